@@ -425,7 +425,7 @@ Partial Module modAdjustments
             ' Only the case-tracking-off branch sets a filter type. With case tracking on, Case
             ' Sts keeps the SFCheckBox default from the loop at the top, unlike Case Nbr above,
             ' which sets a type in both branches.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.Case_Casetracking, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.Case_Casetracking, False)) Then
                 .FilterType = ReportColumnFilter.SFText
             End If
             .ColumnAlias = ReportColumnSelect.SFCaseStatusColumn
@@ -1413,7 +1413,7 @@ Partial Module modAdjustments
             .FilterColumn = "outsource_agency_desc"
             ' With transaction-level agency assignment off, Out Agency filters as text. With it
             ' on, the column keeps the SFCheckBox default from the loop at the top.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.Collections_OutsourceAgency_AssignByTran, False) Then .FilterType = ReportColumnFilter.SFText
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.Collections_OutsourceAgency_AssignByTran, False)) Then .FilterType = ReportColumnFilter.SFText
             .SQLStatement = "62"
             .ColumnAlias = ReportColumnSelect.SFOutsourceAgency
         End With
