@@ -521,7 +521,7 @@ Partial Module modPayments
             ' off does Case Sts get ThreeConditionText. When it is on, Case Sts keeps the
             ' OneConditionText default from the setup loop. The preference is read again here
             ' rather than reused from the Case Nbr block.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.RETURN_CASE_DESCRIPTION, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.RETURN_CASE_DESCRIPTION, False)) Then
                 .FilterType = FilterTypes.ThreeConditionText
             End If
             .ColumnAlias = 2190
@@ -1738,7 +1738,7 @@ Partial Module modPayments
             .ColumnWidth = 0
             .FilterColumn = "outsource_agency_desc"
             ' Added task#24738
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.MULTI_LEVEL_AGENCIES, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.MULTI_LEVEL_AGENCIES, False)) Then
                 .FilterType = FilterTypes.ThreeConditionText
             End If
             .SQLStatement = "62"
