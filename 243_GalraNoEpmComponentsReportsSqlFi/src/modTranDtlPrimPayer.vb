@@ -1031,7 +1031,7 @@ Partial Module modTranDtlPrimPayer
             ' The preference result is used as a Boolean. Only when it is off does this column
             ' switch to filter type 1. When it is on, the column keeps filter type 6 from the
             ' setup loop.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.OutsourcingVisitVendor, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.OutsourcingVisitVendor, False)) Then
                 .FilterType = 1
             End If
             .ColumnGroupByName = "outsource_agency_id"
