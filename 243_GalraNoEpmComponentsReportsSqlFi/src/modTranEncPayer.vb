@@ -423,7 +423,7 @@ Partial Module modTranEncPayer
             .SQLStatement = "17,91"
             ' Case Sts switches to a list filter only when the surgery preference is off.
             ' Otherwise it keeps the string filter set by the initial loop.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.UseSurgery, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.UseSurgery, False)) Then
                 .FilterType = FilterType.List
             End If
             .ColumnAlias = 2190
@@ -1502,7 +1502,7 @@ Partial Module modTranEncPayer
             .FilterColumn = "outsource_agency_desc"
             ' A list filter applies only when multiple outsourcing agencies are not in use.
             ' Otherwise the string filter from the initial loop stays.
-            If Not gcODBC.GetPracticePref(PreferenceKeyID.MultipleOutsourcingAgency, False) Then
+            If Not CBool(gcODBC.GetPracticePref(PreferenceKeyID.MultipleOutsourcingAgency, False)) Then
                 .FilterType = FilterType.List
             End If
             .SQLStatement = "65"
