@@ -1387,7 +1387,7 @@ Partial Module modTranSum
 			' When this practice preference is on, FilterType stays at the CHARACTER default from
 			' the opening loop. Without that loop it would hold whatever a new
 			' MITAREXReportColumns starts with.
-			If Not MITAREXFinancialRptsGlobals.gcODBC.GetPracticePref(PreferenceKeyID.ARDATE_ENTRY_PREFERENCE, False) Then
+			If Not CBool(MITAREXFinancialRptsGlobals.gcODBC.GetPracticePref(PreferenceKeyID.ARDATE_ENTRY_PREFERENCE, False)) Then
 				.FilterType = MITAREXGlobals.ALPHA
 			End If
 			' Filtered by agency description but grouped by agency id, so agencies sharing a
