@@ -206,6 +206,64 @@ Public Class CmnTests
         Assert.Equal(sExpected, CStr(result))
     End Sub
 
+    ' A new CMN with only the height entered is saved on OK: the form chosen (without its questions, which
+    ' are read from the unopened database), OK goes on to the insert, whose first database call reports.
+    <Fact>
+    Public Sub OkSavesANewCmnWhereOnlyTheHeightWasEntered()
+        SignOn("0001")
+        Dim closedItself As Boolean
+        Dim shown = RunCmn(Sub(form)
+                               Dim forms = UiDriver.Find(Of GalraNo.Epm.Components.UI.MITAREXComboEx)(form, "cboCMNFormnumber")
+                               forms.Items.Add(0, "C1", "484" & vbTab & "Oxygen" & vbTab & "E1390")
+                               forms.ListIndex = 0
+                               UiDriver.Find(Of TextBox)(form, "txtHeight").Text = "64"
+                               UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
+                           End Sub, "OK", closedItself)
+        Assert.Equal(3, shown.Count)
+        Assert.Contains("NGEPMCMN.CSQL", shown(2))
+    End Sub
+
+    ' With a date entered, picking a CMN form asks first; No leaves the CMN as it was: no form chosen.
+    <Fact>
+    Public Sub AnsweringNoToAnotherFormKeepsTheCmnAsItWas()
+        SignOn("0001")
+        Dim cmnId As String = "?"
+        Dim index As Integer
+        Dim closedItself As Boolean
+        Dim shown = RunCmn(Sub(form)
+                               CObj(UiDriver.Find(Of Control)(form, "txtCertificationDate")).CtlText = "03/04/2024"
+                               Dim forms = UiDriver.Find(Of GalraNo.Epm.Components.UI.MITAREXComboEx)(form, "cboCMNFormnumber")
+                               forms.Items.Add(0, "C1", "484" & vbTab & "Oxygen" & vbTab & "E1390")
+                               forms.ListIndex = 0
+                               forms.DoClick()
+                               cmnId = form.CMNID
+                               index = forms.SelectedIndex
+                           End Sub, "No", closedItself)
+        Assert.StartsWith("If you change the CMN form", shown.Last())
+        Assert.Null(cmnId)
+        Assert.Equal(-1, index)
+    End Sub
+
+    ' Changing the insurance and cancelling its prompt goes back to the payer chosen before. The combo's
+    ' Change handler is called as the combo raises it on a pick.
+    <Fact>
+    Public Sub CancellingAnInsuranceChangeKeepsThePreviousPayer()
+        SignOn("0001")
+        Dim index As Integer
+        Dim closedItself As Boolean
+        RunCmn(Sub(form)
+                   Dim ins = UiDriver.Find(Of GalraNo.Epm.Components.UI.MITAREXComboEx)(form, "cboIns")
+                   ins.Items.Add(0, "PP1", "First Plan")
+                   ins.Items.Add(1, "PP2", "Second Plan")
+                   ins.SelectedIndex = 0
+                   ins.SelectedIndex = 1
+                   Dim handler = GetType(NGEPMCMN).GetMethod("cboIns_Change", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                   handler.Invoke(form, New Object() {ins, EventArgs.Empty})
+                   index = ins.SelectedIndex
+               End Sub, "Cancel", closedItself)
+        Assert.Equal(0, index)
+    End Sub
+
     ' The CMN list of an encounter on a database object that was never opened (the CMN saved for an
     ' encounter's payer on an open one is VB17's): its Load sets up the list, whose database call
     ' (DBTransMulti of the 170 object) fails, and the list loader has no error handler, so the error
