@@ -223,7 +223,7 @@ Friend Module modAcctSum
             "uds_descendancy_id = per.uds_decendancy_id~ uds_ihs_elig_status_id = per.uds_ihs_elig_status_id~ " & _
             "uds_tribal_class_id = per.uds_tribal_class_id~ uds_consent_to_treat_date = per.uds_consent_to_treat_date~ " & _
             "community_code_id = per.community_code_id~ primary_dental_prov_id = per.primary_dental_prov_id~  " & _
-            "Patient_age_in_months  =DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END " & _
+            "Patient_age_in_months  =" & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd')))", "DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END") & " " & _
             " " & _
             "FROM person per WHERE " & sTFATemp & ".guar_id = per.person_id and " & sTFATemp & ".guar_type = 'P'"
         ' Step 12 applies only to person guarantors (guar_type 'P'). The name is built as "Last,
@@ -598,22 +598,22 @@ Friend Module modAcctSum
         sTSQL = sTSQL & "FROM mstr_lists ml, practice p "
         sTSQL = sTSQL & "WHERE " & sTFATemp & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and " & sTFATemp & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
         ' The UD11 to UD14 columns reference slots 58 to 61 by number.
-        gacTransTS(58).Sql = sTSQL
+        gacTransTS(58).Sql = gcODBC.OracleUpdateStatementConversion(sTSQL, "~")
 
         sTSQL = "UPDATE " & sTFATemp & " SET " & sTFATemp & ".ud_demo12 = ml.mstr_list_item_desc "
         sTSQL = sTSQL & "FROM mstr_lists ml, practice p "
         sTSQL = sTSQL & "WHERE " & sTFATemp & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and " & sTFATemp & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(59).Sql = sTSQL
+        gacTransTS(59).Sql = gcODBC.OracleUpdateStatementConversion(sTSQL, "~")
 
         sTSQL = "UPDATE " & sTFATemp & " SET " & sTFATemp & ".ud_demo13 = ml.mstr_list_item_desc "
         sTSQL = sTSQL & "FROM mstr_lists ml, practice p "
         sTSQL = sTSQL & "WHERE " & sTFATemp & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and " & sTFATemp & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(60).Sql = sTSQL
+        gacTransTS(60).Sql = gcODBC.OracleUpdateStatementConversion(sTSQL, "~")
 
         sTSQL = "UPDATE " & sTFATemp & " SET " & sTFATemp & ".ud_demo14 = ml.mstr_list_item_desc "
         sTSQL = sTSQL & "FROM mstr_lists ml, practice p "
         sTSQL = sTSQL & "WHERE " & sTFATemp & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and " & sTFATemp & ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(61).Sql = sTSQL
+        gacTransTS(61).Sql = gcODBC.OracleUpdateStatementConversion(sTSQL, "~")
 
         sTSQL = gcODBC.OracleUpdateStatementConversion(sTSQL, "~")
         gacTransTS(62).Sql = sTSQL
