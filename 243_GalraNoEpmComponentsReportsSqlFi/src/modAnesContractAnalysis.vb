@@ -1252,7 +1252,7 @@ Module modAnesContractAnalysis
                         "and mstr_list_type = 'ud_demo11' and " &
                         rptTempCH & ".practice_id = p.practice_id " &
                         "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(84).Sql = strLabel
+        gacTransTS(84).Sql = gcODBC.OracleUpdateStatementConversion(strLabel, "~")
 
         strLabel = "UPDATE " & rptTempCH & " " &
                    "SET " & rptTempCH & ".ud_demo12 = ml.mstr_list_item_desc " &
@@ -1261,7 +1261,7 @@ Module modAnesContractAnalysis
                    "and mstr_list_type = 'ud_demo12' and " &
                    rptTempCH & ".practice_id = p.practice_id " &
                    "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(85).Sql = strLabel
+        gacTransTS(85).Sql = gcODBC.OracleUpdateStatementConversion(strLabel, "~")
 
         strLabel = "UPDATE " & rptTempCH & " " &
                    "SET " & rptTempCH & ".ud_demo13 = ml.mstr_list_item_desc " &
@@ -1270,7 +1270,7 @@ Module modAnesContractAnalysis
                    "and mstr_list_type = 'ud_demo13' and " &
                    rptTempCH & ".practice_id = p.practice_id " &
                    "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(86).Sql = strLabel
+        gacTransTS(86).Sql = gcODBC.OracleUpdateStatementConversion(strLabel, "~")
 
         strLabel = "UPDATE " & rptTempCH & " " &
                   "SET " & rptTempCH & ".ud_demo14 = ml.mstr_list_item_desc " &
@@ -1279,7 +1279,7 @@ Module modAnesContractAnalysis
                   "and mstr_list_type = 'ud_demo14' and " &
                   rptTempCH & ".practice_id = p.practice_id " &
                   "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(87).Sql = strLabel
+        gacTransTS(87).Sql = gcODBC.OracleUpdateStatementConversion(strLabel, "~")
 
 
         ' Needs a provider_practice_mstr row for the rendering provider in the charge's practice
