@@ -970,7 +970,7 @@ Module modColFup
                 "and mstr_list_type = 'ud_demo11' " & _
                 "and " & strTempTblName & ".practice_id = p.practice_id " & _
                 "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(50).Sql = psuSQL
+        gacTransTS(50).Sql = gcODBC.OracleUpdateStatementConversion(psuSQL, "~")
 
         psuSQL = "UPDATE " & strTempTblName & " " & _
                 "SET " & strTempTblName & ".ud_demo12 = ml.mstr_list_item_desc " & _
@@ -979,7 +979,7 @@ Module modColFup
                 "and mstr_list_type = 'ud_demo12' " & _
                 "and " & strTempTblName & ".practice_id = p.practice_id " & _
                 "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(51).Sql = psuSQL
+        gacTransTS(51).Sql = gcODBC.OracleUpdateStatementConversion(psuSQL, "~")
 
         psuSQL = "UPDATE " & strTempTblName & " " & _
                 "SET " & strTempTblName & ".ud_demo13 = ml.mstr_list_item_desc " & _
@@ -988,7 +988,7 @@ Module modColFup
                 "and mstr_list_type = 'ud_demo13' " & _
                 "and " & strTempTblName & ".practice_id = p.practice_id " & _
                 "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(52).Sql = psuSQL
+        gacTransTS(52).Sql = gcODBC.OracleUpdateStatementConversion(psuSQL, "~")
 
         psuSQL = "UPDATE " & strTempTblName & " " & _
                 "SET " & strTempTblName & ".ud_demo14 = ml.mstr_list_item_desc " & _
@@ -997,7 +997,7 @@ Module modColFup
                  "and mstr_list_type = 'ud_demo14' " & _
                  "and " & strTempTblName & ".practice_id = p.practice_id " & _
                 "and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(53).Sql = psuSQL
+        gacTransTS(53).Sql = gcODBC.OracleUpdateStatementConversion(psuSQL, "~")
 
 
         'setup selection criteria fields
