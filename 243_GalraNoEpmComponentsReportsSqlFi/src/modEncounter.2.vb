@@ -3311,21 +3311,21 @@ Partial Module modEncounter
             "FROM mstr_lists ml, practice p " & _
             "WHERE " & MainTempTable & ".ud_demo11_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo11' and " & MainTempTable & _
             ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(159).Sql = sScratch
+        gacTransTS(159).Sql = gcODBC.OracleUpdateStatementConversion(sScratch, "~")
 
         sScratch = "UPDATE " & MainTempTable & " " & _
             "SET " & MainTempTable & ".ud_demo12 = ml.mstr_list_item_desc " & _
             "FROM mstr_lists ml, practice p " & _
             "WHERE " & MainTempTable & ".ud_demo12_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo12' and " & MainTempTable & _
             ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(160).Sql = sScratch
+        gacTransTS(160).Sql = gcODBC.OracleUpdateStatementConversion(sScratch, "~")
 
         sScratch = "UPDATE " & MainTempTable & " " & _
             "SET " & MainTempTable & ".ud_demo13 = ml.mstr_list_item_desc " & _
             "FROM mstr_lists ml, practice p " & _
             "WHERE " & MainTempTable & ".ud_demo13_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo13' and " & MainTempTable & _
             ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(161).Sql = sScratch
+        gacTransTS(161).Sql = gcODBC.OracleUpdateStatementConversion(sScratch, "~")
 
 
         sScratch = "UPDATE " & MainTempTable & " " & _
@@ -3333,7 +3333,7 @@ Partial Module modEncounter
             "FROM mstr_lists ml, practice p " & _
             "WHERE " & MainTempTable & ".ud_demo14_id = ml.mstr_list_item_id and mstr_list_type = 'ud_demo14' and " & MainTempTable & _
             ".practice_id = p.practice_id and p.enterprise_id = ml.enterprise_id "
-        gacTransTS(162).Sql = sScratch
+        gacTransTS(162).Sql = gcODBC.OracleUpdateStatementConversion(sScratch, "~")
 
         'Query #170
         'Update the temp table with the section name
