@@ -1670,12 +1670,12 @@ Partial Module modActDtl
 
         iPosition += 1
         With gacColumns(iPosition)
-            ' Referring UPIN # lists its own pair of fragments, 98 and 99, and none of the
-            ' referring provider fragments.
+            ' Referring UPIN # lists 86, which sets the primary payer it matches on, its own pair of
+            ' fragments, 98 and 99, and none of the referring provider fragments.
             .ColumnName = "Referring UPIN #"
             .ColumnWidth = 0
             .FilterColumn = "referring_upin"
-            .SQLStatement = "98,99"
+            .SQLStatement = "86,98,99"
             .ColumnAlias = ColumnAls.UPIN
         End With
 
@@ -2783,12 +2783,12 @@ Partial Module modActDtl
 
         iPosition += 1
         With gacColumns(iPosition)
-            ' Provider # lists 92, 93 and 94, Provider Tax ID lists 95, and Provider CLIA
-            ' lists 96 and 97. None of them lists 36.
+            ' Provider # lists 86 (the primary payer it matches on), 92, 93 and 94, Provider Tax ID
+            ' lists 95, and Provider CLIA lists 96 and 97. None of them lists 36.
             .ColumnName = "Provider #"
             .ColumnWidth = 0
             .FilterColumn = "provider_nbr"
-            .SQLStatement = "92,93,94"
+            .SQLStatement = "86,92,93,94"
             .ColumnAlias = ColumnAls.ProviderNPI
         End With
 
