@@ -34,7 +34,7 @@ Public Class ReportsNarrowedByDatesTests
     End Sub
 
     Private Sub Clean()
-        For Each table In {"practice_payers", "encounter_payer", "person_payer", "charges", "patient_encounter", "patient", "person"}
+        For Each table In {"provider_practice_payers", "practice_payers", "encounter_payer", "person_payer", "charges", "patient_encounter", "patient", "person"}
             Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
         Next
         Exec("DELETE FROM provider_mstr WHERE provider_id = @p0", Gamma)
@@ -104,6 +104,26 @@ Public Class ReportsNarrowedByDatesTests
         Dim row = report.Rows.Single(Function(r) r(report.Columns.IndexOf("Sv It")) <> "")
         Assert.Equal({"OV1", "More, Cora", "1", "$100.00", "$100.00"},
                      {"Sv It", "Pat Name", "COB", "0-30", "Ln Itm Amt"}.Select(Function(c) row(report.Columns.IndexOf(c))))
+    End Sub
+
+    ' The activity detail with its Provider # column, the charge at a location where Dr Gamma has a number for Acme (the
+    ' encounter's first payer) and a default one: Acme's number.
+    <Fact>
+    Public Sub ActivityDetailProviderNumberForTheFirstPayer()
+        Dim location = New Guid("a9999999-0000-0000-0000-000000009586")
+        Exec("UPDATE charges SET location_id = @p0 WHERE practice_id = @p1", location, Practice)
+        Exec("INSERT INTO provider_practice_payers (provider_id, practice_id, location_id, payer_id, provider_nbr, default_payer_ind) VALUES (@p0, @p1, @p2, @p3, 'ACME77', 'N'), (@p0, @p1, @p2, NULL, 'DEF11', 'Y')",
+             New Guid(Gamma), Practice, location, New Guid(Acme))
+        Dim report = RunReport(AddressOf modReportListings.MMRptActivityDetail,
+                               Sub(filter)
+                                   March(filter)
+                                   Dim columns As Object = UiDriver.Find(Of Control)(filter, "lstColumns")
+                                   For i As Integer = 0 To CInt(columns.ListCount) - 1
+                                       If CStr(columns.TextMatrix(i, 3)) = "Provider #" Then columns.Checked(i) = True
+                                   Next
+                               End Sub)
+        Assert.Empty(report.Messages)
+        Assert.Equal({"ACME77"}, report.Column("Provider #").Where(Function(v) v <> "").ToArray())
     End Sub
 
 End Class
