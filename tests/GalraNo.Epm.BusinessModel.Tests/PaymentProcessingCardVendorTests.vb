@@ -17,6 +17,9 @@ Public Class PaymentProcessingCardVendorTests
             Try
                 s.Exec("INSERT INTO practice_misc (practice_id, cc_process_ind, cc_vendor_id, et_debit_ind, et_merchant_id, et_regkey_id) VALUES (@p0, 'Y', '2', 'Y', 'MERCHANT1', 'REGKEY1')", s.PracticeId)
                 s.Exec("UPDATE enterprise_prefs SET cc_vendor_2_ind = 'Y', cc_vendor_2_name = 'Transfirst', cc_vendor_2_user_name = 'tfuser', cc_vendor_2_pwd = 'tfpass' WHERE enterprise_id = @p0", s.EnterpriseId)
+                ' The practice's and the enterprise's preferences read afresh, as the preference screens have them read after a save.
+                s.ODBC.ResetCache(GalraNo.Epm.Components.App.PrefCacheID.mmCacheIDPracMstrPrefs)
+                s.ODBC.ResetCache(GalraNo.Epm.Components.App.PrefCacheID.mmCacheIDEnterprise)
                 ' The host's business model, made on the session's objects as the EPM start makes it.
                 Dim bizModel As New MITAREXBizModel(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
                 Dim tran As New MITAREXTransaction()

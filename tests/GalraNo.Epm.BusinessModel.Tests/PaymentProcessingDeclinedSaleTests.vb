@@ -27,6 +27,9 @@ Public Class PaymentProcessingDeclinedSaleTests
             Next
             s.Exec("INSERT INTO practice_misc (practice_id, cc_process_ind, cc_vendor_id, et_visa_ind, et_debit_ind, et_merchant_id, et_regkey_id) VALUES (@p0, 'Y', '2', 'Y', 'Y', 'MERCHANT1', 'REGKEY1')", s.PracticeId)
             s.Exec("UPDATE enterprise_prefs SET cc_vendor_2_ind = 'Y', cc_vendor_2_name = 'Transfirst', cc_vendor_2_user_name = 'tfuser', cc_vendor_2_pwd = 'tfpass' WHERE enterprise_id = @p0", s.EnterpriseId)
+            ' The practice's and the enterprise's preferences read afresh, as the preference screens have them read after a save.
+            s.ODBC.ResetCache(GalraNo.Epm.Components.App.PrefCacheID.mmCacheIDPracMstrPrefs)
+            s.ODBC.ResetCache(GalraNo.Epm.Components.App.PrefCacheID.mmCacheIDEnterprise)
             s.Exec("INSERT INTO tran_code_mstr (tran_code_id, description, type, source, sign_type, delete_ind) VALUES (CAST(@p0 AS uuid), 'Card payment', 'C', 'P', -1, 'N')", code)
             s.Exec("INSERT INTO practice_defaults (practice_id, def_visa_tran) VALUES (@p0, @p1)", s.PracticeId, code)
             s.Exec("INSERT INTO batches (practice_id, batch_nbr, batch_date, batch_group_nbr, batch_group_date, description, delete_ind, posted_by) VALUES (@p0, '0001', current_date, '0001', current_date, 'Card payments', 'N', @p1)", s.PracticeId, If(posted, CObj(s.UserId), DBNull.Value))
