@@ -23,6 +23,7 @@ namespace GalraNo.Shared.Letters
         /// </summary>
         private static List<ConversionAliasToken> _ApptReminder = null;
         private static List<ConversionAliasToken> _Budget = null;
+        private static string _BudgetType = null;
         private static List<ConversionAliasToken> _DemandAccount = null;
         private static List<ConversionAliasToken> _DemandEncounter = null;
         private static List<ConversionAliasToken> _Recall = null;
@@ -88,13 +89,14 @@ namespace GalraNo.Shared.Letters
                                 case "FTBDGTDFNCT":
                                 case "FTBDGTMISSD":
                                 case "FTBDGTUNDER":
-                                    // This list is built with the letter type of the first budget
-                                    // letter converted. Later budget types reuse that same cached
-                                    // list.
-                                    if (_Budget == null || _Budget.Count <= 0)
+                                    // This list is built with the letter type of the budget
+                                    // letter being converted, and is rebuilt when the budget type
+                                    // changes.
+                                    if (_Budget == null || _Budget.Count <= 0 || _BudgetType != letter.Letter_Type)
                                     {
                                         _conversionList = new Budget();
                                         _Budget = _conversionList.CreateList(letter.Letter_Type);
+                                        _BudgetType = letter.Letter_Type;
                                     }
 
                                     _found = _Budget.Find(x => x.OldIndex == _headerTag.Key);
@@ -226,6 +228,15 @@ namespace GalraNo.Shared.Letters
 
                 _index1 = _text.IndexOf("&");
                 _index2 = _text.IndexOf("&", _index1 + 1);
+                if (_index2 < 0)
+                {
+                    break;
+                }
+                if (_index2 < _index1 + 2)
+                {
+                    _text = _text.Substring(_index2 + 1);
+                    continue;
+                }
                 // The +2 skips "&H". For example, "&H12&" gives "12".
                 _tokentextx = _text.Substring(_index1 + 2, _index2 - (_index1 + 2));
                 // This drops everything up to and including the closing "&", so each pass consumes
@@ -264,10 +275,11 @@ namespace GalraNo.Shared.Letters
                     case "FTBDGTDFNCT":
                     case "FTBDGTMISSD":
                     case "FTBDGTUNDER":
-                        if (_Budget == null || _Budget.Count <= 0)
+                        if (_Budget == null || _Budget.Count <= 0 || _BudgetType != letter.Letter_Type)
                         {
                             _conversionList = new Budget();
                             _Budget = _conversionList.CreateList(letter.Letter_Type);
+                            _BudgetType = letter.Letter_Type;
                         }
 
                         _found = _Budget.Find(x => x.OldIndex == _tokenindex);
