@@ -116,11 +116,10 @@ namespace GalraNo.Shared.Letters
 
             StringBuilder _sbSQL = new StringBuilder(1000);
 
-            // If the pre/post statements cannot be read, no error text is set and bResult stays
-            // false. The error box is shown, but GetData still returns true, so the export goes
-            // ahead without data.
+            // If the pre/post statements cannot be read, bResult stays false. The error box is
+            // shown and GetData returns false, so no export happens.
             if (!GetPrePostSql()) {
-                _DoExport = true;
+                _ErrorMsg = "Error reading pre/post SQL statements.";
                 goto Results;
             }
 
@@ -186,7 +185,7 @@ namespace GalraNo.Shared.Letters
 
             // Execution order is process group, then fire order, then field number. The ALTER
             // entry carries process group "0".
-            _SQLQueries = _SQLQueries.OrderBy(x => x.process_group).ThenBy(x => x.query_fire_order).ThenBy(x => x.field_number).ToList<QueryModel>();
+            _SQLQueries = _SQLQueries.OrderBy(x => SortNumber(x.process_group)).ThenBy(x => SortNumber(x.query_fire_order)).ThenBy(x => SortNumber(x.field_number)).ToList<QueryModel>();
 
             // ReposAlterTableAddColsSql may already have added one ALTER entry. A count of one or
             // less means there are no field queries, and the export proceeds with nothing filled
@@ -256,7 +255,7 @@ namespace GalraNo.Shared.Letters
                         // second is the alias itself, which expands to several columns when the
                         // alias is a comma list such as "a,b". For example, alias "city" with
                         // format 5 selects 'city~F~'=5 and then city.
-                        _SelectFields.Add(new SelectField("'" + _Query.column_alias + "~F~'=" + _Query.default_format, 1, _QFld, _TokenFieldCount));
+                        _SelectFields.Add(new SelectField("'" + _Query.column_alias + "~F~'=" + (string.IsNullOrEmpty(_Query.default_format) ? "NULL" : _Query.default_format), 1, _QFld, _TokenFieldCount));
                         _SelectFields.Add(new SelectField(_Query.column_alias, 2, _QFld, _TokenFieldCount));
                     }
 
@@ -822,9 +821,9 @@ namespace GalraNo.Shared.Letters
                                 sb.Append(_SQLType);
                                 sb.Append(" ");
 
-                                // An empty size string throws here. The catch then ends reading
-                                // for all remaining rows.
-                                if (Convert.ToInt32(_SQLSize) > 0)
+                                // An empty or non-numeric size adds no parentheses.
+                                int _SQLSizeNbr;
+                                if (Int32.TryParse(_SQLSize, out _SQLSizeNbr) && _SQLSizeNbr > 0)
                                 {
                                     sb.Append("(");
                                     sb.Append(_SQLSize);
@@ -1158,6 +1157,15 @@ namespace GalraNo.Shared.Letters
         {
             return (value ?? "").Replace("'", "''");
         }
+
+        /// <summary>
+        /// Returns the numeric value of a sort key, or 0 when it is not a number.
+        /// </summary>
+        private static int SortNumber(string value)
+        {
+            int _n;
+            return Int32.TryParse(value, out _n) ? _n : 0;
+        }
         #endregion
 
         #region Helper Methods
@@ -1374,6 +1382,7 @@ namespace GalraNo.Shared.Letters
                                         isSaveError = true;
                                         throw new Exception(_result);
                                     }
+                                    bReturn = true;
                                 }
                                 else if (_saveResult < 1)
                                 {
