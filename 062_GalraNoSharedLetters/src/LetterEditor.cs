@@ -217,7 +217,7 @@ namespace GalraNo.Shared.Letters
                 }
 
                 //// update the letter
-                if (!newLetterCreated)
+                if (!newLetterCreated && IsSaveSucess)
                     IsSaveSucess = letterRepository.UpdateLetter(ref tempLetter);
 
                 // A letter created in this call is deleted again when the final result is false,
@@ -225,7 +225,7 @@ namespace GalraNo.Shared.Letters
                 if (!IsSaveSucess)
                 {
                     //// undo the new letter
-                    if (isNewLetter)
+                    if (newLetterCreated)
                         letterRepository.DeleteLetter(ref tempLetter);
                 }
                 CurrentLetter = tempLetter;
@@ -235,11 +235,14 @@ namespace GalraNo.Shared.Letters
                     MessageBox.Show("Letter Saved Successfully");
                 }
 
-                // The flags are cleared whether or not the save succeeded, so closing afterwards
+                // The flags are cleared only after a successful save, so closing afterwards
                 // does not prompt again.
-                IsDirty = false;
-                IsFieldDragDrop = false;
-                IsFieldDelete = false;
+                if (IsSaveSucess)
+                {
+                    IsDirty = false;
+                    IsFieldDragDrop = false;
+                    IsFieldDelete = false;
+                }
             }
             catch (Exception ex)
             {
