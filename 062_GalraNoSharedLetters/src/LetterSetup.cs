@@ -229,11 +229,12 @@ namespace GalraNo.Shared.Letters
             // user answers Yes. Content changed only in the editor is not saved from here.
             if (IsDirty && MessageBox.Show("Would you like to save your unsaved changes to the letter name and description?", "Save Changes?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
-                // The name check ignores case. It only shows a message, so the save below still
-                // runs after it.
-                if (LetterParent.Letters.Find((letter) => { return letter.Name.ToLower() == tbName.Text.ToLower(); }) != null)
+                // The name check ignores case and skips the letter being edited. A match stops the
+                // save and keeps the dialog open.
+                if (LetterParent.Letters.Find((letter) => { return !ReferenceEquals(letter, CurrentLetter) && letter.Name.ToLower() == tbName.Text.ToLower(); }) != null)
                 {
                     MessageBox.Show("A letter with this name already exists. Please select another name.", "Letter Exists", MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    return;
                 }
                 CurrentLetter.Name = tbName.Text;
                 CurrentLetter.Description = tbDescription.Text;
