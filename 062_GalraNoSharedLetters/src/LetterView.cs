@@ -217,8 +217,7 @@ private void txExportHeaderTab_Leave(object sender, EventArgs e)
             {
                 if (this.TextFieldIsSelected)
                 {
-                    this.txExportHeaderTab.ContextMenuStrip = this.DeleteMenuStrip;
-                    this.txExportHeaderTab.ContextMenuStrip.Show(this.txExportHeaderTab, new Point(e.X, e.Y));
+                    this.DeleteMenuStrip.Show(this.txExportHeaderTab, new Point(e.X, e.Y));
                 }
                 else
                 {
@@ -367,6 +366,11 @@ txExportHeaderTab.TextFields.Add(_field);
                         okToClose = true;
                     }
                 }
+                else
+                {
+                    MessageBox.Show(@"GalraNo.Shared.Letters - The attempt to save the letter has failed.");
+                    okToClose = false;
+                }
             }
 
             return okToClose;
@@ -505,6 +509,8 @@ return _ok;
 	bool returnOk = true;
             List<string> _fieldNumbers = new List<string>();
             List<string> _letterBodyfieldnumbers = new List<string>();
+            var _savedAliasTokens = new List<Utilities.AliasToken>(CurrentLetter.AliasTokenTable);
+            var _savedExportHeader = new List<DataRepositoryModel>(CurrentLetter.ExportHeader);
 
             try
             {
@@ -558,17 +564,27 @@ foreach(var fNo in _letterBodyfieldnumbers)
 }
 
                     // The export header follows the order of the text fields in the editor. A
-                    // field whose ID has no match in the repository result adds a null entry.
+                    // field with no match by ID or display name in the repository result is skipped.
                     foreach (TextField field in this.txExportHeaderTab.TextFields)
                     {
-                        this.CurrentLetter.ExportHeader.Add(_exportHeaderInDB.Where(x => x.FieldNumber == field.ID.ToString()).FirstOrDefault());
+                        var _model = _exportHeaderInDB.Where(x => x.FieldNumber == field.ID.ToString()).FirstOrDefault()
+                            ?? _exportHeaderInDB.Where(x => x.DisplayName.Trim() == field.Text.Replace("«", "").Replace("»", "").Replace(System.Environment.NewLine, "").Trim()).FirstOrDefault();
+                        if (_model != null)
+                        {
+                            this.CurrentLetter.ExportHeader.Add(_model);
+                        }
                     }
                 }
 
                 returnOk = true;
             }
-            catch
+            catch (Exception ex)
             {
+                CurrentLetter.AliasTokenTable.Clear();
+                CurrentLetter.AliasTokenTable.AddRange(_savedAliasTokens);
+                CurrentLetter.ExportHeader.Clear();
+                CurrentLetter.ExportHeader.AddRange(_savedExportHeader);
+                Helper.MISC.MMErrorMsg(ex, "", "");
                 returnOk = false;
             }
         return returnOk;
