@@ -259,10 +259,14 @@ public partial class LettersList : Form
             }
             else //Desktop Constraint: this is the context menu for hidden letters, when user is showing hidden letters.
             {
-                // For a hidden letter only New and Open are set here. Copy, Edit, UnHide and
-                // Delete keep the default Enabled state of a new item.
+                // For a hidden letter every action, UnHide and Delete included, is controlled by
+                // the LetterAdmin add permission.
                 dgvLetters.ContextMenuStrip.Items[0].Enabled = isAllowedToAdd; 
                 dgvLetters.ContextMenuStrip.Items[1].Enabled = isAllowedToAdd; 
+                dgvLetters.ContextMenuStrip.Items[2].Enabled = isAllowedToAdd;
+                dgvLetters.ContextMenuStrip.Items[3].Enabled = isAllowedToAdd;
+                dgvLetters.ContextMenuStrip.Items[4].Enabled = isAllowedToAdd;
+                dgvLetters.ContextMenuStrip.Items[5].Enabled = isAllowedToAdd;
             }
         }
 
@@ -483,9 +487,8 @@ public partial class LettersList : Form
 
             LetterType lt = new LetterType();
             lt.Letter_Type = newType;
-            // The new type's description is built from the current letter's Description, so
-            // CurrentLetter must be set.
-            lt.Description = "(Copy) " + CurrentLetter.Description;
+            // The new type's description is built from the selected type's Description.
+            lt.Description = "(Copy) " + cmbLetterType.Text;
             lt.PracticeID = Helper.MISC.PracticeID;
             lt.DefaultForm = "";
             lt.Class = "L";
@@ -1042,14 +1045,16 @@ public partial class LettersList : Form
                     switch (e.ColumnIndex)
                     {
                         case 2: //Letter name
-                            // A blank name cancels the edit and reopens it. The checks below still
-                            // run on the blank value.
+                            // A blank name cancels the edit and reopens it. The checks below are
+                            // skipped for the blank value.
                             if (String.IsNullOrWhiteSpace(val))
                             {
                                 MessageBox.Show("Letter Names cannot be blank. Please enter a name.", "Letter Name is blank.", MessageBoxButtons.OK);
                                 dgvLetters.CancelEdit();
                                 e.Cancel = true;
                                 dgvLetters.BeginEdit(true);
+                                blnCancel = true;
+                                break;
                             }
                             // Duplicate names are counted across all letters of this type,
                             // ignoring case, including the letter being edited. The pre-edit name
@@ -1077,6 +1082,7 @@ public partial class LettersList : Form
                                 dgvLetters.CancelEdit();
                                 e.Cancel = true;
                                 dgvLetters.BeginEdit(true);
+                                break;
                             }
                             if (val != _letter.Description)
                             {
