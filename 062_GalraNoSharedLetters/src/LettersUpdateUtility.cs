@@ -83,9 +83,9 @@ namespace GalraNo.Shared.Letters
                         RetrieveLetters(practiceId);
                         SaveLetterTemplate();
                     }
-                    catch(Exception)
+                    catch(Exception ex)
                     {
-                        //do nothing
+                        _Errors.AppendLine("Letters in Practice #" + practiceId + " could not be saved: " + ex.Message);
                     }
 
 
@@ -158,7 +158,7 @@ namespace GalraNo.Shared.Letters
 
                     // Two steps are counted per letter: one here for parsing, and one in
                     // SaveLetterTemplate for saving.
-                    progressBar.Maximum = masterData.Rows.Count;
+                    progressBar.Maximum = masterData.Rows.Count * 2;
 
                     Letter aLetter;
                     foreach (DataRow row in masterData.Rows)
@@ -188,9 +188,9 @@ namespace GalraNo.Shared.Letters
 
                 }
             }
-            catch(Exception)
+            catch(Exception ex)
             {
-                //do nothing
+                _Errors.AppendLine("Letters in Practice #" + practiceID + " could not be updated: " + ex.Message);
             }
             finally
             {
@@ -300,9 +300,9 @@ namespace GalraNo.Shared.Letters
                     adapter.Fill(_availablePractices);
                 }
             }
-            catch(Exception)
+            catch(Exception ex)
             {
-                //do nothing
+                _Errors.AppendLine("The practices with letters to update could not be retrieved: " + ex.Message);
             }
             finally
             {
