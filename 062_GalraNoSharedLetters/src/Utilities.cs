@@ -109,7 +109,7 @@ namespace GalraNo.Shared.Letters
 				if (field.Text.IndexOf("&") >= 0)
 				{
 					_fieldNumber = field.Text.Substring(0, field.Text.IndexOf("&"));
-					_token = field.Text.Replace("&", "");
+					_token = field.Text.Substring(field.Text.IndexOf("&")).Replace("&", "");
 
 					//set extra field attributes
 					field.Editable = false; 
@@ -143,7 +143,7 @@ namespace GalraNo.Shared.Letters
 				if (field.Text.IndexOf("«") >= 0)
 				{
 					_fieldNumber = field.Text.Substring(0, field.Text.IndexOf("«"));
-					_alias = field.Text.Replace("«", "");
+					_alias = field.Text.Substring(field.Text.IndexOf("«")).Replace("«", "");
 					_alias = _alias.Replace("»", "");
 					if (!string.IsNullOrEmpty(_alias))
 					{
@@ -175,11 +175,11 @@ namespace GalraNo.Shared.Letters
 			while (_temp.Contains('&'))
 			{
 				_start = _temp.IndexOf("&");
-				// Codes are taken in pairs of ampersands. The stored code includes its opening
-				// ampersand but not the closing one. An odd ampersand with no partner makes _stop
+				// Codes are taken in pairs of ampersands. The stored code includes neither
+				// ampersand. An odd ampersand with no partner makes _stop
 				// -1 and Substring throws.
 				_stop = _temp.IndexOf("&", _start + 1);
-				_field = _temp.Substring(_start, _stop - _start);
+				_field = _temp.Substring(_start + 1, _stop - _start - 1);
 
 				// Only Token is filled here; the alias, source and field number are left for the
 				// caller to set.
