@@ -324,6 +324,8 @@ namespace GalraNo.GaldaRel.ClientObjects
                         catch (Exception ex)
                         {
                             ExceptionHandler.HandleException(ex);
+                            m_LastErrorMessage = ex.Message;
+                            return;
                         }
 
                         //Wait for the service to stop
@@ -346,11 +348,14 @@ namespace GalraNo.GaldaRel.ClientObjects
             try
             {
                 GalraNo.Core.Logging.Logger.Info("Killing " + this.Name);
-                // Acts only when the service is running and stoppable, and kills every process on
-                // this machine with ProcessName, whatever machine the controller points to.
+                // Acts only when the service is running and stoppable. Processes with ProcessName are
+                // looked up on the machine the controller points to; a remote one cannot be killed
+                // from here, so that error is recorded and no local process is touched.
                 if (this.CanStop)
                 {
-                    System.Diagnostics.Process[] pArr = System.Diagnostics.Process.GetProcessesByName(this.ProcessName);
+                    System.Diagnostics.Process[] pArr = (String.Compare(m_MachineName, Dns.GetHostName(), true) == 0)
+                        ? System.Diagnostics.Process.GetProcessesByName(this.ProcessName)
+                        : System.Diagnostics.Process.GetProcessesByName(this.ProcessName, m_MachineName);
                     foreach (System.Diagnostics.Process p in pArr)
                     {
                         GalraNo.Core.Logging.Logger.Info("Killing " + p.ProcessName);
