@@ -161,8 +161,11 @@ namespace GalraNo.GaldaRel.ClientObjects
         /// </summary>
         public void Refresh()
         {
-            m_Items.Clear();
-            PopulateServiceList();
+            lock (m_Items)
+            {
+                m_Items.Clear();
+                PopulateServiceList();
+            }
         }
 
         /// <summary>
@@ -279,19 +282,27 @@ namespace GalraNo.GaldaRel.ClientObjects
         #region Events
         private void m_Timer_Elapsed(object sender, ElapsedEventArgs e)
         {
-            // The flag only stops overlapping ticks from entering together, and it is not set back
-            // if a controller's Refresh throws, which would stop all later refreshes.
+            // The flag only stops overlapping ticks from entering together; it is set back even
+            // if a controller's Refresh throws.
             if (m_IsRefreshing)
                 return;
 
             m_IsRefreshing = true;
 
-            foreach (GaldaRelServiceController svc in m_Items)
+            try
             {
-                svc.Refresh();
-            }
+                object[] items;
+                lock (m_Items) { items = m_Items.ToArray(); }
 
-            m_IsRefreshing = false;
+                foreach (GaldaRelServiceController svc in items)
+                {
+                    svc.Refresh();
+                }
+            }
+            finally
+            {
+                m_IsRefreshing = false;
+            }
         }
         #endregion
 	}
