@@ -299,11 +299,13 @@ namespace GalraNo.GaldaRel.ClientObjects
                 lock (m_SysMutex)
                 {
                     Logger.Info("Loading Transaction Type Information");
-                    // Statistics are created once, but the file loop below runs on every call, so
-                    // each extra constructor call appends the registration files again.
+                    // Statistics are created once, and the file loop below only loads the
+                    // registration files when they are first created.
+                    bool loadRegFiles = false;
                     if (m_Stats == null)
                     {
                         m_Stats = new TransactionStatistics();
+                        loadRegFiles = true;
                     }
 
                     // get the total number of xml config files for transaction
@@ -313,7 +315,7 @@ namespace GalraNo.GaldaRel.ClientObjects
 
                     // A missing setting converts null to 0, so no files load; non-numeric text
                     // throws and falls to the outer catch, skipping the DSN lists below.
-                    int cntRegFiles = Convert.ToInt32(strRegFiles);
+                    int cntRegFiles = loadRegFiles ? Convert.ToInt32(strRegFiles) : 0;
                     for (int fileIdx = 1; fileIdx <= cntRegFiles; fileIdx++)
                     {
                         regFile = System.Configuration.ConfigurationManager.AppSettings[CFG_NEXMD_MSG_REF_FILE_PREFIX + fileIdx.ToString()];
@@ -431,8 +433,7 @@ namespace GalraNo.GaldaRel.ClientObjects
                 {
                     
                     Logger.Info("Beginning Remoting Configuration");
-                    // A client that was created but failed to connect stays assigned, so later
-                    // calls skip connecting altogether.
+                    // A client that failed to connect is cleared, so later calls try again.
                     if (m_RemotilanroVo == null)
                     {
                         Logger.Info("Loading Remoting Client Information");
@@ -473,6 +474,7 @@ namespace GalraNo.GaldaRel.ClientObjects
                         {
                             // Thrown only to reach the outer catch, which logs it and passes it to
                             // the exception handler; callers do not see it.
+                            m_RemotilanroVo = null;
                             throw new Exception("Unable to connect to the message relay services, " +
                                     "please make sure the message relay service has started");
                         }
