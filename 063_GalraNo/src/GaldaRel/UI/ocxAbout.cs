@@ -138,9 +138,9 @@ namespace GalraNo.GaldaRel.UI
 				g.DrawString(_Copyright, lrgFont, SystemBrushes.ControlText, x, y);
 				y += pixels.Height;
 
-                // The trademark is wrapped into a rectangle starting near the top, so it overlaps
-                // the lines drawn above rather than following them; its measured size is not used.
-                RectangleF rect = new RectangleF(10, pictureBox1.Top + 5,
+                // The trademark is wrapped into a rectangle starting below the lines drawn above;
+                // its measured size is not used.
+                RectangleF rect = new RectangleF(10, y,
                                       pictureBox1.Width - 20, pictureBox1.Height - 50);
 				pixels = g.MeasureString(_TradeMark, lrgFont);
 				g.DrawString(_TradeMark, lrgFont, SystemBrushes.ControlText, rect);
