@@ -260,7 +260,10 @@ namespace GalraNo.GaldaRel.UI
 				else if( grid.DataSource is IListSource )
 					myList = ((IListSource)grid.DataSource).GetList();
 				// An empty or unbound list leaves the columns at their default widths.
-				if( myList == null || myList.Count <= 0 ) return;
+				if( myList == null ) return;
+				if( grid.TableStyles.Count > 0 )
+					grid.TableStyles[0].MappingName = GetMappingName(myList);
+				if( myList.Count <= 0 ) return;
 
 				PropertyDescriptorCollection properties = TypeDescriptor.GetProperties(myList[0]);
 				DataGridTableStyle tableStyle = grid.TableStyles[0];
