@@ -56,6 +56,15 @@ namespace GalraNo.GaldaRel.UI
         void backgroundWorker1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
             timer.Stop();
+            if (e.Error != null)
+            {
+                m_prBar.Value = m_prBar.Minimum;
+                m_prBar.Refresh();
+                this.Cursor = Cursors.Default;
+                ShowMessage(e.Error.Message);
+                m_btnSave.Enabled = true;
+                return;
+            }
             m_prBar.Value = m_prBar.Maximum;
             m_prBar.Refresh();
             this.Cursor = Cursors.Default;
