@@ -390,6 +390,7 @@ namespace GalraNo.NextMD.UI
         {
             // The cursor is not restored in a finally block. TestDataConnection catches its own
             // exceptions, so the reset still runs when the connection fails.
+            if (this.m_CurrentODBCSource == null) return;
             this.Cursor = System.Windows.Forms.Cursors.WaitCursor;
             // TestDataConnection returns the string "OK" on success and the exception message on
             // failure. This check depends on that exact string.
