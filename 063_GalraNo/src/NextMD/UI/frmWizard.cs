@@ -305,12 +305,12 @@ namespace GalraNo.NextMD.UI {
             switch (m_CurrentPage) {
                 case enumWizardPage.pagePassword:
                     // With no new password, Next needs the entered password to equal the stored
-                    // one with its spaces trimmed; a new password needs at least 8 characters
-                    // after trimming.
+                    // one with its spaces trimmed; a new password also needs that match (an empty
+                    // entry where none is stored) and at least 8 characters after trimming.
                     if (string.IsNullOrWhiteSpace(this.ocxPassword1.NewPassword)) {
                         this.btnOk.Enabled = Globals.Config.ConfigurationPassword.Trim().Equals(this.ocxPassword1.Password) && true;
                     } else {
-                        this.btnOk.Enabled = this.ocxPassword1.NewPassword.Trim().Length >= 8;
+                        this.btnOk.Enabled = (Globals.Config.ConfigurationPassword ?? string.Empty).Trim().Equals(this.ocxPassword1.Password) && this.ocxPassword1.NewPassword.Trim().Length >= 8;
                     }
                     break;
 
