@@ -142,7 +142,10 @@ public class TestSuiteInitializer : IDisposable
             }
         }
 
-        File.Move(sourceFile, destFile); 
+        if (File.Exists(sourceFile))
+        {
+            File.Move(sourceFile, destFile);
+        }
     }
 
     /// <summary>
