@@ -35,14 +35,14 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
 
             DatabaseClient db;
             /// <summary>
-            /// The db field must be set before base.Process is called, because the overridden
+            /// The db field must be set before Process is called, because the overridden
             /// Process reads it.
             /// </summary>
             public void DoProcess(EZiREM iREM, DatabaseClient db)
             {
                 this.db = db;
                 EZiREM ackMsg = new EZiREM(agentInfo);
-                base.Process(Purpose.ScheduleActivity, new MessageParsedEventArgs(iREM, ackMsg));
+                Process(Purpose.ScheduleActivity, new MessageParsedEventArgs(iREM, ackMsg));
                 // The success count goes up only when the acknowledgement contains "ACK", and the
                 // asserts expect it to be 1 after the first run and 2 after the second.
                 if (ackMsg.InnerText.Contains("ACK"))
