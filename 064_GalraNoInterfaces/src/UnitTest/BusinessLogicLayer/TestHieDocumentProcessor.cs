@@ -307,7 +307,7 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
             string documentUuid = string.Format("urn:uuid:{0}", Guid.NewGuid());
 
             personId = DBHelpers.AddPerson(agentInfo, Helpers.LastName, "Test_ThatANewDocumentIsReplaced");
-            var iremSubmission1 = ToIrem("CcdDocument.iREM.xml");
+            var iremSubmission1 = ToIrem(@"TestFiles\CcdDocument.iREM.xml");
 
             iremSubmission1.SetNodeValue("/iREM/demographics/patientInfo/ids/ngPersonID", personId.ToString());
             iremSubmission1.SetNodeValue(
@@ -330,7 +330,7 @@ namespace GalraNo.Interfaces.UnitTest.BusinessLogicLayer
             sut.Process(iremSubmission1);
 
             // replacement document
-            string newHashValue = ToBase64String("CcdPseudoHash1.xml");
+            string newHashValue = ToBase64String(@"TestFiles\CcdPseudoHash1.xml");
             // Swapping the content changes the bytes being imported, so the second pass differs
             // from the first by more than its metadata.
             iremSubmission1.SetNodeValue(
