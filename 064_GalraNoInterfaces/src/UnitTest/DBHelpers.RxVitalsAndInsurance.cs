@@ -612,8 +612,8 @@ namespace GalraNo.Interfaces.UnitTest
             {
                 // created_by and modified_by both record the agent's user ID.
                 client.ExecuteNonQuery(@"insert into person_relationship (person_id, related_person_id, relation_code, delete_ind, created_by, modified_by) values (@personID, @related_person_id, @relation_code, @delete_ind, @createdBy, @modifiedBy)",
-                    new SmartParam("@personID", relatedpersonID),
-                    new SmartParam("@related_person_id", personID),
+                    new SmartParam("@personID", personID),
+                    new SmartParam("@related_person_id", relatedpersonID),
                     new SmartParam("@relation_code", relationCode),
                     new SmartParam("@delete_ind", deleteInd),
                     new SmartParam("@createdBy", agentInfo.UserID),
