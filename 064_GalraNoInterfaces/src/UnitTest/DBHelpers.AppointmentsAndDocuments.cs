@@ -506,7 +506,7 @@ namespace GalraNo.Interfaces.UnitTest
             Guid retValue = Guid.Empty;
             using (DatabaseClient sqlConn = CreateDBHelpersDatabaseClient())
             {
-                string doc = File.ReadAllText("TestFiles\\TestDocImport.doc");
+                byte[] doc = File.ReadAllBytes("TestFiles\\TestDocImport.doc");
 
                 EncounterCollection encounters = new EncounterCollection(agentInfo, encounterID, false);
 
@@ -516,7 +516,7 @@ namespace GalraNo.Interfaces.UnitTest
                 document.DocumentDescription = "UnitTests_Word_Document";
                 // FileFormat is taken from the caller, while the file name always ends in ".doc".
                 document.FileFormat = Type;
-                document.Content = System.Text.Encoding.ASCII.GetBytes(doc);
+                document.Content = doc;
                 List<Guid> cats = new List<Guid>();
                 cats.Add(agentInfo.Lookup.CategoryID("UnitTests"));
                 document.Categories = cats;
