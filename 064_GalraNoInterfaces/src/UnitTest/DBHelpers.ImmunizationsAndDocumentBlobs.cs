@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.EMR.Lab.BLL.Orders;
@@ -276,10 +277,9 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.Comment = vaccineName + " comment";
             newOrderedVaccine.Strength = "A1";
             newOrderedVaccine.PrimaryLotNumber = "Lot79";
-            // DateTime.Parse uses the current culture. "9/25/2011" reads as 25 September under a
-            // month-first culture such as en-US, and throws FormatException under a day-first
-            // culture.
-            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            // DateTime.Parse uses the invariant culture, so "9/25/2011" reads as 25 September
+            // whatever the culture of the machine running the tests.
+            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             newOrderedVaccine.Manufacturer.Number = 1;
             newOrderedVaccine.Manufacturer.MVXCode = "M666";
             newOrderedVaccine.Manufacturer.Name = "Merck";
@@ -292,7 +292,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.Site = "Left Thigh";
             newOrderedVaccine.VFCCode = "V01";
             newOrderedVaccine.AdminByPerson = "0";
-            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             immOrderDetail.Vaccines.Add(newOrderedVaccine);
             // VaccineID is read after the vaccine is added, and it is the value stored in the
             // vaccineIds array.
@@ -330,7 +330,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.Comment = "Hepatatis vaccine comment";
             newOrderedVaccine.Strength = "A1";
             newOrderedVaccine.PrimaryLotNumber = "Lot79";
-            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             newOrderedVaccine.Manufacturer.Number = 1;
             newOrderedVaccine.Manufacturer.MVXCode = "M666";
             newOrderedVaccine.Manufacturer.Name = "Merck";
@@ -342,7 +342,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.SiteCode = "LT";
             newOrderedVaccine.Site = "Left Thigh";
             newOrderedVaccine.VFCCode = "V01";
-            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             immOrderDetail.Vaccines.Add(newOrderedVaccine);
             return newOrderedVaccine.VaccineID;
         }
@@ -369,7 +369,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.Comment = "Hepatatis vaccine comment";
             newOrderedVaccine.Strength = "A1";
             newOrderedVaccine.PrimaryLotNumber = "Lot79";
-            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             newOrderedVaccine.Manufacturer.Number = 1;
             newOrderedVaccine.Manufacturer.MVXCode = "M666";
             newOrderedVaccine.Manufacturer.Name = "Merck";
@@ -380,7 +380,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.SiteCode = "LT";
             newOrderedVaccine.Site = "Left Thigh";
             newOrderedVaccine.VFCCode = "V01";
-            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             immOrderDetail.Vaccines.Add(newOrderedVaccine);
             return newOrderedVaccine.VaccineID;
         }
@@ -407,7 +407,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.Comment = "Hepatatis vaccine comment";
             newOrderedVaccine.Strength = "A1";
             newOrderedVaccine.PrimaryLotNumber = "Lot79";
-            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             newOrderedVaccine.Manufacturer.Number = 1;
             newOrderedVaccine.Manufacturer.MVXCode = "M666";
             newOrderedVaccine.Manufacturer.Name = "Merck";
@@ -417,7 +417,7 @@ namespace GalraNo.Interfaces.UnitTest
             newOrderedVaccine.SiteCode = "LT";
             newOrderedVaccine.Site = "Left Thigh";
             newOrderedVaccine.VFCCode = "V01";
-            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+            newOrderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture);
             immOrderDetail.Vaccines.Add(newOrderedVaccine);
             return newOrderedVaccine.VaccineID;
         }
