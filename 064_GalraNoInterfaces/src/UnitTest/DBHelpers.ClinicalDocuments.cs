@@ -68,7 +68,7 @@ namespace GalraNo.Interfaces.UnitTest
                     new SmartParam("@personId", personID),
                     new SmartParam("@categoryId", agentInfo.Lookup.CategoryID("UnitTests")),
                     new SmartParam("@objectType", "D"),
-                    new SmartParam("@objectId", description),
+                    new SmartParam("@objectId", document_id),
                     new SmartParam("@objectDescription", description),
                     new SmartParam("@encounterTimeStamp", DateTime.Now));
 
