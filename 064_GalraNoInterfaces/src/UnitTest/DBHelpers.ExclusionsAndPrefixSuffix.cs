@@ -430,7 +430,7 @@ namespace GalraNo.Interfaces.UnitTest
         {
             using (DatabaseClient dbClient = DBHelpers.CreateDBHelpersDatabaseClient())
             {
-                int _rowCount = dbClient.ExecuteSmartValue("select * from user_todo_list where task_subj ='Unit Test EHR_Task_NoPID' and task_assgn ='G' ").GetInt32Safe();
+                int _rowCount = dbClient.ExecuteSmartValue("select count(*) from user_todo_list where task_subj ='Unit Test EHR_Task_NoPID' and task_assgn ='G' ").GetInt32Safe();
                 return _rowCount > 0 ? true : false;
             }
         }
