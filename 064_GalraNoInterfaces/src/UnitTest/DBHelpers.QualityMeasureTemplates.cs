@@ -679,7 +679,7 @@ namespace GalraNo.Interfaces.UnitTest
 			{
 				try
 				{
-					db.ExecuteNonQuery(@"INSERT INTO OB_postpartPregHx_extended_(enterprise_id, practice_id, person_id,created_by, modified_by, create_timestamp, modify_timestamp,encounterid,txt_snomed_code_liveinf) VALUES(@enterpriseId, @practiceId,@personId,0,0, CAST(0x0000A13C0009B22D AS DateTime), CAST(0x0000A13C0009B22D AS DateTime),@encId, @code,'SNOMED' ) ",
+					db.ExecuteNonQuery(@"INSERT INTO OB_postpartPregHx_extended_(enterprise_id, practice_id, person_id,created_by, modified_by, create_timestamp, modify_timestamp,encounterid,txt_snomed_code_liveinf,txt_snomed_codesys_liveinf) VALUES(@enterpriseId, @practiceId,@personId,0,0, CAST(0x0000A13C0009B22D AS DateTime), CAST(0x0000A13C0009B22D AS DateTime),@encId, @code,'SNOMED' ) ",
 						new SmartParam("@encId", encId),
 						new SmartParam("@enterpriseId", "00001"),
 						new SmartParam("@personId", personID),
