@@ -334,13 +334,10 @@ namespace GalraNo.Interfaces.UnitTest
 		{
 			using (DatabaseClient dbCli = CreateDBHelpersDatabaseClient())
 			{
-				// The table is disposed when the using blocks exit, so callers receive an already
-				// disposed SmartDataTable.
-				using (SmartDataTable dataTable = new SmartDataTable("SELECT closing_date, override_closing_date, note FROM intrf_charge_xref x, charges c WHERE x.internal_rec_id = c.emr_uniq_id AND x.external_rec_id = @externlaChargeId",
-					dbCli, new SmartParam("@externlaChargeId", extChargeId)))
-				{
-					return dataTable;
-				}
+				// The table is returned undisposed, so the caller owns and disposes it.
+				SmartDataTable dataTable = new SmartDataTable("SELECT closing_date, override_closing_date, note FROM intrf_charge_xref x, charges c WHERE x.internal_rec_id = c.emr_uniq_id AND x.external_rec_id = @externlaChargeId",
+					dbCli, new SmartParam("@externlaChargeId", extChargeId));
+				return dataTable;
 			}
 		}
 
