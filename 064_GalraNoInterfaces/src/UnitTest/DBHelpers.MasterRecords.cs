@@ -413,13 +413,14 @@ namespace GalraNo.Interfaces.UnitTest
 			using (DatabaseClient dbClient = CreateDBHelpersDatabaseClient())
 			{
 				ZipCodeCollection zips = new ZipCodeCollection(agentInfo);
-				// Only City is set. The zip value "19044" is used for the lookup but never
-				// assigned, so a newly created row depends on whatever New() gives Zip.
+				// The zip value "19044" is used for the lookup and is also assigned, so a newly
+				// created row carries it.
 				ZipCode zip = zips.FindZipCode("19044");
 				if (zip == null)
 				{
 					zip = zips.New();
 				}
+				zip.Zip = "19044";
 				zip.City = "Horsham";
 				zip.ModifiedBy = 1;
 				zip.CreatedBy = 1;
