@@ -237,15 +237,12 @@ namespace GalraNo.Interfaces.UnitTest
         {
             using (DatabaseClient db = CreateDBHelpersDatabaseClient())
             {
-                // The using block disposes the table before the caller receives it, so callers get
-                // a disposed SmartDataTable.
-                using (SmartDataTable sdt = new SmartDataTable(
+                // The caller receives the table undisposed and is responsible for disposing it.
+                SmartDataTable sdt = new SmartDataTable(
                     @"select int_id,guid_id from intrf_lab_order_tests_g_xref xref inner join lab_order_tests labs on xref.guid_id = labs.order_test_id where labs.order_num = @LabId",
                     db,
-                    new SmartParam("@LabId", LabId)))
-                {
-                    return sdt;
-                }
+                    new SmartParam("@LabId", LabId));
+                return sdt;
             }
         }
         ///***************************************************************************************
