@@ -100,6 +100,7 @@ namespace GalraNo.Interfaces.UnitTest.DataModel
         [TearDown]
         public void TearDown()
         {
+            agentInfo.Options["Archive_Document_Ignore_Document_DSN"] = new NGValue("No");
             // localDocPath is set only by ThrowsForDocumentWithoutBinaryDataDoc. That test ends in
             // the expected exception, so its file is deleted here.
             if (File.Exists(localDocPath))
@@ -122,11 +123,11 @@ namespace GalraNo.Interfaces.UnitTest.DataModel
 
         private void RestoreEmrPreferences()
         {
-            if (!string.IsNullOrEmpty(initialDsnPreference))
+            if (initialDsnPreference != null)
             {
                 DBHelpers.SetGlobalEMRPreference(DOCUMENT_DSN_PREFID, initialDsnPreference);
             }
-            if (!string.IsNullOrEmpty(initialDocumentPathPreference))
+            if (initialDocumentPathPreference != null)
             {
                 DBHelpers.SetGlobalEMRPreference(LOCAL_DOC_PATH_PREFID, initialDocumentPathPreference);
             }
@@ -492,10 +493,18 @@ namespace GalraNo.Interfaces.UnitTest.DataModel
             switch (preferenceId)
             {
                 case DOCUMENT_DSN_PREFID:
-                    initialDsnPreference = DBHelpers.SetGlobalEMRPreference(preferenceId, preferenceValue);
+                    string replacedDsn = DBHelpers.SetGlobalEMRPreference(preferenceId, preferenceValue);
+                    if (initialDsnPreference == null)
+                    {
+                        initialDsnPreference = replacedDsn;
+                    }
                     break;          
                 case LOCAL_DOC_PATH_PREFID:
-                    initialDocumentPathPreference = DBHelpers.SetGlobalEMRPreference(preferenceId, preferenceValue);
+                    string replacedPath = DBHelpers.SetGlobalEMRPreference(preferenceId, preferenceValue);
+                    if (initialDocumentPathPreference == null)
+                    {
+                        initialDocumentPathPreference = replacedPath;
+                    }
                     break;
                 default:
                     throw new InvalidOperationException();
