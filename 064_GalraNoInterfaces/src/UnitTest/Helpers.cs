@@ -170,7 +170,7 @@ namespace GalraNo.Interfaces.UnitTest
                     break;
                 }
 
-                foreach (LogEventArgs log in logList)
+                foreach (LogEventArgs log in logList.ToArray())
                 {
                     if ((log.msg.level == level) && (log.msg.msg.IndexOf(stringToFind) != -1))
                     {
