@@ -90,14 +90,15 @@ namespace GalraNo.Interfaces.UnitTest
             //Remove encounter id from
             var xeEncounter = this.iREM.GetNode("/iREM/encounters/encounter");
             // With the encounter id removed, processing or committing is expected to throw;
-            // Assert.Fail sits inside the try, so the empty catch also swallows the assertion's
-            // own exception and this test cannot fail.
+            // Assert.Fail sits inside the try, so the assertion's own exception is rethrown
+            // ahead of the empty catch and the test can fail.
             xeEncounter.InnerNode.RemoveChild(this.iREM.GetNode("/iREM/encounters/encounter/id").InnerNode);
             try
             {
                 ProcessAndCommit();
                 Assert.Fail();
             }
+            catch (AssertionException) { throw; }
             catch (Exception) { }
         }
 
