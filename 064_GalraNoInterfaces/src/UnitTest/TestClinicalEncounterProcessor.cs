@@ -207,6 +207,7 @@ namespace GalraNo.Interfaces.UnitTest
 				encounterNode.SetNodeValue("provider/externalID", "123456");
 				clinicalEncProcessor = new ClinicalEncounterProcessor(agentInfo);
 				clinicalEncProcessor.Process(iREM, Purpose.REQUEST_ENCOUNTER);
+				Assert.Fail("Expected HoldingTankException was not thrown.");
 			}
 			catch(Exception ex)
 			{
@@ -238,6 +239,7 @@ namespace GalraNo.Interfaces.UnitTest
 				encounterNode.SetNodeValue("location/id/@externalID", "123456");
 				clinicalEncProcessor = new ClinicalEncounterProcessor(agentInfo);
 				clinicalEncProcessor.Process(iREM, Purpose.REQUEST_ENCOUNTER);
+				Assert.Fail("Expected HoldingTankException was not thrown.");
 			}
 			catch(Exception ex)
 			{
