@@ -17,12 +17,12 @@ namespace GalraNo.Interfaces.UnitTest
             SubClassAgentOptions options = new SubClassAgentOptions();
             AgentInfo agent = new AgentInfo("TestAgentInfo","noType",options,DBInfo.Instance.ConnectionString);
             
-            // Only the message is checked; if GetPersonNumber does not throw, no assertion runs
-            // and the test passes.
+            // Only the message is checked; if GetPersonNumber does not throw, the test fails.
             try
             {
                 Lookup lkp = new Lookup(agent);
                 lkp.GetPersonNumber(wrongGuid);
+                Assert.Fail(string.Format("Expected an exception for personID='{0}'", wrongGuid));
             }
             catch (Exception ex)
             {
