@@ -295,9 +295,19 @@ namespace GalraNo.Interfaces.UnitTest
                     while (servicingServerList.Count > 0)
                     {
                         serverConnectDisconnectEvtRecv.Reset();
-                        servicingServerList[0].Stop();
-                        Thread.Sleep(800); // hack!
-                        Assert.IsTrue(serverConnectDisconnectEvtRecv.WaitOne(new TimeSpan(0, 0, 0, 10, 0), false));
+                        ITransportProvider serving = servicingServerList[0];
+                        // The lock is released while waiting so the disconnect handler can run.
+                        Monitor.Exit(this);
+                        try
+                        {
+                            serving.Stop();
+                            Thread.Sleep(800); // hack!
+                            Assert.IsTrue(serverConnectDisconnectEvtRecv.WaitOne(new TimeSpan(0, 0, 0, 10, 0), false));
+                        }
+                        finally
+                        {
+                            Monitor.Enter(this);
+                        }
                     }
                 }
             }
