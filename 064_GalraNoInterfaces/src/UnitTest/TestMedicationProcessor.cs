@@ -93,10 +93,14 @@ namespace GalraNo.Interfaces.UnitTest
 			{
 				ProcessAndCommit();
 				
-				// Reached only if processing succeeds; the catch below accepts any exception, so
-				// the test passes on any failure, not just the rejection of a chart without an
-				// encounter.
+				// Reached only if processing succeeds; the catch below accepts any exception other
+				// than an assertion failure, so the test passes on any failure, not just the
+				// rejection of a chart without an encounter.
 				Assert.Fail();
+			}
+			catch( AssertionException )
+			{
+				throw;
 			}
 			catch( Exception )
 			{
@@ -117,6 +121,10 @@ namespace GalraNo.Interfaces.UnitTest
 				
 				Assert.Fail();
 			}
+			catch( AssertionException )
+			{
+				throw;
+			}
 			catch( Exception )
 			{
 			}
@@ -132,6 +140,10 @@ namespace GalraNo.Interfaces.UnitTest
 				ProcessAndCommit();
 				
 				Assert.Fail();
+			}
+			catch( AssertionException )
+			{
+				throw;
 			}
 			catch( Exception )
 			{
