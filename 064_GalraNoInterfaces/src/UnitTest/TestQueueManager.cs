@@ -64,7 +64,9 @@ namespace GalraNo.Interfaces.UnitTest
         private void HandleQueueEvent(Object sender, QueueEntryEventArgs e)
         {
             // Runs on the worker thread. entryCount and currentItem are read by the test thread
-            // only after it waits on evtQueueEntry.
+            // only after it waits on evtQueueEntry. The previous signal must be consumed (Reset)
+            // before the next entry is recorded, so no signal or item is overwritten.
+            while (evtQueueEntry.WaitOne(0, false)) Thread.Sleep(10);
             entryCount++;
             currentItem = e.Entry;
             // Marking the entry COMPLETED plays the part of a successful handler.
@@ -409,6 +411,7 @@ namespace GalraNo.Interfaces.UnitTest
             for (ii = 0; ii < max; ii++)
             {
                 evtQueueEntry.WaitOne(new TimeSpan(0, 0, 5), false);
+                QueueEntry item = currentItem;
                 evtQueueEntry.Reset();
                 // After entries 2 and 4 (ii = 2 and 4) a batch boundary has been crossed, so the
                 // loop waits for that batch's completion.
@@ -425,11 +428,11 @@ namespace GalraNo.Interfaces.UnitTest
                 // % 2 = 1. Earlier entries come from full batches of 2.
                 if (((max - ii)/exportMgr.BatchSize) == 0)
                 {
-                    Assert.AreEqual(currentItem.ParentCollection.Count, max%exportMgr.BatchSize);
+                    Assert.AreEqual(item.ParentCollection.Count, max%exportMgr.BatchSize);
                 }
                 else
                 {
-                    Assert.AreEqual(currentItem.ParentCollection.Count, exportMgr.BatchSize);
+                    Assert.AreEqual(item.ParentCollection.Count, exportMgr.BatchSize);
                 }
             }
 
