@@ -191,7 +191,7 @@ namespace GalraNo.Interfaces.UnitTest
             Assert.IsTrue(this.serverProvider.ThreadIsRunning == true); //first time started       
 
             //start again
-            SafeStartProvider();
+            this.serverProvider.Start();
             Assert.IsTrue(this.serverProvider.ThreadIsRunning == true);
 
             SafeStopProvider();
@@ -294,9 +294,10 @@ namespace GalraNo.Interfaces.UnitTest
         [Test]
         public void Test_HL7MultipleMessages()
         {           
-            // The base provider is started here and shares the input folder with the HL7 provider,
-            // but it is never stopped in this test.
+            // The base provider is started here to set up the agent, and is stopped again before
+            // the HL7 provider uses the input folder.
             this.SafeStartProvider();
+            this.SafeStopProvider();
 
             File.Copy(@"MultipleHL7Messages.txt", this.inputFolder + @"\MultipleHL7Messages.txt", true);
 
