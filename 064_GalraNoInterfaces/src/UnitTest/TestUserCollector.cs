@@ -192,7 +192,7 @@ namespace GalraNo.Interfaces.UnitTest
 			// With the provider missing, the user part is still written while contactInfo is
 			// absent.
 			Assert.IsNull( iREM.GetNode( "/iREM/header/user/contactInfo" ) );
-            DBHelpers.RemoveProviderUserReln(0, "0001");
+            DBHelpers.RemoveProviderUserReln(0, "0002");
 		}
 	}
 }
