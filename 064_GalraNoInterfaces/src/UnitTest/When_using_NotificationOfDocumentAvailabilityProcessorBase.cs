@@ -155,7 +155,7 @@ namespace GalraNo.Interfaces.UnitTest
 			// Passes only if metadata was retrieved and the default RHIO id was requested during
 			// act.
 			mockXdsService.VerifyAllExpectations();
-			Mocked<IHieGatewayServiceFactory>().VerifyAllExpectations();
+			mockedHieGatewayServiceFactory.VerifyAllExpectations();
 		}
 	}
 }
