@@ -220,9 +220,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
       var collector = new DemographicsCollector(agentInfo);
       collector.Collect(iREM, queueEntry);
 
-      // Expects one relatives node, which confirms the N row was skipped rather than emitted
-      // twice.
-      int count = iREM.GetNodes("/iREM/demographics/relatives").Count;
+      // Expects one entry under the relatives node, which confirms the N row was skipped rather
+      // than emitted twice.
+      int count = iREM.GetNodes("/iREM/demographics/relatives/*").Count;
       Assert.That(count, Is.EqualTo(1));
     }
 
