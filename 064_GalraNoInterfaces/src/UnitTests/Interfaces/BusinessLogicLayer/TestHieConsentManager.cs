@@ -103,7 +103,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
             
             bool consent = sut.HasConsent("00001", "0001", pid, Convert.ToInt32(agentInfo.ExternalSystemID), ConsentType.Patient);
             var policy = DBHelpers.GetPolicy(HieConsentRuleModel.Constants.POLICY_LEVEL_PRACTICE, ConsentModelType.FullPrevious);
-            bool expected = policy.DefaultEffectCode == HieConsentRuleModel.Constants.POLICY_EFFECT_NO;
+            bool expected = policy.DefaultEffectCode == Helpers.POLICY_EFFECT_YES;
             Assert.AreEqual(expected, consent);
         }
 
