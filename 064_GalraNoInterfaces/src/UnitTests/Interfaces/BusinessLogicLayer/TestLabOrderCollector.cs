@@ -123,12 +123,12 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
 
             LabOrderCollector collector = null;
             Decimal count;
-            // If Collect throws no ExportErrorException, the catch block is skipped and the test
-            // passes without any assertion.
+            // If Collect throws no ExportErrorException, the test fails.
             try
             {
                 collector = new LabOrderCollector(agentInfo);
                 collector.Collect(iREM, queueEntry);
+                Assert.Fail("Expected ExportErrorException for an order lacking insurance.");
             }
             catch (ExportErrorException ex)
             {
@@ -166,6 +166,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
             {
                 collector = new LabOrderCollector(agentInfo);
                 collector.Collect(iREM, queueEntry);
+                Assert.Fail("Expected ExportErrorException for an order lacking a diagnosis.");
             }
             catch (ExportErrorException ex)
             {
