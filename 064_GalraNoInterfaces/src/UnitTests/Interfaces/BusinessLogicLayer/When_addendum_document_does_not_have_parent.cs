@@ -128,7 +128,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
           Arg<string>.Is.Equal(this.QueueEntry.EnterpriseID),
           Arg<string>.Is.Equal(this.QueueEntry.PracticeID),
           Arg<Guid>.Is.Equal(this.QueueEntry.PersonID),
-          Arg<int>.Is.Equal(this.AgentInfo.ExternalSystemID),
+          Arg<int>.Is.Equal(Convert.ToInt32(this.AgentInfo.ExternalSystemID)),
           Arg<ConsentType>.Is.Equal(ConsentType.Patient))).Return(true);
     }
     private void SetupHieGatewayExpectations()
@@ -309,7 +309,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
     public void Should_call_XdsService_with_RetrieveRelatedDocumentMetadata_request()
     {
       var request = (RetrieveRelatedDocumentMetadataRequest)this.mockedXdsService.GetArgumentsForCallsMadeOn(xds => xds.RetrieveRelatedDocumentMetadata(null))[0][0];
-      request.AssociationTypes.ForEach(a => Assert.That(a != HieAssociationType.Append || a != HieAssociationType.Replace));
+      request.AssociationTypes.ForEach(a => Assert.That(a == HieAssociationType.Append || a == HieAssociationType.Replace));
       request.DocumentMetadataInfos.ForEach(m => Assert.That(m.DocumentId == DocumentId2));
     }
 
