@@ -390,13 +390,13 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
         [Test]
         public void Should_continue_and_use_XdsService()
         {
-            mockedXdsService.VerifyAllExpectations();
+            mockedXdsService.AssertWasCalled(xds => xds.FindAvailableDocuments(Arg<Messages.FindAvailableDocumentsRequest>.Is.Anything));
         }
 
         [Test]
         public void Should_continue_and_use_GalraNoService()
         {
-            mockedGalraNoService.VerifyAllExpectations();
+            mockedGalraNoService.AssertWasCalled(galraNoService => galraNoService.StoreHieDocument(Arg<StoreHieDocumentRequest>.Is.Anything));
         }
     }
 }
