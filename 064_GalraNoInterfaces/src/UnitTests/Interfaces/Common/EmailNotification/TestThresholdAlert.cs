@@ -32,7 +32,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.Common.EmailNotification
             sut.EmailRecipients = new List<string> { "email@g.com" };
             sut.Threshold = new Threshold
             {
-                ThresholdType = ThresholdType.Warning,
+                ThresholdType = ThresholdType.Success,
                 ThresholdValue = 1
             };
             sut.AgentList = new List<string> { "agent1", "agent2" };
@@ -64,7 +64,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.Common.EmailNotification
             Assert.AreEqual(sut.RateLimit, FireRateLimits.PerHour);
             Assert.AreEqual(sut.EmailRecipients.Count, 1);
             Assert.AreEqual(sut.EmailRecipients[0], "email@g.com");
-            Assert.AreEqual(sut.Threshold.ThresholdType, ThresholdType.Success);
+            Assert.AreEqual(sut.Threshold.ThresholdType, ThresholdType.Error);
             Assert.AreEqual(sut.Threshold.ThresholdValue, 7);
             Assert.AreEqual(sut.AgentList.Count, 2);
             Assert.AreEqual(sut.AgentList[0], "agent1");
