@@ -129,7 +129,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // the sdtc namespace prefix. For example, code "106" with value set
                     // "2.16.840.1.113883.3.464.1003.196.12.1214" matches only an entry element
                     // carrying all three values.
-                    string xpath = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code,code.CodingSystem.Identifier, valueSetId);
+                    string xpath = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code,code.CodingSystem.Identifier, valueSetId);
                     // At least one match is enough, so the same code appearing in several entries
                     // still passes. The message repeats the triple so a failure shows which code,
                     // system and value set were not found.
