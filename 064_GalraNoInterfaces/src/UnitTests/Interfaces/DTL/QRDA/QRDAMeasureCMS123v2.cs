@@ -48,7 +48,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             // sdtc prefix.
             foreach (var ccd in CustomDataCodes)
                 foreach (var valueSetId in ccd.ValueSetIds)
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", ccd.Code, ccd.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", ccd.Code, ccd.CodingSystem.Identifier, valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", ccd.Code, ccd.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", ccd.Code, ccd.CodingSystem.Identifier, valueSetId));
         }
 
         #region Properties
