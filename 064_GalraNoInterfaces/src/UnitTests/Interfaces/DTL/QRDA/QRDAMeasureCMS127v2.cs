@@ -36,7 +36,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 				{
 					// Attribute values are matched exactly. The valueSet attribute is found by its
 					// prefixed name "sdtc:valueSet".
-					var xphrase = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", customDataCode.Code, customDataCode.CodingSystem.Identifier,valueSetId);
+					var xphrase = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", customDataCode.Code, customDataCode.CodingSystem.Identifier,valueSetId);
 					var nodes = qrdaDom.GetNodes(xphrase);
 					Assert.GreaterOrEqual(nodes.Count,1 ,string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",customDataCode.Code,customDataCode.CodingSystem.Identifier,valueSetId));
 				}
