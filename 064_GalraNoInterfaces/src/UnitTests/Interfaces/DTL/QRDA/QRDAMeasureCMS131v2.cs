@@ -56,7 +56,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     var nodes =
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 codingSystemCode.Code, codingSystemCode.CodingSystem.Identifier, valueSetId));
                     // GreaterOrEqual with 1 allows the same code to appear in several entries.
                     // Zero matches fails and the message names the missing triple.
