@@ -73,7 +73,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 foreach (String valueSetId in code.ValueSetIds)
                 {
                     // Prepare query string formats for the given code formats.
-                    String query = String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*"
+                    String query = String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*"
                         + "[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                         code.Code, code.CodingSystem.Identifier, valueSetId);
 
