@@ -56,7 +56,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // Passes only if some entry descendant carries all three attributes: the code,
                     // the OID of the coding system and sdtc:valueSet. A code written without its
                     // value set fails. The assertion message reports every piece of the mismatch.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId));
                 }
             }
         }
