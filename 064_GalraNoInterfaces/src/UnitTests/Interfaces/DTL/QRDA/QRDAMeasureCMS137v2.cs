@@ -58,7 +58,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     var childCount =
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 codingSystemCode.Code,
                                 codingSystemCode.CodingSystem.Identifier,
                                 valueSetId)).Count;
