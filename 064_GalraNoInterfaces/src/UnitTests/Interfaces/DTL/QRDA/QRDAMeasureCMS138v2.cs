@@ -36,7 +36,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     var nodes =
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 codingSystemCode.Code, codingSystemCode.CodingSystem.Identifier, valueSetId));
                     Assert.GreaterOrEqual(nodes.Count, 1, string.Format(
                         "Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",
