@@ -75,7 +75,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA {
           Assert.GreaterOrEqual(
             qrdaDom.GetNodes(string.Format(
               "/ClinicalDocument/component/structuredBody/component/section/entry"
-              + "///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+              + "//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
               customDataCode.Code, customDataCode.CodingSystem.Identifier, valueSetId)).Count,
             1,
             string.Format(
