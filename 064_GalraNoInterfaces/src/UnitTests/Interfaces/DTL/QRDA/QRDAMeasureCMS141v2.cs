@@ -36,13 +36,13 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 // value sets must appear once for each of them.
                 foreach (var valueSetId in codingSystemCode.ValueSetIds)
                 {
-                    // The triple-slash step in the path selects any descendant under an entry, so
+                    // The double-slash step in the path selects any descendant under an entry, so
                     // the match holds however deeply the coded element is nested. Code, code
                     // system and sdtc:valueSet must all sit on the same element.
                     var childCount =
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 codingSystemCode.Code,
                                 codingSystemCode.CodingSystem.Identifier,
                                 valueSetId)).Count;
