@@ -41,7 +41,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             // code, code-system identifier and sdtc:valueSet.
             foreach (var pair in CustomDataCodes)
                 foreach (var id in pair.ValueSetIds)
-                    NUnit.Framework.Assert.GreaterOrEqual(qrdaDom.GetNodes($"/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{pair.Code}' and @codeSystem='{pair.CodingSystem.Identifier}' and @*[name()='sdtc:valueSet']='{id}']").Count,
+                    NUnit.Framework.Assert.GreaterOrEqual(qrdaDom.GetNodes($"/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{pair.Code}' and @codeSystem='{pair.CodingSystem.Identifier}' and @*[name()='sdtc:valueSet']='{id}']").Count,
                         1,
                         $"Could not locate [Code='{pair.Code}',CodeSystem='{pair.CodingSystem.Identifier}', ValueSetId = '{id}'] in the agent's output.");
         }
