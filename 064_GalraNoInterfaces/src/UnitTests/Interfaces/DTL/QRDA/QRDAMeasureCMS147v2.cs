@@ -19,6 +19,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 		/// back to remove that order.
 		/// </summary>
 		private Guid immunizationOrderId;
+		private Guid immunizationOrderId2;
 
 		#endregion
 		/// <summary>
@@ -335,10 +336,10 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 			UnitTest.DBHelpers.AddProToHistoriesMaster(agentInfo, patientPersonId, "0001", encounterId1, "302497006", "code_surgical_management");
 			UnitTest.DBHelpers.AddProToHistoriesMaster(agentInfo, patientPersonId, "0001", encounterId1, "14684005", "code_surgical_management");
 
-			// Each call returns the new order's id, which is kept in immunizationOrderId for
-			// removal.
+			// Each call returns the new order's id, which is kept in immunizationOrderId and
+			// immunizationOrderId2 for removal.
 			immunizationOrderId = UnitTest.DBHelpers.AddImmunizationOrderVaccine (agentInfo, patientPersonId, encounterId1, 111, "influenza virus vaccine, live, attenuated, for intranasal use");
-			immunizationOrderId = UnitTest.DBHelpers.AddImmunizationOrderVaccine (agentInfo, patientPersonId, encounterId1, 135, "influenza, high dose seasonal, preservative-free");
+			immunizationOrderId2 = UnitTest.DBHelpers.AddImmunizationOrderVaccine (agentInfo, patientPersonId, encounterId1, 135, "influenza, high dose seasonal, preservative-free");
 
 			// Adds a quality-measure exclusion on the same encounter. RemoveCQMExclusion later
 			// deletes it by patient alone.
@@ -352,8 +353,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 		public override void RemoveCustomPatientData ()
 		{
 			UnitTest.DBHelpers.ClearHistoriesMaster(agentInfo, patientPersonId);
-			// Removal here is by the single stored order id, not by patient.
+			// Removal here is by the stored order ids, not by patient.
 			UnitTest.DBHelpers.RemoveImmunizationOrderVaccine (agentInfo, immunizationOrderId);
+			UnitTest.DBHelpers.RemoveImmunizationOrderVaccine (agentInfo, immunizationOrderId2);
 
 			UnitTest.DBHelpers.RemoveCQMExclusion (agentInfo, patientPersonId);
 		}
