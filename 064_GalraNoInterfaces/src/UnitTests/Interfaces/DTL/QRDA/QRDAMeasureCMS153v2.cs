@@ -57,7 +57,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // A match needs the code, the coding system identifier and sdtc:valueSet all
                     // on the same element somewhere under a section entry. Here 472837007 has to
                     // carry 2.16.840.1.113883.3.464.1003.111.12.1010.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",code.Code,code.CodingSystem.Identifier,valueSetId)).Count,1,String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code,code.CodingSystem.Identifier,valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",code.Code,code.CodingSystem.Identifier,valueSetId)).Count,1,String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code,code.CodingSystem.Identifier,valueSetId));
                 }
             }
         }
