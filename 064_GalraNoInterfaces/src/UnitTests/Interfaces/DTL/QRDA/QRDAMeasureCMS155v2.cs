@@ -62,7 +62,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // Each code must appear at least once, with its code system and value set
                     // together on one element, anywhere below a section entry. A code that is
                     // present but carries a different sdtc:valueSet still fails.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", c.Code, c.CodingSystem.Identifier, vsId)).Count, 1, String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", c.Code, c.CodingSystem.Identifier, vsId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", c.Code, c.CodingSystem.Identifier, vsId)).Count, 1, String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", c.Code, c.CodingSystem.Identifier, vsId));
                 }
             }
         }
