@@ -26,7 +26,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                // The XPath matches any element below an entry whose code, codeSystem and
                // sdtc:valueSet attributes all match; one hit is enough, and duplicates are
                // allowed.
-               Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId)).Count, 1,
+               Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId)).Count, 1,
                    string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId));
             }
          }
