@@ -42,7 +42,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 {
                     // The code, code system and value set must all sit on the same element for it
                     // to count as a match.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", c.Code, c.CodingSystem.Identifier, vsId)).Count, 1, String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", c.Code, c.CodingSystem.Identifier, vsId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", c.Code, c.CodingSystem.Identifier, vsId)).Count, 1, String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", c.Code, c.CodingSystem.Identifier, vsId));
                 }
             }
         }
