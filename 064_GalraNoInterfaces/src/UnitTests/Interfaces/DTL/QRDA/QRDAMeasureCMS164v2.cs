@@ -49,7 +49,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 // The element must carry code, code system OID and sdtc:valueSet together; a code
                 // emitted under a different value set does not count. At least one match is
                 // required, so duplicates are allowed.
-                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, vsId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code, code.CodingSystem.Identifier, vsId));
+                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, vsId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code, code.CodingSystem.Identifier, vsId));
             }
         }
 
