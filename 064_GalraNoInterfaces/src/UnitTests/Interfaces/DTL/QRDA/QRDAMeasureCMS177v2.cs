@@ -33,7 +33,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     var index =
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 customDataCodes.Code,
                                 customDataCodes.CodingSystem.Identifier,
                                  valueSetId));
