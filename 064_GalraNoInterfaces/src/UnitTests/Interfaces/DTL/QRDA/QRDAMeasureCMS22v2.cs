@@ -22,7 +22,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             {
                // Any descendant element of an entry counts; matching requires the code, codeSystem
                // and sdtc:valueSet attributes together.
-               Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId)).Count, 1,
+               Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId)).Count, 1,
                    String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeinfo.Code, codeinfo.CodingSystem.Identifier, valueSetId));
             }
          }
