@@ -32,7 +32,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     Assert.GreaterOrEqual(
                         qrdaDom.GetNodes(
                             string.Format(
-                                "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                                "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                 t.Code, t.CodingSystem.Identifier, valueSetId)).Count, 1,
                         string.Format(
                             "Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",
