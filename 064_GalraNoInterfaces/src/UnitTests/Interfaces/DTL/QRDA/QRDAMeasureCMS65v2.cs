@@ -110,7 +110,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // A match needs code, codeSystem and the sdtc:valueSet attribute all on one
                     // element. The failure message names all three, so the missing pair can be
                     // traced.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId));
                 }
             }
         }
