@@ -36,7 +36,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                     // The XPath matches any element below a section entry whose code, codeSystem
                     // and sdtc:valueSet attributes all equal the expected values, so one attribute
                     // off makes the element count as missing.
-                    int matchCount = qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                    int matchCount = qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                                                       customDatum.Code,
                                                       customDatum.CodingSystem.Identifier,
                                                       valueSetId)).Count;
