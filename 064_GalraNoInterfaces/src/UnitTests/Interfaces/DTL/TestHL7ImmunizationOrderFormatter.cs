@@ -2,6 +2,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
 {
 	using System;
 	using System.Collections;
+	using System.Globalization;
 	using GalraNo.Core;
 	using GalraNo.Core.Configuration;
 	using GalraNo.Core.Logging;
@@ -454,7 +455,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/unitsCodeType", "ucum");
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/strength", "A1");
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/lotNumbers/lotNumber", "Lot79");
-            this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/expDate", DateTime.Parse("9/25/2011 10:00:00 AM").ToString());
+            this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/expDate", DateTime.Parse("9/25/2011 10:00:00 AM", CultureInfo.InvariantCulture).ToString());
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/manufacturerNumber", "1");
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/manufacturerCdcCode", "M666");
             this.iRemBuilder.IRem.SetNodeValue("/iREM/encounters/encounter/immunizationOrders/immunizationOrder/vaccines/orderedVaccine/manufacturerName", "Merck");
