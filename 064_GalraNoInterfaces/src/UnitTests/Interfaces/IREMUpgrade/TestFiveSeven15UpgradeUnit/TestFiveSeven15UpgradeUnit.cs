@@ -116,7 +116,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.IREMUpgrade.TestFiveSeven15Upg
       irem.XPathSelectElements("//locationID").Remove();
       irem.XPathSelectElements("//extLocationID").Remove();
       // This removes every isDeleted attribute in the document, not only those on locationID.
-      irem.XPathSelectElements("//@isDeleted").Remove();
+      ((System.Collections.IEnumerable)irem.XPathEvaluate("//@isDeleted")).Cast<XAttribute>().Remove();
     }
 
     [Test]
