@@ -133,7 +133,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.Installation.Process.Uninstall
 
             this.serviceNameFactory.Expect(s => s.GetServiceNameList(this.config)).Return(serviceList);
             // Any service name is accepted, so every UnInstall call in this test returns success.
-            this.rosettaServiceInstaller.Expect(r => r.UnInstall(Arg<string>.Is.Anything)).Return(new OperationResult() { Status = OperationStatus.Succeeded });
+            this.rosettaServiceInstaller.Expect(r => r.UnInstall(Arg<string>.Is.Anything)).Return(new OperationResult() { Status = OperationStatus.Succeeded }).Repeat.Any();
             ProgressHelper progressHelper = new ProgressHelper();
             this.sut = new UninstallServiceComponent(this.serviceNameFactory, this.rosettaServiceInstaller);
             this.sut.LoadConfiguration(this.config);
