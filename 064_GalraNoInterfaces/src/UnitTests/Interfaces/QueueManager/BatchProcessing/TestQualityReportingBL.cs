@@ -291,8 +291,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.QueueManager.BatchProcessing
                 return new List<Patient>
                 {
 	                 CreatePatientWithId("1"),
-	                 CreatePatientWithId("2"),
-	                 CreatePatientWithId("3")
+	                 CreatePatientWithId("2")
                     };
           }
 
