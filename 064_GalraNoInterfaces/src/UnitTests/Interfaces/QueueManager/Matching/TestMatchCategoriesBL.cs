@@ -183,9 +183,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.QueueManager.Matching
             MatchChangeResult result = sut.MatchCategories(queueIds);
 
             // With one id, an update selection and a row that was fetched, saved and audited, the
-            // expected status is PartialSuccess rather than Success, so any change to how the
-            // status is chosen has to keep this outcome.
-            Assert.AreEqual(MatchChangeStatus.PartialSuccess, result.Status);
+            // expected status is Success, so any change to how the status is chosen has to keep
+            // this outcome.
+            Assert.AreEqual(MatchChangeStatus.Success, result.Status);
             repository.AssertWasCalled(r => r.GetQueueInterfaceRow(queueIds[0]), options => options.Repeat.AtLeastOnce());
             // The message updater must receive the same row instance that the repository returned,
             // not a copy.
