@@ -356,6 +356,7 @@ namespace GalraNo.Interfaces.UnitTests
             xml.Save(batchWorkingDirectory);
 
             process.Start();
+            process.StandardOutput.ReadToEnd();
             // This blocks until the batch file exits, so report.xml is complete before it is
             // loaded. There is no timeout, so a hung validator stalls the test.
             process.WaitForExit();
