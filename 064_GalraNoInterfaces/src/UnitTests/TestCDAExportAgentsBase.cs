@@ -64,13 +64,13 @@ namespace GalraNo.Interfaces.UnitTests
             // keeps the purpose set by the test.
             this.documentFormat = string.Empty;
 
-            // Both user-provider links are removed in TearDown, which runs after each test, while
-            // Init runs only once per fixture, so tests after the first run without these rows.
+            // Both user-provider links are removed in TearDown, which like Init runs once per
+            // fixture, so every test in the fixture runs with these rows.
             DBHelpers.CreateUserProviderReln(0, DBHelpers.ProviderId, "0002");
             DBHelpers.CreateUserProviderReln(0, DBHelpers.ProviderId, "0001");
         }
 
-        [TearDown]
+        [TestFixtureTearDown]
         public void TearDown()
         {
             DBHelpers.DeleteExclusionRecord("intrf_medication_filter", "52959049505");
@@ -513,6 +513,7 @@ namespace GalraNo.Interfaces.UnitTests
             // the working directory.
             xml.Save(crrFile);
             run.Start();
+            run.StandardOutput.ReadToEnd();
             // The wait has no timeout, so a batch that never ends blocks the test.
             run.WaitForExit();
 
