@@ -180,7 +180,7 @@ namespace GalraNo.Interfaces.UnitTests {
 			Assert.That(xml.GetNodes(string.Format("//templateId[@root='{0}']/../entry/encounter/templateId[@root='2.16.840.1.113883.10.20.22.4.49']/../code/@code", "2.16.840.1.113883.10.20.22.2.22")).Count, Is.EqualTo(1)); //With Code
 			Assert.That(xml.GetNodes(string.Format("//templateId[@root='{0}']/../entry/encounter/templateId[@root='2.16.840.1.113883.10.20.22.4.49']/../code/@nullFlavor", "2.16.840.1.113883.10.20.22.2.22")).Count, Is.EqualTo(1)); //With No Code
 			Assert.That(xml.GetNodes(string.Format("//templateId[@root='{0}']/../entry/encounter/templateId[@root='2.16.840.1.113883.10.20.22.4.49']/../entryRelationship/observation/templateId[@root='2.16.840.1.113883.10.20.22.4.19']", "2.16.840.1.113883.10.20.22.2.22")).Count, Is.EqualTo(2)); //Encounter Diagnosis							
-			Assert.That(xml.GetNodes(string.Format("//templateId[@root='{0}']/../entry/encounter/templateId[@root='2.16.840.1.113883.10.20.22.4.49']/../entryRelationship[@typeCode='SUBJ']/act[@classCode='ACT' and @moodCode='EVN']/templateId[@root='2.16.840.1.113883.10.20.22.4.80']", "2.16.840.1.113883.10.20.22.2.22")).Count, Is.EqualTo(diagnosisExpectedCount)); //Encounter Diagnosis (With Related Entries)
+			Assert.That(xml.GetNodes(string.Format("//templateId[@root='{0}']/../entry/encounter/templateId[@root='2.16.840.1.113883.10.20.22.4.49']/../entryRelationship[@typeCode='SUBJ']/act[@classCode='ACT' and @moodCode='EVN']/templateId[@root='2.16.840.1.113883.10.20.22.4.80']", "2.16.840.1.113883.10.20.22.2.22")).Count, Is.EqualTo(parameters.GetNodes("//diagnosis").Count - 1)); //Encounter Diagnosis (With Related Entries)
 		}
 
 		[Test]
@@ -357,7 +357,7 @@ namespace GalraNo.Interfaces.UnitTests {
 			// One of the three loaded problems is not exported, leaving 3 - 1 = 2 problem rows.
 			int problemExpectedCount = parameters.GetNodes("//demographics/problems/problem").Count - 1;
 			// Five diagnoses are loaded and one is an immunity diagnosis, which is not exported,
-			// so 5 - 1 = 4. The Encounters test also reads this field.
+			// so 5 - 1 = 4. The Encounters test derives the same count itself.
 			diagnosisExpectedCount = parameters.GetNodes("//diagnosis").Count - 1;
 			// The problems table mixes diagnoses and problems, so its row count is the sum: 4 + 2
 			// = 6.
