@@ -296,13 +296,15 @@ RCP|I|10^RD
             IMessageElement response = RunAgent();
 
             IMessageElement queryResponse = response.GetElementAt("QUERY_RESPONSE");
+            Assert.That(queryResponse != null);
             if (queryResponse != null)
             {
-                // Each PATIENT_ENCOUNTER group holds one visit; its PV1, GT1 and INSURANCE parts
-                // are checked only when at least one group is returned.
+                // Each PATIENT_ENCOUNTER group holds one visit; at least one group must be
+                // returned, and the PV1, GT1 and INSURANCE parts of the first are checked.
                 IMessageElement pid = queryResponse.GetElementAt("PATIENT_ENCOUNTER");
 
                 //assert
+                Assert.That(pid.Count > 0);
                 if (pid.Count > 0)
                 {
                     IMessageElement pv1 = pid[0].GetElementAt("PV1");
