@@ -182,6 +182,7 @@ namespace FileStorage
 			// The save runs without a finally block, so an exception here leaves both documents
 			// undisposed.
 			IOStream.Flush();
+			IOStream.Seek(0, IGSeekOrigin.BEGIN);
 			real_document.SaveDocument(_fOptions.SavingFlags, _fOptions.Revision,
 				_fOptions.JPEGQuality, IOStream);
 
