@@ -307,9 +307,8 @@ namespace FileStorage
 			}
 
 			int srcstart = 0;
-			// Doc is dereferenced here even when it was null above, so a null document throws at
-			// this point.
-			int srccount = Doc.Pages.Count;
+			// A null document contributes no pages.
+			int srccount = Doc != null ? Doc.Pages.Count : 0;
 
 			// A PDF source document may cover only part of its file, so only the range recorded by
 			// ReadDocument is copied.
