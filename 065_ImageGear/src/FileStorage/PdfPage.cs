@@ -1,6 +1,7 @@
 using System;
 using App.Metadata;
 using System.Collections;
+using System.Globalization;
 using System.IO;
 using System.Runtime.InteropServices;
 using System.Text;
@@ -1018,10 +1019,10 @@ namespace FileStorage
 			}
 			if (color.Red == color.Green && color.Green == color.Blue)
 			{
-				content += String.Format("{0:R} g\n", color.Red / 255d);
+				content += String.Format(CultureInfo.InvariantCulture, "{0:R} g\n", color.Red / 255d);
 				return;
 			}
-			content += String.Format("{0:R} {1:R} {2:R} rg\n", color.Red / 255d, color.Green / 255d, color.Blue / 255d);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} {2:R} rg\n", color.Red / 255d, color.Green / 255d, color.Blue / 255d);
 		}
 
 		private void AppendLineStyle(ref string content, ImGearARTXMLline line)
@@ -2231,7 +2232,7 @@ namespace FileStorage
 					}
 					else if (reader.HasValue && styleArray.Count > 0)
 					{
-						TextRun stext = (TextRun)styleArray[styleArray.Count - 1];
+						TextRun stext = ((TextRun)styleArray[styleArray.Count - 1]).Clone();
 						stext.Text = reader.Value;
 						if( textArray.Count > 0 )
 						{
