@@ -44,9 +44,9 @@ namespace FileStorage
         {
             try
             {
-                // Text.Length counts UTF-16 chars, while LPStr marshals ANSI bytes; for non-ASCII
-                // text these two counts can differ.
-                m_pASObj = CASText_Create(Text, Text.Length);
+                // LPStr marshals ANSI bytes, so the size passed is the byte count in the system
+                // code page rather than the UTF-16 char count.
+                m_pASObj = CASText_Create(Text, Encoding.Default.GetByteCount(Text));
             }
             catch (Exception e)
             {
