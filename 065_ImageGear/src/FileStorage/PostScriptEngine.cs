@@ -206,9 +206,9 @@ namespace FileStorage
                 // The length is measured by seeking to the end. It is cast to int, so streams over
                 // 2 GB overflow this value.
                 inBuffer.Seek(0, ImageGear.Core.IGSeekOrigin.END);
-                int inBufLength = (int)inBuffer.Position;
-                // The read starts from the saved position but asks for the full stream length.
-                // When the position is not 0, fewer bytes remain than requested.
+                int inBufLength = (int)(inBuffer.Position - oldPosition);
+                // The read starts from the saved position and asks only for the bytes that remain
+                // after it.
                 inBuffer.Seek(oldPosition, ImageGear.Core.IGSeekOrigin.BEGIN);
 
                 byte[] inputBuf = inBuffer.ReadBytes(inBufLength);
