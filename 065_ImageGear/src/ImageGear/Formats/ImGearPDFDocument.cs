@@ -605,7 +605,7 @@ namespace ImageGear.Formats
                 {
                     // OpenOrCreate keeps existing content so insert, append and replace modes can
                     // read the current file first.
-                    using (Stream stream = new FileStream(fileName, FileMode.OpenOrCreate, FileAccess.ReadWrite))
+                    using (Stream stream = new FileStream(fileName, saveMode == ImGearSavingModes.OVERWRITE ? FileMode.Create : FileMode.OpenOrCreate, FileAccess.ReadWrite))
                     {
                         SaveToStream (stream, format, startPageInFile, startPage, pageCount, saveMode);
                         stream.Close ();
@@ -892,9 +892,9 @@ namespace ImageGear.Formats
             public override ImGearDocument Clone ()
             {
                 PdfDocument newDoc = PdfDocument.Create ();
-                // Only pages in the active range are copied, starting from index 0 of the native
+                // Only pages in the active range are copied, starting from ActualStart of the native
                 // document.
-                newDoc.InsertPages (-1, PDFDoc, 0, ActualCount, 0);
+                newDoc.InsertPages (-1, PDFDoc, ActualStart, ActualCount, 0);
                 
                 ImGearMetadataHead newMetadata = Metadata == null ? null :
                     (ImGearMetadataHead) ((ImGearMetadataNode) Metadata).Clone ();
@@ -916,10 +916,12 @@ namespace ImageGear.Formats
                 {
                     // Package the partial document with a copy of itself
                     PdfDocument newDoc = PdfDocument.Create ();
-                    // Copying from index 0 ignores ActualStart; the new document then starts at 0,
+                    // Copying from ActualStart puts the range at index 0 of the new document,
                     // which is why actualStart is reset.
-                    newDoc.InsertPages (-1, PDFDoc, 0, ActualCount, 0);
+                    newDoc.InsertPages (-1, PDFDoc, ActualStart, ActualCount, 0);
+                    PdfDocument oldDoc = pdfDoc;
                     pdfDoc = newDoc;
+                    oldDoc.Dispose ();
                     this.actualStart = 0;
             }
         }
