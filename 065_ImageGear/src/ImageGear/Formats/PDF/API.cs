@@ -468,12 +468,20 @@ namespace ImageGear.Formats.PDF
     /// <param name="rect">Page clipping rectangle. If empty rect is supplied - page will be rasterized with CropBox.</param>
     internal ImGearPDFPage( ImGearPDFDocument document, int index, ImGearPDFFixedRect rect )
     {
-      // An empty rect lets the core page fall back to the crop box, but the DIB is sized from rect
-      // itself, so it is then zero by zero.
+      // An empty rect lets the core page fall back to the crop box, and the DIB is then sized from
+      // the crop box as well.
       PDFPage = PdfPage.Create( document.PDFDoc, index, rect );
 
-      int width = Math.Abs( ImGearPDF.FixedRoundToInt( rect.Right - rect.Left ) );
-      int height = Math.Abs( ImGearPDF.FixedRoundToInt( rect.Bottom - rect.Top ) );
+      ImGearPDFFixedRect sizeRect = rect;
+      if( ( rect.Right == rect.Left ) || ( rect.Bottom == rect.Top ) )
+      {
+        sizeRect = PDFPage.CropBox;
+        sizeRect = RotateRect( sizeRect, PDFPage.Rotation,
+          Math.Abs( sizeRect.Right - sizeRect.Left ), Math.Abs( sizeRect.Bottom - sizeRect.Top ) );
+      }
+
+      int width = Math.Abs( ImGearPDF.FixedRoundToInt( sizeRect.Right - sizeRect.Left ) );
+      int height = Math.Abs( ImGearPDF.FixedRoundToInt( sizeRect.Bottom - sizeRect.Top ) );
       int[] nl = { 8, 8, 8 };
 
       base.InternalDIB = ImGearDIB.Create( width, height, new ImGearColorSpace( ImGearColorSpaceIDs.RGB ), nl, false );
