@@ -78,6 +78,8 @@ namespace ImageGear.Formats.PDF
       // Temporary wrapper around a pointer that the native enumeration owns.
       ImGearPDEClip clip = new ImGearPDEClip(pClipNative);
       returnValue = ImGearPDEClip.enumerateCallback(clip, ImGearPDEClip.enumerateUserData);
+      // The native enumeration keeps ownership, so the wrapper releases nothing.
+      clip.nativeObject = System.IntPtr.Zero;
       // Disposed as soon as the user callback returns, so the callback must not keep the clip
       // after it returns.
       clip.Dispose();      
