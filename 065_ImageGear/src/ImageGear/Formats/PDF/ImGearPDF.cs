@@ -171,13 +171,13 @@ namespace ImageGear.Formats.PDF
 		/// </summary>
 		MIN = -2147483648,
 		/// <summary>
-		/// 0x7FFFFFFF
-		/// </summary>
-		NEGATIVE_INFINITY = 0x7FFFFFFF,
-		/// <summary>
 		/// 0x80000000
 		/// </summary>
-		POSITIVE_INFINITY = -2147483648
+		NEGATIVE_INFINITY = -2147483648,
+		/// <summary>
+		/// 0x7FFFFFFF
+		/// </summary>
+		POSITIVE_INFINITY = 0x7FFFFFFF
 	}
 	internal enum ImGearPDFInclusion
 	{
