@@ -18,6 +18,9 @@ public class ImGearPDFAtom : ImGearPDFObject
 	[return: System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)]
 	private static extern string AtomGetString(IntPtr pNativeObject);
 
+	[System.Runtime.InteropServices.DllImportAttribute("IGPDF17nu.dll", EntryPoint = "AtomGetString")]
+	private static extern IntPtr AtomGetStringPtr(IntPtr pNativeObject);
+
 	/// <summary>
 	/// Create a system font atom from character string.
 	/// </summary>
@@ -33,7 +36,7 @@ public class ImGearPDFAtom : ImGearPDFObject
 			string str = "";
 			try
 				{
-				str = AtomGetString(this.NativeObject);
+				str = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(AtomGetStringPtr(this.NativeObject));
 				}
 			catch (Exception e)
 				{
