@@ -183,7 +183,10 @@ namespace ImageGear.Formats.PDF
             byte[] buffer = new byte[DataLen];
             Marshal.Copy(pData, buffer, 0, DataLen);
             // The writer's return value is given back to native code unchanged, so a writer must
-            // return the byte count or -1 as its contract states.
+            // return the byte count or -1 as its contract states. With no writer the data is
+            // accepted and discarded.
+            if (writer == null)
+                return DataLen;
             return writer(buffer, userContext);
         }
 
