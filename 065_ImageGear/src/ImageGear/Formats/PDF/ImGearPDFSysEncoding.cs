@@ -5,8 +5,8 @@ using ImageGear.Core;
 namespace ImageGear.Formats.PDF
 {
 /// <summary>
-/// Managed wrapper over a native system encoding; creation failures are swallowed, so a failed
-/// constructor leaves the object with its default native handle.
+/// Managed wrapper over a native system encoding; creation failures are passed to the
+/// exception handler, as with the property accessors.
 /// </summary>
 public sealed class ImGearPDFSysEncoding : ImGearPDEObject
 	{
@@ -112,13 +112,14 @@ public sealed class ImGearPDFSysEncoding : ImGearPDEObject
 		try
 			{
 			// The difference array goes as an array of strings; a null base name throws and is
-			// swallowed, leaving the handle unset.
+			// passed to the exception handler.
 			this.NativeObject = 
 				CPDFSysEncoding_CreateSysEncodingFromBaseName(baseEncodingName.NativeObject, 
 															  encodingDifference);
 			}
-		catch (Exception)
+		catch (Exception e)
 			{
+			this.OnException(e);
 			}
 		}
 	    
@@ -131,12 +132,13 @@ public sealed class ImGearPDFSysEncoding : ImGearPDEObject
 		{
 		try
 			{
-			// Failures are swallowed, as with the base name constructor.
+			// Failures are passed to the exception handler, as with the base name constructor.
 			this.NativeObject = 
 				CPDFSysEncoding_CreateSysEncodingFromCMapName(encodingName.NativeObject);
 			}
-		catch (Exception)
+		catch (Exception e)
 			{
+			this.OnException(e);
 			}
 		}
 	    
@@ -150,13 +152,14 @@ public sealed class ImGearPDFSysEncoding : ImGearPDEObject
 		{
 		try
 			{
-			// Failures are swallowed, as with the other constructors.
+			// Failures are passed to the exception handler, as with the other constructors.
 			this.NativeObject = 
 				CPDFSysEncoding_CreateSysEncodingFromCodePage(codePage, 
 															  writeMode);
 			}
-		catch (Exception)
+		catch (Exception e)
 			{
+			this.OnException(e);
 			}
 		}
 
