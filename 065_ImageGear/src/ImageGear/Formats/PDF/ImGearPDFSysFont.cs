@@ -261,10 +261,13 @@ public sealed class ImGearPDFSysFont : ImGearPDEObject
 		ImGearPDFSysFont systemFont = null;
 		try
 			{
-			// The native result is wrapped without a zero check, so a failed match gives a wrapper
-			// holding a zero handle rather than null.
-			systemFont = new ImGearPDFSysFont(CPDFSysFont_FindSysFont(attributes, 
-																	  options));
+			// A failed match returns a zero handle, which gives null rather than a wrapper.
+			IntPtr pSysFont = CPDFSysFont_FindSysFont(attributes, 
+													  options);
+			if (pSysFont != IntPtr.Zero)
+				{
+				systemFont = new ImGearPDFSysFont(pSysFont);
+				}
 			}
 		catch (Exception)
 			{
@@ -285,10 +288,13 @@ public sealed class ImGearPDFSysFont : ImGearPDEObject
 		ImGearPDFSysFont systemFont = null;
 		try
 			{
-			// Same as the attribute overload: no match yields a wrapper around a zero handle, and
-			// a null font throws here and returns null.
-			systemFont = 
-			new ImGearPDFSysFont(CPDFSysFont_FindSysFontForPDEFont(font.NativeObject, options));
+			// As with the attribute overload, no match gives null; a null font throws here and
+			// returns null.
+			IntPtr pSysFont = CPDFSysFont_FindSysFontForPDEFont(font.NativeObject, options);
+			if (pSysFont != IntPtr.Zero)
+				{
+				systemFont = new ImGearPDFSysFont(pSysFont);
+				}
 			}
 		catch (Exception)
 			{
