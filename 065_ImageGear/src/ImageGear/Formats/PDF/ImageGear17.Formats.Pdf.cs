@@ -1047,11 +1047,10 @@ namespace ImageGear.Formats.PDF
     {
       try
       {
-        // This size is passed in bytes: the element count times the size of an int. For example, 4
-        // ints gives 16. GetDecodeArray and SetMatteArray pass element counts instead, so the
-        // units differ between these calls.
+        // This size is passed as the element count, the same unit that GetDecodeArray and
+        // SetMatteArray use.
         CPDEImage_SetDecodeArray (az, decodeArray,
-            decodeArray.Length * Marshal.SizeOf (typeof (int)));
+            decodeArray.Length);
       }
       catch (Exception e)
       {
