@@ -412,9 +412,8 @@ namespace GalraNo.Hie.Xds.Core.Behaviors
             // The first classification with this node is taken as the submission set label. Its
             // classifiedObject must name a registry package in the same list. A missing label and
             // a label that points at nothing are reported with the same message.
-            var submissionUuid = classificationTypes.FirstOrDefault(c => c.classificationNode.Equals("urn:uuid:a54d6aa5-d40d-43f9-88c5-b4633d873bdd"));
-            // A null classificationNode on any classification visited before the match would throw
-            // inside Equals. The same applies to a null package id in the Any call.
+            var submissionUuid = classificationTypes.FirstOrDefault(c => c.classificationNode == "urn:uuid:a54d6aa5-d40d-43f9-88c5-b4633d873bdd");
+            // A null package id in the Any call would throw inside Equals.
             if (submissionUuid == null || !registryPackageTypes.Any(s => s.id.Equals(submissionUuid.classifiedObject) && !submissionUuid.classifiedObject.IsNullOrEmpty()))
             {
                 this.AddErrorToContainer("XDSRegistryMetadataError", "RegistryPackage (SubmissionSet) is not labeled as SubmissionSet.");
@@ -426,7 +425,7 @@ namespace GalraNo.Hie.Xds.Core.Behaviors
             // Folder labels are optional. With none present there is nothing to check. Otherwise,
             // every label must point at a registry package in the list, and each unmatched label
             // adds its own problem.
-            var folders = classificationTypes.Where(c => c.classificationNode.Equals("urn:uuid:d9d542f3-6cc4-48b6-8870-ea235fbc94c2")).ToList();
+            var folders = classificationTypes.Where(c => c.classificationNode == "urn:uuid:d9d542f3-6cc4-48b6-8870-ea235fbc94c2").ToList();
             if (!folders.Any())
             {
                 return;
