@@ -21,10 +21,10 @@ namespace GalraNo.Hie.Xds.Core.Extensions {
                 cdaFormattedDateTime = cdaFormattedDateTime.Substring(0, 14);
             }           
             
-            // Partial dates are padded with zeros to the full yyyyMMddHHmmss length, so "2024"
-            // becomes "20240000000000", which fails to parse and leaves MinValue. "202401" parses
+            // Partial dates are completed to the full yyyyMMddHHmmss length with the first month,
+            // day and midnight, so "2024" becomes "20240101000000". "202401" parses
             // as 2024-01-01.
-            string dateParsedFormattiedDateTime = cdaFormattedDateTime.PadRight(14, char.Parse("0"));
+            string dateParsedFormattiedDateTime = cdaFormattedDateTime + "????0101000000".Substring(cdaFormattedDateTime.Length);
             
             // The parse result is ignored; on failure sourceDateTimeBo is DateTime.MinValue, and
             // that is what is returned.
