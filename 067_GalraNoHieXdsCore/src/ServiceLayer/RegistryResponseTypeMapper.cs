@@ -47,11 +47,11 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
                                                    new RegistryError
                                                        {
                                                            // ErrorCode is taken from the wrapper, while the
-                                                           // message becomes codeContext and a stack trace,
-                                                           // when present, becomes location.
+                                                           // message becomes codeContext; no location
+                                                           // is sent.
                                                            errorCode = error.ErrorCode,
                                                            codeContext = error.Exception.Message,
-                                                           location = error.Exception.StackTrace ?? (error.Exception.InnerException != null ? error.Exception.InnerException.StackTrace : null),
+                                                           location = null,
                                                            severity = "urn:oasis:names:tc:ebxml-regrep:ErrorSeverityType:Error"
                                                        }
                                                }
