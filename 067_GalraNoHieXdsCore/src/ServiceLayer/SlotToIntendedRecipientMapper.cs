@@ -91,18 +91,18 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
                 return;
             }
 
-            // Given name is the second '^' component and family name the third, for example
-            // "id^John^Smith".
+            // Family name is the second '^' component and given name the third, for example
+            // "id^Smith^John".
             var xcnSegments = hl7Segments[1].Split('^');
 
             if (xcnSegments.Length >= 2)
             {
-                intendedRecipient.GivenName = xcnSegments[1];
+                intendedRecipient.FamilyName = xcnSegments[1];
             }
 
             if (xcnSegments.Length >= 3)
             {
-                intendedRecipient.FamilyName = xcnSegments[2];
+                intendedRecipient.GivenName = xcnSegments[2];
             }
         }
 
