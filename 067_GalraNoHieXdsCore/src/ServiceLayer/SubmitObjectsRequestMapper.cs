@@ -111,6 +111,10 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
 
             submissionSetBo.DocumentBos.ForEach(delegate(DocumentBo doc)
                                                            {
+                                                               if (doc == null)
+                                                               {
+                                                                   return;
+                                                               }
                                                                if(!String.IsNullOrEmpty(doc.ReplacementOf))
                                                                {
                                                                    result.Add(CreateAssociationType(doc, AssociationToTargetType.Replace));
@@ -313,10 +317,11 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
 			{
 				foreach (string documentId in folder.Value)
 				{
-					// This association carries no id of its own. Only its target is tied to the
+					// This association gets a generated id of its own. Only its target is tied to the
 					// second association's id.
 					AssociationType1 firstAssociation = new AssociationType1()
 					{
+						id = string.Format("urn:uuid:{0}", Guid.NewGuid()),
 						associationType = "urn:oasis:names:tc:ebxml-regrep:AssociationType:HasMember",
 						sourceObject = submissionSetBo.SubmissionSetId,
 						targetObject = String.Format("{0}_{1}_Assoc", folder.Key, documentId),
@@ -443,7 +448,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
             // The match is by exact string equality on ExtrinsicObjectId. If the entry id was
             // formatted differently, no document is found and the PreviousVersion slot is left
             // out.
-            var doc = submissionSetBo.DocumentBos.FirstOrDefault(d => d.ExtrinsicObjectId == documentObjectId);
+            var doc = submissionSetBo.DocumentBos.FirstOrDefault(d => d != null && d.ExtrinsicObjectId == documentObjectId);
 			if (doc != null)
 			{
 				if (!String.IsNullOrEmpty(doc.PreviousVersion))
