@@ -73,6 +73,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
 
             // Each classification carrying this node marks its classifiedObject as a folder id.
             // Only registry packages whose id is in this list are kept as folders.
+            folders = null;
             var folderIds = (classifications.Where(classification => classification.classificationNode != null
                                                                && classification.classificationNode.
                                                                       Equals(
@@ -140,6 +141,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
 
             // Only the first package whose id equals regPackId is used. Later duplicates are
             // ignored.
+            registryPackage = null;
             foreach (RegistryPackageType registryPackageType in registryPackages.Where(
                 registryPackageType => regPackId.Equals(registryPackageType.id)))
             {
