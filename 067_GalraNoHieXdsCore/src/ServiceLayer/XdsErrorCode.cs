@@ -38,7 +38,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
         /// <summary>
         /// Generic registry failure, for errors no more specific code covers.
         /// </summary>
-        public const string Registry = "XDSRegistry";
+        public const string Registry = "XDSRegistryError";
 
         public const string NonIdenticalHash = "XDSNonIdenticalHash";
 
