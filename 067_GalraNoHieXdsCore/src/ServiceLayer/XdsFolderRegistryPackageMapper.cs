@@ -77,7 +77,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
                                                                                           }
                                                                 },
                                               lid = folder.LogicalId,                                              
-                                              Classification = CreateFolderClassifications(folder.RepresentationCodes, folder.FolderId),
+                                              Classification = CreateFolderClassifications(folder.RepresentationCodes ?? Enumerable.Empty<XdsCodeBo>(), folder.FolderId),
                                               ExternalIdentifier = new[]
                                                                        {
                                                                            new ExternalIdentifierType
