@@ -25,7 +25,7 @@ namespace GalraNo.Hie.Xds.Core
                 {
                     if (xslLocation.IsFile)
                     {
-                        return RetrieveStyleSheetFromFile(xslLocation.AbsolutePath);
+                        return RetrieveStyleSheetFromFile(xslLocation.LocalPath);
                     }
                     // Any other absolute scheme is treated as a web location. Only HTTP responses
                     // are read, and other schemes end with an empty string.
@@ -71,10 +71,10 @@ namespace GalraNo.Hie.Xds.Core
             try
             {
                 var fileRequest = WebRequest.Create(xslLocation) as HttpWebRequest;
-                // The body is decoded as ASCII whatever charset the server declares, unless the
-                // stream begins with a byte order mark. Other bytes above 0x7F come out as '?'.
+                // The body is decoded as UTF-8 whatever charset the server declares, unless the
+                // stream begins with a byte order mark. Invalid byte sequences come out as U+FFFD.
                 using (var fileResponse = fileRequest.GetResponse() as HttpWebResponse)
-                using (var fileReader = new StreamReader(fileResponse.GetResponseStream(), Encoding.ASCII))
+                using (var fileReader = new StreamReader(fileResponse.GetResponseStream(), Encoding.UTF8))
                 {
                     return fileReader.ReadToEnd();
                 }
