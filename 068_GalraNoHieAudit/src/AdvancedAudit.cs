@@ -164,8 +164,13 @@ namespace GalraNo.Hie.Audit
                     logger.Trace("practiceId '{0}'".FormatString(practiceId));
                     auditManager = new Interfaces.Common.AdvancedAuditManager(managerInstanceId, enterpriseId, practiceId, this.ConnectionString, userId, null);
                     logger.Trace("Load Context (Load Audit settings)");
-                    // The settings are loaded here, and the result is only written to the trace.
-                    logger.Trace(auditManager.LoadContext() ? "AATrace: auditManager.LoadContext() is true." : "AATrace: auditManager.LoadContext() is false so AA is stopped.");
+                    // The settings are loaded here, and the audit stops when they fail to load.
+                    var contextLoaded = auditManager.LoadContext();
+                    logger.Trace(contextLoaded ? "AATrace: auditManager.LoadContext() is true." : "AATrace: auditManager.LoadContext() is false so AA is stopped.");
+                    if (!contextLoaded)
+                    {
+                        return;
+                    }
                     logger.Trace("Set Context");
                     auditManager.SetContext("Rosetta");
                     logger.Trace("Call to do audit");
