@@ -24,12 +24,11 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
 				if (phoneElement == null && addressElement == null) {
 					return new UpgradeActivity(ActivityIndicator.Success, 0, "Skipping, no phone or address info for header practice.") { DateStarted = start, DateEnded = DateTime.Now };				
 				}
-				// Renaming the phone to work means the later phone lookup no longer finds it.
 				if(phoneElement != null) phoneElement.Name = "work";
 				// Adding already-parented elements copies them, so the originals still under
 				// practice are removed below.
 				practiceNode.Add(new XElement("contactInfo", phoneElement, addressElement));
-				if (practiceNode.Element("phone") != null) practiceNode.Element("phone").Remove();
+				if (phoneElement != null) phoneElement.Remove();
 				if (practiceNode.Element("address") != null) practiceNode.Element("address").Remove();
 
 				return new UpgradeActivity(ActivityIndicator.Success, 0, "Upgraded header practice information.") { DateStarted = start, DateEnded = DateTime.Now };
