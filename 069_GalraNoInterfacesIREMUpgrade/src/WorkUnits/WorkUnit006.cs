@@ -23,12 +23,13 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
 				if(ScheduleActivityNodeExists(xDocument))
 				{
 					schedule = xDocument.Element("iREM").Element("scheduleActivity");
+					schedule.Remove();
 				}
 				else
 				{
-					// Throws when neither scheduleActivity nor scheduleActivities exists, which is
-					// reported as an error.
-					schedule = xDocument.Element("iREM").Element("scheduleActivities").Element("scheduleActivity");
+					// Yields null when neither scheduleActivity nor scheduleActivities exists, which is
+					// reported as a skip.
+					schedule = xDocument.Element("iREM").Element("scheduleActivities")?.Element("scheduleActivity");
 				}
 
 				
@@ -39,8 +40,7 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
 
 				var scheduleActivities = new XElement("scheduleActivities");
                 xDocument.Element("iREM").Add(scheduleActivities);
-				// The node still has its old parent, so it is copied and the original stays in
-				// place.
+				// A top-level node was detached above, so it is moved rather than copied.
 				scheduleActivities.Add(schedule);
 
 				return new UpgradeActivity(ActivityIndicator.Success, 0, "Moved scheduleActivity under scheduleActivities node.") { DateStarted = start, DateEnded = DateTime.Now };
