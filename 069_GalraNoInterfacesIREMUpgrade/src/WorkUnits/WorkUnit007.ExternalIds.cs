@@ -57,9 +57,8 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
                                 IdElement = element.Element("ids");
                                 break;
                             case ("insurances"):
-                                // An insurances element with no insurance child throws here and
-                                // fails the whole unit.
-                                if (element.Element("insurance").Element("insuredsIDNumber") == null)
+                                // An insurances element with no insurance child is skipped.
+                                if (element.Element("insurance") == null || element.Element("insurance").Element("insuredsIDNumber") == null)
                                 {
                                     continue;
                                 }
