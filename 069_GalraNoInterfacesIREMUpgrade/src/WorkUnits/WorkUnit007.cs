@@ -34,12 +34,13 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
 			var selectExternalSystemTags = xDocument.XPath2SelectElements(encounter + "/" + externalSystemPath);
 			DateTime start = DateTime.Now;
 			// Each id is replaced by an externalID sibling placed right after it, marked with
-			// system internal.
+			// its external system, or system internal when it has none.
 			foreach (XElement externalIdTag in selectExternalIdTags)
 			{
 				string extIdValue = externalIdTag.ValueOrDefault();
 				XElement externalIdElement = new XElement("externalID", extIdValue);
-				externalIdElement.SetAttributeValue("system", "internal");
+				string idExternalSystem = externalIdTag.AttributeValueOrEmpty("externalSystem");
+				externalIdElement.SetAttributeValue("system", string.IsNullOrEmpty(idExternalSystem) ? "internal" : idExternalSystem);
 
 				if(extIdValue != null)
 				putAfterElement(externalIdTag, externalIdElement, "id");
@@ -83,7 +84,7 @@ namespace GalraNo.Interfaces.IREMUpgrade.WorkUnits
 			cleanIEnumerableObject1.Remove();
 			cleanIEnumerableObject2.Remove();
 
-			var newParent = new XElement(parent.Name);
+			var newParent = new XElement(parent.Name, parent.Attributes(), parent.Nodes());
 
 			foreach (var element in xElementArrayObject.Where(element => element != null))
 			{
