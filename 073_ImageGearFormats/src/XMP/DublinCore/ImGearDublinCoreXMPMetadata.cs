@@ -153,7 +153,7 @@ namespace ImageGear.Formats.XMP.DublinCore
 		///		this.Date = new ImGearXMPSeq&lt;ImGearXMPDate&gt;(new ImGearXMPDate("1993-02-09T09:32:21-06:30"));
 		/// </code>
 		///</example>
-		public ImGearXMPSeq<ImGearXMPDate> Date { get { return Seq_Date("Date"); } set { Seq_Date("Date", value); } }
+		public ImGearXMPSeq<ImGearXMPDate> Date { get { return Seq_Date("date"); } set { Seq_Date("date", value); } }
 
 		/// <summary>
 		/// Get or set the schema 'description' There are some differences between XMP metadata lang-alt
