@@ -13,7 +13,7 @@ namespace ImageGear.Formats.XMP
         /// <summary>
         /// Namespace URI and prefix that font fields are written under.
         /// </summary>
-        internal const String NsFont = "http:ns.adobe.com/xap/1.0/sType/Font#";
+        internal const String NsFont = "http://ns.adobe.com/xap/1.0/sType/Font#";
         internal const String PrefixFont = "stFnt";
 
         private ImGearXMPString fontName;
