@@ -469,11 +469,11 @@ namespace ImageGear.Formats.XMP
 		{
 			get
 			{
-                return this.GetQualifiedString("az-az");
+                return this.GetQualifiedString("az-cyrl-az");
 			}
 			set
 			{
-                this.SetQualifiedString("az-az", value);
+                this.SetQualifiedString("az-cyrl-az", value);
 			}
 		}
 
@@ -1445,11 +1445,11 @@ namespace ImageGear.Formats.XMP
 		{
 			get
 			{
-                return this.GetQualifiedString("no-no");
+                return this.GetQualifiedString("nn-no");
 			}
 			set
 			{
-                this.SetQualifiedString("no-no", value);
+                this.SetQualifiedString("nn-no", value);
 			}
 		}
 
@@ -1621,11 +1621,11 @@ namespace ImageGear.Formats.XMP
 		{
 			get
 			{
-                return this.GetQualifiedString("sr-sp");
+                return this.GetQualifiedString("sr-latn");
 			}
 			set
 			{
-                this.SetQualifiedString("sr-sp", value);
+                this.SetQualifiedString("sr-latn", value);
 			}
 		}
 
@@ -2198,11 +2198,11 @@ namespace ImageGear.Formats.XMP
 		{
 			get
 			{
-                return this.GetQualifiedString("uz-uz");
+                return this.GetQualifiedString("uz-latn-uz");
 			}
 			set
 			{
-                this.SetQualifiedString("uz-uz", value);
+                this.SetQualifiedString("uz-latn-uz", value);
 			}
 		}
 
