@@ -1905,6 +1905,8 @@ namespace ImageGear.ART.Forms
                                         Color = new ImGearRGBQuad(255, 255, 255);
                                         PolyMark = new ImGearARTCurve(Points, Color, ImGearARTPenStyle.SOLID, 1, 0.6f, m_DefaultOpacity);
                                         break;
+                                    default:
+                                        return;
                                 }
 
                                 if (ToolBar.NotifyPreCreateMark != null)
@@ -2136,10 +2138,14 @@ namespace ImageGear.ART.Forms
                                 ImageOpen.FilterIndex = 1;
                                 ImageOpen.RestoreDirectory = true;
 
-                                // Cancelling the file dialog leaves Mark null. Mark is still
-                                // passed on to AddMark below.
+                                // Cancelling the file dialog ends the gesture without adding a
+                                // mark.
                                 if (ImageOpen.ShowDialog() != DialogResult.OK)
-                                    break;
+                                {
+                                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
+                                    m_PageView.Update();
+                                    return;
+                                }
 
                                 // Load the image using our file read routine
                                 using (FileStream fr = new FileStream(ImageOpen.FileName, FileMode.Open, FileAccess.Read))
@@ -2170,7 +2176,11 @@ namespace ImageGear.ART.Forms
                                 ImageOpen.RestoreDirectory = true;
 
                                 if (ImageOpen.ShowDialog() != DialogResult.OK)
-                                    break;
+                                {
+                                    SetAction(ImGearARTFormsAction.NONE, ImGearARTMarkType.SELECT);
+                                    m_PageView.Update();
+                                    return;
+                                }
 
                                 // Create the mark
                                 Mark = new ImGearARTImageRef(Rect, ImageOpen.FileName);
