@@ -1877,9 +1877,9 @@ namespace GalraNo.SureScripts.Plugins.Import
         }
 
         /// <summary>
-        /// Finds the patient from the original order's GUID. With more than one order row the
-        /// intent is to fail, but the loop below still sets bRet from any row that has both an NDC
-        /// and a person id. sDeaID and sPatName come from the last such row.
+        /// Finds the patient from the original order's GUID. With more than one order row it
+        /// fails, and no row is used. With one row, bRet is set when that row has both an NDC
+        /// and a person id, and sDeaID and sPatName come from it.
         /// </summary>
         private bool GetOrderData(string MedicationUniqID, out string sDeaID, out string sPatName)
         {
@@ -1909,6 +1909,7 @@ namespace GalraNo.SureScripts.Plugins.Import
                         errorMsg.Description = "Multiple matches - unable to uniquely identify order.";
                         ImportLog.LogInfo(errorMsg.Description);
 
+                        RefillData.person_id = string.Empty;
                         bRet = false;
                     }
                     foreach (DataRow dr in ds.Tables[0].Rows)
@@ -1934,7 +1935,7 @@ namespace GalraNo.SureScripts.Plugins.Import
 
                         ImportLog.LogTrace(String.Format(CultureInfo.CurrentCulture, "PON: {0} - PersonID: {1} - NDC from DB: {2}", MedicationUniqID, sPersonID, ndc));
 
-                        if (ndc.Length > 0 && sPersonID.Length > 0)
+                        if (rows == 1 && ndc.Length > 0 && sPersonID.Length > 0)
                         {
                             RefillData.person_id = sPersonID;
                             RefillData.enterprise_id = enterpriseid;
