@@ -133,7 +133,10 @@ namespace GalraNo.SureScripts.Plugins.PharmacyDownload
 
 				//If we have an existing download, process it
 				PharmacyLog.LogTrace("Processing Downloaded Pharmacies");
-				iTotalPharms = MergeSureScriptsPharmacies(PharmacyDownloaded);
+				if(PharmacyDownloaded != null)
+				{
+					iTotalPharms = MergeSureScriptsPharmacies(PharmacyDownloaded);
+				}
 
 				//autmatch pharmacies to erx_pharmacy_xref if selected
 				if(Config.AutoMatch)
@@ -586,7 +589,7 @@ namespace GalraNo.SureScripts.Plugins.PharmacyDownload
 							// Local faxes hold at most 10 characters, and the downloaded fax may
 							// carry extra characters after them. The comparison therefore uses
 							// only the first 10 downloaded characters.
-							SmartRow sr = smPharmacies.Cast<SmartRow>().Where(ph => ph["fax"].GetString().Trim() == Utility.SubString(srPharmacy["fax"].GetString().Trim(), 10)).FirstOrDefault();
+							SmartRow sr = smPharmacies.Cast<SmartRow>().Where(ph => ph["fax"].GetString().Trim() == Utility.SubString(srPharmacy["fax"].GetString().Trim(), 0, 10)).FirstOrDefault();
 							if (sr != null)
 							{
 								// A link is written only when the fax is unique on both sides.
@@ -594,7 +597,7 @@ namespace GalraNo.SureScripts.Plugins.PharmacyDownload
 								// '%fax%'). If two local pharmacies share a fax, or two downloaded
 								// ones do, neither is mapped. Quotes are doubled so the value
 								// stays a literal inside the DataTable filter.
-								if (smPharmacies.DataTable.Select(String.Format("fax LIKE '%{0}%'", sr["fax"].GetString().Replace("'", "''"))).Length == 1 && surescriptsPharmacies.DataTable.Select(String.Format("fax LIKE '%{0}%'", srPharmacy["fax"].GetString().Replace("'", "''"))).Length == 1)
+								if (smPharmacies.DataTable.Select(String.Format("fax LIKE '%{0}%'", sr["fax"].GetString().Replace("'", "''"))).Length == 1 && surescriptsPharmacies.DataTable.Select(String.Format("fax LIKE '%{0}%'", Utility.SubString(srPharmacy["fax"].GetString().Trim(), 0, 10).Replace("'", "''"))).Length == 1)
 								{
 									adapter.ExecuteNonQuery("INSERT INTO erx_pharmacy_xref ( ncpdp_id, pharmacy_id, created_by, modified_by ) VALUES ( p1, p2, p3, p4 )",
 										new SmartParam("p1", srPharmacy["ncpdp_id"].GetString()),
