@@ -1,6 +1,7 @@
 #region
 
 using System;
+using System.Collections.Generic;
 using System.Configuration;
 using System.Diagnostics;
 using System.IO;
@@ -37,6 +38,14 @@ namespace GalraNo.SureScripts.Plugins
 		/// The path to the various log files
 		/// </summary>
 		private string msLogPath = string.Empty;
+		/// <summary>
+		/// Number of ProcessorLog instances using each shared writer
+		/// </summary>
+		private static readonly Dictionary<XLogWriter, int> moWriterUsers = new Dictionary<XLogWriter, int>();
+		/// <summary>
+		/// Whether this instance has already released its writer
+		/// </summary>
+		private bool mbWriterReleased = false;
 
 		/// <summary>
 		/// Constructor
@@ -60,6 +69,13 @@ namespace GalraNo.SureScripts.Plugins
 				mxEncryptedlwLogger = new XLogWriter(sLogFileName,
 					Path.Combine(msLogPath, sLogFileName),
 					Path.Combine(msLogPath, "LogArchive\\"), true);
+			}
+
+			lock (moWriterUsers)
+			{
+				int iUsers;
+				moWriterUsers.TryGetValue(mxEncryptedlwLogger, out iUsers);
+				moWriterUsers[mxEncryptedlwLogger] = iUsers + 1;
 			}
 
 			// Logging is started only once for the process. Later instances that create a
@@ -227,7 +243,8 @@ namespace GalraNo.SureScripts.Plugins
 			}
 			catch (Exception Ex)
 			{
-				CatchHandler(Ex, "LogError()");
+				// The error logger itself failed, so report outside of it.
+				Trace.WriteLine("LogError(): " + Ex.Message + " - " + Message);
 			}
 		}
 
@@ -332,15 +349,33 @@ namespace GalraNo.SureScripts.Plugins
 		#region IDisposable Members
 
 		/// <summary>
-		/// This disposes the writer even when it was obtained from Logger.FindLogWriter and may be
-		/// shared with other instances.
+		/// This disposes the writer only when no other instance still uses it.
 		/// </summary>
 		public void Dispose()
 		{
 			// dispose if logger has been created
-			if (mxEncryptedlwLogger != null)
+			if (mxEncryptedlwLogger != null && !mbWriterReleased)
 			{
-				mxEncryptedlwLogger.Dispose();
+				mbWriterReleased = true;
+				bool bLastUser;
+				lock (moWriterUsers)
+				{
+					int iUsers;
+					moWriterUsers.TryGetValue(mxEncryptedlwLogger, out iUsers);
+					bLastUser = iUsers <= 1;
+					if (bLastUser)
+					{
+						moWriterUsers.Remove(mxEncryptedlwLogger);
+					}
+					else
+					{
+						moWriterUsers[mxEncryptedlwLogger] = iUsers - 1;
+					}
+				}
+				if (bLastUser)
+				{
+					mxEncryptedlwLogger.Dispose();
+				}
 			}
 		}
 
