@@ -244,7 +244,7 @@ namespace GalraNo.SureScripts.Plugins
             if (proxy.Address != default(Uri))
             {
                 if (proxy.Address.ToString().EndsWith("/"))
-                    ProxyAddress = $"{proxy.Address.ToString().Substring(0, proxy.Address.ToString().Length - 1)}:{proxy.Address.Port}";
+                    ProxyAddress = $"{proxy.Address.Scheme}://{proxy.Address.Host}:{proxy.Address.Port}";
                 else
                     ProxyAddress = $"{proxy.Address.ToString()}:{proxy.Address.Port}";
             }
