@@ -124,6 +124,10 @@ namespace SureScriptsERX
 					// commas with no quote handling, and the total counts lines that raised no
 					// exception, including blank lines that inserted nothing.
 					iRecordCount += productDataFile.Count(line => ProcessLine(line.Trim().Split(',')));
+					if (iRecordCount < productDataFile.Length)
+					{
+						throw new Exception("Not all product listing rows were imported.");
+					}
 				}
 
 				// Save last import date
