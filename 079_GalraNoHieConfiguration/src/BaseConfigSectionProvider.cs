@@ -200,6 +200,7 @@ namespace GalraNo.Hie.Configuration
                 // share a name.
                 string fileName = "configBackup_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".config";
 
+                Directory.CreateDirectory(basePath + @"ConfigBackup");
                 OpenConfigFile().SaveAs(basePath + @"ConfigBackup\" + fileName);
             }
             else if (!string.IsNullOrEmpty(configPath))
@@ -211,8 +212,8 @@ namespace GalraNo.Hie.Configuration
                 var configFileDir = configPath.Substring(0, configPath.LastIndexOf(@"\") + 1);
                 var configBackupDir = configFileDir + @"ConfigBackup";
 
-                // The backup folder is created only on this branch; the web and working-directory
-                // branches expect ConfigBackup to exist already.
+                // The backup folder is created here and on the web branch; the working-directory
+                // branch expects ConfigBackup to exist already.
                 if (!Directory.Exists(configBackupDir))
                 {
                     Directory.CreateDirectory(configBackupDir);
