@@ -90,10 +90,10 @@ namespace GalraNo.Hie.Configuration
                         Directory.CreateDirectory(backupFolder);
                     }
 
-                    // The name has one-second resolution and does not include the source name, so
-                    // documents in the same folder backed up within one second overwrite each
-                    // other's backup.
-                    var backupPath = backupFolder + "\\configBackup_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".config";
+                    // The name has one-second resolution and includes the source file name, so
+                    // documents in the same folder backed up within one second each keep their
+                    // own backup.
+                    var backupPath = backupFolder + "\\configBackup_" + Path.GetFileName(filePath) + "_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".config";
                     File.WriteAllText(backupPath, fileData);
                 }
             }
