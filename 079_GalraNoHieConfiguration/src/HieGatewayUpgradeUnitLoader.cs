@@ -14,6 +14,8 @@ namespace GalraNo.Hie.Configuration
   public class HieGatewayUpgradeUnitLoader: IUpgradeUnitLoader
   {
     private List<IUpgradeUnit> configUpgradeUnits;
+    private double configFromVersion;
+    private Version configFromCodeBaseVersion;
     private readonly Assembly assembly;
 
     public HieGatewayUpgradeUnitLoader(Assembly assembly)
@@ -24,9 +26,9 @@ namespace GalraNo.Hie.Configuration
     public IEnumerable<IUpgradeUnit> LoadUpgradeUnits(double fromVersion, Version fromCodeBaseVersion)
     {
 
-      // The list is built once, so later calls return the first result even when they pass
-      // different versions.
-      if (configUpgradeUnits != null)
+      // The list is built once per pair of versions; later calls with the same versions reuse it.
+      if (configUpgradeUnits != null && configFromVersion == fromVersion &&
+        configFromCodeBaseVersion == fromCodeBaseVersion)
       {
         return configUpgradeUnits;
       }
@@ -52,6 +54,8 @@ namespace GalraNo.Hie.Configuration
           Select(a => Activator.CreateInstance(a.t) as IUpgradeUnit).ToList();
 
       configUpgradeUnits = unitsInOrder;
+      configFromVersion = fromVersion;
+      configFromCodeBaseVersion = fromCodeBaseVersion;
       return configUpgradeUnits;
     }
   }
