@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Xml.Linq;
 using System.Xml.XPath;
 using GalraNo.Hie.Core.Extensions;
@@ -49,9 +50,9 @@ namespace GalraNo.Hie.Configuration.Versioning
             }
 
             double outVersion;
-            // A value that does not parse as a double in the current culture throws instead of
+            // A value that does not parse as a double in the invariant culture throws instead of
             // defaulting.
-            if (!double.TryParse(version, out outVersion))
+            if (!double.TryParse(version, NumberStyles.Float, CultureInfo.InvariantCulture, out outVersion))
             {
                 throw new Exception(string.Format(ErrorMessages.UnableToFormatVersion, version));
             }
@@ -105,7 +106,7 @@ namespace GalraNo.Hie.Configuration.Versioning
             }
 
             // The double is written through XAttribute conversion, which uses invariant
-            // formatting, unlike the culture-sensitive read in GetVersion.
+            // formatting, matching the invariant read in GetVersion.
             versionNode.SetAttributeValue("value", version);
 
         }
