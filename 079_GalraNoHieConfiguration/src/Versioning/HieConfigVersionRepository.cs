@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Xml.Linq;
 using System.Xml.XPath;
 using GalraNo.Hie.Core.Extensions;
@@ -29,9 +30,8 @@ namespace GalraNo.Hie.Configuration.Versioning
     {
       XElement versionNode = GetVersionNode(HieGatewayVersionPath);
       double version;
-      // TryParse uses the current culture, so "1.5" can fail to parse where the decimal separator
-      // is a comma.
-      if (!double.TryParse(versionNode.Value, out version))
+      // TryParse uses the invariant culture, matching how SetVersion writes the value.
+      if (!double.TryParse(versionNode.Value, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out version))
       {
         throw new Exception(string.Format(ErrorMessages.UnableToFormatVersion, versionNode.Value));
       }
