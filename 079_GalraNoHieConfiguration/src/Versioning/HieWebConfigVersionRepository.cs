@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Xml.Linq;
 using System.Xml.XPath;
 using GalraNo.Hie.Core.Extensions;
@@ -38,7 +39,7 @@ namespace GalraNo.Hie.Configuration.Versioning
       }
 
       double convVersion;
-      if (!double.TryParse(version, out convVersion))
+      if (!double.TryParse(version, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out convVersion))
       {
         throw new Exception(string.Format(ErrorMessages.UnableToFormatVersion, version));
       }
