@@ -864,18 +864,20 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                DateTime apptDate;
+                DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
                     // The Guid constructor and DateTime.Parse throw on null or malformed input.
                     // When that happens the catch swallows the error and no event is written. This
                     // applies to every method that uses new Guid, DateTime.Parse or Int32.Parse.
-                    // DateTime.Parse also reads apptDateTime using the current culture.
-                    AuditLog.Chart.AppointmentRequested(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    // DateTime.TryParse also reads apptDateTime using the current culture.
+                    AuditLog.Chart.AppointmentRequested(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentRequested(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentRequested(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
             }
@@ -1497,8 +1499,8 @@ namespace GalraNo.GaldaRel.Auditing
                 if (!_useContext)
                 {
                     // testId must be a valid Guid, including when its default of null is used, or
-                    // no event is written. The same holds for the other lab and ICS methods with
-                    // optional Guid ids.
+                    // no event is written. The same holds for LabResultReadByGuardian and the ICS
+                    // recall methods.
                     AuditLog.Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, new Guid(testId), providerName);
                 }
                 else
@@ -1526,14 +1528,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid testGuid;
+                Guid.TryParse(testId, out testGuid);
                 if (!_useContext)
                 {
-                    AuditLog.Order.LabResultReadByPatient(new Guid(patientId), personName, new Guid(testId), procedureName);
+                    AuditLog.Order.LabResultReadByPatient(new Guid(patientId), personName, testGuid, procedureName);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByPatient(new Guid(patientId), personName, new Guid(testId), procedureName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByPatient(new Guid(patientId), personName, testGuid, procedureName);
 
                 }
             }
@@ -1590,16 +1594,18 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid pageGuid;
+                Guid.TryParse(pageId, out pageGuid);
                 if (!_useContext)
                 {
-                    // pageId defaults to null. Unless a Guid string is given, the call throws and
-                    // nothing is logged.
-                    AuditLog.Ics.DocSentToPortalAllPagesViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    // pageId defaults to null. Unless a Guid string is given, Guid.Empty is
+                    // logged as the page id.
+                    AuditLog.Ics.DocSentToPortalAllPagesViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.DocSentToPortalAllPagesViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.DocSentToPortalAllPagesViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
 
 
                 }
@@ -2051,15 +2057,19 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid accountGuid;
+                Guid.TryParse(accountId, out accountGuid);
+                int accountNum;
+                Int32.TryParse(accountNumber, out accountNum);
                 if (!_useContext)
                 {
                     // amount is passed on as text, without being parsed.
-                    AuditLog.Account.PaymentReceived(new Guid(accountId), fullName, Int32.Parse(accountNumber), amount);
+                    AuditLog.Account.PaymentReceived(accountGuid, fullName, accountNum, amount);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Account.PaymentReceived(new Guid(accountId), fullName, Int32.Parse(accountNumber), amount);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Account.PaymentReceived(accountGuid, fullName, accountNum, amount);
 
                 }
             }
