@@ -187,7 +187,7 @@ namespace GalraNo.EMR.PatientEducation
         {
             try
             {
-                string xmlString = Encoding.ASCII.GetString(buffer);
+                string xmlString = Encoding.GetEncoding("iso-8859-1").GetString(buffer);
                 int xmlIndex = xmlString.IndexOf("<?xml");
                 int dtdIndex = xmlString.IndexOf("!DOCTYPE");
                 if ((dtdIndex != -1) && (xmlIndex != -1))
@@ -209,7 +209,7 @@ namespace GalraNo.EMR.PatientEducation
                     builder.Append(@" --");
                     builder.Append(xmlString.Substring(endDtd));
 
-                    buffer = Encoding.ASCII.GetBytes(builder.ToString());
+                    buffer = Encoding.GetEncoding("iso-8859-1").GetBytes(builder.ToString());
                 }
                 else
                 {
@@ -595,6 +595,7 @@ namespace GalraNo.EMR.PatientEducation
             bool firstCheck = true;
 
             string time;
+            AgeGroup startGroup = null;
             for (int i = 1; i < AgeGroups.Count; i++)
             {
                 if (firstCheck)
@@ -602,7 +603,8 @@ namespace GalraNo.EMR.PatientEducation
                     if (searchAgeGroups.Contains(AgeGroups[i]))
                     {
                         firstCheck = false;
-                        age += "[" + AgeGroups[i].StartAge + " - ";
+                        startGroup = AgeGroups[i];
+                        age += "[" + AgeGroups[i].StartAge;
                     }
                     else
                     {
@@ -616,7 +618,7 @@ namespace GalraNo.EMR.PatientEducation
                         firstCheck = true;
                         // The range ends at the last selected group before the gap, using that
                         // group's unit. For example, Newborn plus Infant closes as "23 Months]".
-                        age += AgeGroups[i - 1].EndAge + AgeGroups[i - 1].TimeString + "] ";
+                        age += (startGroup.IsMonth != AgeGroups[i - 1].IsMonth ? startGroup.TimeString : "") + " - " + AgeGroups[i - 1].EndAge + AgeGroups[i - 1].TimeString + "] ";
                     }
                 }
             }
@@ -626,7 +628,7 @@ namespace GalraNo.EMR.PatientEducation
             if (!firstCheck)
             {
                 time = AgeGroups[AgeGroups.Count - 1].IsMonth ? " Month" : " Years";
-                age += AgeGroups[AgeGroups.Count - 1].EndAge + time + "] ";
+                age += (startGroup.IsMonth != AgeGroups[AgeGroups.Count - 1].IsMonth ? startGroup.TimeString : "") + " - " + AgeGroups[AgeGroups.Count - 1].EndAge + time + "] ";
             }
 
             return "Age: " + age;
