@@ -74,7 +74,7 @@ namespace GalraNo.RT.TransactionsObject
             get
             {
                 StringBuilder x = new StringBuilder("");
-                // Only three fields are written here, and each one only when it is non-empty.
+                // Each field is written only when it is non-empty.
                 if (!string.IsNullOrEmpty(industryCode1))
                     x.AppendFormat("<{0}>{1}</{0}>", "INDUSTRY_CODE1", industryCode1);
 
@@ -83,6 +83,9 @@ namespace GalraNo.RT.TransactionsObject
 
                 if (!string.IsNullOrEmpty(entityIdentifierCode))
                     x.AppendFormat("<{0}>{1}</{0}>", "ENTITY_IDENTIFIER_CODE", entityIdentifierCode);
+
+                if (!string.IsNullOrEmpty(codeListQualifierCode))
+                    x.AppendFormat("<{0}>{1}</{0}>", "CODE_LIST_QUALIFIER_CODE", codeListQualifierCode);
                 return x.ToString();
             }
         }
