@@ -154,12 +154,12 @@ namespace GalraNo.RT.TransactionsObject
                 if (!string.IsNullOrEmpty(x12Errors.XML))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12_ERRORS", x12Errors.XML);
 
-                // The payer id and raw X12 text are written unescaped.
+                // The payer id and raw X12 text are written XML-escaped.
                 if(!string.IsNullOrEmpty(ngPayerId))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "GALRANO_PAYER_ID", ngPayerId);
+                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "GALRANO_PAYER_ID", System.Security.SecurityElement.Escape(ngPayerId));
 
                 if(!string.IsNullOrEmpty(x12))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", x12);
+                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
 
                 returnValue.Append(@"</CLAIM_STATUS_REQUEST>");
 
