@@ -160,19 +160,19 @@ namespace GalraNo.RT.TransactionsObject
                 }
                 if (!String.IsNullOrEmpty(x12))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "X12", x12);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
                 }
                 if (!String.IsNullOrEmpty(rTSTransactionID))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "RTS_TRANSACTION_ID", rTSTransactionID);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "RTS_TRANSACTION_ID", System.Security.SecurityElement.Escape(rTSTransactionID));
                 }
                 if (!String.IsNullOrEmpty(transactionDate))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_DATE", transactionDate);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_DATE", System.Security.SecurityElement.Escape(transactionDate));
                 }
                 if (!String.IsNullOrEmpty(transactionTime))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_TIME", transactionTime);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_TIME", System.Security.SecurityElement.Escape(transactionTime));
                 }
                 sb.Append(base.XML);
                 sb.Append("</CLAIM_STATUS_RESPONSE_BATCH>");
