@@ -1,5 +1,6 @@
 using System;
 using System.Text;
+using System.Security;
 using System.Collections.Generic;
 using System.Runtime.InteropServices;
 
@@ -170,52 +171,52 @@ namespace GalraNo.RT.TransactionsObject
                 StringBuilder builder = new StringBuilder("<ELIGIBILITY_OR_BENEFIT_INFORMATION>");
                 if (!string.IsNullOrEmpty(eligibilityOrBenefitInformation))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "ELIGIBILITY_OR_BENEFIT_INFORMATION", eligibilityOrBenefitInformation);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "ELIGIBILITY_OR_BENEFIT_INFORMATION", SecurityElement.Escape(eligibilityOrBenefitInformation));
                 }
                 if (!string.IsNullOrEmpty(coverageLevelCode))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "COVERAGE_LEVEL_CODE", coverageLevelCode);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "COVERAGE_LEVEL_CODE", SecurityElement.Escape(coverageLevelCode));
                 }
                 if (!string.IsNullOrEmpty(serviceTypeCode))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "SERVICE_TYPE_CODE", serviceTypeCode);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "SERVICE_TYPE_CODE", SecurityElement.Escape(serviceTypeCode));
                 }
                 if (!string.IsNullOrEmpty(insuranceTypeCode))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "INSURANCE_TYPE_CODE", insuranceTypeCode);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "INSURANCE_TYPE_CODE", SecurityElement.Escape(insuranceTypeCode));
                 }
                 if (!string.IsNullOrEmpty(planCoverageDescription))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "PLAN_COVERAGE_DESCRIPTION", planCoverageDescription);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "PLAN_COVERAGE_DESCRIPTION", SecurityElement.Escape(planCoverageDescription));
                 }
                 if (!string.IsNullOrEmpty(timePeriodQualifier))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "TIME_PERIOD_QUALIFIER", timePeriodQualifier);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "TIME_PERIOD_QUALIFIER", SecurityElement.Escape(timePeriodQualifier));
                 }
                 // The amount is written as given. For example, "150.00" keeps its trailing zeros.
                 if (!string.IsNullOrEmpty(monetaryAmount))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "MONETARY_AMOUNT", monetaryAmount);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "MONETARY_AMOUNT", SecurityElement.Escape(monetaryAmount));
                 }
                 if (!string.IsNullOrEmpty(percent))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "PERCENT", percent);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "PERCENT", SecurityElement.Escape(percent));
                 }
                 if (!string.IsNullOrEmpty(quantityQualifier))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "QUANTITY_QUALIFIER", quantityQualifier);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "QUANTITY_QUALIFIER", SecurityElement.Escape(quantityQualifier));
                 }
                 if (!string.IsNullOrEmpty(quantity))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "QUANTITY", quantity);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "QUANTITY", SecurityElement.Escape(quantity));
                 }
                 if (!string.IsNullOrEmpty(yesNoConditionOrResponseCode1))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE1", yesNoConditionOrResponseCode1);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE1", SecurityElement.Escape(yesNoConditionOrResponseCode1));
                 }
                 if (!string.IsNullOrEmpty(yesNoConditionOrResponseCode2))
                 {
-                    builder.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE2", yesNoConditionOrResponseCode2);
+                    builder.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE2", SecurityElement.Escape(yesNoConditionOrResponseCode2));
                 }
                 // The composite's XML is read twice, so it must return the same text both times.
                 if (!string.IsNullOrEmpty(compositeMedicalProcedureIdentifier.XML))
