@@ -144,12 +144,12 @@ namespace GalraNo.RT.TransactionsObject
                 if (!string.IsNullOrEmpty(x12Errors.XML))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12_ERRORS", x12Errors.XML);
 
-                // The payer id and raw X12 text are written unescaped.
+                // The payer id is written unescaped; the raw X12 text is escaped.
                 if (!String.IsNullOrEmpty(ngPayerId))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "GALRANO_PAYER_ID", ngPayerId);
 
                 if (!String.IsNullOrEmpty(x12))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", x12);
+                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
 
 
                 returnValue.Append(@"</ELIGIBILITY_REQUEST>");
