@@ -2,6 +2,7 @@ using System;
 using System.Linq;
 using System.Text;
 using System.Runtime.InteropServices;
+using System.Security;
 using System.Xml.Serialization;
 
 namespace GalraNo.RT.TransactionsObject
@@ -149,12 +150,12 @@ namespace GalraNo.RT.TransactionsObject
                 if (!string.IsNullOrEmpty(sE.XML))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "SE", sE.XML);
 
-                // The payer id and raw X12 text are written unescaped.
+                // The payer id is written unescaped; the raw X12 text is escaped.
                 if (!String.IsNullOrEmpty(ngPayerId))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "GALRANO_PAYER_ID", ngPayerId);
 
                 if (!String.IsNullOrEmpty(x12))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", x12);
+                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "X12", SecurityElement.Escape(x12));
 
                 // 997 FUNCTIONAL ACKNOWLEDGMENT RESPONSE
                 if (!string.IsNullOrEmpty(functionalAcknowledgment.XML))
