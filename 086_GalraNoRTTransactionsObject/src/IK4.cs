@@ -99,7 +99,8 @@ namespace GalraNo.RT.TransactionsObject
         {
             // Writes the segment as one wrapper element with one child per populated element, in a
             // fixed order. Null and empty values produce no child element, so a new object yields
-            // only the empty wrapper. Values are inserted as given, with no escaping.
+            // only the empty wrapper. Values are inserted as given, except the copy of the bad data
+            // element, which is XML-escaped.
             get
             {
                 //start XML string and add main node for group
@@ -119,7 +120,7 @@ namespace GalraNo.RT.TransactionsObject
                 }
                 if (!String.IsNullOrEmpty(copyOfBadDataElement))
                 {
-                    xml.AppendFormat("<{0}>{1}</{0}>", "COPY_OF_BAD_DATA_ELEMENT", copyOfBadDataElement);
+                    xml.AppendFormat("<{0}>{1}</{0}>", "COPY_OF_BAD_DATA_ELEMENT", System.Security.SecurityElement.Escape(copyOfBadDataElement));
                 }
                 //close main note
                 xml.Append("</IMPLEMENTATION_DATA_ELEMENT_NOTE>");
