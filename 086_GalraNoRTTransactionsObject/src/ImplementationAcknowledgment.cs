@@ -110,20 +110,20 @@ namespace GalraNo.RT.TransactionsObject
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "SE", this.sE.XML);
                 if (!string.IsNullOrEmpty(this.x12Errors.XML))
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12_ERRORS", this.x12Errors.XML);
-                // The X12 text is appended unescaped and only when it is non-empty.
+                // The X12 text is appended XML-escaped and only when it is non-empty.
                 if (!string.IsNullOrEmpty(this.x12))
-                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", this.x12);
+                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", System.Security.SecurityElement.Escape(this.x12));
                 x12XML.Append("</Implementation_ACKNOWLEDGMENT>");
                 return x12XML.ToString();
             }
         }
 
         /// <summary>
-        /// This writes the same ST transaction set code, 997, that FunctionalAcknowledgment uses.
+        /// This writes the ST transaction set code of the implementation acknowledgment, 999.
         /// </summary>
         public void SetDefaults()
         {
-            this.sT.TransactionSetIdentifierCode = "997";
+            this.sT.TransactionSetIdentifierCode = "999";
         }
     }
 }
