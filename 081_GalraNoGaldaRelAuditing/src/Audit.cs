@@ -868,10 +868,10 @@ namespace GalraNo.GaldaRel.Auditing
                 DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
-                    // The Guid constructor and DateTime.Parse throw on null or malformed input.
-                    // When that happens the catch swallows the error and no event is written. This
-                    // applies to every method that uses new Guid, DateTime.Parse or Int32.Parse.
-                    // DateTime.TryParse also reads apptDateTime using the current culture.
+                    // The Guid constructor throws on null or malformed input. When that happens
+                    // the catch swallows the error and no event is written. This applies to every
+                    // method that uses new Guid or Int32.Parse.
+                    // DateTime.TryParse reads apptDateTime using the current culture.
                     AuditLog.Chart.AppointmentRequested(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
@@ -903,14 +903,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                DateTime apptDate;
+                DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
-                    AuditLog.Chart.AppointmentRespondedToPatient(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime), status);
+                    AuditLog.Chart.AppointmentRespondedToPatient(new Guid(patientId), patientName, appointmentId, apptDate, status);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentRespondedToPatient(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime), status);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentRespondedToPatient(new Guid(patientId), patientName, appointmentId, apptDate, status);
 
                 }
             }
@@ -935,14 +937,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                DateTime apptDate;
+                DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
-                    AuditLog.Chart.AppointmentReminderSent(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    AuditLog.Chart.AppointmentReminderSent(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentReminderSent(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentReminderSent(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
             }
@@ -967,14 +971,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                DateTime apptDate;
+                DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
-                    AuditLog.Chart.AppointmentScheduledWithRealTime(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    AuditLog.Chart.AppointmentScheduledWithRealTime(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentScheduledWithRealTime(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime));
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentScheduledWithRealTime(new Guid(patientId), patientName, appointmentId, apptDate);
 
                 }
             }
@@ -998,14 +1004,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                DateTime apptDate;
+                DateTime.TryParse(apptDateTime, out apptDate);
                 if (!_useContext)
                 {
-                    AuditLog.Chart.AppointmentCancelled(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime), reason);
+                    AuditLog.Chart.AppointmentCancelled(new Guid(patientId), patientName, appointmentId, apptDate, reason);
 
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentCancelled(new Guid(patientId), patientName, appointmentId, DateTime.Parse(apptDateTime), reason);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Chart.AppointmentCancelled(new Guid(patientId), patientName, appointmentId, apptDate, reason);
 
                 }
             }
@@ -1496,16 +1504,17 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid testGuid;
+                Guid.TryParse(testId, out testGuid);
                 if (!_useContext)
                 {
-                    // testId must be a valid Guid, including when its default of null is used, or
-                    // no event is written. The same holds for LabResultReadByGuardian and the ICS
-                    // recall methods.
-                    AuditLog.Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, new Guid(testId), providerName);
+                    // A testId that is not a valid Guid, such as its default of null, is logged
+                    // as Guid.Empty.
+                    AuditLog.Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, testGuid, providerName);
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, new Guid(testId), providerName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, testGuid, providerName);
                 }
             }
             catch (Exception e)
@@ -1562,14 +1571,16 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid testGuid;
+                Guid.TryParse(testId, out testGuid);
                 if (!_useContext)
                 {
                     // The managerId is parsed and logged as the patient Guid.
-                    AuditLog.Order.LabResultReadByGuardian(new Guid(managerId), personName, guardianName, new Guid(testId), procedureName);
+                    AuditLog.Order.LabResultReadByGuardian(new Guid(managerId), personName, guardianName, testGuid, procedureName);
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByGuardian(new Guid(managerId), personName, guardianName, new Guid(testId), procedureName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByGuardian(new Guid(managerId), personName, guardianName, testGuid, procedureName);
                 }
             }
             catch (Exception e)
@@ -1631,15 +1642,17 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid pageGuid;
+                Guid.TryParse(pageId, out pageGuid);
                 if (!_useContext)
                 {
                     // Note the parameter order: patientName comes before pageId, unlike
                     // ICSImageSentToPatient.
-                    AuditLog.Ics.PortalDocRecalledImageNotViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    AuditLog.Ics.PortalDocRecalledImageNotViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.PortalDocRecalledImageNotViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.PortalDocRecalledImageNotViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
                 }
 
             }
@@ -1664,13 +1677,15 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                Guid pageGuid;
+                Guid.TryParse(pageId, out pageGuid);
                 if (!_useContext)
                 {
-                    AuditLog.Ics.PortalDocRecalledImageViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    AuditLog.Ics.PortalDocRecalledImageViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.PortalDocRecalledImageViewed(new Guid(patientId), new Guid(documentId), new Guid(pageId), patientName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Ics.PortalDocRecalledImageViewed(new Guid(patientId), new Guid(documentId), pageGuid, patientName);
                 }
             }
             catch (Exception e)
@@ -2017,19 +2032,21 @@ namespace GalraNo.GaldaRel.Auditing
         {
             try
             {
+                int accountNum;
+                Int32.TryParse(accountNumber, out accountNum);
                 if (!_useContext)
                 {
                     // The default accountId is Guid.Empty. accountNumber must fit in an Int32, so
                     // for example "12345" works, but a leading-zero string loses its zeros and
-                    // anything over 2147483647 throws.
+                    // anything over 2147483647, like a missing number, is logged as 0.
                     AuditLog.Account.StatementsSentToPatient(accountId, fullName,
-                                                             Int32.Parse(accountNumber), new Guid(patientId));
+                                                             accountNum, new Guid(patientId));
 
                 }
                 else
                 {
                     AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Account.StatementsSentToPatient(accountId, fullName,
-                                                                                       Int32.Parse(accountNumber), new Guid(patientId));
+                                                                                       accountNum, new Guid(patientId));
 
 
                 }
