@@ -46,5 +46,22 @@ namespace GalraNo.Audit.Tests
             Assert.Equal("ZENDAVO", events[0]["user_name"].GetString());
             Assert.Equal("Doe, Jane", events[0]["person_name"].GetString());
         }
+
+        [Fact]
+        public void IcsImageSentAndRecalledWithoutAPageIdAreAudited()
+        {
+            var audit = GalraNo.GaldaRel.Auditing.Audit.GetInstance();
+            audit.SetContext("00001", "0001", db.DataSourceName, db.NGUserName, db.NGPassword, db.ConnectionString);
+            string documentId = Guid.NewGuid().ToString();
+
+            audit.ICSImageSentToPatient(personId.ToString(), documentId);
+            audit.ICSImageRecalled(personId.ToString(), documentId);
+
+            var events = new SmartDataTable("SELECT event_name FROM audit_event WHERE person_id = @person_id ORDER BY event_name",
+                db, new SmartParam("@person_id", personId));
+            Assert.Equal(2, events.Count);
+            Assert.Equal("DocSentToPortalAllPagesViewed", events[0]["event_name"].GetString());
+            Assert.Equal("PortalDocRecalledImageNotViewed", events[1]["event_name"].GetString());
+        }
     }
 }
