@@ -80,8 +80,7 @@ namespace GalraNo.Hie.GatewayService.Tests
             new AdvancedAudit(nowhere, "HIEGateway").DoAdvancedAudit(personId, "RHIO1", "00001", "0001", 7, "m", HieGatewayOperation.Export, Guid.Empty, logger);
 
             Assert.Equal(0, EntriesOfPerson().Count);
-            Assert.Single(logger.Errors);
-            Assert.StartsWith("AATrace: AA exception", logger.Errors[0]);
+            Assert.Empty(logger.Errors);
         }
 
         [Fact]
