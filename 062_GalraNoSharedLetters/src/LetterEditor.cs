@@ -573,6 +573,7 @@ namespace GalraNo.Shared.Letters
             List<string> headerFields = new List<string>();
             bool isModified = true;
             int fieldId = 0;
+            var savedAliasTokens = new List<Utilities.AliasToken>(CurrentLetter.AliasTokenTable);
             try
             {
                 foreach (TextField field in _txTextControl.TextFields)
@@ -599,8 +600,8 @@ namespace GalraNo.Shared.Letters
                 }
 
                 // The alias table is rebuilt from the repository rows, so entries for fields no
-                // longer in the text are dropped. If an exception occurs after this point, the
-                // table stays partly rebuilt and the method returns false.
+                // longer in the text are dropped. If an exception occurs, the table is restored,
+                // the error is shown and the method returns false.
                 CurrentLetter.AliasTokenTable.Clear();
                 CurrentLetter.AliasTokenTable.TrimExcess();
                 if (letterFields.Count() > 0)
@@ -621,8 +622,11 @@ namespace GalraNo.Shared.Letters
 
                 isModified = true;
             }
-            catch
+            catch (Exception ex)
             {
+                CurrentLetter.AliasTokenTable.Clear();
+                CurrentLetter.AliasTokenTable.AddRange(savedAliasTokens);
+                Helper.MISC.MMErrorMsg(ex);
                 isModified = false;
             }
 
