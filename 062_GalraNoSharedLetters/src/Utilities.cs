@@ -176,9 +176,12 @@ namespace GalraNo.Shared.Letters
 			{
 				_start = _temp.IndexOf("&");
 				// Codes are taken in pairs of ampersands. The stored code includes neither
-				// ampersand. An odd ampersand with no partner makes _stop
-				// -1 and Substring throws.
+				// ampersand. An odd ampersand with no partner ends the scan.
 				_stop = _temp.IndexOf("&", _start + 1);
+				if (_stop < 0)
+				{
+					break;
+				}
 				_field = _temp.Substring(_start + 1, _stop - _start - 1);
 
 				// Only Token is filled here; the alias, source and field number are left for the
