@@ -879,12 +879,10 @@ namespace GalraNo.Shared.Letters
 
         private void _txTextControl_MouseUp(object sender, MouseEventArgs e)
         {
-            // The delete menu appears only on a right-click while the caret is inside a field. It
-            // also becomes the form's ContextMenuStrip.
+            // The delete menu appears only on a right-click while the caret is inside a field.
             if ((e.Button == MouseButtons.Right) && (TextFieldIsSelected))
             {
-                ContextMenuStrip = DeleteMenuStrip;
-                ContextMenuStrip.Show(_txTextControl,
+                DeleteMenuStrip.Show(_txTextControl,
                     new Point(e.X, e.Y));
             }
         }
