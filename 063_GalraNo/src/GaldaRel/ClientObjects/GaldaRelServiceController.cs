@@ -307,6 +307,8 @@ namespace GalraNo.GaldaRel.ClientObjects
                             catch (Exception ex)
                             {
                                 ExceptionHandler.HandleException(ex);
+                                m_LastErrorMessage = ex.Message;
+                                return;
                             }
 
                             //Wait for the service to stop
