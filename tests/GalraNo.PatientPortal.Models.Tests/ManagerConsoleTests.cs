@@ -28,7 +28,7 @@ namespace GalraNo.PatientPortal.Models.Tests
         }
 
         [Fact]
-        public void WizardPasswordPageNeedsTheCurrentPasswordOrANewOneOfEightCharacters()
+        public void WizardPasswordPageNeedsTheCurrentPasswordAndAnyNewOneOfEightCharacters()
         {
             using (var wizard = new frmWizard())
             {
@@ -41,6 +41,9 @@ namespace GalraNo.PatientPortal.Models.Tests
 
                 boxes[0].Text = "wrong";
                 Assert.False(next.Enabled);
+                boxes[1].Text = "long-enough";
+                Assert.False(next.Enabled);
+                boxes[1].Text = "";
                 boxes[0].Text = "current-pw";
                 Assert.True(next.Enabled);
 
