@@ -71,6 +71,19 @@ namespace GalraNo.EMR.BusinessLogic.Tests
         }
 
         [Fact]
+        public void HandoutHeaderWithADoctypeKeepsItsAccentedLetters()
+        {
+            string file = Path.Combine(Database.ServerPath, "test24_asma.es-us.htm");
+            File.WriteAllText(file, "<?xml version=\"1.0\" encoding=\"utf-8\"?><!DOCTYPE html PUBLIC \"-//W3C//DTD XHTML 1.0//EN\" \"x.dtd\">"
+                + "<html><head><title>Asma en niños</title><meta name=\"Keywords\" content=\"respiración\"/></head><body/></html>");
+
+            var doc = new PatientEducationDocument(file);
+
+            Assert.Equal("Asma en niños", doc.Title);
+            Assert.Equal("respiración", doc.Keywords);
+        }
+
+        [Fact]
         public void UnknownEncounterOrDescriptionGivesNoPath()
         {
             Assert.Equal("", PatientEducationBroswerBO.Instance.GetPatientDocumentPath("not-a-guid", "Asthma sheet"));
