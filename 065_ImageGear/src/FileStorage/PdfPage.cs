@@ -1035,11 +1035,11 @@ namespace FileStorage
 			}
 			if (line.Color.Red == line.Color.Green && line.Color.Green == line.Color.Blue)
 			{
-				content += String.Format("{0:R} G\n", line.Color.Red / 255d);
+				content += String.Format(CultureInfo.InvariantCulture, "{0:R} G\n", line.Color.Red / 255d);
 			}
 			else
 			{
-				content += String.Format("{0:R} {1:R} {2:R} RG\n", line.Color.Red / 255d, line.Color.Green / 255d, line.Color.Blue / 255d);
+				content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} {2:R} RG\n", line.Color.Red / 255d, line.Color.Green / 255d, line.Color.Blue / 255d);
 			}
 			if (line.Width != 1)
 			{
@@ -1060,7 +1060,7 @@ namespace FileStorage
 
 		private void AppendRectangle(ref string content, double lineWidth, ImGearPDFFixedRect rect, bool fill)
 		{
-			content += String.Format("{0:R} {1:R} {2:R} {3:R} re\n",
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} {2:R} {3:R} re\n",
 				ImGearPDF.FixedToDouble(rect.Left) + lineWidth / 2d,
 				ImGearPDF.FixedToDouble(rect.Bottom) + lineWidth / 2d,
 				ImGearPDF.FixedToDouble(rect.Right - rect.Left) - lineWidth,
@@ -1084,7 +1084,7 @@ namespace FileStorage
 
 			double startX = ImGearPDF.FixedToDouble(centerX);
 			double startY = ImGearPDF.FixedToDouble(rect.Top) - lineWidth;
-			content += String.Format("{0:R} {1:R} m\n", startX, startY);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} m\n", startX, startY);
 
 			x1 = ImGearPDF.FixedToDouble(rect.Right - centerX) * kappa + ImGearPDF.FixedToDouble(centerX);
 			y1 = ImGearPDF.FixedToDouble(rect.Top) - lineWidth;
@@ -1092,7 +1092,7 @@ namespace FileStorage
 			y2 = ImGearPDF.FixedToDouble(rect.Top - centerY) * kappa + ImGearPDF.FixedToDouble(centerY);
 			x3 = ImGearPDF.FixedToDouble(rect.Right) - lineWidth;
 			y3 = ImGearPDF.FixedToDouble(centerY);
-			content += String.Format(curveFormat, x1, y1, x2, y2, x3, y3);
+			content += String.Format(CultureInfo.InvariantCulture, curveFormat, x1, y1, x2, y2, x3, y3);
 
 			x1 = ImGearPDF.FixedToDouble(rect.Right) - lineWidth;
 			y1 = ImGearPDF.FixedToDouble(centerY) - ImGearPDF.FixedToDouble(centerY - rect.Bottom) * kappa;
@@ -1100,7 +1100,7 @@ namespace FileStorage
 			y2 = ImGearPDF.FixedToDouble(rect.Bottom) + lineWidth;
 			x3 = ImGearPDF.FixedToDouble(centerX);
 			y3 = ImGearPDF.FixedToDouble(rect.Bottom) + lineWidth;
-			content += String.Format(curveFormat, x1, y1, x2, y2, x3, y3);
+			content += String.Format(CultureInfo.InvariantCulture, curveFormat, x1, y1, x2, y2, x3, y3);
 
 			x1 = ImGearPDF.FixedToDouble(centerX) - ImGearPDF.FixedToDouble(centerX - rect.Left) * kappa;
 			y1 = ImGearPDF.FixedToDouble(rect.Bottom) + lineWidth;
@@ -1108,7 +1108,7 @@ namespace FileStorage
 			y2 = ImGearPDF.FixedToDouble(centerY) - ImGearPDF.FixedToDouble(centerY - rect.Bottom) * kappa;
 			x3 = ImGearPDF.FixedToDouble(rect.Left) + lineWidth;
 			y3 = ImGearPDF.FixedToDouble(centerY);
-			content += String.Format(curveFormat, x1, y1, x2, y2, x3, y3);
+			content += String.Format(CultureInfo.InvariantCulture, curveFormat, x1, y1, x2, y2, x3, y3);
 
 			x1 = ImGearPDF.FixedToDouble(rect.Left) + lineWidth;
 			y1 = ImGearPDF.FixedToDouble(rect.Top - centerY) * kappa + ImGearPDF.FixedToDouble(centerY);
@@ -1116,7 +1116,7 @@ namespace FileStorage
 			y2 = ImGearPDF.FixedToDouble(rect.Top) - lineWidth;
 			x3 = ImGearPDF.FixedToDouble(centerX);
 			y3 = ImGearPDF.FixedToDouble(rect.Top) - lineWidth;
-			content += String.Format(curveFormat, x1, y1, x2, y2, x3, y3);
+			content += String.Format(CultureInfo.InvariantCulture, curveFormat, x1, y1, x2, y2, x3, y3);
 
 			content += "h\n";
 			if (fill)
@@ -1141,12 +1141,12 @@ namespace FileStorage
 			ImGearDoublePoint end = new ImGearDoublePoint(cropLeft + points[points.Length - 1].X, cropTop - points[points.Length - 1].Y);
 			ImGearDoublePoint prev = new ImGearDoublePoint(cropLeft + points[points.Length - 2].X, cropTop - points[points.Length - 2].Y);
 			ShortenForLineEnding(end, prev, lineWidth, endHead);
-			content += String.Format("{0:R} {1:R} m\n", start.X, start.Y);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} m\n", start.X, start.Y);
 			for (int i = 1; i < points.Length - 1; i++)
 			{
-				content += String.Format("{0:R} {1:R} l\n", cropLeft + points[i].X, cropTop - points[i].Y);
+				content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", cropLeft + points[i].X, cropTop - points[i].Y);
 			}
-			content += String.Format("{0:R} {1:R} l\n", end.X, end.Y);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", end.X, end.Y);
 			content += "S\n";
 			AppendLineEnding(ref content, start, next, lineWidth, rect, startHead);
 			AppendLineEnding(ref content, end, prev, lineWidth, rect, endHead);
@@ -1192,9 +1192,9 @@ namespace FileStorage
 			double x2 = rx * head.Length / length + point.X;
 			double y2 = ry * head.Length / length + point.Y;
 			ExpandRect(rect, lineWidth, x2, y2);
-			content += String.Format("{0:R} {1:R} m\n", x1, y1);
-			content += String.Format("{0:R} {1:R} l\n", point.X, point.Y);
-			content += String.Format("{0:R} {1:R} l\n", x2, y2);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} m\n", x1, y1);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", point.X, point.Y);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", x2, y2);
 			if (ending.String == "OpenArrow")
 			{
 				content += "S\n";
@@ -1222,13 +1222,13 @@ namespace FileStorage
 			}
 			double cropLeft = ImGearPDF.FixedToDouble(CropBox.Left);
 			double cropTop = ImGearPDF.FixedToDouble(CropBox.Top);
-			content += String.Format("{0:R} {1:R} m\n", cropLeft + points[0].X, cropTop - points[0].Y);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} m\n", cropLeft + points[0].X, cropTop - points[0].Y);
 			for (int i = 1; i < points.Length; i++)
 			{
-				content += String.Format("{0:R} {1:R} l\n", cropLeft + points[i].X, cropTop - points[i].Y);
+				content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", cropLeft + points[i].X, cropTop - points[i].Y);
 				ExpandRect(rect, lineWidth, cropLeft + points[i].X, cropTop - points[i].Y);
 			}
-			content += String.Format("{0:R} {1:R} l\n", cropLeft + points[0].X, cropTop - points[0].Y);
+			content += String.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} l\n", cropLeft + points[0].X, cropTop - points[0].Y);
 			ExpandRect(rect, lineWidth, cropLeft + points[0].X, cropTop - points[0].Y);
 			content += "h\n";
 			if (fill)
@@ -1769,9 +1769,9 @@ namespace FileStorage
 				{
 					if (daArray[i] == "rg")
 					{
-						ln.Color.Red = (byte)(255d * double.Parse(daArray[i - 3]));
-						ln.Color.Green = (byte)(255d * double.Parse(daArray[i - 2]));
-						ln.Color.Blue = (byte)(255d * double.Parse(daArray[i - 1]));
+						ln.Color.Red = (byte)(255d * double.Parse(daArray[i - 3], CultureInfo.InvariantCulture));
+						ln.Color.Green = (byte)(255d * double.Parse(daArray[i - 2], CultureInfo.InvariantCulture));
+						ln.Color.Blue = (byte)(255d * double.Parse(daArray[i - 1], CultureInfo.InvariantCulture));
 						ln.Color.Reserved = 0;
 					}
 				}
@@ -1921,7 +1921,7 @@ namespace FileStorage
 			if (val != null && val.Color != null)
 			{
 				ImGearPDFBasString pdfDA = new ImGearPDFBasString(m_PDFDoc, false,
-					String.Format("{0} {1} {2} rg /Arial 11 Tf", val.Color.Red / 255.0, val.Color.Green / 255.0, val.Color.Blue / 255.0));
+					String.Format(CultureInfo.InvariantCulture, "{0} {1} {2} rg /Arial 11 Tf", val.Color.Red / 255.0, val.Color.Green / 255.0, val.Color.Blue / 255.0));
 				dict.Put(new ImGearPDFAtom("DA"), pdfDA);
 				pdfDA.Dispose();
 			}
@@ -2830,7 +2830,7 @@ namespace FileStorage
 							break;
 						case "font-size":
 							i++;
-							Font.Size = Convert.ToSingle(style[i].Split(new char[] { 'p' })[0]);
+							Font.Size = Convert.ToSingle(style[i].Split(new char[] { 'p' })[0], CultureInfo.InvariantCulture);
 							break;
 						case "font-weight":
 							i++;
@@ -2901,7 +2901,7 @@ namespace FileStorage
 					if ((Font.Style & 4) > 0) name += String.Format("text-decoration:underline;");
 					if ((Font.Style & 2) > 0) name += String.Format("font-style:italic;");
 					if ((Font.Style & 1) > 0) name += String.Format("font-weight:bold;");
-					name += String.Format("font-size:{0:F2}pt;", Font.Size);
+					name += String.Format(CultureInfo.InvariantCulture, "font-size:{0:F2}pt;", Font.Size);
 					name += String.Format("font-family:{0}", ToDictFontName(Font.Name));
 				}
 				return name;
