@@ -1165,7 +1165,7 @@ namespace FileStorage
 		{
 			try
 			{
-				CPDFDocument_SetInfoAuto(m_hPDObject, pszAttrName, pszAttrValue, pszAttrValue.Length);
+				CPDFDocument_SetInfoAuto(m_hPDObject, pszAttrName, pszAttrValue, Encoding.Default.GetByteCount(pszAttrValue));
 			}
 			catch (System.Exception ex)
 			{
