@@ -530,11 +530,11 @@ public sealed class ImGearPDEFont : ImGearPDEObject
 		int count = 0;
 		try
 			{
-			// The managed string is marshalled as ANSI while the length passed is its char count;
+			// The managed string is marshalled as ANSI and the length passed is its byte count;
 			// a null text throws and returns 0.
 			count = CPDEFont_GetCodeByteCount(this.NativeObject, 
 											  text, 
-											  text.Length);
+											  System.Text.Encoding.Default.GetByteCount(text));
 			}
 		catch (Exception e)
 			{
@@ -587,7 +587,7 @@ public sealed class ImGearPDEFont : ImGearPDEObject
 			// Marshalled the same way as GetCodeByteCount; a null text throws and returns 0.
 			widths = CPDEFont_SumWidths(this.NativeObject, 
 										text, 
-										text.Length);
+										System.Text.Encoding.Default.GetByteCount(text));
 			}
 		catch (Exception e)
 			{
