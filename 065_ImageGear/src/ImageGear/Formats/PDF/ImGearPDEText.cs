@@ -459,9 +459,9 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                // The string is marshalled as an ANSI LPStr, and text.Length counts UTF-16 chars,
-                // so the length matches only when each char converts to a single byte.
-                CPDEText_Add( this.Native, options, index, text, text.Length, font.Native, 
+                // The string is marshalled as an ANSI LPStr, so its length is sent as the byte
+                // count in the system code page.
+                CPDEText_Add( this.Native, options, index, text, Encoding.Default.GetByteCount(text), font.Native, 
                     graphicsState.NativeObject, textState, textMatrix, strokeMatrix);
             }
             catch (Exception exc)
