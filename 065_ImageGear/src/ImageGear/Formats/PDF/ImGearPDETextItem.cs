@@ -105,9 +105,9 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                // text.Length is sent as the byte length of an ANSI-marshalled string; characters
-                // that convert to more than one byte make the two disagree.
-                native = CPDETextItem_Create( text, text.Length, font.Native, graphicsState.NativeObject, 
+                // The length sent is the byte count of the ANSI-marshalled string, not its char
+                // count.
+                native = CPDETextItem_Create( text, Encoding.Default.GetByteCount(text), font.Native, graphicsState.NativeObject, 
                     textState, textMatrix);
             }
             catch (Exception exc)
@@ -295,7 +295,7 @@ namespace ImageGear.Formats.PDF
         try
             {   
               // The same ANSI length rule as in the constructor applies to the replacement text.
-              CPDETextItem_ReplaceChars ( Native, startIndex, text, text.Length);
+              CPDETextItem_ReplaceChars ( Native, startIndex, text, Encoding.Default.GetByteCount(text));
             }
          catch (Exception exc)
             {
@@ -329,9 +329,9 @@ namespace ImageGear.Formats.PDF
         {
         try
             {   
-              // The same ANSI length rule applies; a null text fails at text.Length and goes to
+              // The same ANSI length rule applies; a null text fails at the byte count and goes to
               // the handler.
-              CPDETextItem_ReplaceText (Native, text, text.Length);
+              CPDETextItem_ReplaceText (Native, text, Encoding.Default.GetByteCount(text));
             }
          catch (Exception exc)
             {
