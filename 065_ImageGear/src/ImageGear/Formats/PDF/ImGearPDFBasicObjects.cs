@@ -382,9 +382,9 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                // The length passed is value.Length in UTF-16 characters, while the string is
-                // marshalled as ANSI. A null value throws before the native call.
-                m_handle = CCosString_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, value.Length);
+                // The length passed is the byte count of the ANSI-marshalled string. A null value
+                // throws before the native call.
+                m_handle = CCosString_Create(owner.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, System.Text.Encoding.Default.GetByteCount(value));
             }
             catch (Exception e)
             {
@@ -403,7 +403,7 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                m_handle = CCosString_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, value.Length);
+                m_handle = CCosString_Create(document.PDFDoc.m_handle, ImGearPDF.BoolToUShort(isIndirect), value, System.Text.Encoding.Default.GetByteCount(value));
             }
             catch (Exception e)
             {
