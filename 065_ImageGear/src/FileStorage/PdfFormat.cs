@@ -320,7 +320,7 @@ namespace FileStorage
 
 			int FistPageIndex = 0;
 			// For documents that are not PDF, every page is copied starting from index 0.
-			int PageCount = Doc.Pages.Count;
+			int PageCount = Doc != null ? Doc.Pages.Count : 0;
 			if (Doc is ImGearPDFDocument)
 			{
 				FistPageIndex = ((ImGearPDFDocument)Doc).ActualStart;
