@@ -1,7 +1,11 @@
 using System;
+using System.Globalization;
 using System.Reflection;
 using System.Resources;
+using System.Runtime.Serialization;
 using System.Text;
+using System.Threading;
+using ImageGear.ART.XML;
 using ImageGear.Core;
 using ImageGear.Formats;
 using ImageGear.Formats.PDF;
@@ -96,6 +100,34 @@ namespace ImageGear.Pdf.Tests
             var saved = Assert.Throws<ImGearException>(() => Call(format, "WriteStdPage", Page(ImGearColorSpaceIDs.RGB, 8, 8, 8),
                 Stream(new byte[0]), 0, ImGearCompressions.DEFLATE, ImGearSavingModes.OVERWRITE, null, Call(format, "GetOptions")));
             Assert.Equal(ImGearErrorCodes.CANT_FIND_FORMAT, saved.ErrorCode);
+        }
+
+        // An annotation's appearance stream and its rich text carry numbers as PDF and CSS write
+        // them, with a point, also when the user's locale writes a comma.
+        [Fact]
+        public void AnnotationNumbersKeepTheirPointUnderACommaLocale()
+        {
+            CultureInfo saved = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                object page = FormatterServices.GetUninitializedObject(Pdf.GetType("FileStorage.PdfPage"));
+                var color = new ImGearARTXMLrgb { Red = 51, Green = 102, Blue = 255 };
+                object[] fill = { "", color };
+                Call(page, "AppendFillColor", fill);
+                Assert.Equal("0.2 0.4 1 rg\n", fill[0]);
+                object[] stroke = { "", new ImGearARTXMLline { Color = color } };
+                Call(page, "AppendLineStyle", stroke);
+                Assert.Equal("0.2 0.4 1 RG\n", stroke[0]);
+
+                object run = Activator.CreateInstance(Pdf.GetType("FileStorage.PdfPage+TextRun"), Any, null, new object[] { "" }, null);
+                Call(run, "ParseStyle", "font-size:10.5pt");
+                Assert.Equal(10.5f, ((ImGearARTXMLfont)run.GetType().GetField("Font").GetValue(run)).Size);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = saved;
+            }
         }
     }
 }
