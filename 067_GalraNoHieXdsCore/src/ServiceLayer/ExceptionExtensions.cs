@@ -16,7 +16,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
         /// </summary>
         public static string GetXdsErrorCode(this Exception exception)
         {
-            var errorCode = "XDSRegistry";
+            var errorCode = "XDSRegistryError";
 
             if (exception != null)
             {
@@ -99,7 +99,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
                 return GetErrorCodeFromDataCollection(exception.InnerException.Data);
             }
 
-            return "XDSRegistry";
+            return "XDSRegistryError";
         }
 
         private static string GetErrorCodeFromDataCollection(IEnumerable data)
