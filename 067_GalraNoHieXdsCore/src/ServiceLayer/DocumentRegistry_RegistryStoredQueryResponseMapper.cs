@@ -79,7 +79,7 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
         {
             // The fallback code matches the default in GetXdsErrorCode, so a null exception still
             // yields a failure response with a generic registry error.
-            var errorCode = exception != null ? exception.GetXdsErrorCode() : "XDSRegistry";
+            var errorCode = exception != null ? exception.GetXdsErrorCode() : "XDSRegistryError";
 
             // Failure responses carry an empty object list rather than null, so consumers can
             // always enumerate RegistryObjectList.
