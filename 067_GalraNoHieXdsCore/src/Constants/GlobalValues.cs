@@ -110,7 +110,7 @@ namespace GalraNo.Hie.Xds.Core.Constants
         /// <summary>
         /// The general registry failure code, used when no more specific code applies.
         /// </summary>
-        public const string ErrorCodeXdsRegistry = "XDSRegistry";
+        public const string ErrorCodeXdsRegistry = "XDSRegistryError";
         public const string ErrorCodeXdsNonIdenticalHash = "XDSNonIdenticalHash";
         public const string ErrorCodeXdsUnknownPatientId = "XDSUnknownPatientId";
         public const string ErrorCodeXdsDuplicateUniqueIdInRegistry = "XDSDuplicateUniqueIdInRegistry";
