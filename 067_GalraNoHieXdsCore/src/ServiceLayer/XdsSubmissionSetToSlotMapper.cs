@@ -70,19 +70,19 @@ namespace GalraNo.Hie.Xds.Core.ServiceLayer
 
         /// <summary>
         /// AssigningAuthority and IdDomain are dereferenced, so both must be non-null. For example,
-        /// "Clinic", "1.2.3", "42", "G", "F", "1.2.4", "ISO", "E" gives
-        /// "Clinic^^^^^^^^^1.2.3|42^G^F^^^^^&amp;1.2.4&amp;ISO|^^Internet^E".
+        /// "Clinic", "1.2.3", "42", "F", "G", "1.2.4", "ISO", "E" gives
+        /// "Clinic^^^^^^^^^1.2.3|42^F^G^^^^^&amp;1.2.4&amp;ISO|^^Internet^E".
         /// </summary>
         private static string FormatIntendedRecipientString(IntendedRecipient recipient)
         {
             // "<OrganizationName>^^^^^^^^^<OID of RegistryOrganizationIdentifier>|
-            // <IDNumber>^<GivenName>^<FamilyName>^^^^^&<OID of IDDomain>&<OIDType of IDDomain>|^^Internet^<Email Address>"
+            // <IDNumber>^<FamilyName>^<GivenName>^^^^^&<OID of IDDomain>&<OIDType of IDDomain>|^^Internet^<Email Address>"
             return "{0}^^^^^^^^^{1}|{2}^{3}^{4}^^^^^&{5}&{6}|^^Internet^{7}".FormatStr(
                         recipient.OrganizationName,
                         recipient.AssigningAuthority.Oid,
                         recipient.IdNumber,
-                        recipient.GivenName,
                         recipient.FamilyName,
+                        recipient.GivenName,
                         recipient.IdDomain.Oid,
                         recipient.IdDomain.OidType,
                         recipient.EmailAddress
