@@ -29,6 +29,7 @@ namespace ImageGear.Xmp.Tests
             "</rdf:Description>" +
             "<rdf:Description rdf:about=\"\" xmlns:dc=\"http://purl.org/dc/elements/1.1/\">" +
             "<dc:subject><rdf:Bag><rdf:li>claims</rdf:li><rdf:li>scan</rdf:li></rdf:Bag></dc:subject>" +
+            "\n<dc:date><rdf:Seq><rdf:li>2026-03-14</rdf:li></rdf:Seq></dc:date>" +
             "</rdf:Description>" +
             "</rdf:RDF>" +
             "</x:xmpmeta>" +
@@ -87,6 +88,7 @@ namespace ImageGear.Xmp.Tests
             Assert.Equal("Scanner 7", xmp.Basic.CreatorTool.Value);
             var subject = xmp.DublinCore.Subject;
             Assert.Equal(new[] { "claims", "scan" }, new[] { subject[0].Value, subject[1].Value });
+            Assert.Equal("2026-03-14", xmp.DublinCore.Date[0].ToString());
         }
 
         // Setting no accessor takes the XMP off the page.
