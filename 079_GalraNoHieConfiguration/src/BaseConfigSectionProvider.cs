@@ -212,8 +212,7 @@ namespace GalraNo.Hie.Configuration
                 var configFileDir = configPath.Substring(0, configPath.LastIndexOf(@"\") + 1);
                 var configBackupDir = configFileDir + @"ConfigBackup";
 
-                // The backup folder is created here and on the web branch; the working-directory
-                // branch expects ConfigBackup to exist already.
+                // The backup folder is created on every branch where it is missing.
                 if (!Directory.Exists(configBackupDir))
                 {
                     Directory.CreateDirectory(configBackupDir);
@@ -225,6 +224,7 @@ namespace GalraNo.Hie.Configuration
             {
                 var fileName = "configBackup_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".config";
 
+                Directory.CreateDirectory("ConfigBackup");
                 OpenConfigFile().SaveAs(@"ConfigBackup\" + fileName);
             }
         }
