@@ -41,5 +41,28 @@ namespace GalraNo.Interfaces.Tests
             Assert.Equal(ActivityIndicator.Failure, activity.ActivityIndicator);
             Assert.Equal("Failed to find root demographics", activity.Description);
         }
+
+        [Fact]
+        public void Header_practice_phone_moves_into_contact_info_without_a_stray_copy()
+        {
+            XDocument doc = XDocument.Parse("<iREM><header><practice><phone>555</phone><address>1 Main</address></practice></header></iREM>");
+            UpgradeActivity activity = new WorkUnit003().ExecuteWorkUnit(doc, null);
+
+            XElement practice = doc.Root.Element("header").Element("practice");
+            Assert.Equal(ActivityIndicator.Success, activity.ActivityIndicator);
+            Assert.Equal(new[] { "contactInfo" }, practice.Elements().Select(e => e.Name.LocalName));
+            Assert.Equal("555", (string)practice.Element("contactInfo").Element("work"));
+        }
+
+        [Fact]
+        public void External_id_unit_skips_an_empty_insurances_element()
+        {
+            XDocument doc = XDocument.Parse("<iREM><header><externalSystem><id>17</id></externalSystem></header>" +
+                "<demographics><insurances /><patientInfo><ids><externalID>E-1</externalID></ids></patientInfo></demographics></iREM>");
+            UpgradeActivity activity = new WorkUnit007().ExecuteWorkUnit(doc, null);
+
+            Assert.Equal(ActivityIndicator.Success, activity.ActivityIndicator);
+            Assert.Equal("17", (string)doc.Root.Element("demographics").Element("patientInfo").Element("ids").Element("externalIDs").Element("externalID").Element("externalSystemID"));
+        }
     }
 }
