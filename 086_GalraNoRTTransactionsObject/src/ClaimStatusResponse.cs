@@ -203,9 +203,9 @@ namespace GalraNo.RT.TransactionsObject
                                 // Builds the response as nested XML in a fixed order: header, BHT,
                                 // 2000A loops, trailer, payer id, raw X12 text, then the 997
                                 // acknowledgment. A part whose XML is empty is left out entirely,
-                                // so an empty child writes no wrapper tag. Values are inserted as
-                                // they stand with no XML escaping, so text holding '<' or '&'
-                                // yields malformed XML.
+                                // so an empty child writes no wrapper tag. Values other than the
+                                // raw X12 text are inserted as they stand with no XML escaping, so
+                                // text holding '<' or '&' in them yields malformed XML.
                                 get
                                 {
                                   StringBuilder xmlObject = new StringBuilder("<CLAIM_STATUS_RESPONSE>");
@@ -241,7 +241,7 @@ namespace GalraNo.RT.TransactionsObject
 
                                   if (!string.IsNullOrEmpty(x12))
                                   {
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "X12", x12);
+                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
                                   }
 
                                   // The functional acknowledgment is written under a tag named
