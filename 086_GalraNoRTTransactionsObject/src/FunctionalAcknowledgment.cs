@@ -144,10 +144,9 @@ namespace GalraNo.RT.TransactionsObject
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "SE", this.sE.XML);
                 if (!string.IsNullOrEmpty(this.x12Errors.XML))
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12_ERRORS", this.x12Errors.XML);
-                // The raw X12 is inserted as it is, with no escaping, so the output is well-formed
-                // only if that text contains no XML markup characters.
+                // The raw X12 is inserted XML-escaped.
                 if (!string.IsNullOrEmpty(this.x12))
-                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", this.x12);
+                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", System.Security.SecurityElement.Escape(this.x12));
                 x12XML.Append("</FUNCTIONAL_ACKNOWLEDGMENT>");
                 return x12XML.ToString();
             }
