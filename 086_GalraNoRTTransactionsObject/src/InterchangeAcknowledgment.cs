@@ -92,10 +92,10 @@ namespace GalraNo.RT.TransactionsObject
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "INTERCHANGE_ACKNOWLEDGMENT_CODE", this.interchangeAcknowledgmentCode);
                 if (!string.IsNullOrEmpty(this.interchangeNoteCode))
                     x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "INTERCHANGE_NOTE_CODE", this.interchangeNoteCode);
-                // The X12 text and the other values are inserted unescaped, so characters such as
-                // < or & pass straight into the output.
+                // The other values are inserted unescaped, so characters such as < or & pass
+                // straight into the output; the X12 text is XML-escaped.
                 if (!string.IsNullOrEmpty(this.x12))
-                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", this.x12);
+                    x12XML.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", System.Security.SecurityElement.Escape(this.x12));
                 x12XML.Append("</" + "INTERCHANGE_ACKNOWLEDGMENT" + ">");
                 return x12XML.ToString();
             }
