@@ -226,10 +226,10 @@ namespace GalraNo.RT.TransactionsObject
                     x12XMl.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "INTERCHANGE_ACTION_DATE", interchangeActionDate);
                 if (!string.IsNullOrEmpty(interchangeActionTime))
                     x12XMl.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "INTERCHANGE_ACTION_TIME", interchangeActionTime);
-                // Values are inserted without escaping, so markup characters in any field,
-                // including the raw X12, end up in the result as they are.
+                // Values are inserted without escaping, so markup characters in any field end up
+                // in the result as they are; only the raw X12 is XML-escaped.
                 if (!string.IsNullOrEmpty(x12))
-                    x12XMl.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", x12);
+                    x12XMl.AppendFormat("<" + "{0}" + ">" + "{1}" + "</" + "{0}" + ">", "X12", System.Security.SecurityElement.Escape(x12));
                 x12XMl.Append("</" + "INTERCHANGE_DELIVERY_NOTICE" + ">");
                 return x12XMl.ToString();
             }
