@@ -572,7 +572,7 @@ namespace GalraNo.RT.TransactionsObject
 				}
 				if (!string.IsNullOrEmpty(this.x12))
 				{
-					stringBuilder.AppendFormat("<{0}>{1}</{0}>", "X12", this.x12);
+					stringBuilder.AppendFormat("<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(this.x12));
 				}
 				return stringBuilder.ToString();
 			}
@@ -1381,7 +1381,7 @@ namespace GalraNo.RT.TransactionsObject
 				}
 				if (!string.IsNullOrEmpty(this.copyOfBadDataElement))
 				{
-					stringBuilder.AppendFormat("<{0}>{1}</{0}>", "COPY_OF_BAD_DATA_ELEMENT", this.copyOfBadDataElement);
+					stringBuilder.AppendFormat("<{0}>{1}</{0}>", "COPY_OF_BAD_DATA_ELEMENT", System.Security.SecurityElement.Escape(this.copyOfBadDataElement));
 				}
 				stringBuilder.Append("</DATE_ELEMENT_NOTE>");
 				return stringBuilder.ToString();
