@@ -162,7 +162,7 @@ namespace GalraNo.RT.TransactionsObject
                 }
                 if (!String.IsNullOrEmpty(x12))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "X12", x12);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
                 }
                 if (!String.IsNullOrEmpty(rTSTransactionID))
                 {
