@@ -48,6 +48,19 @@ namespace GalraNo.RT.Tests
             Assert.Equal("ACME HEALTH", resp.Loop_2000A[0].Loop_2100A.NM1.Name);
             Assert.Equal("ISA*00*~", resp.X12);
         }
+
+        [Fact]
+        public void ImplementationAcknowledgment_XmlKeepsRawX12WithMarkupCharactersAndNames999()
+        {
+            const string x12 = "ISA*00*~NM1*PR*2*SMITH & SONS <WEST>~";
+            ImplementationAcknowledgment ack = new ImplementationAcknowledgment();
+            ack.X12 = x12;
+
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.LoadXml(ack.XML);
+            Assert.Equal(x12, doc.DocumentElement["X12"].InnerText);
+            Assert.Equal("999", doc.SelectSingleNode("//TRANSACTION_SET_IDENTIFIER_CODE").InnerText);
+        }
     }
 
     [Collection("hub")]
