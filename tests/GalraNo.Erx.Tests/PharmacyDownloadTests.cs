@@ -60,6 +60,10 @@ namespace GalraNo.Erx.Tests
             Exec("DELETE FROM surescripts_config WHERE config_id IN ('SITE_ID', 'SS_MSG_EXPORT_URL', 'ENABLE_AUTO_PHARMACY_DOWNLOAD')");
             Exec("DELETE FROM configuration_options WHERE app_name = '' AND instance_name = @instance", new SmartParam("@instance", Environment.MachineName));
             Exec("DELETE FROM erx_pharmacy_mstr WHERE ncpdp_id = @ncpdp", new SmartParam("@ncpdp", "9900001"));
+            Exec("DELETE FROM surescripts_config WHERE config_id = @id", new SmartParam("@id", "AUTO_MATCH_PHARMACIES"));
+            Exec("DELETE FROM erx_pharmacy_xref WHERE ncpdp_id LIKE @ncpdp", new SmartParam("@ncpdp", "99001%"));
+            Exec("DELETE FROM erx_pharmacy_mstr WHERE ncpdp_id LIKE @ncpdp", new SmartParam("@ncpdp", "99001%"));
+            Exec("DELETE FROM pharmacy_mstr WHERE pharmacy_id LIKE @id", new SmartParam("@id", "ERXTST-PH-%"));
             File.Delete(PharmacyFile);
         }
 
@@ -94,6 +98,46 @@ namespace GalraNo.Erx.Tests
                     Assert.Equal(1, merged.Count);
                     Assert.Equal("ERXTST Pharmacy", merged[0]["name"].GetString());
                 }
+            }
+        }
+
+        private static void Downloaded(string ncpdp, string fax, DateTime unenroll)
+        {
+            Exec("INSERT INTO erx_pharmacy_mstr (ncpdp_id, name, fax, surescripts_enroll_date, surescripts_unenroll_date) VALUES (@ncpdp, @name, @fax, @enroll, @unenroll)",
+                new SmartParam("@ncpdp", ncpdp), new SmartParam("@name", "ERXTST " + ncpdp), new SmartParam("@fax", fax),
+                new SmartParam("@enroll", DateTime.Today.AddYears(-2)), new SmartParam("@unenroll", unenroll));
+        }
+
+        private static void Local(string id, string fax)
+        {
+            Exec("INSERT INTO pharmacy_mstr (pharmacy_id, name, fax, delete_ind) VALUES (@id, @id, @fax, 'N')", new SmartParam("@id", id), new SmartParam("@fax", fax));
+        }
+
+        // The network cannot be reached, so nothing is downloaded: the steps on the pharmacies already held still
+        // run. An expired pharmacy loses its link; auto-match links a local pharmacy by fax, but not one whose
+        // fax two downloaded pharmacies share (they differ only in the extras after the ten digits).
+        [Fact]
+        public void AFailedDownloadStillUnmapsExpiredPharmaciesAndAutoMatchLeavesASharedFaxUnlinked()
+        {
+            Exec("UPDATE surescripts_config SET config_value = @url WHERE config_id = @id", new SmartParam("@url", "http://127.0.0.1:1/SureScriptsWebServicev4.asmx"), new SmartParam("@id", "SS_MSG_EXPORT_URL"));
+            Config("AUTO_MATCH_PHARMACIES", "True");
+            Downloaded("9900101", "5550009901", DateTime.Today.AddDays(-1));
+            Exec("INSERT INTO erx_pharmacy_xref (ncpdp_id, pharmacy_id) VALUES (@ncpdp, @id)", new SmartParam("@ncpdp", "9900101"), new SmartParam("@id", "ERXTST-PH-0"));
+            Downloaded("9900102", "55500099171", DateTime.Today.AddYears(1));
+            Downloaded("9900103", "55500099172", DateTime.Today.AddYears(1));
+            Local("ERXTST-PH-1", "5550009917");
+            Downloaded("9900104", "5550009925", DateTime.Today.AddYears(1));
+            Local("ERXTST-PH-2", "5550009925");
+
+            using (var queue = new SureScriptsPharmacyDownloadQueue(new OdbcDataSource(Dsn, User, Password), Environment.MachineName))
+                queue.PollNow(true);
+
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Erx.Tests"), Dsn, User, Password))
+            using (var links = new SmartDataTable("SELECT ncpdp_id, pharmacy_id FROM erx_pharmacy_xref WHERE ncpdp_id LIKE @ncpdp", db, true, new SmartParam("@ncpdp", "99001%")))
+            {
+                Assert.Equal(1, links.Count);
+                Assert.Equal("9900104", links[0]["ncpdp_id"].GetString());
+                Assert.Equal("ERXTST-PH-2", links[0]["pharmacy_id"].GetString());
             }
         }
     }
