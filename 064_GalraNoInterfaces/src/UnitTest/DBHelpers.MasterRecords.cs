@@ -96,7 +96,7 @@ namespace GalraNo.Interfaces.UnitTest
 
 			// added lot, manufacturer, expiration date
 			orderedVaccine.PrimaryLotNumber = "Lot79";
-			orderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+			orderedVaccine.ExpirationDate = DateTime.Parse("9/25/2011 10:00:00 AM", System.Globalization.CultureInfo.InvariantCulture);
 			orderedVaccine.Manufacturer.Number = 1;
 			orderedVaccine.Manufacturer.MVXCode = "M666";
 			orderedVaccine.Manufacturer.Name = "Merck";
@@ -109,7 +109,7 @@ namespace GalraNo.Interfaces.UnitTest
 			orderedVaccine.SiteCode = "LT";
 			orderedVaccine.Site = "Left Thigh";
 			orderedVaccine.VFCCode = "V01";
-			orderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM");
+			orderedVaccine.VFCDate = DateTime.Parse("9/25/2011 10:00:00 AM", System.Globalization.CultureInfo.InvariantCulture);
 			orderedVaccine.FundingSourceCode = "PHC70";
 
 			// this one is used for testing that "Reason" field for 
