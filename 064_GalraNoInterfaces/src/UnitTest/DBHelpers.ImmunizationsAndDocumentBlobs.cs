@@ -581,8 +581,8 @@ namespace GalraNo.Interfaces.UnitTest
                     new SmartParam("@binarydata", fileBytes)
                     );
 
-                // The category id is looked up under the name "UnitTests". Both object_id and
-                // object_desc take the description.
+                // The category id is looked up under the name "UnitTests". object_id takes the
+                // document id and object_desc the description.
                 dc.ExecuteNonQuery(@"INSERT INTO view_history (enterprise_id, practice_id, view_history_id, enc_id, 
                                     person_id, cat_id, object_type, object_id, object_desc, enc_timestamp) 
                                     VALUES(@enterpriseId, @practiceId, @viewHistoryId, @encounterId, @personId, @categoryId, @objectType,
@@ -594,7 +594,7 @@ namespace GalraNo.Interfaces.UnitTest
                                   new SmartParam("@personId", personID),
                                   new SmartParam("@categoryId", agentInfo.Lookup.CategoryID("UnitTests")),
                                   new SmartParam("@objectType", "D"),
-                                  new SmartParam("@objectId", description),
+                                  new SmartParam("@objectId", documentID),
                                   new SmartParam("@objectDescription", description),
                                   new SmartParam("@encounterTimeStamp", DateTime.Now));
 
@@ -619,7 +619,7 @@ namespace GalraNo.Interfaces.UnitTest
         internal static Guid AddDocumentAndStoreAsBlob(AgentInfo agentInfo, Guid encounterID)
         {
             // Uses "DBHelpers 1" as the description. Every call made this way shares that
-            // description and its view_history object id.
+            // description.
             return AddDocumentAndStoreAsBlob(agentInfo, encounterID, "DBHelpers 1");
         }
     }
