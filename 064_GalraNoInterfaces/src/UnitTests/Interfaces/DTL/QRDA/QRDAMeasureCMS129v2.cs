@@ -26,7 +26,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 				{
 					foreach (var valueSetId in code.ValueSetIds)
 					{
-						Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", code.Code, code.CodingSystem.Identifier, valueSetId));
+						Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", code.Code, code.CodingSystem.Identifier, valueSetId));
 					}
 				}
 			}
@@ -115,14 +115,14 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 		{
 			// Takes the first node coded 433371000124106, the seeded code that is expected to
 			// carry a displayName.
-			EZNode cancerlabswitDisplayName = qrdaDom.GetNode("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='433371000124106']");
+			EZNode cancerlabswitDisplayName = qrdaDom.GetNode("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='433371000124106']");
 
 			//Assert a displayName code exists
 			Assert.IsNotEmpty(cancerlabswitDisplayName.GetAttributeValue("displayName"));
 
 			// Code 43337100012410612 is seeded as well, and its node is expected to have no
 			// displayName, or an empty one.
-			EZNode cancerlabswitoutDisplayName = qrdaDom.GetNode("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='43337100012410612']");
+			EZNode cancerlabswitoutDisplayName = qrdaDom.GetNode("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='43337100012410612']");
 
 			//Assert a displayName code doesnt exist
 			Assert.IsNullOrEmpty(cancerlabswitoutDisplayName.GetAttributeValue("displayName"));
