@@ -200,7 +200,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 foreach(var vsid in c.ValueSetIds)
                     Assert.GreaterOrEqual(qrdaDom.GetNodes(
                         string.Format(
-                            "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                            "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                             c.Code,
                             c.CodingSystem.Identifier,
                             vsid)).Count,
