@@ -31,7 +31,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 {
                     // Matches on code, code system OID and sdtc:valueSet together, so a code
                     // exported under some other value set does not count.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codedItem.Code, codedItem.CodingSystem.Identifier, valueSetId));
                 }
             }
         }
