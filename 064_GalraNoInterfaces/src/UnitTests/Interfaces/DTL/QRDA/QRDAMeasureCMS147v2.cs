@@ -39,7 +39,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 					// All three attributes are compared as exact strings. The value set attribute
 					// is found by its prefixed name, so the output has to use the literal
 					// "sdtc:valueSet" name for a match.
-					var xphrase = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", customDataCode.Code, customDataCode.CodingSystem.Identifier,valueSetId);
+					var xphrase = string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", customDataCode.Code, customDataCode.CodingSystem.Identifier,valueSetId);
 					var nodes = qrdaDom.GetNodes(xphrase);
 					// At least one node is enough, so repeated entries for the same code still
 					// pass. The message repeats code, system and value set so a failure shows
