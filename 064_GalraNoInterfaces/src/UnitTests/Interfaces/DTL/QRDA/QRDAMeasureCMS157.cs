@@ -52,10 +52,10 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             {
                 foreach (var valueSetId in csCode.ValueSetIds)
                 {
-                    // The triple-slash path matches nodes at any depth under an entry, and all
+                    // The double-slash path matches nodes at any depth under an entry, and all
                     // three attributes must be on the same node. sdtc:valueSet is matched by its
                     // prefixed name through name(), so the output must use the sdtc prefix.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", csCode.Code, csCode.CodingSystem.Identifier, valueSetId)).Count,
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", csCode.Code, csCode.CodingSystem.Identifier, valueSetId)).Count,
                                  1,
                                  String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", csCode.Code, csCode.CodingSystem.Identifier, valueSetId));
                 }
