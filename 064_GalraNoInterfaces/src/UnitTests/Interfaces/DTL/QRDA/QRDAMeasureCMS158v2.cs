@@ -39,7 +39,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 {
                     // Code, code system identifier and value set must sit on one node; a code
                     // exported under a different value set does not count.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", csCode.Code, csCode.CodingSystem.Identifier, valueSetId)).Count,
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(String.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", csCode.Code, csCode.CodingSystem.Identifier, valueSetId)).Count,
                                  1,
                                  String.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", csCode.Code, csCode.CodingSystem.Identifier, valueSetId));
                 }
