@@ -69,7 +69,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 // different value set does not count.
                 foreach(var stringValueSet in custcode.ValueSetIds)
                 Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format(
-                    "/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                    "/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                     custcode.Code, custcode.CodingSystem.Identifier,
                     stringValueSet)).Count, 1,
                     string.Format(
