@@ -42,7 +42,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             foreach (CodingSystemCode code in this.CustomDataCodes)
             foreach (string vsId in code.ValueSetIds)
             {
-                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, vsId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code, code.CodingSystem.Identifier, vsId));
+                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", code.Code, code.CodingSystem.Identifier, vsId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.",code.Code, code.CodingSystem.Identifier, vsId));
             }
         }
 
