@@ -119,7 +119,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
                 {
                     // One assert per code and value set pair, with code, codeSystem and
                     // sdtc:valueSet on the same element.
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId));
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId)).Count, 1, string.Format("Could not locate [Code='{0}',CodeSystem='{1}', ValueSetId = '{2}'] in the agent's output.", codeSystemCode.Code, codeSystemCode.CodingSystem.Identifier, valueSetId));
                 }
             }
         }
