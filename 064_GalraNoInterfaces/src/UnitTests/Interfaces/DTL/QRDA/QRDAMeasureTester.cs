@@ -677,10 +677,10 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             }
             foreach(CodingSystemCode diagnosisEntry in diagnosisList)
             {
-                // The "///" step matches descendants at any depth under entry, so nesting changes
+                // The "//" step matches descendants at any depth under entry, so nesting changes
                 // in the output do not affect the match.
                 foreach(string vsid in diagnosisEntry.ValueSetIds)                
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", 
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", 
                         diagnosisEntry.Code, 
                         diagnosisEntry.CodingSystem.Identifier, vsid)).Count, 1, 
                         string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}', ValueSetId = '{4}'] in the agent's output.", 
@@ -700,7 +700,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             foreach(CodingSystemCode procedure in PatientProcedures)
             {
                 foreach(string vsid in procedure.ValueSetIds)
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", procedure.Code, procedure.CodingSystem.Identifier, vsid)).Count, 1,
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", procedure.Code, procedure.CodingSystem.Identifier, vsid)).Count, 1,
                         string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}', ValueSetId = '{4}'] in the agent's output.", procedure.Code, procedure.DisplayName, procedure.CodingSystem.Identifier, procedure.CodingSystem.Name, vsid));
             }
         }
@@ -715,7 +715,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             foreach(CodingSystemCode cs in PatientAllergy)
             {
                 foreach(string vsid in cs.ValueSetIds)
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", cs.Code, cs.CodingSystem.Identifier, vsid)).Count, 1,
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", cs.Code, cs.CodingSystem.Identifier, vsid)).Count, 1,
                         string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}', ValueSetId = '{4}'] in the agent's output.",
                             cs.Code, cs.DisplayName, cs.CodingSystem.Identifier, cs.CodingSystem.Name, vsid));
             }
@@ -730,7 +730,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             foreach (CodingSystemCode problemEntry in ActivePatientProblems)
             {
                 foreach (string vsid in problemEntry.ValueSetIds)
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']",
                         problemEntry.Code, problemEntry.CodingSystem.Identifier, vsid)).Count, 1,
                         string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}', ValueSetId = '{4}'] in the agent's output.",
                         problemEntry.Code, problemEntry.DisplayName, problemEntry.CodingSystem.Identifier, problemEntry.CodingSystem.Name,vsid));
@@ -787,7 +787,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 
             foreach(CodingSystemCode cs in PatientMedication)
             {
-                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}']", cs.Code, cs.CodingSystem.Identifier)).Count, 1,
+                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}']", cs.Code, cs.CodingSystem.Identifier)).Count, 1,
                     string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}'] in the agent's output.",
                         cs.Code, cs.DisplayName, cs.CodingSystem.Identifier, cs.CodingSystem.Name));
             }
@@ -803,7 +803,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
             foreach (CodingSystemCode cs in PatientLabResults)
             {
                 foreach(string vsid in cs.ValueSetIds)
-                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", cs.Code, cs.CodingSystem.Identifier, vsid)).Count, 1,
+                    Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}' and @*[name()='sdtc:valueSet']='{2}']", cs.Code, cs.CodingSystem.Identifier, vsid)).Count, 1,
                     string.Format("Could not locate [Code='{0}', DisplayName='{1}', CodeSystem='{2}', CodeSystemName='{3}', ValueSetId = '{4}'] in the agent's output.",
                         cs.Code, cs.DisplayName, cs.CodingSystem.Identifier, cs.CodingSystem.Name, vsid));
             }
@@ -852,7 +852,7 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
 
             foreach (var payer in Payers)
             {
-                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry///*[@code='{0}' and @codeSystem='{1}']", payer.Code, payer.CodingSystem.Identifier)).Count, 1,
+                Assert.GreaterOrEqual(qrdaDom.GetNodes(string.Format("/ClinicalDocument/component/structuredBody/component/section/entry//*[@code='{0}' and @codeSystem='{1}']", payer.Code, payer.CodingSystem.Identifier)).Count, 1,
                     string.Format("Could not locate [Code='{0}', CodeSystem='{1}', CodeSystemName='{2}'] in the agent's output.", payer.Code, payer.CodingSystem.Identifier, payer.CodingSystem.Name));
             }
         }
