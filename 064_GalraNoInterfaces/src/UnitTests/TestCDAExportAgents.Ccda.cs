@@ -361,7 +361,7 @@ namespace GalraNo.Interfaces.UnitTests
             //Provider
             Assert.That(messageXml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']").Count, Is.EqualTo(1));
             // The /// step matches tr at any depth below table, so header rows count toward the 5.
-            Assert.That(messageXml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']/../text/table///tr").Count, Is.EqualTo(5));
+            Assert.That(messageXml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']/../text/table//tr").Count, Is.EqualTo(5));
 
             #region NPI Extensions
 
@@ -397,7 +397,7 @@ namespace GalraNo.Interfaces.UnitTests
             Assert.That(messageXml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../title")[0].InnerText.IndexOf("Functional Status"), Is.Not.EqualTo(-1));
             // The /// step counts item elements at any depth under the functional status table
             // body; 16 are expected.
-            Assert.That(messageXml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../text/table/tbody///item").Count, Is.EqualTo(16));
+            Assert.That(messageXml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../text/table/tbody//item").Count, Is.EqualTo(16));
 
             #endregion Discharge Summary CCDA
         }
