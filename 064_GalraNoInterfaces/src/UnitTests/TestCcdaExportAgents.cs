@@ -120,7 +120,7 @@ namespace GalraNo.Interfaces.UnitTests {
 			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../title")[0].InnerText.IndexOf("Functional Status"),
 					   Is.Not.EqualTo(-1));
 			// Sixteen list items are expected in the table body of that section.
-			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../text/table/tbody///item").Count, Is.EqualTo(16));
+			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.14']/../text/table/tbody//item").Count, Is.EqualTo(16));
 		}
 
 		[Test]
@@ -168,7 +168,7 @@ namespace GalraNo.Interfaces.UnitTests {
 		public void TestHistoryOfPresentIllness() {
 			Assert.That(xml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']").Count, Is.EqualTo(1));
 			// Five table rows are expected in the history of present illness section.
-			Assert.That(xml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']/../text/table///tr").Count, Is.EqualTo(5));
+			Assert.That(xml.GetNodes("//templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.3.4']/../text/table//tr").Count, Is.EqualTo(5));
 		}
 
 		[Test]
@@ -339,14 +339,14 @@ namespace GalraNo.Interfaces.UnitTests {
 			// one.
 			Assert.That(xml.GetNodes("//routeCode").Count, Is.EqualTo(expectedCount));
 			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/../text/table/tbody/tr").Count, Is.EqualTo(expectedCount));
-			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..///templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../consumable/manufacturedProduct/manufacturedMaterial/code").Count, Is.EqualTo(expectedCount));
+			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..//templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../consumable/manufacturedProduct/manufacturedMaterial/code").Count, Is.EqualTo(expectedCount));
 			Assert.That(xml.GetNode("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/../text").InnerNode.OuterXml.IndexOf("WARNING: "), Is.Not.EqualTo(-1));
-			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..///templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../entryRelationship/act/templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.4.4.1']").Count, Is.EqualTo(expectedCount));
-			idNodes = xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..///templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../entryRelationship/act/id");
+			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..//templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../entryRelationship/act/templateId[@root='1.3.6.1.4.1.19376.1.5.3.1.4.4.1']").Count, Is.EqualTo(expectedCount));
+			idNodes = xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..//templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../entryRelationship/act/id");
 			VerifyEncounterId(idNodes, encounterId);
 			// Two of the six medications carry no numeric dose value (one is taken as needed, one
 			// uses a custom unit with a quantity), so 6 - 2 = 4 doseQuantity values are expected.
-			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..///templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../doseQuantity[@value]").Count, Is.EqualTo(expectedCount - 2)); //One Entry Is PRN And Other IsCustom I.E. (Caplet,long, coated, Ora) with a Quantity
+			Assert.That(xml.GetNodes("//templateId[@root='2.16.840.1.113883.10.20.22.2.1.1']/..//templateId[@root='2.16.840.1.113883.10.20.22.4.16']/../doseQuantity[@value]").Count, Is.EqualTo(expectedCount - 2)); //One Entry Is PRN And Other IsCustom I.E. (Caplet,long, coated, Ora) with a Quantity
 		}
 
 		[Test]
