@@ -27,9 +27,8 @@ namespace A
 			base()
 		{
 			try{
-				// The length passed is the managed character count, while the string is marshalled
-				// as ANSI.
-				mpCAS = IgPDFCASText_Create(value, value.Length);
+				// The string is marshalled as ANSI, and the length passed is its byte count.
+				mpCAS = IgPDFCASText_Create(value, System.Text.Encoding.Default.GetByteCount(value));
 			}catch(Exception e){
 				CPB(e);
 			}
