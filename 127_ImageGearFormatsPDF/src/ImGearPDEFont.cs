@@ -487,15 +487,14 @@ namespace ImageGear.Formats.PDF
 		}
 		
 		/// <summary>
-		/// The string is marshalled as ANSI bytes, so text.Length matches the byte length only for
-		/// single-byte characters.
+		/// The string is marshalled as ANSI bytes, and the length passed is their count.
 		/// </summary>
 		public int GetCodeByteCount(string text)
 		{
 			int size=0;
 			try
 			{
-				size = CPDEFont_GetCodeByteCount(this.Instance, text, text.Length);
+				size = CPDEFont_GetCodeByteCount(this.Instance, text, System.Text.Encoding.Default.GetByteCount(text));
 			}
 			catch (Exception e)
 			{
@@ -534,7 +533,7 @@ namespace ImageGear.Formats.PDF
 			int width=0;
 			try
 			{
-				width = CPDEFont_SumWidths(this.Instance, text, text.Length);
+				width = CPDEFont_SumWidths(this.Instance, text, System.Text.Encoding.Default.GetByteCount(text));
 			}
 			catch (Exception e)
 			{
