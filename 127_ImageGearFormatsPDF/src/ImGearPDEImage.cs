@@ -580,7 +580,7 @@ namespace ImageGear.Formats.PDF
 			try
 			{
 				// decodeArray must not be null.
-				iPDEImage_SetDecodeArray(this.m_resource, decodeArray, decodeArray.Length * Marshal.SizeOf(typeof(Int32)));
+				iPDEImage_SetDecodeArray(this.m_resource, decodeArray, decodeArray.Length);
 			}
 			catch(Exception ex)
 			{
