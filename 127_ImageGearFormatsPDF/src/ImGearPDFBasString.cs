@@ -30,10 +30,9 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                // value.Length counts UTF-16 characters, while LPStr marshals ANSI bytes, so for
-                // non-ASCII text the two counts can differ. A null value throws here and is routed
-                // to HandleException.
-                this.peer = CCosString_Create(document.peer, isIndirect ? (UInt16)1 : (UInt16)0, value, value.Length);
+                // LPStr marshals ANSI bytes, so the length passed is the byte count. A null value
+                // throws here and is routed to HandleException.
+                this.peer = CCosString_Create(document.peer, isIndirect ? (UInt16)1 : (UInt16)0, value, System.Text.Encoding.Default.GetByteCount(value));
             }
             catch (Exception e)
             {
@@ -50,7 +49,7 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // The same length rule applies to this overload.
-                peer = CCosString_Create(document.Core.peer, isIndirect ? (UInt16)1 : (UInt16)0, value, value.Length);
+                peer = CCosString_Create(document.Core.peer, isIndirect ? (UInt16)1 : (UInt16)0, value, System.Text.Encoding.Default.GetByteCount(value));
             }
             catch (Exception e)
             {
