@@ -337,8 +337,10 @@ namespace ImageGear.Formats.PDF
             ImGearPDFSysFont pFnt = null;
             try
             {
-                // If no font matches, a zero handle is still wrapped; only exceptions yield null.
-                pFnt = new ImGearPDFSysFont(CPDFSysFont_FindSysFont(attributes, options));
+                // If no font matches, the zero handle gives null.
+                IntPtr pSysFont = CPDFSysFont_FindSysFont(attributes, options);
+                if (pSysFont != IntPtr.Zero)
+                    pFnt = new ImGearPDFSysFont(pSysFont);
             }
             catch (Exception)
             {
@@ -366,8 +368,11 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // A null font throws here, and the exception is swallowed, giving a null result.
-                pFnt = new ImGearPDFSysFont(CPDFSysFont_FindSysFontForPDEFont(
-                    font.m_pObject, options));
+                // No match gives a zero handle, and null too.
+                IntPtr pSysFont = CPDFSysFont_FindSysFontForPDEFont(
+                    font.m_pObject, options);
+                if (pSysFont != IntPtr.Zero)
+                    pFnt = new ImGearPDFSysFont(pSysFont);
             }
             catch (Exception)
             {
