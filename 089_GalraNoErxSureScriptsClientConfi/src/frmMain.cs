@@ -612,7 +612,7 @@ namespace GalraNo.Erx.SureScripts.ClientConfirmation
                 {
                     if (proxy.Address.ToString().EndsWith("/"))
                     {
-                        Address = string.Format("{0}:{1}", proxy.Address.ToString().Substring(0, proxy.Address.ToString().Length - 1), proxy.Address.Port);
+                        Address = string.Format("{0}://{1}:{2}", proxy.Address.Scheme, proxy.Address.Host, proxy.Address.Port);
                     }
                     else
                     {
