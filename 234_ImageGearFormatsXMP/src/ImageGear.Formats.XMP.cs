@@ -844,7 +844,7 @@ namespace ImageGear.Formats.XMP
   /// </summary>
   public class ImGearXMPFont : ImGearXMPStructure
   {
-    internal const string c_uriStFnt = "http:ns.adobe.com/xap/1.0/sType/Font#";
+    internal const string c_uriStFnt = "http://ns.adobe.com/xap/1.0/sType/Font#";
     internal const string c_prefStFnt = "stFnt";
 
     #region Public Methods
