@@ -247,8 +247,8 @@ namespace GalraNo.RT.TransactionsObject
         /// </summary>
         public REF REF2
         {
-            // REF2 is a second REF slot beside REF, but XML writes only REF, so REF2 has no
-            // element in the output.
+            // REF2 is a second REF slot beside REF, and XML writes it as its own REF2 element
+            // right after REF.
             get { return rEF2; }
             set { rEF2 = value; }
         }
@@ -490,14 +490,14 @@ namespace GalraNo.RT.TransactionsObject
                     theBuilder.Append("<SERVICE_PROVIDER_LEVEL>");
                 }
                 // The children are written in a fixed order, and each is skipped when its XML is
-                // empty. REF2 is never written here, so a value set on it does not appear in the
-                // output.
+                // empty. REF2 is written right after REF.
                 if (!string.IsNullOrEmpty(this.hL.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "HL", this.hL.XML); }
                 if (!string.IsNullOrEmpty(this.tRN.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "TRN", this.tRN.XML); }
                 if (!string.IsNullOrEmpty(this.aAA.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "AAA", this.aAA.XML); }
                 if (!string.IsNullOrEmpty(this.uM.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "UM", this.uM.XML); }
                 if (!string.IsNullOrEmpty(this.hCR.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "HCR", this.hCR.XML); }
                 if (!string.IsNullOrEmpty(this.rEF.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "REF", this.rEF.XML); }
+                if (!string.IsNullOrEmpty(this.rEF2.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "REF2", this.rEF2.XML); }
                 if (!string.IsNullOrEmpty(this.dTP1.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "DTP1", this.dTP1.XML); }
                 if (!string.IsNullOrEmpty(this.dTP2.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "DTP2", this.dTP2.XML); }
                 if (!string.IsNullOrEmpty(this.dTP3.XML)) { theBuilder.AppendFormat("<{0}>{1}</{0}>", "DTP3", this.dTP3.XML); }
