@@ -208,10 +208,11 @@ namespace GalraNo.RT.TransactionsObject
                         loopname = "SERVICE_PROVIDER_NAME";
                     }
 
-                    // If neither branch matches, loopname stays empty and this writes "<>" and
-                    // "</>". Any other root type or version pairing reaches here with no element
-                    // name.
-                    strMethod.Append("<" + loopname + ">");
+                    // If neither branch matches, loopname stays empty and the segments are written
+                    // with no wrapper. Any other root type or version pairing reaches here with no
+                    // element name.
+                    if (!string.IsNullOrEmpty(loopname))
+                        strMethod.Append("<" + loopname + ">");
 
                     if (!string.IsNullOrEmpty(nM1.XML))
                         strMethod.AppendFormat("<{0}>{1}</{0}>", "NM1", nM1.XML);
@@ -234,7 +235,8 @@ namespace GalraNo.RT.TransactionsObject
                     if (!string.IsNullOrEmpty(pRV.XML))
                         strMethod.AppendFormat("<{0}>{1}</{0}>", "PRV", pRV.XML);
 
-                    strMethod.Append("</" + loopname + ">");
+                    if (!string.IsNullOrEmpty(loopname))
+                        strMethod.Append("</" + loopname + ">");
                 }
 
                 return strMethod.ToString();
