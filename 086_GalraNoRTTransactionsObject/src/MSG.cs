@@ -55,10 +55,10 @@ namespace GalraNo.RT.TransactionsObject
             {
                 StringBuilder sb = new StringBuilder("<MESSAGE_TEXT>");
                 
-                // Free-form text is inserted raw, so markup characters in a message pass straight
-                // into the XML.
+                // Free-form text is escaped, so markup characters in a message stay literal text
+                // in the XML.
                 if (!String.IsNullOrEmpty(freeFormMessageText))
-                    sb.AppendFormat("<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", freeFormMessageText);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", System.Security.SecurityElement.Escape(freeFormMessageText));
                 if (!String.IsNullOrEmpty(printerCarriageControlCode))
                     sb.AppendFormat("<{0}>{1}</{0}>", "PRINTER_CARRIAGE_CONTROL_CODE", printerCarriageControlCode);
                 if (!String.IsNullOrEmpty(number))
