@@ -137,7 +137,7 @@ namespace GalraNo.RT.TransactionsObject
                 // Name holds the last name or organization name; FirstName and MiddleName are
                 // written only when set, which suits organization entries.
                 if (!String.IsNullOrEmpty(name))
-                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME", name);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME", System.Security.SecurityElement.Escape(name));
                 if (!String.IsNullOrEmpty(firstName))
                     sb.AppendFormat("<{0}>{1}</{0}>", "FIRST_NAME", firstName);
                 if (!String.IsNullOrEmpty(middleName))
@@ -157,7 +157,7 @@ namespace GalraNo.RT.TransactionsObject
                 if (!String.IsNullOrEmpty(entityIdentifierCode2))
                     sb.AppendFormat("<{0}>{1}</{0}>", "ENTITY_IDENTIFIER_CODE2", entityIdentifierCode2);
                 if (!String.IsNullOrEmpty(nameLastOrOrganizationName2))
-                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME_LAST_OR_ORGANIZATION_NAME2", nameLastOrOrganizationName2);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME_LAST_OR_ORGANIZATION_NAME2", System.Security.SecurityElement.Escape(nameLastOrOrganizationName2));
 
                 // An instance with no values still renders its opening and closing wrapper tags.
                 sb.Append("</INDIVIDUAL_OR_ORGANIZATION_NAME>");
