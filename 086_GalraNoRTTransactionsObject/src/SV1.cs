@@ -389,7 +389,7 @@ namespace GalraNo.RT.TransactionsObject
             get
             {
                 //start XML string and add main node for group
-                StringBuilder xml = new StringBuilder("<PROFESSIONAL SERVICE>");
+                StringBuilder xml = new StringBuilder("<PROFESSIONAL_SERVICE>");
                 //add data elements and extended properties
                 if (!String.IsNullOrEmpty(compositeMedicalProcedureIdentifier.XML))
                 {
@@ -479,7 +479,7 @@ namespace GalraNo.RT.TransactionsObject
                 }
 
                 // Close main node
-                xml.Append("</PROFESSIONAL SERVICE>");
+                xml.Append("</PROFESSIONAL_SERVICE>");
 
                 // When nothing is set, only the wrapper tags are returned.
                 return xml.ToString();
