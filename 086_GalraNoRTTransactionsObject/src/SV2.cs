@@ -255,7 +255,7 @@ namespace GalraNo.RT.TransactionsObject
             get
             {
                 //start XML string and add main node for group
-                StringBuilder xml = new StringBuilder("<INSTITUTIONAL SERVICE LINE>");
+                StringBuilder xml = new StringBuilder("<INSTITUTIONAL_SERVICE_LINE>");
                 //add data elements and extended properties
                 if (!String.IsNullOrEmpty(productServiceId))
                 {
@@ -302,7 +302,7 @@ namespace GalraNo.RT.TransactionsObject
                     xml.AppendFormat("<{0}>{1}</{0}>", "LEVEL_OF_CARE_CODE", levelOfCareCode);
                 }
                 // Close main node
-                xml.Append("</INSTITUTIONAL SERVICE LINE>");
+                xml.Append("</INSTITUTIONAL_SERVICE_LINE>");
 
                 // A new string is built on each read, so property changes appear on the next read.
                 return xml.ToString();
