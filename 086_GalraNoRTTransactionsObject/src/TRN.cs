@@ -107,7 +107,7 @@ namespace GalraNo.RT.TransactionsObject
 
                                   if (!string.IsNullOrEmpty(traceTypeCode))
                                   {
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "TRACE_TYPE_CODE", traceTypeCode);
+                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "TRACE_TYPE_CODE", System.Security.SecurityElement.Escape(traceTypeCode));
                                   }
 
                                   if (!string.IsNullOrEmpty(referenceIdentification1))
@@ -115,19 +115,19 @@ namespace GalraNo.RT.TransactionsObject
                                     // The numeric suffix from the field name is kept in the tag,
                                     // so the two reference identifications stay told apart by
                                     // position.
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "REFERENCE_IDENTIFICATION1", referenceIdentification1);
+                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "REFERENCE_IDENTIFICATION1", System.Security.SecurityElement.Escape(referenceIdentification1));
                                   }
 
                                   if (!string.IsNullOrEmpty(originatingCompanyIdentifier))
                                   {
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "ORIGINATING_COMPANY_IDENTIFIER", originatingCompanyIdentifier);
+                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "ORIGINATING_COMPANY_IDENTIFIER", System.Security.SecurityElement.Escape(originatingCompanyIdentifier));
                                   }
 
                                   if (!string.IsNullOrEmpty(referenceIdentification2))
                                   {
                                     // Written last even though it is a reference like the first
                                     // one; consumers that read by order depend on this sequence.
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "REFERENCE_IDENTIFICATION2", referenceIdentification2);
+                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "REFERENCE_IDENTIFICATION2", System.Security.SecurityElement.Escape(referenceIdentification2));
                                   }
 
                                   xmlObject.Append("</TRACE>");
