@@ -26,11 +26,12 @@ namespace GalraNo.Epm.Shared.ElectronicSignature
 		}
 
 		/// <summary>
-		/// Blocks until the window closes. Returns what ReturnBitmap stored, or null if it never
-		/// stored a bitmap.
+		/// Blocks until the window closes. Returns what ReturnBitmap stored, or null if it stored
+		/// none in this showing.
 		/// </summary>
 		public override Bitmap ShowESigForm()
 		{
+			CapturedSignature = null;
 			_form = new AmbirEsigForm(this);
 			_form.ShowDialog();
 			_form.Dispose();
