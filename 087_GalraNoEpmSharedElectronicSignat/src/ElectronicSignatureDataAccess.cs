@@ -87,8 +87,8 @@ namespace GalraNo.Epm.Shared.ElectronicSignature
        }
 
         /// <summary>
-        /// Reads the guarantor's name for the visit. encounter_ID only decides whether the subquery
-        /// is added; the value bound is the engine's _encounterId.
+        /// Reads the guarantor's name for the visit. encounter_ID only decides whether the lookup
+        /// runs; the value bound is the engine's _encounterId.
         /// </summary>
         public string GetPatientName(string encounter_ID)
     {
@@ -104,6 +104,10 @@ namespace GalraNo.Epm.Shared.ElectronicSignature
             {
                 SQL = SQL + "(select guar_id from patient_encounter where enc_id = @encounterID)";
                 parameters.Add(new SmartParam("@encounterID", temp));
+            }
+            else
+            {
+                return patientName;
             }
        
         
