@@ -310,7 +310,16 @@ namespace GalraNo.EMR.ExternalReferences.LDMNet
                             // A rejected image leaves PrintableImage unset, though the program is
                             // still added.
                             if (imagePath != null)
-                                program.PrintableImage = File.ReadAllBytes(imagePath);
+                            {
+                                try
+                                {
+                                    program.PrintableImage = File.ReadAllBytes(imagePath);
+                                }
+                                catch (IOException err)
+                                {
+                                    Logger.Error("Error reading LDM image " + image + ": " + err.Message);
+                                }
+                            }
                             else
                                 Logger.Error("Image path outside LDM cache folder ignored: " + image);
                         }
