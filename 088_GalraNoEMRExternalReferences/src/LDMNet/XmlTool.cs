@@ -83,10 +83,10 @@ namespace GalraNo.EMR.ExternalReferences.LDMNet
         public static string CleanXml(string xml)
         {
             // replace unescaped html entities
-            Regex amps = new Regex(@"\&[#]?[0-9a-zA-Z]*[^0-9a-zA-Z]");
+            Regex amps = new Regex(@"\&[#]?[0-9a-zA-Z]*(;|(?=[^0-9a-zA-Z]))");
             MatchEvaluator callback = new MatchEvaluator(FixEntity);
-            // Each match eats one character after the entity, which is passed back unchanged, so
-            // back-to-back entities with nothing between them can slip past the scan. "<br>" is
+            // Each match takes a closing ';' but only looks ahead at any other character after the
+            // entity, so back-to-back entities are each scanned. "<br>" is
             // then turned into "<br/>" so it parses as a closed element.
             string r = amps.Replace(xml, callback).Replace("<br>", "<br/>");
             return r;
