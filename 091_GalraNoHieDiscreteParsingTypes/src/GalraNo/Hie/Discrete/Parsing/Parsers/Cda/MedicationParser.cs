@@ -254,10 +254,9 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
                     {
                         foreach (POCD_MT000040_EntryRelationship eR in act.MyentryRelationships)
                         {
-                            // Only the substance administrations under the first entry
-                            // relationship of the first act are returned; later acts and entries
-                            // are not visited once one is found.
-                            return eR.MysubstanceAdministrations
+                            // The substance administrations under every entry relationship of
+                            // every act in every entry are collected.
+                            subsAdms.AddRange(eR.MysubstanceAdministrations
                                      .Cast<POCD_MT000040_SubstanceAdministration>()
                                      .ToList()
                                      .Where(subsAdm =>
@@ -270,7 +269,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Parsers.Cda
                                              }
                                          }
                                          return false;
-                                     });
+                                     }));
                         }
                     }
                 }
