@@ -55,7 +55,8 @@ namespace GalraNo.Hie.Discrete.Parsing
             // The whole stream is read into a string so that detection and parsing can both use
             // it. Reading starts at the stream's current position, and the stream is not disposed
             // here.
-            string data = new StreamReader(this.documentStream, Encoding.Default).ReadToEnd();
+            var streamReader = new StreamReader(this.documentStream, Encoding.Default);
+            string data = streamReader.ReadToEnd();
             var detectedTypes = new List<ImportableDocType>();
 
             try
@@ -74,7 +75,7 @@ namespace GalraNo.Hie.Discrete.Parsing
 
             // The text is re-encoded with the same encoding used to read it, so the parser sees
             // the same characters.
-            using (var fileStream = new MemoryStream(Encoding.Default.GetBytes(data)))
+            using (var fileStream = new MemoryStream(streamReader.CurrentEncoding.GetBytes(data)))
             {
                 var xmlFileReader = new XmlTextReader(fileStream);
                 // A null resolver stops the reader from fetching external DTDs or entities.
