@@ -14,6 +14,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Utils
         /// </summary>
         public SchemaBinaryBase()
         {
+            myValue = new byte[0];
             isEmpty = true;
             isNull = false;
         }
