@@ -67,9 +67,9 @@ namespace GalraNo.Hie.Discrete.Parsing.Utils {
             myValue = myValue.AddHours(newhour);
             myValue = myValue.AddMinutes(newminute);
             myValue = myValue.AddSeconds(newsecond);
-            // Here newpartsecond is added as milliseconds unscaled, unlike the other constructors
+            // Here newpartsecond is scaled to milliseconds, like the other constructors
             // that multiply by 1000.
-            myValue = myValue.AddMilliseconds(newpartsecond);
+            myValue = myValue.AddMilliseconds(newpartsecond*1000.0d);
             eTZ = ETZ.Missing;
             offsetTZ = 0;
             isEmpty = false;
