@@ -65,7 +65,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Utils
                 {
                     if (d <= Int32.MaxValue && d >= Int32.MinValue)
                         return new SchemaInt((int)d);
-                    else
+                    else if (d <= Int64.MaxValue && d >= Int64.MinValue)
                         return new SchemaLong((long)d);
                 }
                 return new SchemaDecimal(d);
@@ -74,6 +74,10 @@ namespace GalraNo.Hie.Discrete.Parsing.Utils
             {
                 // Any text that is not a number under the invariant culture falls back to a plain
                 // string.
+                return new SchemaString(newvalue);
+            }
+            catch (System.OverflowException )
+            {
                 return new SchemaString(newvalue);
             }
         }
