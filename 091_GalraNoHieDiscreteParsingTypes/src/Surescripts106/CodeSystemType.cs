@@ -708,13 +708,13 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.Surescripts106
 		
 
 		/// <summary>
-		/// Writes xsi:type on the wrapped element. The value is CodeSystem, not the class name
+		/// Writes xsi:type on the wrapped element. The value is the schema type name
 		/// CodeSystemType. The cast throws InvalidCastException if the node is not an XmlElement.
 		/// </summary>
 		internal void SetXsiType() {
 		  XmlElement domElement = (XmlElement) domNode;
 		  // The attribute goes in the XML Schema instance namespace.
-		  domElement.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "CodeSystem");
+		  domElement.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "CodeSystemType");
 		}
 		
 		/// <summary>
