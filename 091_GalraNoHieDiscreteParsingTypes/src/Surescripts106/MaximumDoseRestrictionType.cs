@@ -124,7 +124,7 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.Surescripts106
       XmlElement el = (XmlElement)domNode;
       // Writes the xsi:type attribute in the XML Schema instance namespace with a fixed value.
       // Calling it again overwrites the attribute rather than adding a second one.
-      el.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "MaximumDoseRestriction");
+      el.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "MaximumDoseRestrictionType");
     }
 
     //*************************************************************************
