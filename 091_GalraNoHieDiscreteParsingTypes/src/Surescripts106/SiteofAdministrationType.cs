@@ -66,8 +66,8 @@ internal class SiteofAdministrationType : Node {
         // other node kind.
         XmlElement el = (XmlElement)domNode;
         // Writes the type attribute in the XML Schema instance namespace, so the element carries
-        // an explicit xsi:type of SiteofAdministration.
-        el.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "SiteofAdministration");
+        // an explicit xsi:type of SiteofAdministrationType.
+        el.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "SiteofAdministrationType");
     }
 
     // Set collection parents
