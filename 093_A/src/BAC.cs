@@ -243,9 +243,9 @@ namespace A
             }
 
             /// <summary>
-            /// Records rows, columns and bits allocated, but only from group 40 elements seen at
-            /// depth greater than zero. The flag is set the first time group 40 appears at depth 0.
-            /// After that, only elements inside a sequence or item update D.
+            /// Records rows, columns and bits allocated from group 40 elements. The flag is set
+            /// the first time group 40 appears at depth 0. After that, elements inside a sequence
+            /// or item no longer update D.
             /// </summary>
             private void GetImageInfo(AAC ut)
             {
@@ -257,7 +257,7 @@ namespace A
                 {
                     ut.ImageGroupSeen = true;
                 }
-                if ((ut.Depth == 0) || !ut.ImageGroupSeen)
+                if ((ut.Depth != 0) && ut.ImageGroupSeen)
                 {
                     return;
                 }
