@@ -178,7 +178,7 @@ namespace ImageGear.Formats.DICOM
             bool flipped = false;
 
             flip = flip.Trim();
-            if (flip.Equals("N"))
+            if (flip.Equals("Y"))
             {
                 flipped = true;
             }
