@@ -548,9 +548,9 @@ namespace A
 
 				scale.m_x	= 1;
 				// Stretches the trace so that minValue..maxValue fills frameHeight (100) units. A
-				// flat channel, or a table range whose min equals its max, makes the divisor zero.
+				// flat channel, or a table range whose min equals its max, keeps a scale of 1.
 				// Example: -1000..1000 gives a scale of 0.05.
-				scale.m_y = (float)(frameHeight / (maxValue - minValue));
+				scale.m_y = (maxValue != minValue) ? (float)(frameHeight / (maxValue - minValue)) : 1f;
 				scale.m_z	= 1;
 				polyline.Scale(scale.m_x, scale.m_y, scale.m_z, true);
 
@@ -607,9 +607,9 @@ namespace A
 			for(int i=0; i < (long)sampleCount; i++)
 			{
 				// One major tick is drawn per second, that is every samplingFrequency samples,
-				// plus minor ticks every fifth of that. A frequency below 5 makes timestep / 5
-				// zero and the modulo throws. A frequency below 1 makes timestep zero.
-				int timestep	= (int)samplingFrequency;
+				// plus minor ticks every fifth of that. A frequency below 5 draws no minor
+				// ticks. A frequency below 1 draws a major tick at every sample.
+				int timestep	= Math.Max(1, (int)samplingFrequency);
 				if(i % timestep == 0)
 				{
 					this.AddLine(page, container, xShift + i, 
@@ -618,7 +618,7 @@ namespace A
 						(float)-channelCount * channelHeight - 40, (i / timestep).ToString(), black, 
 						10, 20);
 				}
-				else if(i % (timestep / 5) == 0)
+				else if(timestep >= 5 && i % (timestep / 5) == 0)
 				{
 					this.AddLine(page, container, xShift + i, 
 						(float)-channelCount * channelHeight - 30, xShift + i, (float)-channelCount * channelHeight - 20,	black);
