@@ -11,8 +11,8 @@ using GalraNo.Core.ExceptionHandling;
 namespace GalraNo.Core.Generics
 {
     /// <summary>
-    /// Hashtable wrapper whose keys are stored trimmed and upper-cased. Keys only match
-    /// case-insensitively when they are added through Add or the indexer.
+    /// Hashtable wrapper whose keys are stored trimmed and upper-cased. Keys match
+    /// case-insensitively when they are added through Add, the indexer or a config load.
     /// </summary>
     public class DynamicPropertyItem : IEnumerable, ICloneable
     {
@@ -47,15 +47,14 @@ namespace GalraNo.Core.Generics
             long nRetVal = 0;
             try
             {
-                // If GetSection fails or returns null, m_Items stays null after this point. Every
-                // later call except Count will then throw.
+                // If GetSection fails or returns null, m_Items stays empty after this point.
                 m_Items.Clear();
-                m_Items = null;
+                m_Items = new Hashtable();
                 Hashtable h = (Hashtable)System.Configuration.ConfigurationManager.GetSection(config_file_section);
-                // Keys from the config section are copied as they are, without upper-casing.
-                // Lookups through the indexer upper-case the key, so mixed-case section keys will
-                // not be found.
-                m_Items = (Hashtable)h.Clone();
+                // Keys from the config section are trimmed and upper-cased as they are copied,
+                // matching how lookups through the indexer normalise the key.
+                foreach (DictionaryEntry de in h)
+                    m_Items[de.Key.ToString().ToUpper().Trim()] = de.Value;
             }
             catch (Exception e)
             {
@@ -68,19 +67,22 @@ namespace GalraNo.Core.Generics
         public virtual long PopulateFromDatabase(ClientDatabaseConnection CDB, string sql, string id_fld, Type dt)
         {
             long lRetVal = 0;
+            System.Data.IDataReader rdr = null;
             try
             {
-                System.Data.IDataReader rdr = CDB.Query(sql, CommandBehavior.Default);
-                // The row type needs a constructor that takes a DataRow, yet it is invoked with a
-                // data reader. That only works if the reader is also a DataRow.
+                rdr = CDB.Query(sql, CommandBehavior.Default);
+                // The row type needs a constructor that takes a DataRow, so the reader is first
+                // loaded into a table and each of its rows is passed in.
                 ConstructorInfo constructor = dt.GetConstructor(new Type[] { typeof(DataRow) });
                 if (rdr != null)
                 {
-                    while (rdr.Read())
+                    DataTable tbl = new DataTable();
+                    tbl.Load(rdr);
+                    foreach (DataRow row in tbl.Rows)
                     {
                         // Add throws on a duplicate id, which ends the whole load with -1. Rows
                         // added before the duplicate stay in place.
-                        Add(rdr[id_fld].ToString(), constructor.Invoke(new object[] { rdr }));
+                        Add(row[id_fld].ToString(), constructor.Invoke(new object[] { row }));
                     }
 
                     // Release the Reader
@@ -92,6 +94,11 @@ namespace GalraNo.Core.Generics
             {
                 lRetVal = -1;
                 ExceptionHandler.HandleException(e);
+            }
+            finally
+            {
+                if (rdr != null)
+                    rdr.Dispose();
             }
             return lRetVal;
         }
@@ -106,10 +113,12 @@ namespace GalraNo.Core.Generics
                 ConstructorInfo constructor = dt.GetConstructor(new Type[] { typeof(DataRow) });
                 // Unlike PopulateFromDatabase, this has no null check on the reader. A null reader
                 // reaches the catch as an exception and returns -1.
-                while (objReader.Read())
+                DataTable tbl = new DataTable();
+                tbl.Load(objReader);
+                foreach (DataRow row in tbl.Rows)
                 {
                     // The key always comes from the first column, whatever the id field is.
-                    Add(objReader[0].ToString(), constructor.Invoke(new object[] { objReader }));
+                    Add(row[0].ToString(), constructor.Invoke(new object[] { row }));
                 }
             }
             catch (Exception e)
