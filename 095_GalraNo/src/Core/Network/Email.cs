@@ -342,6 +342,10 @@ namespace GalraNo.Core.Network
             }
             finally
             {
+                if (objM != null)
+                {
+                    objM.Dispose();
+                }
                 objM = null;
             }
         }
@@ -421,6 +425,10 @@ namespace GalraNo.Core.Network
                     // Credentials are sent only when a user name is set, and SMTPPwd may be empty.
                     if (!string.IsNullOrEmpty(SMTPUserName))
                     {
+                        if (m_UseTLS)
+                        {
+                            smtpClient.EnableSsl = true;
+                        }
                         smtpClient.Credentials = new System.Net.NetworkCredential(SMTPUserName, SMTPPwd);
                     }
 
@@ -442,6 +450,10 @@ namespace GalraNo.Core.Network
             }
             finally
             {
+                if (objM != null)
+                {
+                    objM.Dispose();
+                }
                 objM = null;
             }
         }
