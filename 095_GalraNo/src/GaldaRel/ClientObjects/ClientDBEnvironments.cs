@@ -246,9 +246,15 @@ namespace GalraNo.GaldaRel.ClientObjects
 
             System.Xml.XmlDocument xdoc = new System.Xml.XmlDocument();
             xdoc.XmlResolver = null;
-            // This always reads the copy next to the executable and never the one on the C: drive,
-            // so the override can come from a different file than the address.
-            xdoc.Load( UtilityFunctions.GetExecutableFolder(true) + "GaldaRelAutoUpgrade.dat");
+            // The copy on the C: drive takes priority, as it does for the address.
+            if (System.IO.File.Exists("C:\\\\GaldaRelAutoUpgrade.dat"))
+            {
+                xdoc.Load("C:\\\\GaldaRelAutoUpgrade.dat");
+            }
+            else
+            {
+                xdoc.Load( UtilityFunctions.GetExecutableFolder(true) + "GaldaRelAutoUpgrade.dat");
+            }
             System.Xml.XmlNodeList nlist = xdoc.GetElementsByTagName("ServiceOverride");
             if (nlist.Count > 0) retVal = nlist[0].InnerText;
             return retVal;
