@@ -138,8 +138,8 @@ namespace GalraNo.GaldaRel.ClientObjects
         [XmlIgnore]
         public string CurrentMachineName
         {
-            // This returns m_MachineName, the DNS host name, and not m_CurrentMachineName.
-            get { return m_MachineName; }
+            // This returns m_CurrentMachineName, the local machine name, and not m_MachineName.
+            get { return m_CurrentMachineName; }
 
         }
         // ------------------------------------------------------------------------------------
@@ -191,9 +191,8 @@ namespace GalraNo.GaldaRel.ClientObjects
                 sbOut.AppendFormat("{0}={1}\r\n", "m_MachineName", m_MachineName.ToString());
                 sbOut.AppendFormat("{0}={1}\r\n", "m_InstanceName", m_InstanceName.ToString());
                 sbOut.AppendFormat("{0}={1}\r\n", "m_CurrentMachineName", m_CurrentMachineName.ToString());
-                // The configuration password is written out in plain text to whatever consumes
-                // this string.
-                sbOut.AppendFormat("{0}={1}\r\n", "m_ConfigPassword", m_ConfigPassword.ToString());
+                // The configuration password is masked in this string.
+                sbOut.AppendFormat("{0}={1}\r\n", "m_ConfigPassword", "********");
                 return sbOut.ToString();
             }
             catch (Exception except)
