@@ -78,9 +78,11 @@ namespace GalraNo.GaldaRel.ClientObjects
         {
             List<SmartParam> parms = new List<SmartParam>( base.SQLCommonInsertUpdateValues(cdb, currentUser));
 
-            // The inserts use @type_id and @Name, but only @Id, @description and @interface_name
+            // The inserts use @type_id and @Name; @Id, @type_id, @Name, @description and @interface_name
             // are added here. Any other parameters must come from the base list.
             parms.Add(new SmartParamGaldaRelGuid("@Id", TypeID, cdb));
+            parms.Add(new SmartParamGaldaRelGuid("@type_id", TypeID, cdb));
+            parms.Add(new SmartParam("@Name", m_Name));
             parms.Add(new SmartParam("@description", m_Description));
             parms.Add(new SmartParam("@interface_name", null, GalraNo.Data.DBCommand.DbDataTypes.VARCHAR, ParameterDirection.Input));
         
