@@ -127,7 +127,7 @@ namespace GalraNo.GaldaRel.CommServiceObjs.Utility
                 {
                     AttachmentData = System.Text.Encoding.UTF8.GetBytes(attachment);
                 }
-                else if (this.AttachmentName.ToLower().Contains("xml"))
+                else if (this.AttachmentName.ToLower().Contains("xml") && attachment.IndexOf("<") >= 0)
                 {
                     attachment = ProcessXMLDoc(attachment.Substring(attachment.IndexOf("<"), attachment.Length - attachment.IndexOf("<") - 1));
                     attachment = RemoveControlCharacter(attachment);
