@@ -187,6 +187,11 @@ namespace GalraNo.GaldaRel.Configuration
                     else
                     {
                         iQueueProcessorConfig cfg_cfg = p.CreateConfigObject(odb, instanceName);
+                        if (cfg_cfg == null)
+                        {
+                            result += " -- NULL CONFIG" + p.PluginName;
+                            continue;
+                        }
                         cfg_cfg.LoadSettings();
                         if (cfg_cfg.EnableLogFile)
                         {
