@@ -110,8 +110,11 @@ namespace GalraNo.GaldaRel
                 ExceptionHandler.ShowGUI = false;
                 // The writer is handed to Logger and not stored in m_LogWriter, so StopLogging has
                 // no writer of its own to dispose.
-                XLogWriter lw = new XLogWriter(m_LogFileName, m_LogDirectory + m_LogFileName + ".log", m_EnableLogEncryption);
-                Logger.StartLogging(lw);
+                if (m_EnableLogging)
+                {
+                    XLogWriter lw = new XLogWriter(m_LogFileName, m_LogDirectory + m_LogFileName + ".log", m_EnableLogEncryption);
+                    Logger.StartLogging(lw);
+                }
                 
             }
             catch (Exception ex)
