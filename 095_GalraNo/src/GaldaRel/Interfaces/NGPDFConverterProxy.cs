@@ -383,9 +383,9 @@ namespace GalraNo.GaldaRel.Interfaces
                     pInfoPath.SetValue(objPage, imgHeight, null);
                 }
 
-                // The image type is always declared as Jpeg, whatever docType was passed in, to
-                // match the "_1.jpg" helper file.
-                string imageType = "Jpeg";
+                // The image type is declared as Jpeg when the "_1.jpg" helper file is embedded,
+                // otherwise it follows docType.
+                string imageType = (rawFile == sFileName) ? "Jpeg" : docType == DocumentTypes.BMP ? "Bmp" : docType == DocumentTypes.GIF ? "Gif" : docType == DocumentTypes.TIFF ? "Tiff" : "Jpeg";
 				object enumInst = System.Activator.CreateInstance(m_PdfImageFileTypeEnum);
 				enumInst = System.Enum.Parse(m_PdfImageFileTypeEnum, imageType);
 				PropertyInfo pInfoIFileType = m_PdfImageInfoType.GetProperty("ImageFileType");
@@ -683,12 +683,12 @@ namespace GalraNo.GaldaRel.Interfaces
 					pInfoWidth.SetValue(image, 500, null);
 
                     string imageType = Path.GetExtension(rawFiles[i]);
-                    string imgTypePDF = imageType;
-                    // docType is matched after trimming, ignoring case. Only "JPG" maps to Jpeg,
-                    // so "JPEG" keeps the value taken from the file extension.
-                    if (!string.IsNullOrEmpty(docType))
+                    string imgTypePDF = "Jpeg";
+                    // docType, or the file extension when docType is empty, is matched after
+                    // trimming, ignoring case. Unlisted types keep the Jpeg default.
+                    if (!string.IsNullOrEmpty(docType) || !string.IsNullOrEmpty(imageType))
                     { 
-                        switch (docType.Trim().ToUpper())
+                        switch ((string.IsNullOrEmpty(docType) ? imageType.TrimStart('.') : docType).Trim().ToUpper())
                         { 
                             case "BMP":
                                 imgTypePDF = "Bmp";
@@ -696,6 +696,7 @@ namespace GalraNo.GaldaRel.Interfaces
                             case "GIF":
                                 imgTypePDF = "Gif";
                                 break;
+                            case "JPEG":
                             case "JPG":
                                 imgTypePDF = "Jpeg";
                                 break;
