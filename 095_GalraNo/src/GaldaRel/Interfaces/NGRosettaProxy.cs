@@ -179,11 +179,13 @@ namespace GalraNo.GaldaRel.Interfaces
                 return;
             }
              
-            // Waits up to 180000 ms, which is 3 minutes. The result of WaitOne is ignored, so
-            // after a timeout the work still runs without holding the lock. ReleaseMutex then
-            // throws, and that exception is only traced.
+            // Waits up to 180000 ms, which is 3 minutes. After a timeout a TimeoutException is
+            // thrown and the message is not processed.
             Mutex mutex = SingleInstanceGuard.GetMutex(m_KeyMutexName);
-            mutex.WaitOne(180000);
+            if (!mutex.WaitOne(180000))
+            {
+                throw new TimeoutException("Timed out waiting for the database mutex");
+            }
             try
             {
                 Logger.Trace(m_LogTargetName, "Mutex recieved by the process");
@@ -254,7 +256,10 @@ namespace GalraNo.GaldaRel.Interfaces
             {
                 Logger.Trace(m_LogTargetName, "Acquire the mutex, thread id= " + Thread.CurrentThread.ManagedThreadId);
                 mutex = SingleInstanceGuard.GetMutex(m_KeyMutexName);
-                mutex.WaitOne(mutexTimeOut);
+                if (!mutex.WaitOne(mutexTimeOut))
+                {
+                    throw new TimeoutException("Timed out waiting for the database mutex");
+                }
             }
 
             MethodInfo mif = null;
@@ -291,10 +296,10 @@ namespace GalraNo.GaldaRel.Interfaces
                 }
                 catch (Exception e1)
                 {
-                    // An empty requestParam lets a failed call be retried against the six-argument
-                    // overload without requestParam. When requestParam was given, the failure is
-                    // rethrown, because dropping the parameter would change the request.
-                    if (!string.IsNullOrEmpty(requestParam)) //if request param was not empty, then the exception wasn't because the parameter wasn't supported.
+                    // When the seven-argument overload is missing and requestParam is empty, the
+                    // call is retried against the six-argument overload without requestParam. Otherwise
+                    // the failure is rethrown, because retrying would repeat or change the request.
+                    if (mif != null || !string.IsNullOrEmpty(requestParam)) //if request param was not empty, then the exception wasn't because the parameter wasn't supported.
                     {
                         Logger.Error(m_LogTargetName, "Unable to find Process Message method expecting request parameters value");
                         throw e1;
@@ -377,7 +382,10 @@ namespace GalraNo.GaldaRel.Interfaces
            }
 
            Mutex mutex = SingleInstanceGuard.GetMutex(m_KeyMutexName);
-           mutex.WaitOne(180000);
+           if (!mutex.WaitOne(180000))
+           {
+               throw new TimeoutException("Timed out waiting for the database mutex");
+           }
            try
            {
                Logger.Trace(m_LogTargetName, "Enterprise Id " + enterpriseId);
@@ -494,7 +502,10 @@ namespace GalraNo.GaldaRel.Interfaces
             string[][] result = null;
 
             Mutex lMutex = SingleInstanceGuard.GetMutex(m_KeyMutexName);
-            lMutex.WaitOne(180000);
+            if (!lMutex.WaitOne(180000))
+            {
+                throw new TimeoutException("Timed out waiting for the database mutex");
+            }
             try
             {
                 MethodInfo mif = m_Type.GetMethod("GeneratePartialCCDs", new Type[] {typeof(string[][]), typeof(long), typeof(string[][]).MakeByRefType() });
