@@ -154,8 +154,7 @@ namespace GalraNo.GaldaRel.Messages
 			m_Tag = null;
 			m_Group							=	""		;									
 			// The ID is the two handler strings concatenated with no separator. FindItem compares
-			// it against an upper-cased, trimmed key, so lookups by ID succeed only when this text
-			// is already upper case.
+			// it case-insensitively against a trimmed key.
 			m_TransactionID					=	src.TypeGUID + src.TypeID;
 			m_Name							=	src.Name;
 			m_Description					=	src.Description;
@@ -491,11 +490,11 @@ namespace GalraNo.GaldaRel.Messages
 			int  Index=0;
 			foreach(iBRILELIXStatistic item in m_Items)
 			{
-				// Trims and upper-cases only the search key, never the stored values; a
-				// MessageType matches only if it is already stored in upper case. A Name matches
+				// Trims only the search key, never the stored values; a MessageType matches
+				// case-insensitively. A Name matches
 				// case-insensitively, but padding stored around it is never trimmed. A null key
 				// throws here, so callers pass only non-null strings.
-				if(item.MessageType == transaction_type.ToUpper().Trim() ||
+				if(string.Equals(item.MessageType, transaction_type.Trim(), StringComparison.OrdinalIgnoreCase) ||
 					item.Name.ToUpper()	== transaction_type.ToUpper().Trim())
 				{
 					found=true;
