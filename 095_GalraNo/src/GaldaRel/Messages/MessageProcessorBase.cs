@@ -656,9 +656,9 @@ namespace GalraNo.GaldaRel.Messages
 
 				using (TransactionalBlock tb = new TransactionalBlock(cdb, this.Configuration.LogTargetName, false))
 				{
-					// Deletion uses > while archiving uses >=. With a limit of 3, the third
-					// failure is archived but only a fourth attempt deletes the message.
-					if (WasTransSuccessful || MessageHeader.SendAttemptCount > this.Configuration.MaxProcessingAttempts)
+					// Deletion uses >= like archiving. With a limit of 3, the third
+					// failure is archived and deleted on the same attempt.
+					if (WasTransSuccessful || MessageHeader.SendAttemptCount >= this.Configuration.MaxProcessingAttempts)
 					{
 						if (deleteMessage)
 						{
