@@ -721,6 +721,8 @@ namespace GalraNo.GaldaRel.Messages
                     if (bContinue) bContinue = SaveSetting(ref cdb, ServerConstants.TemplateImageDir, this.m_TemplateImageDirectory.ToString());
                     if (bContinue) bContinue = SaveSetting(ref cdb, ServerConstants.IISIpAddress, m_IISIpAddress.ToString());
                     if (bContinue) bContinue = SaveSetting(ref cdb, ServerConstants.UpconvertX12Messages, this.m_UpconvertX12MessagesTo5010.ToString());
+                    if (bContinue) bContinue = SaveSetting(ref cdb, ServerConstants.MessageAge, this.m_MessageAge.ToString());
+                    if (bContinue) bContinue = SaveSetting(ref cdb, ServerConstants.ConvertMedHxMessages, this.m_ConvertMedHxMessages.ToString());
 
                     if (bContinue) tb.Complete(); else tb.Abort();
                 }
@@ -728,10 +730,10 @@ namespace GalraNo.GaldaRel.Messages
             }
             catch (Exception ex)
             {
-                // The exception is logged without a dialog. The method then returns true.
+                // The exception is logged without a dialog. The method then returns false.
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                bContinue = true;
+                bContinue = false;
             }
             return bContinue;
         }
