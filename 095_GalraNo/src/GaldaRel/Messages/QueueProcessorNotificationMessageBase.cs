@@ -92,10 +92,10 @@ namespace GalraNo.GaldaRel.Messages
         #region iQueueProcessorMessage Members
 
         /// <summary>
-        /// Returns a copy of the base fields only; a derived message cloned through this method
-        /// loses its extra fields.
+        /// Returns a copy of the base fields; derived messages override this to copy their own
+        /// fields as well.
         /// </summary>
-        public iQueueProcessorMessage Clone()
+        public virtual iQueueProcessorMessage Clone()
         {
             return new QueueProcessorNotificationMessageBase(this);
         }
@@ -152,10 +152,10 @@ namespace GalraNo.GaldaRel.Messages
         #region iQueueProcessorMessage Members
 
         /// <summary>
-        /// Hides rather than overrides the base Clone, so it runs only when called through this
-        /// type; a call through iQueueProcessorMessage or the base type uses the base Clone.
+        /// Overrides the base Clone, so it also runs when called through iQueueProcessorMessage
+        /// or the base type.
         /// </summary>
-        public new iQueueProcessorMessage Clone()
+        public override iQueueProcessorMessage Clone()
         {
             return new QueueProcessorsTransCompleteMessage(this);
         }
