@@ -236,7 +236,7 @@ namespace GalraNo.GaldaRel.Messages
             // Only the N-Tier type IDs are handed to the queue engine; the plain type list is not
             // passed here.
             this.m_MessageQueue = new MessageQueueEngine(this.Config, this.Config, config, this.Config.QueueType,
-                                                         this.Config.MaxProcessingAttempts, m_MessageTypesNTier.ToArray());
+                                                         this.Config.MaxProcessingAttempts, this.MessageTypesNTier);
         }
 		/// <summary>
 		/// Constructor
