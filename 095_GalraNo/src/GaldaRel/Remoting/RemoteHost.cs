@@ -89,6 +89,7 @@ namespace GalraNo.GaldaRel.Remoting
                     this.m_Producer = new GaldaRelProducer(this.m_RecentMessages, this.m_Sync);
                     this.m_Consumer = new GaldaRelConsumer(this.m_RecentMessages, this.m_Sync, m_Subscribers, m_Keys);
                     this.consumerThread = new System.Threading.Thread(m_Consumer.ThreadRun);
+                    consumerThread.IsBackground = true;
                     consumerThread.Start();
 			    } // Lock
 			
@@ -228,12 +229,12 @@ namespace GalraNo.GaldaRel.Remoting
 		/// </summary>
 		public void ClearRecentMessages()
 		{
-			lock (m_RecentMessagesMutex)
+			lock (((ICollection)m_RecentMessages).SyncRoot)
 			{
 				m_RecentMessages.Clear();
-				
-				this.PublishMessage(new RemotingMessageBase("Recent Message Cache Cleared", "GaldaRel Message Relay", "GaldaRel Message Relay", "", enumRemotingMessageType.MsgGeneral));
 			}
+				
+			this.PublishMessage(new RemotingMessageBase("Recent Message Cache Cleared", "GaldaRel Message Relay", "GaldaRel Message Relay", "", enumRemotingMessageType.MsgGeneral));
 		} // clear recent messages
 
 		/// <summary>
