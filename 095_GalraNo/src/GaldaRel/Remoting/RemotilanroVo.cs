@@ -97,6 +97,7 @@ namespace GalraNo.GaldaRel.Remoting
 		public bool Connect()
 		{
 			bool RetVal = true;
+			m_LastErrorMessage = "";
 
 			try
 			{
