@@ -91,7 +91,7 @@ namespace GalraNo.GaldaRel.Remoting
 			}
 		}
 
-		public iRemotingMessage Clone()
+		public virtual iRemotingMessage Clone()
 		{
 			 return new RemotingMessageBase(this);
 
@@ -149,7 +149,7 @@ namespace GalraNo.GaldaRel.Remoting
 			}
 		}
 
-		public new iRemotingMessage Clone()
+		public override iRemotingMessage Clone()
 		{
 			return new RemotingMessageTransactionComplete(this);
 		} // clone
