@@ -223,7 +223,7 @@ namespace GalraNo.GaldaRel.Remoting
 			{
 				retVal = "No Name for this profile specified";
 			}
-			if (this._RemoteObjectName.Trim().Length == 0)
+			if ((this._RemoteObjectName ?? String.Empty).Trim().Length == 0)
 			{
 				retVal = "No Remoting Object Name for this profile specified";
 			}
@@ -231,7 +231,7 @@ namespace GalraNo.GaldaRel.Remoting
 			{
 				retVal = "No Remoting Machine Name for this profile specified";
 			}
-			if (this._PortNumber.Trim().Length == 0)
+			if ((this._PortNumber ?? String.Empty).Trim().Length == 0)
 			{
 				retVal = "No Remoting Port Number  for this profile specified";
 			}
