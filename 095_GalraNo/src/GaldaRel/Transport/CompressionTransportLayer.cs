@@ -78,8 +78,8 @@ namespace GalraNo.GaldaRel.Transport
 
             //  2.    configure our certificate
             m_CertificateName = sslCertName;
-            // The port and server address are kept as raw strings. NewUrlBuilder parses them and
-            // may rewrite them on each call.
+            // The port and server address are kept as raw strings. NewUrlBuilder parses them on
+            // each call.
             m_TCPIPPortNumber = tcpipPortNumber;
             m_ServerAddress = serverAddress;
             m_ServiceOverrideName = serviceOverrideName;
@@ -197,6 +197,7 @@ namespace GalraNo.GaldaRel.Transport
             // sub-directory are then overridden from this instance's settings.
             string URI = null;
             string suffix = string.Empty;
+            string serverAddress = m_ServerAddress;
             using (GalraNo.GaldaRel.CommServiceObjs.GaldaRelServerWse.GaldaRelServer ser = new GaldaRelServer())
             {
                 URI = ser.Url;
@@ -212,9 +213,6 @@ namespace GalraNo.GaldaRel.Transport
                 {
                     suffix = m_TCPIPPortNumber.Substring(m_TCPIPPortNumber.IndexOf('/'));
                     rc.Port = int.Parse(m_TCPIPPortNumber.Substring(0, m_TCPIPPortNumber.IndexOf('/')));
-                    // The field is overwritten with the bare port number, so later calls see
-                    // "8443" rather than "8443/svc".
-                    m_TCPIPPortNumber = m_TCPIPPortNumber.Substring(0, m_TCPIPPortNumber.IndexOf('/'));
                 }
                 else
                 {
@@ -226,12 +224,11 @@ namespace GalraNo.GaldaRel.Transport
             if (m_ServerAddress.Contains("/"))
             {
                 suffix = m_ServerAddress.Substring(m_ServerAddress.IndexOf('/'));
-                // The field is trimmed in place, so on later calls the address no longer contains
-                // a slash.
-                m_ServerAddress = m_ServerAddress.Substring(0, m_ServerAddress.IndexOf('/'));
+                // A local copy is trimmed, so the field keeps its path for later calls.
+                serverAddress = serverAddress.Substring(0, serverAddress.IndexOf('/'));
             }
 
-            rc.ServerAddress = m_ServerAddress;
+            rc.ServerAddress = serverAddress;
             rc.SubDirectory = suffix;
             rc.ServiceOverrideName = m_ServiceOverrideName;
             return rc;
