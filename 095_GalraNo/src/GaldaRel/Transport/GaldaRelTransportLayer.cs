@@ -615,7 +615,7 @@ namespace GalraNo.GaldaRel.Transport
 
         /// <summary>
         /// This method mirrors PostMessage but accepts queued messages as well. The attachment
-        /// lookup below still casts msg to the export message type first.
+        /// lookup below applies to export messages only.
         /// </summary>
         public iGaldaRelMessageResult PostMessageNTier(object msg, bool IgnoreFileattachmentName)
         {
@@ -633,7 +633,7 @@ namespace GalraNo.GaldaRel.Transport
                 //IgnoreFileattachmentName will be false - if it is good otherwise resetup the file buffer
                 //Add check to verify the file resides on the correct directory since SetupBackup will save 
                 //the file on ManagedAttachments directory
-                if (!string.IsNullOrEmpty(m_AttachmentDir) && !IgnoreFileattachmentName && !string.IsNullOrEmpty((msg as GaldaRelExportMessage).FileName))
+                if (!string.IsNullOrEmpty(m_AttachmentDir) && !IgnoreFileattachmentName && msg is GaldaRelExportMessage && !string.IsNullOrEmpty((msg as GaldaRelExportMessage).FileName))
                 {
                     if ((msg as GaldaRelExportMessage).FileAttachment != null)
                     {
