@@ -497,7 +497,7 @@ namespace GalraNo.GaldaRel.Transport
                     // A client older than MIN_CLIENT_VERSION_STRING, or one with no enterprise
                     // record and so an empty version, has the collection built with true; newer
                     // clients get false.
-                    if (string.Compare(enterprise_version, MIN_CLIENT_VERSION_STRING) < 0)
+                    if (IsOlderClientVersion(enterprise_version))
                     {
                         messages = new GaldaRelExportMessageCollection(cdb, enterprise_guid, 1, true);
                     }
@@ -676,7 +676,7 @@ namespace GalraNo.GaldaRel.Transport
                     QueueMessageCount type = null;
                     // As in Fetch, a client below MIN_CLIENT_VERSION_STRING, or with no known
                     // version, has the next type peeked with true and newer clients with false.
-                    if (string.Compare(enterprise_version, MIN_CLIENT_VERSION_STRING) < 0)
+                    if (IsOlderClientVersion(enterprise_version))
                     {
                         type = queue.PeekNextType(enterprise_guid, true);
                     }
@@ -880,6 +880,7 @@ namespace GalraNo.GaldaRel.Transport
                                     messageString = "ERROR: Can not create message processing object for type : " + queuedMessage.Type;
                                     if (Logger.LevelSettings.LogError)
                                         Logger.Error(m_LogExportTransactions, messageString);
+                                    continue;
                                 }
                                 using (cdb = CreateDBConnection())
                                 {
@@ -910,6 +911,7 @@ namespace GalraNo.GaldaRel.Transport
                                     messageString = "ERROR: Can not create message processing object for type : " + queuedMessage.Type;
                                     if (Logger.LevelSettings.LogError)
                                         Logger.Error(m_LogExportTransactions, messageString);
+                                    continue;
                                 }
                                 using (cdb = CreateDBConnection())
                                 {
@@ -1540,6 +1542,14 @@ namespace GalraNo.GaldaRel.Transport
             {
                 HandleException(ex, m_LogImportTransactions, "PostPHRDocument Error");
             }
+        }
+
+        private bool IsOlderClientVersion(string version)
+        {
+            Version parsed;
+            if (!Version.TryParse(version, out parsed))
+                return string.Compare(version, MIN_CLIENT_VERSION_STRING) < 0;
+            return parsed < new Version(MIN_CLIENT_VERSION_STRING);
         }
 
         private ClientDatabaseConnection CreateDBConnection()
