@@ -214,14 +214,14 @@ namespace GalraNo.LanteTo
         public override string ToString()
         {
             // Lists every field as name=value on its own line, then appends the base class output.
-            // The values are the decrypted credentials loaded by the reader constructor.
+            // The credential fields are shown masked rather than with their stored values.
             StringBuilder sb = new StringBuilder("Clearing House Information\r\n----------------------------------\r\n");
             sb.AppendFormat("{0}={1}\r\n", "m_Description", this.m_Description.ToString());
-            sb.AppendFormat("{0}={1}\r\n", "m_TestUserID", this.m_TestUserID.ToString());
-            sb.AppendFormat("{0}={1}\r\n", "m_TestPassword", this.m_TestPassword.ToString());
+            sb.AppendFormat("{0}={1}\r\n", "m_TestUserID", "********");
+            sb.AppendFormat("{0}={1}\r\n", "m_TestPassword", "********");
             sb.AppendFormat("{0}={1}\r\n", "m_TestURL", this.m_TestURL.ToString());
-            sb.AppendFormat("{0}={1}\r\n", "m_ProdUserID", this.m_ProdUserID.ToString());
-            sb.AppendFormat("{0}={1}\r\n", "m_ProdPassword", this.m_ProdPassword.ToString());
+            sb.AppendFormat("{0}={1}\r\n", "m_ProdUserID", "********");
+            sb.AppendFormat("{0}={1}\r\n", "m_ProdPassword", "********");
             sb.AppendFormat("{0}={1}\r\n", "m_ProdURL", this.m_ProdURL.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_RemoteHostIP", this.m_RemoteHostIP.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_RemoteHostPort", this.m_RemoteHostPort.ToString());
@@ -236,7 +236,7 @@ namespace GalraNo.LanteTo
             sb.AppendFormat("{0}={1}\r\n", "m_AcknowledgmentRequested", this.m_AcknowledgmentRequested.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_ResponseTypeID", this.m_ResponseTypeID.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_SecurityInfoQualifier", this.m_SecurityInfoQualifier.ToString());
-            sb.AppendFormat("{0}={1}\r\n", "m_SecurityInfo", this.m_SecurityInfo.ToString());
+            sb.AppendFormat("{0}={1}\r\n", "m_SecurityInfo", "********");
             sb.AppendFormat("{0}={1}\r\n", "m_AuthorizationInfoQualifier", this.m_AuthorizationInfoQualifier.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_AuthorizationInformation", this.m_AuthorizationInformation.ToString());
             sb.AppendFormat("{0}={1}\r\n", "m_ReceiverReferenceDescription", this.m_ReceiverReferenceDescription.ToString());
