@@ -62,6 +62,8 @@ namespace GalraNo.NextMD
 				// "MyApp.log". This assumes GetExecutableFolder(true) returns a path that ends in
 				// a separator.
 				Logger.StartLogging(new XLogWriter( ParentAppName, UtilityFunctions.GetExecutableFolder( true) +ParentAppName+ ".log", EnableLogEncryption ));				
+				//Close down logging resources when the process exits
+				AppDomain.CurrentDomain.ProcessExit += (sender, args) => Logger.StopLogging();
 				Logger.Info( ApplicationName + " -- " + ApplicationVersion + " Started");
 
 				//Setup Exception Handling so all trapped exceptions will be saved in a log
@@ -79,15 +81,12 @@ namespace GalraNo.NextMD
 		}
 
 		/// <summary>
-		/// The finalizer runs on the GC thread at an unpredictable time, so logging may stop while
-		/// other code still writes to it.
+		/// The finalizer runs on the GC thread at an unpredictable time, so it leaves logging running;
+		/// logging is closed when the process exits.
 		/// </summary>
 		~AppSystem()
 		{
 			Logger.Trace("AppSystem Destructor");
-
-			//Close down logging resources
-			Logger.StopLogging();
 		}
 
 		#endregion
