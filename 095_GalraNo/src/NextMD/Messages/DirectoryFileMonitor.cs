@@ -117,7 +117,7 @@ namespace GalraNo.NextMD.Messages
                     {
                         // Example: for "xml|txt", the first pass takes "xml" and sets sIdx to 3.
                         // The next pass finds "|" at sIdx, takes the rest as "txt", and sets sIdx
-                        // to 6, which ends the loop.
+                        // to 7, which ends the loop.
                         int sIdx = 0;
                         while (fileExtension.IndexOf("|", sIdx) > -1)
                         {
@@ -125,8 +125,8 @@ namespace GalraNo.NextMD.Messages
                             string fExt;
                             if (eIdx == sIdx)
                             {
-                                eIdx = fileExtension.Length - 1;
-                                fExt = fileExtension.Substring(sIdx + 1, eIdx - sIdx);
+                                eIdx = fileExtension.Length;
+                                fExt = fileExtension.Substring(sIdx + 1, eIdx - sIdx - 1);
                             }
                             else
                             {
@@ -135,7 +135,8 @@ namespace GalraNo.NextMD.Messages
 
                             sIdx = eIdx;
                             // success reflects only the last watcher added.
-                            success = AddFileWatcher(directoryPath, fExt);
+                            if (fExt != "")
+                                success = AddFileWatcher(directoryPath, fExt);
                         }
                     }
                 }
