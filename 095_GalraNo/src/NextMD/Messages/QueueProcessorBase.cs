@@ -72,7 +72,8 @@ namespace GalraNo.NextMD.Messages
 
         private string m_LastPollTime = "";
         private bool m_IsPolling;
-        private bool m_IsRunning;
+        private volatile bool m_IsRunning;
+        private readonly object m_PollLock = new object();
         /// <summary>
         /// Starts in the past so the first tick after Start can poll straight away, unless
         /// Initialize has already set it from the configured interval.
@@ -561,6 +562,7 @@ namespace GalraNo.NextMD.Messages
         public virtual string PollNow(bool ignoreNextRunTime)
         {
             string message = string.Empty;
+            bool started = false;
             try
             {
                 if (IsPollingNow)
@@ -589,9 +591,18 @@ namespace GalraNo.NextMD.Messages
                     return string.Empty;
                 }
 
-                m_IsPolling = true;
+                lock (m_PollLock)
+                {
+                    if (m_IsPolling)
+                    {
+                        return string.Empty;
+                    }
+                    m_IsPolling = true;
+                    started = true;
+                }
                 // The timer is stopped while work runs so ticks don't pile up during a long poll.
-                // The finally block starts it again on every path after this point.
+                // The finally block starts it again on every path after this point while the
+                // processor is running.
                 m_Timer.Stop();
                 m_LastPollTime = DateTime.Now.ToString();
                 DateTime beginCurrent = DateTime.Now;
@@ -633,8 +644,12 @@ namespace GalraNo.NextMD.Messages
             }
             finally
             {
-                m_IsPolling = false;
-                m_Timer.Start();
+                if (started)
+                {
+                    m_IsPolling = false;
+                    if (m_IsRunning)
+                        m_Timer.Start();
+                }
             }
 
             return message;
