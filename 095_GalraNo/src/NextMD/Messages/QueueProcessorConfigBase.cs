@@ -1275,6 +1275,11 @@ namespace GalraNo.NextMD.Messages
                     }
                     if (success)
                     {
+                        success = SaveSetting(ref cdb, Constants.LogFileArchiveDirectory,
+                            this.m_LogArchiveDirectory);
+                    }
+                    if (success)
+                    {
                         success = SaveSetting(ref cdb, Constants.EnableLogFile,
                            this.m_EnableLogFile.ToString());
                     }
