@@ -19,6 +19,11 @@ namespace GalraNo.NextMD.Transport
             this.response = (HttpWebResponse)request.GetResponse();
         }
 
+        public override void Close()
+        {
+            response.Close();
+        }
+
         public override Stream GetResponseStream()
         {
             Stream streamResponse = null;
