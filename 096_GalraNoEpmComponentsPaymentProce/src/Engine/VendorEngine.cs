@@ -17,7 +17,7 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
         /// <summary>
         /// The loaded vendor engine.
         /// </summary>
-        private static IVendorEngine m_IVendorEngine;
+        private IVendorEngine m_IVendorEngine;
 
         /// <summary>
         /// Gets the Vendor instance.
@@ -40,8 +40,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
             // determine the assembly to be loaded
             string vendorPath = this.GetVendorAssemblyName(vendType, localdirectory);
             var vendor = new Vendor(vendorPath);
-            // The engine is kept in a static field, so every VendorEngine instance shares the
-            // plug-in created most recently by any constructor.
+            // The engine is kept per instance, so each VendorEngine uses the plug-in for its own
+            // vendor type.
             m_IVendorEngine = vendor.GetIVendorEngineInstance();
         }
 
@@ -106,9 +106,9 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
                 case PaymentMethod.P2PCheck:
                     validPayment = ValidateECheck(payment);
                     break;
-                // IVR payments skip validation, so validPayment stays false and they are always
-                // returned as a validation decline without reaching the plug-in.
+                // IVR payments skip validation and are passed to the plug-in.
                 case PaymentMethod.IVR:
+                    validPayment = true;
                     break;
                 default:
                     validPayment = ValidateCC(payment);
@@ -139,9 +139,9 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
         /// <returns></returns>
         public IVendorCreditResponse SubmitCredit(IVendorCredit creditPayment)
         {
-            bool validPayment = false;
+            bool validPayment = true;
 
-            // IVR credits are likewise never validated and always declined.
+            // IVR credits likewise skip validation and are passed to the plug-in.
             if (creditPayment.PaymentMethod != PaymentMethod.IVR)
             {
                 validPayment = ValidateCC(creditPayment);
@@ -231,8 +231,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
                     payment.ValidationErrorCode = ValidationErrorCodes.BadCC;
                     return false;
                 }
-                // Luhn parsing throws FormatException on any non-digit, e.g. spaces or dashes.
-                if (!ValidateCCLuhnAlgorithm(payment.CardNumber))
+                // A non-digit, e.g. a space or dash, is declined before the Luhn check parses digits.
+                if (!IsNumber(payment.CardNumber) || !ValidateCCLuhnAlgorithm(payment.CardNumber))
                 {
                     payment.ValidationErrorCode = ValidationErrorCodes.BadCC;
                     return false;
@@ -323,8 +323,8 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
         {
             int checksum = 0;
 
-            // Any length other than nine fails: longer hits the default case and shorter leaves
-            // the checksum incomplete and usually nonzero-unaligned; a length-9 all-zero number is
+            // Any length other than nine fails: longer hits the default case and shorter is
+            // rejected by the length check; a length-9 all-zero number is
             // rejected by the nonzero check.
             for (int i = 1; i <= routingNumber.Length; i++)
             {
@@ -355,7 +355,7 @@ namespace GalraNo.Epm.Components.PaymentProcessing.Vendors.Engine
             }
 
             // Example: "011000015" gives 0+7+1+0+0+0+0+7+5 = 20, which passes.
-            return checksum != 0 && ((checksum % 10) == 0);
+            return routingNumber.Length == 9 && checksum != 0 && ((checksum % 10) == 0);
         }
 
         #endregion
