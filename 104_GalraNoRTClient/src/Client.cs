@@ -266,8 +266,14 @@ namespace GalraNo.RT.Client
                                             globalTransaction,
                                             ref returnedGUID, ref errorCode);
 
-                // This cast throws if the Outbox returns null or another type, and the catch below
-                // then turns that into Internal_FCX_Error.
+                // A null response leaves the previous transaction in place. This cast throws if the
+                // Outbox returns another type, and the catch below then turns that into
+                // Internal_FCX_Error.
+                if (resp == null)
+                {
+                    if (errorCode == 0) errorCode = (int)rtHubError.Internal_FCX_Error;
+                    return sReturn;
+                }
                 globalTransaction = (GalraNo.RT.TransactionsObject.Transaction)resp;
                 // The response type is derived from the request type, for example Eligibility
                 // becomes Eligibility_Response. An unmapped type gives Unknown, and SetResponse
@@ -475,9 +481,10 @@ namespace GalraNo.RT.Client
                 // Setting Batch before SetResponse makes the transaction GUID and batch id come
                 // from the BatchID.
                 globalTransaction.Batch = true;
-                // Always loaded as eligibility responses, whatever kind the batch holds. Error may
-                // be set here while the method still returns true.
-                SetResponse(rtTransactionType.Eligibility_Response, ref Error);
+                // Loaded by the type carried by the returned transaction; a request type there is
+                // mapped to its response type, as in SubmitRequest. Error may be set here while the
+                // method still returns true.
+                SetResponse(GetResponseTransactionType((rtTransactionType)globalTransaction.TransactionType, ref Error), ref Error);
 
                 return true;
 
