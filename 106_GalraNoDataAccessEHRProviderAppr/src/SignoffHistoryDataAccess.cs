@@ -260,6 +260,11 @@ namespace GalraNo.DataAccess.EHR.ProviderApprovalQueue
                 }
             }
 
+            if (string.IsNullOrEmpty(docsSql + noteSql + otherSql))
+            {
+                return result;
+            }
+
             using (DatabaseClient dbclient = new DatabaseClient(InstanceMgr.ProcessInstance))
             {
                 // Parts are concatenated in the same order in which the UNION keywords were
@@ -537,6 +542,11 @@ namespace GalraNo.DataAccess.EHR.ProviderApprovalQueue
                 }
 
                 sql += " h.signoff_action = 'E'";
+            }
+
+            if (!showAccepted && !showRejected && !showReassigned)
+            {
+                sql += "1 = 0";
             }
 
 
