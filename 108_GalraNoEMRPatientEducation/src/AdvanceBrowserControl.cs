@@ -354,7 +354,7 @@ namespace GalraNo.EMR.PatientEducation
 				{
 					flag = true;
 					num = DateTime.Now.Month - dateTime.Month + 12 * (DateTime.Now.Year - dateTime.Year);
-					if (DateTime.Now.Month < dateTime.Month || (DateTime.Now.Month == dateTime.Month && DateTime.Now.Day < dateTime.Day))
+					if (DateTime.Now.Day < dateTime.Day)
 					{
 						num--;
 					}
