@@ -223,7 +223,7 @@ namespace GalraNo.EMR.PatientEducation
         {
             if (rootNode == null)
                 return null;
-            if (rootNode.Text.ToUpper() == name.ToUpper())
+            if (rootNode.Tag != null && rootNode.Text.ToUpper() == name.ToUpper())
                 return rootNode;
             foreach (TreeNode tn in rootNode.Nodes)
             {
@@ -253,8 +253,9 @@ namespace GalraNo.EMR.PatientEducation
             {
                 this.DisplayDocuments();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                ErrorHandler.HandleException(ex, "Fail to load documents for selected language");
             }
         }
 
