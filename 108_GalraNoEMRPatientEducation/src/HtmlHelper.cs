@@ -36,8 +36,8 @@ namespace GalraNo.EMR.PatientEducation
 
 			// The script and link tags are removed only after InsertNestedFile has read their
 			// paths.
-			this.RemoveReferences(ref html, "<script type=\"text/javascript\" src=\"", "</script>", false);
-			this.RemoveReferences(ref html, "<link rel=\"stylesheet\" type=\"text/css\" href=\"", "</link>", false);
+			this.RemoveReferences(ref html, "<script type=\"text/javascript\" src=\"", "</script>", true);
+			this.RemoveReferences(ref html, "<link rel=\"stylesheet\" type=\"text/css\" href=\"", "</link>", true);
 			// Removes local anchors but keeps those with "http" in the 14 characters after the
 			// match.
 			this.RemoveReferences(ref html, "<a href=\"", "</a>", true);
@@ -68,7 +68,7 @@ namespace GalraNo.EMR.PatientEducation
 	
 				if (nextStartTag > -1)
 				{
-					if (ignoreHttp && html.IndexOf("http", startIndex, 14) > -1)
+					if (ignoreHttp && html.IndexOf("http", startIndex, startTag.Length + 5) > -1)
 					{
 						startIndex = nextStartTag + endTag.Length;
 						startIndex = html.IndexOf(startTag, startIndex, StringComparison.InvariantCultureIgnoreCase);
@@ -83,11 +83,11 @@ namespace GalraNo.EMR.PatientEducation
 					nextStartTag = html.IndexOf("/>", startIndex, StringComparison.InvariantCultureIgnoreCase);
 					if (nextStartTag > -1)
 					{
-						if (ignoreHttp && html.IndexOf("http", startIndex, 14) > -1)
+						if (ignoreHttp && html.IndexOf("http", startIndex, startTag.Length + 5) > -1)
 						{
-							// Resumes at the "/>" itself, so the next search starts after the
+							// Resumes after the "/>", so the next search starts after the
 							// skipped tag.
-							startIndex = nextStartTag;
+							startIndex = html.IndexOf(startTag, nextStartTag + "/>".Length, StringComparison.InvariantCultureIgnoreCase);
 							continue;
 						}
 						string firstHalf = html.Substring(0, startIndex);
@@ -134,14 +134,15 @@ namespace GalraNo.EMR.PatientEducation
 			string all = string.Empty;
 			foreach (NestedFile cssFile in cssfiles)
 			{
+				string headerBegin = headerTadBegin;
 				if (cssFile.Media != string.Empty)
 				{
-					// The media attribute goes in just before the closing '>' and is written into
-					// the reused header string, so it carries over to every later file.
-					headerTadBegin = headerTadBegin.Insert(headerTadBegin.Length-1, " media = \"" + cssFile.Media + "\" ");
+					// The media attribute goes in just before the closing '>' and applies only
+					// to this file.
+					headerBegin = headerTadBegin.Insert(headerTadBegin.Length-1, " media = \"" + cssFile.Media + "\" ");
 				}
 				all = all +
-						headerTadBegin +
+						headerBegin +
 						cssFile.Html +
 						headerTagEnd;
 			}
@@ -258,10 +259,11 @@ namespace GalraNo.EMR.PatientEducation
 				string firstPart_ = "";
 
 				int pathStartTagIndex = html.IndexOf(pathStartTag, cssIndex, StringComparison.InvariantCultureIgnoreCase);
-				// The tag length is added before the -1 check, so a missing start tag gives a
-				// small positive index; the later check for pathStartTagIndex > 1 catches that
-				// case.
-				pathStartTagIndex = pathStartTagIndex + pathStartTag.Length;
+				// The tag length is added only when the start tag is found.
+				if (pathStartTagIndex > -1)
+				{
+					pathStartTagIndex = pathStartTagIndex + pathStartTag.Length;
+				}
 				int pathEndTagIndex = 0;
 				if (pathStartTagIndex > -1)
 				{
@@ -285,10 +287,18 @@ namespace GalraNo.EMR.PatientEducation
 				
 				// continue seraching
 				cssIndex = html.IndexOf(searchTagName, (cssIndex + searchTagName.Length), StringComparison.InvariantCultureIgnoreCase);
-				if (isImage && pathStartTagIndex > 1 && pathEndTagIndex > -1)
+				if (isImage && pathStartTagIndex > 1 && pathEndTagIndex > -1 && File.Exists(filePath))
 				{
 					// replace image with encoded iamge
-					string image = this.GetImage(filePath);
+					string image;
+					try
+					{
+						image = this.GetImage(filePath);
+					}
+					catch (Exception)
+					{
+						return filePath;
+					}
 					if (isURL)
 					{
 						html = html.Substring(0, pathStartTagIndex) + "'" + image + "'" + html.Substring(pathEndTagIndex, html.Length - pathEndTagIndex);
