@@ -183,11 +183,10 @@ namespace MSMQInstaller
                     }
                     break;
 
-                // Resets the label to "ready" even after a failure message, and the form closes
-                // one tick later.
+                // Keeps the label that the last step set, so a failure message stays, and the form
+                // closes one tick later.
                 case Progress.Done:
                     m_progress = Progress.Exit;
-                    lblStatus.Text = "<" + m_operatingSystem + "> MSMQ is ready";
                     break;
 
                 case Progress.Exit:
