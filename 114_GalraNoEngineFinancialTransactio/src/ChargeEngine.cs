@@ -319,7 +319,7 @@ namespace GalraNo.Engine.FinancialTransaction
         {
             ChargeData.TaxMode taxRateMode = ChargeData.TaxMode.LineItem;
             var practiceTaxes = PracticeTaxesDataAccess.Get(practiceId);
-            if (practiceTaxes.EnableTaxChargesIndicator)
+            if (practiceTaxes != null && practiceTaxes.EnableTaxChargesIndicator)
             {
                 taxRateMode = practiceTaxes.ApplyTaxChargesAtLineItemIndicator
                     ? ChargeData.TaxMode.LineItem
@@ -331,14 +331,14 @@ namespace GalraNo.Engine.FinancialTransaction
             }
 
             var preferences = PracticePreferencesDataAccess.Get(practiceId);
-            // The practice's service item library is the default. A location found by locationId
-            // overrides it.
-            Guid servieItemLibraryId = preferences.ServiceItemLibraryId;
+            // The practice's tax rate library is the default. A location found by locationId
+            // with its own tax rate library overrides it.
+            Guid servieItemLibraryId = practiceTaxes.TaxRateLibraryId;
 
             var locationData = LocationMasterDataAccess.Get(locationId).FirstOrDefault();
-            if (locationData != null)
+            if (locationData != null && !locationData.TaxRateLibraryId.Equals(Guid.Empty))
             {
-                servieItemLibraryId = locationData.ServiceItemLibraryId;
+                servieItemLibraryId = locationData.TaxRateLibraryId;
             }
 
             var taxRateData = TaxRateMasterDataAccess.GetTop(servieItemLibraryId, dateOfService);
@@ -840,8 +840,8 @@ namespace GalraNo.Engine.FinancialTransaction
 
         /// <summary>
         /// Moves the difference between the new total and LineItemBalance into the COB buckets. The
-        /// new total is newAmount plus SumOfTransactionDetail. An increase goes to the first bucket
-        /// that is non-zero. A decrease is taken from COB1, then COB2, then COB3, and any remainder
+        /// new total is newAmount plus SumOfTransactionDetail. An increase goes to the first COB bucket
+        /// that is positive, else to the patient bucket. A decrease is taken from COB1, then COB2, then COB3, and any remainder
         /// comes off the patient bucket, which may go negative.
         /// </summary>
         public virtual void ProrateCharge(ChargeData charge, decimal newAmount, bool setCobIndicatorsWhenPriceUnchanged)
@@ -869,7 +869,7 @@ namespace GalraNo.Engine.FinancialTransaction
                     // follow. The increase then goes to COB1 if there is a payer, otherwise to the
                     // patient.
                     if (bucket1 == 0 && bucket2 == 0 && bucket3 == 0 && bucket4 == 0 && charge.LineItemBalance == 0)
-                        if (charge.PrimaryPayer.ToString() != "")
+                        if (!Utilities.IsNullOrEmpty(charge.PrimaryPayer))
                             bucket1 += dif;
                         else
                             bucket4 += dif;
@@ -879,7 +879,7 @@ namespace GalraNo.Engine.FinancialTransaction
                         bucket2 += dif;
                     else if (bucket3 > 0)
                         bucket3 += dif;
-                    else if (bucket4 >= 0)
+                    else
                         bucket4 += dif;
                 }
 
@@ -922,11 +922,10 @@ namespace GalraNo.Engine.FinancialTransaction
                                 dif -= bucket3;
                                 bucket3 = 0;
                             }
-                        if (bucket4 >= 0)
-                            if (dif > 0)
-                            {
-                                bucket4 -= dif;
-                            }
+                        if (dif > 0)
+                        {
+                            bucket4 -= dif;
+                        }
                     }
 
                 charge.Cob1Amt = bucket1;
