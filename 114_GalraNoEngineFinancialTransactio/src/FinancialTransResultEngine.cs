@@ -340,12 +340,16 @@ namespace GalraNo.Engine.FinancialTransaction
                 if (simParms.Audit.entries.Count > 0)
                 {
                     var resultAudits = ConvertParmsAuditToResultAudit(simParms.Audit, simParms.ServiceItemId);
-                    if ((!string.IsNullOrEmpty(resultAudit.TraceMessageResult)) && (!string.IsNullOrEmpty(resultAudit.TraceMessageResult)))
+                    if (!string.IsNullOrEmpty(resultAudits.TraceMessageResult))
                         resultAudit.AddMessage(Contract.FinancialTransaction.ResultAudit.MsgType.TRACE, resultAudits.TraceMessageResult.ToString());
-                    if ((!string.IsNullOrEmpty(resultAudit.DebugMessageResult)) && (!string.IsNullOrEmpty(resultAudit.DebugMessageResult)))
+                    if (!string.IsNullOrEmpty(resultAudits.DebugMessageResult))
                         resultAudit.AddMessage(Contract.FinancialTransaction.ResultAudit.MsgType.DEBUG, resultAudits.DebugMessageResult.ToString());
                 }
                 var auditsToLog = CreateAuditResults(resultAudit, simParms.PracticeId, simParms.SourceId, simParms.ServiceItemId);
+                foreach (var auditToLog in auditsToLog)
+                {
+                    auditToLog.SourceType = sourceType;
+                }
                 AddFinancialTransactionResults(auditsToLog);
 
             }
@@ -367,6 +371,7 @@ namespace GalraNo.Engine.FinancialTransaction
                                                                            Guid sourceId,
                                                                            string SimLibId)
         {
+            var createdResults = new List<FinancialTransactionResult>();
             var auditResult = new FinancialTransactionResult();
             if (!(string.IsNullOrEmpty(resultAudit.TraceMessageResult)))
             {
@@ -377,15 +382,15 @@ namespace GalraNo.Engine.FinancialTransaction
                 auditResult.Failure = resultAudit.Failure;
                 auditResult.Category = "PRICING";
                 auditResult.CreatedBy = 0;
-                // SourceType is always "V" here, whatever type was passed to
-                // LogPricingInformation, so invoice entries are stored as encounter entries and
-                // take part in the recalculation flag update.
+                // SourceType defaults to "V" here; LogPricingInformation then sets the type it
+                // was given on the returned entries.
                 auditResult.SourceType = "V";
                 auditResult.TransactionDetailId = Guid.Empty;
                 // new Guid() is Guid.Empty, so ChargeId is stored as null by the converter below.
                 auditResult.ChargeId = new Guid();
                 auditResult.SimLibId = SimLibId;
                 _finTranResultList.Add(auditResult);
+                createdResults.Add(auditResult);
             }
             if (!(string.IsNullOrEmpty(resultAudit.DebugMessageResult)))
             {
@@ -402,8 +407,9 @@ namespace GalraNo.Engine.FinancialTransaction
                 auditResult.ChargeId = new Guid();
                 auditResult.SimLibId = SimLibId;
                 _finTranResultList.Add(auditResult);
+                createdResults.Add(auditResult);
             }
-            return this._finTranResultList;
+            return createdResults;
         }
 
         private ResultAudit ConvertParmsAuditToResultAudit(Audit audits, string serviceItemId)
