@@ -81,13 +81,13 @@ namespace GalraNo.Engine.FinancialTransaction
         void ProrateCharge(GalraNo.Contract.FinancialTransaction.ChargeData charge, decimal newAmount, bool setCobIndicatorsWhenPriceUnchanged);
         
         /// <summary>
-        /// A WCF contract does not allow overloads under one operation name, so this pair needs
-        /// distinct Name values on OperationContract before the service can host.
+        /// A WCF contract does not allow overloads under one operation name, so this pair carries
+        /// distinct Name values on OperationContract.
         /// </summary>
         [OperationContract()]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.ChargeData> GetChargesBySource(string sourceType, System.Guid sourceId, bool includeVoidCharges);
         
-        [OperationContract()]
+        [OperationContract(Name = "GetChargesBySourceWithoutVoidFlag")]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.ChargeData> GetChargesBySource(string sourceType, System.Guid sourceId);
         
         [OperationContract()]
