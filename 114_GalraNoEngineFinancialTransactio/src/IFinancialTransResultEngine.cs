@@ -28,19 +28,19 @@ namespace GalraNo.Engine.FinancialTransaction
         GalraNo.Contract.FinancialTransaction.FinancialTransactionResultData GetMostRecentSession(System.Guid sourceId, string messageCategory);
         
         /// <summary>
-        /// This and the next three overloads share one operation name, which WCF rejects without
+        /// This and the next three overloads share one method name and are told apart by
         /// distinct Name values. The source type is given either as a string or as SourceTypeEnum.
         /// </summary>
         [OperationContract()]
         void LogInformation(System.Guid sourceId, string sourceType, GalraNo.Contract.FinancialTransaction.ServiceItemData simParms);
         
-        [OperationContract()]
+        [OperationContract(Name="LogInformationWithAudit")]
         void LogInformation(System.Guid sourceId, string sourceType, GalraNo.Contract.FinancialTransaction.ServiceItemData simParms, GalraNo.Contract.FinancialTransaction.ResultAudit resultAudit);
         
-        [OperationContract()]
+        [OperationContract(Name="LogInformationByEnum")]
         void LogInformation(System.Guid sourceId, GalraNo.Contract.FinancialTransaction.ServiceItemData.SourceTypeEnum sourceType, GalraNo.Contract.FinancialTransaction.ServiceItemData simParms);
         
-        [OperationContract()]
+        [OperationContract(Name="LogInformationByEnumWithAudit")]
         void LogInformation(System.Guid sourceId, GalraNo.Contract.FinancialTransaction.ServiceItemData.SourceTypeEnum sourceType, GalraNo.Contract.FinancialTransaction.ServiceItemData simParms, GalraNo.Contract.FinancialTransaction.ResultAudit resultAudit);
     }
 }
