@@ -54,13 +54,13 @@ namespace GalraNo.Engine.FinancialTransaction
         GalraNo.Contract.FinancialTransaction.ProviderPracticePayerData GetPayer(GalraNo.Contract.FinancialTransaction.ServiceItemData svcItemData);
         
         /// <summary>
-        /// This overload pair also needs distinct Name values before WCF will host it. One form
+        /// This overload pair also carries distinct Name values for WCF. One form
         /// searches a single library, the other a list of libraries.
         /// </summary>
         [OperationContract()]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.ServiceItemData> GetServiceItemDataByCPT4CodeWith(string cpt4CodeID, System.Guid serviceItemLibraryID, System.DateTime serviceDate);
         
-        [OperationContract()]
+        [OperationContract(Name = "GetServiceItemDataByCPT4CodeWithLibraries")]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.ServiceItemData> GetServiceItemDataByCPT4CodeWith(string cpt4CodeID, System.Collections.Generic.List<GalraNo.Contract.FinancialTransaction.ServiceItemLibraryData> serviceItemLibraries, System.DateTime serviceDate);
         
         [OperationContract()]
