@@ -15,16 +15,16 @@ namespace GalraNo.Engine.FinancialTransaction
         bool SimGroupLocationPayerExists(System.Guid simLibraryId, string simGroupName);
         
         /// <summary>
-        /// There are three overloads of this operation; WCF requires unique operation names before
-        /// they can all be hosted.
+        /// There are three overloads of this operation; each carries its own operation name, as
+        /// WCF requires.
         /// </summary>
         [OperationContract()]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(System.Guid simLibraryId, string simGroupName, System.Guid payerId, System.Guid locationId);
         
-        [OperationContract()]
+        [OperationContract(Name="GetSimGroupMembersByLibrary")]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(System.Guid simLibraryId, string simGroupName);
         
-        [OperationContract()]
+        [OperationContract(Name="GetSimGroupMembersByGroupName")]
         System.Collections.Generic.IEnumerable<GalraNo.Contract.FinancialTransaction.SimGroupMemberData> GetSimGroupMembers(string simGroupName);
         
         [OperationContract()]
