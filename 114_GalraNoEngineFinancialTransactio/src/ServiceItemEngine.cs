@@ -1526,9 +1526,9 @@ namespace GalraNo.Engine.FinancialTransaction
                 var serviceItems = ServiceItemDataAccess.GetServiceItemDataByCPT4CodeWith(cpt4CodeID, serviceItemLibraries, serviceDate);
                 // The first library in the list is the one compared against here, so the caller's
                 // order of serviceItemLibraries matters for what is returned.
-                var advSims = serviceItems.Where(p => p.SimLibraryId.ToString() == serviceItemLibraries[0].ToString()).ToList();
+                var advSims = serviceItems.Where(p => p.SimLibraryId.ToString() == serviceItemLibraries[0].SimLib.ToString()).ToList();
                 var combinedWithAdvSimsPrecedent = serviceItems
-                                              .Where(p => !advSims.Any(s => s.ServiceItemId == p.ServiceItemId));
+                                              .Where(p => p.SimLibraryId.ToString() == serviceItemLibraries[0].SimLib.ToString() || !advSims.Any(s => s.ServiceItemId == p.ServiceItemId));
                 return combinedWithAdvSimsPrecedent;
 
             }
