@@ -115,7 +115,7 @@ namespace GalraNo.Engine.FinancialTransaction
 
         /// <summary>
         /// Returns Guid.Empty when the preferences record is missing, when there is no self-pay
-        /// region library, or when the location/date lookup finds nothing.
+        /// region library and the required-region flag is off, or when the location/date lookup finds nothing.
         /// </summary>
         public Guid GetSimLibIdForSelfPay(EnterprisePreferencesData enterprisePreferencesData, string enterpriseId, Guid locationId, DateTime serviceDate)
         {
@@ -162,6 +162,10 @@ namespace GalraNo.Engine.FinancialTransaction
                                                                                       GetSimLibraryNameById(enterprisePreferencesData.PricingRegionSelfpayLibraryId), 
                                                                                       enterprisePreferencesData.PricingRegionSelfpayLibraryId));
                 }
+            }
+            else if (GetReqEffLocPricingRegInd(enterprisePreferencesData, enterpriseId))
+            {
+                throw new DataException("Pricing region not found. Please assign a default pricing region in Enterprise Preferences");
             }
             return simLibraryId;
 
