@@ -110,6 +110,8 @@ namespace GalraNo.Interfaces.RosettaInterfaceMonitor
                 catch (Exception ex)
                 {
                     Logger.Error("MonitorClientWrapper.InitializeConnection threw exception: " + ex);
+                    pingTimer.Start();
+                    idleStatusTimer.Start();
                 }
 
             }
