@@ -98,6 +98,8 @@ namespace RosettaInterfaceMonitor
                         catch (Exception ex)
                         {
                             Logger.Error("MonitorClientWrapper.InitializeConnection threw exception: " + ex);
+                            pingTimer.Start();
+                            idleStatusTimer.Start();
                         }
                     }
                 }
