@@ -163,6 +163,7 @@ namespace RosettaInterfaceMonitor
                     var endTime = DateTime.Now;
 
                     bool registered = false;
+                    Exception lastError = null;
 
                     while (!registered && (endTime - tempTime).Seconds <= 5)
                     {
@@ -171,12 +172,20 @@ namespace RosettaInterfaceMonitor
                             server.Register(client);
                             registered = true;
                         }
-                        catch
+                        catch (Exception regExc)
                         {
                             registered = false;
+                            lastError = regExc;
                         }
 
                         endTime = DateTime.Now;
+                    }
+
+                    if (!registered)
+                    {
+                        Logger.Error("MonitorRemotingManager.RegisterClientSync failed : " + lastError);
+                        Logger.Info("MonitorRemotingManager.IsRunning = False");
+                        monitorServiceIsRunning = false;
                     }
                 }
             }
