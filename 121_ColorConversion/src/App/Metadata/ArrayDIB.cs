@@ -207,8 +207,8 @@ namespace App.Metadata
                 // narrowed or widened element by element to the raster's element type.
                 if( rasterRef.Content.GetType() == PixArray.Data.GetType() )
                 {
-                    // This copies the whole of PixArray.Data, not the clipped pointCount.
-                    Array.Copy( PixArray.Data, 0, rasterRef.Content, offset, PixArray.Data.Length );
+                    // This copies only the clipped pointCount pixels.
+                    Array.Copy( PixArray.Data, 0, rasterRef.Content, offset, pointCount * channelsQty );
                 }
                 else
                 {
