@@ -198,10 +198,13 @@ namespace App.Metadata
 			}
             // Fast path: while nothing has spilled to the file, the memory window starts at offset
             // zero, so the stream position can index the buffer directly.
-            if ( !storage.SpoolIsUsed && position + 1 <= storage.DataLength)
+            lock (storage)
             {
-				return storage.Buffer[position++];
-			}
+                if ( !storage.SpoolIsUsed && position + 1 <= storage.DataLength)
+                {
+				    return storage.Buffer[position++];
+			    }
+            }
 			Read (singleByte, 0, 1);
 			return singleByte[0];
 		}
@@ -231,14 +234,17 @@ namespace App.Metadata
 				ImGearException.ThrowError (ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			}
 			long end = position + quantity;
-            // The same no-spill fast path as ReadByte. It is taken without the lock, relying on
-            // the pump only ever appending past DataLength while the window has not yet spilled.
-            if (!storage.SpoolIsUsed && end <= storage.DataLength)
+            // The same no-spill fast path as ReadByte. It is taken under the lock, so the pump
+            // cannot spill the window between the check and the copy.
+            lock (storage)
             {
-				System.Array.Copy (storage.Buffer, (int) position, buffer, offset, quantity);
-				position += quantity;
-				return quantity;
-			}
+                if (!storage.SpoolIsUsed && end <= storage.DataLength)
+                {
+				    System.Array.Copy (storage.Buffer, (int) position, buffer, offset, quantity);
+				    position += quantity;
+				    return quantity;
+			    }
+            }
 			long available = EndOfStream (end);
             // After the wait, available never exceeds the stream end, so a read near the end
             // shrinks to the bytes left, which may be zero.
@@ -267,8 +273,8 @@ namespace App.Metadata
         }
 
         /// <summary>
-        /// Nothing stops the pump thread here; it keeps reading from the source while the storage
-        /// is being disposed.
+        /// The pump thread is asked to stop here; it ends before its next block once the storage
+        /// is disposed.
         /// </summary>
         protected override void Dispose (bool disposing)
         {
@@ -278,6 +284,7 @@ namespace App.Metadata
 				{
                     if (disposing) 
                     {
+                        pump.Stop ();
                         if (ownsBaseStream && baseStream != null) 
                         {
                             baseStream.Close ();
@@ -285,7 +292,10 @@ namespace App.Metadata
                         baseStream = null;
 				        if (storage != null) 
                         {
-					        storage.Dispose ();
+                            lock (storage)
+                            {
+					            storage.Dispose ();
+                            }
 				        }
                     }
                     disposed = true;
@@ -673,6 +683,12 @@ namespace App.Metadata
 			private long totalRead;
 			private System.Threading.Thread thread;
 			private SpoolStorage storage;
+			private volatile bool stopRequested;
+
+			public void Stop ()
+			{
+				stopRequested = true;
+			}
 
 			public DownloadPump (System.IO.Stream baseIO, SpoolStorage storage, int blockSize) 
 			{
@@ -697,6 +713,10 @@ namespace App.Metadata
                     int actualBlockSize;
                     lock (storage) 
                     {
+                        if (stopRequested)
+                        {
+                            break;
+                        }
 					    actualBlockSize = storage.PrepareSpace (blockSize);
                     }
 					try
@@ -708,15 +728,23 @@ namespace App.Metadata
 					catch (WebException exception)
 					{
 						// A closed connection counts as a normal end of stream; any other web
-						// error is rethrown and ends the thread without marking the storage done.
+						// error also ends the download and marks the storage done.
 						if (exception.Status == WebExceptionStatus.ConnectionClosed)
 						{
 							bytesRead = 0;
 						}
 						else
 						{
-							throw;
+							bytesRead = 0;
 						}
+					}
+					catch (System.IO.IOException)
+					{
+						bytesRead = 0;
+					}
+					catch (ObjectDisposedException)
+					{
+						bytesRead = 0;
 					}
                     lock (storage) 
                     {
