@@ -497,6 +497,8 @@ namespace Codecs
 				return true;
 			if(deltaSize<bestMatchInfo.DeltaSize)
 				return true;
+			if(deltaSize>bestMatchInfo.DeltaSize)
+				return false;
 			if(deltaSize==bestMatchInfo.DeltaSize)
 			{
 				if(curDelta>=0 && bestMatchInfo.Delta>=0)
