@@ -124,12 +124,12 @@ namespace ColorConversion
 				// if palette is NULL, then construct a grayscale palette
 				if (palette == null)
 				{
-					// The grayscale default always has 256 entries, so at 1 or 4 bpp it overruns
-					// the smaller table and pushes the headers and pixel data out of place.
-					palette = new ImGearRGBQuad[256];
+					// The grayscale default has one entry per possible value for the depth, ramping
+					// evenly from black to white.
+					palette = new ImGearRGBQuad[paletteEntries];
 					for (int index = 0; index < palette.Length; index++)
 					{
-						palette[index].Red = palette[index].Green = palette[index].Blue = unchecked ((byte) index);
+						palette[index].Red = palette[index].Green = palette[index].Blue = unchecked ((byte) (index * 255 / (paletteEntries - 1)));
 					}
 				}
 				int entry = 0;
