@@ -37,6 +37,7 @@ namespace ColorConversion
 				) 
 				buffer = new byte[pixelSize * rasterLength];	 
 
+			rasterBytes = pixelSize * rasterLength;
 			fb = raster;
 		}
 
@@ -52,11 +53,11 @@ namespace ColorConversion
 			if (pixelScaler != null)
 			{
 				// Passes the pixel count: 16 bytes with pixelSize 4 give 4 pixels.
-				pixelScaler.Forward9( buffer, b, fa, f, buffer.Length / pixelSize );			
+				pixelScaler.Forward9( buffer, b, fa, f, rasterBytes / pixelSize );			
 			}
 			else
 			{
-				int nbyte = buffer.Length;
+				int nbyte = rasterBytes;
 				while (nbyte-- > 0)
 				{
 					// The byte widens into an int unchanged, 0..255.
@@ -73,10 +74,10 @@ namespace ColorConversion
 			int		f = fb.Offset;
 			int		b = 0;
 
-			int		nbyte = buffer.Length;
+			int		nbyte = rasterBytes;
 			if (pixelScaler != null)
 			{
-				int nsample = buffer.Length / pixelSize;
+				int nsample = rasterBytes / pixelSize;
 
 				pixelScaler.Backward9( buffer, b, fa, f, nsample );
 				return;
@@ -94,6 +95,7 @@ namespace ColorConversion
 		//============
 		private byte[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					rasterBytes; // cached values needed by the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
