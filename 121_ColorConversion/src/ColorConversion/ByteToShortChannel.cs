@@ -39,6 +39,7 @@ namespace ColorConversion
 				buffer = new byte[pixelSize * rasterLength];	 
 
 			fb = raster;
+			this.rasterLength = rasterLength;
 		}
 
 
@@ -53,11 +54,11 @@ namespace ColorConversion
 			if (pixelScaler != null)
 			{
 				// Passes the pixel count; 24 bytes with pixelSize 3 give 8 pixels.
-				pixelScaler.Forward8( buffer, b, fa, f, buffer.Length / pixelSize );			
+				pixelScaler.Forward8( buffer, b, fa, f, rasterLength );			
 			}
 			else
 			{
-				int nbyte = buffer.Length;
+				int nbyte = pixelSize * rasterLength;
 				while (nbyte-- > 0)
 				{
 					// The byte widens into a short unchanged, so 255 stays 255 rather than being
@@ -75,10 +76,10 @@ namespace ColorConversion
 			int		f = fb.Offset;
 			int		b = 0;
 
-			int		nbyte = buffer.Length;
+			int		nbyte = pixelSize * rasterLength;
 			if (pixelScaler != null)
 			{
-				int nsample = buffer.Length / pixelSize;
+				int nsample = rasterLength;
 				
 				pixelScaler.Backward8( buffer, b, fa, f, nsample );
 				return;
@@ -96,6 +97,7 @@ namespace ColorConversion
 		//============
 		private byte[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					rasterLength; // pixels in the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
