@@ -6,10 +6,12 @@ namespace ColorConversion
     internal class Channels16PixelConverter : CompositePixelConverter
     {
         private short[] pixels;
+        private bool isSigned;
 
         public Channels16PixelConverter(global::App.Metadata.ArrayDIB dib, global::ImageGear.Core.ImGearLUT LUT, global::ImageGear.Core.ImGearMultichannelLUT ContrastLUT, global::ImageGear.Core.IImGearRGBQuad background, global::ImageGear.Core.ImGearDisplayChannels dispChannels) : base(dib, LUT, ContrastLUT, background, dispChannels)
         {
             this.pixels = (short[]) dib.Pixels;
+            this.isSigned = dib.Signed;
         }
 
         protected override void RetrievePixel(int offset)
@@ -23,7 +25,7 @@ namespace ColorConversion
                 }
                 else
                 {
-                    this.pixelBuffer[i] = (byte) this.Lut[this.pixels[offset++]];
+                    this.pixelBuffer[i] = this.isSigned ? (byte) this.Lut[this.pixels[offset++]] : (byte) this.Lut[(ushort) this.pixels[offset++]];
                 }
             }
         }
