@@ -148,11 +148,13 @@ namespace ColorConversion
     internal class ShortPixelRetriever : PixelRetriever
     {
         private short[] pixels;
+        private bool isSigned;
 
         public ShortPixelRetriever(ArrayDIB dib, ImageGear.Core.ImGearColorProfile ColorProfile, ImageGear.Core.ImGearLUT LUT, ImageGear.Core.ImGearMultichannelLUT ContrastLUT, ImageGear.Core.ImGearDisplayChannels dispChannels, ResampleEngine.ExporterState exporterState) :
             base(dib, ColorProfile, LUT, ContrastLUT, dispChannels, exporterState)
         {
             this.pixels = (short[])(object)dib.Pixels;
+            this.isSigned = dib.Signed;
         }
 
         public override void RetrievePixel(int offset)
@@ -167,7 +169,7 @@ namespace ColorConversion
                 }
                 else
                 {
-                    base.PixelBuffer[i] = (byte)Lut[this.pixels[offset++]];
+                    base.PixelBuffer[i] = this.isSigned ? (byte)Lut[this.pixels[offset++]] : (byte)Lut[(ushort)this.pixels[offset++]];
                 }
             }
         }
