@@ -77,9 +77,9 @@ namespace ColorConversion
 		private static byte GetGrayscale(uint[] rgb)
 		{
 			// Weights sum to 256, so the shift by 8 divides by 256 and keeps the result in 0-255.
-			// The first channel gets weight 28 and the third gets 77, so the result depends on the
-			// channel order the row buffer uses.
-			return (byte)((int)(28u * rgb[0] + 151u * rgb[1] + 77u * rgb[2]) >> 8);
+			// The first channel is red with weight 77 and the third is blue with weight 28,
+			// matching the red, green, blue order the row buffer uses.
+			return (byte)((int)(77u * rgb[0] + 151u * rgb[1] + 28u * rgb[2]) >> 8);
 		}
 
 		public static bool ValidateSource(ImGearDIB Data, ImGearColorSpace ColorSpace, bool AllowDifferentOutputBDPC, bool ThrowOnFailure)
@@ -1081,7 +1081,9 @@ namespace ColorConversion
 								}
 								break;
 							case ImGearColorSpaceIDs.Grayscale:
-								z = w = v = (int)pixel[0];
+								z = (int)pixel[0] + pvn[pci++];
+								w = (int)pixel[0] + pvn[pci++];
+								v = (int)pixel[0] + pvn[pci++];
 								break;
 							default:
 								z = w = v = 0;
@@ -1753,7 +1755,7 @@ namespace ColorConversion
             {
                // Maps each octree colour to the caller's palette. remap is never negative here, so
                // the throw does not fire.
-               remap = GetClosestIndex(tree.Palette[ j], palette, colors);
+               remap = GetClosestIndex(tree.Palette[ j], palette, Math.Min(colors, palette.Length));
                if  (remap >= 0)
                {
                   matchUserPalette[j] = (byte)remap;
