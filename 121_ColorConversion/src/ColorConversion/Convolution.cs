@@ -43,9 +43,9 @@ namespace ColorConversion
                     }
                     return value;
 
-                // SIGNED stores negative results above maxValue by subtracting from maxValue + 1,
-                // so the caller's raster type decides how those values are read back; results at
-                // or below -half all map to the same value.
+                // SIGNED stores negative results as maxValue + 1 plus the value, the two's
+                // complement form, so the caller's raster type decides how those values are read
+                // back; results at or below -half all map to the same value.
                 case ImGearConvolutionResults.SIGNED:
                     if (value <= -half)
                     {
@@ -53,7 +53,7 @@ namespace ColorConversion
                     }
                     if (value < 0)
                     {
-                        return ((maxValue + 1) - value);
+                        return ((maxValue + 1) + value);
                     }
                     if (value > maxValue)
                     {
@@ -1695,7 +1695,7 @@ namespace ColorConversion
 
             public override int GetValue(int y, int xoffset)
             {
-                return this.rows[y][xoffset];
+                return this.Context.IsSigned ? (int)this.rows[y][xoffset] : (int)(ushort)this.rows[y][xoffset];
             }
 
             public override void InitTypeBuffer()
