@@ -36,7 +36,7 @@ namespace ColorConversion
         // Target rows above yOffset or below the shifted source fall outside it.
         if (j < yOffset || j >= yOffset + srcHeight || borderPresence)
         {
-          int[] rl = PixelStorage.b(emptyValue);
+          int[] rl = PixelStorage.b(5);
           rl[index++] = emptyValue + 4;
           if (fillPixelValue == RunLengthDib.BackgroundValue)
             rl[index++] = 0;
