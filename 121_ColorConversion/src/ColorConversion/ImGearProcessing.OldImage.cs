@@ -291,6 +291,8 @@ namespace ColorConversion
 				AT_BAGBLOCK[] prevBlocks = prevBAG.lpData;
 
 				BagLineFromFile( ref curBAG, dib, y, revLine);
+				if (bPalChange)
+					InvertBagLine(ref curBAG, revLine);
 
 				posLineEnd = 0;
 				for (int i = 0; i < curBAG.dwCurrentSize; i++) 
@@ -637,6 +639,31 @@ namespace ColorConversion
 			b.lpData[srcSegment].xLeft = INVALID_COORD;
 
 			return true;
+		}
+
+		private static void InvertBagLine(ref BlockBag b, int rightedge)
+		{
+			int count = b.dwCurrentSize;
+			AT_BAGBLOCK[] runs = new AT_BAGBLOCK[count];
+			Array.Copy(b.lpData, runs, count);
+			int pos = 0, n = 0;
+			for (int i = 0; i < count; i++)
+			{
+				if (runs[i].xLeft > pos)
+				{
+					b.lpData[n].xLeft = pos;
+					b.lpData[n].yLeft = runs[i].xLeft - 1;
+					n++;
+				}
+				pos = runs[i].yLeft + 1;
+			}
+			if (pos < rightedge)
+			{
+				b.lpData[n].xLeft = pos;
+				b.lpData[n].yLeft = rightedge - 1;
+				n++;
+			}
+			b.dwCurrentSize = n;
 		}
 
 		private static bool BagAllocMem(ref BlockBag b, int maxsize)
