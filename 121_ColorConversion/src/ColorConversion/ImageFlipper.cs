@@ -68,7 +68,8 @@ public static void FlipHorizontal(ArrayDIB dib) {
 
              while (row < height) {
 
-                    // Rows are found by stride, so padding at the end of a row is never touched.
+                    // Rows are found by their raster offset, so padding at the end of a row is never touched.
+                    offset = dib.GetRaster(row).Offset;
                     MirrorRow(pixels, offset, width, dib.ChannelCount, dib.BitsPerChannel);
 
                    offset +=  stride;
