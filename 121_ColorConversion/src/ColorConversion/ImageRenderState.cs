@@ -55,6 +55,8 @@ namespace ColorConversion
 			// Grayscale without alpha or extra channels uses a single 8-bit channel; everything
 			// else, including grayscale with alpha, is presented as three 8-bit channels.
 			this.channelDepths = new int[ (this.isGrayscale && colRaster) ? 1:3];
+			this.colorSpace = new ImGearColorSpace( ImGearColorSpaceIDs.RGB );
+			this.resampleOperation = null;
 			if(this.isGrayscale)
 			{
 				if(colRaster)
@@ -303,7 +305,7 @@ namespace ColorConversion
 			// and RGB order.
 			if(likeWise==24)
 			{
-				for(int i=0 ; i < lengthRes; i+=3)
+				for(int i=0 ; i + 2 < lengthRes; i+=3)
 				{
 					byte hjelp = buffer[i];
 					buffer[i] = buffer[i+2];
