@@ -741,7 +741,7 @@ namespace ColorConversion
                     {
                         // Adding half of totalWeight before the integer division rounds to the
                         // nearest value instead of truncating.
-                        shift = (UInt64)(totalWeight >> 1);
+                        shift = (rounding > 0) ? 0UL : (UInt64)(totalWeight >> 1);
                         accum = (UInt64)srclinesb[channel] + (UInt64)srclinese[channel] + (UInt64)rounding + shift;
                         result = ((UInt64)accum / (UInt64)((long)totalWeight));
 
