@@ -718,13 +718,13 @@ namespace ColorConversion {
                                         bottom = pLL[idxLL] - (pLR[idxLR] - pLL[idxLL]) * xCube2 +
                                                             (pLR[idxLR] - pLL[idxLL]) * xSq3;
                                     } else {
-                                        // For unsigned 32-bit data the difference is taken in int
-                                        // before the uint cast, so a negative difference wraps to
-                                        // a large positive value.
-                                        top = ((uint)pUL[idxUL]) - ((uint)(pUR[idxUR] - pUL[idxUL])) * xCube2 +
-                                                            ((uint)(pUR[idxUR] - pUL[idxUL])) * xSq3;
-                                        bottom = ((uint)pLL[idxLL]) - ((uint)(pLR[idxLR] - pLL[idxLL])) * xCube2 +
-                                                            ((uint)(pLR[idxLR] - pLL[idxLL])) * xSq3;
+                                        // For unsigned 32-bit data each sample is cast to uint
+                                        // and the difference is taken in double, so a negative
+                                        // difference keeps its sign.
+                                        top = ((uint)pUL[idxUL]) - ((double)(uint)pUR[idxUR] - (uint)pUL[idxUL]) * xCube2 +
+                                                            ((double)(uint)pUR[idxUR] - (uint)pUL[idxUL]) * xSq3;
+                                        bottom = ((uint)pLL[idxLL]) - ((double)(uint)pLR[idxLR] - (uint)pLL[idxLL]) * xCube2 +
+                                                            ((double)(uint)pLR[idxLR] - (uint)pLL[idxLL]) * xSq3;
                                     }
                                     bImgDst32[offs] = (int)(top - (bottom - top) * yCube2 + (bottom - top) * ySq3);
                                     ++offs;
