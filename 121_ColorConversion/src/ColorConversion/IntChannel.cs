@@ -30,13 +30,13 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// The buffer grows only; a block copy below moves its whole length.
+		/// The buffer is sized to the raster length; a block copy below moves its whole length.
 		/// </summary>
 		public override void Init( ImGearArrayRef raster, int rasterLength )
 		{		
 			if (
 					( buffer == null ) ||
-					( (pixelSize * rasterLength) > buffer.Length ) 
+					( (pixelSize * rasterLength) != buffer.Length ) 
 				) 
 				buffer = new int[pixelSize * rasterLength];	 
 
