@@ -27,8 +27,8 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// The buffer only grows and is never shrunk, so a later shorter raster still copies the
-		/// full old buffer length into fb.
+		/// The buffer only grows and is never shrunk; only the current raster length is copied
+		/// into fb.
 		/// </summary>
 		public override void Init( ImGearArrayRef raster, int rasterLength )
 		{		
@@ -38,6 +38,7 @@ namespace ColorConversion
 				) 
 				buffer = new int[pixelSize * rasterLength];	 
 
+			length = pixelSize * rasterLength;
 			fb = raster;
 		}
 
@@ -54,11 +55,11 @@ namespace ColorConversion
 			{
 				// The scaler receives the pixel count, not the value count: 12 ints with pixelSize
 				// 4 give 3 pixels.
-				pixelScaler.Forward7( buffer, b, fa, f, buffer.Length / pixelSize );			
+				pixelScaler.Forward7( buffer, b, fa, f, length / pixelSize );			
 			}
 			else
 			{
-				int nbyte = buffer.Length;
+				int nbyte = length;
 				while (nbyte-- > 0)
 				{
 					// The unscaled cast keeps the low 8 bits only; 300 is written as 44.
@@ -75,11 +76,11 @@ namespace ColorConversion
 			int		f = fb.Offset;
 			int		b = 0;
 
-			int		nbyte = buffer.Length;
+			int		nbyte = length;
 			if (pixelScaler != null)
 			{
 				// The scaler path ignores nbyte and passes whole pixels.
-				int nsample = buffer.Length / pixelSize;
+				int nsample = length / pixelSize;
 				
 				pixelScaler.Backward7( buffer, b, fa, f, nsample );
 				return;
@@ -96,6 +97,7 @@ namespace ColorConversion
 		//============
 		private int[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					length; // number of values in the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
