@@ -27,7 +27,7 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// The buffer only grows and is never shrunk, so the copies below cover its whole length.
+		/// The buffer only grows and is never shrunk, so the copies below cover only the values of the current raster.
 		/// </summary>
 		public override void Init(ImGearArrayRef raster, int rasterLength)
 		{		
@@ -37,6 +37,7 @@ namespace ColorConversion
 				) 
 				buffer = new int[pixelSize * rasterLength];	 
 
+			count = pixelSize * rasterLength;
 			fb = raster;
 		}
 
@@ -51,11 +52,11 @@ namespace ColorConversion
 			
 			if (pixelScaler != null)
 			{
-				pixelScaler.Forward5( buffer, b, fa, f, buffer.Length / pixelSize );			
+				pixelScaler.Forward5( buffer, b, fa, f, count / pixelSize );			
 			}
 			else
 			{
-				int nbyte = buffer.Length;
+				int nbyte = count;
 				while (nbyte-- > 0)
 				{
 					// Casting through ushort keeps the low 16 bits, so 70000 stores 4464.
@@ -72,7 +73,7 @@ namespace ColorConversion
 			int		f = fb.Offset;
 			int		b = 0;
 
-			int		nbyte = buffer.Length;
+			int		nbyte = count;
 			if (pixelScaler != null)
 			{
 				// Pixel count is the value count divided by pixelSize, for example 9 / 3 = 3.
@@ -95,6 +96,7 @@ namespace ColorConversion
 		//============
 		private int[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					count; // number of cached values for the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
