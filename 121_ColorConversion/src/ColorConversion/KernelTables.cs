@@ -188,9 +188,8 @@ namespace ColorConversion {
                 }
             }
             // The rounding residue is subtracted from one cell so the integer weights sum exactly
-            // to zero; the indices are [half_c, half_r], which is the centre only when the kernel
-            // is square.
-            Weights[half_c, half_r] -= summation;
+            // to zero; the indices are [half_r, half_c], the centre cell.
+            Weights[half_r, half_c] -= summation;
 
             Normalizer = gain * ComputeScale();
         }
