@@ -22,7 +22,7 @@ namespace ColorConversion
         ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, scaleMessage);
       }
 
-      if( minDeviation < 0.0 )
+      if( minDeviation <= 0.0 )
       {
         string deviationMessage = "Minimum allowed standard deviation (" + minDeviation.ToString( "#0.###" ) + ") must be great than 0";
         ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, deviationMessage);
@@ -96,8 +96,8 @@ namespace ColorConversion
         variance = sumOfSquares / windowSize - mean * mean;
         deviation = ( float )Math.Sqrt( ( double )variance );
 
-        // Flat regions use minDeviation as their floor; a minDeviation of 0 then makes the gain
-        // infinite.
+        // Flat regions use minDeviation, which is positive, as their floor, so the gain stays
+        // finite.
         if( deviation < minDeviation )
         {
           gain = ( float )( scale * globalMean / minDeviation );
