@@ -166,8 +166,8 @@ namespace ColorConversion
                 return;
             }
             // Profile-based conversion is preferred over the plain converter whenever the spaces
-            // support it.
-            if (ColorSpaceHelper.CanConvertBetweenProfiles(this.source.Space, this.destination.Space))
+            // are in different color families and support it.
+            if (this.UsesProfileConversion(options))
             {
                 this.colorConverter = ColorSpaceHelper.CreateColorSpaceConverter(this.operatingRaster, this.source.Space, this.destination.Space);
                 return;
