@@ -151,9 +151,9 @@ namespace ColorConversion
         public MatrixKernel(int width, int height, double normalizer, ImGearDIB dib)
             : base(width, height, normalizer)
         {
-            // This constructor allocates [width, height], while the other constructor and
-            // ClipToImage read Weights as [row, column].
-            Weights = new int[width, height];
+            // This constructor allocates [height, width], matching the other constructor and
+            // ClipToImage, which read Weights as [row, column].
+            Weights = new int[height, width];
             ClipToImage(dib);
         }
 
