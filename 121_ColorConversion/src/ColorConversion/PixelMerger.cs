@@ -40,7 +40,7 @@ namespace ColorConversion
 
 			// A missing merger (CMYK at other than 8 bits, or an unlisted bit depth) or a region
 			// clipped to nothing leaves the destination untouched.
-			if (merger == null || merger.Left >= merger.Right || merger.Top >= merger.Bottom)
+			if (merger == null || merger.Left > merger.Right || merger.Top > merger.Bottom)
 			{
 				return dstDib;
 			}
@@ -278,12 +278,12 @@ namespace ColorConversion
 					switch (Mode)
 					{
 						case ImGearMergeModes.ADD:
-							value = dst[dstoffset + i] + src[srcoffset + i];
+							value = (ushort)dst[dstoffset + i] + (ushort)src[srcoffset + i];
 							dst[dstoffset + i] = value > MaxValues[i] ? (short)MaxValues[i] : (short)value;
 							break;
 
 						case ImGearMergeModes.ADD_SIGN_CENTERED:
-							value = dst[dstoffset + i] + src[srcoffset + i] - (MaxValues[i] >> 1);
+							value = (ushort)dst[dstoffset + i] + (ushort)src[srcoffset + i] - (MaxValues[i] >> 1);
 							if (value > MaxValues[i]) 
 							{ 
 								dst[dstoffset + i] = (short)MaxValues[i];
@@ -299,13 +299,13 @@ namespace ColorConversion
 							break;
 
 						case ImGearMergeModes.DIVIDE:
-							value = src[srcoffset + i];
+							value = (ushort)src[srcoffset + i];
 							if (value == 0) 
 							{
 								dst[dstoffset + i] = (dst[dstoffset + i] == 0) ? (short)0 : (short)MaxValues[i];
 								break;
 							}
-							dst[dstoffset + i] = (short)(dst[dstoffset + i] / value);
+							dst[dstoffset + i] = (short)((ushort)dst[dstoffset + i] / value);
 							break;
 
 						case ImGearMergeModes.AND:
@@ -321,7 +321,7 @@ namespace ColorConversion
 							break;
 
 						case ImGearMergeModes.MULT:
-							value = dst[dstoffset + i] * src[srcoffset + i];
+							value = (int)System.Math.Min((long)(ushort)dst[dstoffset + i] * (ushort)src[srcoffset + i], MaxValues[i]);
 							if (value > MaxValues[i])
 							{
 								dst[dstoffset + i] = (short)MaxValues[i];
@@ -351,7 +351,7 @@ namespace ColorConversion
 							break;
 
 						case ImGearMergeModes.SUB:
-							value = dst[dstoffset + i] - src[srcoffset + i];
+							value = (ushort)dst[dstoffset + i] - (ushort)src[srcoffset + i];
 							if (value < 0)
 							{
 								dst[dstoffset + i] = 0;
@@ -390,9 +390,9 @@ namespace ColorConversion
 					switch (Mode)
 					{
 						case ImGearMergeModes.ADD:
-							// At 32 bits the int sum and product can wrap before the clamp is
-							// tested.
-							value = dst[dstoffset + i] + src[srcoffset + i];
+							// At 32 bits the sum and product are formed in long and limited to the
+							// channel maximum before narrowing.
+							value = (int)System.Math.Min((long)dst[dstoffset + i] + src[srcoffset + i], MaxValues[i]);
 							dst[dstoffset + i] = value > MaxValues[i] ? MaxValues[i] : value;
 							break;
 
@@ -437,7 +437,7 @@ namespace ColorConversion
 							break;
 
 						case ImGearMergeModes.MULT:
-							value = dst[dstoffset + i] * src[srcoffset + i];
+							value = (int)System.Math.Min((long)dst[dstoffset + i] * src[srcoffset + i], MaxValues[i]);
 							if (value > MaxValues[i])
 							{
 								dst[dstoffset + i] = MaxValues[i];
