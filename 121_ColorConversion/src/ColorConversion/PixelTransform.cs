@@ -76,9 +76,10 @@ namespace ColorConversion
                     // A profile-based instance in the list matches only on profile, bit depth,
                     // channel count and unsigned. When a profile is given, it is never matched by
                     // color space alone.
-                    if (profile != null && transform is ProfileTransformBase)
+                    if (profile != null)
                     {
-                        if (!(transform as ProfileTransformBase).MatchesProfile(profile) || transform.BitDepth != bitDepth ||
+                        if (!(transform is ProfileTransformBase) ||
+                            !(transform as ProfileTransformBase).MatchesProfile(profile) || transform.BitDepth != bitDepth ||
                             transform.ChannelCount != channelCount || transform.IsSigned)
                         {
                             continue;
