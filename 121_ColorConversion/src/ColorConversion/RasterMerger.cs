@@ -320,9 +320,8 @@ namespace ColorConversion
             public override int Apply( int first,
                                         int second )
             {
-                // With ~second almost always nonzero, this gives foreground for nearly every input
-                // pair.
-                return ( first | ~second ) > 0 ? RunLengthDib.ForegroundValue : RunLengthDib.BackgroundValue;
+                // Foreground when the first input is set or the second input is not set.
+                return ( first > 0 || second <= 0 ) ? RunLengthDib.ForegroundValue : RunLengthDib.BackgroundValue;
             }
         }
 
