@@ -83,9 +83,9 @@ namespace ColorConversion
 			int offsetX = deviceRect.Left, offsetY = deviceRect.Top;
 			// The device rectangle is offset by its own origin, and the clip rectangle by the same
 			// amount before it is cut down to the device area.
-			deviceRect.Offset(offsetX, offsetY);
+			deviceRect.Offset(-offsetX, -offsetY);
 
-			clipRect.Offset(offsetX, offsetY);
+			clipRect.Offset(-offsetX, -offsetY);
 			clipRect.Intersect(deviceRect);
 
 			// Only run-length images that are being shrunk keep a palette filter; in every other
