@@ -61,8 +61,13 @@ namespace ColorConversion
 
         public override uint[] Read(int position)
         {
-            // Seeking moves only Cursor. runIndex stays where it was, and the loop in Read only
+            // Seeking back rewinds runIndex to the first run, and the loop in Read then
             // moves it forward.
+            if (position < Cursor)
+            {
+                runIndex = 1;
+                Pixels[0] = (uint)(runIndex & 1);
+            }
             Cursor = position;
             return Read();
         }
