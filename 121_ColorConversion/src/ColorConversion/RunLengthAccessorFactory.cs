@@ -145,9 +145,9 @@ namespace ColorConversion {
             this.pixelSize = (this.scaler = pixelScaler).PixelSize;
         }
         public override void Init(ImGearArrayRef raster, int rasterLength) {
-            // The buffer only grows, so it is reused for shorter rows, but Cache and Flush always
-            // use its full length.
-            if ((this.buffer == null) || ((this.pixelSize * rasterLength) > this.buffer.Length)) {
+            // The buffer is reallocated whenever the row size changes, so Cache and Flush can
+            // always use its full length.
+            if ((this.buffer == null) || ((this.pixelSize * rasterLength) != this.buffer.Length)) {
                 this.buffer = new byte[this.pixelSize * rasterLength];
             }
             this.raster = raster;
