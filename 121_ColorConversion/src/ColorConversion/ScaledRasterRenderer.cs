@@ -504,8 +504,8 @@ namespace ColorConversion {
                 // At vertical scale 1.0 the buffered row is copied whole, one buffer stride, with
                 // no blending.
                 if (this.scaleY == 1.0) {
-                    this.rows[0] = ArrayAccessor.CreateAccessor(this.rowBuffer, (this.outputHeight - deviceLine - 1 + this.bottomMargin) * this.bufferRowStride);
-                    Array.Copy(this.rowBuffer, (this.outputHeight - deviceLine - 1 + this.bottomMargin) * this.bufferRowStride, this.output.Content, this.output.Offset,
+                    this.rows[0] = ArrayAccessor.CreateAccessor(this.rowBuffer, (this.outputHeight - this.clipRect.Top - deviceLine - 1 - this.firstSourceRow + this.topMargin) * this.bufferRowStride);
+                    Array.Copy(this.rowBuffer, (this.outputHeight - this.clipRect.Top - deviceLine - 1 - this.firstSourceRow + this.topMargin) * this.bufferRowStride, this.output.Content, this.output.Offset,
                         this.bufferRowStride);
                 } else if (this.scaleY < 1.0) {
                     // This is the same pixel-centre mapping as the columns. For example, scaleY
