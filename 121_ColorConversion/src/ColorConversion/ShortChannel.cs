@@ -30,8 +30,8 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// A buffer that is already large enough is kept, so the copies below move buffer.Length
-		/// values, not pixelSize * rasterLength.
+		/// A buffer that is already large enough is kept, so the copies below move only
+		/// pixelSize * rasterLength values, not buffer.Length.
 		/// </summary>
 		public override void Init( ImGearArrayRef raster, int rasterLength )
 		{		
@@ -42,6 +42,7 @@ namespace ColorConversion
 				buffer = new short[pixelSize * rasterLength];	 
 
 			fb = raster;
+			this.rasterLength = rasterLength;
 		}
 
 
@@ -51,13 +52,13 @@ namespace ColorConversion
 			
 			if (pixelScaler != null)
 			{
-				pixelScaler.Forward2( buffer, 0,( short[])fb.Content, fb.Offset, buffer.Length / pixelSize );			
+				pixelScaler.Forward2( buffer, 0,( short[])fb.Content, fb.Offset, rasterLength );			
 			}
 			else
 			{
 				// Same element type on both sides, so a block copy is enough; fb.Content must hold
-				// at least Offset + buffer.Length elements.
-				Array.Copy( buffer, 0, fb.Content, fb.Offset, buffer.Length );
+				// at least Offset + pixelSize * rasterLength elements.
+				Array.Copy( buffer, 0, fb.Content, fb.Offset, pixelSize * rasterLength );
 			}
 		}
 		
@@ -67,12 +68,12 @@ namespace ColorConversion
 			// entry with image in fb
 			if (pixelScaler != null)
 			{
-				pixelScaler.Backward2( buffer, 0, (short[])fb.Content, fb.Offset, buffer.Length / pixelSize );
+				pixelScaler.Backward2( buffer, 0, (short[])fb.Content, fb.Offset, rasterLength );
 			}
 			else
 			{
-				// Fills the whole buffer from the frame buffer starting at its offset.
-				Array.Copy( fb.Content, fb.Offset, buffer, 0, buffer.Length );
+				// Fills the current row from the frame buffer starting at its offset.
+				Array.Copy( fb.Content, fb.Offset, buffer, 0, pixelSize * rasterLength );
 			}
 		}
 
@@ -82,6 +83,7 @@ namespace ColorConversion
 		//============
 		private short[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					rasterLength; // pixels in the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
