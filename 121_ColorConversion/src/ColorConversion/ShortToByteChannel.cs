@@ -29,12 +29,13 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// Reuses the existing buffer when it is already large enough, so Flush and Cache always
-		/// work on the whole buffer, which may be longer than pixelSize * rasterLength from an
+		/// Reuses the existing buffer when it is already large enough, so Flush and Cache work
+		/// only on the first pixelSize * rasterLength values of a buffer that may be longer from an
 		/// earlier, larger raster.
 		/// </summary>
 		public override void Init( ImGearArrayRef raster, int rasterLength )
 		{		
+			count = pixelSize * rasterLength;
 			if (
 					( buffer == null ) ||
 					( (pixelSize * rasterLength) > buffer.Length ) 
@@ -55,13 +56,13 @@ namespace ColorConversion
 			
 			if (pixelScaler != null)
 			{
-				// The sample count is buffer length divided by pixelSize; for example 30 values
+				// The sample count is the cached value count divided by pixelSize; for example 30 values
 				// with pixelSize 3 give 10 pixels.
-				pixelScaler.Forward4( buffer, b, fa, f, buffer.Length / pixelSize );			
+				pixelScaler.Forward4( buffer, b, fa, f, count / pixelSize );			
 			}
 			else
 			{
-				int nbyte = buffer.Length;
+				int nbyte = count;
 				while (nbyte-- > 0)
 				{
 					// Without a scaler the 16-bit value is cast down and keeps only its low 8
@@ -79,10 +80,10 @@ namespace ColorConversion
 			int		f = fb.Offset;
 			int		b = 0;
 
-			int		nbyte = buffer.Length;
+			int		nbyte = count;
 			if (pixelScaler != null)
 			{
-				pixelScaler.Backward4( buffer, b, fa, f, buffer.Length / pixelSize );
+				pixelScaler.Backward4( buffer, b, fa, f, count / pixelSize );
 				return;
 			}
 			while (nbyte-- > 0)
@@ -99,6 +100,7 @@ namespace ColorConversion
 		//============
 		private short[]				buffer;
 		private int					pixelSize; // number of cached values per pixel
+		private int					count; // number of cached values for the current raster
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
 	}
