@@ -27,7 +27,7 @@ namespace ColorConversion
 
 
 		/// <summary>
-		/// A buffer that is already large enough is reused, so loops run over its full length.
+		/// A buffer that is already large enough is reused, so loops run over the current raster length only.
 		/// </summary>
 		public override void Init( ImGearArrayRef raster, int rasterLength )
 		{		
@@ -38,6 +38,7 @@ namespace ColorConversion
 				buffer = new short[pixelSize * rasterLength];	 
 
 			fb = raster;
+			length = pixelSize * rasterLength;
 		}
 
 
@@ -47,12 +48,12 @@ namespace ColorConversion
 			
 			if (pixelScaler != null)
 			{
-				pixelScaler.Forward3( buffer, 0,( int[])fb.Content, fb.Offset, buffer.Length / pixelSize );			
+				pixelScaler.Forward3( buffer, 0,( int[])fb.Content, fb.Offset, length / pixelSize );			
 			}
 			else
 			{
 				int n = 0;
-				while ( n < buffer.Length )
+				while ( n < length )
 				{
 					((int[])fb.Content)[n + fb.Offset] = (int)(ushort)buffer[n];
 					n++;
@@ -66,12 +67,12 @@ namespace ColorConversion
 			// entry with image in fb
 			if (pixelScaler != null)
 			{
-				pixelScaler.Backward3( buffer, 0, (int[])fb.Content, fb.Offset, buffer.Length / pixelSize );
+				pixelScaler.Backward3( buffer, 0, (int[])fb.Content, fb.Offset, length / pixelSize );
 			}
 			else
 			{
 				int n = 0;
-				while ( n < buffer.Length )
+				while ( n < length )
 				{
 					// Keeps the low 16 bits of the int; 65536 caches as 0.
 					buffer[n] = (short)(ushort)((int[])fb.Content)[n + fb.Offset];
@@ -88,6 +89,7 @@ namespace ColorConversion
 		private int					pixelSize; // number of cached values per pixel
 		private PixelTransformer	pixelScaler;
 		private ImGearArrayRef		fb;  // frame buffer
+		private int					length; // number of cached values in the current raster
 	}
 	//end class ShortToIntChannel
 }
