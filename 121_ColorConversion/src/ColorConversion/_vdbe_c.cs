@@ -133,7 +133,7 @@ namespace ColorConversion
             // The edge rows and columns that the loop skipped are filled by copying the nearest
             // computed row or pixel. The order matters: row 0 is copied from row 1 before the
             // column pass, so row 0 also gets its first pixel fixed.
-            if (rect.Left == 0 && rect.Top == 0)
+            if (rect.Left == 0 && rect.Top == 0 && !(rect.Width == source.Width && source.Height == rect.Height))
             {
                 for (int i = 0; i < targetStride; i++)
                 {
@@ -993,10 +993,10 @@ namespace ImageGear.Core
                     return;
                 }
                 int channels = sourceDib.ChannelCount;
-                for (int row = 0; row < sourceDib.Height; row++)
+                for (int row = 0; row < bounds.Height; row++)
                 {
-                    ImGearPixelArray sourceRow = sourceDib.GetRowCopy(0, row, sourceDib.Width);
-                    ImGearPixelArray targetRow = targetDib.GetRowCopy(bounds.Left, bounds.Top + row, sourceDib.Width);
+                    ImGearPixelArray sourceRow = sourceDib.GetRowCopy(0, row, bounds.Width);
+                    ImGearPixelArray targetRow = targetDib.GetRowCopy(bounds.Left, bounds.Top + row, bounds.Width);
                     int[] runs = mask.RowRuns[skipY + row];
                     // A mask row with no runs copies the whole source row without masking.
                     if (runs == null || runs.Length <= 3)
