@@ -1162,14 +1162,17 @@ namespace ColorConversion
                 double U = -0.4082482904639 * rgb.First - 0.4082482904639 * rgb.Second + 0.8164965809277 * rgb.Third;
                 double V = 0.4082482904639 * rgb.First - 0.4082482904639 * rgb.Second;
                 ihs.First = (rgb.First + rgb.Second + rgb.Third) / 3;
-                // When U is exactly 0, hue is forced to 0 even if V is nonzero. Otherwise atan2
-                // gives -0.5..0.5 turns, and negative hues are then clamped to 0 rather than
-                // wrapped.
-                ihs.Second = (0 == U) ? 0 : MathHelper.RadiansToDegrees(Math.Atan2(V, U)) / 360;
+                // atan2 gives -0.5..0.5 turns, and negative hues are wrapped by one turn into
+                // 0..1.
+                ihs.Second = MathHelper.RadiansToDegrees(Math.Atan2(V, U)) / 360;
+                if (ihs.Second < 0)
+                {
+                    ihs.Second += 1;
+                }
                 ihs.Third = Math.Sqrt(U * U + V * V);
                 ihs.MultiplyUniformly(this.maxValue);
                 // Saturation can exceed 1 for saturated colours. Example: pure blue gives U about
-                // 0.816, which is under 1, but negative hue fractions are lost to the lower clamp.
+                // 0.816, which is under 1.
                 ihs.ClampComponents(0, this.maxValue);
             }
             #endregion
