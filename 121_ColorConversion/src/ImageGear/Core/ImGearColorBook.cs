@@ -19,7 +19,7 @@ namespace ImageGear.Core
 		private int						_colorsPerPage;
 		private int						_keyColorPage;
 		private ImGearColorSpaceIDs		_colorType;
-		private ImGearColorBookColor[]	_colors;
+		private ImGearColorBookColor[]	_colors = new ImGearColorBookColor[0];
 
         /// <summary>
 		/// <para>The number associated with a particular vendor that represents the vendor-specific color definition.</para>
@@ -121,7 +121,7 @@ namespace ImageGear.Core
 
 			// first 4 bytes is the code word string "8BCB"
 			byte[] bytes = fStream.ReadBytes(4);
-			// A wrong signature leaves the object with default fields and a null Colors array
+			// A wrong signature leaves the object with default fields and an empty Colors array
 			// rather than throwing; callers that add it to the registry get a book with default
 			// VendorID.
 			if ( (bytes[0] != (byte)56) ||
