@@ -46,11 +46,12 @@ namespace ImageGear.Core
 			if (array is ImGearPage[])
 			{
 				ImGearPage[] dstArray = (ImGearPage[])array;
-				// Copies at most as many pages as fit after index; each copied page is a clone,
-				// and a destination other than ImGearPage[] raises PARAMETER_HAS_INVALID_VALUE.
+				// Copies at most as many pages as fit after index; each copied page is a clone, a
+				// null slot stays null, and a destination other than ImGearPage[] raises
+				// PARAMETER_HAS_INVALID_VALUE.
 				int length = System.Math.Min(array.Length - index, Items.Count);
 				for (int i = 0; i < length; i++)
-					dstArray[index + i] = (ImGearPage)((ImGearPage)Items[i]).Clone();
+					dstArray[index + i] = Items[i] == null ? null : (ImGearPage)((ImGearPage)Items[i]).Clone();
 			}
 			else
 				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
@@ -95,7 +96,10 @@ namespace ImageGear.Core
 		}
 		public virtual void Clear() 
 		{ 
-			// Cleared pages keep their document link, unlike Remove and RemoveAt.
+			// Cleared pages lose their document link, as in Remove and RemoveAt.
+			foreach (ImGearPage page in Items)
+				if (page != null)
+					page.ClearDocument();
 			Items.Clear(); 
 		}
 		public bool Contains(ImGearPage value)
@@ -195,7 +199,8 @@ namespace ImageGear.Core
 
 			// Cloned pages carry no document yet, so they are attached to the new copy.
 			foreach(ImGearPage page in PageArray)
-				page.AssignDocument(this);
+				if (page != null)
+					page.AssignDocument(this);
 
 			MetadataHead = metadatasHead;
 		}
