@@ -221,12 +221,12 @@ namespace ImageGear.Core
 		///</remarks>
 		public void Offset(double offsetX, double offsetY)
 		{
-			// The offsets are subtracted, so positive offsets move the rectangle toward smaller
+			// The offsets are added, so positive offsets move the rectangle toward larger
 			// coordinates.
-			m_Left -= offsetX;
-			m_Top -= offsetY;
-			m_Right -= offsetX;
-			m_Bottom -= offsetY;
+			m_Left += offsetX;
+			m_Top += offsetY;
+			m_Right += offsetX;
+			m_Bottom += offsetY;
 		}
 
 		///<summary>
