@@ -228,7 +228,7 @@ namespace ImageGear.Core {
 			if (OutputDepth != lookupTable.InputDepth || OutputIsSigned != lookupTable.InputIsSigned) {
 				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			}
-			var newLookupTable = new ImGearFullLUT(InputDepth, InputIsSigned, OutputDepth, OutputIsSigned);
+			var newLookupTable = new ImGearFullLUT(InputDepth, InputIsSigned, lookupTable.OutputDepth, lookupTable.OutputIsSigned);
 			// The result covers all 2^InputDepth inputs; each output feeds the second table's
 			// indexer, so a negative value from a signed short table goes through its
 			// negative-index handling.
