@@ -153,10 +153,10 @@ namespace ImageGear.Core
 			{
 				ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE);
 			}
-			ImGearLinearLUT imGearLinearLUT = (ImGearLinearLUT)this.Clone();
 			ImGearLinearLUT imGearLinearLUT2 = (ImGearLinearLUT)lookupTable;
-			imGearLinearLUT.Slope += imGearLinearLUT2.Slope;
-			imGearLinearLUT.Intercept += imGearLinearLUT2.Intercept;
+			ImGearLinearLUT imGearLinearLUT = new ImGearLinearLUT(this.inputDepth, this.inputIsSigned, imGearLinearLUT2.OutputDepth, imGearLinearLUT2.OutputIsSigned);
+			imGearLinearLUT.Slope = this.slope * imGearLinearLUT2.Slope;
+			imGearLinearLUT.Intercept = this.intercept * imGearLinearLUT2.Slope + imGearLinearLUT2.Intercept;
 			return imGearLinearLUT;
 		}
 
@@ -180,6 +180,8 @@ namespace ImageGear.Core
 			}
 			this.inputIsSigned = imGearLinearLUT.InputIsSigned;
 			this.outputIsSigned = imGearLinearLUT.OutputIsSigned;
+			this.minValue = imGearLinearLUT.minValue;
+			this.maxValue = imGearLinearLUT.maxValue;
 			this.slope = imGearLinearLUT.Slope;
 			this.intercept = imGearLinearLUT.Intercept;
 		}
