@@ -114,9 +114,11 @@ namespace ImageGear.Core
 				ImGearMetadataHead copy = new ImGearMetadataHead(this.Format);
 				// The clone is assigned to the field, bypassing the Child setter's parent checks.
 				copy.m_Child = m_Child.Clone();
+				copy.m_Child.SetParent(copy);
 				if (m_Common != null)
 				{
 					copy.m_Common = (ImGearMetadataTree)m_Common.Clone();
+					((ImGearMetadataNode)copy.m_Common).SetParent(copy);
 				}
 				copy.Tag = Tag;
 				copy.Format = Format;
