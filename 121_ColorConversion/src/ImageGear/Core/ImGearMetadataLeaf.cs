@@ -150,8 +150,8 @@ namespace ImageGear.Core
             ImGearMetadataLeaf Clone = new ImGearMetadataLeaf();
 
             // Value types and strings are shared as they are. Arrays get Array.Clone, a shallow
-            // copy, which is enough because valid arrays hold only value types or strings. For any
-            // other data, such as a DataHolder, the clone's Data stays null.
+            // copy, which is enough because valid arrays hold only value types or strings. Any
+            // other data, such as a DataHolder, is shared by reference.
             if (m_data is System.ValueType)
             {
                 Clone.m_data = m_data;
@@ -163,6 +163,10 @@ namespace ImageGear.Core
             else if (m_data is System.Array)
             {
                 Clone.m_data = ((System.Array)m_data).Clone();
+            }
+            else
+            {
+                Clone.m_data = m_data;
             }
 
             Clone.NativeType = (object)NativeType; 
