@@ -281,7 +281,7 @@ namespace ImageGear.Core
                 startIndex = index;
             }
             // The list now wraps the sorted array rather than the earlier ArrayList.
-            items = ArrayList.Adapter(array);
+            items = new ArrayList(array);
         }
 
         internal void SortNodesRecursive()
@@ -401,10 +401,14 @@ namespace ImageGear.Core
         }
 
         /// <summary>
-        /// Parents of the removed nodes are not cleared here, unlike Remove and RemoveAt.
+        /// Parents of the removed nodes are cleared here, as in Remove and RemoveAt.
         /// </summary>
         public void Clear()
         {
+            foreach (ImGearMetadataNode node in items)
+            {
+                node.ClearParent();
+            }
             items.Clear();
         }
 
