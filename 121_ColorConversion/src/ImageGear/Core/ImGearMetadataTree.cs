@@ -438,10 +438,10 @@ namespace ImageGear.Core
 		{
 			ImGearMetadataLeaf leaf = m_Children.LookUpLeaf3(tag);
 
-			// The value is widened from the 32-bit conversion, so data that ToUInt32 does not
-			// handle yields 0.
+			// UInt64 data is returned as it is; other data is widened from the 32-bit conversion,
+			// so data that ToUInt32 does not handle yields 0.
 			if (leaf != null)
-				return (UInt64)ImGearMetadataTree.ToUInt32(leaf.Data);
+				return (leaf.Data is UInt64) ? (UInt64)leaf.Data : (UInt64)ImGearMetadataTree.ToUInt32(leaf.Data);
 
 			return null;
 		}
