@@ -135,9 +135,9 @@ namespace ImageGear.Core
 			{
 				if ((index >= 0) && (index < this.Channels.Length))
 				{
-					// This switch uses the exact BitDepth, not the rounded one, so a pixel made
-					// with 1 or 4 bits reads every channel as 0.
-					switch (BitDepth)
+					// This switch uses the rounded BitDepth, so a pixel made with 1 or 4 bits
+					// reads its byte storage.
+					switch (BitUtils.RoundUpToChunk(BitDepth))
 					{
 						case 8:
 							// Bytes read as 0 to 255; 16- and 32-bit channels keep their sign.
@@ -161,7 +161,7 @@ namespace ImageGear.Core
 					ImGearException.ThrowError(ImGearErrorCodes.PARAMETER_HAS_INVALID_VALUE, "Incorrect channel specified.", index);
 				}
 
-				switch (BitDepth)
+				switch (BitUtils.RoundUpToChunk(BitDepth))
 				{
 					case 8:
 						((byte[])Channels)[index] = (byte)value;
