@@ -87,6 +87,7 @@ public abstract class ImGearROI: ICloneable
                 {
                     byte[] bits1 = (byte[])pixels.Data;
                     ImGearPixelArray pixels2 = dibMask2.GetRowCopy(rectL.Left - rect2.Left, pixCountY + rectL.Top - rect2.Top, rectL.Width);
+                    if (pixels2 == null) continue;
                     byte[] bits2 = (byte[])pixels2.Data;
                     for (pixCountX = 0; pixCountX < rectL.Width; pixCountX++)
                     {
