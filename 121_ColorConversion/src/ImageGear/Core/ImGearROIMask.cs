@@ -377,7 +377,7 @@ namespace ImageGear.Core
 							for (int r = 0; r <= 2 * pixCount; r++) {
 								int first = 0;
 								int last = length + 2 * pixCount;
-								if (r == 0 || r == 2 * pixCount) {
+								if (pixCount > 0 && (r == 0 || r == 2 * pixCount)) {
 									first = 1;
 									last = length + 2 * pixCount - 1;
 								}
