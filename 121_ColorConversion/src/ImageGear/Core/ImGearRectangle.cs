@@ -255,12 +255,12 @@ namespace ImageGear.Core
 		///</remarks>
 		public void Offset(int offsetX, int offsetY)
 		{
-			// The offsets are subtracted, so a positive offsetX moves every edge toward smaller X.
+			// The offsets are added, so a positive offsetX moves every edge toward larger X.
 			// All four edges shift together, and Width and Height are unchanged.
-			m_Left -= offsetX;
-			m_Top -= offsetY;
-			m_Right -= offsetX;
-			m_Bottom -= offsetY;
+			m_Left += offsetX;
+			m_Top += offsetY;
+			m_Right += offsetX;
+			m_Bottom += offsetY;
 		}
 
 		///<summary>
