@@ -250,13 +250,28 @@ namespace ImageGear.Core
                 case ImGearResolutionUnits.CENTIMETERS:
                 switch (m_Units)
                 {
-                    // Divide by 2.54, written as 100/254.
+                    // Divide by 2.54, written as 100/254. A numerator too large to multiply is
+                    // scaled directly, keeping its denominator.
                     case ImGearResolutionUnits.NO_ABS:
                     case ImGearResolutionUnits.INCHES:
-                    m_XNumerator *= 100;
-                    m_XDenominator *= 254;
-                    m_YNumerator *= 100;
-                    m_YDenominator *= 254;
+                    if (m_XNumerator > int.MaxValue / 100)
+                    {
+                        m_XNumerator = (int)((double)m_XNumerator * 100 / 254 + 0.5);
+                    }
+                    else
+                    {
+                        m_XNumerator *= 100;
+                        m_XDenominator *= 254;
+                    }
+                    if (m_YNumerator > int.MaxValue / 100)
+                    {
+                        m_YNumerator = (int)((double)m_YNumerator * 100 / 254 + 0.5);
+                    }
+                    else
+                    {
+                        m_YNumerator *= 100;
+                        m_YDenominator *= 254;
+                    }
                     break;
 
                     // Per meter becomes per centimeter by dividing by 100.
@@ -320,13 +335,28 @@ namespace ImageGear.Core
                 case ImGearResolutionUnits.TEN_CENTIMETERS:
                 switch (m_Units)
                 {
-                    // 10 cm = 3.937 in, so multiply by 1000/254.
+                    // 10 cm = 3.937 in, so multiply by 1000/254. A numerator too large to
+                    // multiply is scaled directly, keeping its denominator.
                     case ImGearResolutionUnits.NO_ABS:
                     case ImGearResolutionUnits.INCHES:
-                    m_XNumerator *= 1000;
-                    m_XDenominator *= 254;
-                    m_YNumerator *= 1000;
-                    m_YDenominator *= 254;
+                    if (m_XNumerator > int.MaxValue / 1000)
+                    {
+                        m_XNumerator = (int)((double)m_XNumerator * 1000 / 254 + 0.5);
+                    }
+                    else
+                    {
+                        m_XNumerator *= 1000;
+                        m_XDenominator *= 254;
+                    }
+                    if (m_YNumerator > int.MaxValue / 1000)
+                    {
+                        m_YNumerator = (int)((double)m_YNumerator * 1000 / 254 + 0.5);
+                    }
+                    else
+                    {
+                        m_YNumerator *= 1000;
+                        m_YDenominator *= 254;
+                    }
                     break;
 
                     // 10 cm is a tenth of a meter.
@@ -424,6 +454,10 @@ namespace App.Metadata
                         if(m_OwnStream && m_BaseIO != null)
                         {
                             m_BaseIO.Close();
+                        }
+                        else if(m_BaseIO is BufferedStream && m_BaseIO.CanWrite)
+                        {
+                            m_BaseIO.Flush();
                         }
                         m_BaseIO = null;
                     }
