@@ -2281,21 +2281,21 @@ namespace ImageGear.Display
 			ImGearRectangle exportRect = new ImGearRectangle((IImGearRectangle)imageRect);
 			imageExporter.ExporterState = new ImageExport.ExporterState();
 			imageExporter.ExporterState.Band.ClipRect = new ImGearRectangle((IImGearRectangle)imageClipRect);
-			imageExporter.ExporterState.Band.ClipRect.Offset(exportRect.Left, exportRect.Top);
-			exportRect.Offset(exportRect.Left, exportRect.Top);
+			imageExporter.ExporterState.Band.ClipRect.Offset(-exportRect.Left, -exportRect.Top);
+			exportRect.Offset(-exportRect.Left, -exportRect.Top);
 			imageExporter.ExporterState.Band.ClipRect.Intersect((IImGearRectangle)exportRect);
 			imageExporter.ExporterState.Band.Height = bandHeight;
 
 			while (bandClipRect.Bottom < lastRow)
 			{
-				bandClipRect.Offset(0, -bandHeight);
+				bandClipRect.Offset(0, bandHeight);
 				// The last band usually overshoots. With 1000 rows and 300-row bands, the fourth
 				// band overshoots by 200, so only 100 rows are exported.
 				if (bandClipRect.Bottom > lastRow)
 				{
 					imageExporter.ExporterState.Band.Height -= bandClipRect.Bottom - lastRow;
 				}
-				bandDevRect.Offset(-stepX, -stepY);
+				bandDevRect.Offset(stepX, stepY);
 				clipRect.CopyFrom((IImGearRectangle)bandDevRect);
 				imageClipRect.CopyFrom((IImGearRectangle)bandClipRect);
 
