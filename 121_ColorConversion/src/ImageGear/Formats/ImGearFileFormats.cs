@@ -437,6 +437,7 @@ namespace ImageGear.Formats
             MemoryStream ms = new MemoryStream();
             ImGearSavingFormats saveFormat;
             ImGearSaveOptions options = new ImGearSaveOptions();
+            Action restoreCompLevel = null;
 
             // This uses a private filter set with only BMP and PNG, so the shared filters are not
             // altered by the save options.
@@ -471,12 +472,26 @@ namespace ImageGear.Formats
                 }
                 // Setting CompLevel to 0 writes PNG without compression, which speeds up this
                 // in-memory round trip. This changes the parameter on the filter object shared
-                // with the global Filters, not on a copy.
+                // with the global Filters, not on a copy, so the old value is put back after the save.
                 if (imgearPngFileFilter != null)
-                    imgearPngFileFilter.Parameters.GetByName("CompLevel").Value = 0;
+                {
+                    var compLevelParam = imgearPngFileFilter.Parameters.GetByName("CompLevel");
+                    var previousCompLevel = compLevelParam.Value;
+                    restoreCompLevel = () => compLevelParam.Value = previousCompLevel;
+                    compLevelParam.Value = 0;
+                }
             }
 
-            SavePage(page, ms, 0, ImGearSavingModes.OVERWRITE, saveFormat, options);
+            try
+            {
+                SavePage(page, ms, 0, ImGearSavingModes.OVERWRITE, saveFormat, options);
+            }
+            finally
+            {
+                if (restoreCompLevel != null)
+                    restoreCompLevel();
+            }
+            ms.Position = 0;
             return new Bitmap(ms);
         }
         #region Public Utility methods
