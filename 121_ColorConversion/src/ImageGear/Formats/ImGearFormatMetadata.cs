@@ -26,8 +26,8 @@ protected internal static string[] SplitValues(string value, char separator) {
 
              string[] values = null;
 
-             // Null or one-character input gives null, not an array.
-             if (value != null && value.Length > 1) {
+             // Null or empty input gives null, not an array.
+             if (value != null && value.Length > 0) {
                 char[] separators;
                 separators = new char[] {separator};
                 values = value.Split(separators);
