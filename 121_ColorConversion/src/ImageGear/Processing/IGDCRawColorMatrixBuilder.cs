@@ -239,13 +239,13 @@ namespace ImageGear.Processing
                 // matrix outside the iTemp1..iTemp2 range. With iTemp1 2000, iTemp2 8000 and a
                 // temperature of 4000, lambda is (0.00025 - 0.000125) / (0.0005 - 0.000125), which
                 // is about 0.333.
-                if (m_WhiteBalance.Temperature <= iTemp1)
+                if (m_WhiteBalance.Temperature <= Math.Min(iTemp1, iTemp2))
                 {
-                    lambda = 1.0;
+                    lambda = iTemp1 <= iTemp2 ? 1.0 : 0.0;
                 }
-                else if (m_WhiteBalance.Temperature >= iTemp2)
+                else if (m_WhiteBalance.Temperature >= Math.Max(iTemp1, iTemp2))
                 {
-                    lambda = 0.0;
+                    lambda = iTemp1 <= iTemp2 ? 0.0 : 1.0;
                 }
                 else
                 {
