@@ -39,9 +39,8 @@ namespace ImageGear.Processing
 
 		public static IGDoubleMatrix CreateDefault(int rowCount, int columnCount)
 		{
-			// Arguments are passed to the constructor swapped, so this returns a columnCount by
-			// rowCount matrix.
-			return new IGDoubleMatrix(columnCount, rowCount);
+			// Returns a rowCount by columnCount matrix of zeros.
+			return new IGDoubleMatrix(rowCount, columnCount);
 		}
 
 		public static IGDoubleMatrix Create(int rowCount, int columnCount)
