@@ -156,9 +156,9 @@ internal static void SubtractBlackLevel(ImGearRasterPage page, ImGearBlackLevel 
 
                       while (deltaRow < blackLevel.DeltaV.GetLength(0)) {
 
-                                     // This comparison and subtraction use signed values, unlike
-                                     // the pattern step above.
-                                     pixels[verticalIndex] = pixels[verticalIndex] > blackLevel.DeltaV[deltaRow] ? (short) (pixels[verticalIndex] - blackLevel.DeltaV[deltaRow]) : (short) 0;
+                                     // The sample is read as unsigned, like the pattern step above;
+                                     // the delta keeps its sign.
+                                     pixels[verticalIndex] = (ushort) pixels[verticalIndex] > blackLevel.DeltaV[deltaRow] ? (short) ((ushort) pixels[verticalIndex] - blackLevel.DeltaV[deltaRow]) : (short) 0;
 
                          deltaRow++;
                          verticalIndex += stride;
@@ -180,7 +180,7 @@ internal static void SubtractBlackLevel(ImGearRasterPage page, ImGearBlackLevel 
 
                       while (deltaIndex < blackLevel.DeltaH.GetLength(0)) {
 
-                                     pixels[horizontalIndex] = pixels[horizontalIndex] > blackLevel.DeltaH[deltaIndex] ? (short) (pixels[horizontalIndex] - blackLevel.DeltaH[deltaIndex]) : (short) 0;
+                                     pixels[horizontalIndex] = (ushort) pixels[horizontalIndex] > blackLevel.DeltaH[deltaIndex] ? (short) ((ushort) pixels[horizontalIndex] - blackLevel.DeltaH[deltaIndex]) : (short) 0;
 
                                   deltaIndex++;
                                   horizontalIndex++;
