@@ -128,7 +128,7 @@ namespace ImageGear.Processing
 			ImGearColorSpaceIDs space =
 				page.DIB.ColorSpace.Value & ImGearColorSpaceIDs.ColorMask;
 
-			bool result = false;
+			bool result = true;
 			switch (space)
 			{
 			case ImGearColorSpaceIDs.Indexed:
