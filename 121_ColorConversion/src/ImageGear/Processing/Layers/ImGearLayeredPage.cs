@@ -370,7 +370,7 @@ namespace ImageGear.Processing.Layers
 					}
 					else
 					{
-						tempChannelDepths = new int[addingPage.DIB.ColorSpace.ColorChannelCount + addingPage.DIB.ColorSpace.AlphaChannelCount];
+						tempChannelDepths = new int[colorSpace.ColorChannelCount + 1];
 						Array.Copy(channelDepths, tempChannelDepths, channelDepths.Length);
 						for (int i = channelDepths.Length; i < tempChannelDepths.Length; i++)
 						{
@@ -394,8 +394,8 @@ namespace ImageGear.Processing.Layers
 				}
 				else
 				{
-					ImGearRasterProcessing.ConvertColorSpace(addingPage, this.compColorSpace);
-					ImGearRasterProcessing.ChangeChannelDepths(addingPage, this.compChannelDepths);
+					ImGearRasterProcessing.ConvertColorSpace(addingPage, colorSpace);
+					ImGearRasterProcessing.ChangeChannelDepths(addingPage, channelDepths);
 					ImGearRasterProcessing.Blend(CompositionPage, imageLayer.Location.X, imageLayer.Location.Y, addingPage, 
 						((((double)imageLayer.Opacity)/256.0)*100.0));
 				}
