@@ -91,7 +91,7 @@ namespace GalraNo.RT.ErrorManager
 
                 using (MemoryStream stream = new MemoryStream())
                 {
-                    formatter.Serialize(stream, objErr);	// to stream
+                    formatter.Serialize(stream, objErr == null ? objErr : objErr.ToList());	// to stream
                     Logger.Trace("ErrorObject Serialized Successfully.  Byte Stream Length = " + Convert.ToString(stream.Length));
                     GC.Collect();
                     int chunkSize = 9999;
