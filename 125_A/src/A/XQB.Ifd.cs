@@ -43,11 +43,9 @@ namespace A
                                         // the photoshop resources are not copied
                                         continue;
                                     case 0x83BB:
-									    // The IPTC subtree is flattened to bytes and detached from
-									    // its parent before being stored as a single byte leaf.
+									    // The IPTC subtree is flattened to bytes and stored as a
+									    // single byte leaf.
 									    Byte[] data = XWB.M((ImGearMetadataTree)node);
-									    if (node.Parent != null)
-										    node.K();
 									    leaf = new ImGearMetadataLeaf(ImGearMetadataFormats.LMPI, 0x83BB, data, ImGearNativeDataTypes.Byte, false);
                                         break;
                                     default:
@@ -241,9 +239,9 @@ namespace A
 				{
 					for (Int32 i = values.Length; i < count; i++)
 					{
-						// The resize always uses values.Length + 1, not the current length plus
-						// one, so each turn of the loop yields the same length.
-						result = (UInt32[])global::A.DAB.K(result, values.Length + 1);
+						// The resize uses the current length plus one, so each turn of the loop
+						// adds one value.
+						result = (UInt32[])global::A.DAB.K(result, result.Length + 1);
 						result[result.Length - 1] = result[result.Length - 2];
 					}
 				}
@@ -737,9 +735,9 @@ namespace A
             private ImGearMetadataTree ReadSubIfd(KF stream, Int32 tag, Int32 offset)
             {
                 ImGearMetadataTree tree = null;
-                stream.SB(offset,(DZ)0); // move the stream pointer and read the new IFD
+                stream.SB(offset + baseOffset,(DZ)0); // move the stream pointer and read the new IFD
                 ImGearMetadataFormats subFormat = GetSubIfdFormat(tag);
-                XQB.PQB subIfd = new XQB.PQB(0, subFormat);
+                XQB.PQB subIfd = new XQB.PQB(baseOffset, subFormat);
                 subIfd.M(stream);
                 tree = subIfd.S(stream);
                 if (tree != null)
@@ -1050,8 +1048,9 @@ namespace A
 
 					for (Int32 i = 0; i < tree.Children.Count; i++)
 					{
-						// This cast assumes every child is a leaf. The first pass tests for
-						// ImGearMetadataLeaf, but this one does not.
+						// Like the first pass, only leaf children are written here.
+						if (!(tree.Children[i] is ImGearMetadataLeaf))
+							continue;
 						ImGearMetadataLeaf leaf = (ImGearMetadataLeaf)tree.Children[i];
                         switch ((ImGearNativeDataTypes)leaf.NativeType)
                         {
