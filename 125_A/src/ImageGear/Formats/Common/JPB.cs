@@ -495,6 +495,7 @@ namespace ImageGear.Formats.Common
       arguments.G = parameters.T;
       arguments.H = parameters.U;
       arguments.I = parameters.V;
+      arguments.J = parameters.W;
       
       FVB.JD( A, B, F, arguments );
     } //WO()
