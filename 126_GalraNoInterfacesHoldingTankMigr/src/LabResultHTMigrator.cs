@@ -1351,11 +1351,9 @@ namespace GalraNo.Interfaces.HoldingTankMigrator
             
             if (!string.IsNullOrEmpty(labPanel.TechnicianSuffix))
             {
-                // GetSysGuid is used here, not GetSysGuidSafe as in the other suffix lookups, so
-                // how an unmapped technician suffix behaves depends on that method rather than on
-                // the safe variant.
+                // GetSysGuidSafe is used here, as in the other suffix lookups.
                 Guid suffix =
-                    xref.FindInternalID(labPanel.TechnicianSuffix, CrossReferenceManager.CrossReferenceType.NameSuffix).GetSysGuid();
+                    xref.FindInternalID(labPanel.TechnicianSuffix, CrossReferenceManager.CrossReferenceType.NameSuffix).GetSysGuidSafe();
 
                 EZNode suffixNode = nameNode.AddChild("suffix");
                 suffixNode.AddChild("id", suffix.ToString());
@@ -1397,10 +1395,9 @@ namespace GalraNo.Interfaces.HoldingTankMigrator
             
             if (!string.IsNullOrEmpty(labPanel.TranscriptionistSuffix))
             {
-                // This suffix lookup also uses GetSysGuid rather than the safe variant that the
-                // other roles use.
+                // This suffix lookup also uses the safe variant that the other roles use.
                 Guid suffix =
-                    xref.FindInternalID(labPanel.TranscriptionistSuffix, CrossReferenceManager.CrossReferenceType.NameSuffix).GetSysGuid();
+                    xref.FindInternalID(labPanel.TranscriptionistSuffix, CrossReferenceManager.CrossReferenceType.NameSuffix).GetSysGuidSafe();
 
                 EZNode suffixNode = nameNode.AddChild("suffix");
                 suffixNode.AddChild("id", suffix.ToString());
