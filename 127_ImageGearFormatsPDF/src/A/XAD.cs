@@ -264,6 +264,8 @@ namespace A
         /// </summary>
         private string FindValueInParent(ImGearMetadataNode nodeToFind, string pName)
         {
+            if (nodeToFind == null)
+                return null;
             ImGearMetadataTree foundedParent = (ImGearMetadataTree)FindParameterByTypeInParent((ImGearMetadataTree)nodeToFind, pName);
             if (foundedParent == null)
                 return null;
@@ -300,7 +302,7 @@ namespace A
             extensionPropertyInfo infoAboutProperty = new extensionPropertyInfo();
 
             ImGearMetadataNode propertyNode = FindParameterByTypeInParent((ImGearMetadataTree)foundedProperty, YBD.B(5022));
-            infoAboutProperty.propertyName = FindValueInParent(propertyNode, "rdf:li");
+            infoAboutProperty.propertyName = FindValueInParent(propertyNode, "pdfaProperty:name");
             infoAboutProperty.description = FindValueInParent(propertyNode, "pdfaProperty:description");
             infoAboutProperty.category = FindValueInParent(propertyNode, "pdfaProperty:category");
             infoAboutProperty.valueType = FindValueInParent(propertyNode, "pdfaType:valueType");
@@ -314,7 +316,7 @@ namespace A
             ImGearMetadataNode fieldNode = FindParameterByTypeInParent((ImGearMetadataTree)mainNode, YBD.B(5022));
 
             infoAboutField.fieldName = FindValueInParent(fieldNode, "pdfaField:name");
-            infoAboutField.description = FindValueInParent(fieldNode, "pdfaField:name");
+            infoAboutField.description = FindValueInParent(fieldNode, "pdfaField:description");
             infoAboutField.valueType = FindValueInParent(fieldNode, "pdfaField:valueType");
 
             return infoAboutField;
@@ -330,7 +332,7 @@ namespace A
 
             // The fields container is optional. When it is present, its rdf:Seq is assumed to
             // exist, and each item becomes one field entry.
-            ImGearMetadataNode foundedFields = FindParameterByTypeInParent((ImGearMetadataTree)valueNode, YBD.B(5386));
+            ImGearMetadataNode foundedFields = (valueNode == null) ? null : FindParameterByTypeInParent((ImGearMetadataTree)valueNode, YBD.B(5386));
             if (foundedFields != null)
             {
                 ImGearMetadataNode nodeToRead = FindParameterByTypeInParent((ImGearMetadataTree)foundedFields, "rdf:Seq");
