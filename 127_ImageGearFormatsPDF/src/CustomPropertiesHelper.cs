@@ -75,6 +75,8 @@ namespace ImageGear.Formats.PDF
         /// </summary>
         private void StdToCusConvert(ImageGear.Core.ImGearMetadataTree tree, string[] path, int ind)
         {
+            if (tree == null)
+                return;
             string name = path[ind];
             ImGearMetadataNode nd = Child(tree, name);
             if (nd == null)
