@@ -593,12 +593,13 @@ namespace ImageGear.Formats.PDF
                 // surrogate pair counts as 4.
                 var len = encoding.GetByteCount(text);
 
-				// One extra byte is reserved at the end for a zero terminator.
-				byte[] txt = new byte[len + 1];
+				// Two extra bytes are reserved at the end for a zero UTF-16 terminator.
+				byte[] txt = new byte[len + 2];
                 encoding.GetBytes(text, 0, text.Length, txt, 0);
-				// The last byte is zeroed. The native call receives no length and locates the end
+				// The last two bytes are zeroed. The native call receives no length and locates the end
 				// from this terminator.
 				txt[len] = 0;
+				txt[len + 1] = 0;
 
 				// The returned position is not used. font and graphicsState must not be null,
 				// because their Resource is read.
