@@ -553,12 +553,12 @@ namespace ImageGear.Formats.PDF {
             return Clone();
         }
         /// <summary>
-        /// Copies all DocumentPageCount pages, starting at 0, into a fresh core, along with a clone
+        /// Copies all DocumentPageCount pages, starting at PageOffset, into a fresh core, along with a clone
         /// of the metadata. Page slots start as null and are filled in later.
         /// </summary>
         public override ImGearDocument Clone() {
             DBD core = DBD.EE();
-            core.TJ(-1, Core, 0, DocumentPageCount, 0);
+            core.TJ(-1, Core, PageOffset, DocumentPageCount, 0);
             ImGearMetadataHead metadata = (ImGearMetadataHead)((this.Metadata == null) ? null : ((ImGearMetadataNode)this.Metadata).Clone());
             ImGearPDFDocumentPageArray pages = new ImGearPDFDocumentPageArray();
             for (int index = 0; index < DocumentPageCount; index++) {
@@ -571,7 +571,7 @@ namespace ImageGear.Formats.PDF {
             // new core of its own, and its offset is reset to 0.
             if (PageOffset != 0 || PageOffset + DocumentPageCount != Core.AH) {
                 DBD core = DBD.EE();
-                core.TJ(-1, Core, 0, DocumentPageCount, 0);
+                core.TJ(-1, Core, PageOffset, DocumentPageCount, 0);
                 m_Core = core;
                 m_PageOffset = 0;
             }
