@@ -26,7 +26,7 @@ namespace ImageGear.Formats.PDF
 					// and no page is created just to be disposed.
 					for (int i = 0; i < this.Count; ++i)
 					{
-						if (base[i] != null)
+						if (base[i] is ImGearPDFPage)
 							((ImGearPDFPage)base[i]).Dispose();
 					}
 				}
@@ -387,7 +387,7 @@ namespace ImageGear.Formats.PDF
 			doc.UpdateDocument();
 
 			// Reads the raw slot; a page that was never loaded is null and needs no disposal.
-			ImGearPDFPage page = (ImGearPDFPage)base[index];
+			ImGearPDFPage page = base[index] as ImGearPDFPage;
 			if (page != null)
 				page.Dispose();
 
