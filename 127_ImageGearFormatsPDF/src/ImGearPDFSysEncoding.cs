@@ -79,12 +79,13 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // The difference strings are marshalled as an array of string pointers; exceptions
-                // are swallowed, leaving m_pObject unset.
+                // are passed to HandleException.
                 m_pObject = CPDFSysEncoding_CreateSysEncodingFromBaseName(
                     baseEncodingName.m_pObject, encodingDifference);
             }
-            catch (Exception)
+            catch (Exception eX)
             {
+                HandleException(eX);
             }
         }
 
@@ -103,12 +104,13 @@ namespace ImageGear.Formats.PDF
         {
             try
             {
-                // A failure leaves m_pObject at its default value, and no exception reaches the
-                // caller.
+                // A failure leaves m_pObject at its default value, and the exception is passed to
+                // HandleException.
                 m_pObject = CPDFSysEncoding_CreateSysEncodingFromCMapName(encodingName.m_pObject);
             }
-            catch (Exception)
+            catch (Exception eX)
             {
+                HandleException(eX);
             }
         }
 
@@ -133,8 +135,9 @@ namespace ImageGear.Formats.PDF
                 // side unchecked.
                 m_pObject = CPDFSysEncoding_CreateSysEncodingFromCodePage(codePage, writeMode);
             }
-            catch (Exception)
+            catch (Exception eX)
             {
+                HandleException(eX);
             }
         }
 
