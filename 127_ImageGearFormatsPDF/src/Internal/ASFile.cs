@@ -104,14 +104,15 @@ namespace ImageGear.Formats.PDF.Internal
                 int byteRead = 0;
                 try
                 {
-                    // If a read fails or returns 0 bytes, byteCount never drops and the loop does
-                    // not end.
+                    // If a read fails or returns 0 bytes, the loop stops early.
                     byteRead = CASFile_Read(peer, aByteArray, BUFFER_SIZE);
                 }
                 catch (Exception e)
                 {
                     HandleException(e);
                 }
+                if (byteRead <= 0)
+                    break;
                 aIO.Write(aByteArray, 0, byteRead);
                 byteCount -= byteRead;
             }
