@@ -74,8 +74,7 @@ namespace ImageGear.Formats.PDF.Internal
 			// create the engine
 			try
 			{
-				// Any failure from here on is swallowed by the empty catch, so the object can
-				// exist with a partly configured or zero peer.
+				// Any failure from here on is passed to HandleException by the catch below.
 				peer = CPSEngine_Create(0);
 
 				String igPath = product;
@@ -108,8 +107,9 @@ namespace ImageGear.Formats.PDF.Internal
 				//Call Initialize method to initialize PS interpreter right away.
 				this.Initialize();
 			}
-			catch (Exception)
+			catch (Exception e)
 			{
+				HandleException(e);
 			}
 		}
 
@@ -198,9 +198,9 @@ namespace ImageGear.Formats.PDF.Internal
 				// Seeks to the end to learn the total length, then returns to the saved position
 				// before reading.
 				PSIO.Seek(0, IOSeekOrigin.End);
-				// The size is the whole stream length even though reading starts at the old
-				// position. With position 0 and length 1000, the buffer holds 1000 bytes.
-				int PSSize = (int)PSIO.Position;
+				// The size is the length remaining after the old position, where reading starts.
+				// With position 0 and length 1000, the buffer holds 1000 bytes.
+				int PSSize = (int)(PSIO.Position - oldPosition);
 				PSIO.Seek(oldPosition, IOSeekOrigin.Begin);
                 Byte[] PSBuffer = PSIO.ReadAll(PSSize);
 				// This is a two-call pattern. A null buffer with size 0 asks only for the required
