@@ -215,8 +215,8 @@ namespace ImageGear.Formats.PDF
 					break;
 			}
 
-			// The file is closed before Save writes to it.
-			file.Close();
+			// Rewinds the stream so Save writes from the start of the file.
+			file.Position( 0, SeekOrigin.Begin );
 			
 			doc.Save(param.PSType, param.PSLevel, param.TextEncoding, file);
 
