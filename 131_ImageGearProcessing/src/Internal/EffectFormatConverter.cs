@@ -44,6 +44,7 @@ namespace ImageGear.Processing.Internal
             SupportedFormat[] lFormats = GetSupportedFormats();
             bool bWrongColorSpace = true;
             bool bWrongBitDepth = true;
+            bool bWrongRgbBitDepth = true;
             int lBitDepth = page.DIB.BitDepth;
             // The channel depths are saved before any conversion, so Restore can put back a
             // per-channel layout rather than a single total.
@@ -61,12 +62,17 @@ namespace ImageGear.Processing.Internal
                     if (lFormats[i].EffectName.Equals(effectName))
                         b48BitsAvailable = true;
                 }
-                // Bit depth and colour space are matched separately, so a depth listed for one
-                // colour space counts even when the page has another.
+                // A depth counts only for the colour space it is listed with: the page's own, or
+                // RGB when the page is converted to RGB.
                 if (lFormats[i].BitDepth == lBitDepth)
                 {
                     if (lFormats[i].EffectName.Equals(effectName))
-                        bWrongBitDepth = false;
+                    {
+                        if (lFormats[i].ColorSpace == lColorSpace)
+                            bWrongBitDepth = false;
+                        if (lFormats[i].ColorSpace == ImGearColorSpaceIDs.RGB)
+                            bWrongRgbBitDepth = false;
+                    }
                 }
                 if (lFormats[i].ColorSpace == lColorSpace)
                 {
@@ -74,6 +80,9 @@ namespace ImageGear.Processing.Internal
                         bWrongColorSpace = false;
                 }
             }
+
+            if (bWrongColorSpace)
+                bWrongBitDepth = bWrongRgbBitDepth;
 
             if (bWrongColorSpace)
             {
