@@ -174,7 +174,7 @@ namespace GalraNo.GaldaRel.Plugins
 
                 using (TransactionalBlock tb = new TransactionalBlock(cdb))
                 {
-                    // ToString on a null field throws; the catch below then still returns true.
+                    // ToString on a null field throws; the catch below then returns false.
                     if (success) success = SaveSetting(ref cdb, SiteIDName, m_SiteID.ToString());
                     if (success) success = SaveSetting(ref cdb, ExternalIDField, m_ExternalIDField.ToString());
                     if (success) success = SaveSetting(ref cdb, PersonListToEnroll, m_PersonListToEnrollSQL.ToString());
@@ -189,8 +189,8 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
-                // Save reports success even when an exception was logged.
-                success = true;
+                // Save reports failure when an exception was logged.
+                success = false;
             }
 
             return success;
