@@ -6,10 +6,12 @@ namespace ColorConversion
     internal class Gray16PixelConverter : CompositePixelConverter
     {
         private short[] pixels;
+        private bool isSigned;
 
         public Gray16PixelConverter(global::App.Metadata.ArrayDIB dib, global::ImageGear.Core.ImGearLUT LUT, global::ImageGear.Core.ImGearMultichannelLUT ContrastLUT, global::ImageGear.Core.IImGearRGBQuad background, global::ImageGear.Core.ImGearDisplayChannels dispChannels) : base(dib, LUT, ContrastLUT, background, dispChannels)
         {
             this.pixels = (short[]) dib.Pixels;
+            this.isSigned = dib.Signed;
         }
 
         protected override void RetrievePixel(int offset)
@@ -27,13 +29,13 @@ namespace ColorConversion
             }
             else
             {
-                // The LUT is indexed with the signed short value, without the ushort cast used on
-                // the non-LUT path.
-                this.pixelBuffer[0] = this.pixelBuffer[1] = this.pixelBuffer[2] = (byte) this.Lut[this.pixels[offset]];
-                this.pixelBuffer[3] = (byte) this.Lut[this.pixels[offset + 1]];
+                // An unsigned image indexes the LUT with the ushort value, as the non-LUT path
+                // reads it; a signed image keeps the signed short value.
+                this.pixelBuffer[0] = this.pixelBuffer[1] = this.pixelBuffer[2] = (byte) this.Lut[this.isSigned ? this.pixels[offset] : (ushort) this.pixels[offset]];
+                this.pixelBuffer[3] = (byte) this.Lut[this.isSigned ? this.pixels[offset + 1] : (ushort) this.pixels[offset + 1]];
                 for (int j = 0; j < this.extraChannelCount; j++)
                 {
-                    this.pixelBuffer[4 + j] = (byte) this.Lut[this.pixels[(offset + 2) + j]];
+                    this.pixelBuffer[4 + j] = (byte) this.Lut[this.isSigned ? this.pixels[(offset + 2) + j] : (ushort) this.pixels[(offset + 2) + j]];
                 }
             }
         }
