@@ -54,5 +54,52 @@ namespace ImageGear.Tests
                 for (int y = 0; y < 2; y++)
                     Assert.Equal(At(src, x, y), At(back, x, y));
         }
+
+        // A row accessor reused for a shorter row (the colour transforms pass each call's own
+        // pixel count) must read and write that row only, not its longer earlier buffer.
+        [Theory]
+        [InlineData("ShortChannel", typeof(short))]
+        [InlineData("IntChannel", typeof(int))]
+        [InlineData("ByteToShortChannel", typeof(short))]
+        [InlineData("ByteToIntChannel", typeof(int))]
+        [InlineData("IntToByteChannel", typeof(byte))]
+        [InlineData("IntToShortChannel", typeof(short))]
+        [InlineData("ShortToByteChannel", typeof(byte))]
+        [InlineData("ShortToIntChannel", typeof(int))]
+        [InlineData("BytePixelAccessor2", typeof(byte))]
+        public void ARowAccessorReusedForAShorterRowTouchesOnlyThatRow(string name, Type element)
+        {
+            Type type = Library.GetType("ColorConversion." + name);
+            object channel = Activator.CreateInstance(type, Any, null, new object[] { 1 }, null);
+            Action<Array, int> pass = (row, length) =>
+            {
+                type.GetMethod("Init", Any).Invoke(channel, new object[] { new ImGearArrayRef(row), length });
+                type.GetMethod("Cache", Any).Invoke(channel, null);
+                type.GetMethod("Flush", Any).Invoke(channel, null);
+            };
+            pass(Array.CreateInstance(element, 8), 8);
+
+            Array shorter = Array.CreateInstance(element, 6);
+            for (int i = 0; i < 6; i++)
+                shorter.SetValue(Convert.ChangeType(i < 4 ? i + 1 : 7, element), i);
+            pass(shorter, 4);
+
+            for (int i = 0; i < 6; i++)
+                Assert.Equal(i < 4 ? i + 1 : 7, Convert.ToInt32(shorter.GetValue(i)));
+        }
+
+        [Fact]
+        public void BilevelOrNotMergeSetsWhereFirstIsSetOrSecondIsNot()
+        {
+            Type orNot = Library.GetType("ColorConversion.RasterMerger").GetNestedType("OrNotMerge", Any);
+            object merge = Activator.CreateInstance(orNot, true);
+            MethodInfo apply = orNot.GetMethod("Apply", Any);
+            Func<int, int, int> at = (a, b) => (int)apply.Invoke(merge, new object[] { a, b });
+
+            Assert.Equal(1, at(0, 0));
+            Assert.Equal(0, at(0, 1));
+            Assert.Equal(1, at(1, 0));
+            Assert.Equal(1, at(1, 1));
+        }
     }
 }
