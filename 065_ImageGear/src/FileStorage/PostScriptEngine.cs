@@ -97,9 +97,7 @@ namespace FileStorage
         /// </summary>
         public PostScriptEngine(String PSResPath)
         {
-            // Any failure during setup is swallowed without calling HandleException. The object
-            // may then hold a zero or partly configured handle, and later calls report their own
-            // errors.
+            // Any failure during setup is passed to HandleException by the catch below.
             try
             {
                 m_handle = CPSEngine_Create(0u);
@@ -141,8 +139,9 @@ namespace FileStorage
                 // when it starts.
                 Initialize();
             }
-            catch (Exception)
+            catch (Exception e)
             {
+                this.HandleException(e);
             }
         }
 
