@@ -102,6 +102,17 @@ namespace ImageGear.Pdf.Tests
             Assert.Equal(ImGearErrorCodes.CANT_FIND_FORMAT, saved.ErrorCode);
         }
 
+        // A document's page array that holds a raster page, added as Add and Insert store it,
+        // disposes its pages without tripping over that page.
+        [Fact]
+        public void APageArrayHoldingARasterPageIsDisposed()
+        {
+            var pages = (ImGearPDFDocumentPageArray)Activator.CreateInstance(typeof(ImGearPDFDocumentPageArray), true);
+            typeof(ImGearDocumentPageArray).GetField("Owner", Any).SetValue(pages, new ImGearDocument());
+            Call(pages, "AddInternal", Page(ImGearColorSpaceIDs.RGB, 8, 8, 8));
+            pages.Dispose();
+        }
+
         // An annotation's appearance stream and its rich text carry numbers as PDF and CSS write
         // them, with a point, also when the user's locale writes a comma.
         [Fact]
