@@ -59,8 +59,8 @@ namespace GalraNo.Hie.Discrete.Parsing.Types.Surescripts106
 			// InvalidCastException.
 			XmlElement elem = (XmlElement) domNode;
 			// Puts the attribute in the XML Schema instance namespace, so it serializes as
-			// xsi:type with the value GetMessage.
-			elem.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "GetMessage");
+			// xsi:type with the value GetMessageType.
+			elem.SetAttribute("type", "http://www.w3.org/2001/XMLSchema-instance", "GetMessageType");
 		}
 
 		/**
