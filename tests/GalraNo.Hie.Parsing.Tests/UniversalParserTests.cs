@@ -82,6 +82,22 @@ namespace GalraNo.Hie.Parsing.Tests
         }
 
         [Fact]
+        public void DocumentSavedAsUtf16_IsParsed()
+        {
+            string xml = "<?xml version=\"1.0\" encoding=\"UTF-16\"?>" + Header +
+                         "<templateId root=\"2.16.840.1.113883.10.20.1\"/>" + Author +
+                         "<component><structuredBody><component><section>" +
+                         "<templateId root=\"2.16.840.1.113883.10.20.1.2\"/><title>Allergies</title>" +
+                         AllergyEntry("A-1", "7980", "Pénicilline G", false) +
+                         "</section></component></structuredBody></component></ClinicalDocument>";
+            var stream = new MemoryStream(Encoding.Unicode.GetPreamble().Concat(Encoding.Unicode.GetBytes(xml)).ToArray());
+
+            var items = new UniversalParser(stream).GetImportables();
+
+            Assert.Equal("Pénicilline G", items.OfType<Allergy>().Single().Name);
+        }
+
+        [Fact]
         public void DocumentOfAnUnsupportedKind_IsRefused()
         {
             // A C-CDA document of a kind the parser does not import.
