@@ -65,6 +65,15 @@ namespace GalraNo.EMR.Tests
         }
 
         [Fact]
+        public void HistoryWithNoStatusOrNoItemTypeChosenIsEmpty()
+        {
+            var history = new SignoffHistoryDataAccess(Database.Enterprise, Database.Practice, m_User);
+
+            Assert.Empty(history.GetItems(Database.ProviderId, false, false, false, true, null, null, ViewItemTypes.ViewDocuments, false));
+            Assert.Empty(history.GetItems(Database.ProviderId, true, true, true, true, null, null, ViewItemTypes.None, false));
+        }
+
+        [Fact]
         public void ReassignedDocumentGoesBackToPendingForTheOtherProvider()
         {
             var paq = new ProviderApprovalQueueDataAccess(Database.Enterprise, Database.Practice, m_User);
