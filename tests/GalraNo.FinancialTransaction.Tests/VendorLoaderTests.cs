@@ -75,6 +75,26 @@ namespace GalraNo.FinancialTransaction.Tests
 
             Assert.Equal(((int)ETCCStatusCodes.MessageVendorValidationDeclineErrorCode).ToString(), response.Status);
             Assert.Equal(ValidationErrorCodes.BadCC, response.ValidationErrorCode);
+
+            // A number typed with spaces is a bad card too.
+            payment.CardNumber = "4111 1111 1111 1111";
+            response = new VendorManager().SubmitPayment(payment, localDirectory);
+            Assert.Equal(ValidationErrorCodes.BadCC, response.ValidationErrorCode);
+        }
+
+        // An IVR sale and an IVR credit go to the plug-in (the stand-in declines them) without a card check.
+        [Fact]
+        public void IvrPaymentAndCreditReachThePlugIn()
+        {
+            WriteSettings("TransFirst.xml", "<vendor><filePath>CardProcessor.dll</filePath></vendor>");
+            CopyToLocal("CardProcessor.dll");
+            string declined = ((int)ETCCStatusCodes.mmDeclined).ToString();
+            var payment = Payment(VendorType.TransFirst);
+            payment.PaymentMethod = PaymentMethod.IVR;
+            var credit = new VendorCreditPayment { VendorProcessor = VendorType.TransFirst, Amount = "10.00", PaymentMethod = PaymentMethod.IVR };
+
+            Assert.Equal(declined, new VendorManager().SubmitPayment(payment, localDirectory).Status);
+            Assert.Equal(declined, new VendorManager().SubmitCredit(credit, localDirectory).Status);
         }
 
         [Fact]
