@@ -258,5 +258,32 @@ namespace GalraNo.FinancialTransaction.Tests
             Assert.False(split.ProcClaimCob1Indicator);
             Assert.True(split.ProcClaimCob2Indicator);
         }
+
+        // A practice without a tax row charges no tax: its tax mode is not set.
+        [Fact]
+        public void TaxModeOfAPracticeWithoutTaxSettingsIsNotSet()
+        {
+            Assert.Equal(ChargeData.TaxMode.NotSet, new ChargeEngine().TaxMode(Practice, locationId, payerId, "V", encounterId, new DateTime(2024, 3, 4)));
+        }
+
+        // On a charge with a credit balance (the patient's bucket at -20) a price rise and a price cut
+        // move the patient's bucket, so the buckets still add up to the balance.
+        [Fact]
+        public void PriceChangesOnACreditBalanceKeepTheChargeBalanced()
+        {
+            var engine = new ChargeEngine();
+            var credit = NewCharge(100m);
+            credit.Cob1Amt = 0m;
+            credit.PatientAmt = -20m;
+            credit.SumOfTransactionDetail = -120m;
+            credit.LineItemBalance = -20m;
+            engine.ProrateCharge(credit, 110m, false);
+            credit.LineItemBalance = -10m;
+            Assert.Equal(-10m, credit.PatientAmt);
+            engine.ProrateCharge(credit, 90m, false);
+            credit.LineItemBalance = -30m;
+            Assert.Equal(-30m, credit.PatientAmt);
+            Assert.True(engine.IsLineItemBalanced(credit));
+        }
     }
 }
