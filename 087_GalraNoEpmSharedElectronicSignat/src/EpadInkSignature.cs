@@ -30,7 +30,7 @@ namespace GalraNo.Epm.Shared.ElectronicSignature
         /// </summary>
         public override Bitmap ShowESigForm()
         {
-
+            bmpReturn = null;
             _form = new EpadInkSigForm(this);
             _form.ShowDialog();
 
