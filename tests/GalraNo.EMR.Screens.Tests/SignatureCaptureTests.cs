@@ -28,10 +28,10 @@ namespace GalraNo.EMR.Screens.Tests
             return points;
         }
 
-        private static Bitmap SignOnPad(List<string> messages)
+        private static Bitmap SignOnPad(List<string> messages, Func<IElectronicSignatureBase> pad = null)
         {
             bool begun = false, confirmed = false;
-            return UiDriver.Run(() => new LookForSignaturePadUtility().FindSigPad().ShowESigForm(), form =>
+            return UiDriver.Run(() => (pad ?? new LookForSignaturePadUtility().FindSigPad)().ShowESigForm(), form =>
             {
                 var signing = form as AmbirEsigForm;
                 if (signing == null)
@@ -84,6 +84,20 @@ namespace GalraNo.EMR.Screens.Tests
             Bitmap signature = SignOnPad(messages);
 
             Assert.Null(signature);
+            Assert.Contains(messages, m => m.Contains("No Signature Was Saved"));
+        }
+
+        [Fact]
+        public void SecondSigningOnTheSamePadDoesNotReturnTheFirstSignature()
+        {
+            SimulatedPad.Plug("Sigma", 2);
+            IElectronicSignatureBase pad = null;
+            SimulatedPad.Sign(Stroke(120));
+            Assert.NotNull(SignOnPad(new List<string>(), () => pad = new LookForSignaturePadUtility().FindSigPad()));
+
+            SimulatedPad.Sign(Stroke(30));
+            var messages = new List<string>();
+            Assert.Null(SignOnPad(messages, () => pad));
             Assert.Contains(messages, m => m.Contains("No Signature Was Saved"));
         }
 
