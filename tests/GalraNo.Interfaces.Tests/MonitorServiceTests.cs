@@ -1,8 +1,12 @@
 using System;
 using System.Collections.Generic;
 using System.Reflection;
+using System.Threading;
 using GalraNo.Core.Logging;
+using GalraNo.Interfaces.Common.EmailNotification;
 using GalraNo.Interfaces.Common.Remoting;
+using GalraNo.Interfaces.Common.Remoting.Client;
+using GalraNo.Interfaces.Common.Remoting.Service;
 using GalraNo.Interfaces.MRI;
 using GalraNo.Interfaces.MRI.Contracts;
 using GalraNo.Interfaces.MRI.Contracts.Channels;
@@ -68,6 +72,35 @@ namespace GalraNo.Interfaces.Tests
             finally
             {
                 Logger.LogEvents.MessageLogged -= record;
+            }
+        }
+
+        /// <summary>A Rosetta service that takes the connection and then goes away.</summary>
+        private class VanishingService : IServiceConnector, IMonitorServerCommunication
+        {
+            public ServiceConnectorResult Initialize(IServiceWrapper serviceWrapper) { return new ServiceConnectorResult(true, null, this); }
+            public void Disconnect() { }
+            public void Register(IClientEventHandler clientEventHandler) { }
+            public void UnRegister() { }
+            public AlertSystemConfiguration GetConfiguration() { throw new InvalidOperationException("The service has stopped."); }
+            public List<AgentSummary> GetAgentSummaries() { throw new InvalidOperationException("The service has stopped."); }
+            public void Ping() { throw new InvalidOperationException("The service has stopped."); }
+        }
+
+        [Fact]
+        public void Service_lost_while_its_configuration_loads_is_noticed_by_the_ping()
+        {
+            MonitorServiceWrapper wrapper = new MonitorServiceWrapper(new VanishingService());
+            ManualResetEvent lost = new ManualResetEvent(false);
+            wrapper.ServerDisconnected += (sender, e) => lost.Set();
+            wrapper.InitializeConnection();
+            try
+            {
+                Assert.True(lost.WaitOne(15000));
+            }
+            finally
+            {
+                wrapper.Disconnect(false);
             }
         }
 
