@@ -3940,10 +3940,6 @@ namespace App.Core
 										continue;
 									case 33723:
 										byte[] iptcData = MetadataSerializer.SaveMetadata((ImGearMetadataTree)node);
-										if (node.Parent != null)
-										{
-											node.ClearParent();
-										}
 										leaf = new ImGearMetadataLeaf(ImGearMetadataFormats.TIF, 33723, iptcData, ImGearNativeDataTypes.INT8, false);
 										break;
 									default:
@@ -4155,7 +4151,7 @@ namespace App.Core
 				{
 					for (int i = offsets.Length; i < count; i++)
 					{
-						result = (uint[])ArrayResizer.Resize((Array)result, offsets.Length + 1);
+						result = (uint[])ArrayResizer.Resize((Array)result, result.Length + 1);
 						result[result.Length - 1] = result[result.Length - 2];
 					}
 				}
@@ -4532,10 +4528,10 @@ namespace App.Core
 			ImGearMetadataTree ReadSubIfd(EndianStream stream, int tag, int offset)
 			{
 				ImGearMetadataTree result = null;
-				stream.Seek(offset, IGSeekOrigin.BEGIN);
+				stream.Seek(offset + ir, IGSeekOrigin.BEGIN);
 				ImGearMetadataFormats format = GetSubIfdFormat(tag);
 
-				TiffIfd ifd = new TiffIfd(0, format);
+				TiffIfd ifd = new TiffIfd(ir, format);
 				ifd.Read(stream);
 				result = ifd.ReadData(stream);
 
@@ -4870,6 +4866,10 @@ namespace App.Core
 					fileOffsetOfEndOfEntries = GetEndOfEntries(curFileOffset, entryCount);
 					for (int k = 0; k < metadata.Children.Count; k++)
 					{
+						if (!(metadata.Children[k] is ImGearMetadataLeaf))
+						{
+							continue;
+						}
 						metaLeaf = (ImGearMetadataLeaf)metadata.Children[k];
 						if ((ImGearNativeDataTypes)metaLeaf.NativeType != ImGearNativeDataTypes.UNKNOWN)
 						{
