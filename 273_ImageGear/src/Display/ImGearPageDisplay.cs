@@ -2201,13 +2201,13 @@ namespace ImageGear.Display
 							// The band's source area is offset by the invalid rectangle's origin,
 							// and the invalid rectangle is shifted by the same amount, so their
 							// intersection is unaffected by that offset.
-							drawState.Band.Area.SourceRect.Offset(localRect.Left, localRect.Top);
-							localRect.Offset(localRect.Left, localRect.Top);
+							drawState.Band.Area.SourceRect.Offset(-localRect.Left, -localRect.Top);
+							localRect.Offset(-localRect.Left, -localRect.Top);
 							bool isPresent = drawState.Band.Area.SourceRect.Intersect(localRect);
 							drawState.Band.Area.Height = bandLines;
 							while (bandSrcRect.Bottom < invalidBottom)
 							{
-								bandSrcRect.Offset(0, -bandLines);
+								bandSrcRect.Offset(0, bandLines);
 								// The last band is shortened so no lines past the bottom of the
 								// image are requested.
 								if (bandSrcRect.Bottom > invalidBottom)
@@ -2215,7 +2215,7 @@ namespace ImageGear.Display
 									// cut the last band
 									drawState.Band.Area.Height -= bandSrcRect.Bottom - invalidBottom;
 								}
-								bandDestRect.Offset(-addX, -addY);
+								bandDestRect.Offset(addX, addY);
 								desiredRect.CopyFrom(bandDestRect);
 								totalDesiredRect.CopyFrom(bandSrcRect);
 
