@@ -148,8 +148,8 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
-                // Reports success even after an exception was logged.
-                success = true;
+                // Reports failure when an exception was logged.
+                success = false;
             }
 
             return success;
