@@ -533,7 +533,7 @@ namespace GalraNo.GaldaRel.Plugins {
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
 
-                retVal = true;
+                retVal = false;
             }
             return (retVal);
         }
