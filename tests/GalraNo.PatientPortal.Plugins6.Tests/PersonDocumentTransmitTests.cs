@@ -5,6 +5,8 @@ using GalraNo.GaldaRel.Contracts;
 using GalraNo.GaldaRel.Plugins;
 using GalraNo.GaldaRel.Attributes;
 using GalraNo.GaldaRel.Data;
+using GalraNo.GaldaRel.Messages;
+using GalraNo.NextMD.Data;
 using Xunit;
 
 namespace GalraNo.PatientPortal.Plugins6.Tests
@@ -69,6 +71,27 @@ namespace GalraNo.PatientPortal.Plugins6.Tests
         {
             var queue = new GaldaRelServerPersonDocumentTransmitQueue(new OdbcDataSource(Dsn, User, Password), Environment.MachineName, Name, MessagePriority.Low);
             queue.PollNow(true);
+        }
+
+        [Fact]
+        public void ServerSettingsSavedForThisMachineComeBackWithTheirMessageAgeAndMedHistoryConversion()
+        {
+            OdbcDataSource dsn = new OdbcDataSource(Dsn, User, Password);
+            QueueProcessorConfigServer cfg = new QueueProcessorConfigServer(dsn, Name, Environment.MachineName);
+            cfg.LoadSettings();
+            cfg.MessageAge = 24;
+            cfg.ConvertMedHxMessages = true;
+            using (ClientDatabaseConnection cdb = new ClientDatabaseConnection(cfg.DSNEntry))
+            {
+                ClientDatabaseConnection conn = cdb;
+                Assert.True(cfg.Save(ref conn));
+            }
+
+            QueueProcessorConfigServer loaded = new QueueProcessorConfigServer(dsn, Name, Environment.MachineName);
+            loaded.LoadSettings();
+
+            Assert.Equal(24, loaded.MessageAge);
+            Assert.True(loaded.ConvertMedHxMessages);
         }
 
         [Fact]
