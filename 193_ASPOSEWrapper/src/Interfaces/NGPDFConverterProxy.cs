@@ -276,7 +276,7 @@ namespace ASPOSEWrapper.Interfaces
                 int imgHeight = 0;
                 // Any failure while re-encoding is swallowed; rawFile then still points at the
                 // original file and imgWidth and imgHeight stay 0, so the page size is left at the
-                // generator's default while the image is still declared as Jpeg.
+                // generator's default and the image is declared with docType's type.
                 try
                 {
                     // The re-encoded copy is always written with a .jpg extension beside the
@@ -300,7 +300,7 @@ namespace ASPOSEWrapper.Interfaces
                     rawFile,
                     null);
 
-                string strType = "Jpeg";
+                string strType = (rawFile == tempImg) ? "Jpeg" : docType == DocumentTypes.BMP ? "Bmp" : docType == DocumentTypes.GIF ? "Gif" : docType == DocumentTypes.TIFF ? "Tiff" : "Jpeg";
 
                 // The page is sized to the image's pixel dimensions only when re-encoding
                 // succeeded, so a 1200x800 image gets a 1200 by 800 page.
@@ -609,12 +609,12 @@ namespace ASPOSEWrapper.Interfaces
                         null);
 
                     string strType = System.IO.Path.GetExtension(rawFiles[i]);
-                    string outputType = strType;
-                    if (!string.IsNullOrEmpty(docType))
+                    string outputType = "Jpeg";
+                    if (!string.IsNullOrEmpty(docType) || !string.IsNullOrEmpty(strType))
                     {
-                        // The match is case-insensitive but "JPEG" and "TIF" are not listed, so
-                        // those values fall through to the extension.
-                        switch (docType.Trim().ToUpper())
+                        // docType, or the file extension when docType is empty, is matched
+                        // case-insensitively. Unlisted types keep the Jpeg default.
+                        switch ((string.IsNullOrEmpty(docType) ? strType.TrimStart('.') : docType).Trim().ToUpper())
                         {
                             case "BMP":
                                 outputType = "Bmp";
@@ -622,6 +622,7 @@ namespace ASPOSEWrapper.Interfaces
                             case "GIF":
                                 outputType = "Gif";
                                 break;
+                            case "JPEG":
                             case "JPG":
                                 outputType = "Jpeg";
                                 break;
