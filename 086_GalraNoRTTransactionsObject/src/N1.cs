@@ -84,7 +84,7 @@ namespace GalraNo.RT.TransactionsObject
                 if (!String.IsNullOrEmpty(entityIdentifierCode))
                     sb.AppendFormat("<{0}>{1}</{0}>", "ENTITY_IDENTIFIER_CODE", entityIdentifierCode);
                 if (!String.IsNullOrEmpty(name))
-                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME", name);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "NAME", System.Security.SecurityElement.Escape(name));
                 // Qualifier and code are written independently of each other.
                 if (!String.IsNullOrEmpty(identificationCodeQualifier))
                     sb.AppendFormat("<{0}>{1}</{0}>", "IDENTIFICATION_CODE_QUALIFIER", identificationCodeQualifier);
