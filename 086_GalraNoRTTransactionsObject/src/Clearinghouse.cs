@@ -150,7 +150,7 @@ namespace GalraNo.RT.TransactionsObject
                 if (!string.IsNullOrEmpty(id))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "ID", id);
                 if (!string.IsNullOrEmpty(name))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "NAME", name);
+                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "NAME", System.Security.SecurityElement.Escape(name));
 
                 if (!string.IsNullOrEmpty(enrolmentAndMaintenanceBatches.XML))
                     returnValue.AppendFormat(@"<{0}>{1}</{0}>", "ENROLMENT_AND_MAINTENANCE_BATCHES", enrolmentAndMaintenanceBatches.XML);
