@@ -61,6 +61,23 @@ namespace GalraNo.RT.Tests
             Assert.Equal(x12, doc.DocumentElement["X12"].InnerText);
             Assert.Equal("999", doc.SelectSingleNode("//TRANSACTION_SET_IDENTIFIER_CODE").InnerText);
         }
+
+        [Fact]
+        public void ReferralServiceLevel_XmlParsesWithSecondReferenceAndMarkupInText()
+        {
+            // A 4010 new referral gives the 2010F loop no wrapper name of its own.
+            LOOP_278_2000F loop = new LOOP_278_2000F(new NewReferralRequest(), X12Item.rtX12Version.VERSION_4010);
+            loop.REF2.ReferenceIdentifier = "AUTH-2";
+            loop.MSG.FreeFormMessageText = "PT <5 YRS & ALLERGIC";
+            loop.Loop_2010F.Item(1).NM1.Name = "SMITH & SONS CLINIC";
+
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.LoadXml(loop.XML);
+
+            Assert.Equal("AUTH-2", doc.SelectSingleNode("/SERVICE_LEVEL/REF2/REFERENCE_IDENTIFICATION/REFERENCE_IDENTIFIER").InnerText);
+            Assert.Equal("PT <5 YRS & ALLERGIC", doc.SelectSingleNode("//FREE_FORM_MESSAGE_TEXT").InnerText);
+            Assert.Equal("SMITH & SONS CLINIC", doc.SelectSingleNode("//LOOP_2010F/NM1/INDIVIDUAL_OR_ORGANIZATION_NAME/NAME").InnerText);
+        }
     }
 
     [Collection("hub")]
@@ -73,7 +90,8 @@ namespace GalraNo.RT.Tests
             IEnumerable<ErrorObject> errors = new List<ErrorObject>();
             // Longer than one 9999-byte chunk of the encoder.
             errors = mod.AddError(errors, 0, new string('x', 12000));
-            errors = mod.AddError(errors, 0, "second").ToList();
+            // AddError hands back a lazy sequence, which is encoded as it is.
+            errors = mod.AddError(errors, 0, "second");
 
             string encoded = mod.EncodeErrorObject(errors);
             List<ErrorObject> decoded = mod.DeserializeErrorObject(mod.DecodeErrorObject(encoded)).ToList();
