@@ -109,7 +109,7 @@ namespace GalraNo.RT.TransactionsObject
                     s.AppendFormat("<{0}>{1}</{0}>", "CODE_CATEGORY", this.codeCategory);
 
                 if (!string.IsNullOrEmpty(this.freeFormMessageText))
-                    s.AppendFormat("<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", this.freeFormMessageText);
+                    s.AppendFormat("<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", System.Security.SecurityElement.Escape(this.freeFormMessageText));
 
                 if (!string.IsNullOrEmpty(this.quantity))
                     s.AppendFormat("<{0}>{1}</{0}>", "QUANTITY", this.quantity);
