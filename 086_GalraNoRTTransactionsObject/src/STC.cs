@@ -291,9 +291,9 @@ namespace GalraNo.RT.TransactionsObject
  			                }
  	                              if (!string.IsNullOrEmpty(freeFormMessageText))
 			                {
-                                           // The free text goes in without escaping, so any markup
-                                           // characters in the message pass straight into the XML.
-                                           xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", freeFormMessageText);
+                                           // The free text is escaped, so markup characters in the
+                                           // message stay literal text in the XML.
+                                           xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "FREE_FORM_MESSAGE_TEXT", System.Security.SecurityElement.Escape(freeFormMessageText));
  			                }
  
                                             xmlObject.Append("</STATUS_INFORMATION>");
