@@ -661,8 +661,9 @@ namespace GalraNo.RT.TransactionsObject
                     tagName = "REFERRING_PROVIDER_LEVEL";
                 }
                 // When the root matches none of the checked types, or is null, tagName stays
-                // empty. The output then starts with "<>" and ends with "</>".
-                psXML.Append("<" + tagName + ">");
+                // empty and the children are written with no wrapper.
+                if (!string.IsNullOrEmpty(tagName))
+                    psXML.Append("<" + tagName + ">");
 
 
                 // Add Components
@@ -879,7 +880,8 @@ namespace GalraNo.RT.TransactionsObject
                     psXML.AppendFormat("<{0}>{1}</{0}>", "LOOP_2000F", loop_2000F.XML);
                 }
 
-                psXML.Append("</" + tagName + ">");
+                if (!string.IsNullOrEmpty(tagName))
+                    psXML.Append("</" + tagName + ">");
                 return psXML.ToString();
             }
         } // XML
