@@ -46,8 +46,8 @@ namespace GalraNo.RT.TransactionsObject
             {
                 string tag = string.Empty;
                 // A NewReferralRequest root and a NewReferralResponse root each get their own tag.
-                // Any other root, including none, leaves tag empty, and the output then starts
-                // with "<>" and ends with "</>".
+                // Any other root, including none, leaves tag empty, and the segments are then
+                // written with no wrapper.
                 if (RootParent is NewReferralRequest)
                     tag = "PATIENT_EVENT_TRANSPORT_INFORMATION";
                 else if (RootParent is NewReferralResponse)
@@ -55,7 +55,7 @@ namespace GalraNo.RT.TransactionsObject
                 
                 // The wrapper is built with string concatenation and the tag is not escaped. This
                 // is only sound because the tag comes from the fixed literals above.
-                StringBuilder xmlString = new StringBuilder("<" + tag + ">");
+                StringBuilder xmlString = new StringBuilder(string.IsNullOrEmpty(tag) ? "" : "<" + tag + ">");
                 if (!String.IsNullOrEmpty(nM1.XML))
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "NM1", nM1.XML); }
                 if (!String.IsNullOrEmpty(n3.XML))
@@ -65,7 +65,8 @@ namespace GalraNo.RT.TransactionsObject
                 if (!String.IsNullOrEmpty(pER.XML))
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "PER", pER.XML); }
 
-                xmlString.Append("</" + tag + ">");
+                if (!string.IsNullOrEmpty(tag))
+                    xmlString.Append("</" + tag + ">");
                 return xmlString.ToString();
             }
         }
