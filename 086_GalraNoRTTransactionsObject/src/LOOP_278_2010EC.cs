@@ -53,11 +53,11 @@ namespace GalraNo.RT.TransactionsObject
             {
                 string tag = string.Empty;
                 // There is only one known root type. For any other root the tag stays empty and
-                // the markup becomes "<>...</>".
+                // the segments are written with no wrapper.
                 if (RootParent is NewReferralRequest)
                     tag = "PATIENT_EVENT_OTHER_UMO_NAME";
                   
-                StringBuilder xmlString = new StringBuilder("<" + tag + ">");
+                StringBuilder xmlString = new StringBuilder(string.IsNullOrEmpty(tag) ? "" : "<" + tag + ">");
                 if (!String.IsNullOrEmpty(nM1.XML))
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "NM1", nM1.XML); }
                 if (!String.IsNullOrEmpty(rEF.XML))
@@ -71,7 +71,8 @@ namespace GalraNo.RT.TransactionsObject
                 if (!String.IsNullOrEmpty(aAA.XML))
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "AAA", aAA.XML); }
 
-                xmlString.Append("</" + tag + ">");
+                if (!string.IsNullOrEmpty(tag))
+                    xmlString.Append("</" + tag + ">");
                 return xmlString.ToString();
             }
         }
