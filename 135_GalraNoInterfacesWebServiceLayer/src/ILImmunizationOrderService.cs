@@ -108,6 +108,13 @@ namespace GalraNo.Interfaces.WebServiceLayer
                         else
                         {
                             isNotIcareEntrustCert |= false;
+                            foreach (X509ChainStatus status in chain.ChainStatus)
+                            {
+                                if ((status.Status & ~(X509ChainStatusFlags.RevocationStatusUnknown | X509ChainStatusFlags.OfflineRevocation)) != X509ChainStatusFlags.NoError)
+                                {
+                                    isNotIcareEntrustCert |= true;
+                                }
+                            }
                         }
 
                         isInvalidCert |= isNotIcareEntrustCert;
@@ -118,7 +125,7 @@ namespace GalraNo.Interfaces.WebServiceLayer
                     break;
             }
 
-            // chain errors are accepted only for the Entrust-issued certificate with the expected subject name
+            // chain errors are accepted only for the Entrust-issued certificate with the expected subject name, and only when revocation status could not be checked
 
             return !isInvalidCert;
         }
