@@ -141,9 +141,10 @@ namespace GalraNo.GaldaRel.MessageHandlers
             }
             catch (Exception ex)
             {
-                // If deserialization failed, m_GalraNoObject is null and this logging line throws
-                // from inside the catch.
-                GalraNo.Core.Logging.Logger.Trace(Configuration.LogTargetName, "Error Creating enrollment record for : " + this.m_GalraNoObject.Patient.UserName + "  " + this.m_GalraNoObject.Patient.PersonId);
+                // If deserialization failed, m_GalraNoObject is null, so the record details are
+                // logged only when the object is loaded.
+                if (this.m_GalraNoObject != null)
+                    GalraNo.Core.Logging.Logger.Trace(Configuration.LogTargetName, "Error Creating enrollment record for : " + this.m_GalraNoObject.Patient.UserName + "  " + this.m_GalraNoObject.Patient.PersonId);
                 GalraNo.Core.Logging.Logger.Trace(Configuration.LogTargetName, ex.ToString());
                 bResult = false;
                 base.HandleException(ex, "PostProcessClientMessage");
