@@ -159,12 +159,12 @@ namespace GalraNo.GaldaRel.MessageHandlers
                                                     clientVersion = practices[0].ClientServiceVersion.Trim();
                                                 }
 
-                                                // Ordinal string comparison, so versions compare
-                                                // character by character: "10.0" sorts before "9.0".
+                                                // Versions compare by numeric parts when both parse,
+                                                // otherwise as text.
                                                 // An empty version is below any non-empty minimum,
                                                 // so a plan of care always alerts when the version
                                                 // is unknown.
-                                                if (string.IsNullOrEmpty(phrPlanOfCare) == false && string.Compare(clientVersion, MIN_CLIENT_VERSION_STRING) < 0)
+                                                if (string.IsNullOrEmpty(phrPlanOfCare) == false && CompareVersionStrings(clientVersion, MIN_CLIENT_VERSION_STRING) < 0)
                                                 {
                                                     alertFlag = true;
                                                 }
@@ -388,6 +388,16 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 return result;
             }
         }        
+
+        private static int CompareVersionStrings(string left, string right)
+        {
+            Version leftVersion, rightVersion;
+            if (Version.TryParse(left, out leftVersion) && Version.TryParse(right, out rightVersion))
+            {
+                return leftVersion.CompareTo(rightVersion);
+            }
+            return string.Compare(left, right);
+        }
 
         /// <summary>
         /// Update error message in request and document object and then save to DB
