@@ -57,12 +57,13 @@ namespace GalraNo.GaldaRel.MessageHandlers
                     // The Id is set to "-50" before charting, the same value this file passes as a
                     // fixed argument to the audit context.
                     m_GalraNoObject.Id = "-50";
-                    // A charting failure is only traced and does not make the handler fail.
+                    // A charting failure is traced and makes the handler fail.
                     m_GalraNoObject.SendAndChart(cdb, m_GalraNoObject, AddToChartType.Chart, null, null, false, (GalraNo.GaldaRel.Contracts.ISession)Configuration);
                 }
                 catch 
                 { 
                     Logger.Trace("Failed to process the method SendAndChart()" + m_GalraNoObject.PersonId);
+                    exitStatus = false;
                 }
                  
             }
