@@ -45,6 +45,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
             {
                 string strpatient = MessageHeader.Message;
                 GaldaRelPatient plist = (GaldaRelPatient)SerializationUtility.FromXml(ref strpatient, typeof(GaldaRelPatient));
+                try
+                {
                 GaldaRelPatientCollection patients = new GaldaRelPatientCollection(cdb, plist.Id);
 
                 if (patients.Count > 0)
@@ -63,6 +65,12 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 }
                 else
                     Logger.Info(logTargetServer, string.Format("Locking patiemt account, unable to resolve patient id: {0}", plist.Id));
+                }
+                catch (Exception pex)
+                {
+                    returnValue = false;
+                    base.HandleException(pex, "ServerMessageSpecificProcessing");
+                }
    
                 //Attempt to lock account using ngweb_person account, v2.1 security model
                 try
