@@ -92,9 +92,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
                     }
                     catch (Exception ex)
                     {
-                        // A failed un-enrollment still lets the expiry save run below, and that
-                        // save overwrites result. A failure here can therefore end up reported as
-                        // success.
+                        // A failed un-enrollment still lets the expiry save run below, but the
+                        // failure is kept in result whatever that save returns.
                         result = false;
                         HandleException(ex, "ServerMessageSpecificProcessing - patient un-enrollment");
                     }
@@ -106,7 +105,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 {
                     // Add date of expiration.  After 180 days the patient will need to be reenrolled.
                     this.m_GalraNoObject.EnrollmentTokenExpirationDate = DateTime.UtcNow.AddDays(180);
-                    result = this.m_GalraNoObject.Save(cdb, this.m_ServiceUserAccount);
+                    result = this.m_GalraNoObject.Save(cdb, this.m_ServiceUserAccount) && result;
                     trans.Complete();
                 }
             }
@@ -260,9 +259,9 @@ namespace GalraNo.GaldaRel.MessageHandlers
             }
             catch (Exception ex)
             {
-                // If deserialization failed, m_GalraNoObject is still null here, and this line
-                // itself throws inside the catch.
-                Logger.Trace(Configuration.LogTargetName, "Error sending appointments to send to portal for person id: " + m_GalraNoObject.PersonID + " Error Message: " + UtilityFunctions.RecursiveExceptionMessage(ex));
+                // If deserialization failed, m_GalraNoObject is still null here, so the person id
+                // is left out of the trace.
+                Logger.Trace(Configuration.LogTargetName, "Error sending appointments to send to portal for person id: " + (m_GalraNoObject != null ? (object)m_GalraNoObject.PersonID : null) + " Error Message: " + UtilityFunctions.RecursiveExceptionMessage(ex));
                 HandleException(ex, "PreProcessClientMessage");
             }
 
