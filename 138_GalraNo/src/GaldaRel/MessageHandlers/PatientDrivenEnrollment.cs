@@ -45,8 +45,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
                 }
 
 
-                // This throws when the practice is unknown, and the catch keeps bResult true, so
-                // processing goes on.
+                // This throws when the practice is unknown, and the catch sets bResult false, so
+                // processing stops.
                 GaldaRelPracticesCollection pcol = new GaldaRelPracticesCollection(cdb, this.m_GalraNoObject.NxPracticeId);
 
                 bResult = base.PreProcessServerMessage(cdb);
@@ -55,6 +55,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
             catch (Exception ex)
             {
                 base.HandleException(ex, "PreProcessServerMessage");
+                bResult = false;
             }
             return bResult;
         }
