@@ -419,6 +419,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
                     imageStrms[i].Close();
                     imageStrms[i].Dispose();
                 }
+                if (pdfdata == null)
+                    return false;
                 MessageFileAttachment attach = new MessageFileAttachment();
                 attach.FileBuffer = pdfdata;
                 attach.Folder = MessageHeader.Attachments[0].Folder;
@@ -501,6 +503,7 @@ namespace GalraNo.GaldaRel.MessageHandlers
 				//Set flag to avoid popup notification to the user 
 				ExceptionHandler.ShowGUI = false;
 				ExceptionHandler.HandleException(ex,Configuration.LogTargetName);
+				bretcode = false;
 			}
             output = standardOutput.ToString();
             errors = errorOutput.ToString();
