@@ -508,7 +508,7 @@ namespace GalraNo.NextMD.MessageHandlers
 
             x12Request.X12MessageHeader.InterchangeControlStandardsID = "U";
             x12Request.X12MessageHeader.RepetitionSeparator = Encoding.ASCII.GetString(new byte[] { (byte)31 });
-            x12Request.FunctionalGroupHeader.GroupControlNumber = "00401";
+            x12Request.X12MessageHeader.InterchangeControlVersionNumber = "00401";
             x12Request.FunctionalGroupHeader.Version = "004010X092A1";
             x12Request.TransactionSetHeader[0].ImplementationConventionReference = "004010X092A1";
             foreach (TransactionSetHeader tsHeader in x12Request.TransactionSetHeader)
@@ -598,7 +598,7 @@ namespace GalraNo.NextMD.MessageHandlers
                                     if (addInfo.ReferenceIdentificationQualifier == "6P")
                                     {
                                         addInfo.ReferenceIdentification = Erx.Utility.SubString(addInfo.ReferenceIdentification, 0, 30);
-                                        addInfo.Description = Erx.Utility.SubString(addInfo.ReferenceIdentification, 0, 80);
+                                        addInfo.Description = Erx.Utility.SubString(addInfo.Description, 0, 80);
                                     }
                                 }
                                 // A plan id entry is added from the plan description only when no
