@@ -41,6 +41,8 @@ namespace GalraNo.NextMD.MessageHandlers
         {
             bool bRes = true;
             string phrContent = string.Empty;
+            var prevLogTrace = Logger.LevelSettings.LogTrace;
+            var prevLogSql = Logger.LevelSettings.LogSQL;
             try
             {
                 string messageData = this.MessageHeader.Message;
@@ -318,6 +320,11 @@ namespace GalraNo.NextMD.MessageHandlers
             {
                 this.HandleException(ex, "ClientMessageSpecificProcessing");
                 bRes = false;
+            }
+            finally
+            {
+                Logger.LevelSettings.LogTrace = prevLogTrace;
+                Logger.LevelSettings.LogSQL = prevLogSql;
             }
 
             return bRes;
