@@ -28,8 +28,8 @@ namespace GalraNo.NextMD.MessageHandlers
         }
 
         /// <summary>
-        /// A failed base step is only traced around. Posting still goes ahead, and that flag is
-        /// overwritten only if an exception occurs.
+        /// A failed base step stops processing before any posting, and the failure is returned.
+        /// Otherwise the flag is overwritten only if an exception occurs.
         /// </summary>
         protected override bool ClientMessageSpecificProcessing(ClientDatabaseConnection cdb)
         {
@@ -39,10 +39,11 @@ namespace GalraNo.NextMD.MessageHandlers
             try
             {
                 success = base.ClientMessageSpecificProcessing(cdb);
-                if (success)
+                if (!success)
                 {
-                    Logger.Trace(Configuration.LogTargetName, this.m_GalraNoObject.ToHL7());
+                    return false;
                 }
+                Logger.Trace(Configuration.LogTargetName, this.m_GalraNoObject.ToHL7());
 
                 cp = this.ParentProcessor.CreateBizModel();
 
