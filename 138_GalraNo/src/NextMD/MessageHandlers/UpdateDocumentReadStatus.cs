@@ -39,13 +39,12 @@ namespace GalraNo.NextMD.MessageHandlers
 
             using (ClientDatabaseConnection conn = this.GetClientDBConnection())
             {
-                // Reads up to 100 export messages of every type, so DOC_HIST rows that sit beyond
-                // the first 100 are not seen.
-                NextMDExportMessageCollection msgs = new NextMDExportMessageCollection(conn, 100);
+                // Reads up to 100 export messages of type DOC_HIST.
+                NextMDExportMessageCollection msgs = new NextMDExportMessageCollection(conn, 100, new string[] { "DOC_HIST" });
                 foreach (NextMDExportMessage msg in msgs)
                 {
-                    // The collection is not filtered by type, so this check is the only thing that
-                    // keeps other types out.
+                    // Repeats the type check so the result holds only DOC_HIST messages even if
+                    // the collection returns other types.
                     if (msg.Type == "DOC_HIST")
                     {
                         messages.Add(msg);
@@ -70,7 +69,7 @@ namespace GalraNo.NextMD.MessageHandlers
             using (ClientDatabaseConnection conn = this.GetServerDBConnection())
             {
                 // On the server the type is passed to the collection and only 5 rows are read,
-                // unlike the client side.
+                // fewer than on the client side.
                 NextMDExportMessageCollection msgs = new NextMDExportMessageCollection(conn, 5, new string[] { "DOC_HIST" });
                 foreach (NextMDExportMessage msg in msgs)
                 {
