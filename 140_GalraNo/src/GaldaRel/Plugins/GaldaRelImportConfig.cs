@@ -173,7 +173,7 @@ namespace GalraNo.GaldaRel.Plugins
             bool rtn = true;
             try
             {
-                // The base settings are saved first, and a false result skips both settings below.
+                // The base settings are saved first, and a false result skips the settings below.
                 // The transaction is still opened and then aborted, so nothing further is written.
                 rtn = base.Save(ref cdb);
                 using (var transaction = new TransactionalBlock(cdb))
@@ -186,7 +186,11 @@ namespace GalraNo.GaldaRel.Plugins
                     {
                         rtn = SaveSetting(ref cdb, SettingsAwaitingProcessing, m_AwaitingProcessing.ToString());
                     }
-                    // Complete is only reached when the base save and both settings succeeded. Any
+                    if (rtn)
+                    {
+                        rtn = SaveSetting(ref cdb, SettingsRosettaLocation, m_RosettaBinaryFiles.ToString());
+                    }
+                    // Complete is only reached when the base save and all settings succeeded. Any
                     // false result aborts the transaction as a whole.
                     if (rtn)
                     {
@@ -202,7 +206,7 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                rtn = true;
+                rtn = false;
             }
             return rtn;
         }
