@@ -42,23 +42,28 @@ namespace GalraNo.GaldaRel.Plugins
 		/// <summary>
 		/// Marks unobserved task exceptions as observed so they cannot end the process. The tasks
 		/// started from GeneratePHR are never awaited. Creating an event source needs
-		/// administrative rights, so this handler can itself throw.
+		/// administrative rights, so writing the log entry can fail and is then skipped.
 		/// </summary>
 		private static void TaskScheduler_UnobservedTaskException(object sender, UnobservedTaskExceptionEventArgs e)
 		{
 			// Suppressing as thrown by Task sequencing in HandleMessageProcessing().
-			string logSource = "ZENDAVO Bulk Upload";
-			EventLog eventLog = new EventLog();
-
-			if (!EventLog.SourceExists(logSource))
-			{
-				EventLog.CreateEventSource(logSource, logSource);
-			}
-			eventLog.Source = logSource;
-			eventLog.EnableRaisingEvents = true;
-			eventLog.WriteEntry("Exception occured in TaskScheduler_UnobservedTaskException: " + e.Exception.Message);
-			eventLog.Close();
 			e.SetObserved();
+			string logSource = "ZENDAVO Bulk Upload";
+			try
+			{
+				using (EventLog eventLog = new EventLog())
+				{
+					if (!EventLog.SourceExists(logSource))
+					{
+						EventLog.CreateEventSource(logSource, logSource);
+					}
+					eventLog.Source = logSource;
+					eventLog.EnableRaisingEvents = true;
+					eventLog.WriteEntry("Exception occured in TaskScheduler_UnobservedTaskException: " + e.Exception.Message);
+					eventLog.Close();
+				}
+			}
+			catch { }
 		}
 
 		public const String ProcessorNoteId = "7FA8B8F1-9048-4A28-BEF6-C577F94274A9";
@@ -72,6 +77,9 @@ namespace GalraNo.GaldaRel.Plugins
 		private BlockingCollection<NGWebObject>					  m_ExportPipe = null;
 		private BlockingCollection<ExportAuditKeyValues>		  m_AuditPipe = null;
 		private BlockingCollection<ExportAuditKeyValues>		  m_FailedAuditPipe = null;
+
+		// save tasks started from GeneratePHR
+		private readonly ConcurrentQueue<Task> m_SaveTasks = new ConcurrentQueue<Task>();
 				
 		private string m_RosettaDir = String.Empty;
 		private string m_DBName = String.Empty;
@@ -286,11 +294,23 @@ namespace GalraNo.GaldaRel.Plugins
 					{
 						if (proc != null)
 						{
-							// The 20 second sleep gives Task.Factory tasks started from
-							// GeneratePHR time to enqueue their messages. Once CompleteAdding has
+							// Waits for the Task.Factory tasks started from GeneratePHR to
+							// finish enqueuing their messages. Once CompleteAdding has
 							// run, EnqueAuditMessage and EnqueExportMessage log and drop any later
 							// items.
-							Thread.Sleep(20000);
+							Task saveTask;
+							while (m_SaveTasks.TryDequeue(out saveTask))
+							{
+								try
+								{
+									saveTask.Wait();
+								}
+								catch (AggregateException saveEx)
+								{
+									ExceptionHandler.ShowGUI = false;
+									HandleException(saveEx, "Waiting for save tasks in HandleMessageProcessing");
+								}
+							}
 							//close the queue for new entries so writing tasks can complete successfully
 							m_ExportPipe.CompleteAdding();
 							m_AuditPipe.CompleteAdding();
@@ -537,8 +557,7 @@ namespace GalraNo.GaldaRel.Plugins
 				try
 				{ 
 					// Polls once a second until an engine is free. If the window closes first,
-					// reInd stays -1 and m_Proxys[-1] throws. The outer catch then marks the
-					// request failed.
+					// reInd stays -1 and the request is left pending.
 					while (reInd < 0 && IsInTimeInterval())
 					{
 						reInd = GetFreeEngine();
@@ -546,6 +565,10 @@ namespace GalraNo.GaldaRel.Plugins
 						{
 							Thread.Sleep(1000);
 						}
+					}
+					if (reInd < 0)
+					{
+						return;
 					}
 					
 
@@ -573,15 +596,15 @@ namespace GalraNo.GaldaRel.Plugins
 				//Saving and enqueing tasks are done on separate thread.
 				if (m_ParallelismLevel == 2)
 				{
-					Task.Factory.StartNew(() => { 
+					m_SaveTasks.Enqueue(Task.Factory.StartNew(() => { 
 												CreateExportRecords(req, phrDocument, outErrMsg);
-											}, TaskCreationOptions.PreferFairness);
+											}, TaskCreationOptions.PreferFairness));
 				}
 				else if (m_ParallelismLevel == 1)
 				{			
-					Task.Factory.StartNew(() => { 
+					m_SaveTasks.Enqueue(Task.Factory.StartNew(() => { 
 												CreateAndSaveExportMsgs(req, phrDocument, outErrMsg);
-				}															);
+				}															));
 			
 				}
 				else
@@ -1010,8 +1033,8 @@ namespace GalraNo.GaldaRel.Plugins
 		/// <summary>
 		/// Single consumer of the export pipe. It saves each object, exports it unless it is marked
 		/// "noexport", writes a PHI log for requests and frees document content. A failure in one
-		/// item's PHI or dispose step does not stop the loop. A failure in Save or Export ends this
-		/// consumer.
+		/// item's PHI or dispose step does not stop the loop. A failure in Save or Export is logged
+		/// and the consumer moves on to the next item.
 		/// </summary>
 		private void FetchExportMessages()
 		{ 
@@ -1023,6 +1046,8 @@ namespace GalraNo.GaldaRel.Plugins
 					{
 						// The connection is reused for the whole drain, so it is reopened if it
 						// has dropped between items.
+						try
+						{
 						if (!serverDB.IsConnected)
 						{
 							serverDB.DBConnection.Open();
@@ -1034,6 +1059,14 @@ namespace GalraNo.GaldaRel.Plugins
 						{
 
 							phrDoc.Export(serverDB, m_ServiceAccount);
+						}
+						}
+						catch (Exception e)
+						{
+							ExceptionHandler.ShowGUI = false;
+							ExceptionHandler.HandleException(e, LogTargetName);
+							Console.WriteLine(UtilityFunctions.RecursiveExceptionMessage(e));
+							continue;
 						}
                         
                         // Add PHI log record for the request
