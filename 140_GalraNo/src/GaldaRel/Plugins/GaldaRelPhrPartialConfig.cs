@@ -98,7 +98,7 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                // Unlike the request config, an exception here makes Save return false.
+                // As in the request config, an exception here makes Save return false.
                 success = false;
             }
 

@@ -117,8 +117,7 @@ namespace GalraNo.GaldaRel.Plugins
                         m_RosettaMapFile = val.Trim();
                         break;
 
-                    // The install location is read here but Save never writes it, so a value set
-                    // through the property only lasts until the process restarts.
+                    // The install location is read here and written by Save under the same key.
                     case SettingsRosettaLocation:
                     case "ROSETTALOCATIONS":
                         m_RosettaBinaryFiles = val.Trim();
@@ -179,8 +178,8 @@ namespace GalraNo.GaldaRel.Plugins
         }
                         
         /// <summary>
-        /// The base settings are saved first, outside the transaction below; only the map file and
-        /// processing folder are committed or rolled back together.
+        /// The base settings are saved first, outside the transaction below; only the map file,
+        /// install location and processing folder are committed or rolled back together.
         /// </summary>
         public override bool Save(ref ClientDatabaseConnection cdb)
         {
@@ -193,10 +192,11 @@ namespace GalraNo.GaldaRel.Plugins
                 using (TransactionalBlock transaction = new TransactionalBlock(cdb))
                 {
                     if (success) success = this.SaveSetting(ref cdb, SettingsRosettaMapFile, m_RosettaMapFile.ToString());
+                    if (success) success = this.SaveSetting(ref cdb, SettingsRosettaLocation, m_RosettaBinaryFiles.ToString());
                     if (success) success = this.SaveSetting(ref cdb, SettingsAwaitingProcessing, m_AwaitingProcessing.ToString());
 
-                    // The transaction is aborted when either setting fails to save, so the two
-                    // values are never stored one without the other.
+                    // The transaction is aborted when any setting fails to save, so the
+                    // values are never stored one without the others.
                     if (success)
                         transaction.Complete();
                     else transaction.Abort();                    
@@ -206,8 +206,8 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                // An exception still returns true, so callers cannot tell that saving failed.
-                success = true;
+                // An exception returns false, so callers can tell that saving failed.
+                success = false;
             }
 
             return success;
