@@ -156,9 +156,11 @@ namespace GalraNo.GaldaRel.Plugins
                 Monitor.Exit(GaldaRelPhrRequestProcessor.m_Lock);
             }
 
-            // If this query or the connection throws, the processing flag stays set, because
-            // nothing here clears it on that path.
+            // If this query, the connection or the agent setup throws, the processing flag is
+            // cleared before the exception is passed on.
             messages = null;
+            try
+            {
             using (ClientDatabaseConnection db = this.GetDBConnection())
             {
                 m_DBName = "PHRRequests_" + Config.DSNEntry.Dsn;
@@ -184,6 +186,15 @@ namespace GalraNo.GaldaRel.Plugins
             }
 
             SetupRosettaAgents();
+            }
+            catch
+            {
+                lock (GaldaRelPhrRequestProcessor.m_Lock)
+                {
+                    GaldaRelPhrRequestProcessor.m_IsProcessing = false;
+                }
+                throw;
+            }
             // A failed message is handled and logged on its own and does not stop the rest of the
             // batch.
             foreach (iGaldaRelMessage msg in messages)
