@@ -136,7 +136,7 @@ namespace GalraNo.GaldaRel.Plugins
                         }
                         catch
                         { }
-                        ASCIIEncoding encode = new ASCIIEncoding();
+                        UTF8Encoding encode = new UTF8Encoding();
                         string xml = null;
 
                         try
@@ -252,7 +252,7 @@ namespace GalraNo.GaldaRel.Plugins
 
                 // Create the MemoryStream to be used as the
                 // source.
-                MemoryStream ms = new MemoryStream(System.Text.Encoding.Default.GetBytes(xml));
+                MemoryStream ms = new MemoryStream(System.Text.Encoding.UTF8.GetBytes(xml));
                 if (ms.Length > 0)
                 {
                     // Load the document to be transformed.
@@ -261,11 +261,11 @@ namespace GalraNo.GaldaRel.Plugins
                     // Create the XslCompiledTransform and load the stylesheet.
                     XslCompiledTransform xslt = new XslCompiledTransform();
 
-                    MemoryStream msXSLT = new MemoryStream(System.Text.Encoding.Default.GetBytes(xsltPath));
+                    MemoryStream msXSLT = new MemoryStream(System.Text.Encoding.UTF8.GetBytes(xsltPath));
                     XmlReader reader = XmlReader.Create(msXSLT);
 
-                    // The document() function is off and embedded script is on.
-                    XsltSettings setting = new XsltSettings(false, true);
+                    // The document() function and embedded script are both off.
+                    XsltSettings setting = new XsltSettings(false, false);
 
                     xslt.Load(reader, setting, null);
 
