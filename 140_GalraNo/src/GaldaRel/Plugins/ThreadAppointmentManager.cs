@@ -24,7 +24,10 @@ namespace GalraNo.GaldaRel.Plugins
         {
             if (_AppointmentManagerService != null)
             {
-                _AppointmentManagerService.Close();
+                if (_AppointmentManagerService.State == CommunicationState.Faulted)
+                    _AppointmentManagerService.Abort();
+                else
+                    _AppointmentManagerService.Close();
                 _AppointmentManagerService = null;
             }
             if (_AppointmentManagerService == null)
