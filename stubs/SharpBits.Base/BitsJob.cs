@@ -56,6 +56,14 @@ namespace SharpBits.Base
             m_Files.Add(new KeyValuePair<string, string>(remoteName, localName));
         }
 
+        public BitsFiles EnumFiles()
+        {
+            BitsFiles files = new BitsFiles();
+            foreach (KeyValuePair<string, string> file in m_Files)
+                files.Add(new BitsFile(file.Value));
+            return files;
+        }
+
         public void Resume()
         {
             if (State != JobState.Suspended)
@@ -128,5 +136,19 @@ namespace SharpBits.Base
         {
             return Path.Combine(Path.GetDirectoryName(Path.GetFullPath(localName)), "BIT" + Path.GetFileName(localName) + ".tmp");
         }
+    }
+
+    public class BitsFile
+    {
+        internal BitsFile(string localName)
+        {
+            LocalName = localName;
+        }
+
+        public string LocalName { get; private set; }
+    }
+
+    public class BitsFiles : List<BitsFile>
+    {
     }
 }

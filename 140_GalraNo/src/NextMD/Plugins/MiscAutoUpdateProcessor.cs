@@ -131,7 +131,8 @@ namespace GalraNo.NextMD.Plugins
                         {
                             string sUpgradeLocation = m_RootDownloadFolder + Path.DirectorySeparatorChar.ToString() + m_sComponentName
                                                         + Path.DirectorySeparatorChar.ToString() + filesAvail.ReleaseVersion;
-                            if (Directory.Exists(sUpgradeLocation))
+                            if (Directory.Exists(sUpgradeLocation)
+                                && Array.TrueForAll(UpdateFiles, f => File.Exists(Path.Combine(sUpgradeLocation, f + ".txt"))))
                                 break;
                             Logger.Info(m_LogWriter, "Downloading and installing GalraNo Communication Services update files: " + filesAvail.ReleaseVersion);
 
@@ -265,7 +266,7 @@ namespace GalraNo.NextMD.Plugins
                         }
                         if (!File.Exists(Path.Combine(sDestination, fileName + ".txt")))
                         {
-                            File.Create(Path.Combine(sDestination, fileName + ".txt"));
+                            File.Create(Path.Combine(sDestination, fileName + ".txt")).Dispose();
                             BitsJob job = downloadManager.CreateJob(fileName, JobType.Download);
                             job.AddFile(compVersion.SourcePath + fileName, Path.Combine(sDestination, fileName));
                             job.MinimumRetryDelay = 20;
@@ -333,6 +334,15 @@ namespace GalraNo.NextMD.Plugins
             lock (m_DownloadManagerLock)
             {
                 Logger.Error(m_LogWriter, e.Job.DisplayName + "- Failed to download");
+                try
+                {
+                    foreach (BitsFile file in e.Job.EnumFiles())
+                        File.Delete(file.LocalName + ".txt");
+                }
+                catch (Exception fileEx)
+                {
+                    Logger.Error(m_LogWriter, "Error removing download marker: " + UtilityFunctions.RecursiveExceptionMessage(fileEx));
+                }
                 e.Job.Cancel();
                 Exception ex = new Exception(e.Job.DisplayName + "- Failed to download");
                 Logger.Error(m_LogWriter, "Error downloading file: " + ex.Message);
@@ -347,6 +357,15 @@ namespace GalraNo.NextMD.Plugins
             lock (m_DownloadManagerLock)
             {
                 Logger.Error(m_LogWriter, e.Job.DisplayName + "- Failed to connect");
+                try
+                {
+                    foreach (BitsFile file in e.Job.EnumFiles())
+                        File.Delete(file.LocalName + ".txt");
+                }
+                catch (Exception fileEx)
+                {
+                    Logger.Error(m_LogWriter, "Error removing download marker: " + UtilityFunctions.RecursiveExceptionMessage(fileEx));
+                }
                 e.Job.Cancel();
                 Exception ex = new Exception(e.Job.DisplayName + "- Failed to connect");
                 Logger.Error(m_LogWriter, "Error downloading file: " + ex.Message);
