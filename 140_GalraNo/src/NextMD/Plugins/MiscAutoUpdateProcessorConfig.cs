@@ -80,8 +80,8 @@ namespace GalraNo.NextMD.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(e);
-                // Failures are logged, yet Save still reports success.
-                blnReturn = true;
+                // Failures are logged and Save reports failure.
+                blnReturn = false;
             }
             return blnReturn;
         }
