@@ -220,7 +220,7 @@ namespace GalraNo.NextMD.Plugins
             {
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex);
-                Retval = true;
+                Retval = false;
             }
             return Retval;
         }
