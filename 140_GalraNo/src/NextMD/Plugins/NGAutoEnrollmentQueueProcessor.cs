@@ -201,8 +201,8 @@ namespace GalraNo.NextMD.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(e, cMessage);
-                // Errors are logged but Save still reports success.
-                blnReturn = true;
+                // Errors are logged and Save reports failure.
+                blnReturn = false;
             }
             return blnReturn;
         }
@@ -516,8 +516,8 @@ namespace GalraNo.NextMD.Plugins
 
         /// <summary>
         /// Each rule overwrites sErrorMessage, so only the last failing rule's message is returned.
-        /// The length checks run even when a field was found missing, so a null user name, password
-        /// or answer throws NullReferenceException, which the caller logs per person.
+        /// A missing user name or password returns at once. The other length checks run even when a
+        /// field was found missing, so a null answer throws NullReferenceException, which the caller logs per person.
         /// </summary>
         private bool ValidateData(NextMDPersonToAutoEnroll itemToValidate, out string sErrorMessage)
         {
@@ -527,7 +527,7 @@ namespace GalraNo.NextMD.Plugins
             if (string.IsNullOrEmpty(itemToValidate.UserName) || string.IsNullOrEmpty(itemToValidate.Password))
             {
                 sErrorMessage = "Missing user name or password";
-                sResult = false;
+                return false;
             }
 
             if (string.IsNullOrEmpty(itemToValidate.SecurityQuestionAnswer))
