@@ -230,7 +230,11 @@ namespace GalraNo.NextMD.Plugins
                             else
                             {
                                 if (serverResult == null)
+                                {
                                     base.FireEvent("NULL RESULT MESSAGE!", enumQueueProcessorMessageType.Error);
+                                    iMessage.PostProcessClientMessage(conn, false, "NULL RESULT MESSAGE!");
+                                    throw new Exception("NULL RESULT MESSAGE!");
+                                }
 
                                 // A result that is not successful still goes on to
                                 // post-processing, with WasSuccessful false, after the notice is
@@ -451,7 +455,11 @@ namespace GalraNo.NextMD.Plugins
                             else
                             {
                                 if (serverResult == null)
+                                {
                                     base.FireEvent("NULL RESULT MESSAGE!", enumQueueProcessorMessageType.Error);
+                                    iMessage.PostProcessClientMessage(conn, false, "NULL RESULT MESSAGE!");
+                                    throw new Exception("NULL RESULT MESSAGE!");
+                                }
 
                                 if (!serverResult.WasSuccessful)
                                 {
