@@ -198,6 +198,7 @@ namespace GalraNo.NextMD.Plugins
                             // The error text is cleared per enterprise so that a failure message
                             // from an earlier enterprise is not reported again.
                             trans.LastErrorMessage = String.Empty;
+                            msgProcessingStatus.Clear();
 
                             // Fetch The Messages From the Server
                             try
@@ -701,6 +702,7 @@ namespace GalraNo.NextMD.Plugins
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex, m_LogName);
                 MoveToFailedFolder(msg);
+                success = false;
             }
             finally
             {
@@ -793,6 +795,7 @@ namespace GalraNo.NextMD.Plugins
                 msg.SendAttempts += 1;
                 msg.ErrorMessage = result + " " + trans.LastErrorMessage;
                 messageQueueHandler.IncrementProcessAttemptCount(msg.Id, msg.ErrorMessage);
+                success = false;
             }
             finally
             {
