@@ -211,7 +211,7 @@ namespace GalraNo.NextMD.Plugins
             {
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
                 GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(e);
-                r = true;
+                r = false;
             }
             return r;
         }
