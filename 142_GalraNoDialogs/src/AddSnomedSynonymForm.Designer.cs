@@ -278,7 +278,7 @@ namespace GalraNo.Dialogs
             // 
             // AddSnomedSynonymForm
             // 
-            this.AcceptButton = this.btnCancel;
+            this.AcceptButton = this.btnOk;
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.CancelButton = this.btnCancel;
