@@ -272,10 +272,15 @@ namespace GalraNo.Dialogs
 					this.UserSynonymsNode.ExpandAll();
 				}
 				// The default name is "Synonym N", where N is one more than the count of all tree
-				// nodes, including group nodes. With 3 group nodes and 2 children that gives
-				// "Synonym 6". The name can still clash with an existing one, and
-				// ValidateLabelEdit checks for that once the label is edited.
+				// nodes, including group nodes, raised further while that key is already in the
+				// tree. With 3 group nodes and 2 children that gives "Synonym 6". The name can
+				// still clash with an existing one, and ValidateLabelEdit checks for that once
+				// the label is edited.
 				int iNodeCount = UltraTree1.GetNodeCount(true);
+				while (UltraTree1.GetNodeByKey("Synonym " + (iNodeCount + 1).ToString()) != null)
+				{
+					iNodeCount++;
+				}
 				string NewSynonymText = "Synonym " + (iNodeCount + 1).ToString();
 
 				ISnomedSynonym NewSynonym = this.CreateSnomedUserSynonym();
@@ -335,8 +340,12 @@ namespace GalraNo.Dialogs
 					this.PracticeSynonymsNode.ExpandAll();
 				}
 				// This uses the same default naming as the user add: "Synonym " followed by the
-				// tree-wide node count plus one.
+				// tree-wide node count plus one, raised further while that key is taken.
 				int iNodeCount = UltraTree1.GetNodeCount(true);
+				while (UltraTree1.GetNodeByKey("Synonym " + (iNodeCount + 1).ToString()) != null)
+				{
+					iNodeCount++;
+				}
 				string NewSynonymText = "Synonym " + (iNodeCount + 1).ToString();
 
 				ISnomedSynonym NewSynonym = this.CreateSnomedPracticeSynonym();
