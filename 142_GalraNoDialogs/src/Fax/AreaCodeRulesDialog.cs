@@ -529,7 +529,7 @@ namespace GalraNo.Dialogs.Fax
                     SmartRow dr = sdtAreaCodeRules.NewRow();
 
                     dr["area_code"] = new SmartValue(txtAreaCode.Text);
-                    dr["dial_prefix"] = new SmartValue(txtDial.Text);
+                    dr["dial_prefix"] = new SmartValue(chkDial.Checked ? txtDial.Text : string.Empty);
                     dr["dial_area_code"] = new SmartValue(chkInclude.Checked ? "1" : "0");
                     dr["created_by"] = new SmartValue(msUserID);
                     dr["create_timestamp"] = new SmartValue(DateTime.Now); 
@@ -541,7 +541,7 @@ namespace GalraNo.Dialogs.Fax
 
 				// The list item is added only after the table row has been added. If the row
 				// fails, the list never shows it.
-				lvAreaCode.Items.Add(AreaCodeRuleItem(txtAreaCode.Text, txtDial.Text, chkInclude.Checked));
+				lvAreaCode.Items.Add(AreaCodeRuleItem(txtAreaCode.Text, (chkDial.Checked ? txtDial.Text : string.Empty), chkInclude.Checked));
 				// Marks the dialog so the Closing handler saves the change.
 				mbDirty = true;
 			}
@@ -564,7 +564,7 @@ namespace GalraNo.Dialogs.Fax
                 // renamed first. Every later lookup must use the new code. Reordering these lines
                 // would make the later Find calls miss the row.
                 sdtAreaCodeRules.Find(lvAreaCode.SelectedItems[0].Text)["area_code"] = new SmartValue(txtAreaCode.Text);
-                sdtAreaCodeRules.Find(txtAreaCode.Text)["dial_prefix"] = new SmartValue(txtDial.Text);
+                sdtAreaCodeRules.Find(txtAreaCode.Text)["dial_prefix"] = new SmartValue(chkDial.Checked ? txtDial.Text : string.Empty);
                 SmartRow sr = sdtAreaCodeRules.Find(txtAreaCode.Text);
                 sr["dial_area_code"] = new SmartValue(chkInclude.Checked ? "1" : "0");
                 sdtAreaCodeRules.Find(txtAreaCode.Text)["modified_by"] = new SmartValue(msUserID); 
@@ -572,7 +572,7 @@ namespace GalraNo.Dialogs.Fax
 
 				// The selected list item is replaced in place so its hidden prefix and flag
 				// columns match the edited row.
-				lvAreaCode.Items[lvAreaCode.SelectedIndices[0]] = AreaCodeRuleItem(txtAreaCode.Text, txtDial.Text, chkInclude.Checked);
+				lvAreaCode.Items[lvAreaCode.SelectedIndices[0]] = AreaCodeRuleItem(txtAreaCode.Text, (chkDial.Checked ? txtDial.Text : string.Empty), chkInclude.Checked);
 
 				cmdUpdate.Enabled = false;
 				cmdNew.Enabled = false;
