@@ -59,7 +59,7 @@ namespace GalraNo.Dialogs
 
         public override bool AddToTrackedProblems
         {
-            get { return chkMultiSelectAddToTrackedProblems.Checked; }
+            get { return m_AllowAddToTrackingList && chkMultiSelectAddToTrackedProblems.Checked; }
         }
 
         #endregion PublicProperties
