@@ -487,7 +487,7 @@ namespace GalraNo.Dialogs.PharmacyDownload.Presenter
 
             PharmacyData pdTemp;
             try { pdTemp = _model.ExistingSurescriptsPharmacies.First(dpTemp => dp.NCPDPID.Equals(dpTemp.NCPDPID)); }
-            catch (InvalidOperationException) { return false; }
+            catch (InvalidOperationException) { pdTemp = null; }
 
             // The map is removed whether or not a local eRx record exists, so an expired pharmacy
             // can no longer be routed through an old mapping.
