@@ -93,11 +93,12 @@ namespace GalraNo.Dialogs.PharmacyDownload.Presenter
 
                 // The radius is rounded to a whole number. Convert.ToInt32 rounds halves to even,
                 // so 2.5 becomes 2 and 3.5 becomes 4.
-                var p = new ZipCodeRadiusPair(sZip, System.Convert.ToInt32(dRadius)); this._model.ZipCodeRadiusPairs.Add(p);
+                var p = new ZipCodeRadiusPair(sZip, System.Convert.ToInt32(dRadius));
 
                 // The save below writes only while IsDirty is set, so it has to be set first.
                 this._model.IsDirty = true;
                 SaveZipRadiusPair(p);
+                this._model.ZipCodeRadiusPairs.Add(p);
                 return true;
             }
             catch (Exception ex)
