@@ -298,7 +298,6 @@ namespace GalraNo.Dialogs
             finally
             {
                 brush.Dispose();
-                g.Dispose();
             }
         }
         #endregion
