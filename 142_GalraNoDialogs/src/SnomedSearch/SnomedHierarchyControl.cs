@@ -72,6 +72,7 @@ namespace GalraNo.Dialogs.SnomedSearch
         {
             mConceptId = string.Empty;
             mFullySpecifiedName = string.Empty;
+            mSnomedRow = null;
             this.ultraTree1.Nodes.Clear();
         }
 
