@@ -29,10 +29,10 @@ namespace GalraNo.Dialogs
 
         #region "Properties"
         /// <summary>
-        /// Reads the checkbox even when it is hidden. The designer checks it by default, so this is
-        /// true when adding to tracked problems is not allowed.
+        /// Reads the checkbox only when adding to tracked problems is allowed; otherwise this is
+        /// false, even though the designer checks the box by default.
         /// </summary>
-        public virtual bool AddToTrackedProblems { get { return chkAddToTrackedProblems.Checked; } }
+        public virtual bool AddToTrackedProblems { get { return this.m_AllowAddToTrackingList && chkAddToTrackedProblems.Checked; } }
         #endregion "Properties"
 
         #region "Constructors"
@@ -331,6 +331,7 @@ namespace GalraNo.Dialogs
             this.btnShowInHierarchy.Size = new System.Drawing.Size(166, 22);
             this.btnShowInHierarchy.TabIndex = 19;
             this.btnShowInHierarchy.Text = "Show Selection in Hierarchy";
+            this.btnShowInHierarchy.Click += new System.EventHandler(this.btnShowInHierarchy_Click);
             // 
             // btnClear
             // 
@@ -352,6 +353,7 @@ namespace GalraNo.Dialogs
             this.btnClear.Size = new System.Drawing.Size(101, 22);
             this.btnClear.TabIndex = 20;
             this.btnClear.Text = "Clear Hierarchy";
+            this.btnClear.Click += new System.EventHandler(this.btnClear_Click);
             // 
             // splitContainer3
             // 
