@@ -322,6 +322,7 @@ namespace GalraNo.Dialogs
 
 			m_AvailableColumnNames = new List<DataGridViewColumn>();
 			this.CancelButton = this.btnCancel;
+			this.AcceptButton = this.btnSelect;
 			m_EncounterDate = encounterDate;
 			m_ConceptId = conceptId;
 			m_SnomedDescription = snomedDescription;
@@ -466,7 +467,7 @@ namespace GalraNo.Dialogs
 				smartParams.Add(new SmartParam("pi_encounter_date", m_EncounterDate));
                 smartParams.Add(new SmartParam("pi_user", m_UserId));
                 smartParams.Add(new SmartParam("pi_diag_lib_id", m_DiagnosisCodeLibId));
-                smartParams.Add(new SmartParam("pi_practice_id ", m_PracticeId));
+                smartParams.Add(new SmartParam("pi_practice_id", m_PracticeId));
 
                 using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
 				{
