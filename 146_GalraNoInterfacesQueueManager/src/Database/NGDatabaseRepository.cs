@@ -326,8 +326,8 @@ namespace GalraNo.Interfaces.QueueManager.Database
             // The update is tried first; only when it changes no rows is a new cross-reference
             // inserted, keyed on the external id and external system id.
             int result = this.UpdatePatientXRef(userId, personId, externalPersonId, externalSystemId);
-            // UpdatePatientXRef also returns 0 when it throws, so a failed update leads to an
-            // insert attempt.
+            // UpdatePatientXRef returns -1 when it throws, so a failed update does not lead to
+            // an insert attempt.
             if (result == 0)
             {
                 this.InsertPatientXRef(userId, personId, externalPersonId, externalSystemId);
@@ -364,7 +364,7 @@ namespace GalraNo.Interfaces.QueueManager.Database
         }
 
         /// <summary>
-        /// Returns the number of rows changed, or 0 on any failure after logging it.
+        /// Returns the number of rows changed, or -1 on any failure after logging it.
         /// </summary>
         private int UpdatePatientXRef(string userId, string personId, string externalPersonId, string externalSystemId)
         {
@@ -395,7 +395,7 @@ namespace GalraNo.Interfaces.QueueManager.Database
             catch (Exception exception)
             {
                 this.logger.Error("NGDatabaseRepository.UpdatePatientXRef threw exception: " + exception);
-                return 0;
+                return -1;
             }
             finally
             {
