@@ -288,10 +288,10 @@ namespace GalraNo.Interfaces.QueueManager.IREM.Edit
             }
 
             XmlNode allergyNode = allergyNodes[allergyIndex];
-            // The copies are appended at the end of the first allergies element, so the replaced
-            // allergy loses its place in the order and may move to another encounter.
-            RemoveAllergyNode(allergyIndex);
+            // The copies are appended at the end of the allergy's own allergies element, so the
+            // replaced allergy loses its place in the order but stays in its encounter.
             CopyAndAppendAllergyNode(allergyNode, newAllergies);
+            RemoveAllergyNode(allergyIndex);
         }
 
         public void RemoveAllergyNode(int indexToChange)
@@ -304,7 +304,7 @@ namespace GalraNo.Interfaces.QueueManager.IREM.Edit
                 logger.Info("IRemEditor.ChangeAllergy(" + indexToChange + ") returning unmodified IREM.");
                 return;
             }
-            XmlNode allergiesNode = xmlDocument.SelectSingleNode("//iREM/encounters/encounter/allergies");
+            XmlNode allergiesNode = allergyNodes[indexToChange].ParentNode;
             //Remove the original
             allergiesNode.RemoveChild(allergyNodes[indexToChange]);
         }
@@ -322,7 +322,7 @@ namespace GalraNo.Interfaces.QueueManager.IREM.Edit
                 return;
             }
 
-            XmlNode allergiesNode = xmlDocument.SelectSingleNode("//iREM/encounters/encounter/allergies");
+            XmlNode allergiesNode = sourceAllergy.ParentNode;
             foreach (Allergy newAllergy in newAllergies)
             {
                 // Each clone starts as a copy of the removed allergy, so fields that
@@ -380,18 +380,17 @@ namespace GalraNo.Interfaces.QueueManager.IREM.Edit
         }
 
         /// <summary>
-        /// Clears by position through ChangeLabOrderNumber. That method counts labOrder elements,
-        /// while this list holds only orderNumber elements, so the two line up only when every lab
-        /// order already has an order number.
+        /// Clears by position through ChangeLabOrderNumber. Both count labOrder elements, and only
+        /// lab orders that already have an order number are cleared.
         /// </summary>
         public void ClearAllLabOrderNumbers()
         {
-            XmlNodeList orderNumberNodes = xmlDocument.SelectNodes("//iREM/encounters/encounter/labs/labOrder/orderNumber");
+            XmlNodeList orderNumberNodes = GetLabOrderNodeList();
 
             for (int i = 0; i < orderNumberNodes.Count; i++)
             {
-                XmlNode orderNumberNode = orderNumberNodes[i];
-                this.ChangeLabOrderNumber(i, string.Empty);
+                XmlNode orderNumberNode = orderNumberNodes[i].SelectSingleNode("orderNumber");
+                if (orderNumberNode != null) { this.ChangeLabOrderNumber(i, string.Empty); }
             }
         }
 
@@ -566,6 +565,11 @@ namespace GalraNo.Interfaces.QueueManager.IREM.Edit
         /// </summary>
         private bool EncounterProviderIdIsBlank()
         {
+            if (this.GetEncounterNodeList().Count == 0)
+            {
+                return true;
+            }
+
             var encProviderNodes = this.EncounterProviderNodes();
 
             if (encProviderNodes == null || encProviderNodes.Count == 0)
