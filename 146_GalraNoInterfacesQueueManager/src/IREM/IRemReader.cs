@@ -751,11 +751,23 @@ namespace GalraNo.Interfaces.QueueManager.IREM
         private HieDocument CreateHieDocumentImageIfExists(XmlNode content)
         {
             var hieDocument = new HieDocument();
-            var asciiString = EncodingHelper.GetAsciiStringFromBase64String(content.InnerText);
+            XDocument iremDocument;
+            try
+            {
+                var asciiString = EncodingHelper.GetAsciiStringFromBase64String(content.InnerText);
 
-            if (string.IsNullOrEmpty(asciiString)) return null;
+                if (string.IsNullOrEmpty(asciiString)) return null;
 
-            var iremDocument = XDocument.Parse(asciiString);
+                iremDocument = XDocument.Parse(asciiString);
+            }
+            catch (FormatException)
+            {
+                return null;
+            }
+            catch (XmlException)
+            {
+                return null;
+            }
             var iremContentNode = iremDocument.Elements();
 
             // Takes the first text element whose parent is nonXMLBody, matching on local names so
