@@ -948,6 +948,7 @@ namespace GalraNo.Interfaces.QueueManager
                 return;
             }
 
+            this.InterfaceQueueRibbon.Tools["ButtonTool1"].SharedProps.Enabled = true;
             if (this.orphanedRecordsExist)
             {
                 this.SetOrphanedViewButtonToAlert();
