@@ -152,9 +152,15 @@ namespace GalraNo.Interfaces.QueueManager
                 // BeginUpdate and EndUpdate suppress repainting while the whole tree is rebuilt.
                 // ExpandAll runs after EndUpdate so that every node is shown expanded.
                 this.detailTree.BeginUpdate();
-                this.detailTree.Nodes.Clear();
-                this.BuildTree();
-                this.detailTree.EndUpdate();
+                try
+                {
+                    this.detailTree.Nodes.Clear();
+                    this.BuildTree();
+                }
+                finally
+                {
+                    this.detailTree.EndUpdate();
+                }
                 this.detailTree.ExpandAll();
             }
             catch (Exception ex)
