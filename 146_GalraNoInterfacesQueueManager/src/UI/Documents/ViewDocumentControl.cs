@@ -73,7 +73,17 @@ namespace GalraNo.Interfaces.QueueManager.UI.Documents
 
             if (displayedControl == null || displayedControl.GetType() != newDocumentControl.GetType())
             {
+                Control[] removedControls = new Control[this.Controls.Count];
+                this.Controls.CopyTo(removedControls, 0);
                 this.Controls.Clear();
+
+                if (displayedControl == null)
+                {
+                    foreach (Control designerControl in removedControls)
+                    {
+                        designerControl.Dispose();
+                    }
+                }
                 this.SuspendLayout();
 
                 displayedControl = newDocumentControl;
