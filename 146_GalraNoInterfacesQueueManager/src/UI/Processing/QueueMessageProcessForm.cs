@@ -35,6 +35,7 @@ namespace GalraNo.Interfaces.QueueManager.UI.Processing
             // Progress calls arrive on the worker thread started in the Shown handler, so each one
             // is marshalled back to the UI thread.
             MessageReprocessor.ProgressReporter = this;
+            this.FormClosing += QueueMessageProcessForm_FormClosing;
         }
 
         #endregion //Constructors
@@ -44,6 +45,7 @@ namespace GalraNo.Interfaces.QueueManager.UI.Processing
         ReprocessBusinessLogic MessageReprocessor { get; set; }
         public List<IMessage> MessageList { get; set; }
         public ReprocessResult ReprocessResult { get; set; }
+        bool reprocessing;
 
         #endregion //Properties
 
@@ -54,7 +56,16 @@ namespace GalraNo.Interfaces.QueueManager.UI.Processing
             // Starting it from Shown means the window handle already exists when BeginInvoke is
             // called.
             System.Threading.Thread t = new System.Threading.Thread(ReprocessMessages);
+            reprocessing = true;
             t.Start();
+        }
+
+        private void QueueMessageProcessForm_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            if (reprocessing && e.CloseReason == CloseReason.UserClosing)
+            {
+                e.Cancel = true;
+            }
         }
 
         void ReprocessMessages()
@@ -90,6 +101,7 @@ namespace GalraNo.Interfaces.QueueManager.UI.Processing
                 return;
             }
 
+            reprocessing = false;
             this.Close();
         }
 
