@@ -38,7 +38,7 @@ namespace GalraNo.Interfaces.QueueManager.Xml
                 transformer = new XslCompiledTransform();
                 try
                 {
-                    transformer.Load(NGXSL, new XsltSettings(true, false), null);
+                    transformer.Load(XmlReader.Create(Assembly.ReflectionOnlyLoadFrom("GalraNo.Interfaces.Common.dll").GetManifestResourceStream(resourceName)));
                 }
                 catch (Exception)
                 {
