@@ -103,14 +103,19 @@ namespace GalraNo.Interfaces.ImmServiceAdmin.ConfigData
 			    agents.AppendChild(MakeAgent(doc, settings));
 		    }
 
-		    // The options loaded earlier are reused, so the save becomes an update. With none
-		    // loaded, a new record is made.
-		    if (m_immRegistryConfigOptions == null)
+		    // The options for this user are read again under the lock, so the save becomes an
+		    // update when a record exists. With none stored, a new record is made.
+		    lock (m_optionsLock)
 		    {
-			    m_immRegistryConfigOptions = new ImmRegistryConfigOptions();
+			    SetThreadDataSlots("ImmServiceAdmin.Configuration.SaveRegistrySettings", string.Empty);
+			    m_immRegistryConfigOptions = GetImmRegistryConfigOptions(userID);
+			    if (m_immRegistryConfigOptions == null)
+			    {
+				    m_immRegistryConfigOptions = new ImmRegistryConfigOptions();
+			    }
+			    m_immRegistryConfigOptions.RegistryConfigurations = doc.InnerXml;
+			    SaveImmRegistryConfigOptions(userID);
 		    }
-		    m_immRegistryConfigOptions.RegistryConfigurations = doc.InnerXml;
-		    SaveImmRegistryConfigOptions(userID);
  
 		    return true;
 	    }
@@ -135,16 +140,19 @@ namespace GalraNo.Interfaces.ImmServiceAdmin.ConfigData
 		    // reads the database.
 		    SetThreadDataSlots("ImmServiceAdmin.Configuration.LoadAgentSettings", registryID);
 
-		    m_immRegistryConfigOptions = GetImmRegistryConfigOptions(userId);
-		    if (m_immRegistryConfigOptions != null)
+		    lock (m_optionsLock)
 		    {
-			    // Stored options take priority. The empty template is used only when no record
-			    // exists.
-			    doc.LoadXml(m_immRegistryConfigOptions.RegistryConfigurations);
-		    }
-		    else
-		    {
-			    doc.LoadXml(defaultConfiguration);
+			    m_immRegistryConfigOptions = GetImmRegistryConfigOptions(userId);
+			    if (m_immRegistryConfigOptions != null)
+			    {
+				    // Stored options take priority. The empty template is used only when no record
+				    // exists.
+				    doc.LoadXml(m_immRegistryConfigOptions.RegistryConfigurations);
+			    }
+			    else
+			    {
+				    doc.LoadXml(defaultConfiguration);
+			    }
 		    }
 		
             // Only agents under galranoQuerriesSection/agents are read, which matches the
@@ -178,6 +186,7 @@ namespace GalraNo.Interfaces.ImmServiceAdmin.ConfigData
             // The key names here must match the ones ParseRegistryInfo looks for. The key
             // "PatientIDTypeCode" is stored from PatientIDTypeOption.
             agent.AppendChild(MakeAdd(doc, "VersionID", registryAgent.VersionID));
+            agent.AppendChild(MakeAdd(doc, "InterfaceUserID", registryAgent.InterfaceUserID));
             agent.AppendChild(MakeAdd(doc, "ProviderIDOption", registryAgent.ProviderIDOption));
             agent.AppendChild(MakeAdd(doc, "LocationIDOption", registryAgent.LocationIDOption));
             agent.AppendChild(MakeAdd(doc, "EncounterIDOption", registryAgent.EncounterIDOption));
@@ -504,10 +513,11 @@ namespace GalraNo.Interfaces.ImmServiceAdmin.ConfigData
 	    private static string m_dbUserID  = string.Empty;
 	    private static string m_dbPassword = string.Empty;
 	    /// <summary>
-	    /// This is shared static state across all requests and users. Load and save both depend on
-	    /// it, in that order.
+	    /// This is shared static state across all requests and users. Load and save use it only
+	    /// while holding m_optionsLock.
 	    /// </summary>
 	    private static ImmRegistryConfigOptions m_immRegistryConfigOptions = null;
+	    private static readonly object m_optionsLock = new object();
 
         internal static ImmRegistryConfigOptions ConfigurationOptions
 	    { 
