@@ -348,7 +348,7 @@ namespace GalraNo.Interfaces.ImmServiceAdmin
                 }
             }
 
-            return errorMsg;
+            return "Registry settings not found for: " + agentName;
         }
 
         private void ReadConfigurationSettingsIntoPage()
