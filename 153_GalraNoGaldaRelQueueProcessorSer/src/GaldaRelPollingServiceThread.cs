@@ -90,8 +90,10 @@ namespace GalraNo.GaldaRel.QueueProcessorService
         public void Resume() {
             try {
                 Logger.Info(LOG_FILE_NAME, "Resuming Thread");
-                // A thread that has already run cannot be started again, so this only works if
-                // Start was never called.
+                // A thread that has already run cannot be started again, so a finished one is
+                // replaced by a new one.
+                if ((HostThread.ThreadState & ThreadState.Stopped) != 0)
+                    HostThread = new Thread(this.RemoteHostThread);
                 HostThread.Start();
             }
             catch(Exception ex) {
