@@ -254,13 +254,14 @@ namespace GalraNo.GaldaRel.QueueProcessorService
             File.WriteAllText(Path.Combine(UtilityFunctions.GetExecutableFolder(), VERSION_CHECK_FILE), UtilityFunctions.GetAssemblyVersion(this.GetType()));
         }
         /// <summary>
-        /// Clears every file and folder in the temp path of the service account, not just ones this
-        /// service made; items in use are skipped silently.
+        /// Clears every file and folder in this service's own subfolder of the temp path; items in
+        /// use are skipped silently.
         /// </summary>
         private void DeleteTempFiles() {
             try {
+                string serviceTempPath = Path.Combine(Path.GetTempPath(), this.ServiceName);
                 // Delete all temporary files in the temp directory
-                string[] files = Directory.GetFiles(Path.GetTempPath());
+                string[] files = Directory.GetFiles(serviceTempPath);
                 foreach (string tempFile in files) {
                     try {
                         if (File.Exists(tempFile)) {
@@ -271,7 +272,7 @@ namespace GalraNo.GaldaRel.QueueProcessorService
                 }
 
                 // Delete all temporary directories
-                string[] tempDirs = Directory.GetDirectories(Path.GetTempPath());
+                string[] tempDirs = Directory.GetDirectories(serviceTempPath);
                 foreach (string tempDir in tempDirs) {
                     try {
                         Directory.Delete(tempDir, true);
