@@ -126,29 +126,34 @@ namespace GalraNo.Interfaces.LabResultsEntry
         {
             string sql = "SELECT abnorm_flags FROM lab_results_obx WHERE person_id = @personId AND unique_obr_num = @obrNum AND (delete_ind <> 'Y' OR delete_ind is null)";
 
-            int iLabPriority;
+            int iLabPriority = 2;
             string strLabPriority;
             using (DatabaseClient client = new DatabaseClient(InstanceMgr.ProcessInstance))
             {
-                SmartValue labValue = client.ExecuteSmartValue(sql, new SmartParam("@personId", PersonID), new SmartParam("@obrNum", ObrNum));
-                // A missing or NULL flag is treated as normal priority "2".
-                if (labValue.IsNull)
+                SmartDataTable table = new SmartDataTable(sql, client, new SmartParam("@personId", PersonID), new SmartParam("@obrNum", ObrNum));
+                for (int row = 0; row < table.Count && iLabPriority == 2; ++row)
                 {
-                    return "2";
-                }
-                strLabPriority = labValue.GetString();
-            }
+                    SmartRow theRow = table[row];
+                    SmartValue labValue = theRow[0];
+                    // A missing or NULL flag is treated as normal priority "2".
+                    if (labValue.IsNull)
+                    {
+                        continue;
+                    }
+                    strLabPriority = labValue.GetString();
 
-            // Any one of these abnormal flags makes the task priority "1". Every other value,
-            // including an empty one, gives "2". The comparison is exact and case-sensitive
-            // against the stored text.
-            if (strLabPriority == "H" || strLabPriority == "HH" || strLabPriority == ">" ||
-                strLabPriority == "L" || strLabPriority == "LL" || strLabPriority == "<" ||
-                strLabPriority == "A" || strLabPriority == "AA" ||
-                strLabPriority == "U" || strLabPriority == "D" || strLabPriority == "B" || strLabPriority == "W" || strLabPriority == "R" || strLabPriority == "I")
-                iLabPriority = 1;
-            else
-                iLabPriority = 2;
+                    // Any one of these abnormal flags makes the task priority "1". Every other value,
+                    // including an empty one, gives "2". The comparison is exact and case-sensitive
+                    // against the stored text.
+                    if (strLabPriority == "H" || strLabPriority == "HH" || strLabPriority == ">" ||
+                        strLabPriority == "L" || strLabPriority == "LL" || strLabPriority == "<" ||
+                        strLabPriority == "A" || strLabPriority == "AA" ||
+                        strLabPriority == "U" || strLabPriority == "D" || strLabPriority == "B" || strLabPriority == "W" || strLabPriority == "R" || strLabPriority == "I")
+                        iLabPriority = 1;
+                    else
+                        iLabPriority = 2;
+                }
+            }
 
             return iLabPriority.ToString();
         }
@@ -542,8 +547,8 @@ namespace GalraNo.Interfaces.LabResultsEntry
             // ERROR is returned.
             if (updatePriority || newDesc != curDesc)
             {
-                string sql2 = "UPDATE user_todo_list SET task_priority={0}, task_desc={1} WHERE user_id = {2} AND pat_acct_id = {3} AND task_id = {4}";
-                cmd = conn.CreateCommand(CommandType.Text, Globals.Instance.Transaction, sql2, "priority1", "desc1", "user1", "person1", "task1");
+                string sql2 = "UPDATE user_todo_list SET task_priority={0}, task_desc={1} WHERE (user_id = {2} OR EXISTS (SELECT 1 FROM todo_assign WHERE todo_assign.task_id = user_todo_list.task_id AND todo_assign.assigned_to = {5})) AND pat_acct_id = {3} AND task_id = {4}";
+                cmd = conn.CreateCommand(CommandType.Text, Globals.Instance.Transaction, sql2, "priority1", "desc1", "user1", "person1", "task1", "user2");
                 AddCharParam(cmd, "priority1", TodoPriority);
                 parm = cmd.CreateParameter("desc1", DBCommand.DbDataTypes.Char);
                 parm.Value = newDesc;
@@ -551,6 +556,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
                 AddCharParam(cmd, "user1", UserID);
                 AddCharParam(cmd, "person1", PersonID);
                 AddCharParam(cmd, "task1", taskID);
+                AddCharParam(cmd, "user2", UserID);
 
                 if (cmd.ExecuteNonQuery() == 0)
                 {
