@@ -1832,15 +1832,15 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			collTime.SpinButtonDisplayStyle = SpinButtonDisplayStyle.OnRight;
 			
 			// The collection time column uses a masked editor with a 12-hour "hh" mask and format.
-			// No AM/PM part is entered here.
+			// An AM/PM part is entered with it.
 			band1.Columns[COL_COLL_TIME].Width = 75;
 			band1.Columns[COL_COLL_TIME].Style = ColumnStyle.DropDownCalendar;
 			band1.Columns[COL_COLL_TIME].Editor = collTime;
 			// EditorWithMask mode 
 			// hh:mm:ss 12 hour format
 			// HH:mm:ss 24 hour format
-			band1.Columns[COL_COLL_TIME].MaskInput = "hh:mm:ss";
-			band1.Columns[COL_COLL_TIME].Format = "hh:mm:ss";
+			band1.Columns[COL_COLL_TIME].MaskInput = "hh:mm:ss tt";
+			band1.Columns[COL_COLL_TIME].Format = "hh:mm:ss tt";
 
 			band1.Columns[COL_COLL_DATE].Width = 75;
 			band1.Columns[COL_COLL_DATE].Style = ColumnStyle.DropDownCalendar;
@@ -1877,8 +1877,8 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			obsTime.SpinButtonDisplayStyle = SpinButtonDisplayStyle.OnRight;
 			band2.Columns[COL_OBS_TIME].Style = ColumnStyle.DropDownCalendar;
 			band2.Columns[COL_OBS_TIME].Editor = obsTime;
-			band2.Columns[COL_OBS_TIME].MaskInput = "hh:mm:ss";
-			band2.Columns[COL_OBS_TIME].Format = "hh:mm:ss";
+			band2.Columns[COL_OBS_TIME].MaskInput = "hh:mm:ss tt";
+			band2.Columns[COL_OBS_TIME].Format = "hh:mm:ss tt";
 			
 			band2.Columns[COL_FLAG].Style = ColumnStyle.DropDownList;
 			band2.Columns[COL_FLAG].ValueList = GetFlagsValueList();
@@ -1987,7 +1987,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
                         // The grid cells get display-formatted text, while the panel fields keep
                         // the database format.
                         pnlRow.Cells[COL_COLL_DATE].Value = collDateTime.ToString("MM-dd-yyyy");
-                        pnlRow.Cells[COL_COLL_TIME].Value = collDateTime.ToString("hh:mm:ss");
+                        pnlRow.Cells[COL_COLL_TIME].Value = collDateTime.ToString("HH:mm:ss");
 						panel["COLLDATE"] = collDateTime.ToString(Globals.DB_DATE_FORMAT);
 						panel["DATE_TIME_REGIS"] = collDateTime.ToString(Globals.DB_DATE_FORMAT);
 					}
@@ -2746,7 +2746,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				row = row.GetChild(ChildRow.First);
 
 			ultraGrid1.ActiveRow = row;
-			if ( ultraGrid1.ActiveCell == null )
+			if ( ultraGrid1.ActiveCell == null || ultraGrid1.ActiveCell.Column.Index >= row.Cells.Count )
 				ultraGrid1.ActiveCell = row.Cells[COL_PANEL_COMMENT];
 			else
 				ultraGrid1.ActiveCell = row.Cells[ultraGrid1.ActiveCell.Column.Index];
