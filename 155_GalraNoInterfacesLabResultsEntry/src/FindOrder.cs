@@ -1160,7 +1160,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
             try
             {
                 // The search fields are refreshed from the selected row first, so a date typed
-                // into tbOrderDate is replaced by the row's create date before ENC_DATE is read
+                // into tbOrderDate is replaced by the row's encounter date before ENC_DATE is read
                 // below.
                 OrderSelectionChanged(sender, e);
 
@@ -1269,7 +1269,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			tbOrderNum.Text = lvItem.SubItems[0].Text;
 			tbOrderDesc.Text = lvItem.SubItems[3].Text;
 			tbPersonNum.Text = lvItem.SubItems[5].Text;
-			tbOrderDate.Text = lvItem.SubItems[22].Text;
+			tbOrderDate.Text = lvItem.SubItems[2].Text;
 			tbBirthDate.Text = lvItem.SubItems[10].Text;
 		    cbTestStatus.Text = lvItem.SubItems[25].Text;
 		    cbOrderStatus.Text = lvItem.SubItems[26].Text;
