@@ -76,12 +76,12 @@ namespace GalraNo.Interfaces.LabResultsEntry
 		public void SetConnection(GalraNo.Interfaces.LabResultsEntry.Contracts.ILoggedOnUser user)
         {
 			DatabaseClient dbClient = new DatabaseClient(GalraNo.Core.InstanceMgr.ProcessInstance);
-            Instance.DBConnection = dbClient.DBDriver;
+            m_DBConnection = dbClient.DBDriver;
 			if (m_DBConnection.DBDriverType == DatabaseDriver.Oracle || m_DBConnection.DBDriverType == DatabaseDriver.OracleMTS)
-				Instance.DBType = DBUtilities.DatabaseType.Oracle;
+				m_DBType = DBUtilities.DatabaseType.Oracle;
             else if (m_DBConnection.DBDriverType == DatabaseDriver.MSSQL)
-                Instance.DBType = DBUtilities.DatabaseType.SqlServer;
-            else Instance.DBType = DBUtilities.DatabaseType.Unknown;
+                m_DBType = DBUtilities.DatabaseType.SqlServer;
+            else m_DBType = DBUtilities.DatabaseType.Unknown;
             m_UserLoggedOn = user;
         }
 
@@ -197,7 +197,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			DBDriver conn = Globals.Instance.DBConnection;
 			DBCommand cmd = conn.CreateCommand(CommandType.Text, 
 				Globals.Instance.Transaction, 
-				string.Format("UPDATE ngn_ids SET in_update = 1 WHERE id_name LIKE '{0}%' AND in_update = 0", EscapeQuotes(id)));
+				string.Format("UPDATE ngn_ids SET in_update = 1 WHERE id_name = '{0}' AND in_update = 0", EscapeQuotes(id)));
 			// Claims the counter by flipping in_update from 0 to 1; zero rows updated means
 			// another holder has it, so it retries every half second.
 			while( sec < 10 && cmd.ExecuteNonQuery() == 0)
@@ -229,7 +229,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			DBDriver conn = Globals.Instance.DBConnection;
 			DBCommand cmd = conn.CreateCommand(CommandType.Text, 
 				Globals.Instance.Transaction,
-				string.Format("UPDATE ngn_ids SET in_update = 0 WHERE id_name LIKE '{0}%'", EscapeQuotes(id)));
+				string.Format("UPDATE ngn_ids SET in_update = 0 WHERE id_name = '{0}'", EscapeQuotes(id)));
 
 			if(cmd.ExecuteNonQuery() == 0)
 				return false;
@@ -323,11 +323,10 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			DBDriver conn = Globals.Instance.DBConnection;
 			DBCommand cmd = conn.CreateCommand(CommandType.Text, 
 				Globals.Instance.Transaction, 
-				string.Format("SELECT COUNT(*) FROM ngn_ids WHERE id_name LIKE '{0}%'", EscapeQuotes(id)));
+				string.Format("SELECT COUNT(*) FROM ngn_ids WHERE id_name = '{0}'", EscapeQuotes(id)));
 
 			object result = cmd.ExecuteScalar();
-			// The LIKE prefix match means an existing id that merely starts with this text also
-			// counts as present.
+			// Only an existing id with exactly this name counts as present.
 			if(Convert.ToInt32(result) > 0)
 				return true;
 
