@@ -189,7 +189,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				if(PersonFltr["FIRST_NAME"].Length > 0)
 				{
 					plNames.Add("first_name");
-					plVals.Add(PersonFltr["FIRST_NAME"]);
+					plVals.Add(PersonFltr["FIRST_NAME"].Replace('*', '%'));
 					if(r.IsMatch(PersonFltr["FIRST_NAME"]))
 						strFltr += string.Format("AND p.first_name LIKE {{{0}}} ", nParam++);
 					else
@@ -198,7 +198,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				if(PersonFltr["LAST_NAME"].Length > 0)
 				{
 					plNames.Add("last_name");
-					plVals.Add(PersonFltr["LAST_NAME"]);
+					plVals.Add(PersonFltr["LAST_NAME"].Replace('*', '%'));
 					if(r.IsMatch(PersonFltr["LAST_NAME"]))
 						strFltr += string.Format("AND p.last_name LIKE {{{0}}} ", nParam++);
 					else
@@ -207,7 +207,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				if(PersonFltr["MIDDLE_NAME"].Length > 0)
 				{
 					plNames.Add("middle_name");
-					plVals.Add(PersonFltr["MIDDLE_NAME"]);
+					plVals.Add(PersonFltr["MIDDLE_NAME"].Replace('*', '%'));
 					if(r.IsMatch(PersonFltr["MIDDLE_NAME"]))
 						strFltr += string.Format("AND p.middle_name LIKE {{{0}}} ", nParam++);
 					else
@@ -216,7 +216,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				if(PersonFltr["HOME_PHONE"].Length > 0)
 				{
 					plNames.Add("home_phone");
-					plVals.Add(PersonFltr["HOME_PHONE"]);
+					plVals.Add(PersonFltr["HOME_PHONE"].Replace('*', '%'));
 					if(r.IsMatch(PersonFltr["HOME_PHONE"]))
 						strFltr += string.Format("AND p.home_phone LIKE {{{0}}} ", nParam++);
 					else
