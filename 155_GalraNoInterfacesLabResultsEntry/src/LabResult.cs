@@ -316,6 +316,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
                 ((IDbDataAdapter)adapter).UpdateCommand = (IDbCommand)this.GetResultCommitCommand();
                 adapter.Update(new DataRow[] { m_ResultRow });
 
+                m_ResultRow.SetModified();
                 ((IDbDataAdapter)adapter).UpdateCommand = (IDbCommand)this.GetCommentsCommitCommand();
                 adapter.Update(new DataRow[] { m_ResultRow });
             }
@@ -515,7 +516,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 			{
 				// should never run into this logic
 				if ( startPos >= comments.Length )
-					return;
+					break;
 
 				piece = comments.Substring( startPos, len );
 				commentParam.Value = piece;
@@ -552,6 +553,8 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				DeleteComments();
 
 				DBCommand delCommand = GetDeleteCommand();
+				foreach ( IDbDataParameter p in delCommand.Parameters )
+					p.Value = m_ResultRow[p.SourceColumn, DataRowVersion.Original];
 				delCommand.ExecuteNonQuery();
 
 				Globals.Instance.Commit();
@@ -883,8 +886,8 @@ namespace GalraNo.Interfaces.LabResultsEntry
 				m_CommitComntsCommand.Parameters.Add( p );						
 			}
 			
-			m_CommitRsltCommand.Transaction = Globals.Instance.Transaction;
-			return m_CommitRsltCommand;
+			m_CommitComntsCommand.Transaction = Globals.Instance.Transaction;
+			return m_CommitComntsCommand;
 		}
 
 		private static string QuoteSql( object value )
