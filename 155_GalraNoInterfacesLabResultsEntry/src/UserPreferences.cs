@@ -205,7 +205,7 @@ namespace GalraNo.Interfaces.LabResultsEntry
 					cmd.CommandText = string.Format("UPDATE preference_list " +
 						"SET preference_value = '{0}' " + 
 						"WHERE preference_id = 1203 " + 
-						"AND (user_id = -1 OR user_id = {1})", 
+						"AND user_id = {1}", 
 						prefValue, 
 						Globals.Instance.LogonUser.UserID);
 
