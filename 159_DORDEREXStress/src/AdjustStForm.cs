@@ -95,6 +95,8 @@ namespace DORDEREX.Stress
         {
             if (disposing)
             {
+                OneSecondTimer.Dispose();
+                BtnDownTimer.Dispose();
                 if (components != null)
                 {
                     // The Scaling object and the two fonts created in the constructor are not
