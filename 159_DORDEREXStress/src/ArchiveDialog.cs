@@ -104,7 +104,7 @@ namespace DORDEREX.Stress
 		private static extern bool  DestroyWindow(int hwnd);
 
 		[DllImport("Comdlg32.dll", CharSet = System.Runtime.InteropServices.CharSet.Auto, SetLastError = true)]
-		private static extern Boolean GetSaveFileName([In]	ref OPENFILENAME lpofn) ;
+		private static extern Boolean GetSaveFileName([In, Out]	ref OPENFILENAME lpofn) ;
 		[DllImport("Comdlg32.dll")]
 		private static extern int CommDlgExtendedError();
 
