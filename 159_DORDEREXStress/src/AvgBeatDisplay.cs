@@ -728,7 +728,8 @@ namespace DORDEREX.Stress
 			ReScaleNow();
 
 			// set up default configuration
-			SetConfigParams(true,0,new StSettings(true,true,ST_MEAS_POINT.J_60,60));
+			if (m_StSettings == null)
+				SetConfigParams(true,0,new StSettings(true,true,ST_MEAS_POINT.J_60,60));
 		}
 
 
