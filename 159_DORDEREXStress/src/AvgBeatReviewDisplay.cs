@@ -103,7 +103,7 @@ namespace DORDEREX.Stress
 
         /// <summary>
         /// The buffer size and X step depend on zoom, so this must run again whenever zoom changes.
-        /// IsZoomView calls it only when zoom is turned on, and the doubling there is never undone.
+        /// IsZoomView calls it whenever zoom is turned on or off, so the doubling is undone on zoom off.
         /// </summary>
         protected void InitParams()
         {
@@ -452,6 +452,12 @@ namespace DORDEREX.Stress
                 else
                 {
                     LeadLabel.Font = m_LeadLabelFont;
+                    InitParams();
+                    m_MajorGrid = new MajorGrid(m_Scaling.MajorScaleWidth);
+                }
+                if (m_CurAvg != null)
+                {
+                    BuildSamplePoints(m_CurAvg, m_CurPoints);
                 }
                 Refresh();
             }
