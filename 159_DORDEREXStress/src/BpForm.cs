@@ -281,10 +281,21 @@ namespace DORDEREX.Stress
 			}
 			else 
 			{
-				int SysBP = Convert.ToInt32(Systolic.Text);
-				int DiaBP = Convert.ToInt32(Diastolic.Text);
+				int SysBP;
+				int DiaBP;
 
-				if (SysBP == 0) 
+				if (!int.TryParse(Systolic.Text, out SysBP)) 
+				{
+					result = false;
+					message = GenFunc.LoadString("BpSystolicError");
+				}
+				else if (!int.TryParse(Diastolic.Text, out DiaBP)) 
+				{
+					result = false;
+					IsSystolicError = false;
+					message = GenFunc.LoadString("BpDiastolicError");
+				}
+				else if (SysBP == 0) 
 				{
 					result = false;
 					message = GenFunc.LoadString("BpSystolicGreaterThanZero");
@@ -374,7 +385,11 @@ namespace DORDEREX.Stress
 				return;
 			}
 
-			int value = Convert.ToInt32(Systolic.Text);
+			int value;
+			if (!int.TryParse(Systolic.Text, out value)) 
+			{
+				return;
+			}
 			
 			if (value > 0 && value < 350) 
 			{
