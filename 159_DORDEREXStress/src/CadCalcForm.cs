@@ -930,12 +930,16 @@ namespace DORDEREX.Stress
 		private void Calculate_Click(object sender, System.EventArgs e)
 		{
 			// A validation failure already showed its own message, so the exception is swallowed
-			// here and nothing is calculated.
+			// here and nothing is calculated. A box that does not hold a number gets a message here.
 			bool OK = false;
 			try
 			{
 				GetFormData();
 				OK = true;
+			}
+			catch (FormatException)
+			{
+				MessageBox.Show("Enter a valid number in each box. Some boxes accept whole numbers only.");
 			}
 			catch (Exception)
 			{
