@@ -294,6 +294,14 @@ namespace DORDEREX.Stress
             //Thread is ending:  write out the last samples left in the current buffer
             if (m_BinaryWriter != null)
             {
+                //write any full buffer still waiting to be written
+                int iPendingIdx = BufferReadyIdx;
+                if (iPendingIdx != -1)
+                {
+                    WriteBufferToFile(GetEcgBuffer(iPendingIdx), WRITE_BUFFER_SIZE);
+                    BufferReadyIdx = -1;
+                } //if a full buffer is pending
+
                 //get the current buffer and how many samples left in it
                 EcgSample[] theBuffer = GetEcgBuffer(m_CurrentWriteBufferIdx);
                 int SamplesLeftInBuffer = 0;
