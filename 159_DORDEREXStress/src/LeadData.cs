@@ -387,19 +387,19 @@ namespace DORDEREX.Stress
         }   //public static void LoadLgComboBox(ComboBox Cmb, bool Standard12Lead)
 
         /// <summary>
-        /// Scans every slot, not just the active ones, so the result can be a stale slot at or
-        /// beyond NumActiveLeads. Returns the first match, or -1 if the lead is in no slot.
+        /// Scans only the active slots, so slots at or beyond NumActiveLeads are never
+        /// returned. Returns the first match, or -1 if the lead is in no active slot.
         /// </summary>
         public int IndexOf(STD_12_LEADS LookUpLead)
         {
-            for (int i = 0; i < m_LeadIdxs.Length; i++)
+            for (int i = 0; i < m_NumActiveLeads; i++)
             {
                 STD_12_LEADS CurrLead = (STD_12_LEADS)m_LeadIdxs[i];
                 if (CurrLead == LookUpLead)
                 {
                     return i;
                 }
-            }   //for (int i = 0; i < m_LeadIdxs.Length; i++)
+            }   //for (int i = 0; i < m_NumActiveLeads; i++)
             return -1;
         }   //public int IndexOf(STD_12_LEADS LookUpLead)
     }   //internal class LeadData
