@@ -147,7 +147,6 @@ namespace DORDEREX.Stress
             {
                 m_LeadStatus[0] = ECG_LEAD_STATUS.LEAD_OFF;
                 m_LeadStatus[1] = ECG_LEAD_STATUS.LEAD_OFF;
-                m_LeadStatus[2] = ECG_LEAD_STATUS.LEAD_OFF;
             }
             
             if (m_CurStatus[ELECTRODE_LA].m_Off)
