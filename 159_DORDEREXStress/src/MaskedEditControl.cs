@@ -258,7 +258,7 @@ namespace DORDEREX.Stress
 			else if (e.KeyChar == '.')
 			{
 				// Only one '.' is accepted; a second one is swallowed.
-				if (this.Text.IndexOf('.') > 0)
+				if (this.Text.IndexOf('.') >= 0)
 						e.Handled = true;
 				else
 				{
@@ -390,10 +390,10 @@ namespace DORDEREX.Stress
 			{
 				if (mctl.m_DigitOnly)
 				{
-					// int.Parse throws FormatException for text that is not a whole number, for
-					// example text that was pasted in.
-					int value = int.Parse(mctl.Text);
-					if (value < mctl.m_RangeIntMin || value > mctl.m_RangeIntMax)
+					// Text that is not a whole number, for example text that was pasted in, gets
+					// the range message.
+					int value;
+					if (!int.TryParse(mctl.Text, out value) || value < mctl.m_RangeIntMin || value > mctl.m_RangeIntMax)
 					{
 						this.errorProvider1.SetError(this, "Must enter an integer between " + mctl.RangeIntMin.ToString() + " and " + mctl.RangeIntMax.ToString());
 						mctl.SelectAll();
@@ -402,9 +402,9 @@ namespace DORDEREX.Stress
 				}
 				else if (mctl.m_DecimalOnly)
 				{
-					double value = double.Parse(mctl.Text);
+					double value;
 
-					if (value < mctl.RangeFloatMin || value > mctl.RangeFloatMax)
+					if (!double.TryParse(mctl.Text, out value) || value < mctl.RangeFloatMin || value > mctl.RangeFloatMax)
 					{
 						this.errorProvider1.SetError(this, "Must enter a value between " + mctl.RangeFloatMin.ToString() + " and " + mctl.RangeFloatMax.ToString());
 						mctl.SelectAll();
@@ -454,18 +454,17 @@ namespace DORDEREX.Stress
 
 		/// <summary>
 		/// With a '.', the last character must be 0, 5 or the dot itself, so 12.5, 12.0 and "12."
-		/// pass and 12.3 fails. Text without a dot always passes.
+		/// pass and 12.3 fails. Other numbers pass; text that is not a number, such as ".", fails.
 		/// </summary>
 		public bool IsValidDecimalGrade()
 		{
-			if (Text.Contains("."))
+			double grade;
+			if (!double.TryParse(Text, out grade)
+				|| Text.Contains(".") && !Text.EndsWith("0") && !Text.EndsWith("5") && !Text.EndsWith("."))
 			{
-				if (!Text.EndsWith("0") && !Text.EndsWith("5") && !Text.EndsWith("."))
-				{
-					GenFunc.ShowErrorMessage("InvalidDecimalGrade");
-					this.Focus();
-					return false;
-				}
+				GenFunc.ShowErrorMessage("InvalidDecimalGrade");
+				this.Focus();
+				return false;
 			}
 			return true;
 		}
