@@ -481,6 +481,11 @@ namespace DORDEREX.Stress
 			// Goes back to the stage whose settings failed validation, so the user has to fix them
 			// before moving on. An index of -1 means no stage was loaded, and nothing is
 			// reselected.
+			if (this.InvokeRequired)
+			{
+				this.BeginInvoke(new MethodInvoker(this.ExerciseStageResetOldSel));
+				return;
+			}
 			if (m_CurExerciseStageIndex >= 0)
 				ExerciseStageList.Items[m_CurExerciseStageIndex].Selected = true;
 			m_iResetCount = 0;
@@ -514,7 +519,7 @@ namespace DORDEREX.Stress
 					if (m_iResetCount <= 0)
 					{
 						m_iResetCount++;
-						// The reselect runs on a worker thread so it happens after this
+						// The reselect is posted from a worker thread so it happens after this
 						// selection-change event finishes. m_iResetCount stops a second reset from
 						// being queued while one is pending, and ExerciseStageResetOldSel clears
 						// it again.
