@@ -156,7 +156,7 @@ namespace DORDEREX.Stress
 		{
 			// Keys must match the names read in the serialization constructor. Derived classes
 			// call this first and then add their own, distinctly named keys.
-			info.AddValue("m_Version", m_Version);
+			info.AddValue("m_Version", ProtocolSettingsVERSION);
 			// The enum is stored with an explicit type so it is read back with GetValue and cast.
 			info.AddValue("m_ProtocolType", (object)(m_ProtocolType), typeof(ProtocolType));
 			info.AddValue("m_strName", m_strName);
