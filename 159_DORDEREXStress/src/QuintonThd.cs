@@ -423,6 +423,8 @@ namespace DORDEREX.Stress
                 if (m_StopBeltOnly)
                 {
                     m_SpeedState = SPEED_STATE.Stopped;
+                    cbUSBDBitOut(0, DIO_PORTA, SPINC_IN, 0);
+                    cbUSBDBitOut(0, DIO_PORTA, SPDEC_IN, 0);
                     cbUSBDBitOut(0, DIO_PORTA, START_IN, 0);
                     cbUSBDBitOut(0, DIO_PORTA, STOP_IN, 1);
                     m_StopBeltOnly = false;
@@ -474,6 +476,7 @@ namespace DORDEREX.Stress
             {
                 return;
             }
+            bool StopBelt;
             lock (this.thisLock)
             {
                 if (m_SpeedState == SPEED_STATE.Stopped)
@@ -490,8 +493,13 @@ namespace DORDEREX.Stress
                         m_StopBeltOnly = true;
                     }    
                 }
+                if (SpeedInMph > 0)
+                {
+                    m_StopBeltOnly = false;
+                }
+                StopBelt = m_StopBeltOnly;
             }
-            if (m_StopBeltOnly == true)
+            if (StopBelt == true)
             {
                 m_SpeedSetting = 0;
                 return;
