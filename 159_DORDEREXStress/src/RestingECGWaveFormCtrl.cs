@@ -541,7 +541,10 @@ namespace DORDEREX.Stress
 			g.TranslateTransform( rect.Left, rect.Top );
 			g.SmoothingMode		= SmoothingMode.AntiAlias;
 			g.PixelOffsetMode	= System.Drawing.Drawing2D.PixelOffsetMode.Default;
+			float fScreenZoomFactor = m_fZoomFactor;
+			m_fZoomFactor = 1.0F;
 			DrawEcgSamples( g, CurrentStressProfile.ReportSettings.RestingEcgFormat );
+			m_fZoomFactor = fScreenZoomFactor;
 			// Undoes the translation to the report area so later drawing on the same Graphics is
 			// not shifted.
 			g.ResetTransform();
