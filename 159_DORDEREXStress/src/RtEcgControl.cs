@@ -454,8 +454,8 @@ namespace DORDEREX.Stress
 			DialogResult Res = LeadForm.ShowDialog();
 
 			// Runs after both OK and Cancel, replacing the yellow highlight with the status colour
-			// of the lead selected in the dialog.
-			SetChannelLabelStatus( ChIdx, m_LeadStatus[(int)LeadForm.SelectedIdx] );
+			// of the lead the channel will show.
+			SetChannelLabelStatus( ChIdx, m_LeadStatus[Res == DialogResult.OK ? (int)LeadForm.SelectedIdx : m_LeadData.m_LeadIdxs[ChIdx]] );
 
 			if ( Res == DialogResult.OK )
 			{
