@@ -126,8 +126,10 @@ namespace DORDEREX.Stress
                 for (int i = 0; i < 12; i++ )
                 {
                     m_Points[i]=new PointF[this.ClientSize.Width ];
-	                // Column 0 starts at the last drawn point, so the first segment after a resize
-	                // links to where the pen was.
+	                // The pen moves to column 0 at its last drawn height, so the first segment after
+	                // a resize links to where the pen was.
+	                m_LastPoints[i].X = 0;
+	                m_CurPoints[i].X = 0;
 	                m_Points[i][0]=m_LastPoints[i];
 	                for(int n = 1; n < this.ClientSize.Width; n++)
 	  	            {
