@@ -182,6 +182,7 @@ namespace DORDEREX.Stress {
       }
       set {
         m_AdultMode = value;
+        DORDEREXSetPatientMode(m_AdultMode);
       }
     }
 
@@ -392,6 +393,16 @@ namespace DORDEREX.Stress {
       // A - C Filtering & 100/120hz Rejection.
       if(AcFilter) {//apply 60/50hz AC filter
         MDGRTACFilter(ecg12Array, 12);
+      }
+
+      if(DriftFilter) {
+        short [] driftOut = new short[13];
+        MDGRTDriftFilter(ecg12Array, driftOut, 12);
+        Array.Copy(driftOut, ecg12Array, 12);
+      }
+
+      if(MuscleFilter) {
+        MDGRTEMGFilter(ecg12Array, 12);
       }
 
       ecg12Array[12] = CurSample.StatBits;
