@@ -232,8 +232,8 @@ namespace DORDEREX.Stress
 			m_cur_time+=MS_PER_PT;
 
 			// Detection starts only after the first LEARN_INT ms and only if learning found at
-			// least one beat; until then every sample goes to DoLearning, which acts once, exactly
-			// at LEARN_INT, when the history buffer holds 5000 samples.
+			// least one beat; until then every sample goes to DoLearning, which acts at each
+			// multiple of LEARN_INT, when the history buffer holds the last 5000 samples.
 			if ((m_cur_time > LEARN_INT) &&	//After initial time interval
 				(m_nlearn>0))				//After reasonably learned
 			{
@@ -422,10 +422,10 @@ namespace DORDEREX.Stress
 
 		private void DoLearning()
 		{
-			// Runs only at exactly LEARN_INT ms; m_cur_time rises in steps of MS_PER_PT, so 10000
-			// is hit once. If no beat was learned, later samples pass this point and learning
-			// never reruns.
-			if(m_cur_time != LEARN_INT)
+			// Runs at each multiple of LEARN_INT ms; m_cur_time rises in steps of MS_PER_PT, so
+			// each multiple is hit once. If no beat was learned, learning reruns on the next
+			// LEARN_INT ms of samples.
+			if(m_cur_time % LEARN_INT != 0)
 				return;
 
 			CalculateThresholds();
@@ -435,10 +435,10 @@ namespace DORDEREX.Stress
 
 			m_nlearn = 0;
 			// Replays the buffered 10 s with the same sleep and threshold rules as live detection,
-			// using sample time ind*2 ms, to count beats and average their pp40 amplitudes.
+			// with sample ind at ind*2 ms into that 10 s, to count beats and average pp40 amplitudes.
 			for(int ind = SLOPE_WID; ind < HISTLEN; ind++)
 			{
-				int Time = ind * MS_PER_PT;
+				int Time = m_cur_time - LEARN_INT + ind * MS_PER_PT;
 				if(m_sleeping)
 				{				//Sleeping. 
 					if((Time - m_last_trig_time) > m_sleep_time)
