@@ -117,7 +117,7 @@ namespace DORDEREX.Stress
 				report = null;
 				try 
 				{
-					Str = new FileStream(fileName, FileMode.Open);
+					Str = new FileStream(fileName, FileMode.Open, FileAccess.Read);
 					try 
 					{
 						BinFormatter = new BinaryFormatter();
