@@ -187,6 +187,8 @@ namespace DORDEREX.Stress
 			protocol2.Stages.Add(new TreadmillStage(3.4, 14, threeMinutes));
 			protocol2.Stages.Add(new TreadmillStage(4.2, 16, threeMinutes));
 			protocol2.Stages.Add(new TreadmillStage(5.0, 18, threeMinutes));
+			protocol2.Stages.Add(new TreadmillStage(5.5, 20, threeMinutes));
+			protocol2.Stages.Add(new TreadmillStage(6.0, 22, threeMinutes));
 			m_Protocols.Add("Modified Bruce", protocol2);
 			#endregion
 
@@ -770,8 +772,9 @@ namespace DORDEREX.Stress
 
 			CBox.Items.Add("<None>");					// 0 == no Bp
 			CBox.Items.Add("SunTech Tango");			// 1 = Tango
-			// The index is always 0 here, so the saved AutoBpType is not shown as selected.
-			CBox.SelectedIndex = 0;
+			// The item order must follow the AutoBpType values, because SelectedIndex is set
+			// straight from the enum.
+			CBox.SelectedIndex = (int) this.AutoBpType;
 		}
 
 		#endregion
