@@ -123,6 +123,7 @@ namespace DORDEREX.Stress
 				WriteSampleComplete = true;
 				m_NumWriteFailed = 0;
 				SampleCount = 0;
+				AnChIdx = 0;
 			}
 		}
 
@@ -654,7 +655,10 @@ namespace DORDEREX.Stress
 					// device reopens.
 					if (!m_SomConnected)
 					{
-						OpenStressOutputModule();
+						if (!m_SomDriverOpen)
+						{
+							OpenStressOutputModule();
+						}
 						Thread.Sleep(100);
 					}
 					else
