@@ -423,6 +423,9 @@ namespace DORDEREX.Stress
       if (Sp.EnableDTS)
         DtsString = DukeTreadmillScore();
 
+      if (Sp.EnableCadProbability)
+        CadString = CadProbability();
+
       // create the interpretation string
       if ((DtsString.Length > 0) && (CadString.Length > 0))
       {
