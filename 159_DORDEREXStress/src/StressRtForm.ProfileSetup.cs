@@ -348,10 +348,10 @@ namespace DORDEREX.Stress
 				AvgBeat9.LeadIndex = LeadData.LEAD_AVL_IDX;
 				AvgBeat10.LeadIndex = LeadData.LEAD_V1_IDX;
 				AvgBeat11.LeadIndex = LeadData.LEAD_V2_IDX;
-				AvgBeat12.LeadIndex = LeadData.LEAD_V6_IDX;
+				AvgBeat12.LeadIndex = LeadData.LEAD_V3_IDX;
 
 				AvgBeatTabCtrl.TabPages[0].Text = "I,II,aVF,V4,V5,V6";
-				AvgBeatTabCtrl.TabPages[1].Text = "III,aVR,aVL,V1,V2,V6";
+				AvgBeatTabCtrl.TabPages[1].Text = "III,aVR,aVL,V1,V2,V3";
 			}
 
 			UpdateLeadStatusIndicators();
