@@ -989,6 +989,7 @@ namespace DORDEREX.Stress
 		     m_CurGrade = rampSettings.WarmUpGrade;
 		     StageDown.Enabled = false; // Disable StageDown button
 		     // Reset tretdmill controls
+		     SetTreadmillGrade();
 		     SetTreadmillSpeed();
 		     m_strStageName = GenFunc.LoadString("Warmup");
 		     TopBar.Stage = m_strStageName;
