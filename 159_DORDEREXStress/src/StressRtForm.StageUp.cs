@@ -31,7 +31,7 @@ namespace DORDEREX.Stress {
             StageUp.Enabled = true;
             // While m_CurrentStage is -1 no stage has run yet, so there is nothing to record for
             // the report.
-            if (m_CurrentStage >= 0)
+            if (m_CurrentStage >= 0 && m_CurrentStage < m_CurrentProfile.PreExerciseStages.Count)
             {
                 PreExerciseStage CurStage = (PreExerciseStage)m_CurrentProfile.PreExerciseStages[m_CurrentStage];
                 if (m_StressReport != null)
@@ -63,7 +63,7 @@ namespace DORDEREX.Stress {
                 }
             }
             m_CurrentStage++;
-            // Running past the last configured stage leaves m_CurrentStage equal to the stage
+            // Running past the last configured stage leaves m_CurrentStage at or past the stage
             // count. No setup is done for that index, because the exercise phase resets
             // m_CurrentStage to -1 anyway.
             if (m_CurrentStage >= m_CurrentProfile.PreExerciseStages.Count)
@@ -478,9 +478,9 @@ namespace DORDEREX.Stress {
                 m_GIncInterval = 0;
             } else {
                 // For example, 10% to 12% grade gives 4 half-percent steps. A gap under 0.25%
-                // rounds to 0 steps and throws DivideByZeroException.
+                // rounds to 0 steps, and then the grade is not stepped.
                 int NumIncrements = Convert.ToInt32(GradeIncreaseRequired * 2.0);
-                m_GIncInterval = Convert.ToInt32(Thisstage.Duration.TotalSeconds / NumIncrements);
+                m_GIncInterval = (NumIncrements == 0) ? 0 : Convert.ToInt32(Thisstage.Duration.TotalSeconds / NumIncrements);
             }
             m_LastSpeedIncTime = m_CurrentSecond;
             m_LastGradeIncTime = m_CurrentSecond;
