@@ -46,11 +46,11 @@ namespace DORDEREX.Stress
 
 				// The buttons sit in pairs: the left column is at x 854, the right column at x
 				// 946, and rows are 38 units apart.
-				m_Scaling.ScaleControl(StageDown, 854,488,BP_TIMEOUT_INTERVAL,32);
+				m_Scaling.ScaleControl(StageDown, 854,488,74,32);
 				m_Scaling.ScaleControl(StageUp,946,488,74,32);
-				m_Scaling.ScaleControl(StageHold,854,526,BP_TIMEOUT_INTERVAL,32);
+				m_Scaling.ScaleControl(StageHold,854,526,74,32);
 				m_Scaling.ScaleControl(EnterBp,946,526,74,32);
-				m_Scaling.ScaleControl(RestingEcg,854,564,BP_TIMEOUT_INTERVAL,32);
+				m_Scaling.ScaleControl(RestingEcg,854,564,74,32);
 				m_Scaling.ScaleControl(Settings,946,564,74,32);
 				// Settings must already be placed, because the stretched RestingEcg width is
 				// measured to its right edge.
@@ -58,9 +58,9 @@ namespace DORDEREX.Stress
 				{
 					RestingEcg.Width = Settings.Right - RestingEcg.Left;
 				}
-				m_Scaling.ScaleControl(Print,854,602,BP_TIMEOUT_INTERVAL,32);
+				m_Scaling.ScaleControl(Print,854,602,74,32);
 				m_Scaling.ScaleControl(Freeze,946,602,74,32);
-				m_Scaling.ScaleControl(SaveEcg,854,640,BP_TIMEOUT_INTERVAL,32);
+				m_Scaling.ScaleControl(SaveEcg,854,640,74,32);
 				m_Scaling.ScaleControl(AdjustST,946,640,74,32);
 				m_Scaling.ScaleControl(ExitButton,946,678,74,32);
 				RtEcgCtrl.Width = m_Scaling.ScaleX(846);
