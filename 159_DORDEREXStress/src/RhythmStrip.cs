@@ -102,7 +102,7 @@ namespace DORDEREX.Stress
                 RealTimeRhythmStrip = info.GetBoolean("RealTimeRhythmStrip");
                 RhythmLeadIdx = info.GetInt16("RhythmLeadIdx");
                 PageNumber = info.GetInt16("PageNumber");
-                TotalPages = info.GetInt16("PageNumber");
+                TotalPages = info.GetInt16("TotalPages");
             }
 
             if (m_Version >= 5)
