@@ -277,12 +277,15 @@ namespace DORDEREX.Stress
 			string strDiastolic = str.Substring(DIA_IDX, DIA_LEN);
 			string strDiaQual  = str.Substring(DIA_QUAL_IDX, DIA_QUAL_LEN);
 
-			// Convert.ToInt32 throws on non-numeric text, so a field holding "?" or other
-			// characters would raise here on the worker thread.
-			m_Systolic = Convert.ToInt32(strSystolic);
-			m_Diastolic = Convert.ToInt32(strDiastolic);
-			m_SysQual = StringToQuality(strSysQual);
-			m_DiaQual = StringToQuality(strDiaQual);
+			// A field holding "?" or other non-numeric characters gives 0 with an invalid
+			// quality instead of raising here on the worker thread.
+			int sys, dia;
+			bool sysOk = int.TryParse(strSystolic, out sys);
+			bool diaOk = int.TryParse(strDiastolic, out dia);
+			m_Systolic = sysOk ? sys : 0;
+			m_Diastolic = diaOk ? dia : 0;
+			m_SysQual = sysOk ? StringToQuality(strSysQual) : BpReadingQuality.ReadingInvalid;
+			m_DiaQual = diaOk ? StringToQuality(strDiaQual) : BpReadingQuality.ReadingInvalid;
 		}
 
 		private BpReadingQuality StringToQuality(string strQual)
