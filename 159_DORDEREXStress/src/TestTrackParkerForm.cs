@@ -1184,11 +1184,10 @@ namespace DORDEREX.Stress
 							m_TreadmillThd.AutoCoolDown();
 						else if (ManualCoolDown.Checked)
 						{
-							if (CoolDownSpeed.IsBlank())
+							if (CoolDownSpeed.IsBlank() || !double.TryParse(CoolDownSpeed.Text, out m_CoolDownSpeed))
 								return;
 							if (CoolDownGrade.IsBlank() || !CoolDownGrade.IsValidDecimalGrade())
 								return;
-							m_CoolDownSpeed = double.Parse(CoolDownSpeed.Text);
 							m_CoolDownGrade = double.Parse(CoolDownGrade.Text);
 							m_TreadmillThd.SetSpeed(m_CoolDownSpeed);
 							m_TreadmillThd.SetGrade(m_CoolDownGrade);
@@ -1315,6 +1314,8 @@ namespace DORDEREX.Stress
 			if (GradualStopList.SelectedItems.Count > 0)
 			{
 				int nSelectedIndex = GradualStopList.SelectedItems[0].Index;
+				if (m_GradualStopInProgress && nSelectedIndex <= m_CurGradualStep)
+					return;
 				m_GradualStopSteps.RemoveAt(nSelectedIndex);
 				LoadGradualStopListView();
 				// After removing the last row, the selection moves to the new last row. This works
