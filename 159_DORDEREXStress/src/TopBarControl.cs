@@ -284,6 +284,7 @@ namespace DORDEREX.Stress
 			SpeedDisplay.RePositionControls();
 
 			GradeDisplay.Visible = true;
+			GradeDisplay.Label = m_RM.GetString("GradePercent");
 			MetsDisplay.Enabled = true;
 		}//private void SetupForTreadmill
 
