@@ -56,6 +56,7 @@ namespace DORDEREX.Stress
 			// returns early.
 			if (m_idComDev == (IntPtr)(-1))
 			{
+				m_ComPortFailed = true;
 				SetStatus(TreadmillStatus.Com_Port_Error);
 			}
 
@@ -65,6 +66,8 @@ namespace DORDEREX.Stress
 			{
 				if (m_idComDev == (IntPtr)(-1))
 				{
+					if (IsEnding == true)
+						break;
 					Thread.Sleep(100);
 					continue;
 				}
@@ -363,7 +366,7 @@ namespace DORDEREX.Stress
 
 			// Returns false only when the port never opened. True means the command was queued,
 			// not that the belt started.
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return false;
 
 			byte[] TheCmd = new byte[1];
@@ -379,7 +382,7 @@ namespace DORDEREX.Stress
 
 		public override void StopTreadmill()
 		{
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return;
 
 			byte[] TheCmd = new byte[1];
@@ -393,7 +396,7 @@ namespace DORDEREX.Stress
 
 		public override void SetSpeed(double SpeedInMph)
 		{
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return;
 
 			String SpeedMsg = String.Format("SetSpeed = {0}, BeltStatus = {1}", SpeedInMph, m_BeltStatus);
@@ -459,7 +462,7 @@ namespace DORDEREX.Stress
 
 		public override void SetGrade(double GradeInPercent)
 		{
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return;
 
 			m_GradeSetting = Math.Round(GradeInPercent, 1);
@@ -520,7 +523,7 @@ namespace DORDEREX.Stress
 
 		public void AutoStop()
 		{
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return;
 
 			byte[] TheCmd = new byte[1];
@@ -535,7 +538,7 @@ namespace DORDEREX.Stress
 
 		public void AutoCoolDown()
 		{
-			if (m_idComDev == (IntPtr)(-1))
+			if (m_ComPortFailed)
 				return;
 
 			byte[] TheCmd = new byte[1];
@@ -594,6 +597,7 @@ namespace DORDEREX.Stress
 		private Queue m_CmdQueue;
 					
 		private IntPtr m_idComDev = (IntPtr)(-1);
+		private volatile bool m_ComPortFailed;
 		private BeltStatus m_BeltStatus = BeltStatus.BeltStopped;
 	
 		private bool m_TreadmillResponding;
