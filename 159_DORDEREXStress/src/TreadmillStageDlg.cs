@@ -287,7 +287,14 @@ namespace DORDEREX.Stress
         {
             // speed
             if (Speed.IsBlank()) return;
-            double speed = double.Parse(Speed.Text);
+            double speed;
+            if (!double.TryParse(Speed.Text, out speed))
+            {
+                GenFunc.ShowErrorMessage(m_bUsingMetric ? "TreadmillSpeedKphErr" : "TreadmillSpeedMphErr");
+                Speed.SelectAll();
+                Speed.Focus();
+                return;
+            }
             // grade
             if (Grade.IsBlank() || !Grade.IsValidDecimalGrade()) return;
             double grade = double.Parse(Grade.Text);
