@@ -388,8 +388,8 @@ namespace DORDEREX.Stress
 			ChartGroup chartGroup = m_Chart.ChartGroups[0];					// group 0
 			bool bSuccess = chartGroup.CoordToDataIndex(x, y, CoordinateFocusEnum.XandYCoord, ref iSeriesIdx, ref iPointIdx, ref iGroupIdx);
 			// Picks the nearest point in either series, but the text always reads that index from
-			// the pulse series. Y2 is read only when ShowY2 is on, and both series are assumed to
-			// have the same length.
+			// the pulse series. Y2 is read only when ShowY2 is on and the pressure series holds
+			// that index.
 			if (bSuccess && iPointIdx >= 0 && iSeriesIdx >= 0 && iGroupIdx <= 3)
 			{
 				label = m_Chart.ChartLabels["ValueLabel"];
@@ -413,7 +413,7 @@ namespace DORDEREX.Stress
 				label.AttachMethodData.X = x;
 				label.AttachMethodData.Y = y;
 				label.AttachMethodData.PointIndex = iPointIdx;
-				if (!ShowY2)
+				if (!ShowY2 || iPointIdx >= m_Series1.Y.Length)
 				{
 					label.Text = string.Format("x={0:#0.0}, y={1:#0.00}", m_Series0.X[iPointIdx], m_Series0.Y[iPointIdx]);
 				}
@@ -533,9 +533,9 @@ namespace DORDEREX.Stress
 				{
 					return;
 				}
-				// The bound is checked against the pressure series length, even though OnPaint
-				// indexes the pulse series. Out-of-range values are ignored without any error.
-				if (value >= 0 && value < m_Series1.X.Length)
+				// The bound is checked against the pulse series length, which OnPaint indexes.
+				// Out-of-range values are ignored without any error.
+				if (value >= 0 && value < m_Series0.X.Length)
 				{
 					m_MarkerIndex = value;
 					m_Chart.Invalidate();
