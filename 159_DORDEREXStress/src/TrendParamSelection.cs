@@ -257,6 +257,7 @@ namespace DORDEREX.Stress
             // LeadCombo1
             // 
             this.LeadCombo1.BackColor = System.Drawing.SystemColors.Window;
+            this.LeadCombo1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.LeadCombo1.Items.AddRange(new object[] {
             "I",
             "II",
@@ -391,6 +392,7 @@ namespace DORDEREX.Stress
             // LeadCombo2
             // 
             this.LeadCombo2.BackColor = System.Drawing.SystemColors.Window;
+            this.LeadCombo2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
             this.LeadCombo2.Items.AddRange(new object[] {
             "I",
             "II",
@@ -602,7 +604,7 @@ namespace DORDEREX.Stress
             if (eParams == TrendParams.TREND_ST_LEVEL || eParams == TrendParams.TREND_ST_SLOPE || 
                 eParams == TrendParams.TREND_QRS_AMPLITUDE)
 			{
-				sTrend += " (" + GenFunc.GetLeadLabel( (int)GetLeftLeadSel(), m_CurProfile.MiscSettings.Standard12Lead ) + ")";
+				sTrend += " (" + GenFunc.GetLeadLabel( (int)GetLeftLeadSel(), m_StressReport.TestData.Standard12Lead ) + ")";
 			}
 			return sTrend;
 		}
