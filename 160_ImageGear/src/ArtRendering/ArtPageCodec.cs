@@ -277,7 +277,8 @@ namespace ArtRendering
 									}
 
 									// Update the Mark Attribute
-									ReplaceMarkAttribute(nMarkIndex, markAttributeBlock);
+									if (nMarkIndex >= 0)
+										ReplaceMarkAttribute(nMarkIndex, markAttributeBlock);
 
 
 									break;
