@@ -351,7 +351,7 @@ namespace ArtRendering
 					// Each case here must undo the matching case in ApplyOrientation. The same
 					// case names carry different formulas because the inverse of one rotation is
 					// the opposite rotation.
-					case ImGearOrientationModes.LEFT_TOP:
+					case ImGearOrientationModes.RIGHT_BOTTOM:
 						tmpX = imgHeight - newY;
 						tmpY = imgWidth - newX;
 						newX = tmpX;
@@ -363,7 +363,7 @@ namespace ArtRendering
 						newX = tmpX;
 						newY = tmpY;
 						break;
-					case ImGearOrientationModes.RIGHT_BOTTOM:
+					case ImGearOrientationModes.LEFT_TOP:
 						tmpX = newY;
 						tmpY = newX;
 						newX = tmpX;
@@ -391,9 +391,9 @@ namespace ArtRendering
 
 				if (artPage != null) 
 				{
-					// The result of Combine is not assigned here, unlike in the page display step
+					// The result of Combine is assigned here, as in the page display step
 					// below.
-					ImGearOrientation.Combine(artOrientation, artPage.Orientation);
+					artOrientation = ImGearOrientation.Combine(artOrientation, artPage.Orientation);
 				}
 				return artOrientation.Value;
 			}
@@ -407,7 +407,7 @@ namespace ArtRendering
 
 				if (artPage != null) 
 				{
-					ImGearOrientation.Combine(artOrientation, artPage.Orientation);
+					artOrientation = ImGearOrientation.Combine(artOrientation, artPage.Orientation);
 				}
 
 				if (pageDisplay != null) 
