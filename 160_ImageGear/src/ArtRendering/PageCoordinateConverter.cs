@@ -329,8 +329,7 @@ namespace ArtRendering {
                     break;
                 case ImGearOrientationModes.RIGHT_BOTTOM:                 
                     // For a 100x50 region, the point (10,20) maps to (80,40). The inverse
-                    // mapping's RIGHT_BOTTOM case swaps back to (40,80), not (10,20), so the two
-                    // mappings are not exact inverses for every mode.
+                    // mapping's RIGHT_BOTTOM case maps it back to (10,20).
                     int temp1 = width - y;
                     int temp2 = -x + height;
                     x = temp1;
@@ -509,8 +508,8 @@ namespace ArtRendering {
                     y = height - y;
                     break;
                 case ImGearOrientationModes.LEFT_TOP:
-                    int temp1 = height - y;
-                    int temp2 = width - x;
+                    int temp1 = y;
+                    int temp2 = x;
                     x = temp1;
                     y = temp2;
                     break;
@@ -521,8 +520,8 @@ namespace ArtRendering {
                     y = temp4;
                     break;
                 case ImGearOrientationModes.RIGHT_BOTTOM:
-                    int temp5 = y;
-                    int temp6 = x;
+                    int temp5 = height - y;
+                    int temp6 = width - x;
                     x = temp5;
                     y = temp6;
                     break;
