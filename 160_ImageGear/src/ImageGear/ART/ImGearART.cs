@@ -496,7 +496,8 @@ namespace ImageGear.ART
         /// Rewrites an XML ART document as text. The document is cut at a line/column split point,
         /// the new page is put in, and the remainder is appended. If the stream holds no parsable
         /// document, the page is serialized as a new document at the current position. Any
-        /// exception during the rewrite is swallowed, which can leave the stream partly written.
+        /// exception during the rewrite is passed on to the caller, and the stream may then be
+        /// partly written.
         /// </summary>
         internal static void WriteXmlPage(ImGearARTPage artPage, System.IO.Stream stream, ImGearSavingModes saveMode, int pageNumber)
         {
@@ -676,6 +677,7 @@ namespace ImageGear.ART
                 }
                 catch (System.Exception)
                 {
+                    throw;
                 }
             }
             else
