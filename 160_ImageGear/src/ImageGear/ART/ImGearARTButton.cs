@@ -469,12 +469,13 @@ namespace ImageGear.ART
                 System.Drawing.Font drawableFont = paintInfo.Converter.ScaleFontToDevice(buttonData.Font);
                 // The light, dark and near-black pens are derived from the fill color at 1.5x, 1/2
                 // and 1/4 of each channel to give the raised-edge look.
-                System.Drawing.Color lColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(FillColor.Red * 1.5), ClampChannel(FillColor.Green * 1.5), ClampChannel(FillColor.Blue * 1.5));
+                IImGearRGBQuad edgeColor = FillColor != null ? FillColor : TextColor;
+                System.Drawing.Color lColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(edgeColor.Red * 1.5), ClampChannel(edgeColor.Green * 1.5), ClampChannel(edgeColor.Blue * 1.5));
                 System.Drawing.Pen penLight = new System.Drawing.Pen(lColor, 1);
-                System.Drawing.Color dColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(FillColor.Red / 2), ClampChannel(FillColor.Green / 2), ClampChannel(FillColor.Blue / 2));
+                System.Drawing.Color dColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(edgeColor.Red / 2), ClampChannel(edgeColor.Green / 2), ClampChannel(edgeColor.Blue / 2));
                 System.Drawing.Pen penDark = new System.Drawing.Pen(dColor, 1);
 
-                System.Drawing.Color bColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(FillColor.Red / 4), ClampChannel(FillColor.Green / 4), ClampChannel(FillColor.Blue / 4));
+                System.Drawing.Color bColor = paintInfo.GetDrawColor(buttonData.Opacity, ClampChannel(edgeColor.Red / 4), ClampChannel(edgeColor.Green / 4), ClampChannel(edgeColor.Blue / 4));
                 System.Drawing.Pen penBlack = new System.Drawing.Pen(bColor, 1);
 
 
@@ -527,7 +528,9 @@ namespace ImageGear.ART
 
                 paintInfo.GetDrawColor(TextColor.Red, TextColor.Green, TextColor.Blue);
                 // A zero width or height here leaves nothing to draw the text into, so very small
-                // buttons can fail at this point.
+                // buttons skip the text.
+                if ((int)width < 1 || (int)height < 1)
+                    return;
                 System.Drawing.Bitmap bitmap = new System.Drawing.Bitmap((int)width, (int)height, g);                
                 System.Drawing.Graphics bitmapGraphics = System.Drawing.Graphics.FromImage(bitmap);
                 System.Drawing.RectangleF rect = new System.Drawing.RectangleF();
