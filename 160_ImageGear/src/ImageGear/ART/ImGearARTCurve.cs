@@ -158,7 +158,7 @@ namespace ImageGear.ART
 
         internal override void WriteRecord(MarkRecord xmlImage)
         {
-			xmlImage.Bounds = ArtXmlConverter.RectangleFromXml(_Data.Bounds);
+			xmlImage.Bounds = Bounds;
             xmlImage.color1 = new ImGearRGBQuad(Color);
             xmlImage.Width = Width;
             xmlImage.Style = (int) Style;
@@ -206,8 +206,8 @@ namespace ImageGear.ART
                 Opacity = 127;
             }
 
-            // Saved points are offset by the record bounds, while the writer subtracted the point
-            // bounds, so a round trip keeps positions only when the two boxes share a corner.
+            // Saved points are offset by the record bounds, which the writer sets to the point
+            // bounds it subtracted.
             ImGearRectangle rect = xmlImage.Bounds;
             foreach (DataItem key in xmlImage.KeyedValues)
             {
