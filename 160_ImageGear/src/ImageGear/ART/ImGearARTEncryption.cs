@@ -275,15 +275,16 @@ namespace ImageGear.ART
         {
             if (m_pageParams != null)
             {
-                // Decrypt leaves the page region set to the encryption region; it is not restored
-                // here.
+                // The page region is set to the encryption region for the call and restored
+                // afterwards.
+                ImGearROI pageROI = m_pageParams.Page.ROI;
                 m_pageParams.Page.ROI = m_pageParams.Roi;
                
-                // The check uses the current Password but decryption uses the saved one, so
-                // clearing Password skips decryption while still dropping the state.
-                if ((Password != null) && (Password.Length > 0))
+                // The check and decryption both use the password saved at Encrypt.
+                if ((m_pageParams.Password2 != null) && (m_pageParams.Password2.Length > 0))
                     ImageGear.Processing.ImGearRasterProcessing.Decrypt(m_pageParams.Page, m_pageParams.Password2);
 
+                m_pageParams.Page.ROI = pageROI;
                 // remove the references to the objects so we don't hold state about the encrypt
                 m_pageParams = null;
             }
