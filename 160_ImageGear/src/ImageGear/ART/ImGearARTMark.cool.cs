@@ -568,8 +568,9 @@ namespace ImageGear.ART
 
 				int width = area.Width;
 				int height = area.Height;
-				Bitmap bitmap = new Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
-				Graphics graphics = Graphics.FromImage(bitmap);
+				using (Bitmap bitmap = new Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format24bppRgb))
+				using (Graphics graphics = Graphics.FromImage(bitmap))
+				{
 				graphics.Clear(Color.Black);
 
 				Point testPoint = context.Converter.ConvertMarkToDrawablePoint(markPoint);
@@ -597,6 +598,7 @@ namespace ImageGear.ART
 					{
 						return ImGearARTMarkHitTest.ONMARK;
 					}
+				}
 				}
 			}
 			return ImGearARTMarkHitTest.OUTSIDE;
