@@ -224,7 +224,7 @@ namespace ImageGear.ART
                 graphics.FillRectangle(brush, rect);
             }
 
-            graphics.DrawImage(bitmap, rect, 0, 0, r.Width, r.Height, GraphicsUnit.Pixel, imageAttributes);
+            graphics.DrawImage(bitmap, rect, 0, 0, bitmap.Width, bitmap.Height, GraphicsUnit.Pixel, imageAttributes);
             
 
             //if there is a border (as indicated by border parameter not being NULL)
