@@ -286,127 +286,6 @@ namespace ImageGear.ART
 			RectangleF roundRect = new RectangleF(bounds.Left, bounds.Top, bounds.Width, bounds.Height);
 			Color textBoxColor = Color.Transparent;
 
-			if (this.TextColor != null)
-			{
-				// text particulars
-				string text = null;
-
-				if (this.TextType == ImGearARTTextType.FILE_NAME)
-				{
-					text = m_Text_FromFile;
-				}
-				else
-				{
-					text = this.Text;
-				}
-							
-				// maximum text length = 65535 chars
-				int nMaxLength = 65535;
-				if (text.Length > nMaxLength)
-				{
-					text = text.Remove(nMaxLength, text.Length - nMaxLength);
-				}
-
-				SolidBrush textBoxBrush = null;
-				textBoxColor = drawing.GetDrawColor(
-					(int)this.TextColor.Red, 
-					(int)this.TextColor.Green, 
-					(int)this.TextColor.Blue);
-				textBoxBrush = new SolidBrush(textBoxColor);
-
-				Font font = drawing.Converter.ScaleFontToDevice(m_ART_XML.Font, PageCoordinateConverter.ScreenDpi);
-
-				// the text is drawn only if the font could be scaled
-				if (font != null)
-				{
-					// create the bitmap used to draw the string;
-					// its width and height depend on the final orientation
-					float fbitmapHeight;
-					float fbitmapWidth;
-					if (ImGearPageDisplay.IsDrawOrientationVertical(orientationFinal.Value))
-					{
-						fbitmapHeight = roundRect.Height;
-						fbitmapWidth = roundRect.Width;
-					}
-					else
-					{
-						fbitmapHeight = roundRect.Width;
-						fbitmapWidth = roundRect.Height;
-					}
-
-					RectangleF bitmapRect = new RectangleF(0, 0, fbitmapHeight, fbitmapWidth);
-
-					Bitmap bitmapString = null;
-
-					try
-					{
-						bitmapString = new Bitmap((int)bitmapRect.Width, (int)bitmapRect.Height, graphics);
-					}
-					catch (ArgumentException)
-					{
-						// Fail to create bitmap i.e. text is too big
-						return;
-					}
-
-					// create the graphics for the bitmap
-					// and turn on anti-aliasing for the text
-					Graphics graphicsString = Graphics.FromImage(bitmapString);
-					graphicsString.PageUnit = GraphicsUnit.Pixel;
-					graphicsString.TextRenderingHint = 
-						System.Drawing.Text.TextRenderingHint.AntiAlias;
-
-                    SizeF extent = graphicsString.MeasureString(text, font, 
-						(int)bitmapRect.Width, format);
-
-					// draw the string
-					graphicsString.DrawString(
-						text,
-						font,
-						textBoxBrush,
-						new RectangleF(bitmapRect.Left, bitmapRect.Top, bitmapRect.Width, Math.Max(bitmapRect.Height, extent.Height + 1)),
-						format
-						);
-
-					// rotate it to the required orientation
-                    RotateFlipType type = ImGearPageDisplay.ConvertOrientationToRotateFlipType(orientationFinal.Value);
-					bitmapString.RotateFlip(type);
-
-					// trasparency
-					System.Drawing.Imaging.ImageAttributes attr = 
-						new System.Drawing.Imaging.ImageAttributes();
-
-					// the color matrix
-					System.Drawing.Imaging.ColorMatrix m = 
-						new System.Drawing.Imaging.ColorMatrix();
-
-					// red, green, blue, alpa transparency
-					m.Matrix00 = m.Matrix11 = m.Matrix22 = 1.0f;
-					m.Matrix33 = (float) this.TextOpacity / 255.0F;
-					m.Matrix44 = 1.0f;
-
-					// set the color matrix
-					attr.SetColorMatrix(m, 
-						System.Drawing.Imaging.ColorMatrixFlag.Default, 
-						System.Drawing.Imaging.ColorAdjustType.Bitmap);
-
-					// draw the image
-					graphics.DrawImage(bitmapString, // image to be drawn 
-						bounds, // where it is to be drawn
-						0, // source rectangle
-						0,
-						roundRect.Width,
-						roundRect.Height,
-						System.Drawing.GraphicsUnit.Pixel, // units for source rectangle
-						attr);
-
-					// clear the graphics for bitmap
-					graphicsString.Dispose();
-
-					// clear the bitmap
-					bitmapString.Dispose();
-				}
-			}
-
 			// Pin Up!
 			if (this.Pin != null)
 			{
@@ -518,6 +397,127 @@ namespace ImageGear.ART
 				}
 
 				#endregion
+			}
+
+			if (this.TextColor != null)
+			{
+				// text particulars
+				string text = null;
+
+				if (this.TextType == ImGearARTTextType.FILE_NAME)
+				{
+					text = m_Text_FromFile;
+				}
+				else
+				{
+					text = this.Text;
+				}
+							
+				// maximum text length = 65535 chars
+				int nMaxLength = 65535;
+				if (text.Length > nMaxLength)
+				{
+					text = text.Remove(nMaxLength, text.Length - nMaxLength);
+				}
+
+				SolidBrush textBoxBrush = null;
+				textBoxColor = drawing.GetDrawColor(
+					(int)this.TextColor.Red, 
+					(int)this.TextColor.Green, 
+					(int)this.TextColor.Blue);
+				textBoxBrush = new SolidBrush(textBoxColor);
+
+				Font font = drawing.Converter.ScaleFontToDevice(m_ART_XML.Font, PageCoordinateConverter.ScreenDpi);
+
+				// the text is drawn only if the font could be scaled
+				if (font != null)
+				{
+					// create the bitmap used to draw the string;
+					// its width and height depend on the final orientation
+					float fbitmapHeight;
+					float fbitmapWidth;
+					if (ImGearPageDisplay.IsDrawOrientationVertical(orientationFinal.Value))
+					{
+						fbitmapHeight = roundRect.Height;
+						fbitmapWidth = roundRect.Width;
+					}
+					else
+					{
+						fbitmapHeight = roundRect.Width;
+						fbitmapWidth = roundRect.Height;
+					}
+
+					RectangleF bitmapRect = new RectangleF(0, 0, fbitmapHeight, fbitmapWidth);
+
+					Bitmap bitmapString = null;
+
+					try
+					{
+						bitmapString = new Bitmap((int)bitmapRect.Width, (int)bitmapRect.Height, graphics);
+					}
+					catch (ArgumentException)
+					{
+						// Fail to create bitmap i.e. text is too big
+						return;
+					}
+
+					// create the graphics for the bitmap
+					// and turn on anti-aliasing for the text
+					Graphics graphicsString = Graphics.FromImage(bitmapString);
+					graphicsString.PageUnit = GraphicsUnit.Pixel;
+					graphicsString.TextRenderingHint = 
+						System.Drawing.Text.TextRenderingHint.AntiAlias;
+
+                    SizeF extent = graphicsString.MeasureString(text, font, 
+						(int)bitmapRect.Width, format);
+
+					// draw the string
+					graphicsString.DrawString(
+						text,
+						font,
+						textBoxBrush,
+						new RectangleF(bitmapRect.Left, bitmapRect.Top, bitmapRect.Width, Math.Max(bitmapRect.Height, extent.Height + 1)),
+						format
+						);
+
+					// rotate it to the required orientation
+                    RotateFlipType type = ImGearPageDisplay.ConvertOrientationToRotateFlipType(orientationFinal.Value);
+					bitmapString.RotateFlip(type);
+
+					// trasparency
+					System.Drawing.Imaging.ImageAttributes attr = 
+						new System.Drawing.Imaging.ImageAttributes();
+
+					// the color matrix
+					System.Drawing.Imaging.ColorMatrix m = 
+						new System.Drawing.Imaging.ColorMatrix();
+
+					// red, green, blue, alpa transparency
+					m.Matrix00 = m.Matrix11 = m.Matrix22 = 1.0f;
+					m.Matrix33 = (float) this.TextOpacity / 255.0F;
+					m.Matrix44 = 1.0f;
+
+					// set the color matrix
+					attr.SetColorMatrix(m, 
+						System.Drawing.Imaging.ColorMatrixFlag.Default, 
+						System.Drawing.Imaging.ColorAdjustType.Bitmap);
+
+					// draw the image
+					graphics.DrawImage(bitmapString, // image to be drawn 
+						Rectangle.Round(roundRect), // where it is to be drawn
+						0, // source rectangle
+						0,
+						roundRect.Width,
+						roundRect.Height,
+						System.Drawing.GraphicsUnit.Pixel, // units for source rectangle
+						attr);
+
+					// clear the graphics for bitmap
+					graphicsString.Dispose();
+
+					// clear the bitmap
+					bitmapString.Dispose();
+				}
 			}
 
 			// Callout!
