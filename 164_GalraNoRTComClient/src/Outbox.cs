@@ -214,6 +214,7 @@ namespace GalraNo.RT.ComClient
 						{
 							Logger.Error(string.Format("ComClient.Outbox.RetrieveDataRulesNew: Error description: {0}, Error number: {1})", errObject.ErrorDescription, errObject.ErrorNumber));
 						}
+						throw new CustomException(string.Format("[An error message was returned from the server in ComClient.Outbox.RetrieveDataRulesNew]: Message={0}", err.Last<ErrorObject>().ErrorDescription));
 					}
 				}	    
 			    catch (Exception err)
@@ -708,7 +709,6 @@ namespace GalraNo.RT.ComClient
 			catch (CustomException cex)
 			{
 				errorLog.LastError = RTError.TransactionDeserializationFailure;
-				lError = Convert.ToInt32(errorLog.LastError);
 				Logger.Error("[Error in processing response in ComClient.Outbox.SubmitRequestNew]: " + cex.Message);
 				Logger.Error("RESPONSE from ComClient.Outbox.SubmitRequestNew='" + RetVal + "'");
 				throw cex;
@@ -1077,12 +1077,9 @@ namespace GalraNo.RT.ComClient
 				if (String.IsNullOrEmpty(RetVal))
 				{
 					objRetTransaction = transaction;
-					if (errorNumber != 0)
-					{
-						errorNumber = Convert.ToInt32(RTError.TxSendEmptyStringFailure);
-						Logger.Error("Outbox:RetrieveBatchResponse: Empty transaction returned from Webservice RetrieveBatchResponseNew");
-						throw new CustomException("Empty transaction returned from Webservice RetrieveBatchResponseNew in the Outbox");
-					}
+					errorNumber = Convert.ToInt32(RTError.TxSendEmptyStringFailure);
+					Logger.Error("Outbox:RetrieveBatchResponse: Empty transaction returned from Webservice RetrieveBatchResponseNew");
+					throw new CustomException("Empty transaction returned from Webservice RetrieveBatchResponseNew in the Outbox");
 				}
 				else if (RetVal.StartsWith("Err:"))
 				{
@@ -1175,11 +1172,8 @@ namespace GalraNo.RT.ComClient
 				if (String.IsNullOrEmpty(RetVal))
 				{
 					objRetTransaction = transaction;
-					if (errorNumber != 0)
-					{
-						errorNumber = Convert.ToInt32(RTError.TxSendEmptyStringFailure);
-						errorLog.Log("Empty transaction returned from Webservice RetreiveBatchResponse", "Output", "RetrieveBatchResponse");
-					}
+					errorNumber = Convert.ToInt32(RTError.TxSendEmptyStringFailure);
+					errorLog.Log("Empty transaction returned from Webservice RetreiveBatchResponse", "Output", "RetrieveBatchResponse");
 				}
 				else if (RetVal.StartsWith("Err:"))
 				{
