@@ -36,7 +36,7 @@ namespace Dravonix.Symphonia3.Definition
 			leftExpr = new MultiplicativeExpression();
 			leftExpr.Load(stream, version, item);
 			// The right-hand side is read only when an operator follows, making the chain
-			// right-nested: a - b - c is read as a - (b - c).
+			// right-nested; GetValue evaluates it left to right.
 			this.opType = (Operations)stream.ReadByte();
 			if(this.opType != Expression.Operations.None)
 			{
@@ -48,17 +48,28 @@ namespace Dravonix.Symphonia3.Definition
 		internal double GetValue(FieldDefn[] pFields, MessageComponents.InternalElement pParent, MessageComponents.InternalElement[] pChildren)
 		{
 			double leftValue = leftExpr.GetValue(pFields, pParent, pChildren);
-			double rightValue = 0;
-			if ( rightExpr != null )
+			Operations op = opType;
+			Expression next = rightExpr;
+			while ( next != null )
 			{
-				rightValue = rightExpr.GetValue(pFields, pParent, pChildren);
+				double rightValue = next.leftExpr.GetValue(pFields, pParent, pChildren);
+				switch ( op )
+				{
+					case Operations.Add:
+						leftValue = leftValue + rightValue;
+						break;
+					case Operations.Subtract:
+						leftValue = leftValue - rightValue;
+						break;
+					default:
+						// Multiply, Divide and Modulo give 0 here.
+						return 0;
+				}
+				op = next.opType;
+				next = next.rightExpr;
 			}
-			switch ( opType )
+			switch ( op )
 			{
-				case Operations.Add:
-					return ( leftValue + rightValue );
-				case Operations.Subtract:
-					return ( leftValue - rightValue );
 				case Operations.None:
 					return leftValue;
 			}
