@@ -79,7 +79,8 @@ namespace Dravonix.Symphonia3.Definition
 			if ((flags&FieldInstancesControl.DataFlags.Formatter) != 0 && formatter.Length > 0 && formatter[0] == '@')
 			{
 				this.flags |= FieldInstancesControl.DataFlags.DefaultValue; 
-				this.defaultValue = defaultValue;
+				if ((flags&FieldInstancesControl.DataFlags.DefaultValue) == 0)
+					this.defaultValue = defaultValue;
 				formatter = formatter.Substring(1); 			
 				// Primitive types ordered before Long in the enum get a sectioned number
 				// formatter; this depends on the enum's declared order.
