@@ -36,13 +36,25 @@ sealed class MultiplicativeExpression
 		Dravonix.Symphonia3.MessageComponents.InternalElement[] pChildren)
 	{
 		double lRet1 = leftExpr.GetValue(pFields, pParent, pChildren);
-		double lRet2 = 0;
-		if (rightExpr != null)
+		if (opType == Expression.Operations.None)
 		{
-			// Nesting to the right makes a*b/c evaluate as a*(b/c).
-			lRet2 = rightExpr.GetValue(pFields, pParent, pChildren);
+			return lRet1;
 		}
-		switch (opType)
+		MultiplicativeExpression lNode = this;
+		while (lNode.rightExpr != null)
+		{
+			// The chain is stored nested to the right but evaluated left to right, so a*b/c is (a*b)/c.
+			double lRet2 = lNode.rightExpr.leftExpr.GetValue(pFields, pParent, pChildren);
+			lRet1 = Apply(lNode.opType, lRet1, lRet2);
+			lNode = lNode.rightExpr;
+		}
+		return lRet1;
+
+	}
+
+	private static double Apply(Expression.Operations op, double lRet1, double lRet2)
+	{
+		switch (op)
 		{
 			case Expression.Operations.Multiply:
 				return lRet1 * lRet2;
@@ -59,7 +71,6 @@ sealed class MultiplicativeExpression
 			default:return 0;
 
 		}
-
 	}
 
 	internal string getStringValue(FieldDefn[] pFields,
