@@ -706,7 +706,7 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get
 			{
-				return null;
+				return this;
 			}
 		}
 
