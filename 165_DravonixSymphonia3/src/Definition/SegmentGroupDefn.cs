@@ -320,11 +320,12 @@ namespace Dravonix.Symphonia3.Definition
 				case MessageItemType.Group:
 					grppos.AddTail(i);
 					FSMTerminalList sterms = new FSMTerminalList();
-					FSMTerminalList sterms2;
+					FSMTerminalList sterms2 = new FSMTerminalList();
+					sterms2.Append(termlist);
 
-					// Passes termlist itself, so every alternative's first terminals link from the
+					// Passes a copy of termlist, so every alternative's first terminals link from the
 					// group's predecessors.
-					sterms2 = items[i].segmentGroup.BuildFSM(FSM, sterms, termlist, ref position, grppos);
+					sterms2 = items[i].segmentGroup.BuildFSM(FSM, sterms, sterms2, ref position, grppos);
 					
 					grppos.RemoveTail();
 
@@ -429,9 +430,9 @@ namespace Dravonix.Symphonia3.Definition
 				case MessageItemType.Group:
 					grppos.AddTail(i);
 					FSMTerminalList sterms = new FSMTerminalList();
-					FSMTerminalList sterms2;
-
-					sterms2 = items[i].segmentGroup.BuildFSM(FSM, sterms, termlist, ref position, grppos);
+					FSMTerminalList sterms2 = new FSMTerminalList();
+					sterms2.Append(termlist);
+					sterms2 = items[i].segmentGroup.BuildFSM(FSM, sterms, sterms2, ref position, grppos);
 					
 					grppos.RemoveTail();
 
@@ -713,8 +714,8 @@ namespace Dravonix.Symphonia3.Definition
 			ref int position,
 			IntList grppos)
 		{			
-			// Items are linked from the predecessors; afterwards every item is linked back to the
-			// predecessors' terminals, not to the group's own items.
+			// Items are linked from the predecessors; afterwards every item is linked to the
+			// group's own items.
 			FSMTerminalList templist = new FSMTerminalList();
 
 			for(int i = 0; i < items.Length; i++)
@@ -794,9 +795,8 @@ namespace Dravonix.Symphonia3.Definition
 			FSMIterator titer0 = new FSMIterator(templist);
 			while(!titer0.End)
 			{
-				// This iterates termlist, the outer predecessors, rather than the group's own
-				// starting terminals.
-				FSMIterator titer = new FSMIterator(termlist);
+				// This iterates templist, the group's own terminals.
+				FSMIterator titer = new FSMIterator(templist);
 				while(!titer.End)
 				{
 					if(titer.val.item.type != MessageItemType.MessageSet)
