@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Text;
 
 using Dravonix.Utils;
@@ -66,7 +67,7 @@ namespace Dravonix.Symphonia3.Definition
 
 			// The mask built in the constructor has one digit slot per mask digit plus a spare, so
 			// ToString never drops integer digits here.
-			string val = dDividedValue.ToString(m_tostringformatter);
+			string val = dDividedValue.ToString(m_tostringformatter, CultureInfo.InvariantCulture);
 
 			// Trim off leading zeroes
 			int nFirstNonZero = StringUtils.FindFirstNotOf(val, '0');
@@ -82,7 +83,7 @@ namespace Dravonix.Symphonia3.Definition
 
 			// Trailing zeroes are trimmed only when the mask has decimals; for integer masks they
 			// are significant digits.
-			if (m_decimals != 0)
+			if (m_decimals != 0 && val.IndexOf('.') != -1)
 			{
 				lastnonzero = StringUtils.FindLastNotOf(val, '0');
 				// An all-zero string becomes empty, so the later digit count is zero.
@@ -228,7 +229,7 @@ namespace Dravonix.Symphonia3.Definition
 			}
 
 			// Add any decimal point, as well as any literals in between
-			if (val[parspos] == '.')
+			if (parspos < val.Length && val[parspos] == '.')
 			{
 				++parspos;
 			}
@@ -473,7 +474,7 @@ namespace Dravonix.Symphonia3.Definition
 			bool bNegative = false;
 			// A leading '-' is taken as the sign only when the mask does not itself start with a
 			// literal '-'.
-			if (val[parspos] == '-' && m_format[0] != '-')
+			if (val.Length > 0 && val[parspos] == '-' && m_format[0] != '-')
 			{
 				bNegative = true;
 				val = val.Substring(1);
