@@ -45,12 +45,12 @@ namespace Dravonix.Symphonia3.Definition
 			if (format.Length > 0 && format[0] == '!')
 			{
 				m_bNegate	= true;
-				sRegexp		= "^" + format.Substring(1) + "$";
+				sRegexp		= "^(?:" + format.Substring(1) + ")$";
 			}
 			else
 			{
 				// Anchors force the whole line to match the pattern.
-				sRegexp		= "^" + format + "$";
+				sRegexp		= "^(?:" + format + ")$";
 				m_bNegate	= false;
 			}
 			
