@@ -156,11 +156,11 @@ namespace Dravonix.Symphonia3.Definition.SyntaxRules
 			//remove any empty rules we may have just added
 			if(pOther != null)
 			{
-				// Removes only the entries whose source child in pOther was empty, even if the
-				// recursion above filled them.
+				// Removes only the entries for pOther's children that are still empty after the
+				// merges above.
 				foreach (DictionaryEntry pItem in pOther.m_mapChildren) {
 					int nIndex = (int)pItem.Key;
-					SyntaxRules pNext = (SyntaxRules)pItem.Value;
+					SyntaxRules pNext = (SyntaxRules)m_mapChildren[nIndex];
 					if(pNext.m_lstSyntaxRules.Count == 0 && pNext.m_mapChildren.Count == 0)
 					{
 						m_mapChildren.Remove(nIndex);
