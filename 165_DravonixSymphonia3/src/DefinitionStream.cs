@@ -89,8 +89,8 @@ namespace Dravonix.Symphonia3
 
 		internal double ReadDouble()
 		{
-			// Bytes go in file order with no swapping, so the result matches the file only if its
-			// byte order equals the machine's, unlike the other big-endian reads.
+			// Bytes are read in file order and reversed on little-endian machines, so the result
+			// matches the file like the other big-endian reads.
 			byte[] doubleAsInts = new byte[8];
 			doubleAsInts[0] = this.ReadByte();
 			doubleAsInts[1] = this.ReadByte();
@@ -100,6 +100,8 @@ namespace Dravonix.Symphonia3
 			doubleAsInts[5] = this.ReadByte();
 			doubleAsInts[6] = this.ReadByte();
 			doubleAsInts[7] = this.ReadByte();
+			if (BitConverter.IsLittleEndian)
+				Array.Reverse(doubleAsInts);
 			return BitConverter.ToDouble(doubleAsInts,0);
 		}
 
