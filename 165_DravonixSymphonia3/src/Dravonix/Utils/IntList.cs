@@ -122,7 +122,15 @@ namespace Dravonix.Utils
 
 		public override int GetHashCode()
 		{
-			return m_elements.GetHashCode() | m_count.GetHashCode();
+			unchecked
+			{
+				int hash = m_count;
+				for (int i = 0; i < m_count; i++)
+				{
+					hash = hash * 31 + m_elements[i];
+				}
+				return hash;
+			}
 		}
 	}
 }
