@@ -617,6 +617,10 @@ namespace Dravonix.Symphonia3.MessageComponents
             for (int i = 0; i < count; i ++)
             {
                 FieldBase fld = (FieldBase)fields[i];                
+                if (fld == null)
+                {
+                    continue;
+                }
                 // Repeat positions in error paths are 1-based, while the fields list is 0-based.
                 errorPosition.PushIndex(i + 1);
                 fld.DoValidate(separators, errs, reportWarnings, errorPosition, bInput);                
