@@ -1696,9 +1696,9 @@ namespace Dravonix.Symphonia3.MessageComponents
 							for (int j = 0; j < i; j++)
 							{
 								if (compositeDefn.getField(j).name.ToUpper().Equals(curFieldDef.LengthField.ToUpper())
-									&& messageElements[i] != null)
+									&& messageElements[j] != null)
 								{
-									bytesToRead = Int32.Parse(messageElements[i].Value);
+									bytesToRead = Int32.Parse(messageElements[j].Value);
 								}
 							}
 
@@ -2013,9 +2013,9 @@ namespace Dravonix.Symphonia3.MessageComponents
 					{
 						// Case sensitive?!?!?
 						if (compositeDefn.getField(i).name.ToUpper().Equals(fieldDef.LengthField.ToUpper())
-							&& messageElements[index] != null)
+							&& messageElements[i] != null)
 						{
-							bytesToRead = Int32.Parse(messageElements[index].Value);
+							bytesToRead = Int32.Parse(messageElements[i].Value);
 						}
 					}
 
