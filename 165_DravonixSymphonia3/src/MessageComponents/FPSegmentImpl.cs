@@ -143,7 +143,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			// applies, it is then recomputed so that only the last field counts as trailing, and
 			// only when the message set trims segments.
 			bool bTrailingField = !bFieldWasWritten;
-			this.m_separators.AppendSeparator(SeparatorDefn.SeparatorUsage.Initiator);
+			separators.AppendSeparator(SeparatorDefn.SeparatorUsage.Initiator);
 			bool bFieldWritten = true;
 			for(int i = 0; i <= lastField; i++)
 			{
