@@ -292,6 +292,9 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
             if (binValue == null) {
                 m_value = null;
+                if (FieldDefn.DataType.Binary == FieldDefn.dataType) {
+                    SetLengthField();
+                }
             }
             else {
                 if (binValue.Length > 0) {
@@ -2015,7 +2018,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
             // Truncation to MaxLength happens only on output, never while validating, so length
             // errors still see the full value.
             if (!isValidating && MessageSetDefn.warehouse.TruncateFieldsToMaxLength &&
-                (field != null) && (field.Length > MaxLength)) {
+                (field != null) && MaxLength > 0 && (field.Length > MaxLength)) {
                 return field.Substring(0, MaxLength);
             }
             else {
