@@ -625,7 +625,7 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 			{
 				// Each child is cloned with the new composite as its parent, so paths and
 				// separators resolve against the copy.
-				clone.fields.Add(((InternalElement)fields[count]).Clone(clone));
+				clone.fields.Add(fields[count] == null ? null : ((InternalElement)fields[count]).Clone(clone));
 			}
 			return clone;
 		}
@@ -690,10 +690,10 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 			}
 			else
 			{
-				// The loop dereferences parentElement at once, so this branch needs the composite
-				// to have a parent.
+				// The loop walks the parent chain and does nothing when the composite has no
+				// parent.
 				InternalElement elem = parentElement;
-				do 
+				while (elem != null)
 				{
 					if (elem is GenericMessageImpl)
 					{
@@ -702,7 +702,6 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 					}
 					elem = elem.parentElement;
 				}
-				while (elem != null);
 			}
 			return tempSeps;
 		}
@@ -960,7 +959,7 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 			clone.fields = new ArrayList(fields.Count);
 			for (int count = 0; count < fields.Count; count++)
 			{
-				clone.fields.Add(((InternalElement)fields[count]).Clone(clone));
+				clone.fields.Add(fields[count] == null ? null : ((InternalElement)fields[count]).Clone(clone));
 			}
 			return clone;
 		}
