@@ -431,8 +431,8 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 
 			string				strChild;
 			string				strRemain="";
-			// The child name ends at '.', '/' or '['. For '[', the bracket is skipped so the
-			// remaining text starts at the index digits.
+			// The child name ends at '.', '/' or '['. For '[', the bracket is kept so the child
+			// sees an index path, for example "SEG[2]" gives "SEG" and "[2]".
 			int					nIndex = StringUtils.FindFirstOf(path,"./[");
 			if(-1 == nIndex)
 			{
@@ -441,8 +441,8 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 			else
 			{
 				strChild = path.Substring(0,nIndex);
-				if(path[nIndex] == '[') nIndex++;//skip '[' to get index string
-				strRemain = path.Substring(nIndex+1);
+				if(path[nIndex] != '[') nIndex++;//skip '.' or '/' to get remaining path
+				strRemain = path.Substring(nIndex);
 			}
 				
 			// A name equal to strParent, compared without regard to case, climbs to the parent
