@@ -760,10 +760,14 @@ namespace Dravonix.Symphonia3.MessageComponents.Generic
 				path.Append(Name);
 				// The path ends with the segment's index in brackets, for example "Parent/ABC[3]".
 				path.Append("["+index+"]");
+				// The computed path is cached in m_path until ClearPath resets it for this segment and
+				// its children.
+				m_path = path.ToString();
 			}
-			// The computed path is cached in m_path until ClearPath resets it for this segment and
-			// its children.
-			m_path = path.ToString();
+			else
+			{
+				path.Append(m_path);
+			}
 			return path;
 		}
 		internal override void RemoveInputErrors(InputErrorCollection inputErrors)
