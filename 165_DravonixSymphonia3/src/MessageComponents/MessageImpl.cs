@@ -921,10 +921,10 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							remainingPath[1] == '*') {
 							// This skips past "]" and one more character, the separator after it.
 							// For example, "[*].SEG" becomes "SEG".
-							slash = StringUtils.FindFirstOf(remainingPath, "]") + 2;
+							slash = StringUtils.FindFirstOf(remainingPath, "]");
 							if (slash != - 1)
 							{
-								remainingPath = remainingPath.Substring(slash);
+								remainingPath = remainingPath.Substring(Math.Min(slash + 2, remainingPath.Length));
 							}
 						}
 						return GetElementAtInternal(i).GetElementAt(remainingPath);
@@ -950,10 +950,10 @@ namespace Dravonix.Symphonia3.MessageComponents {
 							remainingPath[0] == '[' &&
 							remainingPath.Length != 1 &&
 							remainingPath[1] == '*') {
-							slash = StringUtils.FindFirstOf(remainingPath, "]") + 2;
+							slash = StringUtils.FindFirstOf(remainingPath, "]");
 							if (slash != - 1)
 							{
-								remainingPath = remainingPath.Substring(slash);
+								remainingPath = remainingPath.Substring(Math.Min(slash + 2, remainingPath.Length));
 							}
 						}
 						return GetElementAtInternal(i).GetElementAt(remainingPath);
@@ -1045,7 +1045,7 @@ namespace Dravonix.Symphonia3.MessageComponents {
 						}
 						return elements;
 					}
-					nHideCount = rgTemp[i];
+					nHideCount += rgTemp[i];
 				}
 			}
 			else {
