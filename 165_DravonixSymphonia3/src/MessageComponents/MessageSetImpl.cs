@@ -223,8 +223,12 @@ namespace Dravonix.Symphonia3.MessageComponents {
 
 				InternalElement msg = (InternalElement) messages[i];
 				SeparatorList msgSeps = msg.Separators;
-				// Each message writes into its own separator list, which is cleared first so
-				// earlier output is not appended again.
+				if (object.ReferenceEquals(msgSeps, separators)) {
+					msg.ParseOutput(separators, bUseRawValues, ref nSegCount);
+					continue;
+				}
+				// A message with its own separator list writes into it, and that list is cleared
+				// first so earlier output is not appended again.
 				msgSeps.ClearFlatwire();
 				msg.ParseOutput(msgSeps, bUseRawValues, ref nSegCount);
 
