@@ -196,7 +196,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 						// Scan the counter's own group: stop at the first non-repeating field, or
 						// at the next counter.
 						bool foundReq = false;
-						for(int iRep = fldIndex; iRep < this.SegmentDefn.NumFields && this.SegmentDefn.Fields[iRep].maxRepeat != 1; iRep++)
+						for(int iRep = fldIndex + 1; iRep < this.SegmentDefn.NumFields && this.SegmentDefn.Fields[iRep].maxRepeat != 1; iRep++)
 						{
 							if(this.SegmentDefn.IsFieldNCPDPCounter(iRep))
 							{
@@ -732,7 +732,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 					stream.SkipOverString(segInit);
 					if(this.m_separators.StartsWithOuterSeparator(stream, 1))
 					{
-						break;
+						return;
 					}
 				}
 			}
