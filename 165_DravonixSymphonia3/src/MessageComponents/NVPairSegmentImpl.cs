@@ -512,7 +512,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 			string sNameFieldSep = SegmentDefn.NameValuePairSeparator != SeparatorDefn.SeparatorType.String ? separators.GetValue(
 				SegmentDefn.NameValuePairSeparator) : SegmentDefn.NameValuePairSeparatorString;
 
-			m_separators.AppendSeparator(SeparatorDefn.SeparatorUsage.Initiator);
+			separators.AppendSeparator(SeparatorDefn.SeparatorUsage.Initiator);
 
 			bool bNonTrailingData = true;
 			for (int iIndex = 0; iIndex <= i; iIndex++)
