@@ -258,7 +258,7 @@ namespace Dravonix.Symphonia3.MessageComponents
 		/// </summary>
 		private RepeatFieldImpl(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context) :base(info, context)
 		{
-			parentSeparator = info.GetByte("parentSeparator");
+			parentSeparator = info.GetByte("parentSep");
 			int count = info.GetInt32("count");
 			fields = new ArrayList();
 			// Rebuilds the list to exactly "count" entries, using null for any missing "Fld"+i, so
@@ -282,8 +282,8 @@ namespace Dravonix.Symphonia3.MessageComponents
 		{			
 			base.GetObjectData(info, context);
 			
-			// Written under the key "parentSep", while the deserializing constructor reads
-			// "parentSeparator"; any change to one key must be matched in the other.
+			// Written under the key "parentSep", which the deserializing constructor also
+			// reads; any change to one key must be matched in the other.
 			info.AddValue("parentSep", parentSeparator);
 			info.AddValue("count", fields.Count);
 			// Null entries get no "Fld"+i key; on load the lookup throws SerializationException
