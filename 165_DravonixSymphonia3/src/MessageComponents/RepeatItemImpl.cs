@@ -984,9 +984,9 @@ namespace Dravonix.Symphonia3.MessageComponents
 				case MessageItemType.Segment :
 					return false;
 				case MessageItemType.Group :
-					// A list already read to its end means no further requirement. Otherwise the
-					// first repeat decides, and it must exist or GetElementAt throws.
-					if (start == list.Count)
+					// A list already read to its end, or a repeat with no items, means no further
+					// requirement. Otherwise the first repeat decides.
+					if (start == list.Count || items.Count == 0)
 						return false;
 					IMessageElement el = GetElementAt(0);
 					return ((InternalElement)el).IsRequired(list, start);
