@@ -1045,11 +1045,10 @@ namespace Dravonix.Symphonia3.MessageComponents {
 						if(messageItemDefn.segmentGroup.unorderedGroup && childPath[0] == '[' && childPath.Length != 1 && childPath[1] == '*') 
 						{
 							// Skips past the closing bracket and the separator after it, so
-							// "[*]/X" leaves "X". When no "]" is found the sum is 1, not -1, so
-							// the test below still passes and one character is dropped.
-							nPathEnd = StringUtils.FindFirstOf(childPath, "]") + 2;
+							// "[*]/X" leaves "X". When no "]" is found the path is left as it is.
+							nPathEnd = StringUtils.FindFirstOf(childPath, "]");
 							if(nPathEnd != -1)
-								childPath = childPath.Substring(nPathEnd);
+								childPath = childPath.Substring(Math.Min(nPathEnd + 2, childPath.Length));
 						}
 						return GetElementAt(nTmpIndex).GetElementAt(childPath);
 					}
@@ -1070,11 +1069,10 @@ namespace Dravonix.Symphonia3.MessageComponents {
 						if(messageItemDefn.segmentGroup.unorderedGroup && childPath[0] == '[' && childPath.Length != 1 && childPath[1] == '*') 
 						{
 							// Skips past the closing bracket and the separator after it, so
-							// "[*]/X" leaves "X". When no "]" is found the sum is 1, not -1, so
-							// the test below still passes and one character is dropped.
-							nPathEnd = StringUtils.FindFirstOf(childPath, "]") + 2;
+							// "[*]/X" leaves "X". When no "]" is found the path is left as it is.
+							nPathEnd = StringUtils.FindFirstOf(childPath, "]");
 							if(nPathEnd != -1)
-								childPath = childPath.Substring(nPathEnd);
+								childPath = childPath.Substring(Math.Min(nPathEnd + 2, childPath.Length));
 						}
 						return GetElementAt(i).GetElementAt(childPath);
 					}
