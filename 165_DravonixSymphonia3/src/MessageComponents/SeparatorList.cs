@@ -1217,7 +1217,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     {
                         // Each default separator's text is replaced by its actual value; the first
                         // matching separator in enum order wins.
-                        if (separators[i].Value.Length > 0 && val.Length >= _pos + separators[i].Defn.Value.Length && search.StartsWith(separators[i].Defn.Value))
+                        if (separators[i].Value.Length > 0 && separators[i].Defn.Value.Length > 0 && val.Length >= _pos + separators[i].Defn.Value.Length && search.StartsWith(separators[i].Defn.Value))
                         {
                             add = separators[i].Value;
                             _increment = separators[i].Defn.Value.Length;
