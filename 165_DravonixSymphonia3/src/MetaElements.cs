@@ -762,7 +762,7 @@ namespace Dravonix.Symphonia3
 					else
 					{
 						field = new MVFieldImpl (m_msgSet, m_composite.getField(index), m_instances, m_indexes, 
-							                     this, m_composite.SyntaxRules.getChildSyntaxRules(index));
+							                     this, m_syntaxRules.m_syntaxRules.getChildSyntaxRules(index));
 					}
 
 					m_indexes.RemoveTail ();
