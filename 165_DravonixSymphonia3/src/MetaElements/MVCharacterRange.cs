@@ -128,9 +128,8 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get
 			{
-				// Throws if the primitive type supplied no expression, since regExpr is read
-				// without a null check.
-				if (regExpr.Length != 0) return true;
+				// Returns false if the primitive type supplied no expression or an empty one.
+				if (regExpr != null && regExpr.Length != 0) return true;
 				
 				return false;
 			}
