@@ -48,7 +48,7 @@ namespace Dravonix.Symphonia3.MetaElements
         /// <summary>
         /// Memory lock object for thread safe access.
         /// </summary>
-        public object SyncRoot { get { return null; } }
+        public object SyncRoot { get { return msgSet; } }
 
         /// <summary>
         /// Copy this list into the specified array starting at an index.
