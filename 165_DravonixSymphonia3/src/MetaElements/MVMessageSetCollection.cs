@@ -82,7 +82,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 		/// <summary>An object that can be used to synchronize access to the ICollection.</summary>
 		public Object SyncRoot {
 			get {
-				return null;
+				return this;
 			}
 		}
 
