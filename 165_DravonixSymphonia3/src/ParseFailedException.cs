@@ -60,7 +60,7 @@ namespace Dravonix.Symphonia3 {
 			// Key names here must match those written in GetObjectData or deserialization fails to
 			// find the values.
 			factory = (MessageFactory) info.GetValue( "MessageFactory", typeof( MessageFactory ) );
-			message = info.GetValue( "Message", typeof( object ) );
+			message = info.GetValue( "FailedMessage", typeof( object ) );
 		}
 		
 		/// <summary>Add exception fields to serialization data</summary>
@@ -70,7 +70,7 @@ namespace Dravonix.Symphonia3 {
 			// The factory and message are serialized with the exception, so both must be
 			// serializable for the exception to cross a serialization boundary.
 			info.AddValue( "MessageFactory", factory );
-			info.AddValue( "Message", message );
+			info.AddValue( "FailedMessage", message );
 		}
 	} // class ParseFailedException
 } // namespace Dravonix.Symphonia3
