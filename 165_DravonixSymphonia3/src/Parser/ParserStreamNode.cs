@@ -132,6 +132,7 @@ namespace Dravonix.Symphonia3.Parser
 		internal void StepIn()
 		{
 			level++;
+			bUpdateAllowable = true;
 		} // StepIn
 
 		/// <summary>
@@ -140,6 +141,7 @@ namespace Dravonix.Symphonia3.Parser
 		internal void StepOut()
 		{
 			level--;
+			bUpdateAllowable = true;
 		} // StepOut
 
 		/// <summary>
@@ -205,6 +207,7 @@ namespace Dravonix.Symphonia3.Parser
 
 			if (pos + 1 < str.Length)
 			{				
+				childNode.bUpdateAllowable = true;
 				childNode._addChild(eSep, str, pos + 1, nodeType, level, sep);		
 			}
 			else
@@ -314,8 +317,8 @@ namespace Dravonix.Symphonia3.Parser
 		private bool bUpdateAllowable;
 
 		/// <summary>
-		/// Returns the cached count unless a child was added since the last call; chars holds the
-		/// first allowCount entries.
+		/// Returns the cached count unless a child was added or the level changed since the last
+		/// call; chars holds the first allowCount entries.
 		/// </summary>
 		internal int Allowable()
 		{
