@@ -255,9 +255,9 @@ namespace Dravonix.Symphonia3.Parser
                         if( pNode == null ) break;
                         else node = pNode;
                     }                    
-                    // The condition looks inverted against the comment, but the reset stops data
+                    // When the separator cannot be completed, the reset stops data
                     // from being consumed past the field limit.
-                    if( !node.NonTerminal )
+                    if( node.NonTerminal )
                     {
                         // We were unable to find a terminator and hence are not able to make a decision about where we
                         // are ans where it might/should end.
