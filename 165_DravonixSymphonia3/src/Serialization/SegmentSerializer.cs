@@ -65,6 +65,7 @@ namespace Dravonix.Symphonia3.Serialization {
 				// The token is reattached after deserialization so a later eviction can record its
 				// new offset on the same token.
 				segment.Token = token;
+				SetSegmentRecentlyModified( segment );
 
 				updater.UpdateSegment( segment, index );
 			}
@@ -84,10 +85,12 @@ namespace Dravonix.Symphonia3.Serialization {
 			formatter.Serialize( file, segment );
 
 			segment.Token.Offset = offset;
+			segment.Token.Segment = null;
 		}
 		
 		/// <summary>Each time a segment is read or created, it is marked so we can track it so that the most recently used objects are stored in RAM - this speeds up performance</summary>
 		internal void SetSegmentRecentlyModified( SegmentImplBase segment ) {
+			segment.Token.Segment = segment;
 			// Marking the segment just stored is a no-op, so repeated touches do not evict other
 			// segments; the check is skipped at index zero, so a wrap-around repeat is stored
 			// again.
@@ -97,7 +100,7 @@ namespace Dravonix.Symphonia3.Serialization {
 			
 			// The ring slot about to be reused holds the oldest segment, which is written to disk
 			// before being replaced.
-			if( recentSegments[recentSegmentsIndex] != null ) {
+			if( recentSegments[recentSegmentsIndex] != null && recentSegments[recentSegmentsIndex].Token.Segment == recentSegments[recentSegmentsIndex] ) {
 				WriteSegment( recentSegments[recentSegmentsIndex] );
 			}
 

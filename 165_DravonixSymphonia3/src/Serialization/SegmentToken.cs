@@ -26,6 +26,6 @@ namespace Dravonix.Symphonia3.Serialization
 		internal long Offset { get { return this.offset; } set { this.offset=value; } }
 
 		internal SegmentSerializer Serializer { get { return this.serializer; } }
-		internal SegmentImplBase Segment { get { return this.segment; } }
+		internal SegmentImplBase Segment { get { return this.segment; } set { this.segment=value; } }
 	} // class SegmentToken
 } // namespace Dravonix.Symphonia3.Serialization
