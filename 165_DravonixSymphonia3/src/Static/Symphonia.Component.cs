@@ -198,6 +198,9 @@ namespace Dravonix.Symphonia3.Static
 			if (parent == null)
 				return null;
 
+			if (parent.Parent == null)
+				return rootMessage;
+
 			string parentPath = parent.Path;
 			// The parent wrapper is found again by path from the root instead of being stored.
 			// Each call builds a fresh lookup, and the result compares equal to other wrappers of
