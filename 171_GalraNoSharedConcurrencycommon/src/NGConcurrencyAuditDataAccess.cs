@@ -410,10 +410,10 @@ namespace GalraNo.Shared.Concurrency.common
             // Any error while running the query returns 0.
             try
             {
-                dresult = dbClient.ExecuteScalar(
+                dresult = Convert.ToDecimal(dbClient.ExecuteScalar(
                         sb.ToString(),
                         paramsColl.ToArray()
-                    );
+                    ));
             }
             catch
             {
