@@ -88,8 +88,9 @@ namespace GalraNo.Shared.Concurrency.common
             if (iminPerUnit <= 0)
             {
                 DataTable dtACDetail = dsACDetail.Tables[0];
+                DataRow drConfig = dsConfigRules.Tables[0].Select("ac_audit_lib_config_id = '" + AuditLibConfigurationID.Replace("'", "''") + "'")[0];
                 ACParmType ParmType = new ACParmType();
-                foreach (DataRow drACDetail in dtACDetail.Rows)
+                foreach (DataRow drACDetail in dtACDetail.Select("ac_audit_lib_id = '" + drConfig["ac_audit_lib_id"].ToString().Replace("'", "''") + "'"))
                 {
                     if (drACDetail["parm_value"].ToString().Trim().Equals(ProvSpecialityCode))
                     {
@@ -104,21 +105,20 @@ namespace GalraNo.Shared.Concurrency.common
                 DataTable dtConfigRules = dsConfigRules.Tables[0];
                 if (ParmType == ACParmType.ngACMedDirSpl)
                 {
-                    // These values come from the first row of the whole config table, not from the
-                    // row for AuditLibConfigurationID.
-                    AnesMinPerUnit = dtConfigRules.Rows[0]["min_per_unit_spl_MD"].ToString();
+                    // These values come from the row for AuditLibConfigurationID.
+                    AnesMinPerUnit = drConfig["min_per_unit_spl_MD"].ToString();
                 }
                 else if (ParmType == ACParmType.ngCRNAspl)
                 {
-                    AnesMinPerUnit = dtConfigRules.Rows[0]["min_per_unit_spl_CRNA"].ToString();
+                    AnesMinPerUnit = drConfig["min_per_unit_spl_CRNA"].ToString();
                 }
                 else if (ParmType == ACParmType.ngCRNAAssistSpl)
                 {
-                    AnesMinPerUnit = dtConfigRules.Rows[0]["min_per_unit_spl_AnesAst"].ToString();
+                    AnesMinPerUnit = drConfig["min_per_unit_spl_AnesAst"].ToString();
                 }
                 // The audit library rounding code is passed back only on this fallback path. After
                 // a SIM range match, AL_RoundCd keeps the caller's value.
-                AL_RoundCd = dtConfigRules.Rows[0]["anes_round_cd"].ToString();
+                AL_RoundCd = drConfig["anes_round_cd"].ToString();
             }
 
             // Runs on every path that found a configuration, so DefaultUnitPrice is always
@@ -557,6 +557,11 @@ namespace GalraNo.Shared.Concurrency.common
             else
             {
                 RoundingCd = "0";
+            }
+
+            if (MinsPerUnit == 0)
+            {
+                return ActualUnits;
             }
 
             switch (RoundingCd)
