@@ -35,9 +35,9 @@ namespace GalraNo.Interfaces.Installation.Helpers
                         {
                             if (line.Length > 0)
                             {
-                                // A batch whose trimmed text starts with "--" is skipped whole,
-                                // even if statements follow the comment.
-                                if (!line.Trim().StartsWith("--") && !string.IsNullOrEmpty(line))
+                                // A batch that holds nothing but "--" comment lines is skipped;
+                                // statements after a comment header still run.
+                                if (Regex.Replace(line, "--.*$", string.Empty, RegexOptions.Multiline).Trim().Length > 0 && !string.IsNullOrEmpty(line))
                                 {
                                     cmd.CommandText = line;
                                     cmd.CommandType = System.Data.CommandType.Text;
@@ -48,16 +48,17 @@ namespace GalraNo.Interfaces.Installation.Helpers
                                     }
                                     catch (SqlException ex)
                                     {
-                                        // A SQL error in one batch is logged and the rest still
-                                        // run.
+                                        // A SQL error in one batch is logged and rethrown, so the
+                                        // transaction is rolled back.
                                         logger.Error("Unexpected exception in ExecuteSqlScript.", ex);
+                                        throw;
                                     }
                                 }
                             }
                         }
                     }
 
-                    // Commits whatever batches succeeded.
+                    // Commits once every batch has succeeded.
                     transaction.Commit();
                 }
             }
