@@ -68,15 +68,17 @@ namespace GalraNo.Interfaces.Installation.Process
         }
 
         /// <summary>
-        /// This recreates the URL from the current configuration rather than the captured value,
-        /// and only when the option existed before.
+        /// This restores the captured URL value when the option existed before, and removes the
+        /// option otherwise.
         /// </summary>
         protected void RevertToPreviousState()
         {
             // revert update
             OnProgressChanged("Reverting update of Discorvery Service Url ...");
             if (previousUrlState.Item1) {
-                CreateDiscoveryServiceUrl();
+                UpdateDiscoveryServiceUrl(previousUrlState.Item2);
+            } else {
+                RemoveServiceUrl(ConfigOptions.WebServicesDiscoveryUrl);
             }
         }
 
