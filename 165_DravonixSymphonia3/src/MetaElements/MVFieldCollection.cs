@@ -135,7 +135,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 		/// This is a dummy implementation only, there is no proper support for this, but they wanted
 		/// to see it so we provided it.
 		/// </summary>
-		public object SyncRoot { get { return null; } }
+		public object SyncRoot { get { return this; } }
 		#endregion Member Functions (ICollection Overrides)
 
 		#region Member Functions (IEnumerable Overrides)
