@@ -287,7 +287,7 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get 
 			{
-				return null;
+				return this;
 			}
 		}
 
