@@ -124,7 +124,7 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get
 			{
-				return null;
+				return this;
 			}
 		}
 
