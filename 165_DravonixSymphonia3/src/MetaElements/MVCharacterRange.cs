@@ -260,7 +260,7 @@ namespace Dravonix.Symphonia3.MetaElements
 		{
 			get
 			{
-				return null;
+				return this;
 			}
 		}
 
