@@ -85,9 +85,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 		/// <summary>An object that can be used to synchronize access to the ICollection.</summary>
 		public Object SyncRoot {
 			get {
-				// SyncRoot is null even though IsSynchronized returns true, so callers cannot lock
-				// on it.
-				return null;
+				return this;
 			}
 		}
 
