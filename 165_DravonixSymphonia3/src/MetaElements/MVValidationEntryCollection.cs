@@ -37,13 +37,12 @@ namespace Dravonix.Symphonia3.MetaElements
 		/// </summary>
 		public bool IsSynchronized
 		{
-			// Reports synchronized although no locking is done here and SyncRoot is null.
 			get { return true; }
 		}
 
 		public object SyncRoot
 		{
-			get { return null; }
+			get { return this; }
 		}
 
 		/// <summary>Copies the array of IMVValidationEntry objects to the end of a one-dimensional
