@@ -49,7 +49,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 		}
 
 		/// <summary>
-		/// Reports synchronized while SyncRoot is null, so callers cannot lock on SyncRoot.
+		/// Reports synchronized; callers may lock on SyncRoot.
 		/// </summary>
 		public bool IsSynchronized {
 			get {
@@ -59,7 +59,7 @@ namespace Dravonix.Symphonia3.MetaElements {
 
 		public object SyncRoot {
 			get {
-				return null;
+				return this;
 			}
 		}
 
