@@ -37,7 +37,6 @@ namespace Dravonix.Symphonia3.MetaElements
         /// </summary>
         public bool IsSynchronized 
         {
-            // Reports synchronized even though no locking happens here and SyncRoot returns null.
             get
             {
                 return true;
@@ -51,7 +50,7 @@ namespace Dravonix.Symphonia3.MetaElements
         {
             get 
             {
-                return null;
+                return this;
             }
         }
 
