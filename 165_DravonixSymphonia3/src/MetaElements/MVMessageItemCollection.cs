@@ -19,7 +19,7 @@ public sealed class MVMessageItemCollection : ICollection
 	}
 
 	/// <summary>
-	/// This returns true, but SyncRoot is null, so callers cannot lock on it.
+	/// This returns true; callers may lock on SyncRoot.
 	/// </summary>
 	public bool IsSynchronized
 	{
@@ -102,7 +102,7 @@ public sealed class MVMessageItemCollection : ICollection
 	{
 		get
 		{
-			return null;
+			return this;
 		}
 	}
 
