@@ -68,7 +68,7 @@ namespace Dravonix.Symphonia3
 
 			public Object SyncRoot
 			{
-				get {return null;}
+				get {return this;}
 			}
 
 			/// <summary>
