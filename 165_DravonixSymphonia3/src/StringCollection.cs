@@ -52,7 +52,7 @@ namespace Dravonix.Symphonia3 {
 		}
 
 		/// <summary>
-		/// Reports synchronized while SyncRoot is null, so callers cannot lock on SyncRoot.
+		/// Reports synchronized; callers may lock on SyncRoot.
 		/// </summary>
 		public bool IsSynchronized {
 			get {
@@ -62,7 +62,7 @@ namespace Dravonix.Symphonia3 {
 
 		public object SyncRoot {
 			get {
-				return null;
+				return this;
 			}
 		}
 
