@@ -379,7 +379,7 @@ namespace Dravonix.Symphonia3.Parser
 						nodeCur = nextNode;
 					}
 
-					if (!nodeCur.NonTerminal)
+					if (nodeCur.NonTerminal)
 					{
 						lastLookupPos = currentPos;
 						break;
