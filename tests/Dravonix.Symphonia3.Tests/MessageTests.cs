@@ -88,4 +88,26 @@ public class MessageTests
         built.GetElementAt("PID/PatientName").Value = "Rivera^Ana";
         Assert.Equal("MSH|^~\\&|||||||ADT^A01\rEVN|A01\rPID|||||Rivera^Ana\r", built.GetEncodedValue());
     }
+
+    // Job: a numeric field's value is written through its definition's number mask, with English separators whatever
+    // the culture.
+    [Fact]
+    public void NumberMask_FormatsWholeNumbersAndUsesPointUnderCommaCulture()
+    {
+        Type type = typeof(MessageFactory).Assembly.GetType("Dravonix.Symphonia3.Definition.SimpleNumberFormatter", true);
+        object formatter = Activator.CreateInstance(type, BindingFlags.Instance | BindingFlags.NonPublic, null, new object[] { "##0.00" }, null);
+        MethodInfo format = type.GetMethod("FormatDouble");
+        Assert.Equal("100.00", format.Invoke(formatter, new object[] { 100.0 }));
+
+        System.Globalization.CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+        try
+        {
+            Assert.Equal("12.50", format.Invoke(formatter, new object[] { 12.5 }));
+        }
+        finally
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+        }
+    }
 }
