@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Specialized;
 using System.IO;
+using System.Reflection;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using Xunit;
 
@@ -69,6 +71,106 @@ namespace DORDEREX.Stress.Tests
 
             Assert.Throws<Exception>(() => stress.GetSerialCompareReportToPdfFile(one, pdf));
             Assert.Throws<Exception>(() => stress.GetSerialCompareReportToPdfFile(five, pdf));
+        }
+
+        private static readonly Assembly Stress = typeof(IQmarkStress).Assembly;
+
+        private static object RoundTrip(object o)
+        {
+            var bf = new BinaryFormatter();
+            using (var ms = new MemoryStream())
+            {
+                bf.Serialize(ms, o);
+                ms.Position = 0;
+                return bf.Deserialize(ms);
+            }
+        }
+
+        /// <summary>
+        /// Only the right-arm electrode is off: leads I and II (which use RA) drop, lead III
+        /// (LA and LL) stays on.
+        /// </summary>
+        [Fact]
+        public void LeadOffDetect_RightArmOff_LeadIIIStaysOn()
+        {
+            Type t = Stress.GetType("DORDEREX.Stress.LeadOffDetect");
+            object detect = Activator.CreateInstance(t, true);
+            MethodInfo process = t.GetMethod("ProcessNewStatus");
+            MethodInfo status = t.GetMethod("GetLeadStatus");
+            for (int i = 0; i < 300; i++)
+            {
+                process.Invoke(detect, new object[] { 0x4000 });
+            }
+
+            Assert.Equal("LEAD_OFF", status.Invoke(detect, new object[] { STD_12_LEADS.I }).ToString());
+            Assert.Equal("LEAD_OFF", status.Invoke(detect, new object[] { STD_12_LEADS.II }).ToString());
+            Assert.Equal("LEAD_ON", status.Invoke(detect, new object[] { STD_12_LEADS.III }).ToString());
+        }
+
+        /// <summary>
+        /// A protocol stored at version 1 is loaded, ramp is turned on, and it is saved and loaded
+        /// again: ramp stays on.
+        /// </summary>
+        [Fact]
+        public void ProtocolSettings_Version1TurnedToRamp_KeepsRampAfterSaveAndLoad()
+        {
+            Type t = Stress.GetType("DORDEREX.Stress.ProtocolSettings");
+            object ps = Activator.CreateInstance(t, true);
+            t.GetField("m_Version", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(ps, 1);
+            object loaded = RoundTrip(ps);
+
+            t.GetProperty("RampThisProtocol").SetValue(loaded, true);
+            object reloaded = RoundTrip(loaded);
+
+            Assert.True((bool)t.GetProperty("RampThisProtocol").GetValue(reloaded));
+        }
+
+        /// <summary>
+        /// A saved rhythm strip (page 1 of 3) keeps its total page count when loaded.
+        /// </summary>
+        [Fact]
+        public void RhythmStrip_SaveAndLoad_KeepsTotalPages()
+        {
+            Type t = Stress.GetType("DORDEREX.Stress.RhythmStrip");
+            object strip = Activator.CreateInstance(t, true);
+            t.GetField("PageNumber").SetValue(strip, (short)1);
+            t.GetField("TotalPages").SetValue(strip, (short)3);
+
+            object loaded = RoundTrip(strip);
+
+            Assert.Equal((short)3, t.GetField("TotalPages").GetValue(loaded));
+            Assert.Equal((short)1, t.GetField("PageNumber").GetValue(loaded));
+        }
+
+        /// <summary>
+        /// Recording stops right after one 5000-sample buffer fills, before the writer thread's
+        /// next poll: all 5000 samples (18 bytes each) are in the file.
+        /// </summary>
+        [Fact]
+        public void FullDisclosureFile_StopRightAfterBufferFills_WritesAllSamples()
+        {
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".fd");
+            Type t = Stress.GetType("DORDEREX.Stress.FullDisclosureFile");
+            Type sampleType = Stress.GetType("DORDEREX.Stress.EcgSample");
+            object fdf = Activator.CreateInstance(t, new object[] { file });
+            MethodInfo write = t.GetMethod("WriteEcgSample");
+            object sample = Activator.CreateInstance(sampleType);
+            System.Threading.Thread.Sleep(50);
+            for (int i = 0; i < 5000; i++)
+            {
+                write.Invoke(fdf, new object[] { sample });
+            }
+            t.GetMethod("EndThread").Invoke(fdf, new object[] { 0 });
+
+            try
+            {
+                Assert.True(File.Exists(file));
+                Assert.Equal(5000L * 18, new FileInfo(file).Length);
+            }
+            finally
+            {
+                File.Delete(file);
+            }
         }
     }
 }
