@@ -1022,15 +1022,15 @@ namespace DORDEREX.Stress
 		}
 
 		/// <summary>
-		/// METS is refilled only for whole minutes from 1 to 21. For an empty or out-of-range
-		/// entry, the METS box keeps its previous text.
+		/// METS is refilled only for whole minutes from 1 to 21. For an empty, non-numeric or
+		/// out-of-range entry, the METS box keeps its previous text.
 		/// </summary>
 		private void ExerMinutesEdit_TextChanged(object sender, System.EventArgs e)
 		{
 			if (ExerMinutesEdit.Text.Length > 0)
 			{
-				int sMinutes = System.Convert.ToInt32(ExerMinutesEdit.Text);
-				if (sMinutes >= 1 && sMinutes <= 21)
+				int sMinutes;
+				if (int.TryParse(ExerMinutesEdit.Text, out sMinutes) && sMinutes >= 1 && sMinutes <= 21)
 				{
 					// The rounded value is what the user sees in MetsEdit. GetFormData reads
 					// MetsEdit as an integer, so the rounding keeps the two consistent. Example:
