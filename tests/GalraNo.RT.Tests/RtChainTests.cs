@@ -162,6 +162,20 @@ namespace GalraNo.RT.Tests
                 CustomException ex = Assert.Throws<CustomException>(() => new Outbox().SubmitRequestNew("db1", Hub.EligibilityQuestion("X"), ref xml, ref err));
 
                 Assert.Contains("Transaction Type Not Supported", ex.Message);
+                Assert.Equal(23, err);
+            }
+        }
+
+        [Fact]
+        public void RetrieveBatchResponse_EmptyAnswersGiveAnError()
+        {
+            using (RtsHub hub = new RtsHub((m, a) => ""))
+            {
+                int err = 0;
+
+                new Outbox().RetrieveBatchResponse("db1", "B1", 0, new Transaction(), ref err);
+
+                Assert.Equal((int)RTError.TxSendEmptyStringFailure, err);
             }
         }
 
