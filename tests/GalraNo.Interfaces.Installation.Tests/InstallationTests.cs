@@ -183,6 +183,43 @@ namespace GalraNo.Interfaces.Installation.Tests
             }
         }
 
+        /// <summary>
+        /// An installation script runs batch by batch in one transaction on the SQL Server database: a
+        /// batch headed by a comment still runs, and a failing batch stops the script and takes back what
+        /// the batches before it did.
+        /// </summary>
+        [Fact]
+        public void SqlScript_RunsBatchesHeadedByAComment_AndRollsBackWhenABatchFails()
+        {
+            var database = new DatabaseConnectionInfo { DSN = "NGProd", Username = DbUser, Password = DbPassword };
+            DropScriptProbe();
+            try
+            {
+                Assert.ThrowsAny<Exception>(() => SqlScriptHelper.ExecuteSqlScript(database,
+                    "-- Probe table\nCREATE TABLE inst_script_probe (x int)\nGO\nSELECT x FROM inst_script_missing\n"));
+                Assert.False(ScriptProbeExists());
+
+                SqlScriptHelper.ExecuteSqlScript(database, "-- Probe table\nCREATE TABLE inst_script_probe (x int)\n");
+                Assert.True(ScriptProbeExists());
+            }
+            finally
+            {
+                DropScriptProbe();
+            }
+        }
+
+        private static bool ScriptProbeExists()
+        {
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Interfaces.Installation.Tests"), Dsn, DbUser, DbPassword))
+                return db.ExecuteScalar("SELECT count(*) FROM information_schema.tables WHERE table_name = @t", new SmartParam("@t", "inst_script_probe")) > 0;
+        }
+
+        private static void DropScriptProbe()
+        {
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.Interfaces.Installation.Tests"), Dsn, DbUser, DbPassword))
+                db.ExecuteNonQuery("DROP TABLE IF EXISTS inst_script_probe");
+        }
+
         // The local database that db/setup.sh makes.
         private const string Dsn = "Interface58UD2";
         private const string DbUser = "testuser";
