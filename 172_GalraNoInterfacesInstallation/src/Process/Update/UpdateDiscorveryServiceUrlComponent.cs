@@ -101,6 +101,10 @@ namespace GalraNo.Interfaces.Installation.Process.Update
                 // below writes again only when that URL existed.
                 UpdateDiscoveryServiceUrl(previousUrlState.Item2);
             }
+            else
+            {
+                RemoveDiscoveryServiceUrl();
+            }
 
             OnProgressChanged("Reverting Share Gateway Endpoints Urls To Previous State ...");
             RevertToPreviousState();
