@@ -71,14 +71,14 @@ namespace GalraNo.Interfaces.Installation.Process.Uninstall
         /// <returns></returns>
         public OperationResult Revert()
         {
-            // Revert only rebuilds the discovery URL from the configured port. Removed endpoint
-            // URLs are not restored.
+            // Revert only puts back the captured discovery URL. Removed endpoint URLs are not
+            // restored.
             OperationResult result = new OperationResult() { Status = OperationStatus.Success };
 
             OnProgressChanged("Reverting removal of Discorvery Service Url ...");
             if (this.previousUrlState.Item1)
             {
-                CreateDiscoveryServiceUrl();
+                CreateServiceUrl("WebServicesDiscoveryUrl", previousUrlState.Item2);
             }
 
             return result;
