@@ -304,7 +304,7 @@ namespace ImageGear.ART
 #endif
 	 void WriteRecord(MarkRecord ig5mark)
 		{
-			ig5mark.Bounds = ArtXmlConverter.RectangleFromXml(_ART.Bounds);
+			ig5mark.Bounds = Bounds;
 			ig5mark.color1 = new ImGearRGBQuad(this.Color);
 			ig5mark.Width = Width;
 			ig5mark.Style = (int) Style;
