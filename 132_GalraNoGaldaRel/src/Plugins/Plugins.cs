@@ -400,21 +400,30 @@ namespace GalraNo.GaldaRel.Plugins {
             {
                 Logger.Info(m_LogTargetName, "Starting Enrollment Manager Service : " + m_Config.AppTierAddress);
 
-                Uri _serviceURI = new Uri(m_Config.AppTierAddress);
+                try {
+                    Uri _serviceURI = new Uri(m_Config.AppTierAddress);
 
-                _EnrollmentManagerService = new ServiceHost(typeof(EnrollmentManagerService), _serviceURI);
-                NetTcpBinding binding = new NetTcpBinding(System.ServiceModel.SecurityMode.None);
-                EndpointAddress endpoint = new EndpointAddress(m_Config.AppTierAddress);
+                    _EnrollmentManagerService = new ServiceHost(typeof(EnrollmentManagerService), _serviceURI);
+                    NetTcpBinding binding = new NetTcpBinding(System.ServiceModel.SecurityMode.None);
+                    EndpointAddress endpoint = new EndpointAddress(m_Config.AppTierAddress);
 
-                _EnrollmentManagerService.AddServiceEndpoint(typeof(IEnrollmentManager), new NetTcpBinding(System.ServiceModel.SecurityMode.None), _serviceURI);
-                _EnrollmentManagerService.Opening += new EventHandler(_Service_Opening);
-                _EnrollmentManagerService.Opened += new EventHandler(_Service_Opened);
-                _EnrollmentManagerService.Closed += new EventHandler(_Service_Closed);
-                _EnrollmentManagerService.Closing += new EventHandler(_Service_Closing);
-                _EnrollmentManagerService.UnknownMessageReceived += new EventHandler<UnknownMessageReceivedEventArgs>(_Service_UnknownMessageReceived);
-                _EnrollmentManagerService.Faulted += new EventHandler(_EnrollmentManagerService_Faulted);
-                _EnrollmentManagerService.Description.Behaviors.Add(new EnrollmentServiceBehavior(m_Config, m_Config, m_Config));
-                _EnrollmentManagerService.Open();
+                    _EnrollmentManagerService.AddServiceEndpoint(typeof(IEnrollmentManager), new NetTcpBinding(System.ServiceModel.SecurityMode.None), _serviceURI);
+                    _EnrollmentManagerService.Opening += new EventHandler(_Service_Opening);
+                    _EnrollmentManagerService.Opened += new EventHandler(_Service_Opened);
+                    _EnrollmentManagerService.Closed += new EventHandler(_Service_Closed);
+                    _EnrollmentManagerService.Closing += new EventHandler(_Service_Closing);
+                    _EnrollmentManagerService.UnknownMessageReceived += new EventHandler<UnknownMessageReceivedEventArgs>(_Service_UnknownMessageReceived);
+                    _EnrollmentManagerService.Description.Behaviors.Add(new EnrollmentServiceBehavior(m_Config, m_Config, m_Config));
+                    _EnrollmentManagerService.Open();
+                    _EnrollmentManagerService.Faulted += new EventHandler(_EnrollmentManagerService_Faulted);
+                } catch (Exception ex) {
+                    GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+                    GalraNo.Core.ExceptionHandling.ExceptionHandler.HandleException(ex, m_LogTargetName);
+                    if (_EnrollmentManagerService != null) {
+                        _EnrollmentManagerService.Abort();
+                        _EnrollmentManagerService = null;
+                    }
+                }
             }
 
         }
@@ -454,8 +463,12 @@ namespace GalraNo.GaldaRel.Plugins {
 
         void _EnrollmentManagerService_Faulted(object sender, EventArgs e) {
             Logger.Error(m_LogTargetName, "Faulted");
-            Stop();
-            Start();
+            ServiceHost faultedHost = _EnrollmentManagerService;
+            _EnrollmentManagerService = null;
+            if (faultedHost != null) {
+                faultedHost.Abort();
+            }
+            ThreadMethod();
         }
     }
 
