@@ -522,9 +522,7 @@ namespace GalraNo.Dialogs
                                 parameters.Add(new SmartParam("pi_billing_search", "N"));
 
                             parameters.Add(new SmartParam("pi_diag_lib_id", m_DiagnosisCodeLibId));
-                            // This parameter name carries a trailing space, and it is passed
-                            // exactly as written in the category, favourite, and all-codes modes.
-                            parameters.Add(new SmartParam("pi_practice_id ", m_PracticeId));
+                            parameters.Add(new SmartParam("pi_practice_id", m_PracticeId));
                             // The kbm flag is the inverse of having an encounter date. With no
                             // date it is sent as "Y", otherwise "N".
                             if (this.m_EncounterDate.HasValue)
@@ -564,7 +562,7 @@ namespace GalraNo.Dialogs
                             if (m_ShowBillingDescriptionOnly)
                                 parameters.Add(new SmartParam("pi_billing_search", "Y"));
                             parameters.Add(new SmartParam("pi_diag_lib_id", m_DiagnosisCodeLibId));
-                            parameters.Add(new SmartParam("pi_practice_id ", m_PracticeId));
+                            parameters.Add(new SmartParam("pi_practice_id", m_PracticeId));
                             break;
 
                         case IcdSearchMode.Favorite:
@@ -585,7 +583,7 @@ namespace GalraNo.Dialogs
                                 parameters.Add(new SmartParam("pi_patient_id", this.m_PersonId));
 
                             parameters.Add(new SmartParam("pi_diag_lib_id", m_DiagnosisCodeLibId));
-                            parameters.Add(new SmartParam("pi_practice_id ", m_PracticeId));
+                            parameters.Add(new SmartParam("pi_practice_id", m_PracticeId));
                             parameters.Add(new SmartParam("pi_user", this.m_UserId));
                             break;
 
