@@ -164,6 +164,36 @@ namespace GalraNo.Immunization.Tests
             Assert.Equal("KEY-1", agent.IdentityKey);
         }
 
+        // A link naming a registry that has no agent says so instead of failing the page.
+        [Fact]
+        public void RegistrySettings_UnknownRegistryName_SaysNotFound()
+        {
+            LocalDatabase.ResetRegistries();
+            using (HttpClient browser = m_Site.NewBrowser())
+            {
+                Get(browser, "Default.aspx");
+                Assert.Contains("Current settings not found for: No Such Registry", Get(browser, "RegistrySettings.aspx?RegistryName=No%20Such%20Registry"));
+            }
+        }
+
+        // An agent's interface user id is kept when the agents are loaded and saved.
+        [Fact]
+        public void SavedAgents_KeepTheirInterfaceUserId()
+        {
+            LocalDatabase.ResetRegistries();
+            RegistrySettingsHolder agent = new RegistrySettingsHolder(LocalDatabase.RegistryId.ToString());
+            agent.RegistryName = LocalDatabase.RegistryName;
+            agent.InterfaceUserID = "IFACE-7";
+            LocalDatabase.InConfigFolder(() =>
+            {
+                Configuration.LoadAllAgentSettings(1);
+                return Configuration.SaveRegistrySettings(1, new List<RegistrySettingsHolder> { agent });
+            });
+
+            RegistrySettingsHolder saved = LocalDatabase.InConfigFolder(() => Configuration.LoadSpecificAgentSettings(1, LocalDatabase.RegistryId));
+            Assert.Equal("IFACE-7", saved.InterfaceUserID);
+        }
+
         // A registry that already has an agent is not offered again; with none left the site says so.
         [Fact]
         public void AddNewAgent_RegistryWithAgent_IsNotOfferedAgain()
