@@ -364,10 +364,10 @@ namespace DORDEREX.Stress {
                                 return false;
                             }
 
-                            // Parsing relies on the blank and grade checks above. The speed text
-                            // is not format-checked here beyond IsBlank.
+                            // Parsing relies on the blank and grade checks above. A speed that is
+                            // not a number reads as 0 and gets the range message below.
                             coolDownGrade = double.Parse(RecoveryCoolDownGrade.Text);
-                            coolDownSpeed = double.Parse(RecoveryCoolDownSpeed.Text);
+                            double.TryParse(RecoveryCoolDownSpeed.Text, out coolDownSpeed);
 
                             // The speed limits depend on the unit the user sees: 1.5 to 5.0 km/h
                             // when metric, 1.0 to 3.0 mph otherwise.
