@@ -222,7 +222,8 @@ namespace DORDEREX.Stress
 
 		private void OK_Click(object sender, System.EventArgs e)
 		{
-			if (PharmDose.Text.Length == 0)
+			double dose;
+			if (PharmDose.Text.Length == 0 || !double.TryParse(PharmDose.Text, out dose))
 			{
 				GenFunc.ShowErrorMessage("DoseFieldBlankErr");
 				PharmDose.Focus();
@@ -235,7 +236,7 @@ namespace DORDEREX.Stress
 
 			// Both fields are written only after both checks pass. The dose is parsed with the
 			// current culture.
-			m_Stage.Dose = double.Parse(PharmDose.Text);
+			m_Stage.Dose = dose;
 			m_Stage.Duration = PharmDuration.ToTimeSpan();
 
 			DialogResult = DialogResult.OK;
