@@ -80,6 +80,7 @@ namespace DORDEREX.Stress
                     RefreshAvgBeats();
                 }
             }
+            astf.Dispose();
             AdjustST.Enabled = true;
             Freeze.Enabled = true;
             m_EnableAvgBeatUpdate = true;
