@@ -339,8 +339,7 @@ sealed class StringUtils
 								n++;
 							}
 							break;
-						// Any other escape drops only the backslash, so "\t" gives "t" and "\\"
-						// gives a single '\'.
+						// Any other escape is kept as written, so "\t" stays "\t" and "\\" stays "\\".
 						default:
 							sb.Append('\\');
 							n++;
