@@ -936,9 +936,11 @@ namespace GalraNo.Interfaces.NgEpmWrapper
             bizModelInstance.Prompt = false;
             bizModelInstance.SuppressAlerts = true;
             // A payment method is only passed through when it is 36 characters long. Otherwise
-            // TransCodeID keeps whatever it already holds.
+            // TransCodeID is cleared.
             if (this.paymentMethod.Length == 36)
                 bizModelInstance.TransCodeID = this.paymentMethod;
+            else
+                bizModelInstance.TransCodeID = string.Empty;
 
             if (isUpdateCoPay)
                 bizModelInstance.CreateTransFromCoPay();
