@@ -138,8 +138,7 @@ namespace App.Imaging
             int f, c;
             if (m_srcdib.Signed)
             {
-                // Unlike the reads, the blend covers all channels 0..m_channelCount-1, not only
-                // the selected range.
+                // Like the reads, the blend changes only the selected channels.
                 f = 0;
                 while (startOffset <= endOffset)
                 {
@@ -149,7 +148,8 @@ namespace App.Imaging
                         {
                             // The +0.5 rounds before the cast; with opacity 0.25, source 100 and
                             // fill 200 gives 100*0.75 + 200*0.25 + 0.5 = 125.5, stored as 125.
-                            m_distdib[startOffset] = (byte)((sbyte)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (byte)(sbyte)((sbyte)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -157,7 +157,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = (byte)((sbyte)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (byte)(sbyte)((sbyte)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -175,7 +176,8 @@ namespace App.Imaging
                         {
                             // Result is cast straight to byte; in the unchecked default context a
                             // value past 255 wraps rather than clamps.
-                            m_distdib[startOffset] = (byte)((byte)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (byte)((byte)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -183,7 +185,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = (byte)((byte)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (byte)((byte)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
