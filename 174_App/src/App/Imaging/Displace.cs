@@ -156,7 +156,7 @@ namespace App.Imaging
 				row++;
 			}
 			
-			depthScale /= 1 << texture.BitsPerChannel;
+			depthScale /= 1L << texture.BitsPerChannel;
 		}
 
 		public override ImGearDIB ProcessStd()
@@ -382,8 +382,8 @@ namespace App.Imaging
 			if (rowPeriod <= 0)
 				rowPeriod = 1;
 			
-			xOffset %= columnPeriod;
-			yOffset %= rowPeriod;
+			xOffset = (xOffset % columnPeriod + columnPeriod) % columnPeriod;
+			yOffset = (yOffset % rowPeriod + rowPeriod) % rowPeriod;
 			
 			angle = (float) (angle * System.Math.PI / 180);
 			
@@ -506,8 +506,8 @@ namespace App.Imaging
 		
         public static ImGearDIB CreateWave(ImGearDIB dib, float amplitude, float[] xWaveGrad, float[] yWaveGrad, int xPeriod, int xOffset, int yPeriod, int yOffset, float smoothness, float angle, IImGearRectangle rect)
         {
-            // The rect argument is not passed on; the effect gets null.
-            WaveDisplacement effect = new WaveDisplacement(dib, null, smoothness, null);
+            // The rect argument is passed on to the effect.
+            WaveDisplacement effect = new WaveDisplacement(dib, null, smoothness, rect);
             effect.Configure(amplitude, xWaveGrad, yWaveGrad, xPeriod, xOffset, yPeriod, yOffset, angle);
 
             if (dib is ArrayDIB)
@@ -562,7 +562,7 @@ namespace App.Imaging
 			case ImGearRipplePattern.IM_RIPPLEPATTERN_COS :
 			case ImGearRipplePattern.IM_RIPPLEPATTERN_SIN :
 				{
-					WaveDisplacement wave = new WaveDisplacement(dib, null, smoothness, null);
+					WaveDisplacement wave = new WaveDisplacement(dib, null, smoothness, rect);
 					// Both ripple patterns use the same ramp wave and differ only in angle: 0
 					// degrees for COS and 45 for SIN.
 					wave.Configure(depth, BuildRamp(width, invert), BuildRamp(height, invert), width, 0, height, 0, (ImGearRipplePattern.IM_RIPPLEPATTERN_COS == pattern ? 0 : 45));
