@@ -45,7 +45,7 @@ namespace App.Imaging
 						{
 							p = 2 * ( (sbyte)dst2[ dst2Row, ch ] - (sbyte)src[ srcRow, ch ] );
 							q = -3 * ( (sbyte)dst2[ dst2Row, ch ] - (sbyte)src[ srcRow, ch ] );
-							dst[ dstRow, ch ] = (byte)( p * k_k_k + q * k_k + (sbyte)dst2[ dst2Row, ch ] );
+							dst[ dstRow, ch ] = (byte)(sbyte)( p * k_k_k + q * k_k + (sbyte)dst2[ dst2Row, ch ] );
 						}
 					else
 						for ( ch = 0; ch < dst.ChannelCount ; ch++ )
@@ -70,7 +70,7 @@ namespace App.Imaging
 						{
 							p = 2 * ( (ushort)dst2[ dst2Row, i ] - (ushort)src[ srcRow, i ] );
 							q = -3 * ( (ushort)dst2[ dst2Row, i ] - (ushort)src[ srcRow, i ] );
-							dst[ dstRow, i ] = (int)(short)( p * k_k_k + q * k_k + (ushort)dst2[dst2Row,i]);
+							dst[ dstRow, i ] = (int)(ushort)( p * k_k_k + q * k_k + (ushort)dst2[dst2Row,i]);
 						}
 					}
 					break;
