@@ -296,6 +296,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
         double iw =  half_width  - ref_x;
         double ih =  half_height - ref_y;
         double len = Math.Sqrt(iw*iw + ih*ih);
+        if (len == 0) { iw = 1; len = 1; }
         
         // Unit vector from the light point towards the centre, stored with the components crossed:
         // horiz_dir holds the y part and verti_dir the x part. The star angle and the hexagon test
@@ -848,6 +849,7 @@ internal class LensFlareRenderer: ColorConversion.SourceRegion
     void DrawRainbow(ref AT_LENS_RAINBOW r)
     {
         int len = (int)(jsqrt100*r.width+0.5);
+        if (len < 2) len = 2;
         
         arr = new double[len][];
 
