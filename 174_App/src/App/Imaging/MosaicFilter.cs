@@ -447,7 +447,7 @@ namespace App.Imaging {
                     // For Up, firstRow = 0 and firstRow + dy = 2 compares the row above with the
                     // row below. For Down, the pair is reversed. Horizontal directions use row 1
                     // on both sides. A step of 2 would index past the three-row window.
-                    int firstRow = dy < 0 ? -dy : 0;
+                    int firstRow = dy < 0 ? -dy : dy == 0 ? 1 : 0;
                     // Splits dx into left and right horizontal offsets. For example, step 2
                     // rightward gives xdec 1 and xinc 1, and step 1 gives xdec 0 and xinc 1.
                     int xdec = dx / 2;
