@@ -112,14 +112,8 @@ namespace App.Imaging
 					}
 					// The scan loops overshoot by one; these steps pull xl and xr back to the last
 					// filled pixel.
-					if (sp.xl < x.minX)
-					{
-						++sp.xl;
-					}
-					if (sp.xr >= x.width)
-					{
-						--sp.xr;
-					}
+					++sp.xl;
+					--sp.xr;
 					k = sp.xl;
 					stage = 0;
 				}
