@@ -98,7 +98,7 @@ namespace App.Imaging
 				{
 					// The 8192L widens to long so the scaled 32-bit value does not overflow before
 					// the shift.
-					signedTarget[targetIndex] = (int)(signedTarget[targetIndex] * 8192L + signedSource[sourceIndex] * 2048 >> 13);
+					signedTarget[targetIndex] = (int)(signedTarget[targetIndex] * 8192L + signedSource[sourceIndex] * 2048L >> 13);
 					targetIndex++;
 					sourceIndex++;
 				}
@@ -108,7 +108,7 @@ namespace App.Imaging
 			uint[] unsignedSource = (uint[])source;
 			while(targetIndex < end)
 			{
-				unsignedTarget[targetIndex] = (uint)((long)(unsignedTarget[targetIndex] * 8192UL + unsignedSource[sourceIndex] * 2048U) >> 13);
+				unsignedTarget[targetIndex] = (uint)((long)(unsignedTarget[targetIndex] * 8192UL + unsignedSource[sourceIndex] * 2048UL) >> 13);
 				targetIndex++;
 				sourceIndex++;
 			}
