@@ -127,8 +127,8 @@ namespace App.Imaging
         }
 
         /// <summary>
-        /// Blends fill or cell colour across all channels of each pixel; f steps once per pixel to
-        /// index m_fillutil.
+        /// Blends fill or cell colour into the selected channels of each pixel; f steps once per
+        /// pixel to index m_fillutil.
         /// </summary>
         protected override void Blend(int y, int startOffset, int endOffset)
         {
@@ -144,7 +144,8 @@ namespace App.Imaging
                         {
                             // Adding 0.5 before truncation rounds positive results; opacity 0.5
                             // with 1000 and 3000 gives 2000.5, stored 2000.
-                            m_distdib[startOffset] = (short)(m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (short)(m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -152,7 +153,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = (short)(m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (short)(m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -170,7 +172,8 @@ namespace App.Imaging
                         {
                             // The double cast keeps the unsigned bit pattern: a blended 40000 is
                             // kept as the same 16 bits in the short buffer.
-                            m_distdib[startOffset] = (short)(ushort)((ushort)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (short)(ushort)((ushort)m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -178,7 +181,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = (short)(ushort)((ushort)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (short)(ushort)((ushort)m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
