@@ -337,7 +337,7 @@ namespace App
                           src_s[ofsx12++]*k2 + src_s[ofsx21++]*k3 + src_s[ofsx22++]*k4);
                     else
                       for (; drow1 <= drow2; ++drow1)
-                        dst_s[drow1]=(short)((ushort)(src_s[ofsx11++])*k1 +
+                        dst_s[drow1]=(short)(ushort)((ushort)(src_s[ofsx11++])*k1 +
                           (ushort)(src_s[ofsx12++])*k2 + (ushort)(src_s[ofsx21++])*k3 +
                           (ushort)(src_s[ofsx22++])*k4);
                     break;
