@@ -226,7 +226,7 @@ namespace BagOperations
                 return false;
 
 	        atBag = (AT_BAG)ptr_array.lpData[index];
-	        AddBlock(ref atBag, xLeft, yLeft, xRight, yLeft);
+	        AddBlock(ref atBag, xLeft, yLeft, xRight, yRight);
 	        ptr_array.lpData[index] = atBag;
 
 	        return true;
@@ -270,6 +270,7 @@ namespace BagOperations
             }
 
 	        atBag.dwCurrentSize = IndexA + IndexB;
+	        atBag.dwBagSize += atBag1.dwBagSize;
 
             // A null slot marks the bag as merged away; ExpandBagAt refuses to act on it.
             ptr_array.lpData[index1] = null;
