@@ -401,7 +401,7 @@ namespace BagOperations
                         {
                             // Without options, only the first run of the starting row is kept.
                             if (ii == start)
-                                run0.dwCurrentSize = 1;
+                                run0.dwCurrentSize = Math.Min(run0.dwCurrentSize, 1);
                         }
                         else
                         {
