@@ -11,10 +11,10 @@ namespace BagOperations
 	internal class DpiConstants
 	{
         /// <summary>
-        /// Both constants hold the same number.
+        /// Both constants give the density of a 300 DPI image, per metre and per inch.
         /// </summary>
         public const double PixelsPerMeter300Dpi = 11811.023622047243;
-        public const double PixelsPerInch300Dpi = 11811.023622047243;
+        public const double PixelsPerInch300Dpi = 300.0;
 
         public const double Ratio8 = 8.0;
         public const double Ratio4 = 4.0;
