@@ -1318,6 +1318,10 @@ namespace BagOperations
                     }
                 }
 
+                // A page without ink is left as it is.
+                if (bounds.Right < bounds.Left)
+                    return;
+
                 // A 2-pixel margin is added, clamped to the image. For example, Left 1 becomes 0
                 // and Left 10 becomes 8.
                 if (bounds.Left - 2 > 0)
