@@ -32,8 +32,8 @@ namespace FourierTransform
 			channelCount = page.DIB.ChannelCount;
 			pageWidth = page.DIB.Width;
 			pageHeight = page.DIB.Height;
-			// One value per pixel per channel; the raster copies below move pageWidth values per
-			// row.
+			// One value per pixel per channel; the raster copies below move one channel of each
+			// row at a time.
 			bufferSize = pageWidth * pageHeight * channelCount;
 
 			this.filterBrand = filterBrand;
@@ -105,43 +105,59 @@ namespace FourierTransform
 			double[] realfarray = new double[a.bufferSize];
 			double[] imagfarray = new double[a.bufferSize];
 
-			for (i = 0; i < a.pageHeight; i++)
+			double[] rowIn = new double[a.pageWidth * a.channelCount];
+			byte[] rowOut = new byte[a.pageWidth * a.channelCount];
+			int x = 0;
+
+			for (int c = 0; c < a.channelCount; c++)
 			{
-				ImGearArrayRef aRef = a.sourcePage.DIB.GetRaster(i);
-				System.Array.Copy(aRef.Content, aRef.Offset, realarray, i * a.pageWidth, a.pageWidth);
-			}
+				for (i = 0; i < a.pageHeight; i++)
+				{
+					ImGearArrayRef aRef = a.sourcePage.DIB.GetRaster(i);
+					System.Array.Copy(aRef.Content, aRef.Offset, rowIn, 0, rowIn.Length);
+					for (x = 0; x < a.pageWidth; x++)
+					{
+						realarray[i * a.pageWidth + x] = rowIn[x * a.channelCount + c];
+					}
+				}
 
-			// without shifting quadrants there are some intersections visible!
-			System.Array.Clear (imagarray, 0, imagarray.Length);
+				// without shifting quadrants there are some intersections visible!
+				System.Array.Clear (imagarray, 0, imagarray.Length);
 
-			// get phase amd magnitude coefficients
-			FftwTransform.TransformRaw (realarray, imagarray, realfarray, imagfarray, ImGearTransformDirections.FORWARD, ImGearFFTScalingMethods.UNITY, true, a.pageWidth, a.pageHeight);
+				// get phase amd magnitude coefficients
+				FftwTransform.TransformRaw (realarray, imagarray, realfarray, imagfarray, ImGearTransformDirections.FORWARD, ImGearFFTScalingMethods.UNITY, true, a.pageWidth, a.pageHeight);
 
-			// The mask lines up element for element with the spectrum, so it has the same size and
-			// row layout.
-			double[] filt = new double[bufferSize];
-			CalculateFilter (filt);
+				// The mask lines up element for element with the spectrum, so it has the same size and
+				// row layout.
+				double[] filt = new double[bufferSize];
+				CalculateFilter (filt);
 
-			// filter can be viewed here as a mask
-			for (i = 0; i < a.bufferSize; i++)         // same element coordinates
-			{
-				realfarray[i] = realfarray[i] * filt[i];
-				imagfarray[i] = imagfarray[i] * filt[i];
-			}
+				// filter can be viewed here as a mask
+				for (i = 0; i < a.bufferSize; i++)         // same element coordinates
+				{
+					realfarray[i] = realfarray[i] * filt[i];
+					imagfarray[i] = imagfarray[i] * filt[i];
+				}
 
-			// The inverse uses N scaling while the forward used UNITY, so after the round trip the
-			// values are back on the original 0..255 scale.
-			FftwTransform.TransformRaw (realfarray, imagfarray, realarray, imagarray, ImGearTransformDirections.INVERSE, ImGearFFTScalingMethods.N, true, pageWidth, pageHeight);
+				// The inverse uses N scaling while the forward used UNITY, so after the round trip the
+				// values are back on the original 0..255 scale.
+				FftwTransform.TransformRaw (realfarray, imagfarray, realarray, imagarray, ImGearTransformDirections.INVERSE, ImGearFFTScalingMethods.N, true, pageWidth, pageHeight);
 
-			byte[] tmpData = new byte[bufferSize];
-			// Filtering can push values outside 0..255, so they are clamped before being stored
-			// back as bytes.
-			ClampToBytes (realarray, tmpData, bufferSize);
+				byte[] tmpData = new byte[bufferSize];
+				// Filtering can push values outside 0..255, so they are clamped before being stored
+				// back as bytes.
+				ClampToBytes (realarray, tmpData, bufferSize);
 
-			for (i = 0; i < a.pageHeight; i++)
-			{
-				ImGearArrayRef aRef = a.sourcePage.DIB.GetRaster(i);
-				System.Array.Copy(tmpData, i * a.pageWidth, aRef.Content, aRef.Offset, a.pageWidth);
+				for (i = 0; i < a.pageHeight; i++)
+				{
+					ImGearArrayRef aRef = a.sourcePage.DIB.GetRaster(i);
+					System.Array.Copy(aRef.Content, aRef.Offset, rowOut, 0, rowOut.Length);
+					for (x = 0; x < a.pageWidth; x++)
+					{
+						rowOut[x * a.channelCount + c] = tmpData[i * a.pageWidth + x];
+					}
+					System.Array.Copy(rowOut, 0, aRef.Content, aRef.Offset, rowOut.Length);
+				}
 			}
 		}
 
