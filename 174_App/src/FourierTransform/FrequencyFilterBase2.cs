@@ -35,6 +35,8 @@ internal abstract class FrequencyFilterBase2
    //% -----------------------------------------------------
    public void Apply()
       {
+      for(int channel = 0; channel < channelCount; channel++)
+         {
       // Copy image into array of doubles.
       double[] reImage = new double[dataSize];
 
@@ -43,7 +45,8 @@ internal abstract class FrequencyFilterBase2
          ImGearArrayRef raster = rasterPage.DIB.GetRaster(row);
          // Rows are packed at row*width with no channel factor; the transform below is sized width
          // by height.
-         System.Array.Copy(raster.Content, raster.Offset, reImage, row * width, width);
+         for(int col = 0; col < width; col++)
+            System.Array.Copy(raster.Content, raster.Offset + col * channelCount + channel, reImage, row * width + col, 1);
          }
 
       // Zero out imaginary data.
@@ -87,7 +90,9 @@ internal abstract class FrequencyFilterBase2
       for(int row = 0; row < height; row++)
          {
          ImGearArrayRef raster = rasterPage.DIB.GetRaster(row);
-         System.Array.Copy(result, row * width, raster.Content, raster.Offset, width);
+         for(int col = 0; col < width; col++)
+            System.Array.Copy(result, row * width + col, raster.Content, raster.Offset + col * channelCount + channel, 1);
+         }
          }
 
       return;
