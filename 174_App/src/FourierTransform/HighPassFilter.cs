@@ -61,10 +61,9 @@ namespace FourierTransform
 							}
 							else
 							{
-								// Dividing by cutoffLow and feeding the low-pass responses gives a
-								// low-pass mask here, not its complement; the only high-pass part
-								// is the zeroed centre.
-								normD = d2 / a.cutoffLow;    // normalize distance
+								// Inverting the normalized distance turns the low-pass responses
+								// into their high-pass counterparts.
+								normD = a.cutoffLow / d2;    // normalize distance
 								m2FiltArray[x] = a.IdealResponse (normD);
 							}
 						}
@@ -85,7 +84,7 @@ namespace FourierTransform
 							}
 							else
 							{
-								normD = d2 / a.cutoffLow;    // normalize distance
+								normD = a.cutoffLow / d2;    // normalize distance
 								m2FiltArray[x] = a.ButterworthResponse (normD);
 							}
 						}
@@ -106,7 +105,7 @@ namespace FourierTransform
 							}
 							else
 							{
-								normD = d2 / a.cutoffLow;    // normalize distance
+								normD = a.cutoffLow / d2;    // normalize distance
 								m2FiltArray[x] = a.GaussianResponse (normD);
 							}
 						}
@@ -127,7 +126,7 @@ namespace FourierTransform
 							}
 							else
 							{
-								normD = d2 / a.cutoffLow;    // normalize distance
+								normD = a.cutoffLow / d2;    // normalize distance
 								m2FiltArray[x] = ChebyshevIResponse (normD);
 							}
 						}
@@ -148,7 +147,7 @@ namespace FourierTransform
 							}
 							else
 							{
-								normD = d2 / a.cutoffLow;    // normalize distance
+								normD = a.cutoffLow / d2;    // normalize distance
 								m2FiltArray[x] = a.ChebyshevIIResponse (normD);
 							}
 						}
