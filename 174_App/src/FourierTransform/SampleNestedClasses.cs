@@ -701,10 +701,10 @@ namespace FourierTransform
 			data = new double[w1*h1];
 			double tmp;
 
-			// This is the largest unsigned value for the channel depth; for example, 8 bits gives
-			// 255 and 16 bits gives 65535.
-			int range = (1 << bpc) - 1;
-			int limit = 0;
+			// This is the value range for the channel depth; for example, unsigned 8 bits gives
+			// [0, 255] and signed 8 bits gives [-128, 127].
+			long range = d.Signed ? (1L << (bpc - 1)) - 1 : (1L << bpc) - 1;
+			long limit = d.Signed ? -(1L << (bpc - 1)) : 0;
 
 			int index = 0;
 			for (ch=0;ch<channels;ch++)
