@@ -357,6 +357,9 @@ namespace FourierTransform
 			// Unpacks from one sequence
 			double[] outBuff = new double[inBuff.Length];
 			outArr.CopyTo(outBuff);
+			GC.KeepAlive(planFft2d);
+			GC.KeepAlive(inArr);
+			GC.KeepAlive(outArr);
 			
 			for( i=0; i<inRe.Length; i++ )
 			{
