@@ -164,9 +164,9 @@ namespace ImageGear.FreqIP
                 bitsPerChannel = 0x10;
                 maxLevel = 0xffff;
             }
-            // When every value is equal the divisor is zero, which gives an infinite or NaN
-            // factor.
-            double factor = maxLevel / (highest - lowest);
+            // When every value is equal the divisor is zero, so a factor of 1 is used and
+            // every pixel gets the lowest level.
+            double factor = (highest > lowest) ? (maxLevel / (highest - lowest)) : 1.0;
             ImGearRasterPage resultPage = new ImGearRasterPage(this.width, this.height, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), new int[] { bitsPerChannel }, true);
             switch (bitsPerChannel)
             {
@@ -199,9 +199,9 @@ namespace ImageGear.FreqIP
                         column = 0;
                         while (column < this.width)
                         {
-                            // The full 0..65535 range is written into a short, so values above
-                            // 32767 wrap to negative in the stored bit pattern.
-                            content[raster.Offset + column] = (short) ((dataArray[rowStart + column] - lowest) * factor);
+                            // The full 0..65535 range is written through ushort into a short,
+                            // so values above 32767 keep their unsigned bit pattern.
+                            content[raster.Offset + column] = (short) (ushort) ((dataArray[rowStart + column] - lowest) * factor);
                             column++;
                         }
                         row++;
@@ -283,9 +283,8 @@ namespace ImageGear.FreqIP
                         int start = row * this.width;
                         for (int column = 0; column < this.width; column++)
                         {
-                            // The phase is reported as 0 when either part is zero, not only when
-                            // both are.
-                            if ((this.realData[start + column] == 0.0) || (this.imaginaryData[start + column] == 0.0))
+                            // The phase is reported as 0 only when both parts are zero.
+                            if ((this.realData[start + column] == 0.0) && (this.imaginaryData[start + column] == 0.0))
                             {
                                 output[start + column] = 0.0;
                             }
@@ -350,8 +349,8 @@ namespace ImageGear.FreqIP
                         int start = row * this.width;
                         for (int column = 0; column < this.width; column++)
                         {
-                            // This also maps elements with only one part zero to 0, like PHASE.
-                            if ((this.realData[start + column] == 0.0) || (this.imaginaryData[start + column] == 0.0))
+                            // Only an exact zero at both parts is mapped to 0, like PHASE.
+                            if ((this.realData[start + column] == 0.0) && (this.imaginaryData[start + column] == 0.0))
                             {
                                 output[start + column] = 0.0;
                             }
@@ -370,7 +369,7 @@ namespace ImageGear.FreqIP
                         int start = row * this.width;
                         for (int column = 0; column < this.width; column++)
                         {
-                            if ((this.realData[start + column] == 0.0) || (this.imaginaryData[start + column] == 0.0))
+                            if ((this.realData[start + column] == 0.0) && (this.imaginaryData[start + column] == 0.0))
                             {
                                 output[start + column] = 0.0;
                             }
