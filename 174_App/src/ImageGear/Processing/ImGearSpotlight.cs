@@ -109,11 +109,12 @@ namespace ImageGear.Processing
 			set
 			{
 				openingAngle = value;
-				// Only the cached sine, cosine and tangent change here; radiusSpan and the
-				// transform origin keep the old opening until Radius or Position is set again.
+				// The cached sine, cosine and tangent change here and the transform origin is
+				// rebuilt; radiusSpan keeps the old opening until Radius is set again.
 				tanOpening = Math.Tan(openingAngle);
 				sinOpening = Math.Sin(openingAngle);
 				cosOpening = Math.Cos(openingAngle);
+				UpdateTransform();
 			}
 			
 		}
