@@ -51,8 +51,8 @@ namespace ImageGear.Processing
             // gives 256 entries.
             histo = SetHisto (histogram, 1 << page.DIB.BitsPerChannel);
 
-            // Hue is read from an HLS copy, while the page itself becomes single-channel output
-            // written at one sample per column, then goes back to its original colour space.
+            // Hue is read from an HLS copy, while the page itself becomes RGB output with the
+            // same value written to all three samples per column, then goes back to its original colour space.
             ImageGear.Core.ImGearRasterPage tmp = (ImageGear.Core.ImGearRasterPage)page.Clone ();
             ImageGear.Core.ImGearColorSpaceIDs oldspace = page.DIB.ColorSpace.Value;
 
@@ -71,15 +71,15 @@ namespace ImageGear.Processing
 
                 if (raster is byte[])
                 {
-                    for (int c = 0; c < width; c++)
+                    for (int c = 0; c < width * 3; c++)
                         ((byte[])raster) [roffs + c] =
-                            Transform ((byte[])raster1, roffs1 + c * 3);
+                            Transform ((byte[])raster1, roffs1 + c / 3 * 3);
                 }
                 else
                 {
-                    for (int c = 0; c < width; c++)
+                    for (int c = 0; c < width * 3; c++)
                         ((ushort[])raster) [roffs + c] =
-                            Transform ((ushort[])raster1, roffs1 + c * 3);
+                            Transform ((ushort[])raster1, roffs1 + c / 3 * 3);
                 }
             }
 
