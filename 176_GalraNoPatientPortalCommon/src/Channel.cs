@@ -39,7 +39,12 @@ namespace GalraNo.PatientPortal.Common
             if (disposing)
             {
                 if (_Channel is IDisposable)
-                    (_Channel as IDisposable).Dispose();
+                {
+                    if (_Channel is ICommunicationObject && (_Channel as ICommunicationObject).State == CommunicationState.Faulted)
+                        (_Channel as ICommunicationObject).Abort();
+                    else
+                        (_Channel as IDisposable).Dispose();
+                }
                 // Close throws if the factory is faulted, and the channel is disposed before it; a
                 // null factory throws NullReferenceException.
                 _ChannelFactory.Close();
