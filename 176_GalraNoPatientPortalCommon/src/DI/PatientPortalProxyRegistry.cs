@@ -83,28 +83,32 @@ namespace GalraNo.PatientPortal.Common.DI
         public PatientPortalProxyRegistry(string defaultServiceBaseAddress)
         {
             m_DefaultServicesBaseAddress = defaultServiceBaseAddress;
+            var callingAssembly = Assembly.GetCallingAssembly();
 
             Scan(scanner =>
             {
                 scanner.AddAllTypesOf<IService>();
-                scanner.Assembly(Assembly.GetCallingAssembly());
+                scanner.Assembly(callingAssembly);
                 scanner.TheCallingAssembly();
                 scanner.IncludeNamespaceContainingType<IService>();
+                scanner.With(new Scanner(m_DefaultServicesBaseAddress));
             });
         }
 
         public PatientPortalProxyRegistry(string defaultServiceBaseAddress, IEnumerable<Assembly> additionalAssemblies)
         {
             m_DefaultServicesBaseAddress = defaultServiceBaseAddress;
+            var callingAssembly = Assembly.GetCallingAssembly();
 
             Scan(scanner =>
             {
                 scanner.AddAllTypesOf<IService>();
-                scanner.Assembly(Assembly.GetCallingAssembly());
+                scanner.Assembly(callingAssembly);
                 scanner.TheCallingAssembly();
                 scanner.IncludeNamespaceContainingType<IService>();
                 foreach(var asm in additionalAssemblies)
                     scanner.Assembly(asm);
+                scanner.With(new Scanner(m_DefaultServicesBaseAddress));
 
             });
         }
