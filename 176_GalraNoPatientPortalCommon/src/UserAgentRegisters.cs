@@ -462,10 +462,12 @@ namespace GalraNo.PatientPortal.Common
                 Logger.Info("In UserAgentRegisters : sAgent " + sAgent);
 
                 // The first "OS" in the string is used; if it lies after "LIKE", or either marker
-                // is missing, the length is negative and Substring throws
-                // ArgumentOutOfRangeException.
-                ios = (sAgent.ToUpper().Substring(sAgent.IndexOf(sStartingRegEx) + sStartingRegEx.Length,
-                   sAgent.IndexOf(sEndingRegEx) - (sAgent.IndexOf(sStartingRegEx) + sStartingRegEx.Length)).Trim()).Replace('_', '.');
+                // is missing, no version is returned.
+                int iStart = sAgent.IndexOf(sStartingRegEx);
+                int iEnd = sAgent.IndexOf(sEndingRegEx);
+                if (iStart >= 0 && iEnd >= iStart + sStartingRegEx.Length)
+                    ios = (sAgent.ToUpper().Substring(sAgent.IndexOf(sStartingRegEx) + sStartingRegEx.Length,
+                       sAgent.IndexOf(sEndingRegEx) - (sAgent.IndexOf(sStartingRegEx) + sStartingRegEx.Length)).Trim()).Replace('_', '.');
 
                 Logger.Info("In UserAgentRegisters : ios " + ios);
 
