@@ -57,14 +57,21 @@ namespace GalraNo.Engine.EHR.Email
             // GetTempFileName creates an empty file on disk, which is then overwritten with the
             // message text.
             string tempFile = Path.GetTempFileName();
-            using (StreamWriter writer = new StreamWriter(tempFile))
+            try
             {
-                // WriteLine adds a line break after the content, so the stored text ends with a
-                // newline.
-                writer.WriteLine(emailContent.ToString());
-            }
+                using (StreamWriter writer = new StreamWriter(tempFile))
+                {
+                    // WriteLine adds a line break after the content, so the stored text ends with a
+                    // newline.
+                    writer.WriteLine(emailContent.ToString());
+                }
 
-            return Add(emailDescription, tempFile, personId, encounterId);
+                return Add(emailDescription, tempFile, personId, encounterId);
+            }
+            finally
+            {
+                File.Delete(tempFile);
+            }
         }
 
         public Guid Add(string emailDescription, string emailCachePath, string personId, string encounterId)
