@@ -353,9 +353,9 @@ namespace ImageGear.TWAIN
 					Marshal.WriteByte(pData, Convert.ToByte(data));
 					break;
 				case TwainItemType.TW_UINT16:
-					// Convert.ToInt16 throws for values above 32767, so TW_UINT16 values from
-					// 32768 to 65535 fail here; the same limit applies to TW_UINT32 with Int32.
-					Marshal.WriteInt16(pData, Convert.ToInt16(data));
+					// TW_UINT16 is converted as unsigned and stored bit for bit, so 0 to 65535 is
+					// accepted; TW_UINT32 is still converted with Int32, which throws above Int32.MaxValue.
+					Marshal.WriteInt16(pData, unchecked((Int16)Convert.ToUInt16(data)));
 					break;
 				case TwainItemType.TW_UINT32:
 					Marshal.WriteInt32(pData, Convert.ToInt32(data));
