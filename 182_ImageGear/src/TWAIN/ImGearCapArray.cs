@@ -185,6 +185,7 @@ namespace ImageGear.TWAIN
 			// add value
 			/////////////
 			int numItems = NumItems + 1;
+			int itemSize = SizeOfDataType(_dataType);
 
 			// Unlock and re-allocate memory
 			////////////////////////////////////////
@@ -194,7 +195,7 @@ namespace ImageGear.TWAIN
 			_pContainer = IntPtr.Zero;
 
 			// size of header
-			int size = Marshal.SizeOf(_cType) + SizeOfDataType(_dataType)*numItems;
+			int size = Marshal.SizeOf(_cType) + itemSize*numItems;
 
 			IntPtr pC = Marshal.ReAllocHGlobal(_cap.hContainer, (IntPtr)size);
 			_cap.hContainer = pC;
@@ -217,12 +218,12 @@ namespace ImageGear.TWAIN
 
 
 		/// <summary>
-		/// The check rejects indexes at or above NumItems; negative indexes are not checked.
+		/// The check rejects negative indexes and indexes at or above NumItems.
 		/// </summary>
 		private IntPtr GetPtrItem(int index)
 		{
 			// sanity check
-			if (index >= NumItems)
+			if (index < 0 || index >= NumItems)
 			{
 				ImGearException.ThrowError(ImGearErrorCodes.INDEX_OUT_OF_RANGE);
 			}
