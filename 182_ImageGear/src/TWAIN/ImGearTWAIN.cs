@@ -1732,8 +1732,9 @@ namespace ImageGear.TWAIN
 			// the source.
 			TWAINException(_TWCC, "DSM_Entry(DAT_IMAGEINFO)", 1, 0);
 
-			_TWCC = DSM_Entry(ref _AppId, ref _SourceId, TWDG.IMAGE, TWDAT.IMAGEINFO, 
-				TWMSG.GET, ref imageInfo);
+			IntPtr fileXfer = IntPtr.Zero;
+			_TWCC = DSM_Entry(ref _AppId, ref _SourceId, TWDG.IMAGE, TWDAT.IMAGEFILEXFER, 
+				TWMSG.GET, ref fileXfer);
 			switch((TWCC)_TWCC)
 			{
 				case TWCC.XFERDONE:
@@ -1937,13 +1938,13 @@ namespace ImageGear.TWAIN
 			{
 				case ImGearContainerType.ONEVALUE:
 					ImGearCapOneValue c1 = (ImGearCapOneValue)cap;
-					if (imgFormat == (TWSX)c1.Value)
+					if (imgFormat == (TWSX)(int)(long)c1.Value)
 						retVal = true;
 					break;
 				case ImGearContainerType.ENUMERATION:
 					ImGearCapEnumeration c2 = (ImGearCapEnumeration)cap;
 					for (int i=0; i<c2.Count; i++)
-						if (imgFormat == (TWSX)c2[i]) 
+						if (imgFormat == (TWSX)(int)(long)c2[i]) 
 						{
 							retVal = true;
 							break;
@@ -2051,8 +2052,8 @@ namespace ImageGear.TWAIN
 					string path = Path.GetDirectoryName(fileName);
 					// For example, "C:\out\scan.tif" with page 2 gives "C:\out\scan2.tif". Any
 					// existing file with that name is deleted first.
-					realFileName = path + "\\" + strippedFileName + 
-						Convert.ToString(pageNumber) + extension; 
+					realFileName = Path.Combine(path, strippedFileName + 
+						Convert.ToString(pageNumber) + extension); 
 					File.Delete(realFileName);
 				}
 			}
