@@ -64,7 +64,7 @@ namespace GalraNo.PatientPortal.Contract.Appointments
         /// This is the ID for the scheduled "resource physician" for which this appointment has been scheduled(as part of approving it)
         /// MUST be mapped as part of the approve request element
         /// </summary>
-        [Column("requested_online_id_id")]
+        [Column("approved_online_id_id")]
         [DataMember]
         public Guid ApprovedOnlineIdId { get; set; }
         /// <summary>
