@@ -41,6 +41,7 @@ namespace GalraNo.PatientPortal.Contract.Appointments
         /// Zip
         /// </summary>
         [Column("zip")]
+        [DataMember]
         public string Zip { get; set; }
     }
 }
