@@ -38,9 +38,9 @@ namespace GalraNo.PatientPortal.Contract.Medication
             }
 
             /// <summary>
-            /// This property has no DataMember attribute, so it is left out of serialization and
-            /// stays null on the receiving side.
+            /// This property is marked as a DataMember, so it is serialized and reaches the receiving side.
             /// </summary>
+            [DataMember]
             public Account.Person[] MedPerson
             {
                 get { return _person; }
