@@ -114,7 +114,7 @@ namespace A
             path.JF(adj1, ay2, adj1, ay2 - a, true);
             path.HF(adj1, cd2y, true);
             path.HF(t4X1, t4Y1, true);
-            path.HF(adj1, t4Y1, true);
+            path.HF(adj1, cd1y, true);
 
             bool stop = path.GF(ShapeTransform);
 
