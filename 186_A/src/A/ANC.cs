@@ -115,7 +115,7 @@ namespace A
                 if ((shape != null) && (shape.NonVisualShapeProperties != null))
                 {
                     PlaceholderShape placeholderShape = shape.NonVisualShapeProperties.ApplicationNonVisualDrawingProperties.PlaceholderShape;
-                    if ((placeholderShape != null) && (placeholderShape.Index != null))
+                    if ((placeholderShape != null) && (placeholderShape.Index != null) && !this.m_ShapesByIndex.ContainsKey(placeholderShape.Index.Value))
                     {
                         this.m_ShapesByIndex.Add(placeholderShape.Index.Value, shape);
                     }
