@@ -291,17 +291,17 @@ namespace A {
         private double ArcTangent(string first, string second) {
             double x = this.Resolve(first);
             double y = this.Resolve(second);
-            // Math.Atan takes no quadrant into account, so the result always lies between -90 and
-            // 90 degrees. When x is 0, y/x is infinite and the result is ±90.
-            return RadiansToDegrees(Math.Atan(y / x));
+            // Math.Atan2 takes the quadrant into account, so the result lies between -180 and
+            // 180 degrees. When x is 0 and y is not, the result is ±90.
+            return RadiansToDegrees(Math.Atan2(y, x));
         }
         private double CosineOfArcTangent(string first, string second, string third) {
             double x = this.Resolve(first);
             double y = this.Resolve(second);
             double z = this.Resolve(third);
-            // Scales x by the cosine of the angle whose tangent is z/y. For example, 10, 3, 4
+            // Scales x by the cosine of the angle of the vector (y, z). For example, 10, 3, 4
             // gives 10 × 3/5 = 6.
-            return x * Math.Cos(Math.Atan(z / y));
+            return x * Math.Cos(Math.Atan2(z, y));
         }
         private double Cosine(string first, string second) {
             double x = this.Resolve(first);
@@ -344,7 +344,7 @@ namespace A {
             double y = this.Resolve(second);
             double z = this.Resolve(third);
             // For example, 10, 3, 4 gives 10 × 4/5 = 8.
-            return x * Math.Sin(Math.Atan(z / y));
+            return x * Math.Sin(Math.Atan2(z, y));
         }
         private double Sine(string first, string second) {
             double x = this.Resolve(first);
