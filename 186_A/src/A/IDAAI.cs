@@ -254,8 +254,8 @@ namespace A
                 result.CellStyleFormat = styleFormat;
             }
 
-            // CellStyles is read without a null check; a stylesheet with no cellStyles element
-            // throws at this point.
+            // A stylesheet with no cellStyles element leaves CellStyle null.
+            if (null != stylesheet.CellStyles)
             foreach (DocumentFormat.OpenXml.OpenXmlElement element in stylesheet.CellStyles.Elements())
             {
                 DocumentFormat.OpenXml.Spreadsheet.CellStyle style = element as DocumentFormat.OpenXml.Spreadsheet.CellStyle;
