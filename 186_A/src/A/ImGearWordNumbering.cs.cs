@@ -476,7 +476,7 @@ namespace A {
         /// <summary>
         /// value is zero-based, and the alphabet comes from the string JZC.B(17173). With n
         /// symbols, any value below n is a single symbol. The value n + 2 splits into 1 and 2 and
-        /// gives the symbol at index 1 followed by the one at index 2.
+        /// gives the symbol at index 0 followed by the one at index 2.
         /// </summary>
         private static string MarkerToRomanLc(int value, bool lowerCase) {
             String result = String.Empty;
@@ -487,7 +487,7 @@ namespace A {
                 return result + ((lowerCase) ? Char.ToLower(JZC.B(17173)[l2], System.Globalization.CultureInfo.InvariantCulture) : JZC.B(17173)[l2]);
             }
 
-            return MarkerToRomanLc(l1, lowerCase) + MarkerToRomanLc(l2, lowerCase);
+            return MarkerToRomanLc(l1 - 1, lowerCase) + MarkerToRomanLc(l2, lowerCase);
         }
             
         [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Globalization", "CA1308:NormalizeStringsToUppercase", Justification = "ONE MORE M$ NONSENSE.")]
