@@ -298,6 +298,8 @@ namespace A
       // and default paragraph and run styles into static fields. Those fields are shared by every
       // ONC instance.
       InitGlobals();
+      m_styles.Clear();
+      m_listStyles.Clear();
       ReadSettings(overrideSettings);
       ReadListStyles();
       ReadAllStyles();
