@@ -20,10 +20,10 @@ namespace A
 			private bool sweep;
 
 			/// <summary>
-			/// A true sweep flag maps to counterclockwise in the WPF segment used for bounds.
+			/// A true sweep flag maps to clockwise in the WPF segment used for bounds.
 			/// </summary>
 			public ArcCommand(double startX, double startY, double radiusX, double radiusY, double rotationAngle, bool isLargeArc, bool sweep, double endX, double endY, bool relative)
-				: base(relative ? JZC.B(17863) : JZC.B(12672), startX, startY, endX, endY, new ArcSegment(new Point(endX, endY), new Size(radiusX, radiusY), rotationAngle, isLargeArc, sweep ? SweepDirection.Counterclockwise : SweepDirection.Clockwise, true))
+				: base(relative ? JZC.B(17863) : JZC.B(12672), startX, startY, endX, endY, new ArcSegment(new Point(endX, endY), new Size(radiusX, radiusY), rotationAngle, isLargeArc, sweep ? SweepDirection.Clockwise : SweepDirection.Counterclockwise, true))
 			{
 				this.radiusX = radiusX;
 				this.radiusY = radiusY;
