@@ -112,6 +112,11 @@ namespace A
 				return text;
 			}
 
+			public virtual PathCommand Clone()
+			{
+				return (PathCommand)MemberwiseClone();
+			}
+
 			public virtual void Offset(double dx, double dy)
 			{
 				StartX += dx;

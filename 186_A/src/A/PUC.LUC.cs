@@ -34,6 +34,13 @@ namespace A
 				bounds = new NPD(geometryBounds.X, geometryBounds.Y, geometryBounds.Width, geometryBounds.Height);
 			}
 
+			public override PathCommand Clone()
+			{
+				CurveCommand copy = (CurveCommand)base.Clone();
+				copy.bounds = new NPD(bounds.F, bounds.G, bounds.H, bounds.I);
+				return copy;
+			}
+
 			public override void Offset(double dx, double dy)
 			{
 				base.Offset(dx, dy);

@@ -14,8 +14,7 @@ namespace A
 		private bool isClosed;
 
 		/// <summary>
-		/// Segments are shared by reference with any copy made by ND, so offsetting or transforming
-		/// a copy also moves this path's segments.
+		/// This path's own segments; a copy made by ND gets copies of them.
 		/// </summary>
 		private List<PathCommand> segments = new List<PathCommand>();
 
@@ -108,13 +107,16 @@ namespace A
 		}
 
 		/// <summary>
-		/// The copy shares this path's segment list instead of cloning it.
+		/// The copy gets its own segment list, holding copies of this path's segments.
 		/// </summary>
 		public override SMC ND(JWD document)
 		{
 			PUC path = new PUC(((XmlDocument)document).CreateElement(string.Empty, JZC.B(17845), JZC.B(1060)) as VCD, null);
 			path.LE(this);
-			path.segments = segments;
+			foreach (PathCommand item in segments)
+			{
+				path.segments.Add(item.Clone());
+			}
 			path.insertBefore = insertBefore;
 			path.OwnerElement = OwnerElement;
 			path.IsClosed = IsClosed;
