@@ -288,7 +288,10 @@ namespace A
 
                 // The stream must be closed before File.Delete, or the open handle blocks the
                 // delete.
-                this.Stream.Dispose();
+                if (this.Stream != null)
+                {
+                    this.Stream.Dispose();
+                }
 
                 // Remove temp file.
                 if (tempName != null)
