@@ -67,8 +67,8 @@ namespace A
             ellipse.Y = centerY;
             ellipse.TF = radiusX;
             ellipse.UF = radiusY;
-            ellipse.BoundingBox.F = centerX - radiusX;
-            ellipse.BoundingBox.G = centerY - radiusY;
+            ellipse.BoundingBox.F = centerX - System.Math.Abs(radiusX);
+            ellipse.BoundingBox.G = centerY - System.Math.Abs(radiusY);
             ellipse.BoundingBox.H = System.Math.Abs(radiusX) * 2D;
             ellipse.BoundingBox.I = System.Math.Abs(radiusY) * 2D;
 
@@ -106,8 +106,8 @@ namespace A
         /// </summary>
         public override void Arrange(double x, double y, double width, double height, double extra, System.Windows.FlowDirection flowDirection, UVC layout)
         {
-            X = x + TF;
-            Y = y + UF;
+            X = x + System.Math.Abs(TF);
+            Y = y + System.Math.Abs(UF);
             BoundingBox.F = x;
             BoundingBox.G = y;
         }
