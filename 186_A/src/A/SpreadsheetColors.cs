@@ -218,10 +218,9 @@ namespace A {
                             // table.
                             if (environment.Settings.CustomColors != null) {
                                 if (environment.Settings.CustomColors.Count > 0) {
-                                    if (color.Indexed.Value < 64) {
-                                        // An index below 64 is used directly against the custom
-                                        // list, so a list with fewer entries than the index
-                                        // throws.
+                                    if (color.Indexed.Value < 64 && color.Indexed.Value < environment.Settings.CustomColors.Count) {
+                                        // An index below 64 that lies within the custom list is
+                                        // used directly against it; others use the built-in table.
                                         result = environment.Settings.CustomColors[(int)color.Indexed.Value];
                                     }
                                     else {
