@@ -356,7 +356,7 @@ namespace A
             if (paragraphProperties.LineSpacingPoints != null)
             {
                 Setters.Add(TVC.F(YPC.MB, LineSpacingRuleValues.Exact));
-                Setters.Add(TVC.F(YPC.LB, (double)paragraphProperties.LineSpacingPoints));
+                Setters.Add(TVC.F(YPC.LB, YSC.B * (double)paragraphProperties.LineSpacingPoints));
             }
             else if (paragraphProperties.LineSpacingPercent != null)
             {
