@@ -1155,7 +1155,7 @@ namespace A
             }
             if (linearFill != null)
             {
-                double angle = YSC.D((int)linearFill.Angle);
+                double angle = YSC.D((linearFill.Angle != null && linearFill.Angle.HasValue) ? linearFill.Angle.Value : 0);
                 if (rotateWithShape && rotation > 0.0)
                 {
                     angle = ((angle + rotation >= 360.0) ? (angle + rotation - 360.0) : (angle + rotation));
