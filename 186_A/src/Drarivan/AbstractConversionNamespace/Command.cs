@@ -292,7 +292,7 @@ namespace Drarivan.AbstractConversionNamespace
             command.ExportingToPpx = true;
 
             // <?xml version="1.0" encoding="utf-8"?>
-            command.AppendChild(command.CreateXmlDeclaration("1.0", null, "utf-8"));
+            command.AppendChild(command.CreateXmlDeclaration("1.0", "utf-8", null));
 
             CommandPropertiesElement commandProperties = command.CreateElement(string.Empty, "PropertiesCommand", Resources.PPX11NamespaceUri) as CommandPropertiesElement;
             
