@@ -327,6 +327,7 @@ namespace Drarivan.ImagXpressFormatsSdk
             char tabFill = FillersBasePoint;
 
             // Finds the next tab stop based on the current cursor position and the flow direction
+            baseline = 0d;
             this.DefineTabWidthByPos(pos, flowDirection, ref baseline, ref customTabType, ref tabFill);
             // The baseline argument is reused as the tab stop position returned by
             // DefineTabWidthByPos.
