@@ -119,7 +119,7 @@ namespace Drarivan.ImagXpressFormatsSdk
 
             if (n1.numbering.AbstractNumberId.Value != n2.numbering.AbstractNumberId.Value)
                 return n2;
-            if (n2.CurrentLevelIndex <= n1.CurrentLevelIndex)
+            if (n1.CurrentLevelIndex <= n2.CurrentLevelIndex)
                 return n1;
             return n2;
         }
