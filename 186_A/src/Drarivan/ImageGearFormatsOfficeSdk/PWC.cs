@@ -122,7 +122,7 @@ namespace Drarivan.ImageGearFormatsOfficeSdk
             try
             {
                 // Open the Zip
-                using (Package zip = Package.Open(packageStream))
+                using (Package zip = Package.Open(packageStream, FileMode.Open, FileAccess.Read))
                 {
                     // You have to have this relationship
                     PackageRelationshipCollection relations_type_test =
