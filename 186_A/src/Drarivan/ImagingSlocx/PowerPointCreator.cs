@@ -89,7 +89,7 @@ namespace Drarivan.ImagingSlocx
             {
                 // Disposing the package here does not close the caller's stream in this flow,
                 // because the finally block in IsValidSlideDocument still seeks on it.
-                using (Package wordPackage = Package.Open(this.openSlideDocumentStream))
+                using (Package wordPackage = Package.Open(this.openSlideDocumentStream, FileMode.Open, FileAccess.Read))
                 {
                     PackageRelationshipCollection packageRelationshipCollection =
                         wordPackage.GetRelationshipsByType(this.officeDocumentRelationshipTypeString);
