@@ -224,9 +224,8 @@ namespace Drarivan.PresentationKnowledge
 
             List<TextLine> textLines = new List<TextLine>();
 
-            // The multiplier read from the style is overwritten here, so every line is spaced at
-            // 1.1 times its measured height.
-            lineHeightMultiplier = 1.1;
+            // The multiplier read from the style sets the spacing of each line relative to its
+            // measured height.
             TextLineBreak previousLineBreak = null;
             TextRunBounds baseLineUnderlineRunBounds = null;
             bool firstLineOfParagraph = true;
@@ -297,7 +296,7 @@ namespace Drarivan.PresentationKnowledge
                 // horizontal overflow check further down.
                 if (totalHeight > envelopeHeight)
                 {
-                    element.Style.CB();
+                    element.Style?.CB();
                 }
             }
 
@@ -306,6 +305,7 @@ namespace Drarivan.PresentationKnowledge
                 TextLine textLine = textLines[textLinesIndex];
                 double baseline = textLine.Baseline;
                 nextLine = false;
+                firstLineOfParagraph = (textLinesIndex == 0);
 
                 double lineHeight = textLine.Height;
 
@@ -400,8 +400,7 @@ namespace Drarivan.PresentationKnowledge
                                     tokenBounds.Height = baseLineUnderlineRunBounds.Rectangle.Height;
                                 }
                             }
-                            // firstLineOfParagraph is false by the time this loop runs, because
-                            // the formatting loop clears it, so this branch is not reached here.
+                            // firstLineOfParagraph is true only while the first line is read.
                             if (firstLineOfParagraph)
                             {
                                 if (element.FirstLineMetrics == null)
@@ -418,7 +417,7 @@ namespace Drarivan.PresentationKnowledge
                             // differences do not mark a run that extends past the element's box.
                             if (Math.Round(textCharactersExtended.Run.BoundingBox.F) < Math.Round(element.BoundingBox.F) || Math.Round(textCharactersExtended.Run.BoundingBox.F + textCharactersExtended.Run.BoundingBox.H) > Math.Round(element.BoundingBox.F + element.BoundingBox.H))
                             {
-                                element.Style.CB();
+                                element.Style?.CB();
                             }
                         }
                     }
