@@ -370,12 +370,12 @@ namespace Drarivan.PresentationsFormat
 		private CompositeLineStyle CreateLineStyleFrom(ThemeableLineStyleType border)
 		{
 			CompositeLineStyle lineStyle;
-			// A theme line index gives the base line style, and the border's own outline then
+			// A theme line index gives the base line style, and the reference's own colour then
 			// overrides it. Without an index, the outline alone defines the line.
 			if (border.LineReference != null && border.LineReference.Index != null)
 			{
 				lineStyle = this.ourContext.ThemeColorScheme.IndexLineStyle(border.LineReference.Index.Value);
-				lineStyle.ApplyElement(border.Outline);
+				lineStyle.ApplyElement(border.LineReference);
 			}
 			else
 			{
