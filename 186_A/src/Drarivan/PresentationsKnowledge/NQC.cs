@@ -91,11 +91,13 @@ namespace Drarivan.PresentationsKnowledge
                 found = false;
             }
 
-            // A string holding only a suffix yields 0. A number part that is not a valid
-            // invariant-culture double makes double.Parse throw a FormatException.
+            // A string holding only a suffix yields 0, as does a number part that is not a valid
+            // invariant-culture double.
             if (!string.IsNullOrEmpty(number))
             {
-                double ret = double.Parse(number, CultureInfo.InvariantCulture);
+                double ret;
+                if (!double.TryParse(number, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out ret))
+                    return 0.0;
                 ret = ret * multiplier;
                 return ret;
             }
@@ -542,9 +544,9 @@ namespace Drarivan.PresentationsKnowledge
                     clipRect += clipArray[i].ToString(CultureInfo.InvariantCulture) + JZC.B(11077);
                 }
                 clipRect += clipArray[clipArray.Length - 1].ToString(CultureInfo.InvariantCulture);
-                // Add throws if the clip key is already present, for example when it was in the
+                // Replaces the clip key if it is already present, for example when it was in the
                 // style string or this method was called before.
-                m_props.Add(JZC.B(11041), clipRect);
+                m_props[JZC.B(11041)] = clipRect;
             }
         }
 
@@ -599,8 +601,7 @@ namespace Drarivan.PresentationsKnowledge
         /// </summary>
         private static double[] ParseDoubleArray(string dashArray, double val)
         {
-            // Parses with the current culture, unlike ParseString, which uses the invariant
-            // culture.
+            // Parses with the invariant culture, as ParseString does.
             string[] values = dashArray.Split(new char[] { ',', ' ' });
             if (values != null && values.Length > 0)
             {
@@ -609,7 +610,7 @@ namespace Drarivan.PresentationsKnowledge
                 for (int i = 0; i < values.Length; i++)
                 {
                     double dashVal = 0.0;
-                    if (!double.TryParse(values[i], out dashVal))
+                    if (!double.TryParse(values[i], NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out dashVal))
                     {
                         dashVal = val;
                     }
@@ -667,7 +668,7 @@ namespace Drarivan.PresentationsKnowledge
                 default:
                     {
                         double scale = 0.0;
-                        if (double.TryParse(val, out scale))
+                        if (double.TryParse(val, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out scale))
                         {
                             if (scale > 1)
                                 return 1;
