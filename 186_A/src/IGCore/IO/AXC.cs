@@ -104,8 +104,8 @@ namespace IGCore.IO
 			finalStyle.IsContextualSpacing = lowerPriority.IsContextualSpacing ? lowerPriority.IsContextualSpacing : higherPriority.IsContextualSpacing;
 
 			bool existe;
-			// Only setters present in the lower-priority style are visited, so a setter found only
-			// in the higher-priority style is never copied into the result.
+			// Setters present in the lower-priority style are visited first; a setter found only
+			// in the higher-priority style is copied into the result afterwards.
 			foreach (INC lowerSetter in lowerPriority.Setters)
 			{
 				existe = false;
@@ -147,6 +147,26 @@ namespace IGCore.IO
 				{
 					finalStyle.Setters.Add(lowerSetter.H());
 					finalStyle.EB(lowerSetter, lowerPriority, null);
+				}
+			}
+
+			foreach (INC higherSetter in higherPriority.Setters)
+			{
+				existe = false;
+
+				foreach (INC lowerSetter in lowerPriority.Setters)
+				{
+					if (lowerSetter.Property.Name == higherSetter.Property.Name && lowerSetter.TargetType == higherSetter.TargetType)
+					{
+						existe = true;
+						break;
+					}
+				}
+
+				if (!existe)
+				{
+					finalStyle.Setters.Add(higherSetter.H());
+					finalStyle.EB(higherSetter, higherPriority, null);
 				}
 			}
 			return finalStyle;
