@@ -200,11 +200,11 @@ namespace IGPowerpoint
                     result += value;
                 }
 
-                if (brush != null)
+                if (brush is SolidColorBrush)
                 {
                     SolidColorBrush sBrush = brush as SolidColorBrush;
-                    // Only a SolidColorBrush can be written here; any other brush type makes
-                    // sBrush null.
+                    // Only a SolidColorBrush can be written here; any other brush type is left
+                    // out.
                     value = JZC.B(97) + ":" + PQC.H(sBrush.Color, false);
                     if (result.Length > 0)
                     {
