@@ -233,7 +233,7 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
               }
             } else {
               if( ( margin.Right.HasValue ) && ( 0 != margin.Right.Value ) ) {
-                width += margin.Right.Value;
+                width -= margin.Right.Value;
               }
             }
           }
@@ -461,7 +461,10 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
       if( states.R && !look.M ) {
         result = NVC.R( result, UMC.GetTableStyleOverride( style, TableStyleOverrideValues.Band1Vertical, context ), context );
         NPC borders = null;
-        result.Y<NPC>( CYC.R, ref borders );
+
+        if( null != result ) {
+          result.Y<NPC>( CYC.R, ref borders );
+        }
 
         if( ( null != borders ) && look.L ) {
           if( ( null != borders.Top ) || ( null != borders.Bottom ) ) {
@@ -473,7 +476,10 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
       if( states.S && !look.M ) {
         result = NVC.R( result, UMC.GetTableStyleOverride( style, TableStyleOverrideValues.Band2Vertical, context ), context );
         NPC borders = null;
-        result.Y<NPC>( CYC.R, ref borders );
+
+        if( null != result ) {
+          result.Y<NPC>( CYC.R, ref borders );
+        }
 
         if( ( null != borders ) && look.L ) {
           if( ( null != borders.Top ) || ( null != borders.Bottom ) ) {
@@ -485,7 +491,10 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
       if( states.T && !look.L ) {
         result = NVC.R( result, UMC.GetTableStyleOverride( style, TableStyleOverrideValues.Band1Horizontal, context ), context );
         NPC borders = null;
-        result.Y<NPC>( CYC.R, ref borders );
+
+        if( null != result ) {
+          result.Y<NPC>( CYC.R, ref borders );
+        }
 
         if( ( null != borders ) && look.M ) {
           if( ( null != borders.Left ) || ( null != borders.Right ) ) {
@@ -497,7 +506,10 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
       if( states.U && !look.L ) {
         result = NVC.R( result, UMC.GetTableStyleOverride( style, TableStyleOverrideValues.Band2Horizontal, context ), context );
         NPC borders = null;
-        result.Y<NPC>( CYC.R, ref borders );
+
+        if( null != result ) {
+          result.Y<NPC>( CYC.R, ref borders );
+        }
 
         if( ( null != borders ) && look.M ) {
           if( ( null != borders.Left ) || ( null != borders.Right ) ) {
@@ -1042,7 +1054,10 @@ namespace ImageGear.Formats.Office.Drawing.Vml {
             --i;
           }
 
-          clonedTable.Rows[0].Previous = null;
+          if( 0 < clonedTable.Rows.Count ) {
+            clonedTable.Rows[0].Previous = null;
+          }
+
           clonedTable.BoundingBox.I = 0.0;
 
           for( index = 0; index < clonedTable.Rows.Count; ++index ) {
