@@ -47,8 +47,8 @@ namespace ImageGear.Formats.Office
             RPC[] array = null;
             if (workbook != null && sheetIndex >= 0)
             {
-                array = workbook.U(sheetIndex, pageSize, (ESC)pageOrder, out pageCount);
-                Size size = workbook.Sheets[sheetIndex].N;
+                array = workbook.U(rangeStart + sheetIndex, pageSize, (ESC)pageOrder, out pageCount);
+                Size size = workbook.Sheets[rangeStart + sheetIndex].N;
                 pageSize = size;
             }
             return array;
