@@ -237,6 +237,7 @@ namespace ImageGear.Formats.Office.Internal {
             Font result = new Font();
             AXC outcome = new AXC(element);
 
+            if (null != element.RunProperties)
             foreach (var runProperty in element.RunProperties) {
                 Bold bold = runProperty as Bold;
                 if (null != bold) {
