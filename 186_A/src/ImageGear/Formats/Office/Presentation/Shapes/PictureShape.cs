@@ -136,6 +136,7 @@ namespace ImageGear.Formats.Office.Presentation.Shapes
                 {
                     BitmapImage CropSource = new BitmapImage();
                     CropSource.BeginInit();
+                    Source.Position = 0;
                     CropSource.StreamSource = Source;
                     CropSource.EndInit();
                     CroppedBitmap CropResult = new CroppedBitmap( CropSource, CropRect.Value );
@@ -151,8 +152,8 @@ namespace ImageGear.Formats.Office.Presentation.Shapes
                         // After a crop, the scale maps the cropped size onto the expected size,
                         // replacing the earlier ratio. For example, an expected width of 200 with
                         // a crop width of 400 gives 0.5.
-                        ScaleX = ( double )ExpectedWidth / ( double )CropRect.Value.Width;
-                        ScaleY = ( double )ExpectedHeight / ( double )CropRect.Value.Height;
+                        ScaleX = ( double )Width / ( double )CropRect.Value.Width;
+                        ScaleY = ( double )Height / ( double )CropRect.Value.Height;
                     }
                     catch
                     {
@@ -193,6 +194,7 @@ namespace ImageGear.Formats.Office.Presentation.Shapes
                 {
                     BitmapImage BitmapSource = new BitmapImage();
                     BitmapSource.BeginInit();
+                    Source.Position = 0;
                     BitmapSource.StreamSource = Source;
                     BitmapSource.EndInit();
                     TransformedBitmap Result = new TransformedBitmap( BitmapSource, new ScaleTransform( ScaleX, ScaleY ) );
