@@ -675,7 +675,7 @@ namespace ImageGear.Formats.Office
                     if (slidePart != null)
                     {
                         SlideBuilderClass.Build(slidePart,
-                                                (slide.ContentElement as BodyXmlElement),
+                                                (slide.ContentElement.FirstChild as BodyXmlElement),
                                                 this);
                     }
                 }
