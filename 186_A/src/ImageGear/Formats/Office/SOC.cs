@@ -106,6 +106,7 @@ namespace ImageGear.Formats.Office
 				{
 					BitmapImage bitmapImage = new BitmapImage();
 					bitmapImage.BeginInit();
+					pngStream.Position = 0;
 					bitmapImage.StreamSource = pngStream;
 					bitmapImage.EndInit();
 					TransformedBitmap scaledBitmap = new TransformedBitmap(bitmapImage, new ScaleTransform(scaleX, scaleY));
