@@ -712,9 +712,9 @@ namespace ImageGear.Formats.Office.Word.OpenXml.DocumentModel
             }
             if (newProps.Top.SpacingType == TSC.B)
             {
-                // The previous bottom is type C, but it is compared here through its last line
-                // height, not through its own value. The next top is type B.
-                return val + (contentSpacing == true ? Math.Abs(previous.LastLineHeight - newProps.Top.Value) : Math.Max(previous.LastLineHeight, newProps.Top.Value));
+                // The previous bottom is type C, so its value is scaled by its last line height
+                // before it is compared. The next top is type B.
+                return val + (contentSpacing == true ? Math.Abs(oldProps.Bottom.Value * previous.LastLineHeight - newProps.Top.Value) : Math.Max(oldProps.Bottom.Value * previous.LastLineHeight, newProps.Top.Value));
             }
             KRC formatThree = new KRC();
             formatThree.FirstLineHeight = 0;
