@@ -74,6 +74,7 @@ namespace ImageGear.Formats.Office.Wordprocessing
             else
             {
                 fieldName = arguments;
+                arguments = String.Empty;
             }
 
             // Unrecognised fields are just treated normally and their runs displayed instead.
