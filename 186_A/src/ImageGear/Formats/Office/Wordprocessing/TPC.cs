@@ -106,7 +106,7 @@ namespace ImageGear.Formats.Office.Wordprocessing
             path.HF(left, bottom, true);
             path.HF(left, rightSpikeEnd, true);
             path.HF(leftSpikeX, leftSpikeY, true);
-            path.HF(left, leftSpikeY, true);
+            path.HF(left, rightSpikeStart, true);
             // The transformed flag is not used later in this method.
             Boolean transformed = path.GF(ShapeTransform);
             path.FF();
