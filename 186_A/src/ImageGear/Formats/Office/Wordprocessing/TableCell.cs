@@ -2262,11 +2262,11 @@ namespace ImageGear.Formats.Office.Wordprocessing
 				return;
 			}
 
-			// A zero column divides the current width evenly by the column count.
+			// A zero column divides the available width evenly by the column count.
 			if ( table.ColumnGrid[cellIndex] > 0 )
 				BoundingBox.Width = table.ColumnGrid[cellIndex];
 			else
-				BoundingBox.Width = BoundingBox.Width / table.ColumnGrid.Count;
+				BoundingBox.Width = widthTwips / table.ColumnGrid.Count;
 
 			// add the spanned columns
 			if ( GridSpan > 1 )
@@ -2819,8 +2819,9 @@ namespace ImageGear.Formats.Office.Wordprocessing
 
 					break;
 
-				// Both is handled as bottom alignment: the content bottom meets the cell bottom
-				// minus the bottom margin.
+				// Bottom, and Both handled as bottom alignment: the content bottom meets the cell
+				// bottom minus the bottom margin.
+				case TableVerticalAlignmentValues.Bottom:
 				case TableVerticalAlignmentValues.Both:
 					moveBy = ( BoundingBox.Top + BoundingBox.Height ) - ( contentBB.Top + contentBB.Height );
 					if ( Margin != null )
