@@ -1,6 +1,7 @@
 namespace XXY
 {
     using System.Diagnostics.CodeAnalysis;
+    using System.Globalization;
     using System.Windows.Media;
     using System.Xml;
 
@@ -93,11 +94,11 @@ namespace XXY
         {
             // Opacity is alpha over 255, e.g. A = 255 gives 1 and A = 51 gives 0.2. It is written
             // into the style string, not as a separate attribute.
-            string style = string.Format(JZC.B(17331), JZC.B(17362), YSC.M(stop, false), JZC.B(17383), (stop.A / 255d).ToString());
+            string style = string.Format(JZC.B(17331), JZC.B(17362), YSC.M(stop, false), JZC.B(17383), (stop.A / 255d).ToString(CultureInfo.InvariantCulture));
             // Stops are appended in call order, so callers must add them in the order they should
             // appear in the gradient.
             VCD stopElement = this.BindingElement.SP.CreateElement(string.Empty, JZC.B(17408), JZC.B(1060)) as VCD;
-            stopElement.SetAttribute(JZC.B(17417), offset.ToString());
+            stopElement.SetAttribute(JZC.B(17417), offset.ToString(CultureInfo.InvariantCulture));
             stopElement.SetAttribute(JZC.B(3855), style);
 
             this.BindingElement.AppendChild(stopElement);
