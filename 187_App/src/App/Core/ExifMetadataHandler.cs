@@ -641,8 +641,9 @@ namespace App.Core
             }
             else if (ParentMetadataTree.Format == ImGearMetadataFormats.JPG)
             {
-                foreach (ImGearMetadataNode entry in ParentMetadataTree.Children)
+                for (int i = ParentMetadataTree.Children.Count - 1; i >= 0; i--)
                 {
+                    ImGearMetadataNode entry = ParentMetadataTree.Children[i];
                     if (entry.Tag == 0xffe1)
                     {
                         // assert that it is our node
