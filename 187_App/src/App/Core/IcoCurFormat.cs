@@ -346,7 +346,7 @@ namespace App.Core {
 								pDIBRow[raster.Offset + j * dibLineSize +	0] = lColorByte[j * colorLineSizeTmp + 2];	// Blue
 								pDIBRow[raster.Offset + j * dibLineSize +	1] = lColorByte[j * colorLineSizeTmp + 1];	// Green
 								pDIBRow[raster.Offset + j * dibLineSize +	2] = lColorByte[j * colorLineSizeTmp + 0];	// Red
-								pDIBRow[raster.Offset + j * dibLineSize +	3] = (byte)((lMaskByte[lBitPos1] & lByteMask1) >> lMask1Shift);	// Mask is an Alpha
+								pDIBRow[raster.Offset + j * dibLineSize +	3] = (byte)(1 - ((lMaskByte[lBitPos1] & lByteMask1) >> lMask1Shift));	// Mask is an Alpha
 							} else {
 								// 1-, 4- or 8-bit
 								pDIBRow[raster.Offset + j * dibLineSize +	0] = page.DIB.Palette[(byte)((lColorByte[lBitPos2] & lByteMask2) >> lMask2Shift)].Red;	// Color is an Index in palette
