@@ -276,7 +276,19 @@ namespace App.Core
 
 							case PhotoshopConstants.XmpId:
 							{
+								long xmpStart = eds.Position;
+
 								resource.Children.Add(LoadXmpTree(eds));
+
+								eds.Position = xmpStart;
+								dataBytes = eds.ReadBytes(dataSize);
+
+								resource.Children.Add(
+									new ImGearMetadataLeaf(
+									ImGearMetadataFormats.ImGearIPTC_PHOTOSHOP,
+									4,
+									dataBytes,
+									ImGearNativeDataTypes.UINT8, false));
 
 								eds.Seek(dataSize % 2 == 0 ? 0 : 1, IGSeekOrigin.CURRENT);
 
