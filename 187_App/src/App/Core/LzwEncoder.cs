@@ -44,6 +44,8 @@ namespace App.Core
 		public void Encode(byte[] data, EndianStream stream)
 		{
 			bitPosition = 32;
+			bitBuffer = 0u;
+			bitCount = 0;
 			ResetTable();
 			writeCode(clearCode);
 
@@ -56,7 +58,7 @@ namespace App.Core
 				if (initialCodeSize == 3)
 				{
 					hash = ((int)current & 0xFFF00) >> 7 | (int)current & 1;
-					if (hashTable[hash] != 0u)
+					if (hashTable[hash] != 0u && ((hashTable[hash] ^ current) & 0xFFFFFu) == 0u)
 					{
 						current = (hashTable[hash] & 0xFFF00000u) >> 12;
 						continue;
