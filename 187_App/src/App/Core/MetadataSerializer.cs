@@ -324,9 +324,9 @@ namespace App.Core
 		/// <param name="type"></param>
 		private static void LookupTag( TagEntry rec, out int tagID, out int length, out ImGearNativeDataTypes type)
 		{
-			// If the record/tag pair is not in the table, the tag id becomes 999, the type
-			// Unknown, and the length the actual data length.
-			tagID=999;
+			// If the record/tag pair is not in the table, the tag id stays the record's tag number,
+			// the type Unknown, and the length the actual data length.
+			tagID=rec.TagNumber;
 			type=ImGearNativeDataTypes.UNKNOWN;
 			length=rec.Data.Length;
 
@@ -647,17 +647,17 @@ namespace App.Core
 					break;
 			}
 			
-			// Lengths below 33023 are stored as a plain short, so a value from 32768 to 33022 has
-			// its high bit set when read back. Larger buffers get the extended form: 1024 is
-			// placed in the size field, and a 4-byte big-endian length is put ahead of the data.
-			if(buf.Length < 33023)
+			// Lengths below 32768 are stored as a plain short. Larger buffers get the extended
+			// form: the high bit and a count of 4 are placed in the size field, and a 4-byte
+			// big-endian length is put ahead of the data.
+			if(buf.Length < 32768)
 			{
 				rec.DataLength = (short)buf.Length;
 			}									
 			else
 			{
 				int[] length = new int[]{buf.Length};
-				rec.DataLength = 1024;
+				rec.DataLength = unchecked((short)0x8004);
 				// rec.Data is reset to empty before each record in BuildBuffer, so here it becomes
 				// exactly the 4 length bytes.
 				rec.Data=(byte[])ArrayResizer.Resize(rec.Data, 4);
@@ -699,6 +699,8 @@ namespace App.Core
 		{			
 			ImGearMetadataTree ret = null;
 			System.Enum[] tagitem = null;
+			if (head.Child == null)
+				return ret;
 			switch (head.Child.Format)
 			{
 				case ImGearMetadataFormats.TIF:
