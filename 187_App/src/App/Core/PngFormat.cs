@@ -1757,7 +1757,7 @@ namespace App.Core
 				else
 				{
 					int num2 = 0;
-					for (int m = 0; m < num; m++)
+					for (int m = 0; m < lpDIB_Img.Width; m++)
 					{
 						((byte[])raster.Content)[raster.Offset + num2] = lpPixelRow[m];
 						((byte[])raster.Content)[raster.Offset + num2 + 1] = lpPixelRow_alpha[m];
@@ -2184,9 +2184,9 @@ namespace App.Core
 			while (num < buffer_size)
 			{
 				b = in_buffer[num + 3];
-				out_buffer[num2++] = (byte)(in_buffer[num] * b / 255 + png_back_color.RGBColor_b2 * (255 - b) / 255);
+				out_buffer[num2++] = (byte)(in_buffer[num + 2] * b / 255 + png_back_color.RGBColor_b2 * (255 - b) / 255);
 				out_buffer[num2++] = (byte)(in_buffer[num + 1] * b / 255 + png_back_color.RGBColor_g1 * (255 - b) / 255);
-				out_buffer[num2++] = (byte)(in_buffer[num + 2] * b / 255 + png_back_color.RGBColor_r0 * (255 - b) / 255);
+				out_buffer[num2++] = (byte)(in_buffer[num] * b / 255 + png_back_color.RGBColor_r0 * (255 - b) / 255);
 				num += 4;
 			}
 		}
@@ -2234,18 +2234,25 @@ namespace App.Core
 			}
 		}
 
+		private static int Blend16(byte[] buf, int pos, int alpha, int back)
+		{
+			int value = (buf[pos] << 8) | buf[pos + 1];
+			return (int)((value * (long)alpha + (65535 - alpha) * (long)back) / 65535);
+		}
+
 		private static void BlendGrayAlpha16(byte[] io_buffer, byte[] out_buffer, int buffer_size, ref PNG_BKGD lpBackColor)
 		{
-			int num = lpBackColor.RGBColor_r0 >> 8;
+			int num = lpBackColor.RGBColor_r0 & 0xFFFF;
 			int num2 = 1;
 			int num3 = 0;
 			while (num2 < buffer_size)
 			{
-				int num4 = io_buffer[num2 + 2];
-				int num5 = (io_buffer[num2] * num4 + (255 - num4) * num) / 255;
-				out_buffer[num3] = (byte)num5;
+				int num4 = (io_buffer[num2 + 2] << 8) | io_buffer[num2 + 3];
+				int num5 = Blend16(io_buffer, num2, num4, num);
+				out_buffer[num3] = (byte)(num5 >> 8);
+				out_buffer[num3 + 1] = (byte)num5;
 				num2 += 4;
-				num3++;
+				num3 += 2;
 			}
 		}
 
@@ -2309,18 +2316,22 @@ namespace App.Core
 			byte b = byte.MaxValue;
 			int[] array = new int[3]
 			{
-				lpBackColor.RGBColor_r0 >> 8,
-				lpBackColor.RGBColor_g1 >> 8,
-				lpBackColor.RGBColor_b2 >> 8
+				lpBackColor.RGBColor_r0 & 0xFFFF,
+				lpBackColor.RGBColor_g1 & 0xFFFF,
+				lpBackColor.RGBColor_b2 & 0xFFFF
 			};
 			int num = 1;
 			int num2 = 0;
 			while (num < buffer_size)
 			{
 				b = io_buffer[num + 6];
-				out_buffer[num2++] = (byte)(io_buffer[num + 4] * b / 255 + array[2] * (255 - b) / 255);
-				out_buffer[num2++] = (byte)(io_buffer[num + 2] * b / 255 + array[1] * (255 - b) / 255);
-				out_buffer[num2++] = (byte)(io_buffer[num] * b / 255 + array[0] * (255 - b) / 255);
+				int alpha = (b << 8) | io_buffer[num + 7];
+				for (int c = 0; c < 3; c++)
+				{
+					int v = Blend16(io_buffer, num + c * 2, alpha, array[c]);
+					out_buffer[num2++] = (byte)(v >> 8);
+					out_buffer[num2++] = (byte)v;
+				}
 				num += 8;
 			}
 		}
