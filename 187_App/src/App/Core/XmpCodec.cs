@@ -420,7 +420,7 @@ namespace App.Core
 				}
 			}
 
-			return xmlReader.Read();
+			return !xmlReader.EOF;
 		}
 
 		/// <summary>
@@ -529,6 +529,10 @@ namespace App.Core
 						simpleVal = ( node.Children[i] as ImGearMetadataTree ).Children.LookUp(ImGearXMPTagIDs.IGXMP_PropSimpleValue) as ImGearMetadataLeaf;
 						break;
 					}
+				}
+				if( simpleVal == null )
+				{
+					return node;
 				}
 				// The parent must be a tree, because the value and the replacement node are both
 				// attached to it.
