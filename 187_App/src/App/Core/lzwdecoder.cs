@@ -159,7 +159,11 @@ namespace App.Core
 							if (_PrefixTable[nextSixBits] != NoSuffix)
 								// in mem table
 							{
-								_SuffixTable[_NextCode] = _OutCodePixels[outCodePixel = nextSixBits]; // k
+								outCodePixel = nextSixBits;
+								if (_NextCode <= MaxCode)
+								{
+									_SuffixTable[_NextCode] = _OutCodePixels[nextSixBits]; // k
+								}
 							}
 							else
 							// previously unused, so just push the last one back out
@@ -173,8 +177,11 @@ namespace App.Core
 
 							// (J,K) = Previous code output stream's first pixel
 							//			where (J = pixel, K = pixel)
-							_OutCodePixels[_NextCode] = _OutCodePixels[_PrevCode];
-							_PrefixTable[_NextCode] = (ushort)_PrevCode;
+							if (_NextCode <= MaxCode)
+							{
+								_OutCodePixels[_NextCode] = _OutCodePixels[_PrevCode];
+								_PrefixTable[_NextCode] = (ushort)_PrevCode;
+							}
 
 							uint burn2 = outCodePixel;
 							int chainLength = 0;
@@ -222,13 +229,13 @@ namespace App.Core
 							}
 							codeStack.Position = 0;
 
-							if (_NextCode < MaxCode)
+							if (_NextCode <= MaxCode)
 							{
 								// With 9-bit codes, GIF widens when the next code reaches 512 and
 								// the other mode at 511; the width never exceeds 12 bits.
 								if (++_NextCode == _OutCode)
 								{
-									if (_NextCode != MaxCode)
+									if (_NextCode < MaxDictionarySize && _NextCode != MaxCode)
 									{
 										_CodeWidth++;
 										_OutCode = (uint)((1 << _CodeWidth) - (_IsGIFCodec ? 0 : 1));
