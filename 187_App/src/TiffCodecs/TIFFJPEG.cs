@@ -455,7 +455,7 @@ namespace TiffCodecs
 			imGearMetadataLeaf = this.up.LookUpTag(ImGearTIFTagIDs.JPEG_RESTART_INTERVAL);
 			if (imGearMetadataLeaf != null)
 			{
-				int restartInterval = TiffCodec.ToInt(imGearMetadataLeaf);
+				int restartInterval = TiffCodec.ToInt(imGearMetadataLeaf.Data);
 				reader.DRI = new JpegFormat.aj(JPEGMarker.DRI, 0, (ushort)restartInterval);
 			}
 			int samplesPerPixel = this.up.SamplesPerPixel;
