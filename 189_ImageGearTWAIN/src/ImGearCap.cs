@@ -309,8 +309,7 @@ namespace ImageGear.TWAIN {
 			switch (ItemType) {
 				case IGItemType.INT8 :
 					// Convert throws OverflowException for values outside the target type's range,
-					// so an unsigned value above 32767 fails for UINT16 and one above
-					// Int32.MaxValue fails for UINT32.
+					// so an unsigned value above Int32.MaxValue fails for UINT32.
 					Marshal.WriteByte(pvData, Convert.ToByte(value));
 					break;
 				case IGItemType.INT16 :
@@ -323,7 +322,7 @@ namespace ImageGear.TWAIN {
 					Marshal.WriteByte(pvData, Convert.ToByte(value));
 					break;
 				case IGItemType.UINT16 :
-					Marshal.WriteInt16(pvData, Convert.ToInt16(value));
+					Marshal.WriteInt16(pvData, unchecked((short)Convert.ToUInt16(value)));
 					break;
 				case IGItemType.UINT32 :
 					Marshal.WriteInt32(pvData, Convert.ToInt32(value));
