@@ -192,13 +192,14 @@ namespace ImageGear.TWAIN {
 		[Obsolete("AddValue is an internal method which will be removed from the public API in a future release.")]
 		protected void AddValue(object value) {
 			int size = ArraySize + 1;
+			int itemSize = GetItemSize(ItemType);
 
 			GlobalUnlock(cap.hContainer);
 			m_Data = IntPtr.Zero;
 
 			// The header size is counted in full even though the item list starts inside it. For
 			// example, a UINT16 list growing to 3 items asks for the header size plus 6 bytes.
-			int containerSize = Marshal.SizeOf(m_ContainerType) + GetItemSize(ItemType) * size;
+			int containerSize = Marshal.SizeOf(m_ContainerType) + itemSize * size;
 			// ReAllocHGlobal may move the block, so the handle is replaced and the lock is taken
 			// again; m_Data must not be used between the unlock and the new lock.
 			IntPtr h = Marshal.ReAllocHGlobal(cap.hContainer, (IntPtr)containerSize);
@@ -215,8 +216,8 @@ namespace ImageGear.TWAIN {
 
 
 		private IntPtr GetItemPtr(int index) {
-			// Only the upper bound is checked, so a negative index reaches the pointer arithmetic.
-			if (index >= ArraySize) {
+			// Both bounds are checked before the pointer arithmetic.
+			if (index < 0 || index >= ArraySize) {
 				ImGearException.ThrowError( ImGearErrorCodes.IG_ERROR_BADINDEX );
 			}
 			// The item address is the ItemList offset plus index times item size, done in 64 bits.
