@@ -742,9 +742,9 @@ namespace ImageGear.TWAIN
             SetCapability(capAutofeed, ImGearMessages.SET);
 
             ImGearCapOneValue capXfer = new ImGearCapOneValue(ImGearCapabilities.CAP_XFERCOUNT);
-            // A pageCount of 0 is passed through unchanged. The summary above treats 0 as "use the
-            // whole feeder".
-            capXfer.Value = pageCount;
+            // A pageCount of 0 is sent as -1, the TWAIN value for "accept all pages". The summary
+            // above treats 0 as "use the whole feeder".
+            capXfer.Value = (pageCount == 0) ? -1 : pageCount;
             SetCapability(capXfer, ImGearMessages.SET);
 
             EnableDataSource(m_bUseUI);
@@ -778,7 +778,7 @@ namespace ImageGear.TWAIN
             SetCapability(capAutofeed, ImGearMessages.SET);
 
             ImGearCapOneValue capXfer = new ImGearCapOneValue(ImGearCapabilities.CAP_XFERCOUNT);
-            capXfer.Value = pageCount;
+            capXfer.Value = (pageCount == 0) ? -1 : pageCount;
             SetCapability(capXfer, ImGearMessages.SET);
 
             EnableDataSource(m_bUseUI);
@@ -816,6 +816,8 @@ namespace ImageGear.TWAIN
                 // goes to name i + 1.
                 for (int i = 0; i < document.Pages.Count; i++)
                 {
+                    if (document.Pages[i] == null)
+                        continue;
                     string filename = this.GetImageFileName(m_ScanPagesParams.FileName, m_ScanPagesParams.FileFormat,
                         i + 1, savePagesSeparately);
                     IGStreamMode mode;
@@ -2299,10 +2301,15 @@ namespace ImageGear.TWAIN
                                                 break;
                                             default:
                                                 // Multi-byte channels are copied straight in. The
-                                                // byte count is capped at the element count of the
-                                                // buffer, so no more bytes than the buffer's length
+                                                // element count is capped at the length of the
+                                                // buffer, so no more elements than the buffer holds
                                                 // are copied.
-                                                Marshal.Copy(hBits, (byte[])rowPix, 0, Math.Min((int)memXfer.BytesPerRow, nCols * nChannelCount));
+                                                if (iColorDepth == 16)
+                                                    Marshal.Copy(hBits, (Int16[])rowPix, 0, Math.Min((int)memXfer.BytesPerRow / 2, nCols * nChannelCount));
+                                                else if (iColorDepth == 32)
+                                                    Marshal.Copy(hBits, (Int32[])rowPix, 0, Math.Min((int)memXfer.BytesPerRow / 4, nCols * nChannelCount));
+                                                else
+                                                    Marshal.Copy(hBits, (byte[])rowPix, 0, Math.Min((int)memXfer.BytesPerRow, nCols * nChannelCount));
                                                 break;
                                         }
 
@@ -2567,14 +2574,14 @@ namespace ImageGear.TWAIN
             {
                 case (ImGearContainerType.ONEVALUE):
                     ImGearCapOneValue capOne = (ImGearCapOneValue)(cap);
-                    if (format == (IGTwainFileFormats)capOne.Value)
+                    if (format == (IGTwainFileFormats)Convert.ToInt32(capOne.Value))
                         bResult = true;
                     break;
                 case (ImGearContainerType.ENUMERATION):
                     ImGearCapEnumeration capEnum = (ImGearCapEnumeration)(cap);
                     for (int i = 0; i < capEnum.Count; i++)
                     {
-                        if (format == (IGTwainFileFormats)capEnum[i])
+                        if (format == (IGTwainFileFormats)Convert.ToInt32(capEnum[i]))
                         {
                             bResult = true;
                             break;
@@ -2683,7 +2690,7 @@ namespace ImageGear.TWAIN
                     string strDirectory = Path.GetDirectoryName(fileName);
                     // The page number goes between the name and the extension. For example,
                     // "C:\out\doc.png" with page 2 becomes "C:\out\doc2.png".
-                    strImageFileName = strDirectory + "\\" + strName + Convert.ToString(page) + strFileExtension;
+                    strImageFileName = Path.Combine(strDirectory, strName + Convert.ToString(page) + strFileExtension);
                     File.Delete(strImageFileName);
                 }
             }
