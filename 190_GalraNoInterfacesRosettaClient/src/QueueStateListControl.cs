@@ -146,8 +146,8 @@ namespace GalraNo.Interfaces.RosettaClient
         }
 
         /// <summary>
-        /// Resolves the item under the pointer so a click anywhere on its row toggles it; clicks
-        /// outside any item change nothing.
+        /// Resolves the item under the pointer so a click anywhere on its row outside the check box
+        /// toggles it; the check box toggles itself, and clicks outside any item change nothing.
         /// </summary>
         private void stateListView_MouseClick(object sender, MouseEventArgs e)
         {
@@ -158,7 +158,9 @@ namespace GalraNo.Interfaces.RosettaClient
             UltraListViewItem xLVIitem = (UltraListViewItem)element.GetContext(typeof(UltraListViewItem));
 
             // toggle checkbox
-            if (xLVIitem != null)
+            if (xLVIitem != null
+                && !(element is Infragistics.Win.CheckBoxUIElement)
+                && element.GetAncestor(typeof(Infragistics.Win.CheckBoxUIElement)) == null)
             {
                 if (xLVIitem.CheckState == CheckState.Checked)
                     xLVIitem.CheckState = CheckState.Unchecked;
