@@ -43,9 +43,10 @@ namespace GalraNo.Interfaces.RosettaClient
         private const int ThirdSeparatorItem = 15;
         private const int RestartIISItem = 16;
         /// <summary>
-        /// Position 17 holds the add immunization service item, which has no constant here. The two
-        /// statistics items therefore sit at 18 and 19.
+        /// Position 17 holds the add immunization service item. The two statistics items
+        /// therefore sit at 18 and 19.
         /// </summary>
+        private const int NewImmunizationServiceItem = 17;
         private const int ResetAgentStatisticsItem = 18;
         private const int ResetAllAgentStatisticsItem = 19;
 
@@ -844,6 +845,16 @@ namespace GalraNo.Interfaces.RosettaClient
                 {
                     ContextMenuStrip.Items[RemFTPServiceItem].Visible = true;
                     ContextMenuStrip.Items[RemFTPServiceItem].Enabled = true;
+                }
+            }
+
+            lock (immunizationServiceLock)
+            {
+                // if the immunizationServiceWrapper has not been set yet, we need to present a context menu item to Add it
+                if (immunizationServiceWrapper == null)
+                {
+                    ContextMenuStrip.Items[NewImmunizationServiceItem].Visible = true;
+                    ContextMenuStrip.Items[NewImmunizationServiceItem].Enabled = true;
                 }
             }
         }
