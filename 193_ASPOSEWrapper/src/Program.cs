@@ -43,6 +43,12 @@ return value: -1 - application error, 0 - success");
                 string mode = args[0];
                 string outFilePath = args[1];
                 string documentType = args[args.Length - 1];
+                // In image mode the type is optional; an existing file in last place is a source image.
+                if (mode.Trim().ToUpper() == "I" && args.Length > 2 && System.IO.File.Exists(documentType))
+                {
+                    GettingSourceFiles.Add(documentType);
+                    documentType = null;
+                }
 
                 // Any mode other than "I", ignoring case and spaces, is handled as document mode.
                 if (mode.Trim().ToUpper() == "I")
