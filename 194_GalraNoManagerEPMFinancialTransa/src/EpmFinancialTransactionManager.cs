@@ -383,7 +383,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             }
 
             // Determine the default library for the practice
-            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, _dataAccessEnvironment);
+            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, DataAccessEnvironment);
 
             // Get alternate library
             ServiceItemLibraryData alternateServiceItemLibraryData = simLibForDataSourceEngine.Get(simLibId, enterpriseId, practiceId);
@@ -428,7 +428,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             }
 
             // Determine the default library for the practice
-            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, _dataAccessEnvironment);
+            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, DataAccessEnvironment);
 
             // Get alternate library
             ServiceItemLibraryData alternateServiceItemLibraryData = simLibForDataSourceEngine.Get(simLibId, enterpriseId, practiceId);
@@ -1295,12 +1295,13 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             var regularCharges = charges.Where(c => !c.IsTaxCharge);
 
             var taxCharges = charges.Where(c => c.IsTaxCharge);
-            // This flag is never reset inside the loop. Once one charge's library changes, the
-            // override-price protection is ignored for every later charge in the batch.
+            // This flag is reset for each charge. When a charge's library changes, the
+            // override-price protection is ignored for that charge only.
             bool isSimUpdatedOrChanged = false;
 
             foreach (var charge in regularCharges)
             {
+                isSimUpdatedOrChanged = false;
                 if (charge != null && !charge.OptikOrderId.IsNullOrEmpty())
                 {
                     AddRecalcResultToList(audit, chargeSource, "RECALC", "I", false, "Optical management charges will not be recalculated.", "AX", charge.ChargeId, Guid.Empty);
@@ -1437,7 +1438,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
                         }
                     }
 
-                    // A price override is respected unless some charge in this batch changed
+                    // A price override is respected unless this charge changed
                     // library.
                     if (!charge.OverrideIndicator || isSimUpdatedOrChanged)
                     {
@@ -1793,7 +1794,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             }
             else
             {
-                AddRecalcResultToList(audit, originalEncounter, "RECALC", "F", true, string.Format("WIP conversion failed for encounter {0}.  Cannot create a new encounter.", originalEncounter.EncounterNumber), "V", Guid.Empty, Guid.Empty);
+                AddRecalcResultToList(audit, originalEncounter, "RECALC", "F", true, string.Format("WIP conversion failed for encounter {0}.  Cannot create a new encounter.", originalEncounter == null ? (object)encounterId : originalEncounter.EncounterNumber), "V", Guid.Empty, Guid.Empty);
             }
 
             return audit;
@@ -2076,11 +2077,11 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             int newEndDateRentalMonths = SqlMethods.DateDiffDay(newBeginDateRentalMonths, endDateOfService);
 
             // Example: Jan 15 to Mar 20 gives monthDiff 2. Mar 14 to Mar 20 is 6 days, which is
-            // not negative, so the result is 2 units.
-            if (newEndDateRentalMonths >= 0)
-                rentalUnitsDuration = monthDiff;
-            else
+            // positive, so the result is 3 units.
+            if (newEndDateRentalMonths > 0)
                 rentalUnitsDuration = monthDiff + 1;
+            else
+                rentalUnitsDuration = monthDiff;
 
             return rentalUnitsDuration;
 
@@ -2272,7 +2273,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
 
             var sim = ServiceItemEngine.GetServiceItem(
                                                     chargeData.ServiceItemId,
-                                                    chargeData.BeginDateOfService.Value,
+                                                    chargeData.BeginDateOfService ?? serviceItemData.ServiceDate,
                                                     chargeData.ServiceItemLibraryId.Value);
 
             if (sim != null)
@@ -2285,7 +2286,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
                 {
                     sim = ServiceItemEngine.GetServiceItem(
                                                 chargeData.ServiceItemId,
-                                                chargeData.BeginDateOfService.Value,
+                                                chargeData.BeginDateOfService ?? serviceItemData.ServiceDate,
                                                 SecondaryLibraryId);
                     if (sim != null)
                     {
