@@ -137,7 +137,10 @@ namespace GalraNo.EMR.BusinessLogic.Allergy
             SaveAllergyAddData(item, patientId);
 
             // Runs only after the insert, because it needs the id the insert returns.
-            MarkAllergyAsReviewed(auditingId, insertedAllergyId, userId);
+            if (isReviewed)
+            {
+                MarkAllergyAsReviewed(auditingId, insertedAllergyId, userId);
+            }
 
             return insertedAllergyId;
         }
