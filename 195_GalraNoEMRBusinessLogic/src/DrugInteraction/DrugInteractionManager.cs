@@ -739,7 +739,7 @@ namespace GalraNo.EMR.BusinessLogic.DrugInteraction
                 // reset to the current practice and is no longer marked as recorded elsewhere.
                 if (itemToCheck.PracticeID == currentPracticeID || string.IsNullOrEmpty(itemToCheck.PracticeID))
                 {
-                    int itemIndex = interactionProblemList.IndexOf(itemToCheck);
+                    int itemIndex = interactionProblemList.IndexOf(itemMatched.First());
 
                     // item we are checking on the list should be in unelavateds mode
                     interactionProblemList[itemIndex].PracticeID = currentPracticeID;
