@@ -117,7 +117,7 @@ namespace GalraNo.EMR.BusinessLogic.HIE
 
                     xslPath = styleSheet;
                 }
-                SetupStyleSheet(filePrefix, styleSheet, xmlContent, xslContent);
+                SetupStyleSheet(filePrefix, styleSheet, xmlContent, useDefaultStyleSheet ? string.Empty : xslContent);
             }
             else if (hieDocType == HIEDocumentType.SCAN_PDF)
             {
@@ -214,8 +214,8 @@ namespace GalraNo.EMR.BusinessLogic.HIE
 
             ReplaceStyleSheet(xmlDoc, xmlPath, xslPath);
 
-            // With the default style sheet xslContent may still be non-empty, but xslPath is then
-            // the preference path, so it would be written there.
+            // With the default style sheet the caller passes empty xslContent, so the shared
+            // preference path is never written.
             if( !string.IsNullOrEmpty(xslContent))
             {
                 StreamWriter writer = new StreamWriter(xslPath);
