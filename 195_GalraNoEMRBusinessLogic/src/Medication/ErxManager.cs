@@ -110,7 +110,7 @@ namespace GalraNo.EMR.BusinessLogic.Medication
                     {
                         description = "STAT:";
                     }
-                    else if (description.Length >= 5 && description.Substring(0, 5).ToUpper() != "STAT:")
+                    else if (description.Length < 5 || description.Substring(0, 5).ToUpper() != "STAT:")
                     {
                         description = "STAT:" + description;
                     }
