@@ -265,7 +265,7 @@ namespace GalraNo.EMR.BusinessLogic.Medication
         {
             // by default, this is not called from the interface, so pass false
             return StopMedications(MedDataList, bMarkIneffective, sEnterpriseId, sPracticeId, sCurrentPersonId, sCurrentProviderId,
-                                    bInternalPharmacy, false, sUserId, bSubstituteGenericForBrandMeds, bErxMedicationWithoutPRN, sPatientFullName, false,
+                                    bInternalPharmacy, bInternalPharmStatInd, sUserId, bSubstituteGenericForBrandMeds, bErxMedicationWithoutPRN, sPatientFullName, false,
                                     isDataFullyLoaded);
         }
 
