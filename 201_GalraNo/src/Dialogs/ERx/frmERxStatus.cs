@@ -595,6 +595,11 @@ namespace GalraNo.Dialogs.ERx
 						//There is no response message, so we have to look for empty response type
 						criteria.Append(" AND ISNULL(e.response_type, '') = '' ");
 					}
+					else if ((enumERxStatus)cboStatus.SelectedItem == enumERxStatus.Verified)
+					{
+						smartParamList.Add(new SmartParam("p08", responseType, typeof(string), ParameterDirection.Input));
+						criteria.Append(" AND ISNULL(e.response_type, '') = p08");
+					}
 					else
 					{
 						//to make sure we don't pull back any "pending" statuses
@@ -810,11 +815,11 @@ namespace GalraNo.Dialogs.ERx
 		{
 			try
 			{
+				MedicationName = string.Empty;
+				PatientName = string.Empty;
 				enumMessageType messageType = ( enumMessageType )Enum.Parse( typeof( enumMessageType ), RequestType, true );
 				enumEnrollmentType enrollmentType = ( enumEnrollmentType )Enum.Parse( typeof( enumEnrollmentType ), ERxType, true );
 				enumMessageSchema enumMessageSchema = GalraNo.Erx.Utility.GetSchemaFileName( RequestMessage );
-				MedicationName = string.Empty;
-				PatientName = string.Empty;
 
 				if( messageType == enumMessageType.RxRefillRequest )
 				{
