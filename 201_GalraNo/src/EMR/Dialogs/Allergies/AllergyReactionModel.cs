@@ -95,8 +95,8 @@ namespace GalraNo.EMR.Dialogs.Allergies {
         public int Compare(T itemX, T itemY)
         {
             int Result;
-            var sortX = this.m_PropertyToSortOn.GetValue(itemX).ToString();
-            var sortY = this.m_PropertyToSortOn.GetValue(itemY).ToString();
+            var sortX = System.Convert.ToString(this.m_PropertyToSortOn.GetValue(itemX));
+            var sortY = System.Convert.ToString(this.m_PropertyToSortOn.GetValue(itemY));
 
             Result = this.ObjectCompare.Compare(sortX, sortY);
 
