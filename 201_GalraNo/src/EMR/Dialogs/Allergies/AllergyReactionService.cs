@@ -99,11 +99,12 @@ namespace GalraNo.EMR.Dialogs.Allergies
                     }
                     
                     // Timestamps use the database server's clock via GETDATE(), not the client's.
-                    sQuery.Append("modified_by = MODIFIED_BY, modify_timestamp = GETDATE() WHERE id = PARAM_ID ");
+                    sQuery.Append("snomed_code = SNOMED, modified_by = MODIFIED_BY, modify_timestamp = GETDATE() WHERE id = PARAM_ID ");
 
                     string sql = sQuery.ToString();
                     var sSafeDescription = EMR.Data.NGDB.UnEscapeString(EMR.Data.NGDB.EscapeSpecialChars(rxn.desc));
                     paramList.Add(new SmartParam("DESC", rxn.desc));
+                    paramList.Add(new SmartParam("SNOMED", rxn.snomed_code ?? string.Empty));
                     paramList.Add(new SmartParam("MODIFIED_BY", userId));
                     paramList.Add(new SmartParam("PARAM_ID", rxn.uniq_id));
 
@@ -145,7 +146,7 @@ namespace GalraNo.EMR.Dialogs.Allergies
                     dCli.Dispose();
                 }
             }
-            return true;
+            return false;
         }
     }
 }
