@@ -92,6 +92,10 @@ namespace GalraNo.EMR.Dialogs
                 {
                     if (!m_sCustomFormat.Contains("{Provider}"))
                     {
+                        if (m_sCustomFormat.Length == 0)
+                        {
+                            m_sCustomFormat = ENC_DISPLAY_DEFAULT;
+                        }
                         // The bare tag has no name format after it. UpdateScreen checks the box
                         // but matches no format, so the list keeps the first entry selected by
                         // InitializeScreen.
