@@ -836,10 +836,12 @@ namespace GalraNo.EMR.Dialogs
 
     /// <summary>
     /// NGN mode makes one OpenFileControl per disk folder that SetDocumentPath found. With no
-    /// folders the controls array stays null, and handlers that loop over it will then fail.
+    /// folders the controls array stays empty and the current list view is an empty placeholder.
     /// </summary>
     private void LoadLvForNGN()
     {
+      _openFileControls = new OpenFileControl[0];
+      _currentListView = new ListView();
       if (_aryFolders.Count == 0)
         return;     
 
