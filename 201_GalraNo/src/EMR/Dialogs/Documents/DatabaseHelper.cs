@@ -1368,7 +1368,7 @@ namespace GalraNo.EMR.Dialogs.Documents
 				{
 					savePath = directory + "\\" + documentId + ".DOC";
 				}
-				if (!reader.Read())
+				else
 				{
 					reader.Close();
 					throw new Exception("Fail to load document from database.");
