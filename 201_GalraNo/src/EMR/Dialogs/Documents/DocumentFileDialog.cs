@@ -296,8 +296,8 @@ namespace GalraNo.EMR.Dialogs.Documents
 		}
 
         /// <summary>
-        /// Drops references and clears the folder list before the base class disposes the designer
-        /// components.
+        /// Drops references, clears the folder list and disposes the designer components before the
+        /// base class disposes the controls.
         /// </summary>
         protected override void Dispose(bool disposing)
         {
@@ -311,6 +311,10 @@ namespace GalraNo.EMR.Dialogs.Documents
                     _folderItems = null;
                 }
                 _selectedDocuments = null;
+                if (components != null)
+                {
+                    components.Dispose();
+                }
             }
             base.Dispose(disposing);
         }
@@ -2642,6 +2646,7 @@ namespace GalraNo.EMR.Dialogs.Documents
 			}
 			catch(Exception excp)
 			{
+				this.DialogResult = System.Windows.Forms.DialogResult.None;
 				MessageBox.Show("Error: " + excp.Message + "\n\nThe specified file name is invalid. Please choose a valid file name to save the document to.", 
 					GlobalSettings.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Stop);
 			}
