@@ -196,7 +196,10 @@ namespace GalraNo.EMR.Dialogs.Documents
                     }
 
                     _description.Text = GlobalSettings.CurrentDocument.Description;
-                    _id.Text = GlobalSettings.CurrentDocument.Id.ToUpper();
+                    if (GlobalSettings.CurrentDocument.Id != null)
+                    {
+                        _id.Text = GlobalSettings.CurrentDocument.Id.ToUpper();
+                    }
                     _title.Text = GlobalSettings.CurrentDocument.Title;
                     _generatedCheckBox.Checked = !GlobalSettings.CurrentDocument.CanDelete;
 
@@ -208,7 +211,7 @@ namespace GalraNo.EMR.Dialogs.Documents
                         // in-memory document is captured first and copied onto the reloaded one.
                         bool _bIsReadOnly = GlobalSettings.CurrentDocument.ReadOnly;
                         DocumentInfo dInfo = _dbHelper.GetAllDocumentInfo(GlobalSettings.CurrentDocument.Id);
-                        _dInfoHistory = dInfo;
+                        _dInfoHistory = dInfo ?? _dInfoHistory;
                         _dInfoHistory.ReadOnly = _bIsReadOnly;                        
                         if (dInfo != null)
                         {
@@ -248,7 +251,10 @@ namespace GalraNo.EMR.Dialogs.Documents
                 // The macro list must be loaded before GetProperties, because SetMacroProperty
                 // reads it to mark the rows that have a macro.
                 _aryPropertyMacros = _dbHelper.GetAllPropertyMacroInfos();
-                GetProperties(GlobalSettings.CurrentDocument.Title);
+                if (GlobalSettings.CurrentDocument != null)
+                {
+                    GetProperties(GlobalSettings.CurrentDocument.Title);
+                }
                 if ((_lvProperties != null) && (_lvProperties.Items.Count > 0))
                 {
                     // Selecting the first row raises SelectedIndexChanged, which fills the macro
@@ -300,7 +306,10 @@ namespace GalraNo.EMR.Dialogs.Documents
                 dInfo = _dbHelper.GetAllDocumentInfo(dInfo.Id);
                 _dInfoHistory = dInfo;
                 // A locked document is always read-only, whatever the caller's flag says.
-                _dInfoHistory.ReadOnly = _dInfoHistory.Locked ? true : _bIsReadOnly;
+                if (_dInfoHistory != null)
+                {
+                    _dInfoHistory.ReadOnly = _dInfoHistory.Locked ? true : _bIsReadOnly;
+                }
                 if ((_lvProperties.Items.Count > 0) && (_lvProperties.Items[0].SubItems.Count > 1))
                 {
                     _fontBold = _lvProperties.Items[0].SubItems[1].Font;
@@ -916,7 +925,7 @@ namespace GalraNo.EMR.Dialogs.Documents
                     {
                         return true;
                     }
-                    if ((_lvProperties.Items[i].Tag != null) && (((PropertyMacroInfo)_lvProperties.Items[i].Tag).Id != originalValue))
+                    if ((_lvProperties.Items[i].Tag is PropertyMacroInfo) && (((PropertyMacroInfo)_lvProperties.Items[i].Tag).Id != originalValue))
                     {
                         return true;
                     }
