@@ -571,11 +571,17 @@ namespace GalraNo.EMR.Dialogs.Documents
 					dbHelper.LockDocument(dInfo.Id);
 				}
 
-				// If this throws, a lock taken above is not released.
-				string sFilename = dbHelper.StoreBlobToFile(dInfo.Id, directory);
-
-				if (bUnlock == true)
-					dbHelper.UnLockDocument(dInfo.Id);
+				// If this throws, a lock taken above is still released.
+				string sFilename;
+				try
+				{
+					sFilename = dbHelper.StoreBlobToFile(dInfo.Id, directory);
+				}
+				finally
+				{
+					if (bUnlock == true)
+						dbHelper.UnLockDocument(dInfo.Id);
+				}
 
 				return sFilename;
 			}
