@@ -233,7 +233,7 @@ namespace GalraNo.EMR.Dialogs.ERx
         {
             // m_nCurrentIndex is the zero-based page, and the title shows it one-based, e.g. index
             // 1 of 3 pages shows "2 of 3".
-            if (m_nCurrentIndex < m_GridViewDataList.Count)
+            if (m_nCurrentIndex < m_GridViewDataList.Count - 1)
             {
                 this.nG_OLDataGridView.Data = m_GridViewDataList[++m_nCurrentIndex];
             }
@@ -323,6 +323,7 @@ namespace GalraNo.EMR.Dialogs.ERx
 
                     if (m_GridViewDataList.Count > 0)
                     {
+                        m_nCurrentIndex = i;
                         nG_OLDataGridView.Data = m_GridViewDataList[i];
                     }
 
@@ -651,6 +652,11 @@ namespace GalraNo.EMR.Dialogs.ERx
         private void EnableDUR()
         {
             bool enableDUR = false;
+            if (!this.nG_OLDataGridView.DataGridView.Columns.Contains("colCheckInteractions"))
+            {
+                this.cmdDUR.Enabled = false;
+                return;
+            }
             foreach (DataGridViewRow row in this.nG_OLDataGridView.DataGridView.Rows)
             {
                 DataGridViewCheckBoxCell checkCell = (DataGridViewCheckBoxCell)row.Cells["colCheckInteractions"];
