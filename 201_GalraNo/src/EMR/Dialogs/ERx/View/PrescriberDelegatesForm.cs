@@ -409,8 +409,8 @@ namespace GalraNo.EMR.Dialogs.ERx.View
                         uLI.Selected = true;
                         // Users without a right get "None", which the users list draws as the deny
                         // glyph.
-                        uLI.SubItems[3].Name = user.CanErx ? DELEGATE_PERM_ERX : DELEGATE_PERM_NONE;
-                        uLI.SubItems[4].Name = user.CanPrintFax ? DELEGATE_PERM_PRINT_FAX : DELEGATE_PERM_NONE;
+                        uLI.SubItems[3].Name = user.HasErxPermissions ? DELEGATE_PERM_ERX : DELEGATE_PERM_NONE;
+                        uLI.SubItems[4].Name = user.HasPrintFaxPermissions ? DELEGATE_PERM_PRINT_FAX : DELEGATE_PERM_NONE;
                         nglvUsers.Items.Add(uLI);
                     }
                 }
