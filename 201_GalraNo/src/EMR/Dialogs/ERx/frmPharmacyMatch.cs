@@ -127,7 +127,7 @@ namespace GalraNo.EMR.Dialogs.ERx
 
         /// <summary>
         /// Adds local pharmacies to the unmapped target tree according to how they compare with
-        /// directory rows. Each branch of the inner loop ends with a break.
+        /// directory rows. The unmatched branches of the inner loop run only at the last directory row.
         /// </summary>
         private void LoadMisMatches()
         {
@@ -148,6 +148,10 @@ namespace GalraNo.EMR.Dialogs.ERx
                         else if((string.Compare(lcROW1["fax"].ToString(), lcROW["fax"].ToString(), true) == 0) && (lcROW1["fax"].ToString() != string.Empty || lcROW["fax"].ToString() != string.Empty))
                         {
                             break;
+                        }
+                        else if (lcROW1 != msdtSource.DataTable.Rows[msdtSource.DataTable.Rows.Count - 1])
+                        {
+                            continue;
                         }
                         //This is UnMatched...Is SureScripts also?
                         else if(lcROW["ncpdp_id"].ToString() != string.Empty)
@@ -186,8 +190,8 @@ namespace GalraNo.EMR.Dialogs.ERx
         }
 
         /// <summary>
-        /// Returns true when the enroll date is now or later and the unenroll date is now or
-        /// earlier. A date that cannot be parsed shows an error and returns false.
+        /// Returns true when the enroll date is later than now or the unenroll date is earlier
+        /// than now. A date that cannot be parsed shows an error and returns false.
         /// </summary>
         private bool InvalidEnrollemt(string EnrollDate, string UnenrollDate)
         {
@@ -198,7 +202,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                 DateTime dtUnenrollDate = DateTime.Parse(UnenrollDate);
                 
                 // if the enrollment dates are invalid then do not add them
-                if ((DateTime.Compare(dtEnrollDate, DateTime.Now) >= 0) && (DateTime.Compare(dtUnenrollDate, DateTime.Now) <= 0))
+                if ((DateTime.Compare(dtEnrollDate, DateTime.Now) > 0) || (DateTime.Compare(dtUnenrollDate, DateTime.Now) < 0))
                     InvalidEnrollemt = true;
                 else
                     InvalidEnrollemt = false;
@@ -454,8 +458,13 @@ namespace GalraNo.EMR.Dialogs.ERx
             try
             {
                 BeginUpdate();
+                if (tvMappedSource.SelectedNode == null || tvMappedSource.SelectedNode.Parent == null ||
+                    tvMappedTarget.SelectedNode == null || tvMappedTarget.SelectedNode.Parent == null)
+                    return;
                 pSourceNode = ((PharmacyNode)(tvMappedSource.SelectedNode));
                 pTargetNode = ((PharmacyNode)(tvMappedTarget.SelectedNode));
+                if (pSourceNode.MapID != pTargetNode.MapID)
+                    return;
 
                 pSourceNode.MapID = string.Empty;
                 pTargetNode.MapID = string.Empty;
@@ -466,6 +475,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                 tvUnmappedTarget.Sort();
                 tvUnmappedSource.Sort();
                 UpdateUnmatchedPharmacies(pTargetNode.PharmacyID);
+                cmdUnmap.Enabled = false;
             }
             catch (Exception ex)
             {
