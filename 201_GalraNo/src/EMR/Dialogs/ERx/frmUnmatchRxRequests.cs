@@ -319,6 +319,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                         btnUnmatch.Enabled = false;
                         btnAddMedication.Enabled = false;
                         btnCancel.Enabled = true;
+                        listView1.EndUpdate( );
                         return;
                     }
                 }
@@ -394,6 +395,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                 listView1.EndUpdate( );
                 listView1.Refresh( );
             } catch (Exception eEx) {
+                listView1.EndUpdate( );
                 CatchHandler( eEx, "FillListView" );
             }
         }
@@ -864,10 +866,9 @@ namespace GalraNo.EMR.Dialogs.ERx
                     }
                      else if (refReq.MatchStatus == MatchStatus.Approved || refReq.MatchStatus == MatchStatus.ApprovedOther)
                     {
-                        // On the approve path, the PIN prompt is raised only for a row whose
-                        // DeaClass is 0 or below. A controlled row reached before any verification
-                        // goes ahead without it.
-                        if (!verificationRequired && refReq.RequestData.DeaClass <= 0)
+                        // On the approve path, the PIN prompt is raised on the first approve row,
+                        // whatever its DEA class.
+                        if (!verificationRequired)
                         {
                             try
                             {
@@ -1005,7 +1006,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                     }
                     else if (refReq.MatchStatus == MatchStatus.Denied || refReq.MatchStatus == MatchStatus.DeniedOther)
                     {
-                        // Unlike the approve path, deny always asks for the PIN on the first deny
+                        // As on the approve path, deny always asks for the PIN on the first deny
                         // row, whatever its DEA class.
                         if (!verificationRequired)
                         {
@@ -1521,9 +1522,10 @@ namespace GalraNo.EMR.Dialogs.ERx
             if (listView1.SelectedItems.Count > 0)
             {
                 this.bDirty = false;
-                for ( int i = 0; i < listView1.SelectedItems.Count; i++ )
+                ListViewItem[] selectedItems = listView1.SelectedItems.Cast<ListViewItem>().ToArray();
+                for ( int i = 0; i < selectedItems.Length; i++ )
                 {
-                    UnmatchedRefillRequest regData = (UnmatchedRefillRequest)listView1.SelectedItems[i].Tag;
+                    UnmatchedRefillRequest regData = (UnmatchedRefillRequest)selectedItems[i].Tag;
                     string requestId = regData.RequestID;
 
                     // Prevent listView1.ItemSelectionChanged when removing last item.
@@ -1537,7 +1539,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                     }
 
                     // Remove current view
-                    listView1.Items.Remove(listView1.SelectedItems[i]);
+                    listView1.Items.Remove(selectedItems[i]);
 
                     if (lastOne)
                         this.listView1.ItemSelectionChanged += new System.Windows.Forms.ListViewItemSelectionChangedEventHandler(this.listView1_ItemSelectionChanged);
