@@ -376,7 +376,7 @@ namespace GalraNo.EMR.Dialogs.ERx
 						break;
 						
 					case enumMaskType.ZipCode:
-						maskValue = Mask.Substring(Mask.IndexOf("f") + 1, (Mask.IndexOf(".") - 1) - Mask.IndexOf("f")).Trim();
+						maskValue = Mask.Substring(Mask.IndexOf("f") + 1, (Mask.LastIndexOf(".") - 1) - Mask.IndexOf("f")).Trim();
 						
 						break;
 				}
