@@ -628,7 +628,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                             // that were already saved are queued in DeleteMelist so OK can delete
                             // them; rows still marked New were never saved and are simply
                             // discarded.
-                            if (delItem.UniqId == item.UniqId)
+                            if (delItem == item || (delItem.UniqId == item.UniqId && !Equals(item.UniqId, new ICDItem().UniqId)))
                             {
                                 if (delItem.ObjectStatus != StatusFlag.New)
                                 {
@@ -714,6 +714,8 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
         /// </summary>
         private void btnOK_Click(object sender, EventArgs e)
         {
+            // btnOK's designer DialogResult would close the dialog with OK whatever the saves do.
+            DialogResult = DialogResult.None;
             try
             {
                 bool result = true;
@@ -772,6 +774,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
             catch ( Exception x)
             {
                 CatchHandler(x);
+                return;
             }
             DialogResult = DialogResult.OK;
         }
