@@ -181,6 +181,20 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                 }
                 for (int i = 0; i < ICDItems.Count; i++)
                 {
+                    if (string.IsNullOrEmpty(ICDItems[i].ICD9_Id) && !string.IsNullOrEmpty(ICDItems[i].ICD10_Id))
+                    {
+                        ICDItem keepItem = new ICDItem();
+                        keepItem.ICD9_Id = string.Empty;
+                        keepItem.ICD9_Description = string.Empty;
+                        keepItem.ICD10_Id = ICDItems[i].ICD10_Id;
+                        keepItem.ICD10_Description = ICDItems[i].ICD10_Description;
+                        keepItem.UniqId = ICDItems[i].UniqId;
+                        if (!AddToEmptySlot(keepItem, emptyTempList))
+                        {
+                            unreachedTempList.Add(keepItem);
+                        }
+                        continue;
+                    }
                     if (!string.IsNullOrEmpty(ICDItems[i].ICD9_Id))
                     {
                         ICDItem newItem = new ICDItem();
@@ -212,6 +226,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                                 // mapping would go to the unreached list.
                                 while (encIcdMapping.Count != 0)
                                 {
+                                    newItem = new ICDItem();
                                     newItem.ICD9_Id = data.Icd9cmCodeId;
                                     newItem.ICD9_Description = data.Description;
 
