@@ -444,12 +444,15 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                         SaveOK = encIcdMapHelper.SaveMapping(encIcdMap);
 
                         if (!SaveOK)
+                        {
+                            this.DialogResult = DialogResult.None;
                             return;
+                        }
                     }
                 }
 
             }
-            catch (Exception ex) { CatchHandler(ex); }
+            catch (Exception ex) { this.DialogResult = DialogResult.None; CatchHandler(ex); }
         }
 
         #region Helper Methods
