@@ -171,8 +171,12 @@ namespace GalraNo.EMR.Dialogs.Medications.View
 
         private void cmbDeaClass_SelectedIndexChanged(object sender, EventArgs e)
         {
-            // With SelectedIndex of -1 SelectedItem is null and reading ClassId throws.
+            // With SelectedIndex of -1 SelectedItem is null, so there is no class to report.
             DeaClass deaClass = (DeaClass)cmbDeaClass.SelectedItem;
+            if (deaClass == null)
+            {
+                return;
+            }
 
             _presenter.StateDeaClassChanged(deaClass.ClassId);
         }
