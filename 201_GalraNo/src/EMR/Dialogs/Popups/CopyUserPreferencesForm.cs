@@ -785,7 +785,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                     {
                         // delete existing rules
                         string removeSql = @"DELETE FROM paq_custom_rules WHERE practice_id = @practice_id AND user_id = @user_id";
-                        dc = new DatabaseClient(InstanceMgr.ProcessInstance);
+                        dc = dc ?? new DatabaseClient(InstanceMgr.ProcessInstance);
                         dc.ExecuteNonQuery(removeSql,
                                            new SmartParam("@practice_id", this.m_practiceId),
                                            new SmartParam("@user_id", userTo));
@@ -885,7 +885,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                     {
                         // delete existing comments
                         string removeSql = @"DELETE FROM paq_quick_comments WHERE practice_id = @practice_id AND user_id = @user_id";
-                        dc = new DatabaseClient(InstanceMgr.ProcessInstance);
+                        dc = dc ?? new DatabaseClient(InstanceMgr.ProcessInstance);
                         dc.ExecuteNonQuery(removeSql,
                                            new SmartParam("@practice_id", this.m_practiceId),
                                            new SmartParam("@user_id", userTo));
