@@ -320,7 +320,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                 }
             }
             catch (Exception ex){
-                ex.ToString();
+                MessageBox.Show(ex.Message, "Allergy Search");
             }
         }
 
@@ -427,8 +427,9 @@ namespace GalraNo.EMR.Dialogs.Popups
 			}
             catch (Exception ex)
             {
-                // Only the cursor is restored here before the exception is passed on to the
-                // caller.
+                // The list drawing and the cursor are restored here before the exception is
+                // passed on to the caller.
+                this.DrugAllergyListView.EndUpdate();
                 this.Cursor = Cursors.Default;
                 throw ex;
             }
@@ -594,9 +595,11 @@ namespace GalraNo.EMR.Dialogs.Popups
                 DrugAllergyListView_Fill();
                 _autoseachTimer.Start();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
                 // Prevent releasing exception to process handler!
+                MessageBox.Show(ex.Message, "Allergy Search");
+                _autoseachTimer.Start();
             }
             #endregion OnFilterChanged Error Handler
         }
