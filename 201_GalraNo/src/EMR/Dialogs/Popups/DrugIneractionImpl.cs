@@ -171,7 +171,7 @@ namespace GalraNo.EMR.Dialogs.Popups
                                     : EnterpriseID;
 
                 PatientMedicationLoader loader = new PatientMedicationLoader();
-                List<PatientMedication> currentMedList = loader.GetActiveListByPatientID(PrsnID, EnterpriseID, false);
+                List<PatientMedication> currentMedList = loader.GetActiveListByPatientID(PrsnID, EntpID, false);
 
                 // A patient with no active medications has nothing to contradict, so this counts
                 // as success.
@@ -212,6 +212,8 @@ namespace GalraNo.EMR.Dialogs.Popups
                 DrugInteractionForm fDurInteraction = new DrugInteractionForm(m_DIXPreferences, lProblems);
                 if (fDurInteraction == null)
                     MessageBox.Show("Failed to create DrugInteractionForm.", "Drug Interaction", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                else if (fDurInteraction.ProblemCount > 0)
+                    fDurInteraction.ShowDialog();
 
                 return true;
             }
