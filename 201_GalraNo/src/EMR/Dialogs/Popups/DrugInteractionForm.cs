@@ -253,6 +253,7 @@ namespace GalraNo.EMR.Dialogs.Popups
           _acknowledgeButton.Enabled = false;
           _acknowledgeCombobox.Enabled = false;
           txtComment.Enabled = false;
+          _doneButton.Enabled = !bAddingNewMedication;
         } else
         {
           _doneButton.Enabled = false;
@@ -347,8 +348,7 @@ namespace GalraNo.EMR.Dialogs.Popups
 
     /// <summary>
     /// Moves the selection to the next row. The finally block then recomputes whether Done may be
-    /// enabled: Done is enabled only when the count of acknowledged problems across the whole list
-    /// reaches the number of grid rows.
+    /// enabled: Done is enabled only when every grid row's problem has been acknowledged.
     /// </summary>
     private void AutoSelectNextItem()
     {
@@ -369,12 +369,12 @@ namespace GalraNo.EMR.Dialogs.Popups
       finally
       {
         int cnt = 0;
-        // The count runs over all problems, including hidden ones that were acknowledged earlier.
-        // This means the count can reach the row total before every visible row has been
-        // acknowledged.
-        for (int index = 0; index < (m_DrugIntProblemList == null ? 0 : m_DrugIntProblemList.Count); ++index)
+        // The count runs over the grid rows only, mapping each row's Tag back to its problem.
+        for (int index = 0; index < nG_OLDataGridView.Items.Count; ++index)
         {
-          if (m_DrugIntProblemList[index].Acknowledged)
+          int probIdx = -1;
+          try { probIdx = System.Convert.ToInt16(((NG_OLDataGridViewData)nG_OLDataGridView.Items[index]).Tag); } catch (System.Exception) { probIdx = -1; }
+          if (probIdx >= 0 && probIdx < m_DrugIntProblemList.Count && m_DrugIntProblemList[probIdx].Acknowledged)
           {
             ++cnt;
           }
@@ -760,6 +760,8 @@ namespace GalraNo.EMR.Dialogs.Popups
             return;
           }
           ProcessDURCancel();
+          if (!m_UserClosing)
+            e.Cancel = true;
           break;
       }
     }
@@ -951,7 +953,7 @@ namespace GalraNo.EMR.Dialogs.Popups
             if (txtComment.Text.Trim() != "")
               text = txtComment.Text.Trim();
             else
-              text = _acknowledgeCombobox.SelectedText.Trim();
+              text = _acknowledgeCombobox.Text.Trim();
             item.Image = GalraNo.EMR.Dialogs.Properties.Resources.green_check.ToBitmap();
             if (currIdx < m_DrugIntProblemList.Count)
             {
