@@ -76,7 +76,7 @@ namespace GalraNo.EMR.Dialogs.Popups
         // </summary>
         ~MedHistoryConsentForm()
         {
-            Dispose();
+            Dispose(false);
         }
 
         public void Dispose()
@@ -449,6 +449,8 @@ namespace GalraNo.EMR.Dialogs.Popups
             catch (Exception ex)
             {
                 System.Diagnostics.Trace.WriteLine("MedHistoryConsentForm btnOK_Click Ex: " + ex.ToString());
+                this.DialogResult = DialogResult.None;
+                MessageBox.Show(ex.Message, this.Text, MessageBoxButtons.OK, MessageBoxIcon.Stop);
             }
         }
 
