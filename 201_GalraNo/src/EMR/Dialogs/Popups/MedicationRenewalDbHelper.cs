@@ -1288,6 +1288,7 @@ namespace GalraNo.EMR.Dialogs.Popups
 
             if (bLoadEnabled)
             {
+                bLoadEnabled = false;
 
                 sSql = "SELECT spi_nbr FROM erx_provider_mstr " +
                                     "     WHERE enroll_date <= { fn NOW() } AND unenroll_date >= { fn NOW() } " +
@@ -1411,7 +1412,10 @@ namespace GalraNo.EMR.Dialogs.Popups
             {
             }
 
-            m_Erx.SubmitRefillResponse(message_id, info.IsControlledSubstance);
+            if (!m_Erx.SubmitRefillResponse(message_id, info.IsControlledSubstance))
+            {
+                throw (new MedicationRenewalDbHelperException("Error: Unable to Deny Refill. SubmitRefillResponse Failed."));
+            }
 
             if (CompleteTask)
             {
@@ -1593,8 +1597,7 @@ namespace GalraNo.EMR.Dialogs.Popups
             {
             }
 
-            // Unlike the standard denial, a failed send here returns false, so the task stays
-            // open.
+            // A failed send here returns false, so the task stays open.
             bool bRetVal = m_Erx.SubmitRefillResponse(message_id, info.IsControlledSubstance);
 
             if (!bRetVal)
@@ -2351,13 +2354,13 @@ namespace GalraNo.EMR.Dialogs.Popups
 
                 using (SmartDataTable sdt = new SmartDataTable(sql, client, new SmartParam("AUDIT_ID", DURAuditID.ToString())))
                 {
-                    if (sdt.Count > 0)
+                    if (sdt.Count > 0 && ((NGValue)(sdt[0]["row_count"])).GetInt32Safe() > 0)
                     {
                         bDURIDExists = true;
                     }
                 }
-                // The DUR audit id is passed only when the lookup above returns rows; otherwise
-                // the procedure gets an empty id.
+                // The DUR audit id is passed only when the lookup above finds a matching audit
+                // row; otherwise the procedure gets an empty id.
                 string sDURAudId = bDURIDExists ? DURAuditID.ToString() : "";
 
                 int detail_count = 0;
@@ -2638,10 +2641,8 @@ namespace GalraNo.EMR.Dialogs.Popups
                             }
                         }
 
-                        // total_processed stays above zero once any response succeeds. From then
-                        // on, every later pass of the loop also writes a patient email for its own
-                        // response.
-                        if (total_processed > 0)
+                        // Only a response processed in this pass writes a patient email.
+                        if (info.Processed)
                         {
                             Guid email_guid = Guid.Empty;
                             string EmailGuidID = email_guid.ToString();
