@@ -203,9 +203,8 @@ namespace GalraNo.EMR.Dialogs.Popups
 			if (_pharmacyRoutingData != null)
 			{
 				pgPharmacyData.SelectedObject = _pharmacyRoutingData;
-				// Once data is bound, editability follows ReadOnly rather than the override box
-				// until the box is toggled.
-				pgPharmacyData.Enabled = !ReadOnly;				
+				// Once data is bound, editability follows ReadOnly and the override box.
+				pgPharmacyData.Enabled = !ReadOnly && cbOverride.Checked;				
 			}
 		}
 
