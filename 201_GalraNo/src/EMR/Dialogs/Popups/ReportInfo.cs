@@ -196,9 +196,9 @@ public string CreatePatientEmail(string RequestID, bool Approved, string RefillQ
             strPharmacyPhone = dt[0]["phone"].GetString();
         }
     }
-    // The report builder is a field and keeps its text between calls. The user and prescriber
-    // lookups run only while it is still empty. On later calls the names stay blank, and each new
-    // request section is added after the earlier ones.
+    // The report builder is a field, so it is emptied here and each call files only its own
+    // request section. The user and prescriber lookups run while it is empty.
+    msReport.Length = 0;
     if (msReport.Length == 0)
     {
         using (DatabaseClient dataClient1 = new DatabaseClient(InstanceMgr.ProcessInstance))
@@ -293,8 +293,7 @@ public string CreatePatientEmail(string RequestID, bool Approved, string RefillQ
         this.msReport.AppendFormat("Notes from Pharmacy: {0}\r\n", strNotesFromPharmacy);
         this.msReport.AppendFormat("Notes to Pharmacy: {0}\r\n", Notes);
         this.msReport.AppendFormat("{0} ({1})\r\n", Approval, Detail);
-        // The whole report built so far, including sections from earlier calls, is filed as a
-        // single email.
+        // The report for this request is filed as a single email.
         return this.AddEmailToChart(Count);
     }
 }
