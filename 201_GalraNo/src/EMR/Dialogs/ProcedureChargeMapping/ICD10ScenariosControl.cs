@@ -45,10 +45,10 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
                 if (maxScenario == 0) return;
                 for (int i = minScenario; i <= maxScenario; i++)
                 {
-                    // Where on a non-null source never returns null, so this check always passes,
-                    // and a scenario number with no data still gets an empty row.
+                    // Where on a non-null source never returns null, so this check tests for rows,
+                    // and a scenario number with no data gets no row.
                     var scenarios = x.Where(sc => sc.Scenario == i).OrderBy(sc => sc.Scenario).ThenBy(sc => sc.Placement);
-                    if (scenarios != null)
+                    if (scenarios.Any())
                     {
                         tableLayoutPanel1.RowCount++;
                         ICD10ScenarioControl icd10ScenarioControl = new ICD10ScenarioControl();
