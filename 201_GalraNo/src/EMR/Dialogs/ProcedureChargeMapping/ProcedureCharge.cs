@@ -207,12 +207,11 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
                                 }
                                 else
                                 {
-                                    // The same newICdItem is reused for every mapping. That works
-                                    // only because AddToEmptySlot copies its fields. However,
-                                    // noSpaceICDItems keeps the reference, so several overflowed
-                                    // entries would all show the last mapping.
+                                    // Each mapping gets its own item, so several overflowed
+                                    // entries each show their own mapping.
                                     while (mappings.Count > 0)
                                     {
+                                        newICdItem = new ICDItem();
                                         // One ICD-9 code with N mappings takes N slots. For
                                         // example, 3 mappings use 3 of the 12 slots, which can
                                         // push later diagnoses into the overflow list.
@@ -255,12 +254,23 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
                             }
                         }
                     }
+                    else if (!string.IsNullOrEmpty(ICDItems[x].ICD10_Id))
+                    {
+                        // A slot that already holds only an ICD-10 code is kept as it is.
+                        newICdItem = new ICDItem();
+                        newICdItem.ICD10_Id = ICDItems[x].ICD10_Id;
+                        newICdItem.ICD10_Description = ICDItems[x].ICD10_Description;
+                        if (!AddToEmptySlot(newICdItem, sourceICDItems))
+                        {
+                            noSpaceICDItems.Add(newICdItem);
+                        }
+                    }
                 }
 
                 if (noSpaceICDItems.Count > 0)
                 {
-                    // Lines are added to the message only for items that have a description. Items
-                    // without one appear in the dialog title but not in its list.
+                    // A line is added to the message for each code of an overflowed item, followed
+                    // by its description when it has one.
                     string message = "These diagnoses will be missing from the charge, is that ok?\n";
 
                     foreach (var item in noSpaceICDItems)
@@ -271,22 +281,22 @@ namespace GalraNo.EMR.Dialogs.ProcedureChargeMapping
 
                             if (item.ICD9_Id != string.Empty)
                             {
-                                displayLine += string.Format("\nICD9: {0}", item.ICD9_Id);
+                                displayLine = string.Format("\nICD9: {0}", item.ICD9_Id);
+                                message += displayLine.PadRight(16);
 
                                 if (item.ICD9_Description != string.Empty)
                                 {
-                                    message += displayLine.PadRight(16);
                                     message += item.ICD9_Description;
                                 }
                             }
 
                             if (item.ICD10_Id != string.Empty)
                             {
-                                displayLine += string.Format("\nICD10: {0}", item.ICD10_Id);
+                                displayLine = string.Format("\nICD10: {0}", item.ICD10_Id);
+                                message += displayLine.PadRight(16);
 
                                 if (item.ICD10_Description != string.Empty)
                                 {
-                                    message += displayLine.PadRight(16);
                                     message += item.ICD10_Description;
                                 }
                             }
