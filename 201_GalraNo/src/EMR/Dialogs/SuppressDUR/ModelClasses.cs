@@ -305,23 +305,22 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
         }
         public static bool operator ==(Drug2Problem pblm1, Drug2Problem pblm2)
         {
-            // A null left operand throws, so comparing against null with == needs a cast to
-            // object.
+            // Two null operands are equal; a single null operand is not equal to anything.
+            if ((object)pblm1 == null) return (object)pblm2 == null;
             return pblm1.Equals(pblm2);
         }
         public static bool operator !=(Drug2Problem pblm1, Drug2Problem pblm2)
         {
-            return !pblm1.Equals(pblm2);
+            return !(pblm1 == pblm2);
         }
 
         /// <summary>
-        /// The hash is taken from warning_detail, a field that Equals does not compare. Two items
-        /// that are equal can hash differently, so hash-based collections may not match them, and a
-        /// null warning_detail throws.
+        /// The hash is built from the same fields that Equals compares, so equal items hash alike.
         /// </summary>
         public override int GetHashCode()
         {
-            return _warning_detail.GetHashCode();
+            string hashStr = this._med_name + "_" + this._dxid.ToString() + "_" + this._icd9_code + "_" + this._sev_level.ToString();
+            return hashStr.GetHashCode();
         }
         #endregion
 
@@ -853,15 +852,16 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
         }
 
         /// <summary>
-        /// A null left operand throws here as well.
+        /// Two null operands are equal; a single null operand is not equal to anything.
         /// </summary>
         public static bool operator ==(Drug2AllergyDUR pblm1, Drug2AllergyDUR pblm2)
         {
+            if ((object)pblm1 == null) return (object)pblm2 == null;
             return pblm1.Equals(pblm2);
         }
         public static bool operator !=(Drug2AllergyDUR pblm1, Drug2AllergyDUR pblm2)
         {
-            return !pblm1.Equals(pblm2);
+            return !(pblm1 == pblm2);
         }
 
         public override int GetHashCode()
