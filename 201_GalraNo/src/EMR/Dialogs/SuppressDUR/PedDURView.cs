@@ -6,6 +6,7 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
     public partial class PedDURView : UserControl, IPedDURView
     {
         public PedDURPresenter _presenter;
+        private bool _loadFailed;
         public PedDURView(string enterprise_id, string practice_id, string user_id)
         {
             InitializeComponent();
@@ -25,12 +26,14 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
         {
             try
             {
-                // Any exception from Initialize is discarded, so the control opens without data
-                // rather than failing to load.
+                // An exception from Initialize is reported to the user and saving is blocked,
+                // so the control opens without data rather than failing to load.
                 _presenter.Initialize();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                _loadFailed = true;
+                ShowMessageToUser(ex.Message);
             }
         }
 
@@ -49,6 +52,11 @@ namespace GalraNo.EMR.Dialogs.SuppressDUR
 
         private void btnSave_Click(object sender, EventArgs e)
         {
+            if (_loadFailed)
+            {
+                ShowMessageToUser("The data could not be loaded, so nothing was saved.");
+                return;
+            }
             _presenter.Save();
         }
     }
