@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Text;
 using System.Windows.Forms;
 
@@ -206,8 +207,8 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
 				bool b12AM = dr.start.EndsWith(strStartMidnight) && dr.end.EndsWith(strEndMidnight);
 				// These strings come from GetDateTimeString in "ddd MM/dd/yyyy hh:mm tt". Changing
 				// that format means this parse and the suffix checks above must change too.
-				DateTime startDt = DateTime.Parse(dr.start);
-				DateTime endDt = DateTime.Parse(dr.end);
+				DateTime startDt = DateTime.ParseExact(dr.start, "ddd MM/dd/yyyy hh:mm tt", CultureInfo.CurrentCulture);
+				DateTime endDt = DateTime.ParseExact(dr.end, "ddd MM/dd/yyyy hh:mm tt", CultureInfo.CurrentCulture);
 
 				if (b12AM && (startDt.Day == endDt.Day && startDt.Month == endDt.Month && startDt.Year == endDt.Year))
 				{
