@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Globalization;
 using System.Windows.Forms;
 using GalraNo.Core;
 using GalraNo.Data;
@@ -283,9 +284,12 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
 					UpdateRowDateTimes(row, "start_date3", "end_date3", nValue++);
 					UpdateRowDateTimes(row, "start_date4", "end_date4", nValue++);
 					UpdateRowDateTimes(row, "start_date5", "end_date5", nValue);
-					row["created_by"] = new SmartValue(userId);
+					if (dt.Count == 0)
+					{
+						row["created_by"] = new SmartValue(userId);
+						row["create_timestamp"] = SmartValue.GetDate();
+					}
 					row["modified_by"] = new SmartValue(userId);
-					row["create_timestamp"] = SmartValue.GetDate();
 					row["modify_timestamp"] = SmartValue.GetDate();
 
 					// Only a new row is added. An existing row fetched from dt is already tracked
@@ -345,9 +349,12 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
 					UpdateRowDateTimes(row, "start_date3", "end_date3", nValue++);
 					UpdateRowDateTimes(row, "start_date4", "end_date4", nValue++);
 					UpdateRowDateTimes(row, "start_date5", "end_date5", nValue);
-					row["created_by"] = new SmartValue(userId);
+					if (dt.Count == 0)
+					{
+						row["created_by"] = new SmartValue(userId);
+						row["create_timestamp"] = SmartValue.GetDate();
+					}
 					row["modified_by"] = new SmartValue(userId);
-					row["create_timestamp"] = SmartValue.GetDate();
 					row["modify_timestamp"] = SmartValue.GetDate();
 
 					if (dt.Count == 0)
@@ -394,8 +401,8 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
 			}
 
 			ListViewItem lvItem = lvwDateRanges.Items[nIndex];
-			DateTime dtStartDate = DateTime.Parse(lvItem.Text);
-			DateTime dtEndDate = DateTime.Parse(lvItem.SubItems[1].Text);
+			DateTime dtStartDate = DateTime.ParseExact(lvItem.Text, "ddd MM/dd/yyyy hh:mm tt", CultureInfo.CurrentCulture);
+			DateTime dtEndDate = DateTime.ParseExact(lvItem.SubItems[1].Text, "ddd MM/dd/yyyy hh:mm tt", CultureInfo.CurrentCulture);
 			// The current All day state is applied to every row written here. When it is checked,
 			// an 11:59 PM end becomes 11:59:59 PM, so the whole final minute is covered.
 			if (chkAllDay.Checked)
@@ -421,8 +428,8 @@ namespace GalraNo.EMR.Dialogs.WorkFlow.Manager
 		/// </summary>
 		private string GetStartDate()
 		{
-			// The result is a string in "ddd MM/dd/yyyy hh:mm tt" form, which DateTime.Parse later
-			// reads back when saving.
+			// The result is a string in "ddd MM/dd/yyyy hh:mm tt" form, which DateTime.ParseExact
+			// later reads back when saving.
 			return dtpStartingDay.Text + " " + dtpStartingHour.Text;
 		}	// GetStartDate()
 
