@@ -21,8 +21,8 @@ namespace GalraNo.Erx.SureScripts
                         MedItem.Directions == null ? "" : MedItem.Directions,
                         MedItem.Quantity == null ? "" : MedItem.Quantity,
                         MedItem.SubstitutionAllowed,
-                        Misc.FormatDate(MedItem.WrittenDate == Utility.DefaultDate() ? "" : MedItem.WrittenDate.ToShortDateString()),
-                        Misc.FormatDate(MedItem.LastFillDate == Utility.DefaultDate() ? "" : MedItem.LastFillDate.ToShortDateString())
+                        Misc.FormatDate(MedItem.WrittenDate == Utility.DefaultDate() ? "" : MedItem.WrittenDate.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)),
+                        Misc.FormatDate(MedItem.LastFillDate == Utility.DefaultDate() ? "" : MedItem.LastFillDate.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture))
                         );
                 Trace.WriteLine("~MedicationInfo RV:" + rv);
                 return rv;
@@ -123,7 +123,7 @@ namespace GalraNo.Erx.SureScripts
                 // the result is empty.
                 if (PInfo.StoreName == null && PInfo.Address == null)
                     return "";
-                if (PInfo.StoreName.Length == 0 && PInfo.Address.AddressLine1.Length == 0)
+                if (string.IsNullOrEmpty(PInfo.StoreName) && (PInfo.Address == null || string.IsNullOrEmpty(PInfo.Address.AddressLine1)))
                     return "";
                 string A = string.Format("{0}\r\n{1} {2}, {3}, {4}",
                     PInfo.StoreName == null ? "" : PInfo.StoreName,
