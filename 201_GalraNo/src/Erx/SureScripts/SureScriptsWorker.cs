@@ -1277,8 +1277,11 @@ namespace GalraNo.Erx.SureScripts
             {
                 // Reads pending export messages with status "?"; the clone keeps only their
                 // schema, which the new row is built from.
-                sdt = new SmartDataTable("ng_ss_get_export_msg", this.mcDBClient, new SmartParam("status", "?"));
-                resultData = sdt.DataTable.DataSet.Clone();
+                using (DatabaseClient dbConn = Utility.OpenDBConnection(null))
+                {
+                    sdt = new SmartDataTable("ng_ss_get_export_msg", dbConn, new SmartParam("status", "?"));
+                    resultData = sdt.DataTable.DataSet.Clone();
+                }
 
                 DataRow drNew = null;
                 // The new row is filled in only when no pending message exists.
@@ -1290,9 +1293,8 @@ namespace GalraNo.Erx.SureScripts
                     drNew["STATUS"] = "P";
                     drNew["data"] = this.m_RequestInputData.PrescriberSPI;
                     drNew["message"] = XMLData;
+                    resultData.Tables[0].Rows.Add(drNew);
                 }
-
-                resultData.Tables[0].Rows.Add(drNew);
 
                 Trace.WriteLine("Creating SureScriptsWebService..");
                 SureScriptsWebServicev4 sswsv4 = Utility.ConfigureWebService(null);
@@ -1337,7 +1339,10 @@ namespace GalraNo.Erx.SureScripts
                 SmartParam MessageIDParam = new SmartParam("MessageID", this.m_MessageID);
                 SmartParam StatusParam = new SmartParam("ErrStatus", "Y");
                 SmartParam ErrorParam = new SmartParam("MessageResponse", MessageText);
-                this.mcDBClient.ExecuteStoredProcedure("ng_ss_logerr_msg", MessageIDParam, StatusParam, ErrorParam);
+                using (DatabaseClient dbConn = Utility.OpenDBConnection(null))
+                {
+                    dbConn.ExecuteStoredProcedure("ng_ss_logerr_msg", MessageIDParam, StatusParam, ErrorParam);
+                }
                 Trace.WriteLine("~MessageError");
             }
             catch (Exception ex)
