@@ -385,7 +385,7 @@ namespace GalraNo.Erx.SureScripts
         for (int k = lastindex; k < MedList.Count; k++)
         {
           FormularyMedication onemed2 = (FormularyMedication)MedList[k];
-          if ((k != i) && (onemed2.Dose == onemed.Dose) && (onemed2.Form == onemed.Form) && (onemed2.Note == onemed.Note) &&
+          if ((k != i) && (onemed2.MedicationName == onemed.MedicationName) && (onemed2.Dose == onemed.Dose) && (onemed2.Form == onemed.Form) && (onemed2.Note == onemed.Note) &&
           (onemed2.CodeDescription == onemed.CodeDescription) && (onemed2.Copay == onemed.Copay) &&
           (onemed2.RelativeValue == onemed.RelativeValue) && (onemed2.Gender == onemed.Gender))
           {
