@@ -684,8 +684,11 @@ namespace GalraNo.Erx.SureScripts
 
 			this.SetUpDisplay();
 			// Runs after SetUpDisplay, so the controlled-substance note in tbComments is the one
-			// that shows. It also runs in approve mode, where the combo is hidden.
-			this.FillDenialCombo();
+			// that shows. It runs only in deny mode, where the combo is shown.
+			if(this.bDenyMode == true)
+			{
+				this.FillDenialCombo();
+			}
 		}
 
 		private void btnOK_Click(object sender, EventArgs e)
