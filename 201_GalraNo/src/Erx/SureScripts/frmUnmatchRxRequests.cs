@@ -1273,8 +1273,8 @@ namespace GalraNo.Erx.SureScripts
                         else
                             bFullyAuthorized = true;
                         // The renew step runs only when the patient's chart has a medication with
-                        // this NDC. OrderId stays empty otherwise, or keeps a value left from an
-                        // earlier row, because it is declared outside the loop.
+                        // this NDC. OrderId is reset for each row, so it stays empty otherwise.
+                        OrderId = string.Empty;
                         if (da.sp_GetRenewMedID(Req.GalraNoData.PatientID, Req.RequestData.RequestNDC, ref RenewMedID))
                             da.sp_RenewMed(RenewMedID, ref OrderId, lvi.SubItems[9].Text.ToString(), Req.ResponseData.RefillsGranted,Req.GalraNoData.ProviderID);
 
@@ -1330,8 +1330,9 @@ namespace GalraNo.Erx.SureScripts
                                 break;
                         }
                         scDenyRx.DenyRefill(DenyReason, Req.ResponseData.NoteToPharmacy);
-                        // RenewMedID is declared outside the loop. If this lookup finds nothing,
-                        // it may still hold the id from an earlier row.
+                        // RenewMedID is reset for each row, so it stays empty when this lookup
+                        // finds nothing.
+                        RenewMedID = string.Empty;
                         da.sp_GetRenewMedID(Req.GalraNoData.PatientID, Req.RequestData.RequestNDC, ref RenewMedID);
                         scDenyRx.PersonID = Req.GalraNoData.PatientID;
                         scDenyRx.ProviderID = Req.GalraNoData.ProviderID;
@@ -1558,8 +1559,9 @@ namespace GalraNo.Erx.SureScripts
                             lvi.SubItems[2].ForeColor = UnmatchedRxColor;
                             lvi.Group = listView1.Groups["R"];
                             Req.MatchErrorType = MatchErrorType.NonMatchedRx;
-                            // The status is left unchanged on this path. The row text shows the
-                            // old status, though the row moves to group "R".
+                            // The status becomes MatchedNoRx on this path, and the row moves to
+                            // group "R".
+                            Req.MatchStatus = MatchStatus.MatchedNoRx;
                             lvi.Text = Req.MatchStatus.ToString();
                             lvi.ToolTipText = "Although the patient has been matched, and the drug is valid, there is no prescription for this medication in the patient's chart.";
                         }
