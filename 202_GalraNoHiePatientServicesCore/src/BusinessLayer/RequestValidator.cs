@@ -55,15 +55,15 @@ namespace GalraNo.Hie.PatientServices.Core.BusinessLayer {
         }
 
         /// <summary>
-        /// isInbound is not passed on, so the domain and system id rules always run in their
-        /// outbound form here.
+        /// isInbound is passed on, so inbound requests must name a domain and skip the system id
+        /// rules.
         /// </summary>
         public bool IsValidPdqQueryRequest(PdqQueryRequestBo request, bool isInbound = false) {
-            CommonValidationLogic(request);
+            CommonValidationLogic(request, isInbound);
             if (request.QueryId == null) {
                 errors.Add(ValidationErrors.QueryIdRequired);
             }
-            ValidateAssigningAuthorities(request.AssigningAuthorities);
+            ValidateAssigningAuthorities(request.AssigningAuthorities, isInbound);
             // A search needs a patient, criteria and at least one matching field; any one missing
             // adds a single SearchInformationRequired.
             if (request.SearchPatient == null || request.SearchCriteria == null || request.SearchCriteria.MatchingFields.IsNullOrEmpty())
