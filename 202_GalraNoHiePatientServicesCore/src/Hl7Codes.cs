@@ -59,7 +59,8 @@ namespace GalraNo.Hie.PatientServices.Core
         public class InteractionId
         {
             private const string Id = "2.16.840.1.113883.1.6";
-            public static readonly II CreateRequest = new II { root = Id, extension = "PRPA_IN201302UV02" };
+            public static readonly II CreateRequest = new II { root = Id, extension = "PRPA_IN201301UV02" };
+            public static readonly II UpdateRequest = new II { root = Id, extension = "PRPA_IN201302UV02" };
             /// <summary>
             /// Create replies use a different extension from every other entry here, while PIX and
             /// PDQ replies reuse their request ids.
