@@ -9,14 +9,15 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
     public class ADMapper : NullAwareMapper<Address, AD>
     {
         /// <summary>
-        /// The address type is read without a null check, so an address without a type or coded
-        /// name throws here.
+        /// The address use is only written when the address type and its coded name are present.
         /// </summary>
         protected override AD MapInternal(Address source)
         {
             var ad = new AD
                 {
-                    use = new[] { source.AddressType.CodeName.Code },
+                    use = source.AddressType != null && source.AddressType.CodeName != null
+                        ? new[] { source.AddressType.CodeName.Code }
+                        : null,
                 };
 
             var addressParts = new List<ADXP>();
