@@ -33,7 +33,7 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                 { 
                     typeof(CreateOrUpdateResponseBo),
                     new HeaderData(
-                        Hl7Codes.ProcessingMode.RestoreFromArchive, 
+                        Hl7Codes.ProcessingMode.CurrentProcessing, 
                         Hl7Codes.AckAccept.Never, 
                         Hl7Codes.InteractionId.CreateResponse) 
                 },
@@ -54,7 +54,7 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                 { 
                     typeof(PdqQueryRequestBo), 
                     new HeaderData(
-                        Hl7Codes.ProcessingMode.InitialLoad, 
+                        Hl7Codes.ProcessingMode.CurrentProcessing, 
                         Hl7Codes.AckAccept.Always, 
                         Hl7Codes.InteractionId.PdqRequest) 
                 },
@@ -68,8 +68,8 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                 { 
                     typeof(MergePatientRequestBo), 
                     new HeaderData(
-                        Hl7Codes.ProcessingMode.RestoreFromArchive, 
-                        Hl7Codes.AckAccept.Never,
+                        Hl7Codes.ProcessingMode.CurrentProcessing, 
+                        Hl7Codes.AckAccept.Always,
                         Hl7Codes.InteractionId.MergeRequest) 
                 }
             };
