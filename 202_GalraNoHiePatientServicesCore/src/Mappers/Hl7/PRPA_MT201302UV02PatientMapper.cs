@@ -66,12 +66,11 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                                 {
                                     // Takes the first active identity whose source is a
                                     // PIX-manager domain and that has an assigning-authority OID.
-                                    // If none matches, FirstOrDefault returns null and reading
-                                    // AssigningAuthorityOid throws. PatientIdentities must also be
-                                    // non-null.
+                                    // If none matches, root is left null. PatientIdentities must
+                                    // also be non-null.
                                     root =
-                                        source.PatientIdentities.FirstOrDefault(
-                                            pi => pi.Active && pi.IdentitySource != null && pi.IdentitySource.PixManagerDomainInd && !string.IsNullOrEmpty(pi.AssigningAuthorityOid)).AssigningAuthorityOid
+                                        source.PatientIdentities.Where(
+                                            pi => pi.Active && pi.IdentitySource != null && pi.IdentitySource.PixManagerDomainInd && !string.IsNullOrEmpty(pi.AssigningAuthorityOid)).Select(pi => pi.AssigningAuthorityOid).FirstOrDefault()
                                 }},
                 contactParty =
                     new[]
