@@ -51,6 +51,10 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                     .Message
             };
 
+            // The builder gives every add-or-update request the add interaction id; this message
+            // is the revise one.
+            request.PRPA_IN201302UV02.interactionId = Hl7Codes.InteractionId.UpdateRequest;
+
             // The control act is attached last, so the header, sender and receiver already set by
             // the builder stay in place.
             this.SetControlAct(request.PRPA_IN201302UV02, source);
@@ -105,7 +109,7 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
             // If the mapped patient has a null id array, the Select below throws.
             var ids = hl7Message.subject[0].registrationEvent.subject1.patient.id;
             var allDefinedPatientOids = ids.Select(id => id.root);
-            var patientPatientOids = source.PatientIds.Select(id1 => id1.AssigningAuthority.Oid);
+            var patientPatientOids = source.PatientIds.Where(id1 => id1.AssigningAuthority != null).Select(id1 => id1.AssigningAuthority.Oid);
             // Except compares roots by value and drops duplicates, so each unwanted root is
             // removed once, whatever the count of ids that carry it.
             var irrelevantOids = allDefinedPatientOids.Except(patientPatientOids);
@@ -133,13 +137,11 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Hl7
                                                                                                   {
                                                                                                       // The first active identity from a PIX manager
                                                                                                       // domain with a non-empty OID is used; if none
-                                                                                                      // matches, FirstOrDefault yields null and reading
-                                                                                                      // AssigningAuthorityOid throws a
-                                                                                                      // NullReferenceException.
-                                                                                                      root = source.Patient.PatientIdentities.FirstOrDefault(
+                                                                                                      // matches, root is left null.
+                                                                                                      root = source.Patient.PatientIdentities.Where(
                                                                                                           pi => pi.Active && pi.IdentitySource != null
                                                                                                           && pi.IdentitySource.PixManagerDomainInd 
-                                                                                                          && !string.IsNullOrEmpty(pi.AssigningAuthorityOid)).AssigningAuthorityOid
+                                                                                                          && !string.IsNullOrEmpty(pi.AssigningAuthorityOid)).Select(pi => pi.AssigningAuthorityOid).FirstOrDefault()
                                                                                                   }
                                                                                               }
                                                                                      }
