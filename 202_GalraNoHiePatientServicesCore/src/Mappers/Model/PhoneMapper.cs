@@ -20,6 +20,9 @@ namespace GalraNo.Hie.PatientServices.Core.Mappers.Model
                 PhoneType = new PhoneType(source.use[0])
             };
 
+            if (string.IsNullOrEmpty(source.value))
+                return phone;
+
             string number;
             if (source.value.Contains(";ext="))
             {
