@@ -342,9 +342,9 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade
                         var value = dt[dr]["option_value"].ToString();
 
                         int indx = value.IndexOf(valueToCompare);
-                        // A match at index 0 also counts as absent, so a value that starts with
-                        // valueToCompare gets it appended again.
-                        if (indx < 1)
+                        // Only a value that lacks valueToCompare anywhere gets valueToAdd
+                        // appended.
+                        if (indx < 0)
                         {
                             var updatedOption = value + valueToAdd;
                             ret += UpdateOptionValue(dbClient, updatedOption, dt[dr]["instance_name"].ToString(), "CODING_SYSTEM_STRINGS");
