@@ -120,10 +120,11 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 {
                     // Get the single database that the Rosetta.Net.AgentsConfig.xml will subsequently contain.
                     ConfigManager.DatabaseInfo selectedDatabase = GetSelectedDatabase(dsns.AsReadOnly());
-                    // Closing the dialog without choosing returns with activity still empty and
-                    // nothing saved, so the caller reports Success.
+                    // Closing the dialog without choosing returns with nothing saved, and the
+                    // cancel text makes the caller report a cancellation.
                     if (selectedDatabase == null)
                     {
+                        activity = " User cancelled.";
                         return;
                     }
 
@@ -163,6 +164,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                             // in memory.
                             if (string.IsNullOrEmpty(exportFolder))
                             {
+                                activity = " User cancelled.";
                                 return;
                             }
 
@@ -179,9 +181,9 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 }
                 else
                 {
-                    // With one DSN the first agent's database is used. This assumes Agents[0] has
-                    // a non-null Database, because GetDSNs skips agents whose Database is null.
-                    configMgr.Database = configMgr.Agents[0].Database;
+                    // With one DSN the first agent that has a database supplies it, because
+                    // GetDSNs skips agents whose Database is null.
+                    configMgr.Database = configMgr.Agents.Cast<ConfigManager.AgentInformation>().First(a => a.Database != null).Database;
                 }
 
                 // Write the database information to the configuration file.
@@ -248,9 +250,8 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 {
                     agent = new Agent(false, info);
                     ExportAgent(xDocument, agent, exportFolder);
-                    // Removal follows the export, but the export reports its own errors in a
-                    // message box and does not throw, so an agent is removed even if its export
-                    // failed.
+                    // Removal follows the export. The export reports its errors in a message box
+                    // and then throws, so an agent whose export failed is not removed.
                     RemoveAgent(configMgr, agent);
                     sb.Append(string.Format(" Export config for {0}. ", agent.Information.Name));
                 }
@@ -378,6 +379,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                     "Export Agent",
                     MessageBoxButtons.OK,
                     MessageBoxIcon.Error);
+                throw;
             }
         }
 
