@@ -88,7 +88,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
             foreach (var agentInfo in configMgr.Agents)
             {
                 // Only agents whose type is in this exact list are considered; the database query
-                // below also filters on "Immunization %", and an agent must pass both filters.
+                // below also filters on agent type, and an agent must pass both filters.
                 if (agentInfo.AgentType == "Immunization File Export Agent"
                 || agentInfo.AgentType == "Immunization Order File Export Agent"
                 || agentInfo.AgentType == "Immunization TCP/IP Export Agent"
@@ -247,9 +247,9 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
 
             var agentNamesAndValueForIMMUseConsentOptionYes = new Dictionary<string, string>();
             var queryForImmAgentsWithImmUseConsentOptionValue = new StringBuilder("select c.option_value, c.instance_name from configuration_options c, intrf_interface_ids i");
-            queryForImmAgentsWithImmUseConsentOptionValue.Append(" where i.interface_name=c.instance_name and i.agent_type like 'Immunization %'");
+            queryForImmAgentsWithImmUseConsentOptionValue.Append(" where i.interface_name=c.instance_name and (i.agent_type like 'Immunization %' or i.agent_type = @nycAgentType)");
             queryForImmAgentsWithImmUseConsentOptionValue.Append(" and c.key_name like 'IMM_USE_CONSENT_OPTIONS'");
-            using (SmartDataTable immAgentsWithIMMUseConsentOptionValue = new SmartDataTable(queryForImmAgentsWithImmUseConsentOptionValue.ToString(), dbClient))
+            using (SmartDataTable immAgentsWithIMMUseConsentOptionValue = new SmartDataTable(queryForImmAgentsWithImmUseConsentOptionValue.ToString(), dbClient, new SmartParam("@nycAgentType", "NYC Immunization Export Agent")))
             {
                 if (immAgentsWithIMMUseConsentOptionValue.Count > 0)
                 {
