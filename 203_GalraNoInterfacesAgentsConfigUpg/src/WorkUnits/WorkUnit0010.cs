@@ -141,7 +141,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
         {
             Dictionary<string, string> instanceNameAndAppName = new Dictionary<string, string>();
             // DISTINCT on the pair (instance_name, app_name) still allows one instance under two
-            // app names, which would make the Add below throw.
+            // app names; only the first app name found for an instance is kept.
             var query = "select distinct instance_name, app_name from configuration_options where key_name='MOTHERS_MAIDEN_NAME_TYPE' or key_name='PATIENT_NAME_TYPE'";
             using (SmartDataTable instanceNames = new SmartDataTable(query.ToString(), dbClient))
             {
@@ -149,7 +149,8 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 {
                     for (int i = 0; i <= instanceNames.Count - 1; i++)
                     {
-                        if (namesOfAllAgentsFromConfig.Contains(instanceNames[i]["instance_name"].ToString()))
+                        if (namesOfAllAgentsFromConfig.Contains(instanceNames[i]["instance_name"].ToString())
+                            && !instanceNameAndAppName.ContainsKey(instanceNames[i]["instance_name"].ToString()))
                         {
                             instanceNameAndAppName.Add(instanceNames[i]["instance_name"].ToString(), instanceNames[i]["app_name"].ToString());
                         }
@@ -169,9 +170,12 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 {
                     for (int i = 0; i <= instanceNames.Count - 1; i++)
                     {
-                        // Only the two filtered keys are read, so a duplicate key row for one
-                        // instance would make Add throw.
-                        keyAndValues.Add(instanceNames[i]["key_name"].ToString(), instanceNames[i]["option_value"].ToString());
+                        // A key stored under two app names for one instance is read once; the
+                        // first value found is kept.
+                        if (!keyAndValues.ContainsKey(instanceNames[i]["key_name"].ToString()))
+                        {
+                            keyAndValues.Add(instanceNames[i]["key_name"].ToString(), instanceNames[i]["option_value"].ToString());
+                        }
                     }
                 }
             }
