@@ -95,9 +95,9 @@ namespace Dorrezo.Sdk.Common
 
         override public Int32 GetHashCode()
         {
-            // The hash comes from object identity, so equal code systems can hash differently and
-            // are not found as keys in hashed collections.
-            return base.GetHashCode();
+            // The hash comes from the id and the version, the same fields that Equals compares.
+            return (_SystemId == null ? 0 : _SystemId.GetHashCode())
+                 ^ (_Version == null ? 0 : _Version.GetHashCode());
         }
 	}
 }
