@@ -68,9 +68,9 @@ namespace Dorrezo.Sdk.Common
 
 		override public Int32 GetHashCode()
 		{
-			// The hash comes from object identity, so CodedValue instances that are equal can hash
-			// differently.
-			return base.GetHashCode();
+			// The hash comes from the code alone, so CodedValue instances that are equal hash
+			// alike.
+			return _Code != null ? _Code.GetHashCode() : 0;
 		}
 
 		override public String ToString()
