@@ -90,9 +90,12 @@ namespace Dorrezo.Sdk.Common
 			{
 				return false;
 			}
-			// The cast throws InvalidCastException when obj is not an InstanceIdentifier, rather
-			// than returning false.
-			InstanceIdentifier specifiedValue = (InstanceIdentifier)obj;
+			// An object that is not an InstanceIdentifier is never equal to this one.
+			InstanceIdentifier specifiedValue = obj as InstanceIdentifier;
+			if (specifiedValue == null)
+			{
+				return false;
+			}
 			return (this.Extension == specifiedValue.Extension)
 					&& (this.Root == specifiedValue.Root);
 		}
