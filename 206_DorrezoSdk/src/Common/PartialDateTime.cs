@@ -384,7 +384,8 @@ namespace Dorrezo.Sdk.Common
         public DateTime ToDateTime()
         {
             // Tries the fullest form first: down to milliseconds, then down to seconds, then the
-            // date alone; the timezone is never applied, so the result has Unspecified kind.
+            // date with whatever time parts are set; the timezone is never applied, so the result
+            // has Unspecified kind.
             if (Date != null && Date.Month != null &&
                 Date.Day != null && _Time != null &&
                 _Time.Minute != null && _Time.Second != null &&
@@ -415,11 +416,14 @@ namespace Dorrezo.Sdk.Common
             else if (Date != null && Date.Month != null &&
                 Date.Day != null)
             {
-                // Time parts are dropped whenever minute or second is missing, giving midnight;
-                // for example 2020-05-07 with only the hour 14 set gives 2020-05-07 00:00.
+                // Missing time parts count as zero; for example 2020-05-07 with only the hour 14
+                // set gives 2020-05-07 14:00.
                 return new DateTime(this.Date.Year
                 , this.Date.Month.Value
-                , this.Date.Day.Value);
+                , this.Date.Day.Value
+                , _Time != null ? _Time.Hour ?? 0 : 0
+                , _Time != null ? _Time.Minute ?? 0 : 0
+                , _Time != null ? _Time.Second ?? 0 : 0);
             }
             else
             {
@@ -457,9 +461,8 @@ namespace Dorrezo.Sdk.Common
         /// <returns></returns>
         override public int GetHashCode()
         {
-            // Uses the reference hash while Equals compares values, so two equal instances can
-            // hash differently; keep this in mind before using these as dictionary keys.
-            return base.GetHashCode();
+            // Uses only the year, which equal instances always share, so the hash agrees with Equals.
+            return this.Year.GetHashCode();
         }
 
         #region IComparable<PartialDateTime> Members
