@@ -81,11 +81,11 @@ namespace Dorrezo.Sdk.Common
             else
             {
                // "+10:30" gives sign 1, hour 10 and minute 30; "-05" gives hour -5 and minute 0,
-               // with the sign carried on the hour only.
+               // with the sign carried on both the hour and the minute.
                int sign = (groups["offset"].Value.Equals("-")) ? -1 : 1;
                // offseth is always present when zone is not "Z", so Value is safe here.
                int? hour = GetGroupValueInt(groups["offseth"]).Value * sign;
-               int? minute = GetGroupValueInt(groups["offsetm"]);
+               int? minute = GetGroupValueInt(groups["offsetm"]) * sign;
                dt.TimeZone = new BasicTimeZone(hour.Value, (minute == null)? 0 : minute.Value);
             }
          }
@@ -148,7 +148,7 @@ namespace Dorrezo.Sdk.Common
                            // A fraction of 0.25 gives "0.25" and the part after the separator,
                            // "25", is written; a whole value such as 0 has no separator and is
                            // written as "0".
-                           string decimalPlaces = dt.Fraction.Value.ToString("G", NumberFormatInfo.InvariantInfo);
+                           string decimalPlaces = dt.Fraction.Value.ToString("0.####################", NumberFormatInfo.InvariantInfo);
                            int idx = decimalPlaces.IndexOf(NumberFormatInfo.InvariantInfo.NumberDecimalSeparator);
 
                            if (idx > -1)
