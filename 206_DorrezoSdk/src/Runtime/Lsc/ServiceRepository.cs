@@ -35,8 +35,8 @@ namespace Dorrezo.Sdk.Runtime.Lsc
             }
             LscModule lscModule = null;
 
-            // Only the module lookup and creation is locked; the registration below runs outside
-            // the lock.
+            // The module lookup and creation is locked on _Modules; the registration below is
+            // locked on the module.
             lock(_Modules)
             {
                 if (!_Modules.ContainsKey(qualifier.ModuleName))
@@ -59,15 +59,18 @@ namespace Dorrezo.Sdk.Runtime.Lsc
 
             // Registering the same interface and implementation pair again is a no-op, so the
             // registration initializer runs at most once per pair.
-            if (!lscModule.ExistsServiceContext(serviceInterface, serviceImplementation))
+            lock (lscModule)
             {
-                lscModule.RegisterService(serviceInterface, serviceImplementation);
-                if (qualifier.ServiceRegistrationInitializer != null)
+                if (!lscModule.ExistsServiceContext(serviceInterface, serviceImplementation))
                 {
-                    // The registration context carries no qualifier and gets a fresh session
-                    // dictionary with a new session GUID.
-                    ILscContext context = CreateLscContext(qualifier, null, false);
-                    qualifier.ServiceRegistrationInitializer.Init(context);
+                    lscModule.RegisterService(serviceInterface, serviceImplementation);
+                    if (qualifier.ServiceRegistrationInitializer != null)
+                    {
+                        // The registration context carries no qualifier and gets a fresh session
+                        // dictionary with a new session GUID.
+                        ILscContext context = CreateLscContext(qualifier, null, false);
+                        qualifier.ServiceRegistrationInitializer.Init(context);
+                    }
                 }
             }
         }
