@@ -54,9 +54,9 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 			String line = null;
 			while( (line = sr.ReadLine()) != null)
 			{
-				// A line with more than one "=" keeps only the text between the first and second
-				// "=" as its value; lines with no "=" are skipped.
-				String[] keyValuePair = line.Split("=".ToCharArray());
+				// A line with more than one "=" keeps all text after the first "=" as its value;
+				// lines with no "=" are skipped.
+				String[] keyValuePair = line.Split("=".ToCharArray(), 2);
 				if (keyValuePair.Length < 2)
 				{
 					continue;
