@@ -1008,8 +1008,8 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 			}
 
 			/// <summary>
-			/// Double.TryParse without a format provider uses the current culture, so "1.5" may
-			/// fail to parse, or parse differently, under a culture with a comma decimal separator.
+			/// The value is parsed with invariant culture, so "1.5" reads the same under any
+			/// current culture.
 			/// A failed parse gives null, which leaves that bound open.
 			/// </summary>
 			private static double? ParseDoubleAttribute(XPathNavigator element, string attributeName)
@@ -1021,7 +1021,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 				{
 					double d = 0;
 
-					if (Double.TryParse(sDouble, out d))
+					if (Double.TryParse(sDouble, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out d))
 					{
 						result = d;
 					}
