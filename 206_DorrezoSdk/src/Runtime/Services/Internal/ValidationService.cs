@@ -27,6 +27,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
         string _DisplayLanguage;
         Dictionary<MetaDataPropertyNode, List<GraphItem>> _Graph = new Dictionary<MetaDataPropertyNode, List<GraphItem>>();
         bool _InitiallyLoaded;
+        List<string> _LoadedRoots = new List<string>();
         CustomMessageVocabularyIdentifier _CustomMessageVocabularyIdentifier;
         #endregion
 
@@ -455,11 +456,14 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
                         {
                             GraphItem newItem = new GraphItem(item.MetaDataTypeNode, mnode, item.Container, item.Value, item.Path);
                             List<Violation> newViolations = CheckConstraints(newItem);
-                            // Each item's last path segment must carry an index, and it must be
-                            // below the count of this collection; an item without an index, or one
+                            // Only items whose last path segment carries an index below the count
+                            // of this collection are recorded; an item without an index, or one
                             // whose index came from a longer collection elsewhere in the graph,
-                            // makes this line throw.
-                            result[(int)item.Path.Segments[item.Path.Segments.Count - 1].Index] = (newViolations.Count == 0);
+                            // is skipped.
+                            object itemIndex = item.Path.Segments[item.Path.Segments.Count - 1].Index;
+                            if (itemIndex == null || (int)itemIndex >= result.Length)
+                                continue;
+                            result[(int)itemIndex] = (newViolations.Count == 0);
                         }
                     }
 
@@ -862,9 +866,9 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 
         /// <summary>
         /// The provider is loaded into a new repository and stored in the repository service only
-        /// on the first call for this service instance; later calls just read the latest stored
-        /// repository. A domain object without a metadata provider makes the last line throw,
-        /// because it reads the provider's identifier.
+        /// on the first call for each provider root in this service instance; later calls just read
+        /// the latest stored repository. A domain object without a metadata provider leaves the
+        /// repository null.
         /// </summary>
         private void LoadMetaDataRepository(IValidation domainObject)
         {
@@ -873,7 +877,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 
             _Repository = null;
 
-            if (domainObject.MetaDataProvider != null && !this._InitiallyLoaded)
+            if (domainObject.MetaDataProvider != null && !_LoadedRoots.Contains(domainObject.MetaDataProvider.Identifier.Root))
             {
                 _Repository = new MetaDataRepository();
                 //load the meta data and get it to fill the repository
@@ -883,9 +887,11 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
                 _RepositoryService.Update(RepositoryType.MetaData, domainObject.MetaDataProvider.Identifier.Root, _Repository);
 
                 this._InitiallyLoaded = true;
+                _LoadedRoots.Add(domainObject.MetaDataProvider.Identifier.Root);
             }
 
-            _Repository = _RepositoryService.LoadLatest(RepositoryType.MetaData, domainObject.MetaDataProvider.Identifier.Root) as MetaDataRepository;
+            if (domainObject.MetaDataProvider != null)
+                _Repository = _RepositoryService.LoadLatest(RepositoryType.MetaData, domainObject.MetaDataProvider.Identifier.Root) as MetaDataRepository;
         }
 
         #region IValidationService Members
@@ -918,7 +924,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
             {
                 // The identifier is set before resolving metadata because the checks read it for
                 // every custom message lookup.
-                this._CustomMessageVocabularyIdentifier = new CustomMessageVocabularyIdentifier(domainObject.MetaDataProvider.VocabularyIdentifier);
+                this._CustomMessageVocabularyIdentifier = new CustomMessageVocabularyIdentifier(domainObject.MetaDataProvider != null ? domainObject.MetaDataProvider.VocabularyIdentifier : null);
                 // resolve the meta data structure of the domain object
                 ReadOnlyCollection<MetaDataTypeNode> metaDataTypeNodes = ResolveMetaData(domainObject, ruleset);
 
