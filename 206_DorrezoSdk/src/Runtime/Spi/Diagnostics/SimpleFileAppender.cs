@@ -123,7 +123,7 @@ namespace Dorrezo.Sdk.Runtime.Spi.Diagnostics
                 LogDirectory = LogDirectory + @"\";
             }
             // Doubled backslashes are collapsed, as GetPath style joins can produce them.
-            string logFile = LogDirectory.Replace(@"\\", @"\") + LogFilename;
+            string logFile = (LogDirectory.StartsWith(@"\\") ? @"\" : "") + LogDirectory.Replace(@"\\", @"\") + LogFilename;
             try
             {
                 if (!File.Exists(logFile))
