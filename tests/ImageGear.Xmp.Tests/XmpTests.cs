@@ -91,6 +91,32 @@ namespace ImageGear.Xmp.Tests
             Assert.Equal("2026-03-14", xmp.DublinCore.Date[0].ToString());
         }
 
+        // A packet written without whitespace between the properties of a description keeps every
+        // property.
+        [Fact]
+        public void PropertiesWithNoWhitespaceBetweenThemAreAllRead()
+        {
+            RegisterXmpAccessor();
+            ImGearMetadataHead head = TiffHead();
+            string packet =
+                "<x:xmpmeta xmlns:x=\"adobe:ns:meta/\">" +
+                "<rdf:RDF xmlns:rdf=\"http://www.w3.org/1999/02/22-rdf-syntax-ns#\">" +
+                "<rdf:Description rdf:about=\"\" xmlns:xmp=\"http://ns.adobe.com/xap/1.0/\">" +
+                "<xmp:CreatorTool>Scanner 7</xmp:CreatorTool><xmp:Label>claims</xmp:Label><xmp:Nickname>scan</xmp:Nickname>" +
+                "</rdf:Description>" +
+                "</rdf:RDF>" +
+                "</x:xmpmeta>";
+            ImGearMetadataTree tree = (ImGearMetadataTree)XmpCodec.GetMethod("ParseXmpTree", Any)
+                .Invoke(null, new object[] { new MemoryStream(Encoding.UTF8.GetBytes(packet)) });
+            XmpCodec.GetMethod("SetXmpTree", Any).Invoke(null, new object[] { head, tree });
+
+            var xmp = (ImageGear.Formats.XMP.ImGearXMPMetadataRoot)head.XMP;
+
+            Assert.Equal("Scanner 7", xmp.Basic.CreatorTool.Value);
+            Assert.Equal("claims", xmp.Basic.Label.Value);
+            Assert.Equal("scan", xmp.Basic.Nickname.Value);
+        }
+
         // Setting no accessor takes the XMP off the page.
         [Fact]
         public void SettingNoXmpAccessorRemovesTheXmpFromThePage()
