@@ -72,6 +72,32 @@ namespace ImageGear.Formats.Tests
             AssertSamePixels(page, SaveAndLoad("App.Core.PngFormat", page, ImGearSavingFormats.PNG));
         }
 
+        // With the KeepAlpha option off, an RGBA PNG of opaque pixels loads as the same RGB pixels.
+        [Theory]
+        [InlineData(8)]
+        [InlineData(16)]
+        public void AnOpaqueRgbaPngLoadedWithoutItsAlphaKeepsItsColours(int depth)
+        {
+            ImGearRasterPage page = Pages.Make(5, 3, ImGearColorSpaceIDs.RGBA, new[] { depth, depth, depth, depth });
+            int scale = depth == 16 ? 257 : 1;
+            for (int y = 0; y < 3; y++)
+                for (int x = 0; x < 5; x++)
+                {
+                    var pixel = new ImGearPixel(4, depth);
+                    pixel[0] = (40 * x + 1) * scale;
+                    pixel[1] = (30 * y + 2) * scale;
+                    pixel[2] = (200 - 9 * x - 7 * y) * scale;
+                    pixel[3] = 255 * scale;
+                    page.DIB.UpdatePixelFrom(x, y, pixel);
+                }
+            IImGearFormat format = Pages.Format("App.Core.PngFormat");
+            var output = new MemoryStream();
+            Pages.Registered(format, () => ImGearFileFormats.SavePage(page, output, 0, ImGearSavingModes.OVERWRITE, ImGearSavingFormats.PNG));
+            format.Parameters.GetByName("KeepAlpha").Value = false;
+            ImGearRasterPage loaded = Pages.Load(format, output.ToArray(), Pages.Make(5, 3, ImGearColorSpaceIDs.RGB, new[] { depth, depth, depth }));
+            AssertSamePixels(page, loaded);
+        }
+
         [Fact]
         public void ATiffPageIsSavedAndLoadedWithTheSamePixels()
         {
