@@ -243,7 +243,10 @@ namespace A
                     fileName = fs.Name;
                 }
 
-                Stream.Dispose();
+                if (Stream != null)
+                {
+                    Stream.Dispose();
+                }
 
                 if (fileName != null)
                 {
