@@ -110,7 +110,7 @@ namespace XXY
             try
             {
                 // Package structure. 
-                using (Package package = Package.Open(this.data))
+                using (Package package = Package.Open(this.data, System.IO.FileMode.Open, System.IO.FileAccess.Read))
                 {
                     // Get Package relationships. 
                     System.Collections.Generic.IEnumerable<PackageRelationship> relationship = package.GetRelationshipsByType(this.xlsx);
