@@ -96,7 +96,7 @@ namespace A
         }
 
         /// <summary>
-        /// A copy in the target document: the Word build's copy of the path (sharing its segments, PUC.ND),
+        /// A copy in the target document: the Word build's copy of the path (with copies of its segments, PUC.ND),
         /// with this element's attributes and box.
         /// </summary>
         public override NopiElement Clone(JWD target)
