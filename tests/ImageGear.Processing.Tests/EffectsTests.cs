@@ -55,6 +55,23 @@ namespace ImageGear.Processing.Tests
             Assert.Equal(new[] { 60, 60, 70 }, new[] { Pages.At(high, 0, 0), Pages.At(high, 1, 0), Pages.At(high, 2, 0) });
         }
 
+        // A lens flare on a thumbnail with the light at its very centre: the rings are at least two
+        // pixels wide and the star gets a direction, so the flare is drawn instead of failing.
+        [Fact]
+        public void LensFlareDrawsOnAThumbnailLitAtItsCentre()
+        {
+            ImGearDIB dib = Pages.Rgb(8, 8, 0, 0, 0);
+            System.Type renderer = Pages.Imaging.GetType("App.Imaging.LensFlareRenderer");
+            Pages.Call("App.Imaging.LensFlareRenderer", "InitPresets");
+            object lens = renderer.GetField("InvertedLens", Pages.Any).GetValue(null);
+            lens.GetType().GetField("Amount").SetValue(lens, 1.0);
+            lens.GetType().GetField("Factor").SetValue(lens, 1.0);
+
+            Pages.Call("App.Imaging.LensFlareRenderer", "Apply", dib, new ImGearPoint(4, 4), lens, null);
+
+            Assert.True(Pages.At(dib, 4, 4) > 0);
+        }
+
         // A circle cell leaves its corners to the fill colour, blended by the fill opacity.
         [Fact]
         public void CircleCellsLeaveTheirCornersToTheFill()

@@ -28,6 +28,21 @@ namespace ImageGear.Processing.Tests
             return dib;
         }
 
+        // An 8-bit RGB DIB of one colour.
+        internal static ImGearDIB Rgb(int width, int height, int red, int green, int blue)
+        {
+            var dib = (ImGearDIB)Activator.CreateInstance(Core.GetType("App.Metadata.ArrayDIB"), Any, null,
+                new object[] { width, height, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), new[] { 8, 8, 8 }, true }, null);
+            var pixel = new ImGearPixel(3, 8);
+            pixel[0] = red;
+            pixel[1] = green;
+            pixel[2] = blue;
+            for (int y = 0; y < height; y++)
+                for (int x = 0; x < width; x++)
+                    dib.UpdatePixelFrom(x, y, pixel);
+            return dib;
+        }
+
         internal static int At(ImGearDIB dib, int x, int y)
         {
             return dib.GetPixelCopy(x, y)[0];
