@@ -25,6 +25,21 @@ namespace ImageGear.Processing.Tests
             Assert.Equal(6, page.DIB.Height);
         }
 
+        // A page without ink has nothing to crop to and keeps its size.
+        [Fact]
+        public void AutoCropLeavesABlankPageAsItIs()
+        {
+            int[][] rows = new int[12][];
+            for (int y = 0; y < rows.Length; y++)
+                rows[y] = Pages.Row(20);
+            ImGearRasterPage page = Pages.Page(Pages.Bilevel(20, rows));
+
+            ImGearIC.AutoCrop(page);
+
+            Assert.Equal(20, page.DIB.Width);
+            Assert.Equal(12, page.DIB.Height);
+        }
+
         // The cleaning functions take bilevel pages only; any other page is refused.
         [Fact]
         public void CleaningRefusesPagesThatAreNotBilevel()
