@@ -84,7 +84,8 @@ namespace App.Imaging
                         {
                             // float math loses precision for large ints; values above about 16
                             // million may shift by a few units after rounding.
-                            m_distdib[startOffset] = (int)(m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (int)(m_distdib[startOffset] * (1f - m_fillParams.Opacity) + m_intfill[c] * m_fillParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -92,7 +93,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = m_intfill[c];
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = m_intfill[c];
                             ++startOffset;
                         }
                     }
@@ -105,7 +107,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = (int)(m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = (int)(m_distdib[startOffset] * (1f - m_cellParams.Opacity) + m_pixels[c] * m_cellParams.Opacity + 0.5);
                             ++startOffset;
                         }
                     }
@@ -113,7 +116,8 @@ namespace App.Imaging
                     {
                         for (c = 0; c < m_channelCount; ++c)
                         {
-                            m_distdib[startOffset] = m_pixels[c];
+                            if (c >= m_channel && c <= m_stopChannel)
+                                m_distdib[startOffset] = m_pixels[c];
                             ++startOffset;
                         }
                     }
