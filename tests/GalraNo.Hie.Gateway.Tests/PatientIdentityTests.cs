@@ -4,6 +4,7 @@ using System.Linq;
 using GalraNo.Core.Logging;
 using GalraNo.Hie.Core.BusinessObjects;
 using GalraNo.Hie.ExternalServiceTypes;
+using GalraNo.Hie.ExternalServiceTypes.Hl7;
 using GalraNo.Hie.Model.PatientServices;
 using GalraNo.Hie.Model.PatientServices.Server;
 using GalraNo.Hie.PatientServices.Core.BusinessLayer;
@@ -81,6 +82,13 @@ namespace GalraNo.Hie.Gateway.Tests
 
             Exception refused = Assert.Throws<Exception>(() => new PrpaIn201301Uv02RequestMapper().Map(request));
             Assert.Equal("Unknown custodian", refused.Message);
+        }
+
+        [Fact]
+        public void PatientAddAndReviseCarryTheirOwnInteractionIds()
+        {
+            Assert.Equal("PRPA_IN201301UV02", new PrpaIn201301Uv02RequestMapper().Map(AddRequest(Ann())).PRPA_IN201301UV02.interactionId.extension);
+            Assert.Equal("PRPA_IN201302UV02", new PrpaIn201302Uv02RequestMapper().Map(AddRequest(Ann())).PRPA_IN201302UV02.interactionId.extension);
         }
 
         [Fact]
