@@ -92,6 +92,19 @@ namespace GalraNo.Hie.Gateway.Tests
         }
 
         [Fact]
+        public void PatientReviseWithoutAPixManagerIdentityIsBuiltWithoutACustodianId()
+        {
+            Patient patient = Ann();
+            patient.PatientIdentities.Single().IdentitySource.PixManagerDomainInd = false;
+
+            PrpaIn201302Uv02Request message = new PrpaIn201302Uv02RequestMapper().Map(AddRequest(patient));
+
+            var registration = message.PRPA_IN201302UV02.controlActProcess.subject[0].registrationEvent;
+            Assert.Equal("P1300", registration.subject1.patient.id.Single().extension);
+            Assert.Null(registration.custodian.assignedEntity.id.Single().root);
+        }
+
+        [Fact]
         public void RequestWithoutNamesOrSendingSystemFailsValidationWithEachReason()
         {
             CreateOrUpdatePatientRequestBo request = AddRequest(new Patient { Name = new PersonName() });
