@@ -105,6 +105,20 @@ namespace GalraNo.Hie.Gateway.Tests
         }
 
         [Fact]
+        public void PatientAddWithAnUntypedAddressIsReadBackWithIt()
+        {
+            Patient patient = Ann();
+            patient.Addresses.Add(new Address { StreetAddress1 = "2 Oak St", City = "Springfield" });
+
+            PrpaIn201301Uv02Request message = new PrpaIn201301Uv02RequestMapper().Map(AddRequest(patient));
+
+            Address address = new CreateUpdatePatientRequestBoMapper().Map(message.PRPA_IN201301UV02).Patient.Addresses.Single();
+            Assert.Equal("2 Oak St", address.StreetAddress1);
+            Assert.Equal("Springfield", address.City);
+            Assert.Null(address.AddressType);
+        }
+
+        [Fact]
         public void RequestWithoutNamesOrSendingSystemFailsValidationWithEachReason()
         {
             CreateOrUpdatePatientRequestBo request = AddRequest(new Patient { Name = new PersonName() });
