@@ -119,6 +119,15 @@ namespace GalraNo.Hie.Gateway.Tests
         }
 
         [Fact]
+        public void TelecomWithoutAValueIsAPhoneWithoutANumber()
+        {
+            Phone phone = new PhoneMapper().Map(new TEL { use = new[] { "HP" } });
+
+            Assert.Equal("HP", phone.PhoneType.CodeName.Code);
+            Assert.Null(phone.Number);
+        }
+
+        [Fact]
         public void RequestWithoutNamesOrSendingSystemFailsValidationWithEachReason()
         {
             CreateOrUpdatePatientRequestBo request = AddRequest(new Patient { Name = new PersonName() });
