@@ -5,6 +5,7 @@ using System.Dynamic;
 using System.Linq;
 using GalraNo.Data;
 using GalraNo.EMR.BusinessLogic.DrugInteraction;
+using GalraNo.EMR.Data.Diagnosis;
 using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Data.Medication.DrugInteraction;
 using Xunit;
@@ -49,6 +50,29 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
             Guid audit;
             Assert.True(Guid.TryParse(warfarin.DurAuditId, out audit));
             Assert.Equal(1, Database.Count("SELECT COUNT(*) FROM dur_audit WHERE audit_id = @id AND warning_type = 'DDI'", new SmartParam("@id", audit)));
+        }
+
+        [Fact]
+        public void ANewDiagnosisContraindicatingTwoPrescriptionsOfOneDrugGivesOneProblem()
+        {
+            SmartParam code = new SmartParam("@c", "E87.5");
+            Database.Exec("DELETE FROM drug_contraindication WHERE hicl_seqno = 1950 AND code_system = 'ICD' AND condition_code = @c", code);
+            Database.Exec("INSERT INTO drug_contraindication (hicl_seqno, code_system, condition_code, severity_level, nav_code, description) "
+                + "VALUES (1950, 'ICD', @c, 1, 1, 'Hyperkalemia')", code);
+            Database.AddMedication(Database.ProviderId, false);
+            Database.AddMedication(Database.ProviderId, false);
+            dynamic env = new ExpandoObject();
+            env.UserId = Database.User.ToString();
+            env.EnterpriseId = Database.Enterprise;
+            env.PracticeId = Database.Practice;
+            env.PersonId = Database.PersonId.ToString();
+            var diagnosis = new DiagnosisData { PersonId = Database.PersonId.ToString(), EnterpriseId = Database.Enterprise, PracticeId = Database.Practice,
+                Icd9cmCodeId = "E87.5", Description = "Hyperkalemia", CreatedBy = Database.User };
+
+            DrugInteractionProblem problem = Assert.Single(new DrugInteractionManager((object)env).PerformContraindicationsCheckForNewDiagnosis(diagnosis, false));
+            Assert.Equal(DrugInteractionProblem.eWarningType.DAC, problem.WarningType);
+            Assert.Equal("Zestril Rx", problem.CauseText);
+            Assert.Equal(Database.Practice, problem.PracticeID);
         }
     }
 }
