@@ -6,6 +6,7 @@ using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.Hie.Configuration;
 using GalraNo.Interfaces.AgentsConfigUpgrade;
+using GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits;
 using Xunit;
 
 namespace GalraNo.Interfaces.Tests
@@ -57,6 +58,28 @@ namespace GalraNo.Interfaces.Tests
                         new XElement("agent", new XAttribute("name", labAgent), new XAttribute("agentType", "Lab File Import Agent"),
                             new XAttribute("agentClass", "DotNetImportAgent"), new XAttribute("assembly", "ItemPool.dll"))),
                     new XElement("alertConfig", new XElement("alertList", alert))))).Save(path);
+        }
+
+        private static XElement Database()
+        {
+            return new XElement("database", new XAttribute("dsn", Dsn), new XAttribute("user", User), new XAttribute("password", Password),
+                new XAttribute("server", "127.0.0.1"), new XAttribute("database", "interface58ud2"));
+        }
+
+        private static XElement Agent(string name, string agentType, XElement database = null)
+        {
+            return new XElement("agent", new XAttribute("name", name), new XAttribute("agentType", agentType),
+                new XAttribute("agentClass", "DotNetExportAgent"), new XAttribute("assembly", "ItemPool.dll"), database);
+        }
+
+        // A configuration of the given database and agents, named to the work units as the upgrade names it.
+        private XDocument WriteAgentsConfig(XElement database, params XElement[] agents)
+        {
+            new XDocument(new XElement("configuration",
+                new XElement("rosettaSection", new XAttribute("version", "5.7"), new XAttribute("minorVersion", "0"),
+                    database, new XElement("agents", agents)))).Save(path);
+            ConfigFilePath.Instance.FilePath = path;
+            return XDocument.Load(path);
         }
 
         private string Option(string agent, string key)
@@ -156,6 +179,17 @@ namespace GalraNo.Interfaces.Tests
             {
                 Directory.Delete(dir, true);
             }
+        }
+
+        [Fact]
+        public void Single_database_conversion_takes_the_one_dsn_when_the_first_agent_names_none()
+        {
+            XDocument document = WriteAgentsConfig(null, Agent(ccdAgent, "CCD Export File"), Agent(labAgent, "Lab File Import Agent", Database()));
+
+            UpgradeActivity activity = new WorkUnit0001().ExecuteWorkUnit(document);
+
+            Assert.Equal(ActivityIndicator.Success, activity.ActivityIndicator);
+            Assert.Equal(Dsn, (string)XDocument.Load(path).Root.Element("rosettaSection").Element("database").Attribute("dsn"));
         }
 
         [Fact]
