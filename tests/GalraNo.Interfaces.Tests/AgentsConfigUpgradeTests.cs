@@ -193,6 +193,24 @@ namespace GalraNo.Interfaces.Tests
         }
 
         [Fact]
+        public void Consent_field_of_an_nyc_immunization_export_agent_is_upgraded()
+        {
+            XDocument document = WriteAgentsConfig(Database(), Agent(ccdAgent, "NYC Immunization Export Agent"));
+            using (DatabaseClient client = Open())
+            {
+                client.ExecuteNonQuery("INSERT INTO intrf_interface_ids (interface_name, agent_type) VALUES (@n, 'NYC Immunization Export Agent')", new SmartParam("@n", ccdAgent));
+                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'IMM_USE_CONSENT_OPTIONS', 'No')", new SmartParam("@n", ccdAgent));
+                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'IMM_CONSENT_FIELD', '{[ConsentFieldName=consent]}')", new SmartParam("@n", ccdAgent));
+            }
+
+            UpgradeActivity activity = new WorkUnit0009().ExecuteWorkUnit(document);
+
+            Assert.Equal(ActivityIndicator.Success, activity.ActivityIndicator);
+            Assert.Equal("{[ConsetTableName=]}{[ConsentFieldName=]}{[ConsentEffectiveDateField=]}{[PublicityFieldName=]}{[PublicityCodeEffectiveDateField=]}",
+                Option(ccdAgent, "IMM_CONSENT_FIELD"));
+        }
+
+        [Fact]
         public void A_missing_config_file_is_refused()
         {
             Assert.Throws<ArgumentException>(() => new AgentsConfigUpgradeMgr(path, null));
