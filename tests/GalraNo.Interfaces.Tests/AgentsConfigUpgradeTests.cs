@@ -211,6 +211,24 @@ namespace GalraNo.Interfaces.Tests
         }
 
         [Fact]
+        public void Name_type_codes_of_an_agent_with_its_options_under_two_app_names_are_added_once()
+        {
+            XDocument document = WriteAgentsConfig(Database(), Agent(labAgent, "Lab File Import Agent"));
+            using (DatabaseClient client = Open())
+            {
+                foreach (string app in new[] { "Rosetta Interface Engine", "Rosetta Agent" })
+                    client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES (@a, @n, 'PATIENT_NAME_TYPE', 'L')",
+                        new SmartParam("@a", app), new SmartParam("@n", labAgent));
+            }
+
+            UpgradeActivity activity = new WorkUnit0010().ExecuteWorkUnit(document);
+
+            Assert.Equal(ActivityIndicator.Success, activity.ActivityIndicator);
+            Assert.Equal("{[PatientName=L]}{[NextOfKinName=L]}{[OrderEnteredBy=L]}{[OrderingProvider=L]}{[InsuredsName=L]}{[GuarantorsName=L]}{[MothersMaidenName=]}",
+                Option(labAgent, "NAME_TYPE_CODE_STRINGS"));
+        }
+
+        [Fact]
         public void A_missing_config_file_is_refused()
         {
             Assert.Throws<ArgumentException>(() => new AgentsConfigUpgradeMgr(path, null));
