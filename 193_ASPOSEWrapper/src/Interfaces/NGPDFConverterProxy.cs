@@ -102,9 +102,9 @@ namespace ASPOSEWrapper.Interfaces
                 // has them set.
                 m_Enabled = (m_Instance != null) && (m_DocType != null);
 
-                // Only the generator instance m_Instance gets the copy-protection object; the
-                // conversion methods below create fresh generator objects through Activator and do
-                // not copy these settings onto them.
+                // The copy-protection object is set on the generator instance m_Instance; the
+                // conversion methods below create fresh generator objects through Activator and
+                // copy only its Security setting onto them.
                 Type AsposeSecurity = PDFAssembly.GetType("Aspose.Pdf.Generator.Security");
                 object objSecurity = Activator.CreateInstance(AsposeSecurity);
                 pinfo = AsposeSecurity.GetProperty("IsCopyingAllowed");
@@ -220,6 +220,7 @@ namespace ASPOSEWrapper.Interfaces
                     // Each text file gets a fresh generator object with one section holding the
                     // whole file as a single Text paragraph.
                     object objPdf = Activator.CreateInstance(m_Type);
+                    ApplySecurity(objPdf);
 
                     PropertyInfo pinfo = m_Type.GetProperty("Sections");
                     object secs = pinfo.GetValue(objPdf, null);
@@ -264,6 +265,7 @@ namespace ASPOSEWrapper.Interfaces
                 tempImg = rawFile;
 
                 object objPdf = Activator.CreateInstance(m_Type);
+                ApplySecurity(objPdf);
 
                 PropertyInfo pinfo = m_Type.GetProperty("Sections");
                 object objSections = pinfo.GetValue(objPdf, null);
@@ -285,7 +287,7 @@ namespace ASPOSEWrapper.Interfaces
                     // C:\in\scan_1.jpg.
                     tempImg = Path.GetDirectoryName(rawFile) + Path.DirectorySeparatorChar + Path.GetFileNameWithoutExtension(rawFile) + "_1.jpg";
                     BitmapImage bmi = BitmapImageFromFile(rawFile);
-                    string imgType = Path.GetExtension(rawFile);
+                    string imgType = Path.GetExtension(rawFile).ToLowerInvariant();
                     Bitmap bitmap = BitmapToBitmap(bmi, imgType, ref imgWidth, ref imgHeight);
                     BitmapToFile(bitmap, tempImg);
                     rawFile = tempImg;
@@ -364,6 +366,7 @@ namespace ASPOSEWrapper.Interfaces
             try
             {
                 object objPdf = Activator.CreateInstance(m_Type);
+                ApplySecurity(objPdf);
                 // An empty rawFiles array still saves a generator with no sections.
                 for (int i = 0; i < rawFiles.Length; i++)
                 {
@@ -466,6 +469,7 @@ namespace ASPOSEWrapper.Interfaces
             try
             {
                 object objPdf = Activator.CreateInstance(m_Type);
+                ApplySecurity(objPdf);
                 for (int i = 0; i < rawFiles.Length; i++)
                 {
                     PropertyInfo pinfo = m_Type.GetProperty("Sections");
@@ -566,6 +570,7 @@ namespace ASPOSEWrapper.Interfaces
                 long numBytes = new FileInfo(strTempFile).Length;
                 bContent = br.ReadBytes((int)numBytes);
             }
+            File.Delete(strTempFile);
             return bContent;
         }
 
@@ -581,6 +586,7 @@ namespace ASPOSEWrapper.Interfaces
             try
             {
                 object objPdf = Activator.CreateInstance(m_Type);
+                ApplySecurity(objPdf);
                 for (int i = 0; i < rawFiles.Length; i++)
                 {
                     PropertyInfo pinfo = m_Type.GetProperty("Sections");
@@ -627,6 +633,7 @@ namespace ASPOSEWrapper.Interfaces
                                 outputType = "Jpeg";
                                 break;
                             case "TIFF":
+                            case "TIF":
                                 outputType = "Tiff";
                                 break;
 
@@ -838,6 +845,12 @@ namespace ASPOSEWrapper.Interfaces
         }
 
 
+        private void ApplySecurity(object objPdf)
+        {
+            PropertyInfo secInfo = m_Type.GetProperty("Security");
+            secInfo.SetValue(objPdf, secInfo.GetValue(m_Instance, null), null);
+        }
+
         /// <summary>
         /// Loads a BitmapImage from a file
         /// </summary>
@@ -870,9 +883,9 @@ namespace ASPOSEWrapper.Interfaces
 
             using (MemoryStream outStream = new MemoryStream())
             {
-                // imgType comes from Path.GetExtension unchanged, so it matches only lower-case
-                // extensions; an upper-case or unlisted extension leaves encoder null and the next
-                // line throws, which the caller in ConvertImageToPDF swallows.
+                // imgType comes from Path.GetExtension in lower case; an unlisted extension leaves
+                // encoder null and the next line throws, which the caller in ConvertImageToPDF
+                // swallows.
                 switch (imgType)
                 {
                     case ".bmp":
