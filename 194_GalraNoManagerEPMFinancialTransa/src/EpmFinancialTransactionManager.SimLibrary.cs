@@ -20,7 +20,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
             var simLibs = new List<ServiceItemLibraryData> { new ServiceItemLibraryData { SimLib = derived.SimLibraryId } };
             librarySource = CommonData.ServiceItemLibrarySource.Primary;
 
-            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, _dataAccessEnvironment);
+            IServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine simLibForDataSourceEngine = new ServiceItemLibraryIdForDefLibIfSIMNotFoundIndEngine(resultAudit, DataAccessEnvironment);
             var alternate = simLibForDataSourceEngine.Get(derived.SimLibraryId, derived.EnterpriseId, derived.PracticeId);
             if (alternate != null)
             {
