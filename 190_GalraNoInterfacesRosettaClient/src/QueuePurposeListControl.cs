@@ -163,7 +163,9 @@ namespace GalraNo.Interfaces.RosettaClient
             UltraListViewItem xLVIitem = (UltraListViewItem)element.GetContext(typeof(UltraListViewItem));
 
             // toggle checkbox
-            if (xLVIitem != null)
+            if (xLVIitem != null
+                && !(element is Infragistics.Win.CheckBoxUIElement)
+                && element.GetAncestor(typeof(Infragistics.Win.CheckBoxUIElement)) == null)
             {
                 if (xLVIitem.CheckState == CheckState.Checked)
                     xLVIitem.CheckState = CheckState.Unchecked;
