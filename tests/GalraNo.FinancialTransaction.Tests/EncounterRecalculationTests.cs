@@ -181,5 +181,39 @@ namespace GalraNo.FinancialTransaction.Tests
             Assert.DoesNotContain(results, r => r.StatusMessage != null && r.StatusMessage.Contains(Pending));
             Assert.Equal(120m, new ChargeEngine().GetChargeById(chargeId).Amt);
         }
+
+        // A rental billed by the month, copied forward onto a new rental encounter for 15 January to 20 March: two whole
+        // months and part of a third, so the copied charge bills 3 units.
+        [Fact]
+        public void RentalCopiedForwardBillsEveryMonthBegun()
+        {
+            var rentalId = Guid.NewGuid();
+            Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id, cob1_payer_id, rental_ind) VALUES (@e, @a, @p, @b, 2, @t, @l, @r, @c, @y)",
+                rentalId, Enterprise, Practice, personId, new DateTime(2025, 1, 15), locationId.ToString(), providerId.ToString(), payerId, "Y");
+            Exec("UPDATE service_item_mstr SET rental_duration_per_unit = @d WHERE service_item_lib_id = @a", "2", libraryId);
+
+            new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager().CopyForwardChargesForRentalEncounter(encounterId, rentalId, new DateTime(2025, 1, 15), new DateTime(2025, 3, 20), "U");
+
+            Assert.Equal(3m, Assert.Single(new ChargeEngine().GetChargesBySource("V", rentalId)).Quantity);
+        }
+
+        // A batch of rental encounters to convert that names an encounter no longer there reports that one as failed
+        // instead of stopping the batch.
+        [Fact]
+        public void RentalConversionOfAMissingEncounterIsReportedAsFailed()
+        {
+            var missing = Guid.NewGuid();
+            try
+            {
+                var results = new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager()
+                    .ConvertRentalWipEncounters(new[] { missing }, null, 7).ToList();
+
+                Assert.Contains(results, r => r.Failure && r.Code == "V" && r.StatusMessage.Contains(missing.ToString()));
+            }
+            finally
+            {
+                db.ExecuteNonQuery("DELETE FROM financial_trans_result WHERE source_id IS NULL AND message_result LIKE @m", new SmartParam("@m", "%" + missing + "%"));
+            }
+        }
     }
 }
