@@ -45,13 +45,14 @@ namespace GalraNo.DocumentConverter.Tests
             }
         }
 
-        // Started the way 138's PatientICSImage2 starts it: " I  "out.pdf" "src0" "src1" "type"".
+        // Started the way 138's PatientICSImage2 starts it: " I  "out.pdf" "src0" "src1" "type"" (a null type is left out).
         private static int Convert(string outputPdf, string type, params string[] sources)
         {
             string args = " I  \"" + outputPdf + "\" ";
             foreach (string source in sources)
                 args += "\"" + source + "\" ";
-            args += "\"" + type + "\"";
+            if (type != null)
+                args += "\"" + type + "\"";
             if (Type.GetType("Mono.Runtime") != null)
                 return Run("mono", "\"" + ConverterExe() + "\"" + args);
             return Run(ConverterExe(), args);
@@ -102,6 +103,20 @@ namespace GalraNo.DocumentConverter.Tests
             File.Delete(pdf);
             Assert.Equal(-1 & 0xFF, Convert(pdf, "png", png) & 0xFF);
             Assert.False(File.Exists(pdf));
+        }
+
+        // The type argument is optional: without it every file after the output is an image, each typed by its
+        // extension.
+        [Fact]
+        public void WithoutATypeEveryImageIsConvertedAsItsExtensionSays()
+        {
+            string pdf = Path.Combine(m_Dir, "images.pdf");
+            string bitmap = MakeImage("scan.bmp", 120, 80, Color.Red, ImageFormat.Bmp);
+            string tiff = MakeImage("scan.tif", 60, 90, Color.Blue, ImageFormat.Tiff);
+
+            Assert.Equal(0, Convert(pdf, null, bitmap, tiff));
+
+            Assert.Equal(2, RenderedPages(pdf));
         }
     }
 }
