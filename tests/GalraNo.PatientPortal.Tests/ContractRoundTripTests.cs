@@ -1,6 +1,8 @@
 using System.IO;
 using System.Runtime.Serialization;
 using System.Xml;
+using GalraNo.PatientPortal.Contract.Account;
+using GalraNo.PatientPortal.Contract.Medication;
 using GalraNo.PatientPortal.Contract.PHR;
 using Xunit;
 
@@ -35,6 +37,23 @@ namespace GalraNo.PatientPortal.Tests
                 serializer.WriteObject(writer, point);
 
             Assert.Contains("<Units>%</Units>", written.ToString());
+        }
+
+        // The medication details a practice sends to the portal carry the persons of the account, whose medications
+        // may be renewed.
+        [Fact]
+        public void MedicationDetailsReachTheReceiverWithTheirPersons()
+        {
+            var serializer = new DataContractSerializer(typeof(PracticeMedicationDetails));
+            var sent = new PracticeMedicationDetails { MedPerson = new[] { new Person { PersonId = System.Guid.NewGuid(), PersonName = "Ann Lee" } } };
+
+            var stream = new MemoryStream();
+            serializer.WriteObject(stream, sent);
+            stream.Position = 0;
+            var received = (PracticeMedicationDetails)serializer.ReadObject(stream);
+
+            Assert.NotNull(received.MedPerson);
+            Assert.Equal("Ann Lee", Assert.Single(received.MedPerson).PersonName);
         }
     }
 }
