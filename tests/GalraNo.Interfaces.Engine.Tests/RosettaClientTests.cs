@@ -2,6 +2,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using System.Runtime.Remoting;
 using System.Runtime.Remoting.Channels;
 using System.Runtime.Remoting.Channels.Tcp;
@@ -229,6 +230,39 @@ namespace GalraNo.Interfaces.Engine.Tests
 
                 Assert.Equal("RosettaService>Interface58UD2>Demographics,LabResults", shown);
                 Assert.Equal(new[] { "StartAgent LabResults" }, TestRosettaServer.Calls);
+            }
+            finally
+            {
+                wrapper.Clean();
+            }
+        }
+
+        // A right click on the tree's empty space, with no immunization service set up yet, offers to add one.
+        [Fact]
+        public void RightClickOnEmptyTreeSpaceOffersToAddTheImmunizationService()
+        {
+            var wrapper = Connect(new Running());
+            try
+            {
+                var offered = OnScreen(() =>
+                {
+                    using (var form = new Form())
+                    {
+                        var tree = new RosettaAgentsTreeControl { Dock = DockStyle.Fill };
+                        form.Controls.Add(tree);
+                        form.Show();
+                        tree.RosettaServiceWrapper = wrapper;
+                        Application.DoEvents();
+
+                        var agentsTree = (UltraTree)tree.Controls.Find("agentsTree", true).Single();
+                        typeof(Control).GetMethod("OnMouseUp", BindingFlags.Instance | BindingFlags.NonPublic)
+                            .Invoke(agentsTree, new object[] { new MouseEventArgs(MouseButtons.Right, 1, 5, agentsTree.Height - 1, 0) });
+                        var add = tree.ContextMenuStrip.Items["addImmunizatonServiceToolStripMenuItem"];
+                        return add.Available && add.Enabled;
+                    }
+                });
+
+                Assert.True(offered);
             }
             finally
             {
