@@ -182,6 +182,18 @@ namespace GalraNo.FinancialTransaction.Tests
             Assert.Equal(120m, new ChargeEngine().GetChargeById(chargeId).Amt);
         }
 
+        // A charge entered without a date of service is priced at the encounter's date.
+        [Fact]
+        public void ChargeWithoutADateOfServiceIsRecalculatedAtTheEncounterDate()
+        {
+            Exec("UPDATE charges SET begin_date_of_service = NULL WHERE charge_id = @a", chargeId);
+
+            var results = Recalculate();
+
+            Assert.DoesNotContain(results, r => r.Failure);
+            Assert.Equal(120m, new ChargeEngine().GetChargeById(chargeId).Amt);
+        }
+
         // A rental billed by the month, copied forward onto a new rental encounter for 15 January to 20 March: two whole
         // months and part of a third, so the copied charge bills 3 units.
         [Fact]
