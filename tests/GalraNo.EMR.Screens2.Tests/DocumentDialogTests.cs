@@ -54,6 +54,45 @@ namespace GalraNo.EMR.Screens2.Tests
         }
 
         [Fact]
+        public void WithNoDocumentFolderATypedNameIsAddedToTheSecurityList()
+        {
+            Exception thrown = null;
+            string[] secured = null;
+            ModalDialog.OnShown("DocumentSecurityForm", form =>
+            {
+                form.Controls.Find("txtAddDocument", true)[0].Text = "Discharge summary";
+                try
+                {
+                    ((Button)form.Controls.Find("bnAddText", true)[0]).PerformClick();
+                }
+                catch (Exception ex)
+                {
+                    thrown = ex;
+                }
+                secured = ((ListView)form.Controls.Find("lvDocs", true)[0]).Items.Cast<ListViewItem>().Select(i => i.Text).ToArray();
+                // The name is left unsaved: the form's save question is answered No.
+                var answer = new Timer { Interval = 200 };
+                answer.Tick += (s, e) =>
+                {
+                    Form box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.GetType().Name.Contains("MessageBox"));
+                    Button no = box == null ? null : box.Controls.OfType<Button>().FirstOrDefault(b => b.Text == "No");
+                    if (no != null)
+                    {
+                        answer.Stop();
+                        no.PerformClick();
+                    }
+                };
+                answer.Start();
+                form.Close();
+            });
+
+            Assert.True(new DocumentSecurityForm().ShowDialogCom(Database.User));
+
+            Assert.Null(thrown);
+            Assert.Contains("Discharge summary", secured);
+        }
+
+        [Fact]
         public void TheDrugAllergyPickerOpensWithItsTypeIconsAndCancelReturnsFalse()
         {
             int icons = -1;
