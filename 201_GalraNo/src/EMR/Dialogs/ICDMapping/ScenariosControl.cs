@@ -40,7 +40,7 @@ namespace GalraNo.EMR.Dialogs.ICDMapping
                     var scenarios = datas.Where( sc1 => sc1.Scenario == isc )
                                          .OrderBy( sc1 => sc1.Scenario )
                                          .ThenBy( sc1 => sc1.Placement );
-                    if( scenarios == null )
+                    if( !scenarios.Any() )
                         continue;
                     tableLayoutPanel1.RowCount++;
                     // create UI
