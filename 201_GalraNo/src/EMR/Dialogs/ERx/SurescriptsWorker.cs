@@ -999,9 +999,9 @@ namespace GalraNo.EMR.Dialogs.ERx
 						dr1["STATUS"] = "P";
 						dr1["data"] = m_RequestInputData.PrescriberSPI;
 						dr1["message"] = XMLData;
+						result.Tables[0].Rows.Add(dr1);
 					}
 
-					result.Tables[0].Rows.Add(dr1);
 					GalraNo.Erx.NGSureScriptsWS.SureScriptsWebServicev4 _webService = GalraNo.Erx.Utility.ConfigureWebService();
 					if(_webService != null)
 					{
