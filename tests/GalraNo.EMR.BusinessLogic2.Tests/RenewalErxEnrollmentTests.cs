@@ -1,0 +1,40 @@
+using System;
+using GalraNo.Data;
+using GalraNo.EMR.Dialogs.Popups;
+using Xunit;
+
+namespace GalraNo.EMR.BusinessLogic2.Tests
+{
+    /// <summary>
+    /// Whether 201's renewal screen may e-prescribe (MedicationRenewalDbHelper.ErxEnabled): the site is set up for
+    /// SureScripts (surescripts_config) but the provider's enrollment (erx_provider_mstr) ended last month.
+    /// </summary>
+    public class RenewalErxEnrollmentTests : IDisposable
+    {
+        public RenewalErxEnrollmentTests()
+        {
+            Database.Ready();
+            Database.Exec("DELETE FROM surescripts_config WHERE config_id = 'site_id'");
+            Database.Exec("INSERT INTO surescripts_config (config_id, config_value) VALUES ('site_id', @v)", new SmartParam("@v", "19500000-0000-0000-0000-000000000099"));
+            Database.Exec("DELETE FROM erx_provider_mstr WHERE provider_id = @id", new SmartParam("@id", Database.ProviderId.ToString()));
+            Database.Exec("INSERT INTO erx_provider_mstr (provider_id, enterprise_id, practice_id, spi_nbr, enroll_date, unenroll_date) "
+                + "VALUES (@id, @e, @p, '1950000001001', CURRENT_DATE - 400, CURRENT_DATE - 30)",
+                new SmartParam("@id", Database.ProviderId.ToString()), new SmartParam("@e", Database.Enterprise), new SmartParam("@p", Database.Practice));
+        }
+
+        public void Dispose()
+        {
+            Database.Exec("DELETE FROM surescripts_config WHERE config_id = 'site_id'");
+            Database.Exec("DELETE FROM erx_provider_mstr WHERE provider_id = @id", new SmartParam("@id", Database.ProviderId.ToString()));
+        }
+
+        [Fact]
+        public void AProviderWhoseEnrollmentEndedCannotERx()
+        {
+            var helper = new MedicationRenewalDbHelper(Database.Enterprise, Database.Practice, Guid.NewGuid().ToString(), Database.ProviderId.ToString(),
+                Database.PersonId.ToString(), Database.User);
+
+            Assert.False(helper.ErxEnabled());
+        }
+    }
+}
