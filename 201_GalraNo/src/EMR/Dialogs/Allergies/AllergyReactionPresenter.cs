@@ -92,9 +92,7 @@ namespace GalraNo.EMR.Dialogs.Allergies
                 }
                 else
                 {
-                    // Only description (case-insensitive), common and hidden are compared, so a
-                    // row whose only change is its clinical code is not seen as changed.
-                    var result = _rxnList.Find(r => r.uniq_id.ToLower() == rxn.uniq_id.ToLower() && (r.desc.ToLower() != rxn.desc.ToLower() || r.iscommon != rxn.iscommon || r.ishidden != rxn.ishidden));
+                    var result = _rxnList.Find(r => r.uniq_id.ToLower() == rxn.uniq_id.ToLower() && (r.desc.ToLower() != rxn.desc.ToLower() || r.iscommon != rxn.iscommon || r.ishidden != rxn.ishidden || (r.snomed_code ?? "") != (rxn.snomed_code ?? "")));
                     if(result != null)
                     {
                         bUpdate = true;
