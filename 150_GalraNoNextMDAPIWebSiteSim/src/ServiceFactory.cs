@@ -90,7 +90,10 @@ namespace GalraNo.NextMD.API.WebSiteSim
             {
                 if (_Channel is IDisposable)
                 {
-                    (_Channel as IDisposable).Dispose();
+                    if (_Channel is ICommunicationObject && (_Channel as ICommunicationObject).State == CommunicationState.Faulted)
+                        (_Channel as ICommunicationObject).Abort();
+                    else
+                        (_Channel as IDisposable).Dispose();
                 }
                 // Closing the factory also closes channels it created.
                 _ChannelFactory.Close();
