@@ -108,7 +108,7 @@ namespace GalraNo.GaldaRel.Interfaces
 
 				Type objSecurity = assem.GetType("Aspose.Pdf.Generator.Security");
 				object objSecurityInst = System.Activator.CreateInstance(objSecurity);
-				// Turns off copying for documents produced by the shared m_Instance.
+				// Turns off copying; each conversion copies it onto the generator it creates.
 				PropertyInfo piType = objSecurity.GetProperty("IsCopyingAllowed");
 				piType.SetValue(objSecurityInst, false, null);
 				piImgInTruetypeFontMapCached = PDFType.GetProperty("Security");
@@ -280,6 +280,7 @@ namespace GalraNo.GaldaRel.Interfaces
 				using( TextReader   tr = new StreamReader(rawFile))
 				{
 					object pages = System.Activator.CreateInstance(m_Type);
+					ApplySecurity(pages);
 
 					// Add a section into the document object
 					PropertyInfo pInfo = m_Type.GetProperty("Sections");
@@ -334,6 +335,7 @@ namespace GalraNo.GaldaRel.Interfaces
 				sFileName = rawFile;
 				BitmapImage rawBitMap;
 				object pages = System.Activator.CreateInstance(m_Type);
+				ApplySecurity(pages);
 
 				// Add a section into the document object
 				PropertyInfo pInfo = m_Type.GetProperty("Sections");
@@ -356,7 +358,7 @@ namespace GalraNo.GaldaRel.Interfaces
                 {
                     sFileName = Path.GetDirectoryName(rawFile) + Path.DirectorySeparatorChar + Path.GetFileNameWithoutExtension(rawFile) + "_1.jpg";
                     rawBitMap = BitmapImageFromFile(rawFile);
-                    string sExt = Path.GetExtension(rawFile);
+                    string sExt = Path.GetExtension(rawFile).ToLowerInvariant();
                     System.Drawing.Bitmap fixedBitMap = BitmapToBitmap(rawBitMap, sExt, ref imgWidth, ref imgHeight);
                     BitmapToFile(fixedBitMap, sFileName);
 
@@ -465,6 +467,7 @@ namespace GalraNo.GaldaRel.Interfaces
 			try
 			{
 				object pages = System.Activator.CreateInstance(m_Type);
+				ApplySecurity(pages);
 				// Add a section into the document object
 				for (int i=0; i<rawFiles.Length; i++)
 				{
@@ -557,6 +560,7 @@ namespace GalraNo.GaldaRel.Interfaces
 			try
 			{
 				object pages = System.Activator.CreateInstance(m_Type);
+				ApplySecurity(pages);
 				// Add a section into the document object
 				for (int i=0; i<rawFiles.Length; i++)
 				{
@@ -634,7 +638,7 @@ namespace GalraNo.GaldaRel.Interfaces
 
 		/// <summary>
 		/// Returns the whole PDF as bytes. The cast to int limits this to files under 2 GB. The
-		/// temp PDF file remains on disk afterwards.
+		/// temp PDF file is deleted afterwards.
 		/// </summary>
 		public byte[] ConvertImagesToPDFStream(Stream[] rawFiles, DocumentTypes[] docTypes)
 		{
@@ -645,6 +649,8 @@ namespace GalraNo.GaldaRel.Interfaces
 			BinaryReader br = new BinaryReader(fs);
 			long numBytes = new FileInfo(sFile).Length;
 			retStream = br.ReadBytes((int)numBytes);
+			br.Close();
+			File.Delete(sFile);
 
 			return retStream;
 		}
@@ -659,6 +665,7 @@ namespace GalraNo.GaldaRel.Interfaces
 			try
 			{
 				object pages = System.Activator.CreateInstance(m_Type);
+				ApplySecurity(pages);
 				// Add a section into the document object
 				for (int i=0; i<rawFiles.Length; i++)
 				{
@@ -701,6 +708,7 @@ namespace GalraNo.GaldaRel.Interfaces
                                 imgTypePDF = "Jpeg";
                                 break;
                             case "TIFF":
+                            case "TIF":
                                 imgTypePDF = "Tiff";
                                 break;
                         }
@@ -879,6 +887,12 @@ namespace GalraNo.GaldaRel.Interfaces
 			}
 		}
 
+		private void ApplySecurity(object pages)
+		{
+			PropertyInfo piSecurity = m_Type.GetProperty("Security");
+			piSecurity.SetValue(pages, piSecurity.GetValue(m_Instance, null), null);
+		}
+
 		/// <summary>IMAGE CONVERSION
 		/// </summary>
 		private System.Windows.Media.Imaging.BitmapImage BitmapImageFromFile(string sFileName)
@@ -892,7 +906,7 @@ namespace GalraNo.GaldaRel.Interfaces
 		}
 
 		/// <summary>
-		/// The image is re-encoded with an encoder chosen by extension, matched case-sensitively.
+		/// The image is re-encoded with an encoder chosen by its lower-case extension.
 		/// An unlisted extension leaves encoder null and throws, which sends ConvertImageToPDF down
 		/// its fallback path.
 		/// </summary>
