@@ -222,7 +222,8 @@ namespace GalraNo.Data
             var byName = new Dictionary<string, SmartParam>(StringComparer.OrdinalIgnoreCase);
             foreach (SmartParam sp in parameters)
                 byName[sp.BareName] = sp;
-            var bare = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            // A bare name stands only for a word of its own case: "WHERE audit_id = AUDIT_ID" keeps the column.
+            var bare = new HashSet<string>(StringComparer.Ordinal);
             foreach (SmartParam sp in parameters)
                 if (sp.Name == sp.BareName)
                     bare.Add(sp.BareName);

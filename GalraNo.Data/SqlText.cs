@@ -41,7 +41,7 @@ namespace GalraNo.Data
 
         /// <summary>
         /// As above; a parameter given without a marker (SmartParam("p1", ...), <paramref name="bare"/>)
-        /// also stands in the text as that whole word, e.g. "WHERE person_id = p1".
+        /// also stands in the text as that whole word of the same case, e.g. "WHERE person_id = p1".
         /// </summary>
         public static string ReplaceNamedMarkers(string text, Func<string, bool> known, Func<string, bool> bare, Func<string, string> marker, List<string> order)
         {
