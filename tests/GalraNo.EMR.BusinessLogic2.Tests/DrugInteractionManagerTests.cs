@@ -55,10 +55,10 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
         [Fact]
         public void ANewDiagnosisContraindicatingTwoPrescriptionsOfOneDrugGivesOneProblem()
         {
-            SmartParam code = new SmartParam("@c", "E87.5");
-            Database.Exec("DELETE FROM drug_contraindication WHERE hicl_seqno = 1950 AND code_system = 'ICD' AND condition_code = @c", code);
+            SmartParam[] row = { new SmartParam("@h", 1950), new SmartParam("@s", "ICD"), new SmartParam("@c", "E87.5"), new SmartParam("@l", 1), new SmartParam("@d", "Hyperkalemia") };
+            Database.Exec("DELETE FROM drug_contraindication WHERE hicl_seqno = @h AND code_system = @s AND condition_code = @c", row);
             Database.Exec("INSERT INTO drug_contraindication (hicl_seqno, code_system, condition_code, severity_level, nav_code, description) "
-                + "VALUES (1950, 'ICD', @c, 1, 1, 'Hyperkalemia')", code);
+                + "VALUES (@h, @s, @c, @l, @l, @d)", row);
             Database.AddMedication(Database.ProviderId, false);
             Database.AddMedication(Database.ProviderId, false);
             dynamic env = new ExpandoObject();

@@ -1,6 +1,7 @@
 using System;
 using System.Linq;
 using System.Windows.Forms;
+using GalraNo.Data;
 using GalraNo.EMR.Dialogs.ICDMapping;
 using GalraNo.EMR.Dialogs.ProcedureChargeMapping;
 using Xunit;
@@ -17,14 +18,16 @@ namespace GalraNo.EMR.Screens2.Tests
         public IcdScenarioGapTests()
         {
             Database.Ready();
-            Database.Execute("DELETE FROM icd_mapping_scenario WHERE source_code = '920.03'");
+            Database.Execute("DELETE FROM icd_mapping_scenario WHERE source_code = @s", new SmartParam("@s", "920.03"));
             Database.Execute("INSERT INTO icd_mapping_scenario (source_code, source_system, scenario, placement, target_code, target_description) VALUES "
-                + "('920.03', '09', 1, 1, 'E11.9', 'Type 2 diabetes'), ('920.03', '09', 3, 1, 'E11.65', 'Type 2 diabetes with hyperglycemia')");
+                + "(@s, @y, @n1, @p, @c1, @d1), (@s, @y, @n3, @p, @c3, @d3)",
+                new SmartParam("@s", "920.03"), new SmartParam("@y", "09"), new SmartParam("@n1", 1), new SmartParam("@n3", 3), new SmartParam("@p", 1),
+                new SmartParam("@c1", "E11.9"), new SmartParam("@d1", "Type 2 diabetes"), new SmartParam("@c3", "E11.65"), new SmartParam("@d3", "Type 2 diabetes with hyperglycemia"));
         }
 
         public void Dispose()
         {
-            Database.Execute("DELETE FROM icd_mapping_scenario WHERE source_code = '920.03'");
+            Database.Execute("DELETE FROM icd_mapping_scenario WHERE source_code = @s", new SmartParam("@s", "920.03"));
         }
 
         private static T[] Find<T>(Control parent) where T : Control

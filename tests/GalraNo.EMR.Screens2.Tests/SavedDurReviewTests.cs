@@ -22,8 +22,10 @@ namespace GalraNo.EMR.Screens2.Tests
         {
             Database.Ready();
             Database.Execute("INSERT INTO dur_audit (audit_id, warning_type, event_type, cause, cause_text, warning, override_text, severity_level, practice_id, "
-                + "source_id, created_by, create_timestamp) VALUES (@id, 'DDI', 'DrugToDrug', '92021', 'Coumadin', 'Increased bleeding risk', 'Monitored', 1, @p, 1, @u, "
-                + "CURRENT_TIMESTAMP)", new SmartParam("@id", m_AuditId), new SmartParam("@p", Database.Practice), new SmartParam("@u", Database.User));
+                + "source_id, created_by, create_timestamp) VALUES (@id, @wt, @et, @c, @ct, @w, @o, @l, @p, @s, @u, @t)",
+                new SmartParam("@id", m_AuditId), new SmartParam("@wt", "DDI"), new SmartParam("@et", "DrugToDrug"), new SmartParam("@c", "92021"),
+                new SmartParam("@ct", "Coumadin"), new SmartParam("@w", "Increased bleeding risk"), new SmartParam("@o", "Monitored"), new SmartParam("@l", 1),
+                new SmartParam("@p", Database.Practice), new SmartParam("@s", 1), new SmartParam("@u", Database.User), new SmartParam("@t", DateTime.Now));
         }
 
         public void Dispose()

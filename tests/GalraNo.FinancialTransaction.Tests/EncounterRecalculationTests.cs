@@ -200,8 +200,8 @@ namespace GalraNo.FinancialTransaction.Tests
         public void RentalCopiedForwardBillsEveryMonthBegun()
         {
             var rentalId = Guid.NewGuid();
-            Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id, cob1_payer_id, rental_ind) VALUES (@e, @a, @p, @b, 2, @t, @l, @r, @c, @y)",
-                rentalId, Enterprise, Practice, personId, new DateTime(2025, 1, 15), locationId.ToString(), providerId.ToString(), payerId, "Y");
+            Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, location_id, rendering_provider_id, cob1_payer_id, rental_ind) VALUES (@e, @a, @p, @b, @n, @t, @l, @r, @c, @y)",
+                rentalId, Enterprise, Practice, personId, 2, new DateTime(2025, 1, 15), locationId.ToString(), providerId.ToString(), payerId, "Y");
             Exec("UPDATE service_item_mstr SET rental_duration_per_unit = @d WHERE service_item_lib_id = @a", "2", libraryId);
 
             new GalraNo.Manager.EPM.FinancialTransaction.EpmFinancialTransactionManager().CopyForwardChargesForRentalEncounter(encounterId, rentalId, new DateTime(2025, 1, 15), new DateTime(2025, 3, 20), "U");

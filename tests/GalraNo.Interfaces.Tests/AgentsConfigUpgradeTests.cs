@@ -198,9 +198,10 @@ namespace GalraNo.Interfaces.Tests
             XDocument document = WriteAgentsConfig(Database(), Agent(ccdAgent, "NYC Immunization Export Agent"));
             using (DatabaseClient client = Open())
             {
-                client.ExecuteNonQuery("INSERT INTO intrf_interface_ids (interface_name, agent_type) VALUES (@n, 'NYC Immunization Export Agent')", new SmartParam("@n", ccdAgent));
-                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'IMM_USE_CONSENT_OPTIONS', 'No')", new SmartParam("@n", ccdAgent));
-                client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES ('Rosetta Interface Engine', @n, 'IMM_CONSENT_FIELD', '{[ConsentFieldName=consent]}')", new SmartParam("@n", ccdAgent));
+                client.ExecuteNonQuery("INSERT INTO intrf_interface_ids (interface_name, agent_type) VALUES (@n, @t)", new SmartParam("@n", ccdAgent), new SmartParam("@t", "NYC Immunization Export Agent"));
+                foreach (string[] option in new[] { new[] { "IMM_USE_CONSENT_OPTIONS", "No" }, new[] { "IMM_CONSENT_FIELD", "{[ConsentFieldName=consent]}" } })
+                    client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES (@a, @n, @k, @v)",
+                        new SmartParam("@a", "Rosetta Interface Engine"), new SmartParam("@n", ccdAgent), new SmartParam("@k", option[0]), new SmartParam("@v", option[1]));
             }
 
             UpgradeActivity activity = new WorkUnit0009().ExecuteWorkUnit(document);
@@ -217,8 +218,8 @@ namespace GalraNo.Interfaces.Tests
             using (DatabaseClient client = Open())
             {
                 foreach (string app in new[] { "Rosetta Interface Engine", "Rosetta Agent" })
-                    client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES (@a, @n, 'PATIENT_NAME_TYPE', 'L')",
-                        new SmartParam("@a", app), new SmartParam("@n", labAgent));
+                    client.ExecuteNonQuery("INSERT INTO configuration_options (app_name, instance_name, key_name, option_value) VALUES (@a, @n, @k, @v)",
+                        new SmartParam("@a", app), new SmartParam("@n", labAgent), new SmartParam("@k", "PATIENT_NAME_TYPE"), new SmartParam("@v", "L"));
             }
 
             UpgradeActivity activity = new WorkUnit0010().ExecuteWorkUnit(document);
