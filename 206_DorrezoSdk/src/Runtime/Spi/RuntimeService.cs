@@ -85,8 +85,8 @@ namespace Dorrezo.Sdk.Runtime.Spi
 				{
 					CodedValue cv = new CodedValue(qn[1], new CodeSystem(qn[0], String.Empty));
 					BackendException bee = new BackendException(e.Message, e, cv);
-					// Assumes the fault carries a Detail element; a null Detail throws here.
-					bee.Detail = soapException.Detail.InnerText;
+					// The fault may carry no Detail element; the detail text is then null.
+					bee.Detail = soapException.Detail != null ? soapException.Detail.InnerText : null;
 					_Log.Warn(bee);
 					return bee;
 				}
