@@ -248,14 +248,14 @@ namespace Dalsatec.QuestionWeb
 
         #region QWebAPI Methods
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QAddComplaint@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl )]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QAddComplaint@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall )]
         public static extern
         bool QAPI_AddComplaint(
             int                         pi_hSession,
             ref QComplaintInfo          pi_aComplaintInfo,
             ref QStatus                 po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QAnswerQuestion@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl )]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QAnswerQuestion@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall )]
         public static extern
         bool QAPI_AnswerQuestion(
             int pi_hSession,
@@ -263,13 +263,13 @@ namespace Dalsatec.QuestionWeb
             int idAnswer,
             ref QStatus aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QCanUndoProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl )]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QCanUndoProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.StdCall )]
         public static extern
         bool QAPI_CanUndoProcessAnswers(
             int pi_hSession,
             ref QStatus aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QChangeAnswer@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QChangeAnswer@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_ChangeAnswer(
             int     pi_hSession,
@@ -277,7 +277,7 @@ namespace Dalsatec.QuestionWeb
             int     idAnswer,
             ref     QStatus aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QCreateReport@20", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QCreateReport@20", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_CreateReport(
              int                          pi_hSession,
@@ -286,7 +286,7 @@ namespace Dalsatec.QuestionWeb
             ref  QReportInfo              aReportInfo,
             ref  QStatus                  po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetCurrentQuestionIds@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetCurrentQuestionIds@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetCurrentQuestionIds(
             int      pi_hSession,
@@ -294,7 +294,7 @@ namespace Dalsatec.QuestionWeb
             ref int   pcItemsRet,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetEmployerName@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetEmployerName@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetEmployerName(
             int                 pi_hSession,
@@ -304,14 +304,14 @@ namespace Dalsatec.QuestionWeb
         /// <summary>
         /// messageRet must have at least cbMax characters of capacity.
         /// </summary>
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetErrorMessage@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetErrorMessage@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetErrorMessage(
             ref QStatus status,
             int cbMax,
             System.Text.StringBuilder messageRet);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetMedicalSpecialities@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetMedicalSpecialities@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetMedicalSpecialties(
             int                          pi_hSession,
@@ -319,7 +319,7 @@ namespace Dalsatec.QuestionWeb
             ref IntPtr                   pprgItemsRet,
             ref QStatus                  po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetNextQuestionIds@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetNextQuestionIds@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetNextQuestionIds(
             int      pi_hSession,
@@ -327,69 +327,69 @@ namespace Dalsatec.QuestionWeb
             ref int   pcItemsRet,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetPatientSSN@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetPatientSSN@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetPatientSSN(
             int                 pi_hSession,
             ref IntPtr          ppszRet,
             ref QStatus         po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetProviderInfo2@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetProviderInfo2@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetProviderInfo2(
             int                 pi_hSession,
             ref QProviderInfo   po_aProvider,
             ref QStatus         po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQCategoryDetailLevelSettings@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQCategoryDetailLevelSettings@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetQCategoryDetailLevelSettings(
             int     pi_hSession,
             ref IntPtr  ppszSettingsRet,
             ref QStatus po_aStatus);
 
-        [DllImport("QWebEng20.dll", EntryPoint = "_QGetQCategoryItems@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QGetQCategoryItems@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern
         bool QAPI_GetQCategoryItems(int pi_hSession,
             ref int pcItemsRet,
             ref IntPtr pprgItemsRet,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQuestionDoneAt@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQuestionDoneAt@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern bool QAPI_GetQuestionDoneAt(
             int   pi_hSession,
             int   iQuestion,
             ref   int       po_idQuestion,
             ref   QStatus   po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQuestionInfo@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetQuestionInfo@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern bool QAPI_GetQuestionInfo(
             int         pi_hSession,
             int         pi_idQuestion,
             ref QQuestionAPI aQuestionAPIRef,
             ref QStatus po_aStatus);
         
-        [DllImport("QWebEng20.dll", EntryPoint = "_QGetQuestionsDoneCount@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QGetQuestionsDoneCount@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern
         bool QAPI_GetQuestionsDoneCount(
             int                         pi_hSession,
             ref int                    po_cQuestionsDone,
             ref QStatus                 po_aStatus);
 
-        [DllImport("QWebEng20.dll", EntryPoint = "_QGetScreeningData@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QGetScreeningData@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern bool QAPI_GetScreeningData(
             int                         pi_hSession,
             ref QScreeningDataInfo      aScreeningDataInfo,
             ref QStatus                 po_aStatus);
 
-        [DllImport("QWebEng20.dll", EntryPoint = "_QGetScreeningState@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QGetScreeningState@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern bool QAPI_GetScreeningState(
             int                         pi_hSession,
             ref int                      po_cbScreeningState,
             ref IntPtr                   ppbScreeningDataRet,
             ref QStatus                  po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetSpecialtyFilter@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetSpecialtyFilter@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetSpecialtyFilter(
             int                 pi_hSession,
@@ -399,7 +399,7 @@ namespace Dalsatec.QuestionWeb
         /// <summary>
         /// CharSet.Ansi marshals szTOCStartAt as an ANSI string.
         /// </summary>
-        [DllImport( "QWebEng20.dll", CharSet=CharSet.Ansi, EntryPoint = "_QGetTOCItems@24", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", CharSet=CharSet.Ansi, EntryPoint = "_QGetTOCItems@24", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetTOCItems(
             int                 pi_hSession,
@@ -409,26 +409,26 @@ namespace Dalsatec.QuestionWeb
             ref IntPtr          pprgItemsRet,
             ref QStatus         po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetUserInfo@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QGetUserInfo@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_GetUserInfo(
             int           pi_hSession,
             ref QUser     pi_aUser,
             ref QStatus   po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QLogoff@8", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QLogoff@8", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_Logoff(
             int                 pi_hSession,
             ref QStatus         po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QLogon@8", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QLogon@8", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_Logon(
             ref int                      po_hSession,
             ref QStatus                  po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QLookupAnswer@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QLookupAnswer@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_LookupAnswer(
             int     pi_hSession,
@@ -436,7 +436,7 @@ namespace Dalsatec.QuestionWeb
             ref int     po_idAnswer,
             ref QStatus po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QLookupAnswerOriginal@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QLookupAnswerOriginal@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_LookupAnswerOriginal(
             int pi_hSession,
@@ -444,7 +444,7 @@ namespace Dalsatec.QuestionWeb
             ref int po_idAnswer,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QNLQLookupEx@20", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QNLQLookupEx@20", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_NLQLookupEx(
             int         pi_hSession,
@@ -453,32 +453,32 @@ namespace Dalsatec.QuestionWeb
             ref IntPtr   pprgItemsRet,
             ref QStatus  po_aStatus);
 
-        [DllImport("QWebEng20.dll", EntryPoint = "_QProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern
         bool QAPI_ProcessAnswers( int pi_hSession, ref QStatus aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetEmployerName@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetEmployerName@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetEmployerName(
             int         pi_hSession,
             string      szEmployerName,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetPatientSSN@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetPatientSSN@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetPatientSSN(
             int         pi_hSession,
             string      szPatientSSN,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetProviderInfo2@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetProviderInfo2@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetProviderInfo2(
             int                 pi_hSession,
             ref  QProviderInfo  pi_aProvider,
             ref  QStatus        po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetQCategoryDetailLevel@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetQCategoryDetailLevel@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetQCategoryDetailLevel(
             int     pi_hSession,
@@ -486,7 +486,7 @@ namespace Dalsatec.QuestionWeb
             int     threshold,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetQCategoryDetailLevelSettings@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetQCategoryDetailLevelSettings@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetQCategoryDetailLevelSettings(
             int     pi_hSession,
@@ -496,28 +496,28 @@ namespace Dalsatec.QuestionWeb
         /// <summary>
         /// The caller owns the pointed-to buffer, which must hold pi_cbScreeningState bytes.
         /// </summary>
-        [DllImport("QWebEng20.dll", EntryPoint = "_QSetScreeningState@16", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl)]
+        [DllImport("QWebEng20.dll", EntryPoint = "_QSetScreeningState@16", ExactSpelling = true, CallingConvention = CallingConvention.StdCall)]
         public static extern bool QAPI_SetScreeningState(
             int                         pi_hSession,
             int                          pi_cbScreeningState,
             IntPtr                      pbScreeningDataRet,
             ref QStatus                  po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetSpecialtyFilter@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetSpecialtyFilter@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetSpecialtyFilter(
             int         pi_hSession,
             string      szSpecialtyFilter,
             ref QStatus po_aStatus);
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetUserInfo@12", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QSetUserInfo@12", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_SetUserInfo(
             int           pi_hSession,
             ref QUser     pi_aUser,
             ref QStatus   po_aStatus );
 
-        [DllImport( "QWebEng20.dll", EntryPoint = "_QUndoProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.Cdecl ) ]
+        [DllImport( "QWebEng20.dll", EntryPoint = "_QUndoProcessAnswers@8", ExactSpelling = true, CallingConvention = CallingConvention.StdCall ) ]
         public static extern
         bool QAPI_UndoProcessAnswers( int pi_hSession, ref QStatus aStatus );
 
