@@ -427,7 +427,7 @@ namespace Dalsatec.QuestionWeb
 
 					// lookup original answer
 					retVal = QWebAPI.LookupAnswerOriginal(m_EngineHandle, newQuestionId, ref answerId, ref status);
-					if (retVal)
+					if (retVal && retQuestion != null)
 					{
 						Answer answer = retQuestion.FindAnswer(answerId);
 						retQuestion.OriginalPatientAnswer = answer;
