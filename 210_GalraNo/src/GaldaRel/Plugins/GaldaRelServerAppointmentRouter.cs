@@ -24,6 +24,7 @@ namespace GalraNo.GaldaRel.Plugins
     public class GaldaRelServerAppointmentRouter : QueueProcessorBase<GaldaRelServerAppointmentRouterConfig>
     {
         private ServiceHost _Service;
+        private bool _Opening;
 
         public GaldaRelServerAppointmentRouter(OdbcDataSource dsn, string instanceId)
             : base(dsn, new GaldaRelServerAppointmentRouterConfig(dsn, instanceId), Resources.NameGaldaRelAppointmentRouter)
@@ -146,7 +147,15 @@ namespace GalraNo.GaldaRel.Plugins
                 throttleBehaviour.MaxConcurrentInstances = Config.TrottleMaxConcurrentInstances;
                 throttleBehaviour.MaxConcurrentSessions = Config.TrottleMaxConcurrentSessions;
 
-                _Service.Open();
+                _Opening = true;
+                try
+                {
+                    _Service.Open();
+                }
+                finally
+                {
+                    _Opening = false;
+                }
 
                 Logger.Info(LogTargetName, "D");
             }
@@ -162,7 +171,10 @@ namespace GalraNo.GaldaRel.Plugins
                 _Service = null;
             }
 
-            InitializeService();
+            if (!_Opening)
+            {
+                InitializeService();
+            }
         }
 
         private void GaldaRelServerAppointmentRouter_StatusMessage(string msg)
