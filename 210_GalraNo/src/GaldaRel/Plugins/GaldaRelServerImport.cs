@@ -201,12 +201,12 @@ namespace GalraNo.GaldaRel.Plugins
     }
 
     /// <summary>
-    /// This class reuses the normal-priority display name resource, although its constructor passes
-    /// the high-priority name.
+    /// This class uses the high-priority display name resource, matching the name its constructor
+    /// passes.
     /// </summary>
     [
    Serializable()
-    ,GlobalizedNameAttribute("NameGaldaRelServerImportNormalPriority", typeof(Properties.Resources), "GalraNo.GaldaRel.Properties.Resources")
+    ,GlobalizedNameAttribute("NameGaldaRelServerImportHighPriority", typeof(Properties.Resources), "GalraNo.GaldaRel.Properties.Resources")
     ,LegacyGlobalizedName("LegacyNameGaldaRelServerImport", typeof(Properties.Resources), "GalraNo.GaldaRel.Properties.Resources")
 
     ,GlobalizedCategoryAttribute("CategoryGaldaRel", typeof(Properties.Resources), "GalraNo.GaldaRel.Properties.Resources")
