@@ -245,8 +245,8 @@ namespace GalraNo.GaldaRel.Plugins
                                 }
                                 else
                                 {
-                                    // An unknown format jumps to the outer catch. The file is not
-                                    // deleted, so it is tried again every cycle.
+                                    // An unknown format jumps to the outer catch. The file is moved
+                                    // to the rejected folder there.
                                     throw new Exception("Unknown File Format, can not process file " + file.Name);
                                 }
 
@@ -271,10 +271,8 @@ namespace GalraNo.GaldaRel.Plugins
                                 ExceptionHandler.ShowGUI = false;
                                 ExceptionHandler.HandleException(loadEx, m_LogName);
                                 retMessage = loadEx.Message;
-                                // This passes importMsg from an earlier export-message file, or
-                                // null. It is not the failing file. A null argument fails inside
-                                // MoveToFailedFolder and is swallowed there.
-                                MoveToFailedFolder(importMsg);
+                                // The failing file itself is moved to the rejected folder.
+                                MoveFileToFailedFolder(file);
                             }
                         }
                     }
@@ -332,9 +330,9 @@ namespace GalraNo.GaldaRel.Plugins
                     Logger.Trace(this.m_LogWriter, iImport.ToString());
 
                     // The handler key is the message type GUID, after ReplaceGuidChars, followed
-                    // by the upper-cased type. A null GUID or Type throws here and is caught as an
-                    // error.
-                    MessageHandler MessageHandler = Handlers[UtilityFunctions.ReplaceGuidChars(iImport.MessageTypeGUID.ToUpper()) + iImport.Type.ToUpper()];
+                    // by the upper-cased type. A null GUID is taken as empty; a null Type throws
+                    // here and is caught as an error.
+                    MessageHandler MessageHandler = Handlers[UtilityFunctions.ReplaceGuidChars((iImport.MessageTypeGUID ?? string.Empty).ToUpper()) + iImport.Type.ToUpper()];
                     // The fixed GUID fallback is tried only when the message has no type GUID, and
                     // only if the first lookup found nothing.
                     if (MessageHandler == null && String.IsNullOrEmpty(iImport.MessageTypeGUID)) {
@@ -361,7 +359,7 @@ namespace GalraNo.GaldaRel.Plugins
                     {
                         retMessage = "ProcessMessageServer Exception : " + ((iQueuedMessageProcessor)msgProc).LastErrorMsg;
                         // A handler that returns false is written to the rejected folder.
-                        // Exceptions are only logged and are not written there.
+                        // Exceptions are written there by the catch below.
                         MoveToFailedFolder(iImport);
                     }
                     else
@@ -379,6 +377,7 @@ namespace GalraNo.GaldaRel.Plugins
                 success = false;
                 retMessage = "Error Occured Handling Import Message : " + iImport.Id + " -- ";
                 FireEvent(UtilityFunctions.RecursiveExceptionMessage(ee), enumQueueProcessorMessageType.Error);
+                MoveToFailedFolder(iImport);
             }
             finally
             {
@@ -453,6 +452,7 @@ namespace GalraNo.GaldaRel.Plugins
                 success = false;
                 retMessage = "Error Occured Handling Import Message : " + iImport.Id + " -- ";
                 FireEvent(UtilityFunctions.RecursiveExceptionMessage(ee), enumQueueProcessorMessageType.Error);
+                MoveToFailedFolder(iImport);
             }
             finally
             {
@@ -510,6 +510,37 @@ namespace GalraNo.GaldaRel.Plugins
 
                 Logger.Info(m_LogWriter, "Moving " + ImportMessage.Id + " file to the Rejected Messages Folder.");
                 File.WriteAllText(Path.Combine(rejectedMessageFolder, ImportMessage.Type + "." + ImportMessage.Id + ".xml"), SerializationUtility.ToXml(ImportMessage));
+            }
+            catch (Exception exFailedFolder)
+            {
+                ExceptionHandler.ShowGUI = false;
+                ExceptionHandler.HandleException(exFailedFolder, m_LogName);
+            }
+        }
+        /// <summary>
+        /// Move a dropped import file that could not be processed to the Rejected Messages folder
+        /// </summary>
+        /// <param name="file"></param>
+        private void MoveFileToFailedFolder(FileInfo file)
+        {
+            try
+            {
+                string rejectedMessageFolder = UtilityFunctions.NormalizePath(((QueueProcessorConfigBase)this.Config).RejectedMessagesFolder);
+                rejectedMessageFolder = Path.Combine(rejectedMessageFolder, ((QueueProcessorConfigBase)Config).DSNEntry.Dsn);
+                rejectedMessageFolder = Path.Combine(rejectedMessageFolder, "Import");
+
+                if (!Directory.Exists(rejectedMessageFolder))
+                {
+                    Directory.CreateDirectory(rejectedMessageFolder);
+                }
+
+                Logger.Info(m_LogWriter, "Moving " + file.Name + " file to the Rejected Messages Folder.");
+                string target = Path.Combine(rejectedMessageFolder, file.Name);
+                if (File.Exists(target))
+                {
+                    File.Delete(target);
+                }
+                file.MoveTo(target);
             }
             catch (Exception exFailedFolder)
             {
