@@ -113,9 +113,9 @@ namespace GalraNo.GaldaRel.Plugins
                 {
                     // Each setting is written only while all earlier writes succeeded; any failure
                     // aborts the whole block, and an exception is caught and reported as false.
-                    if (ret) ret = SaveSetting(ref cdb, ConfigListeningAddress, m_ListeningAddress.ToString());
-                    if (ret) ret = SaveSetting(ref cdb, CAServerLocation, m_CAServerAddress.ToString());
-                    if (ret) ret = SaveSetting(ref cdb, CAServiceLocation, m_CAServiceAddress.ToString());
+                    if (ret) ret = SaveSetting(ref cdb, ConfigListeningAddress, m_ListeningAddress ?? string.Empty);
+                    if (ret) ret = SaveSetting(ref cdb, CAServerLocation, m_CAServerAddress ?? string.Empty);
+                    if (ret) ret = SaveSetting(ref cdb, CAServiceLocation, m_CAServiceAddress ?? string.Empty);
                     if (ret) tb.Complete(); else tb.Abort();
                 }
             }
