@@ -126,7 +126,7 @@ namespace GalraNo.GaldaRel.Plugins
                 ExceptionHandler.ShowGUI = false;
 
                 ExceptionHandler.HandleException(ex);
-                rv = true;
+                rv = false;
             }
 
             return rv;
@@ -170,7 +170,9 @@ namespace GalraNo.GaldaRel.Plugins
 
                 ExchangeService service = new ExchangeService(ExchangeVersion.Exchange2007_SP1);
               
-                service.UseDefaultCredentials = true;
+                service.UseDefaultCredentials = string.IsNullOrEmpty(Config.ScanEmailUsername);
+                if (!service.UseDefaultCredentials)
+                    service.Credentials = new WebCredentials(Config.ScanEmailUsername, Config.ScanEmailPassword);
 
                 service.TraceEnabled = true;
                 service.TraceFlags = TraceFlags.All;
@@ -280,18 +282,19 @@ namespace GalraNo.GaldaRel.Plugins
                         if (!message.IsRead)
                         {
                             message.Load();
+                            bool saved = true;
                             foreach (Attachment attachment in message.Attachments)
                             {
-                                if ((message.Attachments[0]).ContentType != null && (message.Attachments[0]).ContentType.ToString().Contains("pkcs7"))
+                                if (attachment.ContentType != null && attachment.ContentType.ToString().Contains("pkcs7"))
                                 {
 
                                     if (attachment is FileAttachment)
                                     {
                                         FileAttachment fileAttachment = attachment as FileAttachment;
+                                        fileAttachment.Load();
                                         smime = new SmimeMessage(fileAttachment.Content);
                                         if (fileAttachment.Content != null)
                                         {
-                                            fileAttachment.Load();
                                             ClientDatabaseConnection cdb = new ClientDatabaseConnection(dSource, true);
                                             try
                                             {
@@ -305,6 +308,8 @@ namespace GalraNo.GaldaRel.Plugins
                                                     GaldaRelPractice practice = new GaldaRelPractice(cdb, message.Sender.Address, "");
 
                                                     rv = PHRDocument.ParseAndSavePHRDocument(cdb, practice.PracticeId, sendDoc.InnerXml, "86394DC1-1E40-4505-9683-DE0F4658004C");
+                                                    if (!rv)
+                                                        saved = false;
                                                 }
                                             }
                                             finally
@@ -330,8 +335,11 @@ namespace GalraNo.GaldaRel.Plugins
                                 }
                             }
 
-                            message.IsRead = true;
-                            message.Update(ConflictResolutionMode.AutoResolve);
+                            if (saved)
+                            {
+                                message.IsRead = true;
+                                message.Update(ConflictResolutionMode.AutoResolve);
+                            }
                             Console.WriteLine(item.Subject);
                         }
 
