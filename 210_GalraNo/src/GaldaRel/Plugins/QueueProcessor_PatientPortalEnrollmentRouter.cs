@@ -308,7 +308,6 @@ namespace GalraNo.GaldaRel.plugins
             _Service.Opening += _Service_Opening;
             _Service.Closed += _Service_Closed;
             _Service.Closing += _Service_Closing;
-            _Service.Faulted += _Service_Faulted;
 
             _Service.Description.Behaviors.Add(new MyRoutingServiceBehavior(Config, Config, Config));
 
@@ -323,7 +322,18 @@ namespace GalraNo.GaldaRel.plugins
             throttle.MaxConcurrentInstances = Config.ThrottleMaxConcurrentInstances;
             throttle.MaxConcurrentSessions = Config.ThrottleMaxConcurrentSessions;
 
-            _Service.Open();
+            try
+            {
+                _Service.Open();
+            }
+            catch
+            {
+                _Service.Abort();
+                _Service = null;
+                throw;
+            }
+
+            _Service.Faulted += _Service_Faulted;
 
             Logger.Info(LogTargetName, "D");
         }
