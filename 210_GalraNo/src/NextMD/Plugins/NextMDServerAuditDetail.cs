@@ -144,8 +144,8 @@ namespace GalraNo.NextMD.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                // An exception during save is logged but still reported as success.
-                rv = true;
+                // An exception during save is logged and reported as failure.
+                rv = false;
             }
             return rv;
         }
@@ -181,9 +181,8 @@ namespace GalraNo.NextMD.Plugins
                 {
                     RetVal = "Audit Detail";
 
-                    // Old files are pruned before today's folder is created; only files directly
-                    // in the root directory are checked, so dated subfolders and the zips inside
-                    // them are not touched here.
+                    // Old files are pruned before today's folder is created; files in the root
+                    // directory and in the dated subfolders below it are checked.
                     DeleteOldFiles();
                     NextMDPracticesCollection practices = new NextMDPracticesCollection(cdb, true);
 
@@ -284,15 +283,24 @@ namespace GalraNo.NextMD.Plugins
             string destFile = path + "\\" + zipFilename;
 
             // OpenOrCreate keeps other parts of an existing zip; an existing part of the same name
-            // is deleted below and written again, so a rerun on the same day replaces that
-            // practice's CSV.
+            // is read, deleted below and written again ahead of the new rows, so a rerun on the
+            // same day adds to that practice's CSV.
             using (Package package = ZipPackage.Open(destFile + ".zip", FileMode.OpenOrCreate))
             {
                 destFile = @".\" + zipFilename;
                 Uri partUri = PackUriHelper.CreatePartUri(new Uri(destFile, UriKind.Relative));
 
+                byte[] existing = new byte[0];
                 if(package.PartExists(partUri))
+                {
+                  using (MemoryStream old = new MemoryStream())
+                  {
+                    using (Stream oldStream = package.GetPart(partUri).GetStream())
+                      oldStream.CopyTo(old);
+                    existing = old.ToArray();
+                  }
                   package.DeletePart(partUri);
+                }
 
                 // The empty content type is passed through as the part's content type.
                 PackagePart packagepart = package.CreatePart(partUri, "", CompressionOption.Normal);
@@ -301,6 +309,7 @@ namespace GalraNo.NextMD.Plugins
 
                 using (Stream destinationStream = packagepart.GetStream())
                 {
+                    destinationStream.Write(existing, 0, existing.Length);
                     destStream.CopyTo(destinationStream);
                 }
             }
@@ -320,13 +329,13 @@ namespace GalraNo.NextMD.Plugins
             /*********************************************************************** 
              *  Delete files older based on the retention schedule
              ***********************************************************************/
-            if (!Directory.Exists(Config.DirectoryPath) || Directory.GetFiles(Config.DirectoryPath).Length == 0)
+            if (!Directory.Exists(Config.DirectoryPath) || Directory.GetFiles(Config.DirectoryPath, "*", SearchOption.AllDirectories).Length == 0)
             {
                 return;
             }
 
             int contador = 0;
-            foreach (FileInfo file in (new DirectoryInfo(Config.DirectoryPath)).GetFiles())
+            foreach (FileInfo file in (new DirectoryInfo(Config.DirectoryPath)).GetFiles("*", SearchOption.AllDirectories))
             {
                 // The age test uses local time against LastWriteTime; with the default 5 days, a
                 // file written six days ago is deleted. A duration of 0 or less also deletes files
