@@ -337,9 +337,9 @@ namespace GalraNo.NextMD.Plugins
                 if (ImportItems != null && ImportItems.Count > 0)
                 {
                     m_Queue1Size = ImportItems.Count;
-                    // The batch runs on a task that is started and not awaited, so this method
-                    // returns and fires the ending event while messages may still be processing;
-                    // exceptions inside the loop do not reach the catch below.
+                    // The batch runs on a task that is waited for, so this method returns and
+                    // fires the ending event only after the messages have been processed;
+                    // exceptions inside the loop reach the catch below.
                     Task.Factory.StartNew(() => Parallel.For(0, ImportItems.Count, parllelOptions,
                                                              x =>
                                                                  {
@@ -350,17 +350,16 @@ namespace GalraNo.NextMD.Plugins
                                                                      // Interlocked keeps the decrement atomic, so with 10
                                                                      // items the last worker prints 0.
                                                                      Console.WriteLine(@"Total Processed {0}", Interlocked.Decrement(ref m_Queue1Size));
-                                                                 }));
+                                                                 })).Wait();
                 }
-                // The second source is dequeued right after the first batch is started, so both
-                // batches can run at the same time, each limited by the same degree of
-                // parallelism.
+                // The second source is dequeued after the first batch has finished; each batch is
+                // limited by the same degree of parallelism.
                 var rows = Queue.DeQueue((int)Config.MaxRecordsPerCycle, MessageTypes);
                 if (rows.Length > 0)
                 {
                     m_Queue2Size = rows.Length;
-                    // Runs unawaited like the first batch; a second cycle can start before this
-                    // one finishes, and m_Queue2Size would then be overwritten.
+                    // Waited for like the first batch, so a second cycle cannot start before this
+                    // one finishes.
                     Task.Factory.StartNew(() => Parallel.For(0, rows.Length, parllelOptions,
                         x =>
                             {
@@ -368,7 +367,7 @@ namespace GalraNo.NextMD.Plugins
                                 Console.WriteLine(rows[x].Id);
                                 PerformMessageImport((QueuedMessage)rows[x]);
                                 Console.WriteLine(@"Total Processed {0}", Interlocked.Decrement(ref m_Queue2Size));
-                            }));
+                            })).Wait();
                 }
             }
             catch (Exception ex)
@@ -434,7 +433,7 @@ namespace GalraNo.NextMD.Plugins
                     
                     // Handler key is the message type GUID with its separator characters replaced,
                     // followed by the upper-cased type name, both upper case.
-                    MessageHandler RetHandler = this.Handlers[UtilityFunctions.ReplaceGuidChars(iImport.MessageTypeGUID.ToUpper()) + iImport.Type.ToUpper()];
+                    MessageHandler RetHandler = this.Handlers[UtilityFunctions.ReplaceGuidChars((iImport.MessageTypeGUID ?? string.Empty).ToUpper()) + iImport.Type.ToUpper()];
                    
                     // work around for migration to new messageversionnuber format
                     if (RetHandler == null && string.IsNullOrEmpty(iImport.MessageTypeGUID))
