@@ -124,6 +124,10 @@ namespace Cgm
             if (endPage < 0)
             {
                 endPage = base.GetPageCount(stream);
+            }
+            else
+            {
+                endPage += startPage;
             };
             int pageIndex;
             long startPosition = stream.Position;
