@@ -151,12 +151,12 @@ namespace Dwf
             ImGearDocument document = new ImGearDocument();
             if (endPage < 0)
             {
-                endPage = base.GetPageCount(stream);
+                endPage = base.GetPageCount(stream) - startPage;
             };
             int pageIndex = new int();
             byte[] fileData = new byte[(int)stream.Length];
             stream.Read(fileData, 0, fileData.Length);
-            for (pageIndex = startPage; pageIndex < endPage; pageIndex++)
+            for (pageIndex = startPage; pageIndex < startPage + endPage; pageIndex++)
             {
                 ImGearPage page = ReadPageInternal(stream, pageIndex, options, formatOptions, fileData);
                 if (page == null)
