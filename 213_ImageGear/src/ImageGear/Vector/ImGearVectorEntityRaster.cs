@@ -38,7 +38,7 @@ namespace ImageGear.Vector {
         public int Height {
             get {
                 int result = 0;
-                NativeVectorMethods.RasterGetWidth(nativeHandle, ref result);
+                NativeVectorMethods.RasterGetHeight(nativeHandle, ref result);
                 return result;
             }
         }
