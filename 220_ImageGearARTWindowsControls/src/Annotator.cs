@@ -92,7 +92,8 @@ namespace ImageGear.ART.Windows.Controls
                         this._processor = new Controls.RunProcessor(this);
                         // Run and View clear the selection through the new processor's page and
                         // then redraw, so marks selected in Edit mode are not left highlighted.
-                        this._processor.Page.SelectMarks(false);
+                        if (this._processor.Page != null)
+                            this._processor.Page.SelectMarks(false);
                         // PageView can be set to null after construction, so the redraw is skipped
                         // then.
                         if (this._pageView != null)
@@ -100,7 +101,8 @@ namespace ImageGear.ART.Windows.Controls
                         break;
                     case Mode.View:
                         this._processor = new Controls.ViewProcessor(this);
-                        this._processor.Page.SelectMarks(false);
+                        if (this._processor.Page != null)
+                            this._processor.Page.SelectMarks(false);
                         if (this._pageView != null)
                             this._pageView.UpdateAnnotations(true);
                         break;
