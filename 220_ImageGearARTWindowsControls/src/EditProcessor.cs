@@ -42,7 +42,9 @@ namespace ImageGear.ART.Windows.Controls
                     else
                     {
                         // Handle cursors are offered only on selected marks. Unselected marks
-                        // under the pointer keep whatever cursor is already set.
+                        // under the pointer get the default cursor.
+                        if (!Page.MarkIsSelected(index))
+                            _cursor.SetDefault();
                         if (Page.MarkIsSelected(index))
                         {
                             // Size-all is the fallback. A later matching handle test may replace
