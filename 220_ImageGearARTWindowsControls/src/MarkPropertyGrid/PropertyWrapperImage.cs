@@ -151,9 +151,10 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
                     if (System.Windows.MessageBox.Show("Do you want to embed the Image file?", "Annotator",
                         System.Windows.MessageBoxButton.YesNo) == System.Windows.MessageBoxResult.Yes)
                     {
-                        // File.Open runs outside the try, so a missing or locked file throws out
-                        // of the setter after the old image is already cleared.
-                        using (Stream stream = File.Open(value, FileMode.Open))
+                        // File.Open runs outside the try, so a missing file, or one another program
+                        // holds against reading, throws out of the setter after the old image is
+                        // already cleared.
+                        using (Stream stream = File.Open(value, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         {
                             try
                             {
