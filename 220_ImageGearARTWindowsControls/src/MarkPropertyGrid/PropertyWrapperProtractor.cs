@@ -263,13 +263,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Bold) == ImGearARTFontStyles.Bold;
             }
-            // Setting true ORs the flag in. Setting false XORs it, which flips the current bit.
+            // Setting true ORs the flag in. Setting false masks it out, clearing the bit.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Bold;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Bold;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Bold;
 
                 OnPropertyChanged();
             }
@@ -283,13 +283,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Italic) == ImGearARTFontStyles.Italic;
             }
-            // The italic setter uses the same OR and XOR handling as bold.
+            // The italic setter uses the same OR and mask handling as bold.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Italic;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Italic;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Italic;
 
                 OnPropertyChanged();
             }
@@ -303,13 +303,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Underline) == ImGearARTFontStyles.Underline;
             }
-            // The underline setter uses the same OR and XOR handling as bold.
+            // The underline setter uses the same OR and mask handling as bold.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Underline;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Underline;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Underline;
 
                 OnPropertyChanged();
             }
