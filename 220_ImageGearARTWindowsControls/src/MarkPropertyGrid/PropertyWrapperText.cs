@@ -558,14 +558,14 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Bold) == ImGearARTFontStyles.Bold;
             }
-            // Setting true ORs the bold flag in. Setting false XORs it, which flips the current
-            // bit.
+            // Setting true ORs the bold flag in. Setting false clears it, leaving the other
+            // bits as they are.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Bold;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Bold;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Bold;
 
                 OnPropertyChanged();
             }
@@ -579,13 +579,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Italic) == ImGearARTFontStyles.Italic;
             }
-            // The italic setter uses the same OR and XOR handling as bold.
+            // The italic setter uses the same set and clear handling as bold.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Italic;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Italic;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Italic;
 
                 OnPropertyChanged();
             }
@@ -599,13 +599,13 @@ namespace ImageGear.ART.Windows.Controls.MarkPropertyGrid
             {
                 return (mark.FontStyleART & ImGearARTFontStyles.Underline) == ImGearARTFontStyles.Underline;
             }
-            // The underline setter uses the same OR and XOR handling as bold.
+            // The underline setter uses the same set and clear handling as bold.
             set
             {
                 if (value)
                     mark.FontStyleART |= ImGearARTFontStyles.Underline;
                 else
-                    mark.FontStyleART ^= ImGearARTFontStyles.Underline;
+                    mark.FontStyleART &= ~ImGearARTFontStyles.Underline;
 
                 OnPropertyChanged();
             }
