@@ -239,8 +239,8 @@ namespace GalraNo.Controls
         /// <param name="e"></param>
         protected override void OnPaint(PaintEventArgs e)
         {
-            // base.OnPaint is not called in this method, so handlers attached to the Paint event
-            // are not raised by this panel.
+            // base.OnPaint is called after the panel's own drawing, so handlers attached to the
+            // Paint event draw on top of it.
             try
             {
                 // Both colours Empty means no gradient is set, so the panel falls back to
@@ -298,6 +298,7 @@ namespace GalraNo.Controls
                 // Do any post processing needed here.
                 CatchHandler(eEx, "GradientPanel_Paint()");
             }
+            base.OnPaint(e);
         }
 
 
