@@ -327,8 +327,10 @@ namespace GalraNo.Controls.MacControls
          SolidBrush _brshFill = new SolidBrush(_colorFill);
          // Positioned from this control's width, not the sender's: 22 px in from the right edge
          // and 5 px down.
-         e.Graphics.DrawString("u", new Font("Marlett", 9.75F, FontStyle.Bold, GraphicsUnit.Point, ((byte)(2))), _brshFill, new PointF(Width - 22, 5));
+         Font _fontMarlett = new Font("Marlett", 9.75F, FontStyle.Bold, GraphicsUnit.Point, ((byte)(2)));
+         e.Graphics.DrawString("u", _fontMarlett, _brshFill, new PointF(Width - 22, 5));
          _brshFill.Dispose();
+         _fontMarlett.Dispose();
       }
 
       private void DrawLine(object sender, PaintEventArgs e)
