@@ -244,7 +244,7 @@ namespace GalraNo.Controls.MacControls
       {
          base.OnHandleCreated(e);
 
-         CueText = String.Empty;
+         CueText = m_CueText;
       }
 
       #endregion
