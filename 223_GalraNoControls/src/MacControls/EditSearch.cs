@@ -191,8 +191,8 @@ namespace GalraNo.Controls.MacControls
         protected override void OnHandleCreated(EventArgs e)
         {
             base.OnHandleCreated(e);
-            // This runs once the window exists and assigns an empty cue text.
-            CueText = string.Empty;
+            // This runs once the window exists and re-applies the stored cue text.
+            CueText = m_CueText;
         }
         #endregion
 
