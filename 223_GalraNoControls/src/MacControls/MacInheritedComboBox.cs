@@ -191,12 +191,12 @@ namespace GalraNo.Controls.MacControls
             SolidBrush _foreBrush = new SolidBrush(_btnColor);
 
             Rectangle rect = new Rectangle();
-            // The button starts 20 + 2 * 2 = 24 px left of the clip's right edge. At clip width
+            // The button starts 20 + 2 * 2 = 24 px left of the control's right edge. At width
             // 121 its width is 101, so it runs past the edge and is clipped.
-            rect.X = e.ClipRectangle.Right - (_downyButtonWidth + (_borderWidth * 2));
-            rect.Y = e.ClipRectangle.Top;
-            rect.Width = e.ClipRectangle.Width - _downyButtonWidth;
-            rect.Height = e.ClipRectangle.Height;
+            rect.X = ClientRectangle.Right - (_downyButtonWidth + (_borderWidth * 2));
+            rect.Y = ClientRectangle.Top;
+            rect.Width = ClientRectangle.Width - _downyButtonWidth;
+            rect.Height = ClientRectangle.Height;
 
             LinearGradientBrush linGradBrush = new LinearGradientBrush(rect, Color.LightGray, Color.WhiteSmoke, LinearGradientMode.Vertical);
 
