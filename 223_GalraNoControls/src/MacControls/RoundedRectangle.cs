@@ -93,6 +93,7 @@ namespace GalraNo.Controls.MacControls
             BackDrawGradient = true;
             BackGradientMode = LinearGradientMode.Vertical;
             Invalidate();
+            bInitialized = true;
         }
         #endregion
 
