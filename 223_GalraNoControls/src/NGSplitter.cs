@@ -477,12 +477,11 @@ namespace GalraNo.Controls
       try
       {
         ProcessWinMessage(m);
-        base.WndProc(ref m);
       }
       catch (System.Exception ex)
       {
-        base.WndProc(ref m);
       }
+      base.WndProc(ref m);
     }
 
     public void ProcessWinMessage(System.Windows.Forms.Message m)
@@ -538,7 +537,7 @@ namespace GalraNo.Controls
         {
           Pen p = new Pen(this._gradientObj.NGBorderBeginColor, (float)this._gradientObj.NGBorderWidth);
 
-          pevent.Graphics.DrawRectangle(p, pevent.ClipRectangle);
+          pevent.Graphics.DrawRectangle(p, this.ClientRectangle);
           p.Dispose();
         }
       }
@@ -552,7 +551,7 @@ namespace GalraNo.Controls
         {
           Pen p = new Pen(this._gradientObj.NGBorderBeginColor, (float)this._gradientObj.NGBorderWidth);
 
-          pevent.Graphics.DrawRectangle(p, pevent.ClipRectangle);
+          pevent.Graphics.DrawRectangle(p, this.ClientRectangle);
           p.Dispose();
         }
       }
