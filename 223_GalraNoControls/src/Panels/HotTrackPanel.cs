@@ -334,14 +334,13 @@ namespace GalraNo.Controls.Panels
             {
                 // process hot track message
                 ProcessWinMessage(m);
-
-                // process base message proecs
-                base.WndProc(ref m);
             }
             catch (Exception)
             {
-                base.WndProc(ref m);
             }
+
+            // process base message proecs
+            base.WndProc(ref m);
         }
         #endregion
 
@@ -495,7 +494,7 @@ namespace GalraNo.Controls.Panels
                 // to ProcessWinMessage.
                 Message msg = new Message();
                 msg.Msg = (int)WindowMessageFlags.WM_MOUSEMOVE;
-                WndProc(ref msg);
+                ProcessWinMessage(msg);
             }
             catch (Exception)
             {
@@ -536,7 +535,7 @@ namespace GalraNo.Controls.Panels
                 // keeps the panel hot.
                 Message msg = new Message();
                 msg.Msg = (int)WindowMessageFlags.WM_MOUSELEAVE;
-                WndProc(ref msg);
+                ProcessWinMessage(msg);
             }
             catch (Exception)
             {
@@ -568,9 +567,10 @@ namespace GalraNo.Controls.Panels
         /// </summary>
         public void ForceHotTrackStart()
         {
-            // Does not check or set _bMouseEntered. Calling it while already hot saves the hover
+            // Sets but does not check _bMouseEntered. Calling it while already hot saves the hover
             // colours as the ones to restore.
             HotTrackEnter();
+            _bMouseEntered = true;
         }
 
         //****************************************************
