@@ -160,7 +160,8 @@ namespace GalraNo.Interfaces.MigrationProgram
             }
 
             // With an empty list configManager is still null here.
-            configManager.Save();
+            if (configManager != null)
+                configManager.Save();
         }
 
         private void MoveLogBackupFile(String oldDirectory)
