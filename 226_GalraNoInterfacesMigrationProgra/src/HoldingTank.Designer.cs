@@ -45,7 +45,8 @@ namespace GalraNo.Interfaces.MigrationProgram
                 var agent = (GalraNo.Interfaces.RosettaMgr.Agent)li.Tag;
                 if (agent != null)
                 {
-                    using (var dbc = CreateDBClient(agent.Information.Database)) legacyHoldingTdmbankManager.Add(new LegacyHoldingTankManager(dbc));
+                    var dbc = CreateDBClient(agent.Information.Database);
+                    legacyHoldingTdmbankManager.Add(new LegacyHoldingTankManager(dbc));
                 }
             }
             var lhtm = new LegacyMigrator(legacyHoldingTdmbankManager);
