@@ -29,6 +29,12 @@ namespace GalraNo.Interfaces.MigrationProgram
 
         List<string> errorLog = new List<string>();
 
+        int batchStartErrors = 0;
+        int batchStartDocumentFailures = 0;
+        int batchStartImageFailures = 0;
+        int batchStartMedicationFailures = 0;
+        int batchStartLabFailures = 0;
+
         public LegacyMigrator(List<LegacyHoldingTankManager> holdingTankManagerList)
         {
             totalEntries = 0;
@@ -92,6 +98,11 @@ namespace GalraNo.Interfaces.MigrationProgram
                 // Resets the per-batch counter, while totalEntries stays the sum over all batches
                 // from the constructor.
                 processed = 0;
+                batchStartErrors = errorLog.Count;
+                batchStartDocumentFailures = documentFailures;
+                batchStartImageFailures = imageFailures;
+                batchStartMedicationFailures = medicationFailures;
+                batchStartLabFailures = labFailures;
                 MigrateDocumentLegacyEntries(legacyManagerList[i]);
                 MigrateImageLegacyEntries(legacyManagerList[i]);
                 MigrateMedicationLegacyEntries(legacyManagerList[i]);
@@ -106,9 +117,10 @@ namespace GalraNo.Interfaces.MigrationProgram
 
         private void UpdateHoldingTankStatus(int i)
         {
-            // The failure counts, errorLog and allSucceeded are never reset between batches, so
-            // each batch's status carries running totals for all batches so far.
-            holdingTankCallBack(i, allSucceeded, errorLog, documentFailures, imageFailures, medicationFailures, labFailures);
+            // The failure counts, errorLog and allSucceeded keep running totals for all batches,
+            // so each batch's status is reported as the change since that batch started.
+            List<string> batchErrors = errorLog.GetRange(batchStartErrors, errorLog.Count - batchStartErrors);
+            holdingTankCallBack(i, batchErrors.Count == 0, batchErrors, documentFailures - batchStartDocumentFailures, imageFailures - batchStartImageFailures, medicationFailures - batchStartMedicationFailures, labFailures - batchStartLabFailures);
         }
 
         private void MigrateDocumentLegacyEntries(LegacyHoldingTankManager legacyManager)
