@@ -804,7 +804,7 @@ namespace GalraNo.Interfaces.MigrationProgram
         }
 
         /// <summary>
-        /// Queues every unexported locked encounter row as LOCKENCPENDING under this agent,
+        /// Queues this agent's unexported locked encounter rows as LOCKENCPENDING under this agent,
         /// skipping encounters already queued for it.
         /// </summary>
         private void MigrateLockedEncounter(Agent a)
@@ -814,8 +814,9 @@ namespace GalraNo.Interfaces.MigrationProgram
             int fail = 0;
             using (DatabaseClient client = CreateDBClient(a.Information.Database))
             {
-                // All unexported rows are read, with no filter on export_agent_name.
-                SmartDataTable sdt = new SmartDataTable("select * from intrf_export_queue where is_exported_ind='N'", client);
+                // Only unexported rows whose export_agent_name is this agent's name are read.
+                SmartDataTable sdt = new SmartDataTable("select * from intrf_export_queue where is_exported_ind='N' and export_agent_name=@agentName", client,
+                    new SmartParam("@agentName", a.Information.Name));
 
                 for (int i = 0; i < sdt.Count; i++)
                 {
