@@ -136,9 +136,8 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                // Even a thrown exception reports success to the caller, so the save must not be
-                // treated as confirmed by this value.
-                result = true;
+                // A thrown exception is reported to the caller as a failed save.
+                result = false;
             }
 
             return result;
@@ -454,8 +453,8 @@ namespace GalraNo.GaldaRel.Plugins
                     fileName = Guid.NewGuid().ToString() + ".xml";
 
                     Logger.Info(m_LogWriter, "Exporting file: " + fileName);
-                    // Logs the full XML, including the SSN field, into the worker log.
-                    Logger.Info(m_LogWriter, "XML: " + xml);
+                    // Logs only the XML length, so field values stay out of the worker log.
+                    Logger.Info(m_LogWriter, "XML length: " + xml.Length);
 
                     File.WriteAllText(Path.Combine(exportPath, fileName), xml);
                 }
@@ -647,8 +646,8 @@ namespace GalraNo.GaldaRel.Plugins
             {
                 ExceptionHandler.ShowGUI = false;
                 ExceptionHandler.HandleException(ex);
-                // As in the email stub config, an exception is reported as a successful save.
-                result = true;
+                // As in the email stub config, an exception is reported as a failed save.
+                result = false;
             }
 
             return result;
