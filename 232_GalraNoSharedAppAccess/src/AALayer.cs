@@ -447,6 +447,8 @@ namespace GalraNo.Shared.AppAccess
             Process[] processlist = Process.GetProcesses();
             foreach (var theprocess in processlist)
             {
+                if (theprocess.SessionId != Process.GetCurrentProcess().SessionId)
+                    continue;
                 _productName = theprocess.ProcessName;
                 switch (_productName)
                 {
@@ -496,12 +498,12 @@ namespace GalraNo.Shared.AppAccess
                 using (var qry = new DatabaseClient(InstanceMgr.ProcessInstance))
                 {
                     _sSql = @"UPDATE active_stations
-                                SET function_name = @function_name " +
+                                SET jsession_id = @jsession_id " +
                         "WHERE station_id = @station_id " +
                         "AND user_id = @user_id " +
                         "AND hwnd = @hwnd";
                     _retVal = qry.ExecuteNonQuery(_sSql,
-                        new SmartParam("@function_name", _samlToken ?? "", ParameterDirection.Input),
+                        new SmartParam("@jsession_id", _samlToken ?? "", ParameterDirection.Input),
                         new SmartParam("@station_id", _stationId ?? "", ParameterDirection.Input),
                         new SmartParam("@user_id", _userId, ParameterDirection.Input),
                         new SmartParam("@hwnd", _hwnd, ParameterDirection.Input));
@@ -652,12 +654,10 @@ namespace GalraNo.Shared.AppAccess
 	                            ON S.user_id = U.user_id
                             WHERE S.user_id = @user_id AND S.station_id = @station_id";
 
-                using (SmartDataTable _data = new SmartDataTable(_sSql, qry,
+                SmartDataTable _data = new SmartDataTable(_sSql, qry,
                     new SmartParam("@user_id", _userid, ParameterDirection.Input),
-                    new SmartParam("@station_id", GetStationID() ?? "", ParameterDirection.Input)))
-                {
-                    return _data;
-                }
+                    new SmartParam("@station_id", GetStationID() ?? "", ParameterDirection.Input));
+                return _data;
             }
         }
         #endregion
