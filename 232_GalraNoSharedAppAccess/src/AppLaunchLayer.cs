@@ -100,7 +100,7 @@ namespace GalraNo.Shared.AppAccess
                         // Splits on ';' or '=' into at most three parts and takes the second as
                         // the session id. For example, "JSESSIONID=abc;Path=/" gives "abc".
                         string[] words = _samlToken.Split(delimiterChars, 3);
-                        sessionJsessionId = words[1];
+                        sessionJsessionId = (words.Length > 1) ? words[1] : "";
 
                         // Validity depends only on the key being present: a response code other
                         // than OK keeps the new id but does not update the sessions.
