@@ -186,7 +186,7 @@ namespace GalraNo.Shared.AppAccess.SamlConsumer
             // Uses local time in the default DateTime format, not UTC. A missing AuthnRequest root
             // throws.
             request.Element(ns2 + "AuthnRequest").SetAttributeValue("IssueInstant", DateTime.Now);
-            request.Element(ns2 + "AuthnRequest").SetAttributeValue("ID", Guid.NewGuid());
+            request.Element(ns2 + "AuthnRequest").SetAttributeValue("ID", "_" + Guid.NewGuid().ToString());
             request.Element(ns2 + "AuthnRequest").SetAttributeValue("AssertionConsumerServiceIndex", 1);
 
             var assertions =
