@@ -48,6 +48,9 @@ namespace GalraNo.Shared.AppAccess
             catch (WebException ex)
             {
 
+                if (ex.Response == null)
+                    throw;
+
                 var stream = new StreamReader(ex.Response.GetResponseStream());
 
                 using (stream)
