@@ -72,12 +72,15 @@ namespace GalraNo.Shared.AppAccess
                     return null;
                 }
 
-                using (System.IO.Compression.DeflateStream sr = new System.IO.Compression.DeflateStream(mStream, System.IO.Compression.CompressionMode.Decompress))
+                string decoded;
+                mStream.Position = 0;
+                using (System.IO.Compression.GZipStream sr = new System.IO.Compression.GZipStream(mStream, System.IO.Compression.CompressionMode.Decompress))
+                using (StreamReader reader = new StreamReader(sr, new UTF8Encoding(false)))
                 {
-                    sr.Read(decompressedData.ToArray(), 0, decompressedData.ToArray().Length);
+                    decoded = reader.ReadToEnd();
                 }
 
-                return System.Text.Encoding.UTF8.GetString(mStream.ToArray());
+                return decoded;
             }
         }
 
