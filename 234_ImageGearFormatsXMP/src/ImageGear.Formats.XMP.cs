@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 
 using ImageGear.Core;
 using ImageGear.Formats.Common;
@@ -178,14 +179,14 @@ namespace ImageGear.Formats.XMP
       if( s.Length > 0 )
       {
         date.Minute = ImGearXMPInteger.ParseString( s.Substring( 0, 2 ) );
-        s = s.Substring( Math.Min( 3, s.Length ) );
-      }
-      if( s.Length > 0 )
-      {
-        date.Second = ImGearXMPInteger.ParseString( s.Substring( 0, 2 ) );
-        // Only the two seconds digits are consumed here, because the next character may be a
-        // fraction point or a zone sign, not a fixed separator.
         s = s.Substring( Math.Min( 2, s.Length ) );
+      }
+      if( s.Length > 0 && s[ 0 ] == ':' )
+      {
+        date.Second = ImGearXMPInteger.ParseString( s.Substring( 1, 2 ) );
+        // Only the colon and the two seconds digits are consumed here, because the next character
+        // may be a fraction point or a zone sign, not a fixed separator.
+        s = s.Substring( Math.Min( 3, s.Length ) );
       }
       if( s.Length > 0 )
       {
@@ -670,19 +671,19 @@ namespace ImageGear.Formats.XMP
       }
       if( mCyan != null )
       {
-        messages.Add( new ImGearElement( "xapG:cyan", mCyan.Value.ToString() ) );
+        messages.Add( new ImGearElement( "xapG:cyan", mCyan.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mMagenta != null )
       {
-        messages.Add( new ImGearElement( "xapG:magenta", mMagenta.Value.ToString() ) );
+        messages.Add( new ImGearElement( "xapG:magenta", mMagenta.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mYellow != null )
       {
-        messages.Add( new ImGearElement( "xapG:yellow", mYellow.Value.ToString() ) );
+        messages.Add( new ImGearElement( "xapG:yellow", mYellow.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mBlack != null )
       {
-        messages.Add( new ImGearElement( "xapG:black", mBlack.Value.ToString() ) );
+        messages.Add( new ImGearElement( "xapG:black", mBlack.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mRed != null )
       {
@@ -698,7 +699,7 @@ namespace ImageGear.Formats.XMP
       }
       if( mL != null )
       {
-        messages.Add( new ImGearElement( "xapG:L", mL.Value.ToString() ) );
+        messages.Add( new ImGearElement( "xapG:L", mL.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mA != null )
       {
@@ -818,11 +819,11 @@ namespace ImageGear.Formats.XMP
 
       if( mWidth != null )
       {
-        messages.Add( new ImGearElement( "stDim:w", mWidth.Value.ToString() ) );
+        messages.Add( new ImGearElement( "stDim:w", mWidth.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mHeight != null )
       {
-        messages.Add( new ImGearElement( "stDim:h", mHeight.Value.ToString() ) );
+        messages.Add( new ImGearElement( "stDim:h", mHeight.Value.ToString( CultureInfo.InvariantCulture ) ) );
       }
       if( mUnit != null )
       {
@@ -1128,7 +1129,7 @@ namespace ImageGear.Formats.XMP
     #region Private Methods
     /// <summary>
     /// Returns null for null input or text that Double.Parse rejects as badly formatted. Parsing
-    /// uses the current culture, so a value such as "1.5" depends on the thread's decimal
+    /// uses the invariant culture, so a value such as "1.5" does not depend on the thread's decimal
     /// separator. An out-of-range number throws OverflowException, which is not caught here.
     /// </summary>
     internal static ImGearXMPReal ParseString( string s )
@@ -1140,9 +1141,9 @@ namespace ImageGear.Formats.XMP
       ImGearXMPReal real = null;
       try
       {
-        // Double.Parse uses the current culture here, while GetValues writes Value.ToString() with
-        // the current culture too. The text round-trips only under the same culture.
-        real = new ImGearXMPReal( Double.Parse( s ) );
+        // Double.Parse uses the invariant culture here, and GetValues writes Value.ToString() with
+        // the invariant culture too, so the text round-trips under any culture.
+        real = new ImGearXMPReal( Double.Parse( s, CultureInfo.InvariantCulture ) );
       }
       catch( FormatException )
       {
