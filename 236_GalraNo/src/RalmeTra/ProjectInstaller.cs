@@ -96,6 +96,7 @@ namespace RalmeTra
             catch(Exception ex)
             {
                 Console.WriteLine("An exception was thrown during service installation:\n" + ex.Message);
+                throw;
             }
         }
 
