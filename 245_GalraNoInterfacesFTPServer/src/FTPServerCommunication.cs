@@ -48,10 +48,9 @@ namespace GalraNo.Interfaces.FTPServer
         public void Register(IClientEventHandler clientEventHandler)
         {
             Logger.Trace("FTPServerCommunication.Register called");
-            // Each registration subscribes to the manager's event again, so registering twice
-            // sends every update twice.
             client = clientEventHandler;
             FtpClientManager.Instance.ServerCommunication = this;
+            FtpClientManager.Instance.FileTransferFinishedEvent -= InstanceRaiseFtpClientManagerEvent;
             FtpClientManager.Instance.FileTransferFinishedEvent += InstanceRaiseFtpClientManagerEvent;
             CreateClientUpdateThread();
             Logger.Trace("FTPServerCommunication.Register called");
@@ -88,7 +87,7 @@ namespace GalraNo.Interfaces.FTPServer
             // between the check and the call.
             var currentClient = client;
             if (currentClient != null)
-                currentClient.UpdateAgentSummary(metrics);
+                UpdateAgentSummary(metrics);
         }
 
         public void Stop()
@@ -155,6 +154,8 @@ namespace GalraNo.Interfaces.FTPServer
         private void CreateClientUpdateThread()
         {
             Logger.Trace("FTPServerCommunication.CreateClientUpdateThread called");
+            if (FireThread != null)
+                DestroyClientUpdateThread();
             // The order of the handles matters: FireThreaded reads index 0 as data ready and index
             // 1 as stop.
             eventArray = new WaitHandle[2];
