@@ -158,7 +158,14 @@ namespace GalraNo.Interfaces.FTPServer
 
         private void StartAgent(object agentName)
         {
-            StartAgent((string) agentName);
+            try
+            {
+                StartAgent((string) agentName);
+            }
+            catch (Exception e)
+            {
+                Logger.Trace("Agent " + agentName + " thread ended after a start failure : " + e.Message);
+            }
         }
 
         public void StartAgent(string agentName)
@@ -182,8 +189,8 @@ namespace GalraNo.Interfaces.FTPServer
             catch (Exception e)
             {
                 Logger.Trace("Exception thrown within Agent's Start : " + e);
-                // When this is reached on a thread created by StartAllAgents, nothing catches the
-                // exception on that thread.
+                // When this is reached on a thread created by StartAllAgents, that thread's entry
+                // point catches the exception.
                 throw new ApplicationException("Exception thrown within Agent's Start : ", e);
             }
             Logger.Trace("FTPClientManager.StartAgent exited");
