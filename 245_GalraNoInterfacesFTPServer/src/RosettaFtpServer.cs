@@ -64,6 +64,8 @@ namespace GalraNo.Interfaces.FTPServer
         public void Register(IFTPClientEventHandler clientEventHandler)
         {
             Logger.Trace("FTPServerCommunication.Register called");
+            FtpClientManager.Instance.FileTransferFinishedEvent -= InstanceRaiseFtpClientManagerEvent;
+            DestroyClientUpdateThread();
             client = clientEventHandler;
             FtpClientManager.Instance.ServerCommunication = this;
             // From here on, finished transfers are pushed to this console until UnRegister removes
