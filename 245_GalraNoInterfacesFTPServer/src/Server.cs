@@ -117,6 +117,7 @@ namespace GalraNo.Interfaces.FTPServer
 			catch(Exception ex)
 			{
 				Logger.Error("Server.InitializeFTPConnection threw Exception : " + ex);
+				throw;
 			}
 
 			Logger.Trace("Server.InitializeFTPConnection exitted");
