@@ -2,6 +2,7 @@ using System;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Threading;
+using System.Collections.Generic;
 using Microsoft.Win32;
 using System.ComponentModel;
 using System.IO;
@@ -26,9 +27,10 @@ namespace RenbeTor.IWS.FileLink {
         private AutoResetEvent m_JobAddedEvent;
         private readonly int m_FinishTimerProcDelay;
         /// <summary>
-        /// Static, so all instances share the last test assigned.
+        /// The test assigned to this instance.
         /// </summary>
-        private static object m_Test;
+        private object m_Test;
+        private readonly List<Timer> m_FinishTimers = new List<Timer>();
         /// <summary>
         /// Counts pending finish timers; completion is reported only when it drops back to zero.
         /// </summary>
@@ -235,7 +237,9 @@ namespace RenbeTor.IWS.FileLink {
                     Interlocked.Increment(ref m_JobCheck);
                     // One-shot timer; m_JobCheck makes sure only the last of several overlapping
                     // timers reports completion.
-                    new Timer(new TimerCallback(FinishTimerProc), null, m_FinishTimerProcDelay, Timeout.Infinite);
+                    lock (m_FinishTimers) {
+                        m_FinishTimers.Add(new Timer(new TimerCallback(FinishTimerProc), null, m_FinishTimerProcDelay, Timeout.Infinite));
+                    }
                 }
             } catch (Exception) {
             }
@@ -278,6 +282,12 @@ namespace RenbeTor.IWS.FileLink {
                         m_PrinterQueue = null;
                     }
                     m_PrintManager = null;
+                    lock (m_FinishTimers) {
+                        foreach (Timer finishTimer in m_FinishTimers) {
+                            finishTimer.Dispose();
+                        }
+                        m_FinishTimers.Clear();
+                    }
                 }
             }
             disposed = true;
