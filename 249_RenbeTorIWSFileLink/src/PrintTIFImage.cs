@@ -37,6 +37,7 @@ namespace RenbeTor.IWS.FileLink {
         /// completion.
         /// </summary>
         private long m_JobCheck;
+        private readonly System.Collections.ArrayList m_FinishTimers = new System.Collections.ArrayList();
         private bool disposed = false;
         private bool cancelled = false;
         private string m_INIFileName = string.Empty;
@@ -258,7 +259,10 @@ namespace RenbeTor.IWS.FileLink {
                     Interlocked.Increment(ref m_JobCheck);
                     // One-shot timer; each one increments m_JobCheck, so several rapid deletions
                     // lead to only one completion.
-                    new Timer(new TimerCallback(FinishTimerProc), null, m_FinishTimerProcDelay, Timeout.Infinite);
+                    Timer finishTimer = new Timer(new TimerCallback(FinishTimerProc), null, m_FinishTimerProcDelay, Timeout.Infinite);
+                    lock (m_FinishTimers) {
+                        m_FinishTimers.Add(finishTimer);
+                    }
                 }
             } catch (Exception) {
             }
@@ -297,6 +301,12 @@ namespace RenbeTor.IWS.FileLink {
                         m_PrinterQueue = null;
                     }
                     m_PrintManager = null;
+                    lock (m_FinishTimers) {
+                        foreach (Timer finishTimer in m_FinishTimers) {
+                            finishTimer.Dispose();
+                        }
+                        m_FinishTimers.Clear();
+                    }
                 }
             }
             disposed = true;
