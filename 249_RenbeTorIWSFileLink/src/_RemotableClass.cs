@@ -134,7 +134,7 @@ namespace RenbeTor.IWS.FileLink
 			RegistryKey RegKey = null;
 
 			// Created signaled, meaning idle. FileWriteStarted resets it, and FileWriteCompleted
-			// or FileWriteError sets it again. PrintImageProc tests it with WaitOne(0), so a
+			// or FileWriteError (except for a busy report) sets it again. PrintImageProc tests it with WaitOne(0), so a
 			// second request never blocks and is reported as busy instead.
 			m_FileLinkCreatingOutput = new ManualResetEvent(true);
 								
@@ -346,7 +346,17 @@ namespace RenbeTor.IWS.FileLink
 
 				#endregion
 				
-				if (!m_FileLinkCreatingOutput.WaitOne(0))
+				bool Busy;
+				lock (m_FileLinkCreatingOutput)
+				{
+					Busy = !m_FileLinkCreatingOutput.WaitOne(0);
+					if (!Busy)
+					{
+						m_FileLinkCreatingOutput.Reset();
+					}
+				}
+
+				if (Busy)
 				{
 					// this provides filelink clients an opportunity to receive a filelink busy notification
 					FileWriteError(new FailedEventArgs(new FileLinkBusyException("Busy - File Link output is already in progress")));
@@ -356,6 +366,7 @@ namespace RenbeTor.IWS.FileLink
 				}
 
 				FileWriteStarted();
+				m_FileList = new string[] { };
 								
 				// The current default printer is remembered here. Printing through the virtual
 				// printer may change it, and the finish, fail and quit handlers restore it.
@@ -800,7 +811,10 @@ namespace RenbeTor.IWS.FileLink
 			}
 			catch { }												
 			
-			m_FileLinkCreatingOutput.Set();
+			if (!(e.Exception is FileLinkBusyException))
+			{
+				m_FileLinkCreatingOutput.Set();
+			}
 		}
 
 		#endregion
@@ -899,6 +913,8 @@ namespace RenbeTor.IWS.FileLink
 			string				XmlFileName		= string.Empty;
 			string				TempPath		= string.Empty;
 			
+			bool Serialized = false;
+
 			try
 			{
 				// TIF and PDF are refused so the XML file can never take the image file's name and
@@ -938,6 +954,7 @@ namespace RenbeTor.IWS.FileLink
 
 				XmlSerializer x = new XmlSerializer(typeof(CPWSSerializer));
 				x.Serialize(Writer, s);
+				Serialized = true;
 				
 				#endregion
 			}
@@ -959,7 +976,7 @@ namespace RenbeTor.IWS.FileLink
 				}
 				
 				// Process XmlTransformFile if one exists
-				if (File.Exists(TempFilePathName))
+				if (Serialized && File.Exists(TempFilePathName))
 				{										
 					// test to see if User wants Xml processed by a .XLST file
 					if (!string.IsNullOrEmpty(m_XmlTransformFileName))
