@@ -36,6 +36,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.AutoCcdImport
                         // Copies the DTO values onto the tracked entity, so the next SubmitChanges
                         // writes them as an update.
                         Mapper.Map<AutoCcdImportCnfgDto, AutoCcdImportCnfg>(autoCcdImportCnfgDto, autoCcdImportCnfg);
+                        ctx.SubmitChanges();
 
                         // A null list keeps the existing practices, while an empty list removes
                         // them all.
@@ -91,10 +92,11 @@ namespace GalraNo.Hie.Gateway.AdminChannel.AutoCcdImport
                     ctx.SubmitChanges();
                     autoCcdImportCnfgDto.ConfigurationId = autoCcdImportCnfg.ConfigurationId;
 
-                    // Returning here disposes the scope without calling Complete. The
-                    // configuration insert is then rolled back even though its id is returned.
+                    // With no practices the scope is completed before returning, so the
+                    // configuration insert is kept and its id is valid.
                     if (autoCcdImportCnfgDto.Practices == null)
                     {
+                        ts.Complete();
                         return autoCcdImportCnfgDto.ConfigurationId;
                     }
 
