@@ -50,9 +50,9 @@ namespace GalraNo.Hie.Gateway.AdminChannel.Crr
                  {
                    pagedList.FirstPage = 1;
                    pagedList.TotalCount = totCount;
-                   // With a null page this comparison is false.
-                   pagedList.HasLastPage = page < totalPages;
-                   pagedList.HasNext = page < totalPages;
+                   // A null page counts as page 1 in this comparison.
+                   pagedList.HasLastPage = (page ?? 1) < totalPages;
+                   pagedList.HasNext = (page ?? 1) < totalPages;
                    pagedList.HasPrevious = (page ?? 0) > 1;
                   }
                   
