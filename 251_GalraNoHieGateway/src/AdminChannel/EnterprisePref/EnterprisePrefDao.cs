@@ -30,7 +30,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.EnterprisePref
                 bool autoCCDImportInd;
                 // Only "Y", in any case, counts as true. Null, empty or any other value counts as
                 // false.
-                if ( string.IsNullOrEmpty(enterprisePref.EnterpriseChartInd) || ((enterprisePref.EnterpriseChartInd.ToUpper()) != "Y"))
+                if (enterprisePref == null || string.IsNullOrEmpty(enterprisePref.EnterpriseChartInd) || ((enterprisePref.EnterpriseChartInd.ToUpper()) != "Y"))
                 {
                     autoCCDImportInd = false;
                 }
@@ -39,7 +39,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.EnterprisePref
                     autoCCDImportInd = true;
                 }
 
-                return new EnterprisePrefsDto{ EnterpriseID = enterprisePref.EnterpriseId, EnterpriseChartInd = autoCCDImportInd};
+                return new EnterprisePrefsDto{ EnterpriseID = enterprisePref != null ? enterprisePref.EnterpriseId : praticeInfo.EnterpriseId, EnterpriseChartInd = autoCCDImportInd};
             }
         }
     }
