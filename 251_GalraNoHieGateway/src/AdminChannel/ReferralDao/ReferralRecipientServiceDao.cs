@@ -365,7 +365,7 @@ namespace GalraNo.Hie.Gateway.AdminChannel.ReferralDao
                 // The next id is the numeric maximum plus one, zero-padded to four digits: "0041"
                 // gives 42, which becomes "0042". PadLeft never truncates, so 10000 stays five
                 // digits. Every existing id must be numeric text, or Convert.ToInt32 throws.
-                var identity = Convert.ToInt32(context.ExternalPractice.Select(p => p.ExternalPracticeId).Max()) + 1;
+                var identity = context.ExternalPractice.Select(p => p.ExternalPracticeId).ToList().Select(id => Convert.ToInt32(id)).DefaultIfEmpty(0).Max() + 1;
                 practice.ExternalPracticeId = identity.ToString().PadLeft(4, '0');
 
                 if (!string.IsNullOrEmpty(practice.Phone))
