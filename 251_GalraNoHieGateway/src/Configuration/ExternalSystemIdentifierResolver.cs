@@ -55,7 +55,13 @@ namespace GalraNo.Hie.Gateway.Configuration
             }
 
             string rhioId;
-            if (!this.pairs.TryGetValue(extSysId, out rhioId))
+            bool found;
+            lock (this.pairsLock)
+            {
+                found = this.pairs.TryGetValue(extSysId, out rhioId);
+            }
+
+            if (!found)
             {
                 // On a cache miss the configuration file is read again; only ids that are found
                 // get cached, so unknown ids reread the file on every call.
@@ -108,12 +114,16 @@ namespace GalraNo.Hie.Gateway.Configuration
 
         private void AddNewExternalSystemIdRhioPair(int externalSystemId, string rhioId)
         {
-            // Dictionary.Add throws on a duplicate key, which can happen if two threads miss on
-            // the same id together.
-            this.pairs.Add(externalSystemId, rhioId);
+            // Two threads may miss on the same id together, so the entry is set rather than added.
+            lock (this.pairsLock)
+            {
+                this.pairs[externalSystemId] = rhioId;
+            }
         }
 
         #endregion
+
+        private readonly object pairsLock = new object();
 
         private Dictionary<int, string> pairs;
     }
