@@ -146,12 +146,15 @@ namespace GalraNo.Hie.Gateway.Configuration
             catch (Exception ex)
             {
                 // Only this exact message falls back to the default logger; any other failure,
-                // including the missing-logger exception above, is swallowed and null is returned,
-                // so callers may get a null logger.
+                // including the missing-logger exception above, is rethrown.
                 if (ex.Message == "Rhio not found in operation context")
                 {
                     // The Rhio is missing so just return the default one
                     logger = GetDefaultLogger();
+                }
+                else
+                {
+                    throw;
                 }
             }
 
