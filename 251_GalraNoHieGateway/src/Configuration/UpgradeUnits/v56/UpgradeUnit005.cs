@@ -85,13 +85,19 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v56
                     { DateStarted = startdate, DateEnded = DateTime.Now };
             }
 
-            // A new endpointBehaviors element is always appended, even when one already exists
-            // under behaviors.
-            bindings.Add(new XElement("endpointBehaviors",
+            // The behavior goes into the existing endpointBehaviors element, which is created
+            // under behaviors only when none exists.
+            var endpointBehaviors = bindings.Element("endpointBehaviors");
+            if (endpointBehaviors == null)
+            {
+                endpointBehaviors = new XElement("endpointBehaviors");
+                bindings.Add(endpointBehaviors);
+            }
+            endpointBehaviors.Add(
                 new XElement("behavior",
                     new XAttribute("name", "restBehavior"),
                     new XElement("webHttp")
-                ))
+                )
             );
             return new UpgradeActivity(ActivityIndicator.Success, 0.82,
                 "Added restBehavior to behaviors collection")
