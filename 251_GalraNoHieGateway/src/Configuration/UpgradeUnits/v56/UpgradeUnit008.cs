@@ -67,7 +67,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v56
                 new XElement("behavior",
                     new XAttribute("name","XdrHttpBehavior"),
                     new XElement("serviceDebug",
-                        new XAttribute("includeExceptionDetailInFaults", "true"))));
+                        new XAttribute("includeExceptionDetailInFaults", "false"))));
 
             return UpgradeActivity(ActivityIndicator.Success, "Added new service behavior for XDR.", start);
         }
