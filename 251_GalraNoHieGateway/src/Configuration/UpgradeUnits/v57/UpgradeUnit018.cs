@@ -69,9 +69,9 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
 
             DateTime DateStarted = DateTime.Now;
             var rhioId = rhioNode.XPathSelectElement("Id").Value;
-            // Because the path starts with "//", it searches the whole document rather than just
-            // this Rhio. With several Rhios, each pass finds the same first V2/AdtType.
-            var adtTypeElement = rhioNode.XPathSelectElement("//V2/AdtType");
+            // Because the path starts with ".//", it searches only within this Rhio.
+            // With several Rhios, each pass finds that Rhio's own V2/AdtType.
+            var adtTypeElement = rhioNode.XPathSelectElement(".//V2/AdtType");
 
             // A missing V2 AdtType is a warning, not an error, so the upgrade goes on.
             if (adtTypeElement == null)
