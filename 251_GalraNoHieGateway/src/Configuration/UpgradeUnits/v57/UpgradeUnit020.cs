@@ -69,7 +69,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
         {
             var dateAction = DateTime.Now;
 
-            var crossCommunityElement = xdsConfigElement.XPathSelectElement("CrossCommunity");
+            var crossCommunityElement = xdsConfigElement?.XPathSelectElement("CrossCommunity");
             // A Rhio without a CrossCommunity element is skipped and adds no activity.
             if (crossCommunityElement.IsNullOrEmpty())
             {
