@@ -37,14 +37,13 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
             for (var i = 0; i < nodes.Count; i++)
             {
                 var node = nodes[i];
-                // The path starts with //, so it searches the whole document, not just this node;
-                // every Security node therefore sees the document's first CertificatePath.
-                var temp = node.XPathSelectElement("//CertificatePath");
+                // The path starts with .//, so it searches only within this Security node.
+                var temp = node.XPathSelectElement(".//CertificatePath");
 
                 if (temp != null)
                 {
                     string certName = null;
-                    var certPath = node.XPathSelectElement("//CertificatePath").Value;
+                    var certPath = temp.Value;
                     if (File.Exists(certPath))
                     {
                         var localRhioCertificate = new X509Certificate2(certPath);
