@@ -38,6 +38,10 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
                     new XElement("Thumprint")
                     );
                 var targetCn = security.XPathSelectElement("TargetCn");
+                if (targetCn == null)
+                {
+                    continue;
+                }
                 // The copy is added to Security, the parent of TargetCn, and then the original
                 // TargetCn is removed so only the nested copy remains.
                 if (targetCn.Parent != null)
