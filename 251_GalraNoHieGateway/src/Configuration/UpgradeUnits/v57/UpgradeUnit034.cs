@@ -187,10 +187,10 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
             {
                 var issuerName = security.XPathSelectElement("RemoteCertificateDetails/IssuerName");
                 // Example: for the issuer "CN=Test CA, O=Org", splitting on commas gives "CN=Test
-                // CA", which becomes "Test CA". An issuer with no CN part makes FirstOrDefault
-                // return null and the Replace call throws.
+                // CA", which becomes "Test CA". An issuer with no CN part keeps the full issuer
+                // name.
                 var X509Name = certificate.IssuerName.Name.Split(',');
-                issuerName.Value = X509Name.Where(c => c.Contains("CN=")).Select(p => p).FirstOrDefault().Replace("CN=", string.Empty).Trim();
+                issuerName.Value = (X509Name.Where(c => c.Contains("CN=")).Select(p => p).FirstOrDefault() ?? certificate.IssuerName.Name).Replace("CN=", string.Empty).Trim();
                 security.XPathSelectElement("RemoteCertificateDetails/Thumprint").Value = certificate.Thumbprint.Trim();
             }
             // A TargetCn that already has a value is kept; the resolved host name fills only an
