@@ -483,11 +483,10 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
                     var attributeValue = userCategory.DescendantsAnyNs("AttributeValue").FirstOrDefault();
                     if (attributeValue != null)
                     {
-                        // Descendants returns every level, so nested elements are added both as
-                        // copies under their own parent and again as direct children of
-                        // UserCategory; the elements are copied since they still have a parent
-                        // when added.
-                        attributeValue.Descendants().ForEach(userCategory.Add);
+                        // Nodes returns only the direct children, text included, so each is added
+                        // once under UserCategory with its own subtree; the nodes are copied since
+                        // they still have a parent when added.
+                        attributeValue.Nodes().ForEach(userCategory.Add);
                         // AttributeValue is removed after its contents are copied up, leaving them
                         // directly under UserCategory.
                         attributeValue.Remove();
