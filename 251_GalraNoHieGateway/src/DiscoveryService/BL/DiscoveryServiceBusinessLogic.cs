@@ -43,9 +43,9 @@ namespace GalraNo.Hie.Gateway.DiscoveryService.BL
                 return "Unknown";
             }
 
-            // AbsolutePath keeps forward slashes and escaped characters such as %20, so it relies
-            // on the loader accepting that form.
-            string assemblyPath = string.Format("{0}\\GalraNo.Hie.Gateway.dll", uri.AbsolutePath);
+            // LocalPath unescapes characters such as %20 and yields a native file path for the
+            // loader.
+            string assemblyPath = string.Format("{0}\\GalraNo.Hie.Gateway.dll", uri.LocalPath);
 
             // LoadFrom throws when the file is absent rather than returning null.
             var assembly = Assembly.LoadFrom(assemblyPath);
