@@ -197,6 +197,7 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.BL
             this.RhioLogger.Trace("NG BL: SetDeliveryHieSubSetStatus: transactionId '{0}'; status {1}.".FormatString(transactionId, mdnStatus));
 
             Guid orderId = default(Guid);
+            bool statusRecorded = false;
             // A transaction id takes precedence over the package id; the package id is used only
             // when no transaction id is given, and when both are empty nothing is recorded and
             // orderId stays empty.
@@ -213,6 +214,8 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.BL
                     {
                         RhioLogger.Warning("There are no evidence of successful delivery of the document in sequence '{0}'. Will set delivery to failed.".FormatString(transactionId));
                         dao.SetDeliveryHieDocumentStatus(transactionId, MdnStatus.Failure.ToString(), coments, userId);
+                        mdnStatus = MdnStatus.Failure;
+                        statusRecorded = true;
                     }
                 }
                 else
@@ -232,12 +235,16 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.BL
                     if (insertStatus)
                     {
                         this.dao.SetDeliveryHieDocumentStatus(transactionId, mdnStatus.ToString(), coments, userId);
+                        statusRecorded = true;
                     }
                 }
                 
-                // The order is looked up even when no status was inserted, so the referral status
-                // below may still be set from mdnStatus.
-                orderId = this.dao.GetOrderIdForMsgPackage(transactionId);
+                // The order is looked up only when a status was recorded, so the referral status
+                // below follows the document status.
+                if (statusRecorded)
+                {
+                    orderId = this.dao.GetOrderIdForMsgPackage(transactionId);
+                }
             }
             else if (packageId != Guid.Empty)
             {
