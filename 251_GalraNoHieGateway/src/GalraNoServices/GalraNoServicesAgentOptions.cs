@@ -16,7 +16,7 @@ namespace GalraNo.Hie.Gateway.GalraNoServices
         {
             // Every new options instance starts with this time zone value, which a caller may
             // overwrite through either indexer.
-            this["Time_Zone"] = new NGValue("Default Behavior");
+            this["Time_Zone"] = new NGValue("Default Behavior").Value;
         }
 
         /// <summary>
