@@ -1,3 +1,4 @@
+using System.Security;
 using GalraNo.Core.Extensions;
 using GalraNo.Hie.Core;
 using GalraNo.Hie.Gateway.Contracts.GalraNoServices.DataContracts;
@@ -22,9 +23,9 @@ namespace GalraNo.Hie.Gateway.GalraNoServices.Mappers
             if (source.UserContext != null
                 && !source.UserContext.PracticeId.IsNullOrEmpty())
             {
-                // The practice id goes into the XML as it is, without escaping. For example "42"
+                // The practice id goes into the XML with XML special characters escaped. For example "42"
                 // gives "<parameters><practiceID>42</practiceID></parameters>".
-                businessObject.Parameters = "<parameters><practiceID>{0}</practiceID></parameters>".FormatString(source.UserContext.PracticeId);
+                businessObject.Parameters = "<parameters><practiceID>{0}</practiceID></parameters>".FormatString(SecurityElement.Escape(source.UserContext.PracticeId));
             }
             return businessObject;
         }
