@@ -87,13 +87,18 @@ namespace GalraNo.Hie.Gateway.HpdServices
                 var relationshipsRequest = new HpdGetRelationshipsRequest { HpdDn = response.Value.DistinguishedName };
                 HpdGetRelationshipsResponse relationshipsResponse = hpdExternalServices.MapAndQuery<HpdGetRelationshipsResponse, HpdGetRelationshipsRequest>(relationshipsRequest);
 
-                // Only Failed stops here; any other non-success status continues into the loop
-                // below.
+                // Only Failed stops here; any other non-success status continues, and a missing
+                // relationship list returns the provider as found.
                 if (relationshipsResponse.Status == ServiceStatus.Failed)
                 {
                     RhioLogger.Error("Getting HPD Provider by DN failed, reason: {0}".FormatStr(relationshipsResponse.Message));
                     response.Status = ServiceStatus.Failed;
                     response.Message = relationshipsResponse.Message;
+                    return response;
+                }
+
+                if (relationshipsResponse.Value == null)
+                {
                     return response;
                 }
 
