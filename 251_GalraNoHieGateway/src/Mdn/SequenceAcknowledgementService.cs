@@ -171,7 +171,14 @@ namespace GalraNo.Hie.Gateway.Mdn
             // The sequence id is registered before sending so the broker is already waiting when
             // the acknowledgement arrives.
             ackBroker.RegisterSequenceId(RhioLogger, request.SequenceId);
-            communicator.Communicate(RhioConfig.Xds.Mdn.Security, arg => channel.Request(arg), RhioLogger, msg);
+            try
+            {
+                communicator.Communicate(RhioConfig.Xds.Mdn.Security, arg => channel.Request(arg), RhioLogger, msg);
+            }
+            finally
+            {
+                channel.Abort();
+            }
             var syncReceived = ackBroker.GetAck();
             // If the broker reports no acknowledgement, the status is PendingDelivery rather than
             // a failure.
@@ -192,7 +199,14 @@ namespace GalraNo.Hie.Gateway.Mdn
                 GetMdnBehaviors,
                 WSMessageEncoding.Mtom);
             ackBroker.RegisterSequenceId(RhioLogger, request.SequenceId);
-            communicator.Communicate(RhioConfig.Xds.Mdn.Security, arg => channel.Request(arg), RhioLogger, msg);
+            try
+            {
+                communicator.Communicate(RhioConfig.Xds.Mdn.Security, arg => channel.Request(arg), RhioLogger, msg);
+            }
+            finally
+            {
+                channel.Abort();
+            }
         }
 
         /// <summary>
