@@ -92,6 +92,7 @@ namespace GalraNo.Hie.Gateway.PatientServices.BusinessLogic
             PrpaIn201305Uv02Request query = null;
 
             var result = new PdqSupplierResultsBo();
+            var success = false;
 
             try
             {
@@ -117,6 +118,7 @@ namespace GalraNo.Hie.Gateway.PatientServices.BusinessLogic
                 var pdqSupplier = new MapComposite<PrpaIn201306Uv02Response, PixV3>(response, v3Config);
                 result = mapperRegistry.Map<PdqSupplierResultsBo>(pdqSupplier);
                 result.Ack = findPatientAck;
+                success = true;
                 return result;
             }
             catch (Exception e)
@@ -127,10 +129,10 @@ namespace GalraNo.Hie.Gateway.PatientServices.BusinessLogic
             finally
             {
                 // This runs on success, on an error acknowledgement and on an exception, and
-                // always passes true as the success flag. On the early error return, result is the
+                // passes true as the success flag only on success. On the early error return, result is the
                 // fresh object built at the start, not the one returned. If mapping throws, query
                 // may still be null here.
-                auditLogic.AuditFindPatient(true, userContext, result.PatientCollection, query);
+                auditLogic.AuditFindPatient(success, userContext, result.PatientCollection, query);
             }
         }
 
