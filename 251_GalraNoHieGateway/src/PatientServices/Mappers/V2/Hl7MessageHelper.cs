@@ -293,12 +293,12 @@ namespace GalraNo.Hie.Gateway.PatientServices.Mappers.V2
                 {
                     id = string.Format("{0}:{1}", phoneWork.GetElementAt("ID").Value,
                         phoneWork.GetElementAt("Type").Value);
-                    if (id.ToUpper().Equals("WPN:PH"))
+                    if (!id.ToUpper().Equals("WPN:PH"))
                     {
-                        // phoneValue is not reset for each entry, so a work entry that is not
-                        // WPN:PH carries the previous number forward.
-                        phoneValue = new NGValue(phoneWork.GetElementAt("CityCode").Value + phoneWork.GetElementAt("PhoneNumber").Value).GetNGPhone();
+                        // A work entry that is not WPN:PH is not returned.
+                        continue;
                     }
+                    phoneValue = new NGValue(phoneWork.GetElementAt("CityCode").Value + phoneWork.GetElementAt("PhoneNumber").Value).GetNGPhone();
 
                     var extension = !string.IsNullOrEmpty(phoneWork.GetElementAt("Extension").Value)
                         ? phoneWork.GetElementAt("Extension").Value
