@@ -107,11 +107,11 @@ namespace GalraNo.Hie.Gateway.PatientServices.Mappers.V2
             qryRoot.GetElementAt("QRFMeditech/WhereSubjectFilter").SetEncodedValue("EPI");
             IMessageElement otherQryData = qryRoot.GetElementAt("QRFMeditech/OtherQRYSubjectFilter").AppendElement();
 
-            // Name parts are uppercased before sending. A null Last, First or Middle name throws
-            // here, since ToUpper runs before the empty check.
-            SetValueNotEmpty(otherQryData.GetElementAt("LastName"), source.PatientFilter.NameInfo.Last.ToUpper());
-            SetValueNotEmpty(otherQryData.GetElementAt("FirstName"), source.PatientFilter.NameInfo.First.ToUpper());
-            SetValueNotEmpty(otherQryData.GetElementAt("MiddleName"), source.PatientFilter.NameInfo.Middle.ToUpper());
+            // Name parts are uppercased before sending. A null Last, First or Middle name is
+            // treated as empty and left unset.
+            SetValueNotEmpty(otherQryData.GetElementAt("LastName"), (source.PatientFilter.NameInfo.Last ?? "").ToUpper());
+            SetValueNotEmpty(otherQryData.GetElementAt("FirstName"), (source.PatientFilter.NameInfo.First ?? "").ToUpper());
+            SetValueNotEmpty(otherQryData.GetElementAt("MiddleName"), (source.PatientFilter.NameInfo.Middle ?? "").ToUpper());
             SetValueNotEmpty(otherQryData.GetElementAt("Type"), "S");
             SetValueNotEmpty(otherQryData.GetElementAt("Sex"), source.PatientFilter.Sex);
             SetValueNotEmpty(otherQryData.GetElementAt("Birthday"), birthday);
