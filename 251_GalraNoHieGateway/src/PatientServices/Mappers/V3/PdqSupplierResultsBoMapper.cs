@@ -123,10 +123,10 @@ namespace GalraNo.Hie.Gateway.PatientServices.Mappers.V3
 					if(otherID.id != null){
 						foreach(var id in otherID.id)
 						{
-							// Tests the first id of the entry on every pass, so a matching entry
-							// calls GetPatientSSN once per id it holds; the result is the same
+							// Tests each id of the entry, so an entry calls GetPatientSSN once
+							// per SSN id it holds; the result is the same
 							// each time.
-							if(string.Compare(otherID.id[0].root, Constants.SsnAssigningAuthorityOid, StringComparison.OrdinalIgnoreCase) == 0)
+							if(string.Compare(id.root, Constants.SsnAssigningAuthorityOid, StringComparison.OrdinalIgnoreCase) == 0)
 							{
 								GetPatientSSN(otherID, ref patient);
 							}
