@@ -63,7 +63,8 @@ namespace GalraNo.Hie.Gateway.PatientServices
             }
             catch (Exception ex)
             {
-                // Only the exception message is returned; the stack trace is not logged here.
+                // The full exception is logged; the caller receives the resource message.
+                RhioLogger.Error("Failed to find Patient: '{0}'".FormatStr(ex.ToString()));
                 return new FindPatientResponse(ServiceStatus.Failed, Messages.UnexpectedError.FormatStr(ex.Message));
             }
         }
