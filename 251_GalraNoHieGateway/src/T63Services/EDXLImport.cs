@@ -268,9 +268,11 @@ namespace GalraNo.Hie.Gateway.T63Services
 
             foreach (var address in addresses)
             {
-                // An address without '^' makes IndexOf return -1, and Substring throws, which
-                // aborts the whole message.
-                string providerNpi = address.Trim().Substring(0, address.Trim().IndexOf('^'));
+                // An address without '^' (including an empty entry) is skipped.
+                int caretIndex = address.Trim().IndexOf('^');
+                if (caretIndex < 0)
+                    continue;
+                string providerNpi = address.Trim().Substring(0, caretIndex);
                 var providerId = Lookup.GetProviderGuidFromNpi(agentInfo, providerNpi);
                 if (providerId == Guid.Empty)
                 {
