@@ -460,13 +460,13 @@ namespace GalraNo.Hie.Gateway.XdrServices.BL
 
         private static string GetAuthorNames(List<AuthorBo> authors)
         {
-            // Only the first author is checked for a Person. A later author with a null Person
-            // would make ParseProviderName throw.
+            // Only the first author is checked for a Person. Later authors with a null Person
+            // are skipped.
             if (authors.IsNullOrEmpty() || authors[0].Person == null)
             {
                 return null;
             }
-            return authors.Select(author => ParseProviderName(author.Person)).ToSeperatedString(";");
+            return authors.Where(author => author.Person != null).Select(author => ParseProviderName(author.Person)).ToSeperatedString(";");
         }
 
         private static string GetAuthorInstitution(List<AuthorBo> authors)
@@ -677,9 +677,16 @@ namespace GalraNo.Hie.Gateway.XdrServices.BL
 
         private void AdjustFormatCode(SubmissionSetBo submissionSetBo)
         {
-            // When TypeCodeBo is null, the lambda dereferences it and throws. A code that is only
+            // When TypeCodeBo is null, a new code is created. A code that is only
             // blank is replaced by the MIME type.
-            submissionSetBo.DocumentBos.Where(doc => doc.TypeCodeBo == null || string.IsNullOrWhiteSpace(doc.TypeCodeBo.Code)).ForEach(doc => doc.TypeCodeBo.Code = doc.MimeType);
+            submissionSetBo.DocumentBos.Where(doc => doc.TypeCodeBo == null || string.IsNullOrWhiteSpace(doc.TypeCodeBo.Code)).ForEach(doc =>
+                {
+                    if (doc.TypeCodeBo == null)
+                    {
+                        doc.TypeCodeBo = new XdsCodeBo();
+                    }
+                    doc.TypeCodeBo.Code = doc.MimeType;
+                });
 
             foreach (var documentBo in submissionSetBo.DocumentBos.Where(documentBo =>
                                                                          !documentBo.Content.IsNullOrEmpty() && !string.IsNullOrWhiteSpace(documentBo.MimeType) && documentBo.MimeType.EndsWith("/xml", StringComparison.InvariantCultureIgnoreCase) &&
@@ -931,11 +938,9 @@ namespace GalraNo.Hie.Gateway.XdrServices.BL
 
             public int GetHashCode(string[] obj)
             {
-                var xdsPatient = mapper.Map(obj);
-                // Fields that the equality check treats as wildcards still feed the hash. Records
-                // that are equal but have blanks in different places can hash differently and then
-                // never be compared.
-                return xdsPatient.FirstName.GetHashCodeIfNotNull() ^ xdsPatient.LastName.GetHashCodeIfNotNull() ^ xdsPatient.BirthDate.GetHashCodeIfNotNull() ^ xdsPatient.GenderCode.GetHashCodeIfNotNull();
+                // Every field can act as a wildcard in the equality check, so all records share
+                // one hash and are always compared through Equals.
+                return 0;
             }
         }
     }
