@@ -259,6 +259,8 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.BusinessLogic
                 pendingResponseBos.AddRange(docResponse);
 
                 this.RhioLogger.Error(registryError);
+
+                return null;
             }
 
             return result;
