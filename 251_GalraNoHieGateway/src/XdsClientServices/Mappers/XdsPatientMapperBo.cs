@@ -7,19 +7,19 @@ namespace GalraNo.Hie.Gateway.XdsClientServices.Mappers
     public class XdsPatientMapperBo : NullAwareMapper<XdsPatient, XdsPatientBo>
     {
         /// <summary>
-        /// Null sources are handled by the base class, but a null Address on a non-null patient
-        /// throws here, unlike the reverse mapper, which supplies an empty one.
+        /// Null sources are handled by the base class, and a null Address on a non-null patient
+        /// maps to an empty one here, like the reverse mapper.
         /// </summary>
         protected override XdsPatientBo MapInternal(XdsPatient source)
         {
             return new XdsPatientBo(source.Id, source.FirstName, source.LastName, source.BirthDate, source.GenderCode,
                 new AddressBo
                     {
-                        AddressLine = source.Address.AddressLine,
-                        City = source.Address.City,
-                        Country = source.Address.Country,
-                        State = source.Address.State,
-                        ZipCode = source.Address.ZipCode
+                        AddressLine = source.Address?.AddressLine,
+                        City = source.Address?.City,
+                        Country = source.Address?.Country,
+                        State = source.Address?.State,
+                        ZipCode = source.Address?.ZipCode
                     });
         }
     }
