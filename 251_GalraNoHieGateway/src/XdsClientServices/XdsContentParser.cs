@@ -60,7 +60,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
 
         public void LoadContent(byte[] content)
         {
-            Encoding encoding = Encoding.Default;
+            Encoding encoding = Encoding.UTF8;
             string xmlContent = encoding.GetString(content);
 
             ccdDom = new EZDom();
@@ -151,7 +151,7 @@ namespace GalraNo.Hie.Gateway.XdsClientServices
             {
                 "PID-3|{0}".FormatStr(domainPatientId),
                 "PID-5|{0}^{1}^^^".FormatStr(patient.LastName, patient.FirstName),
-                "PID-7|{0}".FormatStr(patient.BirthTime),
+                "PID-7|{0}".FormatStr(patient.BirthTime.ToString("yyyyMMdd", CultureInfo.InvariantCulture)),
                 "PID-8|{0}".FormatStr(patient.GenderCode),
                 "PID-11|{0}^^{1}^{2}^{3}^{4}".FormatStr(patient.Address.AddressLine, 
                         patient.Address.City, patient.Address.State, patient.Address.ZipCode, 
