@@ -234,16 +234,16 @@ namespace GalraNo.iFX.Proxy
             // The factory must exist before Channel is read, because the getter creates the
             // channel from Factory.
             Factory = CreateFactory(baseAddress, callTimeout, maxMessageSize);
-            IContextChannel channel = (IContextChannel)Channel;
-            // The operation timeout is set per channel. A channel recreated later by the Channel
-            // getter after a fault does not get this value.
-            channel.OperationTimeout = callTimeout;
-            // Credentials are set after the channel has been created.
+            // Credentials are set before the channel is created, while the factory is still writable.
             if (credentials!= null)
             {
                 Factory.Credentials.UserName.UserName = credentials.Username;
                 Factory.Credentials.UserName.Password = credentials.Password;
             }
+            IContextChannel channel = (IContextChannel)Channel;
+            // The operation timeout is set per channel. A channel recreated later by the Channel
+            // getter after a fault does not get this value.
+            channel.OperationTimeout = callTimeout;
 
             Factory.Faulted += Factory_Faulted;
         }
@@ -366,19 +366,28 @@ namespace GalraNo.iFX.Proxy
         protected bool InterfaceFilter(Type i, object filterCriteria)
         {
             MethodFilterCriteria filterAttribute = (MethodFilterCriteria)filterCriteria;
-            // The overload is matched by the arguments' runtime types; a null argument throws
-            // inside GetType, and a subtype argument may match no signature.
-            if (i.GetMethod(filterAttribute.Operation, filterAttribute.Args == null ? Type.EmptyTypes : filterAttribute.Args.Select(a => a.GetType()).ToArray()) != null)
+            // The overload is matched as FindMethod matches it.
+            if (MatchMethod(i, filterAttribute.Operation, filterAttribute.Args) != null)
             {
                 return true;
             }
             return false;
         }
+        private static bool ArgsMatch(ParameterInfo[] parameters, object[] args)
+        {
+            return parameters.Length == args.Length && parameters.All(p => args[p.Position] == null
+                ? !p.ParameterType.IsValueType || Nullable.GetUnderlyingType(p.ParameterType) != null
+                : p.ParameterType.IsAssignableFrom(args[p.Position].GetType()));
+        }
+        private static MethodInfo MatchMethod(Type i, string operation, object[] args)
+        {
+            return args == null ? i.GetMethod(operation, Type.EmptyTypes) : (args.Contains(null) ? null : i.GetMethod(operation, args.Select(a => a.GetType()).ToArray())) ?? i.GetMethods().FirstOrDefault(m => m.Name == operation && ArgsMatch(m.GetParameters(), args));
+        }
         protected System.Reflection.MethodInfo FindMethod(string operation, params object[] args)
         {
-            // Null args selects the parameterless overload. The lookup uses the exact runtime
-            // types, so a derived argument type may not find the method.
-            MethodInfo methodInfo = typeof(I).GetMethod(operation, args == null ? Type.EmptyTypes : args.Select(a => a.GetType()).ToArray());
+            // Null args selects the parameterless overload. An exact runtime type match is tried
+            // first, then any overload whose parameters accept the arguments.
+            MethodInfo methodInfo = MatchMethod(typeof(I), operation, args);
             if (methodInfo == null)
             {
                 // Builds the error text from the argument type names; this throws instead when
