@@ -452,7 +452,7 @@ namespace GalraNo.GaldaRel.JALNOTIA.Appointments
         /// delete_ind = 'Y'.
         /// </summary>
         private const string SQL_SELECT_BY_ID = @"SELECT
-                x.evaluation_id, x.person_id, x.appointment_id
+                x.evaluation_id, x.person_id, x.appointment_id, x.timezone
                 FROM ngweb_appointment_xref  x
                 WHERE x.evaluation_id = @evaluation_id
                 AND x.delete_ind = 'N'";
@@ -462,7 +462,7 @@ namespace GalraNo.GaldaRel.JALNOTIA.Appointments
         /// match the column type.
         /// </summary>
         private const string SQL_SELECT_BY_ID_AND_PERSON = @"SELECT
-                x.evaluation_id, x.person_id, x.appointment_id
+                x.evaluation_id, x.person_id, x.appointment_id, x.timezone
                 FROM ngweb_appointment_xref  x
                 WHERE x.evaluation_id = @evaluation_id
                 AND x.person_id = @person_id
