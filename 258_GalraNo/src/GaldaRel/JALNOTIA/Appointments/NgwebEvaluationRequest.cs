@@ -368,10 +368,8 @@ namespace GalraNo.GaldaRel.JALNOTIA.Appointments
         public NgwebEvaluationXref LoadEvaluationEmployee(ClientDatabaseConnection cdb)
         {
             NgwebEvaluationXrefCollection evaluationEmployees = new NgwebEvaluationXrefCollection(cdb, EvaluationId, EvaluationPersonIndicators.Employee);
-            // Index 0 is read without checking Count, so a request with no employee
-            // cross-reference either fails here or returns whatever the collection indexer gives
-            // for an empty list.
-            return evaluationEmployees[0];
+            // A request with no employee cross-reference has no employee, so null is returned.
+            return evaluationEmployees.Count > 0 ? evaluationEmployees[0] : null;
         }
 
         #region System Properties
@@ -1285,10 +1283,6 @@ namespace GalraNo.GaldaRel.JALNOTIA.Appointments
                         // already saved as booked.
                         NgwebAppointmentXref.ExportRequestDataToAppoitments(cdb, EvaluationId, user);
                     }
-
-                    // This Complete call runs whether or not the save succeeded, before success is
-                    // checked.
-                    transaction.Complete();
 
                     if (success)
                     {
