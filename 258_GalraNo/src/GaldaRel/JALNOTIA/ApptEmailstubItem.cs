@@ -337,9 +337,9 @@ namespace GalraNo.GaldaRel.JALNOTIA
 
             foreach (DictionaryEntry xmlField in fields)
             {
-                // Values are written without XML escaping, so a name or location holding '<' or
-                // '&' yields malformed markup; a null value would throw here.
-                buffer.AppendFormat("<{0}>{1}</{0}>\r\n", xmlField.Key, xmlField.Value.ToString());
+                // Values are XML-escaped, so a name or location holding '<' or '&' stays well
+                // formed; a null value would throw here.
+                buffer.AppendFormat("<{0}>{1}</{0}>\r\n", xmlField.Key, System.Security.SecurityElement.Escape(xmlField.Value.ToString()));
             }
 
             buffer.Append("</" + rootNodeName + ">");
