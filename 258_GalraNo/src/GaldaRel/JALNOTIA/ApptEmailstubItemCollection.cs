@@ -29,7 +29,7 @@ namespace GalraNo.GaldaRel.JALNOTIA
         //----------------------------------------------------------------------------------
         private const string MSSQL_RESCHEDULED_APPT = @"select 2 as EMAILSTUB_TYPE, apptxref.evaluation_id, req.ain, appt.person_id as NG_ID, p.ssn, 
             p.first_name + ' ' + p.last_name as name, p.other_id_number as OTHER_ID, e.event as appt_type,
-            CONVERT(CHAR(10),appt_date,101) as appt_date, appt.begintime,
+            CONVERT(CHAR(10),CONVERT(DATETIME,appt_date,112),101) as appt_date, appt.begintime,
             l.location_name + ' - ' + l.address_line_1 + ' ' + l.address_line_2 + ' ' + l.city + ' ' + l.state + ' ' + l.zip as location
             from ngweb_appointment_xref apptxref inner join appointments appt on apptxref.appointment_id = appt.appt_id
             and appt.delete_ind = 'N' and apptxref.delete_ind ='N' and appt.resched_ind= 'N' and appt.cancel_ind = 'N'
@@ -58,7 +58,7 @@ namespace GalraNo.GaldaRel.JALNOTIA
         private const string MSSQL_CANCELLED_APPT = @"select 3 as EMAILSTUB_TYPE, apptxref.evaluation_id, req.ain, appt.person_id as NG_ID, p.ssn,
             p.first_name + ' ' + p.last_name as name, p.other_id_number as OTHER_ID, e.EVENT as APPT_TYPE,
             l.location_name + ' - ' + l.address_line_1 + ' ' + l.address_line_2 + ' ' + l.city + ' ' + l.state + ' ' + l.zip as location,
-            CONVERT(CHAR(10),appt_date,101) as appt_date, appt.begintime
+            CONVERT(CHAR(10),CONVERT(DATETIME,appt_date,112),101) as appt_date, appt.begintime
             from ngweb_appointment_xref apptxref inner join appointments appt on apptxref.appointment_id = appt.appt_id
             and appt.delete_ind = 'N' and apptxref.delete_ind ='N' and appt.cancel_ind = 'Y' 
             inner join ngweb_evaluation_req req on apptxref.evaluation_id = req.evaluation_id
@@ -84,7 +84,7 @@ namespace GalraNo.GaldaRel.JALNOTIA
         private const string MSSQL_NOSHOW_APPT = @"select 4 as EMAILSTUB_TYPE, apptxref.evaluation_id, req.ain, appt.person_id as NG_ID, p.ssn,
             p.first_name + ' ' + p.last_name as name, p.other_id_number as OTHER_ID, e.EVENT as APPT_TYPE,
             l.location_name + ' - ' + l.address_line_1 + ' ' + l.address_line_2 + ' ' + l.city + ' ' + l.state + ' ' + l.zip as location,
-            CONVERT(CHAR(10),appt_date,101) as appt_date, appt.begintime
+            CONVERT(CHAR(10),CONVERT(DATETIME,appt_date,112),101) as appt_date, appt.begintime
             from ngweb_appointment_xref apptxref inner join appointments appt on apptxref.appointment_id = appt.appt_id
             and appt.delete_ind = 'N' and apptxref.delete_ind ='N' and appt.appt_kept_ind = 'N' and appt.cancel_ind = 'N' 
             inner join ngweb_evaluation_req req on apptxref.evaluation_id = req.evaluation_id
@@ -109,7 +109,7 @@ namespace GalraNo.GaldaRel.JALNOTIA
         private const string MSSQL_COMPLETED_EVAL_APPT_BY_ID = @"select 1 as EMAILSTUB_TYPE, apptxref.evaluation_id, req.ain, appt.person_id as NG_ID, p.ssn, 
             l.location_name + ' - ' + l.address_line_1 + ' ' + l.address_line_2 + ' ' + l.city + ' ' + l.state + ' ' + l.zip as location,
             p.first_name + ' ' + p.last_name as name, p.other_id_number as OTHER_ID, e.EVENT as APPT_TYPE,
-            CONVERT(CHAR(10),appt_date,101) as appt_date, appt.begintime
+            CONVERT(CHAR(10),CONVERT(DATETIME,appt_date,112),101) as appt_date, appt.begintime
             from ngweb_appointment_xref apptxref inner join appointments appt on apptxref.appointment_id = appt.appt_id
             and appt.delete_ind = 'N' and apptxref.delete_ind ='N' and appt.resched_ind= 'N' and appt.cancel_ind = 'N'
             inner join ngweb_evaluation_req req on apptxref.evaluation_id = req.evaluation_id
