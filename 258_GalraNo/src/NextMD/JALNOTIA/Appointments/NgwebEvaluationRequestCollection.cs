@@ -35,8 +35,8 @@ namespace GalraNo.NextMD.JALNOTIA.Appointments
                 AND delete_ind = 'N' order by date_received desc";
 
         /// <summary>
-        /// The OR binds looser than AND, so rows marked 'R' in stub_processed are returned even
-        /// when delete_ind is not 'N' or date_processed is later than today.
+        /// The OR binds looser than AND, so rows marked 'R' in stub_processed are returned whatever
+        /// their date_processed, but only when delete_ind is 'N'.
         /// </summary>
         const string SQL_ALL_TODAY_COMPLETED_REQUEST = @"SELECT
                 evaluation_id, provider_id, practice_id, nx_practice_id, hro_name, travel_type, travel_date, 
@@ -45,8 +45,8 @@ namespace GalraNo.NextMD.JALNOTIA.Appointments
                 date_received, date_processed, xml_data, location_id, timezone
                 FROM ngweb_evaluation_req 
                 WHERE delete_ind = 'N' and
-                (to_date(to_char(date_processed, 'MM/DD/YYYY'), 'MM/DD/YYYY') <= to_date(TO_CHAR(SYSDATE, 'MM/DD/YYYY'), 'MM/DD/YYYY')
-                and (upper(stub_processed) = 'N' or stub_processed is null)) or upper(stub_processed) = 'R' order by date_processed";
+                ((to_date(to_char(date_processed, 'MM/DD/YYYY'), 'MM/DD/YYYY') <= to_date(TO_CHAR(SYSDATE, 'MM/DD/YYYY'), 'MM/DD/YYYY')
+                and (upper(stub_processed) = 'N' or stub_processed is null)) or upper(stub_processed) = 'R') order by date_processed";
         /// <summary>
         /// SQL Server form of the same query; datediff(day, date_processed, getdate()) &lt;= 0
         /// keeps rows processed today or on a later day, not only earlier ones as in the Oracle
@@ -59,8 +59,8 @@ namespace GalraNo.NextMD.JALNOTIA.Appointments
                 date_received, date_processed, xml_data, location_id, timezone
                 FROM ngweb_evaluation_req 
                 WHERE delete_ind = 'N' and
-                datediff(day,date_processed,getdate())<=0
-                and (upper(stub_processed) = 'N' or stub_processed is null) or upper(stub_processed) = 'R' order by date_processed";
+                (datediff(day,date_processed,getdate())<=0
+                and (upper(stub_processed) = 'N' or stub_processed is null) or upper(stub_processed) = 'R') order by date_processed";
 
         /// <summary>
         /// A request is returned only when its provider and location both match the user's row in
