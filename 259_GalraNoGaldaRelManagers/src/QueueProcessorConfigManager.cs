@@ -13,10 +13,10 @@ namespace GalraNo.GaldaRel.Managers
 {
   /// <summary>
   /// Calls within one session can run at the same time on one instance, and a message is accepted
-  /// whatever its To address. Every public method catches its own exceptions, so callers see no
-  /// fault from these operations.
+  /// whatever its To address. Every public method catches and logs its own exceptions; failures
+  /// of the save operations are then rethrown to the caller.
   /// </summary>
-  [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = true, AddressFilterMode = AddressFilterMode.Any)]
+  [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = false, AddressFilterMode = AddressFilterMode.Any)]
   public class QueueProcessorConfigManager : ManagerBase, IQueueProcessorConfigManager
   {
     #region Default Constructor - <methods>
@@ -118,11 +118,12 @@ namespace GalraNo.GaldaRel.Managers
       catch (Exception ex)
       {
         Logger.Error(Session.LogTargetName, ex.ToString());
+        throw;
       }
     }
 
     /// <summary>
-    /// A null array throws in the loop and is only logged; nothing is saved.
+    /// A null array throws in the loop and is logged and rethrown; nothing is saved.
     /// </summary>
     public void SaveSettings(ZENDAVOConfigEntity[] configSettings)
     {
@@ -143,6 +144,7 @@ namespace GalraNo.GaldaRel.Managers
       catch (Exception ex)
       {
         Logger.Error(Session.LogTargetName, ex.ToString());
+        throw;
       }
     }
 
@@ -186,7 +188,7 @@ namespace GalraNo.GaldaRel.Managers
     }
 
     /// <summary>
-    /// Save failures are only logged and never reported to the caller.
+    /// Save failures are logged and rethrown to the caller.
     /// </summary>
     public void SaveContactInfo(ZENDAVOContactInfo contactInfo)
     {
@@ -204,6 +206,7 @@ namespace GalraNo.GaldaRel.Managers
       catch (Exception ex)
       {
         Logger.Error(Session.LogTargetName, ex.ToString());
+        throw;
       }
     }
 
