@@ -21,13 +21,13 @@ namespace GalraNo.Research.Foothold.Managers
 {
     /// <summary>
     /// One instance serves each client session, and calls within a session may run concurrently, so
-    /// instance state is shared between overlapping calls. Exception details go back to clients in
-    /// faults, and messages are accepted whatever their To address.
+    /// instance state is shared between overlapping calls. Exception details are not sent to clients
+    /// in faults, and messages are accepted whatever their To address.
     /// </summary>
     [ServiceBehavior(
         InstanceContextMode = InstanceContextMode.PerSession,
         ConcurrencyMode = ConcurrencyMode.Multiple,
-        IncludeExceptionDetailInFaults = true,
+        IncludeExceptionDetailInFaults = false,
         AddressFilterMode = AddressFilterMode.Any)]
     public class AppointmentManagerService : ManagerBase, IAppointmentManager
     {
