@@ -309,6 +309,7 @@ namespace GalraNo.EMR.Cache
                 this.bEnterpriseChart = false;
                 this.bBaseEnterpriseChart = false;
                 this.bEnterpriseCase = false;
+                this.bMultiEdit = false;
                 this.bAllowDemoExEdit = false;
                 this.bUseEAD = false;
                 this.bGSMEnabled = false;
@@ -317,6 +318,9 @@ namespace GalraNo.EMR.Cache
                 this.bCachePCharge = false;
                 this.bEnableCaseManInd = false;
                 this.bMyPractice = false;
+                this.bEnableEightDiagsInd = false;
+                this.title_format = string.Empty;
+                this.bUseNGAudit = false;
                 this.medical_sum_cdd_output_path = string.Empty;
                 this.medical_sum_cdd_url = string.Empty;
                 this.bSkipPAQLogin = false;
