@@ -290,7 +290,8 @@ namespace App.Annotations
 			{
 				if (screenDC != IntPtr.Zero)
 				{
-					graphics.ReleaseHdc(screenDC);
+					if (disposing)
+						graphics.ReleaseHdc(screenDC);
 					screenDC = IntPtr.Zero;
 				}
 
