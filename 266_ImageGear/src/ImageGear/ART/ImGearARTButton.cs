@@ -474,14 +474,15 @@ namespace ImageGear.ART
 				Font textFont = displayData.Converter.CreateFont(this.xmlButton.Font, CoordinateConverter.PixelsPerInch);
 
 				//Calculate Text Rectangle
-				Color colorH = displayData.ToColor(this.xmlButton.Opacity, Trim(FillColor.Red * 1.5), 
-					Trim(FillColor.Green * 1.5), Trim(FillColor.Blue * 1.5));
+				IImGearRGBQuad edgeColor = FillColor != null ? FillColor : TextColor;
+				Color colorH = displayData.ToColor(this.xmlButton.Opacity, Trim(edgeColor.Red * 1.5), 
+					Trim(edgeColor.Green * 1.5), Trim(edgeColor.Blue * 1.5));
 				Pen penH = new Pen(colorH, 1);
-				Color colorM = displayData.ToColor(this.xmlButton.Opacity, Trim(FillColor.Red / 2), 
-					Trim(FillColor.Green / 2), Trim(FillColor.Blue / 2));
+				Color colorM = displayData.ToColor(this.xmlButton.Opacity, Trim(edgeColor.Red / 2), 
+					Trim(edgeColor.Green / 2), Trim(edgeColor.Blue / 2));
 				Pen penM = new Pen(colorM, 1);
-				Color colorL = displayData.ToColor(this.xmlButton.Opacity, Trim(FillColor.Red / 4), 
-					Trim(FillColor.Green / 4), Trim(FillColor.Blue / 4));
+				Color colorL = displayData.ToColor(this.xmlButton.Opacity, Trim(edgeColor.Red / 4), 
+					Trim(edgeColor.Green / 4), Trim(edgeColor.Blue / 4));
 				Pen penL = new Pen(colorL, 1);
 
 				RectangleF markTextRect = new RectangleF(0, 0, 0, 0);
