@@ -503,7 +503,7 @@ namespace ImageGear.ART {
         /// Writes this curve into the legacy record format, the reverse of the legacy constructor.
         /// </summary>
         internal override void ExportTo(MarkRecord curve) {
-            curve.BoundsBox = XmlConverter.ToXmlBounds (curve_.Bounds);
+            curve.BoundsBox = XmlConverter.ToXmlBounds (XmlConverter.ToXmlRectangle (Bounds));
             curve.LineColorValue = new ImGearRGBQuad(Color);
             curve.LineWidth = Width;
             curve.LineStyle = (int)Style;
