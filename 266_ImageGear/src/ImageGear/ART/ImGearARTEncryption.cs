@@ -309,9 +309,11 @@ namespace ImageGear.ART
 
             if (markData != null)
             {
+                ImGearROI oldROI = markData.Page.ROI;
                 markData.Page.ROI = markData.Roi;
-				if(this.Password != null && this.Password.Length > 0)
+				if(markData.Password2 != null && markData.Password2.Length > 0)
 					ImGearRasterProcessing.Decrypt(markData.Page, markData.Password2);
+                markData.Page.ROI = oldROI;
                 markData = null;
             }
         }
