@@ -198,7 +198,7 @@ namespace ImageGear.ART
             }
             set
             {
-                CheckAccess(ImGearARTAccessRights.View);
+                CheckAccess(ImGearARTAccessRights.Edit);
                 if (ellipse.Visible != value)
                 {
                     ellipse.Visible = value;
