@@ -114,9 +114,10 @@ namespace ImageGear.ART
             {
                 if ( Page != null )
                 {
-                    // An unknown name gives null, which is then passed to the rights check and to
-                    // Remove.
+                    // An unknown name gives null, and then nothing is removed.
                     ImGearARTGroup group = Page.MarkGroups[ name ];
+                    if ( group == null )
+                        return;
                     validateRights( ImGearARTAccessRights.Delete, group );
                     Remove( group );
                 }
