@@ -72,10 +72,10 @@ namespace ImageGear.ART
 			}
 			else
 				border.Opacity = 255;
-			// In legacy mode this runs whatever isHighlighted is, so every rectangle built by this
-			// constructor is a highlighter there.
+			// In legacy mode this runs whatever isHighlighted is, so the rectangle is a highlighter
+			// there exactly when isHighlighted is true.
 			if (IsLegacyAppearanceModeEnabled)
-				Shape.IsHighlighter = true;
+				Shape.IsHighlighter = isHighlighted;
 		}
 
 		#region "Redirect") 
