@@ -465,7 +465,7 @@ namespace ImageGear.ART
             {
                 CheckAccess(ImGearARTAccessRights.Edit);
                 ImGearARTXMLrgb headFillColor = XmlConverter.ToXmlColor(value);
-                if ((ImGearARTXMLrgb)m_lineMark.Line.Color != headFillColor)
+                if ((ImGearARTXMLrgb)m_lineMark.FillColor != headFillColor)
                 {
                     m_lineMark.FillColor = headFillColor;
                     OnPropertyChanged("HeadFillColor");
