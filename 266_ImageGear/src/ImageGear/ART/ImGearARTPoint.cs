@@ -295,8 +295,8 @@ namespace ImageGear.ART
             if (Color != null)
             {
                 Color brushColor = drawParams.ArgbFromColor(artXML.Opacity, (int)Color.Red, (int)Color.Green, (int)Color.Blue);
-                Pen myPen = new Pen(brushColor, devWidth);
-                g.DrawEllipse(myPen, clientPoint.X, clientPoint.Y, devWidth, devWidth);
+                using (Pen myPen = new Pen(brushColor, devWidth))
+                    g.DrawEllipse(myPen, clientPoint.X, clientPoint.Y, devWidth, devWidth);
             }
         }
 
