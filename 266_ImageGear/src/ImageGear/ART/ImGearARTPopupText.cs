@@ -892,13 +892,14 @@ namespace ImageGear.ART
             {
                 System.Reflection.Assembly myAssembly;
                 myAssembly = Assembly.GetExecutingAssembly();
-                Stream stream = myAssembly.GetManifestResourceStream("ImageGear.ART.resources.TextPopup.img");
-                Image myimg = Image.FromStream(stream);
-
-                IImGearSize imgSize = GetPageSize();
-                Rectangle rect_src = new Rectangle(0, 0, myimg.Width, myimg.Height);
-                Rectangle rect_dest = new Rectangle(deviceAnchor.X - imgSize.cX / 2, deviceAnchor.Y - imgSize.cY / 2, imgSize.cX, imgSize.cY);
-                gr.DrawImage(myimg, rect_dest, rect_src, GraphicsUnit.Pixel);
+                using (Stream stream = myAssembly.GetManifestResourceStream("ImageGear.ART.resources.TextPopup.img"))
+                using (Image myimg = Image.FromStream(stream))
+                {
+                    IImGearSize imgSize = GetPageSize();
+                    Rectangle rect_src = new Rectangle(0, 0, myimg.Width, myimg.Height);
+                    Rectangle rect_dest = new Rectangle(deviceAnchor.X - imgSize.cX / 2, deviceAnchor.Y - imgSize.cY / 2, imgSize.cX, imgSize.cY);
+                    gr.DrawImage(myimg, rect_dest, rect_src, GraphicsUnit.Pixel);
+                }
             }
             
             if (IsOpen)
