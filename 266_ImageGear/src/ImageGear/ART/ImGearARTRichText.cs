@@ -820,7 +820,10 @@ namespace ImageGear.ART
             catch (system.Exception)
             {
                 result = false;
-                EndEdit(pageView);
+                if (pageView is System.Windows.Forms.UserControl)
+                    EndEdit(pageView);
+                else
+                    isEditing = false;
             }
             return result;
         }
