@@ -804,7 +804,7 @@ namespace ImageGear.ART
                 }
 
                 int denominator = AspectDenominatorX;
-                if (ParentGroup.HB.AspectKind == ImGearARTAspectKind.Absolute)
+                if (ParentGroup.HB.AspectKind != ImGearARTAspectKind.Absolute)
                 {
                     IImGearResolution resolution = ParentGroup.HB.Resolution;
                     if (resolution == (IImGearResolution)null) {
