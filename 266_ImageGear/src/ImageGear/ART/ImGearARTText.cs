@@ -1135,6 +1135,9 @@ namespace ImageGear.ART
                     }
                 }
                 graphics.DrawImage(pinImage, pinRect, 0, 0, pinImage.Width, pinImage.Height, GraphicsUnit.Pixel, pinAttributes);
+                pinAttributes.Dispose();
+                pinImage.Dispose();
+                pinStream.Dispose();
             }
 
             object calloutShape = null;
