@@ -303,7 +303,7 @@ namespace GalraNo.Engine.EHR.ProviderApprovalQueue
                 result.AddTaskNotAllowedReason = string.Format(Resources.NoAddTaskDifferentPractice, detailsItemTypeString);
                 result.OpenNotAllowedReason = string.Format(Resources.NoOpenDifferentPractice, detailsItemTypeString);
             }
-            else if (paqItem.ItemType == ItemType.HIEDocument)
+            else if (paqItem.ItemType == ItemType.HIEDocument && result.HasViewPermission && !result.IsRestricted)
             {
                 result.CanAddTask = false;
                 result.AddTaskNotAllowedReason = Resources.NoAddTaskHIEDocuments;
