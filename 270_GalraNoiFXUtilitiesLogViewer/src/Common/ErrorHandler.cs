@@ -61,6 +61,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.Common {
 		}
 
 		public void Dispose() {
+			if(_textLogger == null)
+				return;
 			Logger.StopLogging();
             _textLogger.Dispose();
 			_textLogger = null;
