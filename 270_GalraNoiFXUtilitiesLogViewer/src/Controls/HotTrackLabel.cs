@@ -137,10 +137,9 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls {
         protected override void WndProc(ref Message m) {
             try {
                 ProcessWinMessage(m);
-                base.WndProc(ref m);
             } catch(Exception) {
-                base.WndProc(ref m);
             }
+            base.WndProc(ref m);
         }
 
         public void ProcessWinMessage(Message m) {
