@@ -218,16 +218,13 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
             {
 
                 // Runs before the base so the colours change before MouseMove or MouseLeave is
-                // raised. If it throws, the catch still hands the message to the base.
+                // raised. If it throws, the message still goes to the base.
                 ProcessWinMessage(m);
-
-
-                base.WndProc(ref m);
             }
             catch( Exception )
             {
-                base.WndProc(ref m);
             }
+            base.WndProc(ref m);
 
         }//WndProc()
 
@@ -295,7 +292,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                 // Only Msg is set; ProcessWinMessage reads nothing else.
                 Message m = new Message();
                 m.Msg = WM_MOUSEMOVE;
-                WndProc(ref m);
+                ProcessWinMessage(m);
             }
             catch( Exception )
             {
@@ -308,7 +305,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
             {
                 Message m = new Message();
                 m.Msg = WM_MOUSELEAVE;
-                WndProc(ref m);
+                ProcessWinMessage(m);
             }
             catch( Exception )
             {
@@ -426,13 +423,13 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
         #endregion
 
         /// <summary>
-        /// Does not set _bMouseEntered, so call ForceHotTrackStop before the mouse enters.
-        /// Otherwise the next move runs HotTrackEnter again and saves the hot colours as the ones
-        /// to restore.
+        /// Sets _bMouseEntered, so the next move does not run HotTrackEnter again and save the hot
+        /// colours as the ones to restore.
         /// </summary>
         public void ForceHotTrackStart()
         {
             HotTrackEnter();
+            _bMouseEntered = true;
         }
 
         public void ForceHotTrackStop()
