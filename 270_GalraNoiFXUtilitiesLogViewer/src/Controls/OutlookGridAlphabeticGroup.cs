@@ -29,8 +29,9 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls {
                 return val;
             }
             set {
-                // A null value throws, and so does an empty string, through Substring.
-                val = value.ToString().Substring(0, 1).ToUpper();
+                // A null or empty value gives an empty group key.
+                string s = Convert.ToString(value);
+                val = s.Length > 0 ? s.Substring(0, 1).ToUpper() : string.Empty;
             }
         }
 
@@ -41,7 +42,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls {
         public override int CompareTo(object obj) {
             // The argument is reduced to its own upper-cased first character, so a raw value can
             // be compared against this group.
-            return String.Compare(val.ToString(), obj.ToString().Substring(0, 1).ToUpper());
+            string s = Convert.ToString(obj);
+            return String.Compare(val.ToString(), s.Length > 0 ? s.Substring(0, 1).ToUpper() : string.Empty);
         }
     }
 }
