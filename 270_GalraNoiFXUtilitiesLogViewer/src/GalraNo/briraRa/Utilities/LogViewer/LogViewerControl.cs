@@ -263,7 +263,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                                 else
                                     sb.AppendFormat("{0}{1}", message.Substring(0, 32765), Environment.NewLine);
 
-                            else if (length > 32765)
+                            else if (length > 0)
                             {
                                 if (message.Contains("\"") || message.Contains(","))
                                     sb.AppendFormat(",,\"{0}\"{1}", message.Substring((32765 * j), 32765), Environment.NewLine);
@@ -271,9 +271,9 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                                     sb.AppendFormat(",,{0}{1}", message.Substring((32765 * j), 32765), Environment.NewLine);
                             }
                             else if (message.Contains("\"") || message.Contains(","))
-                                sb.AppendFormat(",,\"{0}\"{1}", message.Substring(32765), Environment.NewLine);
+                                sb.AppendFormat(",,\"{0}\"{1}", message.Substring(32765 * j), Environment.NewLine);
                             else
-                                sb.AppendFormat(",,{0}{1}", message.Substring(32765), Environment.NewLine);
+                                sb.AppendFormat(",,{0}{1}", message.Substring(32765 * j), Environment.NewLine);
                         }
                     }
                 }
@@ -412,6 +412,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
              Expression<Func<XElement, bool>> searchPredicate = null;
 
              var indicies = new List<int>();
+             var filtered = false;
              var ser = new XmlSerializer(typeof(LogFile));
              // The search works on the decrypted copy saved to disk, so the Message criterion
              // compares against plain text.
@@ -461,12 +462,13 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                      // This skips the "To" entry, which the branch above has already used as the
                      // upper bound.
                      i++; // Add 1 more to handle "To" date and control creation indexes
+                     filtered = true;
                  }
                  else if (criterias[i].Name == "Level" && !string.IsNullOrWhiteSpace(criterias[i].SelectedValue))
                  {
-                     // An empty list means no earlier criterion matched yet, so this criterion
-                     // seeds the list. Otherwise it keeps only indexes present in both.
-                     if (!indicies.Any())
+                     // Until an earlier criterion has run, this criterion seeds the list.
+                     // Otherwise it keeps only indexes present in both.
+                     if (!filtered)
                      {
                          indicies.AddRange((from log in listLog.Events
                                             where log.Level == criterias[i].SelectedValue
@@ -478,6 +480,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                                                    where log.Level == criterias[i].SelectedValue && indicies.Contains(log.Index)
                                                    select log.Index));
                      }
+                     filtered = true;
                  }
                  else if (criterias[i].Name == "Message" && !string.IsNullOrWhiteSpace(criterias[i].SelectedValue))
                  {
@@ -486,7 +489,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                      {
                          // This follows the same seed-or-intersect rule as Level, using the
                          // wildcard match instead of a substring test.
-                         if (!indicies.Any())
+                         if (!filtered)
                          {
                              indicies.AddRange((from log in listLog.Events
                                                 where GalraNo.briraRa.Core.VBHelpers.Match(log.Message, criterias[i].SelectedValue)
@@ -504,7 +507,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                      {
                          // Without wildcards the message test is a case-insensitive substring
                          // match. For example, "err" matches "Error opening file".
-                         if (!indicies.Any())
+                         if (!filtered)
                          {
                              indicies.AddRange((from log in listLog.Events
                                                 where log.Message.ToLower().Contains(criterias[i].SelectedValue.ToLower())
@@ -517,6 +520,7 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                                                        select log.Index));
                          }
                      }
+                     filtered = true;
                  }
              }
 
@@ -838,7 +842,14 @@ namespace GalraNo.briraRa.Utilities.LogViewer
                 foreach (var file in files)
                 {
                     // Display Selected Log File
-                    DisplayData(file);
+                    try
+                    {
+                        DisplayData(file);
+                    }
+                    catch (Exception ex)
+                    {
+                        ErrorHandler.HandleException(ex, "Failed to display dropped log file.");
+                    }
 
                     // Only display the first file
                     break;
@@ -1080,8 +1091,8 @@ namespace GalraNo.briraRa.Utilities.LogViewer
             {
                 if (!string.IsNullOrWhiteSpace(_xmlSearchableFileName))
                 {
-                    // Only the previous temp file of this instance is removed here. Any others are
-                    // cleaned up in Dispose.
+                    // Only the previous temp file of this instance is removed here. The current one
+                    // is cleaned up in Dispose.
                     File.Delete(_xmlSearchableFileName);
                 }
             }
@@ -1167,8 +1178,8 @@ namespace GalraNo.briraRa.Utilities.LogViewer
             try
             {
                 //=========================
-                //Clean random temp files...
-                var randomFiles = Directory.GetFiles(Path.GetTempPath(), "XmlLogSearchable*.xml");
+                //Clean this instance's temp file...
+                var randomFiles = string.IsNullOrWhiteSpace(_xmlSearchableFileName) ? new string[0] : new[] { _xmlSearchableFileName };
                 foreach(var randomFile in randomFiles)
                 {
                     File.Delete(randomFile);
