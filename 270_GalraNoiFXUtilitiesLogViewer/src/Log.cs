@@ -52,6 +52,18 @@ namespace GalraNo.iFX.Utilities.LogViewer
                 {
                     throw new Exception("Unable to parse the log file", xmlEx);
                 }
+                catch (FileNotFoundException)
+                {
+                    throw;
+                }
+                catch (DirectoryNotFoundException)
+                {
+                    throw;
+                }
+                catch (UnauthorizedAccessException)
+                {
+                    throw;
+                }
                 catch(Exception)
                 {
                     _delayCounter++;
