@@ -87,7 +87,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.LogViewer
                     Rows[i].Dispose();
                     Rows[i] = null;
                 }
-                int count = xmlData.Elements().Count();
+                int count = xmlData.Elements("event").Count();
                 // One reusable row is allocated for every child element. Each sort refills these
                 // same row objects through CreateCells instead of creating new ones.
                 Rows = new OutlookGridRow[count];
@@ -133,6 +133,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.LogViewer
 				{
 					// This falls back to sorting by date. It flips SortOrder again, because the
 					// failed attempt had already flipped it.
+					if (sortColumnName == "datetime")
+						throw;
 					DisplayData(xmlData, "datetime");
 					return;
 				}
@@ -240,8 +242,8 @@ namespace GalraNo.iFX.Utilities.LogViewer.LogViewer
 			int index = Convert.ToInt32(this.Grid.SelectedRows[0].Tag);
 
 			// Every row in FullView must carry an int Tag. If two rows share an index,
-			// SingleOrDefault throws.
-			DataGridViewRow row = FullView.Grid.Rows.Cast<DataGridViewRow>().SingleOrDefault(r => (int)r.Tag == index);
+			// the first one is used.
+			DataGridViewRow row = FullView.Grid.Rows.Cast<DataGridViewRow>().FirstOrDefault(r => (int)r.Tag == index);
 
 			if (row == null)
 				return;
