@@ -45,6 +45,7 @@ namespace GalraNo.Hie.Gateway.Administration.Controllers
 
 		private Guid hieRecipientId = Guid.Empty;
 		private Guid inboundReferralRecipientId = Guid.Empty;
+		private bool hieRecipientCreated;
 
 		public HomeController(IMappingEngine mapper, IAdminChannelServiceFactory serviceFactory, ILog logger) : base(AdminChannelUtil.GetAdminChannelService(serviceFactory))
 		{
@@ -949,7 +950,7 @@ namespace GalraNo.Hie.Gateway.Administration.Controllers
 			}
 			catch (Exception exc)
 			{
-				if (hieRecipientId != Guid.Empty)
+				if (hieRecipientId != Guid.Empty && hieRecipientCreated)
 				{
 					adminChannelService.DeleteHieRecipient(hieRecipientId);
 				}
@@ -1155,7 +1156,7 @@ namespace GalraNo.Hie.Gateway.Administration.Controllers
 			}
 			catch (Exception exc)
 			{
-				if (hieRecipientId != Guid.Empty)
+				if (hieRecipientId != Guid.Empty && hieRecipientCreated)
 				{
 					adminChannelService.DeleteHieRecipient(hieRecipientId);
 				}
@@ -1280,6 +1281,7 @@ namespace GalraNo.Hie.Gateway.Administration.Controllers
 				UserContext = UserContext
             };
 		    var recipientId = adminChannelService.AddHieRecipient(hieRecipientDto);
+		    hieRecipientCreated = true;
 			return recipientId;
 		}
 
