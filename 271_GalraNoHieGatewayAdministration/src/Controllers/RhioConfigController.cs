@@ -334,7 +334,7 @@ namespace GalraNo.Hie.Gateway.Administration.Controllers
 			{
                 logger.Error(ex.Message, ex);
 				FlashHelpers.FlashError(this, ex.Message);
-                return View(new GalraNoService());
+                return View(new GalraNoServiceModel());
 			}
 		}
 
