@@ -1,5 +1,6 @@
 using GalraNo.Hie.Configuration.Attributes;
 using GalraNo.Hie.Configuration.ConfigSections;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.ComponentModel.DataAnnotations;
 
@@ -9,7 +10,7 @@ namespace GalraNo.Hie.Gateway.Administration.Models
     /// Settings for the agents that generate content and import documents, with optional
     /// impersonation.
     /// </summary>
-    public class ContentGeneration
+    public class ContentGeneration : IValidatableObject
     {
         /// <summary>
         /// Hidden flag carried through the form to skip this configuration section.
@@ -28,21 +29,17 @@ namespace GalraNo.Hie.Gateway.Administration.Models
         public bool EnableImpersonation { get; set; }
 
         /// <summary>
-        /// Required on its own. The message speaks of impersonation being enabled, but no attribute
-        /// here ties the check to EnableImpersonation.
+        /// Required only when EnableImpersonation is set; the check is done in Validate.
         /// </summary>
         [Display(Name = "Impersonation User Name", Description = "The name of the user that is used for impersonation")]
-        [Required(ErrorMessage = "When Impersonation enabled, Impersonation User Name is required")]
         public string ImpersonationUserName { get; set; }
 
         [Display(Name = "Impersonation Domain", Description = "The domain name of the user that is used for impersonation")]
-        [Required(ErrorMessage = "When Impersonation enabled, Impersonation Domain is required")]
         public string ImpersonationDomain { get; set; }
 
         [Display(Name = "Impersonation Password", Description = "Password of the user that is used for impersonation")]
         [UIHint("Password")]
         [PasswordPropertyText]
-        [Required(ErrorMessage = "When Impersonation enabled, Impersonation Password is required")]
         public string ImpersonationPassword { get; set; }
 
         [Required]
@@ -54,5 +51,17 @@ namespace GalraNo.Hie.Gateway.Administration.Models
         /// </summary>
         [Display(Name = "Alert Notification agent", Description = "The name of the Alert Notification agent sending alerts to other providers")]
         public string AlertNotificationAgentName { get; set; }
+
+        public IEnumerable<ValidationResult> Validate(ValidationContext validationContext)
+        {
+            if (!EnableImpersonation)
+                yield break;
+            if (string.IsNullOrWhiteSpace(ImpersonationUserName))
+                yield return new ValidationResult("When Impersonation enabled, Impersonation User Name is required", new[] { nameof(ImpersonationUserName) });
+            if (string.IsNullOrWhiteSpace(ImpersonationDomain))
+                yield return new ValidationResult("When Impersonation enabled, Impersonation Domain is required", new[] { nameof(ImpersonationDomain) });
+            if (string.IsNullOrWhiteSpace(ImpersonationPassword))
+                yield return new ValidationResult("When Impersonation enabled, Impersonation Password is required", new[] { nameof(ImpersonationPassword) });
+        }
     }
 }
