@@ -6,51 +6,61 @@ using System.ComponentModel.DataAnnotations;
 namespace GalraNo.Hie.Gateway.Administration.Models
 {
     /// <summary>
-    /// Members without [DataMember] are left out of data contract serialization. Here that is every
-    /// property of this class.
+    /// Members without [DataMember] are left out of data contract serialization. Every property of
+    /// this class carries [DataMember].
     /// </summary>
     [DataContract]
     public class InboundReferralRecipientInfo
     {
+        [DataMember]
         public String EmailAddress { get; set; }
+        [DataMember]
         public HieRecipientType Type { get; set; }
+        [DataMember]
         public String ProviderLastName
         {
             get; set;
         }
+        [DataMember]
         public String ProviderFirstName
         {
             get; set;
         }
+        [DataMember]
         public String Practice { get; set; }
+        [DataMember]
         public Guid Id { get; set; }
     }
 
     /// <summary>
-    /// Only EmailAddress carries [DataMember]. Type, the provider names, ExternalPractice and Id
-    /// are left out when serialized as a data contract.
+    /// Every property carries [DataMember], so all are kept when serialized as a data contract.
     /// </summary>
     [DataContract]
     public class OutboundReferralRecipientInfo
     {
         [DataMember]
         public String EmailAddress { get; set; }
+        [DataMember]
         public HieRecipientType Type { get; set; }
+        [DataMember]
         public String ProviderLastName
         {
             get;
             set;
         }
+        [DataMember]
         public String ProviderFirstName
         {
             get;
             set;
         }
+        [DataMember]
         public String ExternalPractice
         {
             get;
             set;
         }
+        [DataMember]
         public Guid Id { get; set; }
     }
 
