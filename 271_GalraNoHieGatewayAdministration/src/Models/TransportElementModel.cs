@@ -17,6 +17,7 @@ namespace GalraNo.Hie.Gateway.Administration.Models
         {
             NumRetries = 3;
             SleepBetweenRetries = 200;
+            Timeout = 4000;
         }
 
         [DataMember]
