@@ -54,9 +54,9 @@ namespace GalraNo.Hie.Gateway.Administration.Utils
             for (var i = 0; i <= uri.Segments.Length - 1; i++)
             {
                 // The earlier segments keep their trailing slash, so no separator is added; a
-                // discovery URL ending in "/" has its empty last segment replaced, so the admin
-                // path is appended after it.
-                url += (i == (uri.Segments.Length - 1)) ? "AdminChannel/HieGatewayConfiguration.svc" : uri.Segments[i];
+                // discovery URL ending in "/" keeps its last segment, so the admin path is
+                // appended after it.
+                url += (i == (uri.Segments.Length - 1)) ? (uri.Segments[i].EndsWith("/") ? uri.Segments[i] : "") + "AdminChannel/HieGatewayConfiguration.svc" : uri.Segments[i];
             }
 
             return new Uri(url);
