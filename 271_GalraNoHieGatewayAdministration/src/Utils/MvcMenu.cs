@@ -125,7 +125,7 @@ namespace GalraNo.Hie.Gateway.Administration.Utils
                 // script function with no arguments and ignores action, controller and parameters.
                 if (!string.IsNullOrEmpty(item.ClientCallbackMethod))
                 {
-                    menuItem.InnerHtml = string.Format("<a href=\"#\" onclick=\"{1}()\">{0}</a>", item.Text, item.ClientCallbackMethod);
+                    menuItem.InnerHtml = string.Format("<a href=\"#\" onclick=\"{1}()\">{0}</a>", Helper.Encode(item.Text), Helper.AttributeEncode(item.ClientCallbackMethod));
                     
                 }
                 else if(Helper.IsActiveMenuItem(item.ControllerName,item.ActionName))
