@@ -139,11 +139,19 @@ namespace ImageGear.Core
         }
 
         /// <summary>
-        /// Clears the list without calling FB on the removed pages, unlike Remove and RemoveAt.
+        /// Clears the list and calls FB on the removed pages, like Remove and RemoveAt.
         /// </summary>
         public virtual void Clear()
         {
+            object[] pages = this.arrayList.ToArray();
             this.arrayList.Clear();
+            foreach (object page in pages)
+            {
+                if (page != null)
+                {
+                    ((ImGearPage)page).FB();
+                }
+            }
         }
 
         public bool Contains(ImGearPage value)
