@@ -1928,6 +1928,7 @@ namespace ImageGear.Display
 				destRectX, destRectY, drawWidth, drawHeight, srcContextNative,
 				0, 0, NativeMethods.SRCCOPY);
 
+			NativeMethods.SelectObject(srcContextNative, oldSrcContextLocal);
 			bool res2 = NativeMethods.DeleteObject(bmp);
 
 			destGraphics.ReleaseHdc(dstContextLocal);
@@ -2375,10 +2376,11 @@ namespace ImageGear.Display
 			else
 			{
 				// With no page or an empty raster page, only the background is painted. This path
-				// uses pageView.ClientRectangle, so it requires a view.
+				// uses pageView.ClientRectangle, or the wrapper bounds when there is no view.
 				NotifyScrollBarsVisible(pageView);
 				display.Background.CopyFrom(layoutParams.Background);
-				DrawBackground(objWrapper, display.Background.Color, pageView.ClientRectangle);
+				DrawBackground(objWrapper, display.Background.Color,
+					pageView != null ? pageView.ClientRectangle : objWrapper.Bounds);
 			}
 		}
 
