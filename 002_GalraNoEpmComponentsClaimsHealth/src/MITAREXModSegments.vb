@@ -161,13 +161,24 @@ Public Class NGEPMCHLSegments
 
         ' A segment whose HL03 matches none of the three level codes changes no count. The default
         ' segment, whose HL03 is empty, is one such case.
+        ' A count goes down only when the segment holding the highest ID of its level is removed,
+        ' so a later ID never repeats one still in use.
         Select Case objHL.HL03
             Case mmHLLevelCodeProvider
-                mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeProvider) -= 1
+                Dim objProvider As NGEPMCHLProvider = TryCast(objHL, NGEPMCHLProvider)
+                If objProvider IsNot Nothing AndAlso objProvider.IDNumber = mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeProvider) Then
+                    mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeProvider) -= 1
+                End If
             Case mmHLLevelCodeSubscriber
-                mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeSubscriber) -= 1
+                Dim objSubscriber As NGEPMCHLSubscriber = TryCast(objHL, NGEPMCHLSubscriber)
+                If objSubscriber IsNot Nothing AndAlso objSubscriber.IDNumber = mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeSubscriber) Then
+                    mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypeSubscriber) -= 1
+                End If
             Case mmHLLevelCodePatient
-                mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypePatient) -= 1
+                Dim objPatient As NGEPMCHLPatient = TryCast(objHL, NGEPMCHLPatient)
+                If objPatient IsNot Nothing AndAlso objPatient.IDNumber = mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypePatient) Then
+                    mlHLSegmentCount(HLSegmentTypeConstants.mmHLSegmentTypePatient) -= 1
+                End If
         End Select
         objHL = Nothing
     End Sub
