@@ -678,8 +678,8 @@ Partial Public Class MITAREXListBox
 
         ' set bExact to true if passed as true
         If Not IsNothing(vExact) Then
-            ' Only a boxed Boolean is honoured; an Integer 1 counts as False.
-            bExact = CBool(IIf(TypeOf vExact Is Boolean, CBool(vExact), False))
+            ' A Boolean or a numeric value is honoured; an Integer 1 counts as True.
+            bExact = If(TypeOf vExact Is Boolean OrElse IsNumeric(vExact), CBool(vExact), False)
         End If
 
         ' check for any entries
@@ -783,7 +783,7 @@ Partial Public Class MITAREXListBox
 
         ' set bExact to true if passed as true
         If Not IsNothing(vExact) Then
-            bExact = CBool(IIf(TypeOf vExact Is Boolean, CBool(vExact), False))
+            bExact = If(TypeOf vExact Is Boolean OrElse IsNumeric(vExact), CBool(vExact), False)
         End If
 
         If MultiBand = True Then
