@@ -95,6 +95,7 @@ Partial Public Class MITAREXListBox
 		Else
 			If AsGrid.ActiveCell IsNot Nothing Then AsGrid.ActiveCell.CancelUpdate()
 		End If
+		EndEdit = True
 	End Function
 
 	Public Overloads Sub DeleteDependents(ByVal iRow As Integer)
@@ -338,7 +339,7 @@ Partial Public Class MITAREXListBox
 			Dim aRow As UltraGridRow = GetRow(iRow, Nothing)
 			' A missing row or an out-of-range column falls back to the grid's fore color.
 			If Not aRow Is Nothing AndAlso aRow.Cells.Count > iCol Then
-				If aRow.Cells(iCol).Appearance.HasFontData Then defaultForeColor = aRow.Cells(iCol).Appearance.ForeColor
+				If Not aRow.Cells(iCol).Appearance.ForeColor.IsEmpty Then defaultForeColor = aRow.Cells(iCol).Appearance.ForeColor
 			End If
 			Return defaultForeColor
 		End Get
@@ -400,8 +401,12 @@ Partial Public Class MITAREXListBox
 			iNewIndex = AddTreeItem(sValue, iParent, iItemLevel)
 		Else
 			AddItem(sValue, lIndex)
-			' In a flat list the returned index is always the last position, ListCount - 1.
-			iNewIndex = ListCount - 1
+			' In a flat list the returned index is the inserted position, or ListCount - 1 for an append.
+			If lIndex >= 0 AndAlso lIndex <= ListCount - 2 Then
+				iNewIndex = lIndex
+			Else
+				iNewIndex = ListCount - 1
+			End If
 		End If
 		Return iNewIndex
 
@@ -520,7 +525,7 @@ SkipExtended:
 		If lCols > Columns Then lCols = Columns
 		' Value k of the split goes to column iCurrCol + k. lColStart tracks k even for a skipped
 		' column.
-		For iCol = iCurrCol + 1 To lCols - 1
+		For iCol = iCurrCol + 1 To Math.Min(iCurrCol + lCols - 1, Columns - 1)
 			lColStart += 1
 			' The first visible untitled column after the start, under text headers, has its value
 			' left unwritten. If it is the checkbox column it is only unchecked.
