@@ -553,14 +553,16 @@ Partial Public Class MITAREXListBox
             Try
                 If iColumn > -1 And AsGrid.DisplayLayout.Bands(0).Columns.Count > iColumn Then
                     For i = 0 To AsGrid.DisplayLayout.Bands.Count - 1
-                        ' A width of zero or less hides the column in every band instead of sizing
-                        ' it.
-                        If Value > 0 Then
-                            AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Hidden = False
-                            AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Width = Value
-                        Else
-                            AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Hidden = True
-                            AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Width = 0
+                        If AsGrid.DisplayLayout.Bands(i).Columns.Count > iColumn Then
+                            ' A width of zero or less hides the column in every band holding it instead of sizing
+                            ' it.
+                            If Value > 0 Then
+                                AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Hidden = False
+                                AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Width = Value
+                            Else
+                                AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Hidden = True
+                                AsGrid.DisplayLayout.Bands(i).Columns(iColumn).Width = 0
+                            End If
                         End If
                     Next
                 End If
