@@ -49,18 +49,21 @@ Partial Public Class MITAREXListBox
         Try
 
             'Get width of band header
-            iNewOptimal = gr.MeasureString(AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Caption, GetFontFromFontData(AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Appearance.FontData), 5000, StringFormat.GenericDefault).ToSize().Width + 10
+            Using objFontHeader As Font = GetFontFromFontData(AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Appearance.FontData)
+                iNewOptimal = gr.MeasureString(AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Caption, objFontHeader, 5000, StringFormat.GenericDefault).ToSize().Width + 10
+            End Using
             If iNewOptimal > iOptimal Then iOptimal = iNewOptimal
 
-            Dim objFontBold As New Font(Me.AsGrid.Font, (FontStyle.Bold))
+            Using objFontBold As New Font(Me.AsGrid.Font, (FontStyle.Bold))
 
-            'loop through row
-            For Each row In AsGrid.DisplayLayout.Rows
+                'loop through row
+                For Each row In AsGrid.DisplayLayout.Rows
 
-                iNewOptimal = gr.MeasureString(row.Cells(iCol).Text, objFontBold, 5000).ToSize().Width + 4
+                    iNewOptimal = gr.MeasureString(row.Cells(iCol).Text, objFontBold, 5000).ToSize().Width + 4
 
-                If iNewOptimal > iOptimal Then iOptimal = iNewOptimal
-            Next row
+                    If iNewOptimal > iOptimal Then iOptimal = iNewOptimal
+                Next row
+            End Using
         Finally
             If Not gr Is Nothing Then
                 gr.Dispose()
@@ -113,6 +116,12 @@ Partial Public Class MITAREXListBox
                 AsGrid.DisplayLayout.Override.SelectedRowAppearance.ForeColor = System.Drawing.Color.Black
             Else
                 'change colors back
+                AsGrid.DisplayLayout.Override.RowAppearance.BackColor = System.Drawing.SystemColors.Window
+                AsGrid.DisplayLayout.Override.RowAppearance.ForeColor = System.Drawing.Color.Empty
+                AsGrid.DisplayLayout.Override.ActiveRowAppearance.BackColor = System.Drawing.SystemColors.Highlight
+                AsGrid.DisplayLayout.Override.ActiveRowAppearance.ForeColor = System.Drawing.SystemColors.HighlightText
+                AsGrid.DisplayLayout.Override.SelectedRowAppearance.BackColor = System.Drawing.SystemColors.Highlight
+                AsGrid.DisplayLayout.Override.SelectedRowAppearance.ForeColor = System.Drawing.SystemColors.HighlightText
                 MyBase.Enabled = True
                 AsGrid.Enabled = True
             End If
@@ -162,6 +171,11 @@ Partial Public Class MITAREXListBox
             ' Indexes at or beyond Columns leave the header unchanged.
             If iCol >= Columns Then Exit Property
 
+            Dim oOldImage As Image = Nothing
+            If UCase(TypeName(AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Tag)) = "BITMAP" Then
+                oOldImage = AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Appearance.Image
+            End If
+
             ' The caller's own object is kept in Tag before any conversion, so the getter returns
             ' what was assigned rather than the transparent copy.
             AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Tag = Value
@@ -191,6 +205,10 @@ Partial Public Class MITAREXListBox
                 Else
                     AsGrid.DisplayLayout.Bands(0).Columns(iCol).Header.Appearance.Image = Value.Picture
                 End If
+            End If
+
+            If Not oOldImage Is Nothing Then
+                oOldImage.Dispose()
             End If
 
         ColumnPicture_EXIT:
