@@ -78,7 +78,7 @@ Partial Public Class MITAREXListBox
         If UseManualScrolls Then
             If AsGrid.Rows IsNot Nothing Then
                 ' The bar is only shown here, when the rows plus one do not fit in the control's
-                ' height. When they do fit, its visibility is left as it was.
+                ' height. When they do fit, it is hidden.
                 If AsGrid.Rows.Count > 0 AndAlso (AsGrid.Rows.Count + 1) * AsGrid.Rows(0).Height > Me.Height Then
                     If AsGrid.DisplayLayout.Bands(0).ColHeadersVisible Then
                         ' Maximum is the row count plus one, less the rows that fit below the
@@ -92,6 +92,8 @@ Partial Public Class MITAREXListBox
                     ' Maximum, so the last rows can be reached.
                     mvScroll.LargeChange = 1
                     mvScroll.Visible = True
+                Else
+                    mvScroll.Visible = False
                 End If
             Else
                 mvScroll.Visible = False
@@ -310,7 +312,7 @@ Partial Public Class MITAREXListBox
         End Sub
 
         Public Overloads Function Equals(ByVal obj As Object) As Boolean
-            Equals = False
+            Equals = (TypeOf obj Is MITAREXNullImage)
         End Function
 
         ''' <summary>
