@@ -307,7 +307,9 @@ Partial Public Class MITAREXListBox
 						c = CType(drawParams.Element.Parent, CellUIElement).Cell
 
 						If Not c.Appearance.BackColorDisabled2.IsEmpty Then
-							drawParams.Graphics.FillRectangle(New SolidBrush(c.Appearance.BackColorDisabled2), r)
+							Using b As New SolidBrush(c.Appearance.BackColorDisabled2)
+								drawParams.Graphics.FillRectangle(b, r)
+							End Using
 							Return True
 						End If
 					End If
