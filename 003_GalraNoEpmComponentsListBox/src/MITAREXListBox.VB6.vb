@@ -34,6 +34,7 @@ Partial Public Class MITAREXListBox
         mbIgnoreEvent = True
         mbCanDrag = False
         If grd.DisplayLayout Is Nothing Then
+            mbIgnoreEvent = False
             GoTo GridMouseDownExit '8/18/06
         End If
         Dim UI As Infragistics.Win.UltraWinGrid.UltraGridUIElement = grd.DisplayLayout.UIElement
@@ -593,6 +594,7 @@ GridMouseDownExit:
             Width = .Width
             Height = .Height
         End With
+        GetCellPos = True
     End Function
     '****************************************************************
     '* Routine: GetHeaderPos
@@ -670,7 +672,7 @@ GridMouseDownExit:
         Dim sItemTest As String
         ' The first match wins. With no match the function returns 0, which is the same result as
         ' a match on row 0.
-        For iRow = 0 To ListCount
+        For iRow = 0 To ListCount - 1
             sItemTest = ItemDataString(iRow, Nothing)
             ' The comparison is exact and case-sensitive. A Nothing search string raises an error
             ' here.
@@ -708,8 +710,8 @@ GridMouseDownExit:
         Dim iRow As Integer
         Dim pRow As UltraGridRow = Nothing
         Dim childRow As UltraGridRow = Nothing
-        ' With no match the result stays 0, which cannot be told apart from a match whose key is
-        ' 0.
+        Dim bMatch As Boolean
+        ' With no match the result is -1, which no matching row can return.
         iRow = 0
 
         For i = 0 To AsGrid.Rows.Count - 1
@@ -717,7 +719,9 @@ GridMouseDownExit:
 
             ' Matching is whole-text and case-insensitive: a search for "smith" matches a cell
             ' showing "Smith", but not one showing "Smithson".
-            If pRow.Cells(ColNum).Text.ToLower.Equals(SearchString.ToLower) Then
+            bMatch = False
+            bMatch = pRow.Cells(ColNum).Text.ToLower.Equals(SearchString.ToLower)
+            If bMatch Then
                 ' The result is the row's __key value, not its position. A match whose key is
                 ' below 0 is skipped and the search goes on.
                 iRow = CInt(pRow.Cells("__key").Value)
@@ -731,7 +735,9 @@ GridMouseDownExit:
             ' Grandchild rows are never examined.
             If pRow.ChildBands IsNot Nothing AndAlso pRow.ChildBands.Count > 0 Then
                 For Each childRow In pRow.ChildBands(0).Rows()
-                    If childRow.Cells(ColNum).Text.ToLower.Equals(SearchString.ToLower) Then
+                    bMatch = False
+                    bMatch = childRow.Cells(ColNum).Text.ToLower.Equals(SearchString.ToLower)
+                    If bMatch Then
                         iRow = CInt(childRow.Cells("__key").Value)
                         If iRow > -1 Then
                             FindString = iRow
@@ -741,7 +747,7 @@ GridMouseDownExit:
                 Next
             End If
         Next
-        FindString = iRow
+        FindString = -1
     End Function
 
     Public Property SavedSortColumn As Integer
