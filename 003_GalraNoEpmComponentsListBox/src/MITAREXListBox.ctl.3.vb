@@ -103,7 +103,7 @@ ErrorHandler:
             .Trans = "Select"
             .Table = "user_listcolumn_preferences"
             .Columns = "column_order, column_widths"
-            .Where = "where user_id = " & mcMisc.User & " and screen_name = '" & Replace(sFormName, "'", "''") & "' " & " and control_name = '" & Replace(Me.Name, "'", "''") & "' "
+            .Where = "where user_id = " & mcMisc.User & " and screen_name = '" & Replace(sFormName, "'", "''") & "' " & " and control_name = '" & Replace(Me.Name, "'", "''") & "' " & " and product_id = '" & Replace(If(Len(msProductID) = 0, "EPM", msProductID), "'", "''") & "' "
             .FormatCol(2) = TransTypeFormat.fkGreenBar
         End With
         lResult = mcMisc.Process(mcODBC.DBLoadArray(tTrans, vData, lResult, vResult, Nothing))
