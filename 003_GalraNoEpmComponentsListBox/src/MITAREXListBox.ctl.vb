@@ -150,7 +150,7 @@ Partial Public Class MITAREXListBox
         ' stay aligned.
         If iToCol < 0 Then iToCol = AsGrid.DisplayLayout.Bands(0).Columns.Count - 1
         For i = 0 To AsGrid.DisplayLayout.Bands.Count - 1
-            AsGrid.DisplayLayout.Bands(i).Columns(RealColumn(iFromCol)).Header.VisiblePosition = iToCol - 1
+            AsGrid.DisplayLayout.Bands(i).Columns(RealColumn(iFromCol)).Header.VisiblePosition = iToCol
         Next i
     End Sub
 
@@ -218,6 +218,7 @@ Partial Public Class MITAREXListBox
                     If ugStartRow IsNot Nothing AndAlso ugEndRow IsNot Nothing Then
                         If ugStartRow.ParentRow IsNot Nothing Then
                             ic = ugEndRow.Index
+                            iStartIndex = ugStartRow.Index
                             ugStartRow.ParentRow.ChildBands(0).Rows.Move(ugStartRow, ugEndRow.Index, True)
                             z = 0
                             If ugEndRow.Index > ugStartRow.Index Then
@@ -230,7 +231,7 @@ Partial Public Class MITAREXListBox
                                     z += 1
                                 Next i
                             Else
-                                For i = ugStartRow.Index To ugEndRow.Index
+                                For i = iStartIndex To ic
                                     ugStartRow.ParentRow.ChildBands(0).Rows(i).Cells("__key").Value = (iStart + z).ToString
                                     mhtRowsInGrid(iStart + z) = ugStartRow.ParentRow.ChildBands(0).Rows(i)
                                     z += 1
@@ -428,7 +429,7 @@ Partial Public Class MITAREXListBox
             ' Clear the background picture.
             ColumnPicture(miCheckBoxColumn) = Nothing
 
-            AsGrid.DisplayLayout.Bands(0).Columns(iPicCol).Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Default
+            AsGrid.DisplayLayout.Bands(0).Columns(miCheckBoxColumn).Style = Infragistics.Win.UltraWinGrid.ColumnStyle.Default
 
             ' Check box
             mbCheckBox = False
