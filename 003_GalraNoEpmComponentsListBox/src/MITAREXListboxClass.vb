@@ -119,7 +119,11 @@ Partial Public Class MITAREXListBox
                 ' In multi-band mode the top-level Rows collection leaves out child rows, so the
                 ' count is taken from the highest row id instead. Keys 0 to 4 give miRowId 4 and a
                 ' count of 5, which holds only while keys run without gaps from 0.
-                iReturn = miRowId + 1
+                If AsGrid.Rows Is Nothing OrElse AsGrid.Rows.Count = 0 Then
+                    iReturn = 0
+                Else
+                    iReturn = miRowId + 1
+                End If
             ElseIf Not AsGrid.Rows Is Nothing Then
                 iReturn = AsGrid.Rows.Count
             Else
@@ -204,7 +208,7 @@ Partial Public Class MITAREXListBox
             ' out of range, but no row is touched then.
             If Value <> miListIndex Then
                 miListIndex = Value
-                If Value >= 0 AndAlso Value < AsGrid.Rows.Count Then
+                If Value >= 0 AndAlso Value < ListCount Then
 
                     If AsGrid.DisplayLayout.Bands(0).SortedColumns.Count <= 0 Then
                         AsGrid.EventManager.AllEventsEnabled = True
@@ -249,6 +253,7 @@ Partial Public Class MITAREXListBox
             mbIgnoreEvent = True
             Try
                 If Me.MultiBand Then iCurCount -= 2
+                If Me.IsLedgerLook Then iCurCount -= 2
 
                 If iCurCount > Value Then
                     AsGrid.DisplayLayout.Bands(0).SortedColumns.Clear()
