@@ -234,7 +234,7 @@ Partial Public Class NGCEMPI
                 ' flag. With msUseQRFInd "Y", the column is written only when flag is positive.
                 ' With any other value, the returned code is written unconverted.
                 If Not IsNothing(masReturnAddressType) AndAlso _
-                    (Trim(masReturnAddressType(miIndex) <> String.Empty)) Then
+                    (Trim(masReturnAddressType(miIndex)) <> String.Empty) Then
                     If mbExtMPI And msUseQRFInd = "Y" Then
                         flag = 0
                         ConvertAddressType(masReturnAddressTypeDesc(miIndex), masReturnAddressType(miIndex), flag)
@@ -407,12 +407,12 @@ Partial Public Class NGCEMPI
                     ' Layout: slot 0 is unused, slot 1 holds the DELETE, and entry i goes in slot
                     ' i + 2. For example, three races give inserts in slots 2, 3 and 4.
                     ReDim masUpdRaceID(masReturnRaceID(miIndex).Length + 1)
-                    flag = 0
                     For raceItemsCount = 0 To masReturnRaceID(miIndex).Length - 1
+                        flag = 0
                         ' An entry that already has both a code and a description counts directly.
                         ' Otherwise ConvertRace is asked to supply the missing part. flag is
-                        ' cleared once before the loop and not per entry, so once it is positive,
-                        ' every later entry passes the test below.
+                        ' cleared for each entry, so each entry is judged on its own by the
+                        ' test below.
                         If mbExtMPI And msUseQRFInd = "Y" Then
                             If (Not String.IsNullOrEmpty((masReturnRaceID(miIndex)(raceItemsCount))) AndAlso _
                                 Not String.IsNullOrEmpty((masReturnRace(miIndex)(raceItemsCount)))) Then
