@@ -48,8 +48,8 @@ Partial Public Class NGCEMPI
 #Region "Assign an External ID"
     ''' <summary>
     ''' Returns True unless an error is raised or Process returns something other than -1. The WHERE
-    ''' clause uses only person_id, so every xref row for the person is changed, whatever its
-    ''' external_system_id.
+    ''' clause uses person_id and, once Go has set it, msExtSysId, so only the person's xref row
+    ''' for that external system is changed.
     ''' </summary>
     Public Function UpdateExternalID(ByVal PersonID As String, ByVal ExternalID As String) As Boolean
         On Error GoTo ErrorHandler
@@ -61,7 +61,7 @@ Partial Public Class NGCEMPI
         uoTrans(1) = New MITAREXTransTSType
         With uoTrans(1)
             .Init()
-            .Sql = "UPDATE person_external_xref SET external_id = '" & Replace(ExternalID, "'", "''") & "' WHERE person_id = '" & Replace(PersonID, "'", "''") & "'"
+            .Sql = "UPDATE person_external_xref SET external_id = '" & Replace(ExternalID, "'", "''") & "' WHERE person_id = '" & Replace(PersonID, "'", "''") & "'" & If(String.IsNullOrEmpty(msExtSysId), "", " and external_system_id = '" & Replace(msExtSysId, "'", "''") & "'")
         End With
 
         ' A result of -1 counts as success. Any other value makes the function return False.
