@@ -369,11 +369,11 @@ Partial Public Class NGCEMPI
 
 						If .Races IsNot Nothing Then
 							If .Races.Count > 0 Then
-								' ReDim Preserve sets the outer upper bound to i and keeps the
+								' ReDim Preserve keeps the outer upper bound at mlCount and keeps the
 								' race lists of earlier patients. The inner list is then sized to
 								' the race count, so 2 races give slots 0 and 1.
-								ReDim Preserve masReturnRace(i)
-								ReDim Preserve masReturnRaceID(i)
+								ReDim Preserve masReturnRace(mlCount)
+								ReDim Preserve masReturnRaceID(mlCount)
 								ReDim masReturnRace(i)(.Races.Count - 1)
 								ReDim masReturnRaceID(i)(.Races.Count - 1)
 								For j = 0 To .Races.Count - 1
@@ -387,15 +387,15 @@ Partial Public Class NGCEMPI
 							' When the race list is empty, one Nothing entry is still allocated,
 							' so slot 0 exists for this patient.
 							If .Races.Count <= 0 Then
-								ReDim Preserve masReturnRace(i)
-								ReDim Preserve masReturnRaceID(i)
+								ReDim Preserve masReturnRace(mlCount)
+								ReDim Preserve masReturnRaceID(mlCount)
 								ReDim masReturnRace(i)(0)
 								ReDim masReturnRaceID(i)(0)
 							End If
 						Else
 							' Only the code array is resized here, and masReturnRace keeps its
 							' current bound.
-							ReDim Preserve masReturnRaceID(i)
+							ReDim Preserve masReturnRaceID(mlCount)
 						End If
 
 						If .Ethnicity IsNot Nothing Then
