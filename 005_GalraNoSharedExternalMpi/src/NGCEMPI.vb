@@ -683,10 +683,10 @@ Partial Public Class NGCEMPI
     ''' MSFlag1 column.</remarks>
     Public Property InterfaceType() As String
         Get
-            Return msExternalID
+            Return msInterfaceType
         End Get
         Set(ByVal Value As String)
-            msExternalID = Trim(Value)
+            msInterfaceType = Trim(Value)
         End Set
     End Property
 
@@ -1897,7 +1897,11 @@ Partial Public Class NGCEMPI
                 ' added by the loop. For example {"White", "Asian"} builds "White; Asian; " and
                 ' returns "White; Asian". A ";" inside a value is kept, because only the last one
                 ' is cut.
-                ReturnRace = sRace.Remove(sRace.LastIndexOf(";"), sRace.Length - sRace.LastIndexOf(";"))
+                If sRace.Length = 0 Then
+                    ReturnRace = String.Empty
+                Else
+                    ReturnRace = sRace.Remove(sRace.LastIndexOf(";"), sRace.Length - sRace.LastIndexOf(";"))
+                End If
             End If
         End Get
     End Property
