@@ -41,10 +41,10 @@ Module modDesigner
     Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
     'UPGRADE_WARNING: Structure WINDOWPLACEMENT may require marshalling attributes to be passed as an argument in this Declare statement.
-    Public Declare Function SetWindowPlacement Lib "user32" (ByVal hwnd As Integer, ByVal lpwndpl As WINDOWPLACEMENT) As Integer
+    Public Declare Function SetWindowPlacement Lib "user32" (ByVal hwnd As Integer, ByRef lpwndpl As WINDOWPLACEMENT) As Integer
 
     'UPGRADE_WARNING: Structure WINDOWPLACEMENT may require marshalling attributes to be passed as an argument in this Declare statement.
-    Public Declare Function GetWindowPlacement Lib "user32" (ByVal hwnd As Integer, ByVal lpwndpl As WINDOWPLACEMENT) As Integer
+    Public Declare Function GetWindowPlacement Lib "user32" (ByVal hwnd As Integer, ByRef lpwndpl As WINDOWPLACEMENT) As Integer
     Public gcPlayBook As MITAREXPlayBook
     Public gcEventsSettings As MITAREXEventSettings
     Public gcSecurity As MITAREXSecurity
