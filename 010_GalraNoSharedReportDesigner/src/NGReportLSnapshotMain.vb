@@ -116,6 +116,7 @@ Public Class NGReportLSnapshotMain
 
             ' The viewer raises EventCallback when a snapshot is picked, which loads it through
             ' SetAndLoadSnapshot.
+            RemoveHandler mFrmSnapshots.EventCallback, AddressOf SetAndLoadSnapshot
             AddHandler mFrmSnapshots.EventCallback, AddressOf SetAndLoadSnapshot
 
             mFrmSnapshots.Show()
@@ -212,6 +213,7 @@ Public Class NGReportLSnapshotMain
         ' Resetting these stops the next snapshot from reusing this snapshot's practice rows or
         ' its block.
         masUserAccessPracticeIds = Nothing
+        msUserAccessPracticeIds = Nothing
         mbIsBlockedFormUser = False
 
     End Sub
@@ -228,7 +230,8 @@ Public Class NGReportLSnapshotMain
         Dim sCriteria As StringBuilder
 
         Select Case moSnapshot.RptProperties.ReportType
-            Case Epm.Components.Reports.Misc.ReportTypes.FinancialReport
+            Case Epm.Components.Reports.Misc.ReportTypes.FinancialReport, _
+                Epm.Components.Reports.Misc.ReportTypes.FinancialSummary
                 nPermPosObj = Epm.Components.Security.PermPosOperation.FinancialReferredFromTaskDetails
             Case Epm.Components.Reports.Misc.ReportTypes.ARAnalysis, _
                 Epm.Components.Reports.Misc.ReportTypes.FormB
