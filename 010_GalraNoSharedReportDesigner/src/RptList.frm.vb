@@ -205,7 +205,7 @@ Partial Friend Class frmRptList
         ' Answering anything but Yes skips the True result, so the caller gets False. Both paths
         ' still pass the exit label that releases sqlTrans.
         If bReportOutOfDate Then
-            iRet = mcMisc.ShowMessageBox("The memorized report you have chosen was saved in an earlier version of " & mcMisc.MessageBoxTitle & "." & vbCrLf & "Since this time, modifications have been made to the original report type." & vbCrLf & "It is recommended that you delete this report and save a new one of this type." & vbCrLf & "Do you wish to continue opening this report?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, mcMisc.MessageBoxTitle)
+            iRet = mcMisc.ShowMessageBox("The memorized report you have chosen was saved in an earlier version of " & mcMisc.MessageBoxTitle & "." & vbCrLf & "Since this time, modifications have been made to the original report type." & vbCrLf & "It is recommended that you delete this report and save a new one of this type." & vbCrLf & "Do you wish to continue opening this report?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, mcMisc.MessageBoxTitle)
             If iRet <> MsgBoxResult.Yes Then
                 GoTo MMCheckReportVersion_Exit
             End If
