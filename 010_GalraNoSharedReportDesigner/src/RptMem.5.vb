@@ -329,6 +329,7 @@ Partial Friend Class RptMem
         With cRptProperties
             .ReportPreFilter = True
             .DrillType = REPORT_DRILLTYPES.PatientStatusMaster
+            .ReportName = "Patient Status Master"
             .ReportType = REPORT_TYPES.FileMaintenance_10
         End With
 
