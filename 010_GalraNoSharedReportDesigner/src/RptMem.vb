@@ -177,7 +177,7 @@ Partial Friend Class RptMem
         End With
         With cRptProperties
             .ReportPreFilter = True
-            .ReportName = "Default User Preferences - General"
+            .ReportName = "Default User Preferences - Scheduling"
             .ReportType = mkRptFileM
             .DrillType = mkFMDefaultUserPrefsSched
         End With
@@ -498,6 +498,7 @@ Partial Friend Class RptMem
             ' mkLevelSummary.
             .ReportLevel = Components.Reports.Properties.ReportLevelOfDetail.mkLevelDetail
         End With
+        System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
     Public Sub MMRptMemKeptAppointments(cRptSQL As MITAREXSchedRpts, cRptProperties As Components.Reports.Properties.MITAREXRptProperties)
         ' Custom report not found in DorlaRen use - Kept Appointment w/ No Charges
