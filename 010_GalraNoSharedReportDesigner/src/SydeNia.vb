@@ -95,6 +95,8 @@ Public Class SydeNia
                           Optional ByVal oLicense As ZENREROLicense = Nothing)
         gcMisc = oMisc
         gcODBC = oODBC
+        gcODBCRS = oODBCRS
+        gcEventsSettings = oEventSettings
         gcPlayBook = oPlaybook
         gcSecurity = oSecurity
         gcLicense = oLicense
