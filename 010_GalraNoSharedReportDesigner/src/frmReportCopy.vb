@@ -237,7 +237,9 @@ Friend Class frmReportCopy
 		' filters on it.
 		sAccessIDs = GetPracticeAccessIds()
 		FormatListBox()
-		MMLoadListBox(sAccessIDs)
+		If sAccessIDs <> vbNullString Then
+			MMLoadListBox(sAccessIDs)
+		End If
 		' Applies the description column's database length to txtReportName.
 		Call SQL()
 		
@@ -403,8 +405,8 @@ Friend Class frmReportCopy
 			ElseIf myMode = ngModeReportType Then  'copy report type
 				ProcessReportTypeCopy()
 			End If
+			Me.Close()
 		End If
-		Me.Close()
 	End Sub
 	
 	Private Function ValidateData() As Boolean
@@ -833,6 +835,7 @@ Friend Class frmReportCopy
 		
 		Dim i As Long
 		
+        msErrors = Nothing
         ' List rows are indexed from 0, unlike the database arrays, which start at 1. The loop
         ' stops at the first target that adds to msErrors. An exception caught in
         ' CopyToCurrentReportType does not add to msErrors, so the loop goes on after one.
