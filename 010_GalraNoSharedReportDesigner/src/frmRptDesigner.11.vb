@@ -58,6 +58,7 @@ Partial Public Class frmRptDesigner
         Dim lLastTotalsOnlyRow As Integer
         Dim bSubRowExists As Boolean
         Dim bRptRowExists As Boolean
+        Dim bGroupLineEnded As Boolean
         Dim sTempDataOut As String
         Dim RowData As String 'CSV Line without Header Row
         Dim iTotalsOnlyRowInstance As Integer
@@ -191,9 +192,9 @@ Partial Public Class frmRptDesigner
             ' still runs.
             If sFile = Nothing Then Exit Sub
 
-            ' Any dot in the path, including one in a directory name, stops ".csv" from being
-            ' appended.
-            If InStr(1, sFile, ".") = 0 Then sFile &= ".csv"
+            ' A dot in the file name itself stops ".csv" from being appended; dots in directory
+            ' names are ignored.
+            If InStr(1, Mid(sFile, Math.Max(InStrRev(sFile, "\"), InStrRev(sFile, "/")) + 1), ".") = 0 Then sFile &= ".csv"
 
             For iCol = 1 To miColumns
                 ' RowData is a blank row with one comma per column, zero-width columns included.
@@ -337,6 +338,7 @@ Partial Public Class frmRptDesigner
                                     If (UCase(sGroupByHolder(iCol)) <> UCase(sChars2)) Then   'Compare last row of Groupby Data with current row Groupby data
                                         ' No subtotal is attempted before the very first data row
                                         ' of the whole export.
+                                        bGroupLineEnded = False
                                         If iTotalsOnlyRowInstance <> 1 Then
                                             ' Groups close from the deepest level
                                             ' (iHighestGroupBy) back to the column whose value
@@ -350,6 +352,7 @@ Partial Public Class frmRptDesigner
                                                     '*******************************************
                                                     ' add blank row here for total row
                                                     .WriteLine(RowData)
+                                                    bGroupLineEnded = True
                                                     sTempDataOut = String.Empty
                                                     For iColOffset = 1 To miColumns 'prior to writing a total row, go through all columns
                                                         ' Only SubTotal, ColumnCount and CalcColumn columns
@@ -558,7 +561,7 @@ Partial Public Class frmRptDesigner
                                                 ' An empty group value is written as an ordinary
                                                 ' cell with no heading line of its own.
                                                 If sChars2 <> String.Empty Then
-                                                    .Write(StrDup(iCol - 1, ",") & SetCellTextCSV(sChars2, iColWidth))
+                                                    .Write(StrDup(If(bGroupLineEnded, iCol - 1, 0), ",") & SetCellTextCSV(sChars2, iColWidth))
                                                     For iRowOffset = iCol + 1 To miColumns   'Fill the rest of the columns after the groupby with a ,
                                                         If iRowOffset = iCol + 1 Then
                                                             .Write(StrDup(1, ","))
@@ -731,7 +734,7 @@ Partial Public Class frmRptDesigner
                                             If mcRptProps.SubTotalSum And mcRptProps.SubTotalCount Then
                                                 .Write(SetCellTextCSV(mcRptProps.SubTotalText & sGroupByHolder(iGroupCol) & " (" &
                                                             MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance, 2, True) & ", " &
-                                                            MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance - 1, 5, True) &
+                                                            MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance, 5, True) &
                                                             " )", macColumns(iColOffset).ColumnWidth))
                                             ElseIf mcRptProps.SubTotalCount Then
                                                 ' added for large report average when row count is used
@@ -865,7 +868,7 @@ Partial Public Class frmRptDesigner
                                             If mcRptProps.SubTotalSum And mcRptProps.SubTotalCount Then
                                                 .Write(SetCellTextCSV(mcRptProps.SubTotalText & sGroupByHolder(iGroupCol) & " (" &
                                                             MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance, 2, True) & ", " &
-                                                            MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance - 1, 5, True) &
+                                                            MMGetSubTotalValue(CShort(iColOffset), alGroupByHolderStartRow(iGroupCol), iTotalsOnlyRowInstance, 5, True) &
                                                             " )", macColumns(iColOffset).ColumnWidth))
                                             ElseIf mcRptProps.SubTotalCount Then
                                                 ' added for large report average when row count is used
@@ -1253,7 +1256,7 @@ Partial Public Class frmRptDesigner
             'copy data from hidden file to actual file
             If File.Exists(sChars) Then
                 ' Copying with overwrite replaces any existing target, and only then is the temp
-                ' file deleted. If the copy throws, the temp file is left in place.
+                ' file deleted. If the copy throws, the temp file is deleted in the Finally block.
                 File.Copy(sChars, sFile, True)
                 File.Delete(sChars)
             End If
@@ -1265,17 +1268,20 @@ Partial Public Class frmRptDesigner
             Exit Sub
 
         Finally
-            ' The status window is stopped here only when it can have been shown: not silent and
-            ' not one of the EMR modes.
+            ' The status window is stopped here whenever it can have been shown: not silent. The
+            ' final progress value is set only outside the EMR modes.
             If Not mcMisc.SilentMode Then
                 If Not (meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or
                    meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Or
                    meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP Or
                    meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML) Then
                     frmFloatingStatus.FloatingStatus(99, 0, "", False)
-                    frmFloatingStatus.StopFloating()
                 End If
+                frmFloatingStatus.StopFloating()
             End If
+
+            ' The temp file is removed if it is still present.
+            If File.Exists(sChars) Then File.Delete(sChars)
 
             Cursor.Current = Windows.Forms.Cursors.Default
         End Try
