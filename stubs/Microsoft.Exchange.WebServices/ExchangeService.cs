@@ -50,6 +50,7 @@ namespace Microsoft.Exchange.WebServices.Data
         }
 
         public bool UseDefaultCredentials { get; set; }
+        public WebCredentials Credentials { get; set; }
         public bool TraceEnabled { get; set; }
         public TraceFlags TraceFlags { get; set; }
         public Uri Url { get; set; }
@@ -108,6 +109,12 @@ namespace Microsoft.Exchange.WebServices.Data
                 mailbox[name] = folder = new List<EmailMessage>();
             return folder;
         }
+    }
+
+    // The user name and password a service logs in with instead of the process's account (this server asks for none).
+    public class WebCredentials
+    {
+        public WebCredentials(string username, string password) { }
     }
 
     public class ItemView
