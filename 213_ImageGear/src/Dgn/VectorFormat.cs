@@ -78,6 +78,10 @@ namespace Dgn
             if (endPage < 0)
             {
                 endPage = base.GetPageCount(stream);
+            }
+            else
+            {
+                endPage += startPage;
             };
             for (int pageIndex = startPage; pageIndex < endPage; pageIndex++)
             {
