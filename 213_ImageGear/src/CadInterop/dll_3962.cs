@@ -198,8 +198,12 @@ namespace CadInterop
             {
                 PageCount = base.GetPageCount(IOStream);
             }
-            // PageCount works as an exclusive end index, not a count. Start 0 with end 1 reads one
-            // page. ReadPageInternal ignores PageNum, so each pass reads the same drawing.
+            else
+            {
+                PageCount += StartPageNumber;
+            }
+            // PageCount now works as an exclusive end index. ReadPageInternal ignores PageNum, so
+            // each pass reads the same drawing.
             for (int PageNum = StartPageNumber; PageNum < PageCount; PageNum++)
             {
                 ImGearPage Page = ReadPageInternal(IOStream, PageNum, Options, FrmtOptions);
