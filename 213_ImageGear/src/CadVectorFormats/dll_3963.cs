@@ -93,6 +93,10 @@ namespace CadVectorFormats
             {
                 PageCount = 65535;
             }
+            else
+            {
+                PageCount += StartPageNumber;
+            }
             for (int PageNum = StartPageNumber; PageNum < PageCount; PageNum++)
             {
                 try
