@@ -394,6 +394,9 @@ namespace ImageGear.ART
 						pinup.Width, pinup.Height, 
 						System.Drawing.GraphicsUnit.Pixel, 
 						imageAttributes);
+					imageAttributes.Dispose();
+					pinup.Dispose();
+					file.Dispose();
 				}
 
 				#endregion
