@@ -263,11 +263,11 @@ namespace ImageGear.ART
         	if (Color != null) 
             {
 				System.Drawing.Color col = paintInfo.GetDrawColor(pointData.Opacity, Color.Red, Color.Green, Color.Blue);
-				System.Drawing.Pen pen = new System.Drawing.Pen(col, width);
 				// The ellipse starts at the point, so the dot extends right and down from it
 				// rather than being centered on it.
-				g.DrawEllipse(pen, point.X, point.Y, width, 
-					width);
+				using (System.Drawing.Pen pen = new System.Drawing.Pen(col, width))
+					g.DrawEllipse(pen, point.X, point.Y, width, 
+						width);
 			}
         }
 
