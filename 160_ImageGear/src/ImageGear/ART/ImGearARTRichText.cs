@@ -330,7 +330,8 @@ namespace ImageGear.ART
             }
             catch (System.Exception)
             {
-                EndEdit(pageView);
+                if (pageView is UserControl)
+                    EndEdit(pageView);
                 return false;
             }
 
