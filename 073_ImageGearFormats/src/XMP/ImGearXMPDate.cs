@@ -182,14 +182,14 @@ namespace ImageGear.Formats.XMP
             if (rest.Length > 0)
             {
                 date.Minute = ImGearXMPInteger.FromString(rest.Substring(0, 2));
-                rest = rest.Substring(Math.Min(3, rest.Length));
-            }
-            if (rest.Length > 0)
-            {
-                date.Second = ImGearXMPInteger.FromString(rest.Substring(0, 2));
-                // Only the two seconds digits are consumed here, so a following '.' or zone sign
-                // stays at the front of the remainder.
                 rest = rest.Substring(Math.Min(2, rest.Length));
+            }
+            if (rest.Length > 0 && rest[0] == ':')
+            {
+                date.Second = ImGearXMPInteger.FromString(rest.Substring(1, 2));
+                // Only the colon and the two seconds digits are consumed here, so a following '.'
+                // or zone sign stays at the front of the remainder.
+                rest = rest.Substring(Math.Min(3, rest.Length));
             }
             if (rest.Length > 0 && rest[0] == '.')
             {
