@@ -286,9 +286,11 @@ namespace GalraNo.Controls.Panels
         /// </summary>
         public void ForceHotTrackStart()
         {
-            // This does not touch the entered flag. Pair each call with ForceHotTrackStop, because
-            // a second start before a stop saves the hot colours as the ones to restore.
+            // Sets the entered flag, so a later mouse move over the panel does not run the enter
+            // again. Pair each call with ForceHotTrackStop, because a second start before a stop
+            // saves the hot colours as the ones to restore.
             HotTrackEnter();
+            _bMouseEntered = true;
         }
 
         /// <summary>
