@@ -228,12 +228,11 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
             try
             {
                 this.ProcessWinMessage(m);
-                base.WndProc (ref m);
             }
             catch(Exception)
             {
-                base.WndProc (ref m);
             }
+            base.WndProc (ref m);
         }
 		
         /// <summary>
@@ -293,9 +292,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                 if(_gradientObj.NGBorder != NGBorderStyles.None)
                 {
                     Pen borderPen=new Pen(_gradientObj.NGBorderBeginColor,_gradientObj.NGBorderWidth);
-                    // The clip rectangle is the region being repainted, which is not always the
-                    // whole control.
-                    pevent.Graphics.DrawRectangle(borderPen,pevent.ClipRectangle);
+                    pevent.Graphics.DrawRectangle(borderPen,this.ClientRectangle);
                     borderPen.Dispose();
                 }
                 return;
@@ -309,7 +306,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                 if(_gradientObj.NGBorder != NGBorderStyles.None)
                 {
                     Pen borderPen=new Pen(_gradientObj.NGBorderBeginColor,_gradientObj.NGBorderWidth);
-                    pevent.Graphics.DrawRectangle(borderPen,pevent.ClipRectangle);
+                    pevent.Graphics.DrawRectangle(borderPen,this.ClientRectangle);
                     borderPen.Dispose();
                 }
                 return;
