@@ -130,6 +130,29 @@ Public Class ExternalMpiTests
         End Using
     End Sub
 
+    ' With the lookup's preferred external system set, a new id from the index replaces the person's id in that system
+    ' only; the person's id in another system stays.
+    <Fact>
+    Public Sub UpdateExternalID_ChangesOnlyThePreferredSystemsId()
+        Dim oEMPI As NGCEMPI = NewLookup(Nothing, Nothing)
+        GetType(NGCEMPI).GetField("msExtSysId", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oEMPI, "9005")
+        Dim sPersonID As String = Guid.NewGuid().ToString()
+        Using db As New DatabaseClient(New InstanceMgr("GalraNo.Shared.ExternalMpi.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+            Try
+                oEMPI.CreatePatientLink(sPersonID, "E100", "9005")
+                oEMPI.CreatePatientLink(sPersonID, "X300", "9006")
+                oEMPI.NGPersonID = sPersonID
+
+                Assert.True(oEMPI.UpdateExternalID(sPersonID, "E200"))
+
+                Assert.Equal("E200", oEMPI.GetExternalID("9005"))
+                Assert.Equal("X300", oEMPI.GetExternalID("9006"))
+            Finally
+                db.ExecuteNonQuery("DELETE FROM person_external_xref WHERE person_id = @p", New SmartParam("@p", sPersonID))
+            End Try
+        End Using
+    End Sub
+
     ' A trusted link looks the person's external id up at the index, through the gateway's discovery and patient
     ' services, and keeps the one patient it returns in result slot 1: the birth date as yyyyMMdd, the phones without
     ' punctuation, a ZIP+4 without its dash, the work phone's extension after the 14th character, each race.
