@@ -252,6 +252,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
         public void ForceHotTrackStart()
         {
             HotTrackEnter();
+            _bMouseEntered = true;
         }
 
         public void ForceHotTrackStop()
