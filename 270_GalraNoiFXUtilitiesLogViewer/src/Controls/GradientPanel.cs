@@ -324,7 +324,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.Controls
                 // Paint errors are not swallowed, because CatchHandler always throws.
                 CatchHandler( cc, "GradientPanel_Paint()" );
             }
-
+            base.OnPaint( e );
         }
 
         
