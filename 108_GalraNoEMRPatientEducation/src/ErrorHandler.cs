@@ -75,6 +75,8 @@ namespace GalraNo.EMR.PatientEducation
 
 		public void Dispose()
 		{
+			if(_textLogger == null)
+				return;
 			Logger.StopLogging();
 			_textLogger.Dispose();
 			_textLogger = null;
