@@ -18,7 +18,7 @@ namespace GalraNo.Research.Foothold.Router
     /// Defines a simple forwarding service. 
     /// Clients can Register with the service via callback to receive messages.
     /// </summary>
-    [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = true, UseSynchronizationContext = false, AddressFilterMode = AddressFilterMode.Any)]
+    [ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = false, UseSynchronizationContext = false, AddressFilterMode = AddressFilterMode.Any)]
     public class RoutingService : ManagerBase, IRoutingService
     {
         // Attributes
