@@ -18,7 +18,7 @@ namespace GalraNo.GaldaRel.FootHold.Managers
 {
 	#region EnrollmentManagerService
 
-	[ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = true, AddressFilterMode = AddressFilterMode.Any)]
+	[ServiceBehavior(InstanceContextMode = InstanceContextMode.PerSession, ConcurrencyMode = ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults = false, AddressFilterMode = AddressFilterMode.Any)]
 	public class EnrollmentManagerService : ManagerBase, IEnrollmentManager, IDisposable
 	{
         private static object _Lock = new object();
