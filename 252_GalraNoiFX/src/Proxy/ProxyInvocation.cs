@@ -97,7 +97,7 @@ namespace GalraNo.iFX.Proxy
             {
                 foreach (Type inherited in typeof(I).FindInterfaces(InterfaceFilter, criteria))
                 {
-                    return inherited.GetMethod(operation, args == null ? Type.EmptyTypes : args.Select(a => a.GetType()).ToArray());
+                    return MatchMethod(inherited, operation, args);
                 }
             }
             return FindMethod(operation, args);
