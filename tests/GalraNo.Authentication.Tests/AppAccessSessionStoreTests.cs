@@ -12,7 +12,7 @@ namespace GalraNo.Authentication.Tests
         [Fact]
         public void NewSessionTokenIsStoredForTheProductWindow()
         {
-            string stationId = "G8-" + Guid.NewGuid().ToString("N").Substring(0, 20);
+            string stationId = "AAT-" + Guid.NewGuid().ToString("N").Substring(0, 20);
             string previous = AALayer._jsessionId;
             using (DatabaseClient db = Database.Open())
             {
