@@ -7,8 +7,8 @@ using Xunit;
 namespace ImageGear.AddOns.Tests
 {
     // 213: ReadDocument takes a start page and a page count. Reading one page from page 1 must
-    // read page 1, which stops at the native libraries (not present here); taking the count for an
-    // end index reads nothing and gives an empty document.
+    // read page 1, which stops where the page is read (the native libraries are not present here);
+    // taking the count for an end index reads nothing and gives an empty document.
     public class VectorPageRangeTests
     {
         private const BindingFlags Any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static;
@@ -27,15 +27,15 @@ namespace ImageGear.AddOns.Tests
         }
 
         [Theory]
-        [InlineData("Dwf.DwfFormat")]
-        [InlineData("Dgn.VectorFormat")]
-        [InlineData("CadInterop.DwgFormat")]
-        public void OnePageFromPageOneIsRead(string formatType)
+        [InlineData("Dwf.DwfFormat", typeof(ImGearException))]
+        [InlineData("Dgn.VectorFormat", typeof(DllNotFoundException))]
+        [InlineData("CadInterop.DwgFormat", typeof(DllNotFoundException))]
+        public void OnePageFromPageOneIsRead(string formatType, Type stopsWith)
         {
             object format = Activator.CreateInstance(typeof(ImGearVectPage).Assembly.GetType(formatType), true);
             object options = Call(format, "GetOptions");
 
-            Assert.ThrowsAny<Exception>(() => Call(format, "ReadDocument", Stream(new byte[16]), 1, 1, null, options));
+            Assert.Throws(stopsWith, () => Call(format, "ReadDocument", Stream(new byte[16]), 1, 1, null, options));
         }
     }
 }
