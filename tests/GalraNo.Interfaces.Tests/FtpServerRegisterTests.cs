@@ -47,7 +47,10 @@ namespace GalraNo.Interfaces.Tests
                 manager.GetMethod("FileTransferFinished", BindingFlags.Instance | BindingFlags.NonPublic)
                     .Invoke(instance, new object[] { this, new FtpEventArgs("Lab upload 45", "a.txt", "Uploaded", 1, "20260101") });
 
-                Thread.Sleep(1500);
+                // The service hands updates on from its own thread: wait for the first, then a while for a second.
+                for (int waited = 0; waited < 10000 && console.Updates.Count == 0; waited += 100)
+                    Thread.Sleep(100);
+                Thread.Sleep(1000);
                 lock (console.Updates)
                     Assert.Single(console.Updates);
             }
