@@ -42,6 +42,8 @@ timeout 900 mono "$nunit" 064_GalraNoInterfaces/src/bin/Release/net48/GalraNo.In
   --result=TestResults/GalraNo.Interfaces.UnitTests.nunit.xml \
   --where "test != GalraNo.Interfaces.UnitTest.TestXmlHelpers.Test_Transform && test != GalraNo.Interfaces.UnitTests.Interfaces.MRI.Services.TestDefaultWindowsServiceProvider.Test_Get_Containing_Directory && test != GalraNo.Interfaces.UnitTests.Interfaces.Common.Remoting.Client.TestClientEventHandler.Test_Null_Logger_Throws_Exception" \
   > TestResults/nunit.log || status=1
+# The failed tests by name, so that the end of the output says which ones they were.
+grep -h -e "\[FAIL\]" -e ") Failed : " -e ") Error : " TestResults/*.log 2>/dev/null | sort -u
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
 p = f = 0
