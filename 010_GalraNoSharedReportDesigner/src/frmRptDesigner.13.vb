@@ -542,8 +542,6 @@ ErrorHandler:
             oLayer = .Add(vKey)
             oEvents = oLayer.MMEvents
             oEvent = oEvents.Add()
-
-            oEvent = oEvents.Add()
             With oEvent
 
                 .ID = eSignificantEvent
@@ -621,7 +619,7 @@ ErrorHandler:
         Next
     End Sub
     ''' <summary>
-    ''' Closes gaps in the 1-based sort order by moving the column at i + 1 down to i: orders 1, 3,
+    ''' Closes gaps in the 1-based sort order by moving the column with the next higher order down to i: orders 1, 3,
     ''' 4 become 1, 2, 3. Columns with 0 or less are not sorted and are left alone.
     ''' </summary>
     Private Sub MMCompactSortOrder(ByVal bCallback As Boolean)
@@ -630,6 +628,7 @@ ErrorHandler:
         Dim bFound As Boolean
         Dim iNumberOfColumns As Short
         Dim iHighestSortOrder As Short
+        Dim iNext As Short
 
         'count columns
         If bCallback Then
@@ -657,14 +656,15 @@ ErrorHandler:
             If Not bFound Then
                 'if highest sortorder has been found, exit the for loop
                 If i = iHighestSortOrder Then Exit For
+                iNext = 0
                 For j = 1 To iNumberOfColumns
-                    ' Only the first column with order i + 1 moves; a later gap is handled when i
-                    ' reaches it.
-                    If macColumns(j).SortOrder = i + 1 Then
-                        macColumns(j).SortOrder = i
-                        Exit For
+                    ' Only the first column with the next higher order moves; a later gap is
+                    ' handled when i reaches it.
+                    If macColumns(j).SortOrder > i AndAlso (iNext = 0 OrElse macColumns(j).SortOrder < macColumns(iNext).SortOrder) Then
+                        iNext = j
                     End If
                 Next j
+                If iNext > 0 Then macColumns(iNext).SortOrder = i
             End If
         Next i
 
