@@ -38,6 +38,7 @@ Partial Public Class frmRptDesigner
     Inherits NGEPMBaseForm
 
 #Region "Variable Declarations..."
+    Private mlRepeatingCalcRow As Integer 'Running data row used by MMCheckRepeatingRow for the calc array
 
 #End Region
 
@@ -219,6 +220,7 @@ Partial Public Class frmRptDesigner
                     If mbRepeatingCols = True Then
                         ' lMainCounter indexes the current batch, so the first row of a batch
                         ' is never compared with the last row of the previous batch.
+                        mlRepeatingCalcRow = lSeqCalcRow
                         MMCheckRepeatingRow(lSeqCalcRow + lStatusCounter, lMainCounter)
                     End If
                     If mcMisc.SilentMode = False Then
@@ -715,7 +717,7 @@ ErrorHandler:
         For iJCounter = 1 To miColumns
             If macColumns(iJCounter).RepeatColumn = False Then
                 MMWriteCellText(iJCounter, lRow, vbNullString)
-                MMUpdateCalcArray(vbNullString, iJCounter, lSQLRow)
+                MMUpdateCalcArray(vbNullString, iJCounter, mlRepeatingCalcRow)
             End If
         Next iJCounter
 
