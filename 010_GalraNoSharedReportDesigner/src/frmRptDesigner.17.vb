@@ -287,7 +287,7 @@ Partial Public Class frmRptDesigner
                                     'could be left alone here.
                                     If macColumns(iCol).ColumnFormat = "#" Then
                                         If IsStringNumeric(sFormatData) Then
-                                            sFormatData = VB6.Format(sFormatData, macColumns(iCol).ColumnFormat)
+                                            MMFormatReportData = VB6.Format(sFormatData, macColumns(iCol).ColumnFormat)
                                         End If
                                     Else
                                         MMFormatReportData = VB6.Format(sFormatData, macColumns(iCol).ColumnFormat)
