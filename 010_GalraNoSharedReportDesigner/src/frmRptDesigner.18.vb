@@ -157,13 +157,15 @@ Partial Public Class frmRptDesigner
                     'Sum total
                     Dim k As Short
                     k = 0
-                    ' k counts only totalled columns that are also calc columns with a positive
-                    ' width, and k is used as the masCalcData row.
+                    ' k counts every column that has a masCalcData row, and k is used as the
+                    ' masCalcData row; only totalled calc columns with a positive width are summed.
                     For j = 1 To miColumns
+                        If ((macColumns(j).SubTotal Or macColumns(j).ReportTotal) Or macColumns(j).ColumnCount) Or macColumns(j).CalcColumn Then
+                            k += 1
+                        End If
                         If ((macColumns(j).SubTotal Or macColumns(j).ReportTotal) Or
                             macColumns(j).ColumnCount) AndAlso
                            (macColumns(j).CalcColumn And macColumns(j).ColumnWidth > 0) Then
-                            k += 1
                             sData = masCalcData(k, lLoop)
                             If sData <> vbNullString Then dValue += CDbl(sData)
                         End If
@@ -471,30 +473,32 @@ Partial Public Class frmRptDesigner
 
                 ' The source columns for an alias are looked up once and cached in its slot.
                 iArrayIndex = MapPercColumnAliasToArrayIndex(iColumnAlias)
-                udtPercColumnSourceColumns = maudtPercentColumnSourceColumns(iArrayIndex)
-                ' A slot whose iPercentColumnAlias is below 1 has not been filled yet.
-                If udtPercColumnSourceColumns.iPercentColumnAlias < 1 Then 'Have not fetch info on this alias
-                    udtPercColumnSourceColumns = GetPercColumnSourceColumns(iColumnAlias)
-                    udtPercColumnSourceColumns.iPercentColumnAlias = iColumnAlias
-                    maudtPercentColumnSourceColumns(iArrayIndex) = udtPercColumnSourceColumns
+                If iArrayIndex <= UBound(maudtPercentColumnSourceColumns) Then
+                    udtPercColumnSourceColumns = maudtPercentColumnSourceColumns(iArrayIndex)
+                    ' A slot whose iPercentColumnAlias is below 1 has not been filled yet.
+                    If udtPercColumnSourceColumns.iPercentColumnAlias < 1 Then 'Have not fetch info on this alias
+                        udtPercColumnSourceColumns = GetPercColumnSourceColumns(iColumnAlias)
+                        udtPercColumnSourceColumns.iPercentColumnAlias = iColumnAlias
+                        maudtPercentColumnSourceColumns(iArrayIndex) = udtPercColumnSourceColumns
+                    End If
+
+                    'This is the difference between the VB6 and .NET code, that  in VB6 it
+                    ' was possible to retrieve object values from the sheet without carring
+                    ' about object types, but in .NET, this is not possible. So, here we
+                    ' need to convert and using the Variant trick was of big help
+                    lCountCol = udtPercColumnSourceColumns.iCountColumnIndex * 2
+                    lTotalCol = udtPercColumnSourceColumns.iTotalColumnIndex * 2
+
+                    ' Get values from sheet
+                    '   Note The call to GetText provides a warning in VS2012+ and has to be
+                    '   suppressed as follows. The Object type must be preserved as it does
+                    '   hold different: DataTypes including a DBNull Type value 
+                    ' <Warning!!! 'GetText' calls may cause type conversion and array bounds checking errors.>
+                    ' <Warning!!! Dimensions of new Object may be incorrect>
+
+                    Dim gettextflag As Boolean = sprReport.GetText(lCountCol, lRow, lngPercentValue)
+                    gettextflag = sprReport.GetText(lTotalCol, lRow, lngCountVlaue)
                 End If
-
-                'This is the difference between the VB6 and .NET code, that  in VB6 it
-                ' was possible to retrieve object values from the sheet without carring
-                ' about object types, but in .NET, this is not possible. So, here we
-                ' need to convert and using the Variant trick was of big help
-                lCountCol = udtPercColumnSourceColumns.iCountColumnIndex * 2
-                lTotalCol = udtPercColumnSourceColumns.iTotalColumnIndex * 2
-
-                ' Get values from sheet
-                '   Note The call to GetText provides a warning in VS2012+ and has to be
-                '   suppressed as follows. The Object type must be preserved as it does
-                '   hold different: DataTypes including a DBNull Type value 
-                ' <Warning!!! 'GetText' calls may cause type conversion and array bounds checking errors.>
-                ' <Warning!!! Dimensions of new Object may be incorrect>
-
-                Dim gettextflag As Boolean = sprReport.GetText(lCountCol, lRow, lngPercentValue)
-                gettextflag = sprReport.GetText(lTotalCol, lRow, lngCountVlaue)
 
 
             End If
