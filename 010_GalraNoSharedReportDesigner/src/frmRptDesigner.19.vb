@@ -237,11 +237,11 @@ Partial Public Class frmRptDesigner
         End If
         bRows = bRowCount
         iCol = 0
-        ' iCol becomes the position of iColumn among the columns that have a report total, a count
-        ' or a calculation, e.g. if only columns 2 and 5 qualify, column 5 maps to 2. That
+        ' iCol becomes the position of iColumn among the columns that have a subtotal, a report total,
+        ' a count or a calculation, e.g. if only columns 2 and 5 qualify, column 5 maps to 2. That
         ' position is the first index into masCalcData below.
         For i = 1 To miColumns
-            If macColumns(i).ReportTotal = True Or macColumns(i).ColumnCount = True Or macColumns(i).CalcColumn Then
+            If macColumns(i).SubTotal = True Or macColumns(i).ReportTotal = True Or macColumns(i).ColumnCount = True Or macColumns(i).CalcColumn Then
                 iCol = iCol + 1
             End If
             If i = iColumn Then
@@ -728,6 +728,7 @@ L_Done:
                 iPos1 = CShort(InStr(iPos2, sBuffer, "="))
             Else
                 sReturnString = sReturnString & " " & sBuffer
+                sBuffer = vbNullString
                 iPos1 = 0
             End If
 
