@@ -81,9 +81,9 @@ Partial Public Class frmRptDesigner
         Else
             sANDOR = " AND "
         End If
-        ' iCount is not a true count. It is 2 when the connector occurs at least twice after the
-        ' first "=", so "a = b AND c = d" gives 1 and "a = b AND c = d AND e = f" gives 2.
-        iInstr2 = InStr(iInstr2 + 1, sSQL, sANDOR, CompareMethod.Text)
+        ' iCount is not a true count. It is 2 when the connector occurs at least once after the
+        ' first "=", so "a = b" gives 1 and "a = b AND c = d" gives 2.
+        iInstr2 = InStr(iPos, sSQL, sANDOR, CompareMethod.Text)
         If iInstr2 > 0 Then
             iCount = 2
         Else
