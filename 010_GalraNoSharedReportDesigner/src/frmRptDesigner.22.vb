@@ -500,13 +500,12 @@ ErrorHandler:
                     alOBSortColX(macColumns(lColIndex).SortOrder) = macColumns(lColIndex).FilterColumn
 
                     ' When a SortColumn is set, ordering uses it instead of FilterColumn. It is
-                    ' also grouped, in the slot after SortOrder, so the ORDER BY column appears in
-                    ' the GROUP BY.
+                    ' also grouped, in the same slot after FilterColumn, so the ORDER BY column
+                    ' appears in the GROUP BY.
                     If macColumns(lColIndex).SortColumn = vbNullString Then
                         alOBSortColY(macColumns(lColIndex).SortOrder) = macColumns(lColIndex).FilterColumn
                     Else
-                        ReDim Preserve alOBSortColX(macColumns(lColIndex).SortOrder + 1)
-                        alOBSortColX(macColumns(lColIndex).SortOrder + 1) = macColumns(lColIndex).SortColumn
+                        alOBSortColX(macColumns(lColIndex).SortOrder) = macColumns(lColIndex).FilterColumn & ", " & macColumns(lColIndex).SortColumn
                         alOBSortColY(macColumns(lColIndex).SortOrder) = macColumns(lColIndex).SortColumn
                     End If
                 End If
