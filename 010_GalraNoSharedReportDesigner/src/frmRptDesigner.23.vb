@@ -510,10 +510,12 @@ Partial Public Class frmRptDesigner
             If sLastID1 <> asSQLData(ReportIDColumn, lRow) Then
 
                 'Write out the latest data than has been rolled up. ie: The first set of ICD 9 codes.
-                If lLastRow > 0 And Len(sRollupData) > 0 Then
+                If lLastRow > 0 And (Len(sRollupData) > 0 Or Len(sRollupName) > 0) Then
                     ' The trailing ";" is cut off. For example, rows for one ID with keys "401",
                     ' "250", "401" give "401;250".
-                    masSQLData(ReportKeyColumn, lLastRow) = VB.Left(sRollupData, Len(sRollupData) - 1)
+                    If Len(sRollupData) > 0 Then
+                        masSQLData(ReportKeyColumn, lLastRow) = VB.Left(sRollupData, Len(sRollupData) - 1)
+                    End If
 
                     If ReportNameColumn <> -1 And Not sRollupName = vbNullString Then
                         masSQLData(ReportNameColumn, lLastRow) = VB.Left(sRollupName, Len(sRollupName) - 1)
@@ -535,16 +537,15 @@ Partial Public Class frmRptDesigner
 
             'Rollup the other data.  (This is the code the rollsup the ICD 9 codes and other types of data.)
             If Len(Trim(asSQLData(ReportKeyColumn, lRow))) > 0 Then
-                ' Values are de-duplicated by substring search, not exact match, so a value
-                ' contained in one already collected is dropped. For example, after "250.01;" the
-                ' value "250" is skipped.
-                If InStr(1, sRollupData, asSQLData(ReportKeyColumn, lRow)) = 0 Then
+                ' Values are de-duplicated by exact match against the entries already collected.
+                ' For example, after "250.01;" the value "250" is still added.
+                If InStr(1, ";" & sRollupData, ";" & asSQLData(ReportKeyColumn, lRow) & ";") = 0 Then
                     sRollupData = sRollupData & asSQLData(ReportKeyColumn, lRow) & ";"
                 End If
             End If
             If ReportNameColumn <> -1 Then
                 If Len(Trim(asSQLData(ReportNameColumn, lRow))) > 0 Then
-                    If InStr(1, sRollupName, asSQLData(ReportNameColumn, lRow)) = 0 Then
+                    If InStr(1, ";" & sRollupName, ";" & asSQLData(ReportNameColumn, lRow) & ";") = 0 Then
                         sRollupName = sRollupName & asSQLData(ReportNameColumn, lRow) & ";"
                     End If
                 End If
