@@ -36,7 +36,7 @@ Partial Public Class frmRptDesigner
                                     macTransRptTS(mnSQL).Sql = mcNewSQL & mcRightSQL
                                 Else
                                     If mcODBC.DBMS = GalraNo.Epm.Components.Odbc.DBMSList.OLEDB Then
-                                        mcNewSQL = Mid(macTransRptTS(mnSQL).Sql, 1, intPos - 1) & "'" & mcODBC.GetDBConvert(mcODBC.DBFormat(mcODBC.DBGetDateTime("YYYYMMDD"), TransTypeFormat.General, True) + mcODBC.GetDBConcat() + " ' 00:00:00.00000'", "timestamp", "dd-mm-yyyy hh24:mi:ss.sssss") & ""
+                                        mcNewSQL = Mid(macTransRptTS(mnSQL).Sql, 1, intPos - 1) & mcODBC.GetDBConvert(mcODBC.DBFormat(mcODBC.DBGetDateTime("YYYYMMDD"), TransTypeFormat.General, True) + mcODBC.GetDBConcat() + " ' 00:00:00.00000'", "timestamp", "dd-mm-yyyy hh24:mi:ss.sssss") & ""
                                     Else
                                         mcNewSQL = Mid(macTransRptTS(mnSQL).Sql, 1, intPos - 1) & "'" & mcODBC.DBGetDateTime("YYYYMMDD") & "'"
                                     End If
