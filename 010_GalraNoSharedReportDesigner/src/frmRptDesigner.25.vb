@@ -339,7 +339,7 @@ Partial Public Class frmRptDesigner
                     Next iPtr
                     ' The closing parenthesis of the in-list is appended after the loop, so every
                     ' branch above leaves the list open.
-                    sSQL = sSQL & ")"
+                    If sSQL <> vbNullString Then sSQL = sSQL & ")"
                     If sSQL = vbNullString Then
                         masFilterWhere(iIndex) = vbNullString
                     Else
