@@ -165,11 +165,11 @@ Partial Public Class frmRptDesigner
                                     ReDim sGroupBy(1)
 
                                     iPos = 1
-                                    If InStr(1, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) > 0 Then
+                                    If InStr(1, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) > 0 AndAlso InStr(1, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) < InStr(1, macFilterColumns(iDetail).ColumnGroupByName, ",") Then
                                         'make sure the comma is after isnull( 
                                         iEndPos = InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, ")")
-                                        ' Commas inside isnull(...) are not split points. Once
-                                        ' "isnull" appears anywhere ahead, the split moves to the
+                                        ' Commas inside isnull(...) are not split points. When
+                                        ' "isnull" comes before the next comma, the split moves to the
                                         ' first comma after the next ")". E.g. "isnull(a.x,0),b.y"
                                         ' gives "isnull(a.x,0)" and "b.y".
                                         iEndPos = InStr(iEndPos, macFilterColumns(iDetail).ColumnGroupByName, ",")
@@ -185,7 +185,7 @@ Partial Public Class frmRptDesigner
                                             ReDim Preserve sGroupBy(iStartSearch)
                                             sGroupBy(iStartSearch) = Mid(macFilterColumns(iDetail).ColumnGroupByName, iPos, iEndPos - iPos)
                                             iPos = iEndPos + 1
-                                            If InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) > 0 Then
+                                            If InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) > 0 AndAlso InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, "isnull", CompareMethod.Text) < InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, ",") Then
                                                 'make sure the comma is after isnull( 
                                                 iEndPos = InStr(iPos, macFilterColumns(iDetail).ColumnGroupByName, ")")
                                                 iEndPos = InStr(iEndPos, macFilterColumns(iDetail).ColumnGroupByName, ",")
@@ -705,8 +705,13 @@ Partial Public Class frmRptDesigner
             Next iQPos
 
             ' This drops the trailing comma left by the last ", ". If no item was collected, Left
-            ' gets a length of -1, which raises an error that ends in ErrorHandler.
-            sNewList = Strings.Left(Trim(sNewList), Len(Trim(sNewList)) - 1)
+            ' gets a length of -1, which raises an error that ends in ErrorHandler. A GROUP BY
+            ' whose items were all removed becomes an empty list.
+            If Trim(sNewList) = "GROUP BY" Then
+                sNewList = vbNullString
+            Else
+                sNewList = Strings.Left(Trim(sNewList), Len(Trim(sNewList)) - 1)
+            End If
 
             If iSelect = 1 Then
                 ' Aging is added to GROUP BY only when the rebuilt select list still contains a
@@ -722,6 +727,7 @@ Partial Public Class frmRptDesigner
                     ' This call must come before the next line, because it appends to sNewList by
                     ' reference.
                     AddAgingColumnToGroupBy(sNewList, iQuery)
+                    If Strings.Left(sNewList, 2) = ", " Then sNewList = "GROUP BY " & Mid(sNewList, 3)
                 End If
                 macTransRptTS(iQuery).Sql = Mid(macTransRptTS(iQuery).Sql, 1, iGroupBy - 1) & " " & sNewList
             End If
