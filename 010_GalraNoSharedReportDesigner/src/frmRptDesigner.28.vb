@@ -313,8 +313,7 @@ Partial Public Class frmRptDesigner : Inherits NGEPMBaseForm
 
         'Drop the temporary tables
         If UBound(macTempTbls) > 0 Then
-            ' Only type 1 temp tables are dropped. This runs only when no error occurred earlier,
-            ' because the error path jumps straight to ExitHere.
+            ' Only type 1 temp tables are dropped. The error path drops them in ErrHnd.
             For iTempTbl = 1 To UBound(macTempTbls)
                 If macTempTbls(iTempTbl).TempTblType = 1 Then
                     DropTempTable(macTempTbls(iTempTbl).TempTblName)
@@ -340,6 +339,14 @@ ExitHere:
 
 ErrHnd:
         mcMisc.MMErrorMsg(Err, TypeName(Me), "MMLoadReportData")
+        sprReport.Redraw = True
+        If UBound(macTempTbls) > 0 Then
+            For iTempTbl = 1 To UBound(macTempTbls)
+                If macTempTbls(iTempTbl).TempTblType = 1 Then
+                    DropTempTable(macTempTbls(iTempTbl).TempTblName)
+                End If
+            Next iTempTbl
+        End If
         GoTo ExitHere
     End Sub
 
