@@ -305,7 +305,7 @@ PROC_ERR:
                                sValue As String,
                                yAlign As Byte)
 
-        If mbIsReportSnapshot = False Then PrepReportHeaderSnapshot(iSection, sValue, yAlign)
+        If mbIsReportSnapshot = False Then PrepReportFooterSnapshot(iSection, sValue, yAlign)
 
         Select Case iSection
             Case Footer.NGReportFooterSections.ngFootFreeForm
@@ -326,15 +326,15 @@ PROC_ERR:
 
         Dim iElement As Short
 
-        If macAddendumSnapshot Is Nothing Then
+        If macFooterSnapshot Is Nothing Then
             iElement = 1
         Else
-            iElement = UBound(macAddendumSnapshot, 2) + 1
+            iElement = UBound(macFooterSnapshot, 2) + 1
         End If
-        ReDim Preserve macAddendumSnapshot(4, iElement)
-        macAddendumSnapshot(1, iElement) = CStr(iSection)
-        macAddendumSnapshot(2, iElement) = sValue
-        macAddendumSnapshot(3, iElement) = CStr(yAlign)
+        ReDim Preserve macFooterSnapshot(4, iElement)
+        macFooterSnapshot(1, iElement) = CStr(iSection)
+        macFooterSnapshot(2, iElement) = sValue
+        macFooterSnapshot(3, iElement) = CStr(yAlign)
 
     End Sub
 
@@ -531,7 +531,7 @@ PROC_ERR:
             End If
             If macFilterFields(iCounter).DataType = 3 And macFilterFields(iCounter).SQLStatement = macFilterFields(i).SQLStatement Then
                 If iDotPos > 0 Then
-                    sTablePrefix = macFilterFields(i).SQLInfo.Substring(0, iDotPos - 1)
+                    sTablePrefix = macFilterFields(i).SQLInfo.Substring(0, iDotPos)
                     sTablePrefix = Trim(sTablePrefix)
                     iSpacePos = sTablePrefix.IndexOf(" ", 1)
                     sTablePrefix = sTablePrefix.Substring(iSpacePos + 1)
