@@ -47,8 +47,8 @@ Partial Public Class frmRptDesigner
                         Case 1
                             'access doesn't like '' for 8 digit number (for example int) & leaves null for datetype
                             If UCase(Trim(.DefaultData)) = "'__/__/____' AND '__/__/____'" Or UCase(Trim(.DefaultData)) = "'' AND ''" Then
-                                stData = "'__/__/____'"
-                                edData = "'__/__/____'"
+                                stData = "__/__/____"
+                                edData = "__/__/____"
                             Else
                                 stData = Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Left(.DefaultData, 9), 8)
                                 If Microsoft.VisualBasic.Right(Trim(.DefaultData), 12) = "'__/__/____'" Then
