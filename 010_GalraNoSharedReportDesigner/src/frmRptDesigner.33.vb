@@ -109,17 +109,12 @@ Partial Class frmRptDesigner
 			Case 18
 				PrintLetters()
 			Case 19
-				' Without a parent form the normal close path runs. With one, this branch repeats
-				' the FormClosed cleanup without closing, then hands focus back to the parent
-				' outside the EMR modes.
+				' Without a parent form the normal close path runs. With one, the form is closed
+				' the same way, then focus is handed back to the parent outside the EMR modes.
 				If moRptDesignerParent Is Nothing Then
 					Me.Close()
 				Else
-					PostMessages()
-					CleanupTempTables()
-					MMUpdateLastRunInfo()
-					CleanUpVariables()
-					DestroyToolbar()
+					Me.Close()
 					If meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML Then
 						'UPGRADE_WARNING (#2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D): Message queue constant QBCmdSelectForm was changed from 5073 to 5113. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D"'
 						mcPlaybook.MMPostMessage(QBCalls.QBCmdSelectForm, Me, moRptDesignerParent.hwnd)
@@ -485,12 +480,12 @@ ErrorHandler:
 			If Me.WindowState = FormWindowState.Minimized Or Me.WindowState = System.Windows.Forms.FormWindowState.Maximized Then Exit Sub
 		End If
 		
-		If VB6.PixelsToTwipsY(Me.Height) < 4500 / 15 Then
-			Me.Height = VB6.TwipsToPixelsY(4500 / 15)
+		If VB6.PixelsToTwipsY(Me.Height) < 4500 Then
+			Me.Height = VB6.TwipsToPixelsY(4500)
 		End If
 		
-		If VB6.PixelsToTwipsX(Me.Width) < 6000 / 15 Then
-			Me.Width = VB6.TwipsToPixelsX(6000 / 15)
+		If VB6.PixelsToTwipsX(Me.Width) < 6000 Then
+			Me.Width = VB6.TwipsToPixelsX(6000)
 		End If
 		
 		' The header grid takes a fixed 1270 twips at the top of the report panel, and the report
