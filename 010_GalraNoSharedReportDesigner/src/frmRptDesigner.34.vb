@@ -394,6 +394,7 @@ Partial Public Class frmRptDesigner
 						' An appointment row with no Appt ID value does not drill.
 						If Len(vEncounterId) = 0 Then Exit Sub
 					Else
+						vPerson = Nothing
 						For lColCtr = miColumns To 1 Step -1
 							If macColumns(lColCtr).ColumnName = "Submit Status" Then
 								sprReport.GetText((lColCtr * 2), iRow, vEncounterId)
