@@ -253,9 +253,9 @@ Partial Public Class frmRptDesigner
                             ' The end date gets 23:59:59.999 appended so rows with a time of day
                             ' on the last date still fall under the upper bound. Oracle compares
                             ' yyyymmdd text instead, through ConvertDateToString.
-                            sWhereStmt = sWhereStmt & "isnull(" & sColumn & ",'') > '" & sDate1 & "' AND isnull(" & sColumn & ",'') < '" & sDate2 & " 23:59:59.999'"
+                            sWhereStmt = sWhereStmt & "isnull(" & sColumn & ",'') >= '" & sDate1 & "' AND isnull(" & sColumn & ",'') < '" & sDate2 & " 23:59:59.999'"
                         ElseIf gcODBC.DBMS = DBMSList.Oracle Then
-                            sWhereStmt = sWhereStmt & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') > '" & ConvertDateToString(sDate1) & "' AND isnull(to_char(" & sColumn & ",'yyyymmdd'),'') < '" & ConvertDateToString(sDate2) & "'"
+                            sWhereStmt = sWhereStmt & "isnull(to_char(" & sColumn & ",'yyyymmdd'),'') >= '" & ConvertDateToString(sDate1) & "' AND isnull(to_char(" & sColumn & ",'yyyymmdd'),'') <= '" & ConvertDateToString(sDate2) & "'"
                         End If
 
                     Case Else
