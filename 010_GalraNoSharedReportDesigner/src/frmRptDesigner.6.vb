@@ -548,7 +548,7 @@ L2:
 
                 Next iRows
                 For iRows = 1 To iSprRows
-                    shFloatPer = ((iCols + 10) * 0.4)
+                    shFloatPer = ((iRows * 60) / iSprRows)
 
                     If (meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML) Then
                     Else
@@ -591,20 +591,17 @@ L2:
                             End If
 
                         End If
+                        If .ColWidth(iCols) <= 0 Then
+                            .Col = iCols
+                            .Col2 = iCols
+                            .ColHidden = True
+                        End If
                     Next
                     ' One line is written per report row. A row skipped as hidden under
                     ' totals-only still gives an empty line.
                     oWriter.WriteLine(builder.ToString)
                     oWriter.Flush()
                     builder.Clear()
-                    If (iCols <> 1 And .ColWidth(iCols) <> 8.5) Or .ColWidth(iCols) > .MaxTextColWidth(iCols, iRows) Then
-                        .ColWidth(iCols) = .MaxTextColWidth(iCols, iRows)
-                    End If
-                    If .ColWidth(iCols) <= 0 Then
-                        .Col = iCols
-                        .Col2 = iCols
-                        .ColHidden = True
-                    End If
 
                 Next
                 ' The writer is disposed even when a write fails, so the file is closed before the
@@ -639,9 +636,8 @@ L2:
 
             '/////////////////////////// Set the Report 'Filters' line for export.
             .Col = 1
-            ' iRows holds whatever the last loop above left: iSprRows + 1 after the forward loop,
-            ' or 0 after the totals-only deletion loop. Reordering those loops moves the filter
-            ' line.
+            ' The filter line goes to export row iSprRows + 3, whichever loop ran last above.
+            iRows = iSprRows + 1
             .Row = iRows + 2
             sprReport.Col = 1
             sprReport.Row = iRows + 2
