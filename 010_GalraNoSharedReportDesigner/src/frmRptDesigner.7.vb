@@ -319,7 +319,7 @@ Partial Public Class frmRptDesigner
                                     liCol2 = CType(.MaxCols / 2, Int32)
                                     Do While liCol2 >= 1
                                         If .ColWidth(liCol2) > 15 Then
-                                            Call .SetText(4, liCnt - 1, lsValue)
+                                            Call .SetText(liCol2, liCnt - 1, lsValue)
                                             .Col = liCol2
                                             .Col2 = liCol2
                                             .Row = liCnt - 1
