@@ -85,8 +85,8 @@ Partial Public Class frmRptDesigner
             .RefreshStyle = Excel.XlCellInsertionMode.xlInsertDeleteCells
             ' Added to not give "Connection string required message on open"
             .SavePassword = False
-            ' The sheet keeps only the values, not a live link to the CSV file.
-            .SaveData = False
+            ' The imported rows are saved with the workbook.
+            .SaveData = True
             .AdjustColumnWidth = False
             'Since it is a static dump of data, I do not need to refresh after opening the workbook.
             .RefreshPeriod = 0
