@@ -238,7 +238,7 @@ Friend Class frmRptGraph
         Dim cColumnsToTotal() As Object
         Dim bHasDataToGraph As Boolean
         Dim i As Int16
-        Dim dRow As Int16
+        Dim dRow As Integer
         Dim curTotal As Object = Nothing
         Dim oCurVal As Object = Nothing
         Dim curDesc As String
@@ -354,6 +354,8 @@ Friend Class frmRptGraph
             frmFloatingStatus.StopFloating()
 
         Catch ex As System.Exception
+            frmFloatingStatus.StopFloating()
+            ds = Nothing
             mcMisc.ShowMessageBox("Internal reporting error.  Graphing failed." & vbCrLf & "Please contact technical support if this problem persists.", MsgBoxStyle.Exclamation, "")
             If mcMisc.SilentMode Then
                 Throw ex
@@ -362,8 +364,8 @@ Friend Class frmRptGraph
             Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
 
-        ' This is outside the Try, so after a caught error (outside silent mode) the rows added so
-        ' far are still returned. A validation exit returns Nothing.
+        ' This is outside the Try. After a caught error (outside silent mode) ds is cleared, so
+        ' Nothing is returned. A validation exit returns Nothing.
         MMSetupGraphData = ds
 
     End Function
