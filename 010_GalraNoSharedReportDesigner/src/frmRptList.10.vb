@@ -22,7 +22,7 @@ Partial Friend Class frmRptList
 
         'Populate column object data here
         For iLoop2 = 1 To UBound(asColumns, 2)
-            For iLoop1 = 1 To UBound(acColumns)
+            For iLoop1 = iLoop2 To Math.Min(iLoop2, UBound(acColumns))
                 With acColumns(iLoop1)
                     Dim TempForVarType As Object
                     ' IIf evaluates both branches, so CByte(Val(...)) still runs for an empty
