@@ -248,7 +248,7 @@ Partial Friend Class frmRptList
                 cSubMem.MMRptMemPracticeList(mcRptFileMaintSQL, cRptProps)
             Case "PRACTICE SUMMARY"
                 mcRptFinSQL = New MITAREXFinancialRpts(mcMisc, mcODBC, mcPlaybook, mcEventSettings, mcSecurity, gcTransMisc)
-                cSubMem.MMRptMemBalancing(mcRptFinSQL, cRptProps)
+                cSubMem.MMRptMemPracticeSummary(mcRptFinSQL, cRptProps)
             Case "PROVIDER NUMBER LISTING"
                 mcRptFileMaintSQL = New MITAREXFileMaintRpts(mcMisc, mcODBC, mcPlaybook, mcEventSettings, mcSecurity)
                 cSubMem.MMRptMemProviderGroupList(mcRptFileMaintSQL, cRptProps)
