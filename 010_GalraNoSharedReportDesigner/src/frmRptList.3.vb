@@ -431,9 +431,9 @@ ErrHandler:
         Else
             For i = 1 To y
                 If i <> iCurColumn Then
-                    ' The current name is compared as it stands while the others are trimmed.
-                    ' "Amt" matches " Amt ", but " Amt" matches neither.
-                    If sCol = Trim(asColumns(1, i)) Then
+                    ' Both names are trimmed before they are compared.
+                    ' "Amt" matches " Amt ", and " Amt" matches both.
+                    If Trim(sCol) = Trim(asColumns(1, i)) Then
                         FoundDupeColumn = True
                         Exit For
                     End If
