@@ -48,7 +48,7 @@ Partial Friend Class frmRptList
                 ' through to the delete path below.
                 If Not FoundDupeColumn(asColumns, iColumnCtr) Then
                     For iColumnFieldCtr = 1 To UBound(macColumns)
-                        If (Trim(macColumns(iColumnFieldCtr).ColumnName) = Trim(asColumns(1, iColumnCtr)) And Trim(asColumns(27, iColumnCtr)) = vbNullString) Or (Trim(macColumns(iColumnFieldCtr).ColumnName) = Trim(asColumns(27, iColumnCtr)) And macColumns(iColumnFieldCtr).FilterColumn = Trim(asColumns(17, iColumnCtr)) And Trim(asColumns(27, iColumnCtr)) <> vbNullString) Or macColumns(iColumnFieldCtr).ColumnName <> vbNullString Then
+                        If (Trim(macColumns(iColumnFieldCtr).ColumnName) = Trim(asColumns(1, iColumnCtr)) And Trim(asColumns(27, iColumnCtr)) = vbNullString) Or (Trim(macColumns(iColumnFieldCtr).ColumnName) = Trim(asColumns(27, iColumnCtr)) And macColumns(iColumnFieldCtr).FilterColumn = Trim(asColumns(17, iColumnCtr)) And Trim(asColumns(27, iColumnCtr)) <> vbNullString) Then
                             With macColumns(iColumnFieldCtr)
                                 ' Only an exact "Y" gives True; "y" or an empty string gives
                                 ' False.
