@@ -172,8 +172,8 @@ Partial Friend Class frmRptList
             iRtnCode = reportMisc.KillReport(sReportID, sReportTypeID, mcMisc.PracticeID)
 
             ' Runs before the list is reloaded because it reads columns 2 and 3 of the
-            ' still-selected row. It runs whatever KillReport returned.
-            LogSigEvents()
+            ' still-selected row. It runs only when KillReport returns non-zero.
+            If iRtnCode Then LogSigEvents()
             ' The list is reloaded only when KillReport returns non-zero.
             If iRtnCode Then SQL("REPORTS")
         End If
