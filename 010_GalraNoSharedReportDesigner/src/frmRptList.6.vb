@@ -696,7 +696,7 @@ Partial Class frmRptList
                         If macTempTbls(iLoop).TempTblType = 37 Then
                             ' A value that ends in "U" gets a leading tab before
                             ' MMGetTempTableValues splits it.
-                            If Mid$(Trim$(aTempTblData(1, iRowCount)), Len(aTempTblData(1, iRowCount)), 1) = "U" Then
+                            If Strings.Right(Trim$(aTempTblData(1, iRowCount)), 1) = "U" Then
                                 aTempTblData(1, iRowCount) = vbTab & aTempTblData(1, iRowCount)
                             End If
                         End If
