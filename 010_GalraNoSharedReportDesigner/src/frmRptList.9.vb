@@ -261,7 +261,7 @@ Partial Friend Class frmRptList
 
             If lMemRecords > 0 Then
                 'VALIDATE
-                ConvertFilterColumns(arrMemReportFilterColumns, gcEMRReportGlobal.TopReport.Reports(iCount).ReportID)
+                ConvertFilterColumns(arrMemReportFilterColumns, gcEMRReportGlobal.TopReport.Reports(temp).ReportID)
             End If
 
             '
@@ -597,6 +597,8 @@ procDone:
 
         rptTempDesigner = Nothing
         rptMisc20 = Nothing
+
+        If Not frmDesigner Is Nothing AndAlso Not frmDesigner.Visible Then frmDesigner.Dispose()
 
         Me.Close()
         Exit Sub
