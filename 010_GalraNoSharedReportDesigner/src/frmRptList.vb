@@ -298,7 +298,7 @@ Partial Friend Class frmRptList
                 ' eight-character YYYYMMDD string that the Left calls below rely on.
                 sDate = mcODBC.DBGetDateTime("YYYYMMDD")
 
-            Case mmCurBeginMonth
+            Case mmCurBeginMonth, mmCurEndMonth
                 ' Keeps the YYYYMM prefix and forces day 01.
                 sDate = VB.Left(mcODBC.DBGetDateTime("YYYYMMDD"), 6) & "01"
 
@@ -318,7 +318,7 @@ Partial Friend Class frmRptList
             Case mmNextWeek, mmNextWeekDay
                 sDate = mcODBC.DBGetDateTime("YYYYMMDD")
 
-            ' mmCurEndMonth has no case of its own and lands here with today's date.
+            ' Any other selection lands here with today's date.
             Case Else
                 sDate = mcODBC.DBGetDateTime("YYYYMMDD")
         End Select
