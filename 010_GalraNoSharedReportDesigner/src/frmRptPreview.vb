@@ -1691,7 +1691,7 @@ Friend Class frmRptPreview
         ' A practice column of -1 means the report has none.
         If mbMultiPrac = True And miPracticeCol <> -1 Then
             mcSpread.GetText(miPracticeCol, lSpreadRow, vSpreadText)
-            If CStr(vSpreadText) <> vbNullString And msPracticeName <> vbNullString Then
+            If CStr(vSpreadText) <> vbNullString And msPracticeName = vbNullString Then
                 msPracticeName = CStr(vSpreadText)
             End If
         End If
@@ -2345,6 +2345,7 @@ Friend Class frmRptPreview
                     Exit For
                 End If
                 iSpaceLoc = InStrRev(Microsoft.VisualBasic.Left(sFilterLine, iRowCharWidth), " ")
+                If iSpaceLoc = 0 Then iSpaceLoc = iRowCharWidth
                 sFilterLineTmp = Microsoft.VisualBasic.Left(sFilterLine, iSpaceLoc)
                 .AddTable(sFilterRowOutput, vbNullString, sFilterLineTmp, Nothing, Nothing, False)
                 sFilterLine = Microsoft.VisualBasic.Right(sFilterLine, Len(sFilterLine) - iSpaceLoc)
@@ -2450,6 +2451,7 @@ Friend Class frmRptPreview
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
 		    System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Catch ex As Exception
+            mbProcessing = False
             mcMisc.MMErrorMsgAndReRaise(ex)
         End Try
 	End Sub
@@ -2553,6 +2555,12 @@ Friend Class frmRptPreview
                     ' prints nothing.
                     If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count < 1 Then
                         mbStopLoad = True
+                        If Not (meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR _
+                         Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML) Then
+                            frmFloatingStatus.StopFloating()
+                            If mbHideForm Then Me.Show()
+                        End If
+                        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                         Exit Sub
                     End If
                 End If
@@ -2793,9 +2801,8 @@ End Sub
                 'Template
                 For c = 1 To GetUpper(gcEMRReportGlobal.GlobalReport.Columns)
                     With gcEMRReportGlobal.GlobalReport.Columns(c)
-                        ' CDbl on EntryFilterData throws for non-numeric text, which ends the
-                        ' listing through the Catch.
-                        If (LCase(.TabName) = "template") AndAlso ((.FilterExp > 0) Or ((CDbl(.EntryFilterData)) > 0)) Then
+                        ' Non-numeric EntryFilterData counts as no entry filter.
+                        If (LCase(.TabName) = "template") AndAlso ((.FilterExp > 0) Or (IsNumeric(.EntryFilterData) AndAlso (CDbl(.EntryFilterData)) > 0)) Then
                             ' bTemplatesPrinted is not reset per report, so the TEMPLATES heading
                             ' appears once in the whole listing, unlike the PATIENT heading.
                             If Not bTemplatesPrinted Then
@@ -3049,8 +3056,8 @@ End Sub
                     tmpCount = 0
                 End If
             Next r
-            'Print number of entries that wasn't able to group if greater than 1.
-            If tmpCount > 1 And tmpCount < intNumCodeInRow Then
+            'Print number of entries that wasn't able to group if any.
+            If tmpCount > 0 And tmpCount < intNumCodeInRow Then
                 vsPrinter.AddTable(sFormat, vbNullString, UCase(strData), Color.Black, Color.Black, False)
             End If
 
