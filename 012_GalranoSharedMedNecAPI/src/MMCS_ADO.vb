@@ -136,11 +136,12 @@ L1:
         End If
 
         If mcnnDB Is Nothing Then
-            mcnnDB = New Odbc.OdbcConnection("DSN=" & msODBCDSN & ";uid=" & msODBCUserID & ";pwd=" & msODBCUserPass)
+            mcnnDB = New Odbc.OdbcConnection()
         End If
         If mcnnDB.State = ConnectionState.Open Then
             mcnnDB.Close()
         End If
+        mcnnDB.ConnectionString = "DSN=" & msODBCDSN & ";uid=" & msODBCUserID & ";pwd=" & msODBCUserPass
         mcnnDB.Open()
 
         'This never seems to be anything other than open, under ADO this was valid.  Errors now when .open
@@ -160,6 +161,7 @@ L1:
 
         CopyADOError()
         msODBCDSN = ""
+        meODBCStatus = eADOStatus.eClosed
 
         GoTo EndProc
 
@@ -169,10 +171,11 @@ L1:
         If mcnnDB IsNot Nothing AndAlso mcnnDB.State = ConnectionState.Open Then
             mcnnDB.Close()
         End If
+        meODBCStatus = eADOStatus.eClosed
     End Sub
 
     Private Sub CopyADOError()
-
+        mcolErrors.Add(Err.Number & " - " & Err.Description)
     End Sub
 
     Public Function MCSErrorLast() As String
@@ -229,7 +232,7 @@ L1:
         iRes = cmdExec.ExecuteNonQuery()
 
         If iRes <> -1 Then
-            retval = False
+            retval = True
         Else
             retval = True
         End If
@@ -269,7 +272,7 @@ L1:
         If lStart > 0 Then
             lEnd = StrBreak(sConnStr, lStart, ";""")
             If lEnd = 0 Then
-                lEnd = Len(sConnStr) - lStart + lLen + 1
+                lEnd = Len(sConnStr) + 1
             End If
             ZENDAVOGetADOProperty = Mid(sConnStr, lStart + lLen + 1, lEnd - lStart - lLen - 1)
         Else
