@@ -284,18 +284,29 @@ Public Class MMCS_MN
 	End Sub
 
 	''' <summary>
-	''' Appends every message currently held in gcADO.MCSError, and logs each one when debugging.
+	''' Appends each message held in gcADO.MCSError that is not already in the list, and logs each
+	''' one added when debugging.
 	''' </summary>
 	Private Sub CopyODBCErrors()
 		Dim vItem As Object
 		For Each vItem In gcADO.MCSError
-			mcolErrors.Add(CStr(vItem))
-			If (mbDebug = True) Then
-				MNWriteLog(msDebugFile, "ODBC Error: " & CStr(vItem))
+			If Not (HasError(CStr(vItem))) Then
+				mcolErrors.Add(CStr(vItem))
+				If (mbDebug = True) Then
+					MNWriteLog(msDebugFile, "ODBC Error: " & CStr(vItem))
+				End If
 			End If
 		Next
 
 	End Sub
+
+	Private Function HasError(ByVal sMsg As String) As Boolean
+		Dim vItem As Object
+		For Each vItem In mcolErrors
+			If (CStr(vItem) = sMsg) Then Return True
+		Next
+		Return False
+	End Function
 
 	''' <summary>
 	''' Collection is 1-based, so Count is the newest message. Call this only when MNErrorCount is
