@@ -24,12 +24,13 @@ Friend Module modADOUtils
         'SHARING violation (53, 75, 76), break out
         'of loop
         Do
+            Err.Clear()
             FileOpen(iFile, sFile, OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite)
             iErr = Err.Number
             If iErr = 0 Then
                 PrintLine(iFile, sOutput)
+                bGood = (Err.Number = 0)
                 FileClose(iFile)
-                bGood = True
                 Exit Do
             End If
             iAttempts += 1
