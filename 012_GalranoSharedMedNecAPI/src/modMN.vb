@@ -259,6 +259,7 @@ L1:
         'Then find any ICD9 codes related to the IIndex that match the those submitted
 
         For Each iCPT4 In clsIn.MNCPT4Col
+            sIIndex = String.Empty
 
             'Get the related policy IIndexes
             '========================================
@@ -305,7 +306,7 @@ L1:
                     sSQL = ReplaceString(sSQL, "<p2>", sLoc.Replace("'", "''"), Nothing)
                     sSQL = ReplaceString(sSQL, "<p3>", MCSGetPartStr(clsIn.MNMCPart), Nothing)
                     rs = gcADO.MCSRecordset(sSQL)
-                    If rs.Tables("table1").Rows.Count < 1 Then
+                    If CInt(rs.Tables("table1").Rows(0).Item(0)) < 1 Then
                         'No matching policy number on these ICD9 codes
                         clsOut.MNPass = MMCS_MN.eMNReturnCode.eNoConfirm
                     Else
