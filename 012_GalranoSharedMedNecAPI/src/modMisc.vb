@@ -462,7 +462,7 @@ Module modMisc
     End Function
     Public Function NullToZero(ByVal sVar) As Double
         ' helper function for numeric concatenations - handles DBNull and empty string.
-        If IsDBNull(sVar) Then
+        If IsDBNull(sVar) OrElse sVar.ToString = "" Then
             NullToZero = 0
         Else
             NullToZero = CDbl(sVar.ToString)
