@@ -96,13 +96,12 @@ Public Class MITAREXSearchParse
                     Case sLiteral
                         iEnd = InStr(iStart + 1, sTmp, sLiteral)
                         If iEnd > 0 Then
-                            sToken = sToken + Mid$(sTmp, iStart + 1, iEnd - iStart - 1)
+                            sToken = sToken + DBCheckSingleQuotes(EscapeLikeChars(Mid$(sTmp, iStart + 1, iEnd - iStart - 1)))
                             iStart = iEnd + 1
                         Else
-                            sToken = sToken + Mid$(sTmp, iStart + 1, lStr)
+                            sToken = sToken + DBCheckSingleQuotes(EscapeLikeChars(Mid$(sTmp, iStart + 1, lStr)))
                             iStart = lStr + 1
                         End If
-                        sToken = DBCheckSingleQuotes(sToken)
 
                         sRet = CreateWhere(sRet, sToken, sCol, bWithIn)
                     Case sWithIn
@@ -121,6 +120,9 @@ Public Class MITAREXSearchParse
                         iStart = iStart + 1
                     Case sDBWild
                         sToken = sToken + "[%]"
+                        iStart = iStart + 1
+                    Case "_", "["
+                        sToken = sToken + "[" + sA.Value + "]"
                         iStart = iStart + 1
                     Case sDBSep
                         sToken = sToken + sA.Value & sA.Value
@@ -141,6 +143,11 @@ Public Class MITAREXSearchParse
 
         MMParse = CreateWhere(sRet, sToken, sCol, bWithIn)
 
+    End Function
+
+    Private Shared Function EscapeLikeChars(ByVal s As String) As String
+        s = Replace(s, "[", "[[]")
+        Return Replace(s, "_", "[_]")
     End Function
 
     Private Function CreateWhere(ByRef sOut As String, ByRef sTok As String, ByRef sCol As String, ByRef bWithIn As Boolean) As String
