@@ -323,7 +323,7 @@ Public Class MITAREXActiveStation
                 End If
 
                 If (mcODBC.DBMS = DBMSList.ORACLE) Then
-                    .Where &= " AND rownum<=1"
+                    .Where &= " AND modify_timestamp = (SELECT MAX(modify_timestamp) FROM active_stations " & .Where & ") AND rownum<=1"
                 End If
 
                 .OrderBy = "Order by modify_timestamp desc"
