@@ -257,7 +257,7 @@ Module NGICSProductivityFiledRpt
             .Columns = .Columns & "mo_last_name, mo_first_name, mo_mi, doc_modify_timestamp, doc_modify_timestamp_tz, station_id, locked, locked_last_name, locked_first_name, locked_mi, "
             ' practice_id, batch_id and document_id come last and back the hidden Batch ID and
             ' Practice ID columns. document_id has no column of its own.
-            .Columns = .Columns & "doc_number , page_count, practice_id, batch_id, document_id "
+            .Columns = .Columns & "doc_number , page_count, ocr_ind, practice_id, batch_id, document_id "
             .Where = Nothing
             .OrderBy = "ORDER BY practice_name"
         End With
