@@ -99,7 +99,7 @@ Module modBatchStatusRpt
         stemp = stemp & "page_count int, last_name varchar(18) null, first_name varchar(18) null, mi char(1) null, "
         stemp = stemp & "cr_last_name varchar(18) null, cr_first_name varchar(18) null, cr_mi char(1) null, "
         stemp = stemp & "mo_last_name varchar(18) null, mo_first_name varchar(18) null, mo_mi char(1) null, "
-        stemp = stemp & "practice_name varchar(40) NULL, delete_ind char(1) null) " & gcODBC.CreateTempTableOnCommitPreserveRows
+        stemp = stemp & "practice_name varchar(40) NULL, delete_ind char(1) null) "
         stemp = stemp & gcODBC.CreateTempTableOnCommitPreserveRows
         gacTransTS(1).Sql = stemp
 
