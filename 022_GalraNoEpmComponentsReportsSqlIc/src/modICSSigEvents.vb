@@ -103,7 +103,11 @@ Module modICSSigEvents
 		slSQLText = slSQLText & "SELECT s.practice_id, s.sig_id, s.sig_msg, s.created_by, s.create_timestamp, s.create_timestamp_tz, s.modified_by, s.modify_timestamp, s.modify_timestamp_tz, s.pre_mod, s.post_mod, s.source1_id, s.source2_id, s.source3_id, s.source4_id, s.event_source_type "
 		slSQLText = slSQLText & "FROM sig_events s "
 
-		slSQLText = slSQLText & "WHERE s.sig_id in (" & sSource1ID & ") and s.practice_id = '" & gcMisc.PracticeID & "' "
+		If sSource1ID <> vbNullString Then
+			slSQLText = slSQLText & "WHERE s.sig_id in (" & sSource1ID & ") and s.practice_id = '" & gcMisc.PracticeID & "' "
+		Else
+			slSQLText = slSQLText & "WHERE s.practice_id = '" & gcMisc.PracticeID & "' "
+		End If
 
 		gacTransTS(2).Sql = slSQLText
 
