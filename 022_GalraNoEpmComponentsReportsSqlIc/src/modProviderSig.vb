@@ -119,7 +119,7 @@ Module modProviderSig
 
         ' The filter fragments below refer to the aliases pii and d, so these aliases must stay as
         ' they are.
-        sCreate &= "select pii.practice_id, pii.person_id, pii.enc_id, pii.document_id, pii.signoff_status, pii.source_product_id, pii.created_by, pii.create_timestamp, pii.create_timestamp_tz, "
+        sCreate &= "select distinct pii.practice_id, pii.person_id, pii.enc_id, pii.document_id, pii.signoff_status, pii.source_product_id, pii.created_by, pii.create_timestamp, pii.create_timestamp_tz, "
         '04.02.09 - added pii_provider_id field
         sCreate &= "pii.provider_id "
         '04.02.08 - changed to a join query for performance
@@ -196,15 +196,15 @@ Module modProviderSig
 
         gacTransTS(9).Sql = sCreate
 
-        ' SQL Server receives an UPDATE ... FROM form, and every other DBMS receives a correlated
-        ' subquery. Both count only page rows where delete_ind <> 'Y'. Rows with a NULL delete_ind
+        ' Every DBMS receives a correlated subquery, as SQL Server rejects an aggregate in the SET
+        ' list. It counts only page rows where delete_ind <> 'Y'. Rows with a NULL delete_ind
         ' also fail that test.
         If gcODBC.DBMS = Odbc.DBMSList.eMSSQL Then
             '04.02.08 - "Optimized" the SQL Query
             sCreate = "UPDATE " & sTempTbl & " "
-            sCreate &= "SET page_count = sum(image_count) "
+            sCreate &= "SET page_count = (select sum(image_count) "
             sCreate &= "FROM page p "
-            sCreate &= "WHERE document_id = " & sTempTbl & ".doc_document_id and delete_ind <> 'Y'"
+            sCreate &= "WHERE document_id = " & sTempTbl & ".doc_document_id and delete_ind <> 'Y')"
             sCreate = gcODBC.OracleUpdateStatementConversion(sCreate, "~")
 
             gacTransTS(10).Sql = sCreate
@@ -310,10 +310,9 @@ Module modProviderSig
             .Table = sTempTbl & " fin "
             '04.02.08 - made changes to this select stmt to get rid of selecting store number, stock page indicator & page number
             .Columns = "practice_name, bat_description, bat_station_id, bat_status, doc_doc_number,doc_create_timestamp, doc_create_timestamp_tz, doc_modify_timestamp, doc_modify_timestamp_tz, "
-            .Columns = .Columns = "pii_signoff_status, pii_source_product_id, pii_create_timestamp, doc_document_type, doc_created_first_name, doc_created_mi, "
-            .Columns = .Columns = "doc_created_last_name, doc_modified_first_name, doc_modified_mi, doc_modified_last_name, pii_prov_first_name, pii_prov_mi, "
-            .Columns = .Columns = "pii_prov_last_name, pii_created_first_name, pii_created_mi, pii_created_last_name, page_count, pii_practice_id, page_count "
-            .Columns = .Columns = "from #tmp_prov_sig_report "
+            .Columns = .Columns & "pii_signoff_status, pii_source_product_id, pii_create_timestamp, doc_document_type, doc_created_first_name, doc_created_mi, "
+            .Columns = .Columns & "doc_created_last_name, doc_modified_first_name, doc_modified_mi, doc_modified_last_name, pii_prov_first_name, pii_prov_mi, "
+            .Columns = .Columns & "pii_prov_last_name, pii_created_first_name, pii_created_mi, pii_created_last_name, page_count, pii_practice_id, page_count "
             .Where = Nothing
             ' Sorting by practice_name first keeps the rows grouped for the practice page break
             ' that column 1 defines.
