@@ -229,10 +229,9 @@ Public Class MITAREXAppHelper
 
     Public ReadOnly Property TempDirectory() As String
         Get
-            Dim sTempPath As String = New String(CChar(ChrW(0)), 260)
-            Dim luhOsErrCode As Integer = mcODBC.GetTempFilePath()
-            If luhOsErrCode <> 0 Then
-                Return Left$(sTempPath, InStr(sTempPath, vbNullChar) - 1)
+            Dim sTempPath As String = mcODBC.GetTempFilePath()
+            If Not String.IsNullOrEmpty(sTempPath) Then
+                Return sTempPath
             Else
                 Return String.Empty
             End If
@@ -405,7 +404,7 @@ Public Class MITAREXAppHelper
         iErrNum = mcODBC.DBLoadArray(tTrn, vHoldIt, iFunc, lRecs)
 
         Try
-            If lRecs >= 1 Then
+            If lRecs > 1 Then
                 ShowLocation = True
                 Exit Function
             ElseIf lRecs = 1 And msLocationID = Nothing Then
@@ -492,13 +491,13 @@ Public Class MITAREXAppHelper
             Case 10
                 sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10)).Equals(Nothing), "UD Demo 10", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10))
             Case 11
-                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10)).Equals(Nothing), "UD Demo 11", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO11))
+                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO11)).Equals(Nothing), "UD Demo 11", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO11))
             Case 12
-                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10)).Equals(Nothing), "UD Demo 12", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO12))
+                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO12)).Equals(Nothing), "UD Demo 12", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO12))
             Case 13
-                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10)).Equals(Nothing), "UD Demo 13", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO13))
+                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO13)).Equals(Nothing), "UD Demo 13", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO13))
             Case 14
-                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO10)).Equals(Nothing), "UD Demo 14", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO14))
+                sCaption = IIf((mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO14)).Equals(Nothing), "UD Demo 14", mcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.UD_DEMO14))
             Case Else
                 sCaption = Nothing
         End Select
