@@ -222,10 +222,10 @@ Public Class MITAREXScanner
             End With
 
 
-        ' This runs after the With block, so in insurance card mode ImageFile1 ends up holding the
-        ' form's ImageFile2, not the value copied just above.
+        ' This runs after the With block, so in insurance card mode ImageFile1 keeps the
+        ' form's ImageFile1, the value copied just above.
         IF meMode = ScanningModes.ngModeInsCard Then
-                msImageFile1 = lSCanner.ImageFile2
+                msImageFile1 = lSCanner.ImageFile1
             End If
 
         IF meMode = ScanningModes.ngModePatientPicture then
@@ -272,7 +272,7 @@ IF meMode=ScanningModes.ngModePatientPicture then
         mcMisc.SilentMode = False
 			   IF liResult <>- 1 Then
 				mcMisc.ShowMessageBox( "Error with DBWriteBinary:Insert. Error = " & Str(liResult) ,vbExclamation, "" )
-				Exit Function
+				GoTo EXIT_
 			   End If
 
 			   ' Without a person ID, the new image row is written but not linked; its GUID stays
@@ -289,7 +289,7 @@ IF meMode=ScanningModes.ngModePatientPicture then
         mcMisc.SilentMode = False
 			IF liResult <>- 1 Then
 				mcMisc.ShowMessageBox( "Error with DBWriteBinary:Update. Error = " & Str(liResult) ,vbExclamation, "" )
-				Exit Function
+				GoTo EXIT_
 			End If
     End If
 End If
@@ -309,7 +309,7 @@ IF meMode=ScanningModes.ngModeInsCard then
             mcMisc.SilentMode = False
             IF liResult <>- 1 Then
                 mcMisc.ShowMessageBox( "Error with DBWriteBinary:Insert. Error = " & Str(liResult) ,vbExclamation, "" )
-                Exit Function
+                GoTo EXIT_
             End If
         Else
             mcMisc.SilentMode =True
@@ -317,7 +317,7 @@ IF meMode=ScanningModes.ngModeInsCard then
             mcMisc.SilentMode = False
             IF liResult <>- 1 Then
                 mcMisc.ShowMessageBox( "Error with DBWriteBinary:Update. Error = " & Str(liResult) ,vbExclamation, "" )
-                Exit Function
+                GoTo EXIT_
             End If
         End If
 
@@ -345,21 +345,21 @@ IF meMode=ScanningModes.ngModeInsCard then
             msImageID2 = mcODBC.CreateGUID( )
             mcMisc.SilentMode =True
             liResult=mcODBC.DBWriteBinary("Insert",msImageID2,msImageFile2,False,False)
+            mcMisc.SilentMode = False
             If liResult <>- 1 Then
       	    	mcMisc.ShowMessageBox( "Error with DBWriteBinary:Insert. Error = " & Str(liResult) ,vbExclamation, "" )
-       	        Exit Function
+       	        GoTo EXIT_
 		    End If
-            mcMisc.SilentMode = False
             'Insert image 2 above this line
         else
             If Len(msImageFile2) > 0 Then
                 mcMisc.SilentMode =True
                 liResult=mcODBC.DBWriteBinary("Update",msImageID2,msImageFile2,False,False)
+                mcMisc.SilentMode = False
                 If liResult <>- 1 Then
                     mcMisc.ShowMessageBox( "Error with DBWriteBinary:Update. Error = " & Str(liResult) ,vbExclamation, "" )
-                    Exit Function
+                    GoTo EXIT_
                 End If
-                mcMisc.SilentMode = False
             End If
         End If
 
