@@ -66,8 +66,8 @@ Public Class NGEPMWebCam
         Do
             bCont = capGetDriverDescriptionA(CShort(iCount), sName, 100, sVer, 100)
             If bCont Then
-                sDevices.Add(sName.Trim())
-                sDeviceVersions.Add(sVer.Trim())
+                sDevices.Add(sName.Split(Chr(0))(0).Trim())
+                sDeviceVersions.Add(sVer.Split(Chr(0))(0).Trim())
             End If
             iCount += 1
         Loop While bCont
