@@ -41,9 +41,9 @@ Public Class MITAREXTaskMisc
                    bRet = True
                ElseIf InStr(sAssignedTo, Left(sUser, Len(sUser) - 2)) > 0 Then ' the id is part of other combination like role;
                    bRet = True
-               ElseIf InStr(sAssignedTo, sRole & ";") > 0 Then 'the role and a semicolon are inthe assigned field
+               ElseIf sRole <> vbNullString AndAlso InStr(sAssignedTo, sRole & ";") > 0 Then 'the role and a semicolon are inthe assigned field
                    bRet = True
-               ElseIf InStr(sAssignedTo, "; " & sRole) > 0 Then ' the role is not the first in the sAssignedTo field
+               ElseIf sRole <> vbNullString AndAlso InStr(sAssignedTo, "; " & sRole) > 0 Then ' the role is not the first in the sAssignedTo field
                    bRet = True
                ElseIf InStr(sAssignedTo, "; " & sUser) > 0 Then 'the user name is not the first in the sAssignedTo field
                    bRet = True
