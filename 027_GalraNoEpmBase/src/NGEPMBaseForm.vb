@@ -271,10 +271,12 @@ Public Class NGEPMBaseForm
             If bRedrawParent Then
                 Me.TopLevelControl.Refresh()
             ElseIf Me.OptimizeShow Then
-                ' This step is repeated after MyBase.OnLoad. The position that Load handlers
-                ' left is the one restored, and the form goes back off-screen in case they
+                ' This step is repeated after MyBase.OnLoad. A position that Load handlers
+                ' set is the one restored, and the form goes back off-screen in case they
                 ' moved it.
-                miLastLeft = Me.Left
+                If Me.Left <> -9999 Then
+                    miLastLeft = Me.Left
+                End If
                 Me.Left = -9999
                 mbProcessing = False
                 Me.tmrShow.Enabled = True
