@@ -135,7 +135,7 @@ Public Class MITAREXClaimStatus
     Public Sub New()
         MyBase.New()
         ' These defaults apply until the ISA segment is read. The ISA itself is cut from the
-        ' data with the default terminator.
+        ' data with the terminator found at its fixed position 106.
         msComponentElementSeparator = ":"
         msSegmentTerminator = "~"
         msElementSeparator = "*"
@@ -304,6 +304,11 @@ Public Class MITAREXClaimStatus
         ' Only CR LF pairs are removed. A lone CR or LF stays at the front of the next
         ' segment, and its identifier then matches no case in the dispatcher.
         sResponseFileLocal = Replace(sResponseFileLocal, vbCrLf, "")
+
+        'Take the segment terminator from the fixed-width ISA
+        If UCase(Left(sResponseFileLocal, 3)) = "ISA" AndAlso Len(sResponseFileLocal) >= 106 Then
+            msSegmentTerminator = Mid(sResponseFileLocal, 106, 1)
+        End If
 
         'Make sure the data ends with a segment terminator
         If Right(sResponseFileLocal, 1) <> msSegmentTerminator Then
@@ -735,6 +740,7 @@ fTakeApartDMGRecordFinish:
             If miLineItem > 0 Then
                 ReDim Preserve maLineItem(miLineItem)
                 maLineItem(miLineItem) = moLineItem
+                moLineItem = New tLineItem
             End If
             miLineItem = miLineItem + 1
             ' This ties the line to the claim status being filled. After several claim-level
@@ -1469,6 +1475,11 @@ fTakeApartSTCRecordFinish:
                 bFoundRecord = True
                 GoTo fTakeApartServiceLineSTCRecordFinish
             End If
+            sRecord = Mid(sRecord, InStr(sRecord, msElementSeparator) + 1)
+            If Len(sRecord) = 0 Then
+                bFoundRecord = True
+                GoTo fTakeApartServiceLineSTCRecordFinish
+            End If
             'STC10
             sTransactions = Split(Left(sRecord, InStr(sRecord, msElementSeparator) - 1), msComponentElementSeparator)
             Select Case UBound(sTransactions)
@@ -1528,13 +1539,12 @@ fTakeApartServiceLineSTCRecordFinish:
         Dim bValid As Boolean
 
         bValid = False
-        ' HL03 is read by position. Dropping the last three characters (the terminator, a
-        ' one-character HL04 and its separator) leaves HL03 at the end. For HL*1**20*1~ that
-        ' leaves HL*1**20, and the code read is 20. With no HL04, or a longer one, the two
-        ' characters read are not HL03 and match no case below.
-        sComponentElements = Mid(sRecord, 1, Len(sRecord) - 3)
-        'Last Two
-        sComponentElements = Right(sComponentElements, 2)
+        ' HL03 is the third element after the segment ID. The terminator is dropped and the
+        ' segment split at the element separator, so for HL*1**20*1~ and HL*3*2*23~ the codes
+        ' read are 20 and 23.
+        Dim aElements() As String = Split(Replace(sRecord, msSegmentTerminator, ""), msElementSeparator)
+        sComponentElements = String.Empty
+        If UBound(aElements) >= 3 Then sComponentElements = aElements(3)
 
         ' A code outside 19 to 23 leaves HierarchicalLevelMode as it was. The NM1 and DMG
         ' segments that follow are then filed under the previous level.
