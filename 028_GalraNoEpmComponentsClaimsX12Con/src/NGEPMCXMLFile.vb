@@ -133,6 +133,8 @@ Friend Class NGEPMCXMLFile
 		End If
 
 		CurrNode = Nothing
+		
+		Save = True
 				
 	End Function
 	
