@@ -69,10 +69,10 @@ Module mod275ClaimCreate
         gacTransTS(5).Sql = sTempTableSQL
 
 
-        ' NULL <> 'Y' is not true in SQL. A row whose indicators are NULL and not 'Y' matches
-        ' neither this step nor step 3, so its create_msg stays NULL.
+        ' NULL <> 'Y' is not true in SQL, so NULL indicators are tested explicitly here so that
+        ' every row not matched by step 3 is matched by this step.
         sTempTableSQL = "UPDATE " & sTempTable & " SET create_msg = 'No attachment created'"
-        sTempTableSQL = sTempTableSQL & " WHERE image_ind <> 'Y' AND hl7_ind <> 'Y'"
+        sTempTableSQL = sTempTableSQL & " WHERE (image_ind <> 'Y' OR image_ind IS NULL) AND (hl7_ind <> 'Y' OR hl7_ind IS NULL)"
         gacTransTS(6).Sql = sTempTableSQL
 
         gcTrans = New MITAREXTransType()
@@ -81,7 +81,7 @@ Module mod275ClaimCreate
             .Trans = "select"
             .Table = sTempTable
             .Columns = "emc_prov_id, enc_nbr, pat_name, claim_id_nbr, claim_id, practice_id, create_msg, " & "image_msg, hl7_msg "
-            .OrderBy = "order by claim_clean_desc, func_group_id,trans_set_id, emc_prov_id, enc_id"
+            .OrderBy = "order by emc_prov_id, enc_id"
         End With
 
         Erase gacColumns
