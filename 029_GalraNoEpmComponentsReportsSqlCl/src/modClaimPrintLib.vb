@@ -887,7 +887,8 @@ Module modClaimPrintLib
     With gacColumns(iCount)
       .ColumnName = "Box33 PIN Group Mode"
       .ColumnWidth = 120
-      .FilterColumn = "cpm.docname_box33PIN_code"
+      .FilterColumn = "cpm.docname_box33PIN_grp_ind"
+      .FormatCol = NGEnums.CRptFormatColumns.CRPTFC_IND
       .ColumnAlias = NGEnums.CRptColAlias.CRPTCA_BOX33PINGRPMODE
     End With
 
