@@ -343,7 +343,7 @@ Module modClmProdSts
       .ColumnName = "Status"
       .ColumnWidth = 63
       .FilterColumn = "status"
-      .SQLStatement = "11,12,18,19,20,21"
+      .SQLStatement = "11,12,19,20,21,22"
       .ColumnAlias = MITAREXTransColAliasType.igClm_Status
     End With
 
