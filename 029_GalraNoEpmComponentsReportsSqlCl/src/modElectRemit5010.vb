@@ -574,7 +574,7 @@ Module modElectRemit5010
         End With
 
         With gacColumns(43)
-            .ColumnName = "APG Amount"
+            .ColumnName = "APG Qty"
             .ColumnWidth = 73
             .ColumnAlign = enuColumnTextAlign.Left
             .FilterColumn = "apg_qty"
