@@ -96,7 +96,7 @@ Module modElectRemitPatPay
             ' FormatCol indexes below point at positions in this list. Moving a column here means
             ' fixing them too.
             .Columns = "dos_file_name, practice_name, posted_status, era_batch_nbr, " &
-                "patient_last, patient_middle, patient_first, enc_inv_nbr, service_date, " &
+                "patient_last, patient_middle, patient_first, era_acct_nbr, enc_inv_nbr, service_date, " &
                 "era_cpt4, mod1, mod2, mod3, mod4, era_charge_amt, era_paid_amt, " &
                 "era_desc_150, user_id, enc_id "
             ' era_file is not selected, but it is still sorted on first because it is in the same
