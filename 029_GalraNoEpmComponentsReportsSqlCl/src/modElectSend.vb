@@ -96,7 +96,7 @@ Module modElectSend
                 "group_npi, p.practice_name"
             ' Claim file status comes first, matching column 12, which has sort order 1 and a page
             ' break.
-            .OrderBy = "order by claim_clean_desc, func_group_id,trans_set_id, emc_prov_id, enc_id"
+            .OrderBy = "order by claim_clean_desc, func_group_id,trans_set_id_sort, emc_prov_id, enc_id"
         End With
 
         ReDim gacColumns(20)
