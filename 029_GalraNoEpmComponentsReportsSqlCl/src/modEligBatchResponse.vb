@@ -172,9 +172,12 @@ Module modEligBatchResponse
         gacTransTS(3).Sql = sSql
         sbSQLInclude.Clear().Append("  Section :-   Preparing SQL to upadet xref table ")
         ' This must run after the insert in step 2, because that insert selects transactions by
-        ' submit_status 'R'. Run before it, the insert would find no rows. This update does not
-        ' apply the practice filter.
+        ' submit_status 'R'. Run before it, the insert would find no rows. This update applies the
+        ' same practice filter as the insert.
         sSql = "UPDATE elig_ref_submit_xref set submit_status = 'C' where submit_status = 'R'"
+        If (String.IsNullOrEmpty(sJobPracticeId) = False) Then
+            sSql = sSql & " and submit_id in (select trans_id from elig_ref_transactions where practice_id = " & sJobPracticeId & ")"
+        End If
         gacTransTS(4).Sql = sSql
 
         ' Rows are filled only where enc_id matched an encounter. Rows with a null enc_id keep the
