@@ -129,7 +129,9 @@ Module modEligBatchSubmit
         ' The same column list is used on both sides, so the batch table must have columns with
         ' these names.
         lTrans_key = lTrans_key & "FROM " & sBatchCriticalValueName
-        gacTransTS(3).Sql = lTrans_key
+        If Not String.IsNullOrEmpty(sBatchCriticalValueName) Then
+            gacTransTS(3).Sql = lTrans_key
+        End If
 
         oSBMsg.Clear.Append("   Section :- Prepare SQL Query for gacTransTS(4).Sql ")
         lTrans_key = "UPDATE " & lTempTbls & " set dependent_name = 'N/A' where dependent_name = ',  ' "
