@@ -142,8 +142,8 @@ Module modSubProfile
                        "sm.ref_nbr_qual_ind, sm.other_prov_ind, sm.discharge_hour_ind, " & _
                        "sm.claim_break_ind, sm.ub92_populate_fl76_ind, sm.ub92_populate_fl83_ind, sm.ub92_loc_tax_id_ind, " & _
                        "sm.policy_nbr_plan_code_ind, sm.nm103_org_name_Ind, " & _
-                       "rta_connection_string, rta_sender_name, rta_username, rta_password, " & _
-                       "sm.version_5010_ind, sm.repetition_separator, rta_receiver_name, " & _
+                       "rta_connection_string, rta_sender_name, rta_receiver_name, rta_username, rta_password, " & _
+                       "sm.version_5010_ind, sm.repetition_separator, " & _
                        "isnull(u.last_name,'') " & MITAREXClaimRptsGlobals.gcODBC.GetDBConcat() & " ', ' " & MITAREXClaimRptsGlobals.gcODBC.GetDBConcat() & _
                        " isnull(u.first_name,'') " & MITAREXClaimRptsGlobals.gcODBC.GetDBConcat() & " ' ' " & MITAREXClaimRptsGlobals.gcODBC.GetDBConcat() & _
                        " isnull(u.mi,''), lm.create_timestamp, " & _
