@@ -490,7 +490,7 @@ Module modUB92PayerLoc
             .DataType = MITAREXRptFilterDataType.CMBT_PrcPayGrp
             .TabType = MITAREXTableList.PY
             .SQLStatement = MITAREXRptFilterSQLType.Filter_DB
-            .TempTableSQL = "AND plpl.rendering_provider_id = " & sEV_TblName & ".provider_id"
+            .TempTableSQL = "AND plpl.provider_id = " & sEV_TblName & ".provider_id"
             .IncludeFilter = True
         End With
 
@@ -515,7 +515,7 @@ Module modUB92PayerLoc
                    "payer_name, " &
                    "payer_subgrouping1_desc, " &
                    "payer_subgrouping2_desc, " &
-                   "financial_class, " &
+                   "financial_class_desc, " &
                    "field_loc1, " &
                    "field_loc51, " &
                    "facility_type_desc, " &
@@ -535,7 +535,7 @@ Module modUB92PayerLoc
                    "create_timestamp, " &
                    "creator_name, " &
                    "modify_timestamp, " &
-                   "modified_by, " &
+                   "modified_name, " &
                    "national_provider_id, " &
                    "taxonomy_desc, " &
                    "field_ub_referring_desc "
@@ -841,7 +841,8 @@ Module modUB92PayerLoc
         With gacColumns(lCurrentTblIdx)
             .ColumnName = "Modified By"
             .ColumnWidth = 120
-            .FilterColumn = "modified_by"
+            .FilterColumn = "modified_name"
+            .SQLStatement = "11"
             .ColumnAlias = 204
         End With
 
