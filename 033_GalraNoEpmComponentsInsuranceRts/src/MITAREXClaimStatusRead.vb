@@ -307,8 +307,8 @@ Error_Renamed:
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200D ")
                 ' Every STC of the item is read in turn and each one overwrites the same fields,
                 ' so the last STC wins.
-                For i = 1 To CShort(mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).STC.Count)
-                    With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).STC.Item(i)
+                For i = 1 To CShort(mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).STC.Count)
+                    With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).STC.Item(i)
                         msCategoryCode = .HealthCareClaimStatus1.IndustryCode1 : msCategoryDef = GetClaimStatusCatCode(msCategoryCode)
                         msCode = .HealthCareClaimStatus1.IndustryCode2 : msCodeDef = GetClaimStatusCode(msCode)
                         msLocation = .HealthCareClaimStatus1.EntityIdentifierCode
@@ -339,7 +339,7 @@ Error_Renamed:
                 End With
             Case eCurrentLoop.ng2200E
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200E ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).STC
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).STC
                     msCategoryCode = .HealthCareClaimStatus1.IndustryCode1 : msCategoryDef = GetClaimStatusCatCode(msCategoryCode)
                     msCode = .HealthCareClaimStatus1.IndustryCode2 : msCodeDef = GetClaimStatusCode(msCode)
                     msLocation = .HealthCareClaimStatus1.EntityIdentifierCode
@@ -418,7 +418,7 @@ Error_Renamed:
 
             Case eCurrentLoop.ng2100D
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2100D ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.NM1
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.NM1
                     msSubscriber = MakeFullName(.Name, .FirstName, .MiddleName)
                     msMemberIDNbr = .IdentificationCode
                 End With
@@ -447,13 +447,13 @@ Error_Renamed:
         Select Case cLoop
             Case eCurrentLoop.ng2200D
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200D ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).TRN
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).TRN
                     msRefTransTraceNbr = .ReferenceIdentification1
                 End With
 
             Case eCurrentLoop.ng2200E
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200E ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).TRN
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).TRN
                     msRefTransTraceNbr = .ReferenceIdentification1
                 End With
         End Select
@@ -474,7 +474,7 @@ Error_Renamed:
         Select Case cLoop
             Case eCurrentLoop.ng2200D
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200D ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).REF1
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).REF1
                     ' The payer's claim number is replaced only when the new value is non-blank. A
                     ' value set through PayersClaimNbr, or read from an earlier item, survives a
                     ' blank REF1.
@@ -482,7 +482,7 @@ Error_Renamed:
                 End With
             Case eCurrentLoop.ng2200E
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200E ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF1
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF1
                     If Len(Trim(.Value)) Then msPayersClaimNbr = .Value
                 End With
         End Select
@@ -505,13 +505,13 @@ Error_Renamed:
 
             Case eCurrentLoop.ng2200D
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200D ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).REF2
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).REF2
                     ' REF2 overwrites msBillingType even when the value is empty.
                     msBillingType = .Value
                 End With
             Case eCurrentLoop.ng2200E
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200E ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF2
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF2
                     msBillingType = .Value
                 End With
         End Select
@@ -533,7 +533,7 @@ Error_Renamed:
         Select Case cLoop
             Case eCurrentLoop.ng2200D
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200D ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2200D.Item(mi2200D).REF3
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2200D.Item(mi2200D).REF3
                     ' The record ID is replaced only when the new value is non-blank, so a value
                     ' set through MedRecIDNbr survives a blank REF3.
                     If Len(Trim(.Value)) Then msMedRecIDNbr = .Value
@@ -541,7 +541,7 @@ Error_Renamed:
 
             Case eCurrentLoop.ng2200E
                 sSection.Length = 0 : sSection.Capacity = 0 : sSection.Append("  Section :- cLoop mc2200E ")
-                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D(1).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF3
+                With mcRTCResp.ClaimStatusResponseBatch(1).Transaction.Loop_2000A(1).Loop_2100A(1).Loop_2000B(1).Loop_2100B(1).Loop_2000C(1).Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2000E.Item(mi2000E).Loop_2100E.Loop_2200E.Item(mi2200E).REF3
                     If Len(Trim(.Value)) Then msMedRecIDNbr = .Value
                 End With
         End Select
@@ -822,7 +822,7 @@ Error_Renamed:
                         "Payment Date: " & msPaymentDate & vbNewLine & _
                         "Payment Method: " & GetPaymentMethodCode(msPaymentMethod) & vbNewLine & _
                         "Check Number: " & msCheckNbr & vbNewLine & _
-                        "Payment Amount: " & msClaimPayment & vbNewLine & _
+                        "Total Claim Charge Amount: " & msTotalClaimChargeAmt & vbNewLine & _
                         "Claim Payment Amount: " & msClaimPayment & vbNewLine & _
                         "Message: " & msTextMessage
                 .Signature = SignatureFormat.CUSTOMUSERWHEREDATE
