@@ -1313,12 +1313,12 @@ PROC_ERR:
                     asEB_Value(6) = .TimePeriodQualifier
                     ' Val reads the leading number of the text and drops the rest. "125.50" is
                     ' written as "125.5", and "1,000" as "1", because Val stops at the comma.
-                    ' Only a negative result leaves the element empty. The same applies to the
-                    ' percent and quantity elements.
-                    asEB_Value(7) = IIf(Val(.MonetaryAmount) >= 0, Val(.MonetaryAmount), Nothing)
-                    asEB_Value(8) = IIf(Val(.Percent) >= 0, Val(.Percent), Nothing)
+                    ' An empty value or a negative result leaves the element empty. The same
+                    ' applies to the percent and quantity elements.
+                    asEB_Value(7) = IIf(Len(Trim$(.MonetaryAmount)) > 0 AndAlso Val(.MonetaryAmount) >= 0, Val(.MonetaryAmount), Nothing)
+                    asEB_Value(8) = IIf(Len(Trim$(.Percent)) > 0 AndAlso Val(.Percent) >= 0, Val(.Percent), Nothing)
                     asEB_Value(9) = .QuantityQualifier
-                    asEB_Value(10) = IIf(Val(.Quantity) >= 0, Val(.Quantity), Nothing)
+                    asEB_Value(10) = IIf(Len(Trim$(.Quantity)) > 0 AndAlso Val(.Quantity) >= 0, Val(.Quantity), Nothing)
                     asEB_Value(11) = .YesNoConditionOrResponseCode1
                     asEB_Value(12) = .YesNoConditionOrResponseCode2
                     asEB_Value(13) = .CompositeMedicalProcedureIdentifier.ProductServiceIdQualifier
@@ -1341,10 +1341,10 @@ PROC_ERR:
                     asEB_Value(4) = .InsuranceTypeCode
                     asEB_Value(5) = .PlanCoverageDescription
                     asEB_Value(6) = .TimePeriodQualifier
-                    asEB_Value(7) = IIf(Val(.MonetaryAmount) >= 0, Val(.MonetaryAmount), Nothing)
-                    asEB_Value(8) = IIf(Val(.Percent) >= 0, Val(.Percent), Nothing)
+                    asEB_Value(7) = IIf(Len(Trim$(.MonetaryAmount)) > 0 AndAlso Val(.MonetaryAmount) >= 0, Val(.MonetaryAmount), Nothing)
+                    asEB_Value(8) = IIf(Len(Trim$(.Percent)) > 0 AndAlso Val(.Percent) >= 0, Val(.Percent), Nothing)
                     asEB_Value(9) = .QuantityQualifier
-                    asEB_Value(10) = IIf(Val(.Quantity) >= 0, Val(.Quantity), Nothing)
+                    asEB_Value(10) = IIf(Len(Trim$(.Quantity)) > 0 AndAlso Val(.Quantity) >= 0, Val(.Quantity), Nothing)
                     asEB_Value(11) = .YesNoConditionOrResponseCode1
                     asEB_Value(12) = .YesNoConditionOrResponseCode2
                     asEB_Value(13) = .CompositeMedicalProcedureIdentifier.ProductServiceIdQualifier
@@ -2388,7 +2388,7 @@ PROC_ERR:
                     ' benefit index is past the end of the collection.
                     If mi2110C <= .Loop_2110C.Count Then
                         iTwo15Count = .Loop_2110C.Item(mi2110C).Loop_2115C.Count
-                        For iIndex = 1 To iTwo15Count
+                        For iIndex = mi2115C To mi2115C
                             With .Loop_2110C.Item(mi2110C).Loop_2115C.Item(iIndex).III
                                 asIII_Value(1) = .CodeListQualifierCode
                                 asIII_Value(2) = .IndustryCode
@@ -2408,7 +2408,7 @@ PROC_ERR:
             Case eCurrentLoop.e2115D
                 sVerMName.Clear.Append("  Section :- Case cLoop mc2115D ")
                 With mcRTCResp.EligibilityResponseBatch.Item(miTrans).Transaction.Loop_2000A.Item(mi2000A).Loop_2000B.Item(mi2000B).Loop_2000C.Item(mi2000C).Loop_2100C
-                    For iIndex = 1 To .Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2110D.Item(mi2110D).Loop_2115D.Count
+                    For iIndex = mi2115D To mi2115D
                         With .Loop_2000D.Item(mi2000D).Loop_2100D.Loop_2110D.Item(mi2110D).Loop_2115D.Item(iIndex).III
                             asIII_Value(1) = .CodeListQualifierCode
                             asIII_Value(2) = .IndustryCode
