@@ -171,6 +171,7 @@ Partial Friend Class MITAREXEligibilityXML
     ''' </summary>
     Private msServiceCodes As String = String.Empty
     Private mbInactiveFound As Boolean
+    Private msHSDFrequencyCode As String = String.Empty
 
     ''' <summary>
     ''' Parses one response per ConvertResponse call into fields, collections and two temp tables,
@@ -605,8 +606,8 @@ HandleErr:
             .CreateRecord("DEPENDENT_LAST_NAME", msDependentName, 0)
             .CreateRecord("DEPENDENT_FIRST_NAME", msDependentFirstName, 0)
             .CreateRecord("DEPENDENT_MIDDLE_NAME", msDependentMiddleName, 0)
-            .CreateRecord("DEPENDENT_ID_QUALIFIER", msDependentIdDefinition, 0)
-            .CreateRecord("DEPENDENT_ID_DEFINITION", msDependentIdQualifier, 0)
+            .CreateRecord("DEPENDENT_ID_QUALIFIER", msDependentIdQualifier, 0)
+            .CreateRecord("DEPENDENT_ID_DEFINITION", msDependentIdDefinition, 0)
             .CreateRecord("DEPENDENT_ID_CODE", msDependentId, 0)
             .CreateRecord("DEPENDENT_TRACE_NUMBER", msDependentTraceNumber, 0)
             .CreateRecord("DEPENDENT_DOB", msDependentDOB, 0)
@@ -926,6 +927,8 @@ HandleErr:
                 If TakeApartPERRecord(sRecord, lError) = False Then TakeApartRecord = False
             Case "REF"
                 If TakeApartREFRecord(sRecord, lError) = False Then TakeApartRecord = False
+            Case "PRV"
+                If TakeApartPRVRecord(sRecord, Nothing, lError) = False Then TakeApartRecord = False
         End Select
 
 ExitHere:
@@ -2118,6 +2121,7 @@ HandleErr:
             oSegment.HSD_NumberOfPeriods = sNumPeriods
             oSegment.HSD_CalenderPatternCode = sPatternTimeCode
             oSegment.Message = sInfo
+            msHSDFrequencyCode = sFreqCode
             Call InsertOtherBenefitInformation(oSegment, "HSD", lError)
         Else
             ' Before any EB, summaries are kept in mcolServicesDelivery.
@@ -2934,7 +2938,7 @@ HandleErr:
             sColumns = sColumns & ", eb_id, ls_loop_id, nm1_relation_code, iii_code_category, iii_message_text, dtp_date_qualifier, dtp_date_format, dtp_date_time_period  "
             sColumns = sColumns & ", hsd_quantity_qual, hsd_quantitiy, hsd_measure_code, hsd_modulus, hsd_time_qual, hsd_periods, hsd_frequency_code, hsd_pattern_time_code  "
 
-            ' There are 49 columns in the list, and Vars(n) must stay in step with it. Only the
+            ' There are 50 columns in the list, and Vars(n) must stay in step with it. Only the
             ' first AAA entry (index 0) is stored. msLS_Guid is empty outside LS loops.
             .VarColumns = sColumns
 
@@ -2988,7 +2992,8 @@ HandleErr:
             .Vars(46) = oBenefitInfo.HSD_SelectionModulus
             .Vars(47) = oBenefitInfo.HSD_TimePeriodQualifier
             .Vars(48) = oBenefitInfo.HSD_NumberOfPeriods
-            .Vars(49) = oBenefitInfo.HSD_CalenderPatternCode
+            .Vars(49) = If(sType = "HSD", msHSDFrequencyCode, String.Empty)
+            .Vars(50) = oBenefitInfo.HSD_CalenderPatternCode
 
         End With
 
