@@ -253,7 +253,7 @@ Partial Public Class MITAREXReferralXML
 			Case 0 'XML
 				ConvertResponse = GetResponseFile(lError)
 			Case 1 'Text
-				ConvertResponse = GetResponseFile(lError)
+				Call GetResponseFile(lError)
 
 		End Select
 
@@ -271,6 +271,7 @@ ErrHandler:
 
 		sRecordType = Left(sRecord, 3)
 		sRecordType = UCase(sRecordType)
+		TakeApartRecord = True
 
 		' The key is the first three characters, upper-cased. Two-letter segment IDs are
 		' matched together with the "*" that follows them. Segment types not listed here are
@@ -341,7 +342,6 @@ ErrHandler:
 		End Select
 
 ErrorExit:
-		TakeApartRecord = True
 		Exit Function
 ErrHandler:
 		TakeApartRecord = False
@@ -535,13 +535,14 @@ ErrHandler:
 
 
 		GetDateInformationXML = True
+CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 
 ErrHandler:
 		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetDateInformationXML")
 		GetDateInformationXML = False
-		GoTo ErrHandler
+		GoTo CleanUp
 	End Function
 
 
@@ -942,7 +943,7 @@ ErrHandler:
 
 			For i = 1 To mcolReferringProvider.Count
 				objEntity = CType(mcolReferringProvider.Item(i), MITAREXEntitySegments)
-				tempName = MakeFullName(objEntity.Name, objEntity.FirstName, objEntity.MiddleName)
+				tempName = MakeFullName(objEntity.Name, objEntity.MiddleName, objEntity.FirstName)
 
 
 				objXML.CreateRecord("Referring_Provider", " ", 0)
@@ -957,7 +958,7 @@ ErrHandler:
 				objXML.CreateRecordChild("zip", objEntity.Zip)
 				objXML.CreateRecordChild("prv_qualifier", objEntity.ProviderIdentificationQualifier)
 
-				objXML.CreateRecordChild("prv_qualifier_def", GetProviderCode(objEntity.ProviderIdentificationQualifier))
+				objXML.CreateRecordChild("prv_qualifier_def", GetProviderIDCode(objEntity.ProviderIdentificationQualifier))
 				objXML.CreateRecordChild("prv_value", objEntity.ProviderIdentification)
 
 				' Written only when the NM1 segment supplied an identification code.
@@ -987,7 +988,7 @@ ErrHandler:
 				If Len(objEntity.Name) > 0 Then
 					objXML.CreateRecord("SERVICE_PROVIDER", " ", 0)
 
-					tempName = MakeFullName(objEntity.Name, objEntity.FirstName, objEntity.MiddleName)
+					tempName = MakeFullName(objEntity.Name, objEntity.MiddleName, objEntity.FirstName)
 
 					objXML.CreateRecordChild("provider_name", tempName)
 					objXML.CreateRecordChild("nm1_qualifier_def", objEntity.IdentificationCodeDefinition)
@@ -1075,10 +1076,10 @@ ErrHandler:
 					objXML.CreateRecordGrandchild("Category_Code", ServiceSegment.UM_RequestCategoryCode)
 					objXML.CreateRecordGrandchild("Category_Code_Def", GetRequestCategoryCode(ServiceSegment.UM_RequestCategoryCode))
 					objXML.CreateRecordGrandchild("Certificate_Code", ServiceSegment.UM_CertificationTypeCode)
-					objXML.CreateRecordGrandchild("Certificate_Code", GetCertificationTypeCode(ServiceSegment.UM_CertificationTypeCode))
+					objXML.CreateRecordGrandchild("Certificate_Code_Def", GetCertificationTypeCode(ServiceSegment.UM_CertificationTypeCode))
 					objXML.CreateRecordGrandchild("Service_Code", ServiceSegment.UM_ServiceTypeCode)
 					objXML.CreateRecordGrandchild("Service_Code_Def", GetServiceType(ServiceSegment.UM_ServiceTypeCode))
-					objXML.CreateRecordGrandchild("Location_Code", ServiceSegment.UM_CurrentHealthCode)
+					objXML.CreateRecordGrandchild("Location_Code", ServiceSegment.UM_ServiceLocation)
 					objXML.CreateRecordGrandchild("Level_Service_Code", ServiceSegment.UM_LevelOfServiceCode)
 				End If
 
@@ -1794,9 +1795,8 @@ ErrHandler:
 		Dim objServiceSegment As MITAREXRefService
 
 
-		' Errors here jump straight to CleanUp, so they never reach MMErrorMsg and the
-		' function returns False.
-		On Error GoTo CleanUp
+		' Errors here are logged by MMErrorMsg and the function returns False.
+		On Error GoTo ErrHandler
 
 		varx = Split(Replace(sRecord, ngSegmentTerminator, vbNullString), ngElementSeparator)
 
@@ -1833,6 +1833,10 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		objServiceSegment = Nothing
 		Exit Function
+ErrHandler:
+		TakeApartHCRRecord = False
+		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartHCRRecord")
+		GoTo CleanUp
 	End Function
 
 
