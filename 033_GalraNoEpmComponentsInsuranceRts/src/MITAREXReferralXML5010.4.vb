@@ -608,6 +608,7 @@ Partial Public Class MITAREXReferralXML5010
 
               If .SV2_Found Then
                 objXML.CreateRecordChild("SV2_LOOP", " ")
+                sTempString = System.String.Empty
                 If Len(.SV2_Product) Then
                   sTempString = "Rev Code:" & .SV2_Product
                 End If
