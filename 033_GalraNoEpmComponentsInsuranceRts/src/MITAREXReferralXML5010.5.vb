@@ -172,7 +172,7 @@ Partial Public Class MITAREXReferralXML5010
                         '"		<SV2_PROCEDURE"			        HCPC_Code " Description " Units 
                         If .SV2_Found Then
                             objXML.CreateRecordChild("SV2_LOOP", " ")
-                            If Len(.SV2_Product) Then strAmt = "Rev Code:" & .SV2_Product
+                            If Len(.SV2_Product) Then strAmt = "Rev Code:" & .SV2_Product Else strAmt = String.Empty
                             ' Trim drops the leading space when nothing comes before the
                             ' qualifier. With product P and qualifier Q this gives "Rev Code:P
                             ' Q:P", so the product appears twice.
