@@ -336,6 +336,7 @@ TakeApartHSDRecordError:
 					insEntitySeg.Message = asSplit(i)
 			End Select
 		Next
+		TakeApartMSGRecord = True
 
 TakeApartMSGRecordExit:
 		'UPGRADE_NOTE: Object insEntitySeg may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
