@@ -79,7 +79,7 @@ Partial Public Class MITAREXReferralXML5010
                 Case 4
                     oSegment.SV3_Cavity_Designation = asSplitSV3(jj)
                 Case 5
-                    oSegment.SV3_Prosthesis_Inlay_Code = GetNDCUnitOfMeasure(asSplitSV3(jj))
+                    oSegment.SV3_Prosthesis_Inlay_Code = asSplitSV3(jj)
                 Case 6
                     oSegment.SV3_Quantity = asSplitSV3(jj)
             End Select
@@ -740,11 +740,11 @@ ReturnError:
                 Case 5
                     oSegment.CR1_UnitForMeasurementCode2 = GetAmbulanceUnitMeasureCode(asSplitString(jj))
                 Case 6
-                    ' CInt raises an error for an empty or non-numeric quantity, which sends the
-                    ' method to ReturnError with the later elements unread. A value of 0 or less
-                    ' is stored as String.Empty, while "2" is stored as "2". CInt rounds, so "0.4"
-                    ' counts as 0 and is blanked.
-                    oSegment.CR1_Quantity = IIf(CInt(asSplitString(jj)) > 0, asSplitString(jj), String.Empty)
+                    ' Val reads an empty or non-numeric quantity as 0, so it is blanked and the
+                    ' later elements are still read. A value of 0 or less is stored as
+                    ' String.Empty, while "2" is stored as "2". CInt rounds, so "0.4" counts as 0
+                    ' and is blanked.
+                    oSegment.CR1_Quantity = IIf(CInt(Val(asSplitString(jj))) > 0, asSplitString(jj), String.Empty)
                 Case 7
                     oSegment.CR1_Address1 = asSplitString(jj)
                 Case 8
