@@ -50,7 +50,7 @@ Partial Public Class MITAREXReferralXML5010
                 Case 9 : lpEntity.CR2_ConditionResponseCode1 = vaArray(liElement)
                 Case 10 : lpEntity.CR2_Description1 = vaArray(liElement)
                 Case 11 : lpEntity.CR2_Description2 = vaArray(liElement)
-                Case 12 : lpEntity.CR2_ConditionResponseCode1 = vaArray(liElement)
+                Case 12 : lpEntity.CR2_ConditionResponseCode2 = vaArray(liElement)
             End Select
         Next liElement
 
