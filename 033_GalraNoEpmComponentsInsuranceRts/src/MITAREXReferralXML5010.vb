@@ -207,7 +207,7 @@ Partial Public Class MITAREXReferralXML5010
                 '* Text File
                 '******************************************
             Case modEligRef.textFile
-                ConvertResponse = GetResponseFile(lError) 'This returns an string
+                GetResponseFile(lError) 'This returns a string and writes the text file; the result stays Nothing
         End Select
 
 ' The normal path and the error handler both pass through here, so ReRaiseError runs after
@@ -434,7 +434,7 @@ ErrorHandler:
                 GetResponseFile = oXmlFile.Document
             Case modEligRef.textFile
                 sFileName = "Text format is currently not supported by Realtime Transaction Server"
-                Me.CreateFile(sFileName, CInt(ErrorToString()))
+                Me.CreateFile(sFileName, lError)
                 ' The caller receives the message text itself, not a file name.
                 GetResponseFile = sFileName
 
