@@ -129,9 +129,9 @@ lERROR:
 
         On Error GoTo lERROR
 
-        ' BHT is read from EligibilityResponseBatch, not NewReferralResponseBatch, so it depends
-        ' on that batch holding a first item.
-        cBht = mcRTCResp.EligibilityResponseBatch.Item(1).Transaction.BHT
+        ' BHT is read from NewReferralResponseBatch, so it depends on that batch holding a first
+        ' item.
+        cBht = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.BHT
         With cBht
             sArray(1) = .HierarchicalStructureCode
             sArray(2) = .TransactionSetPurposeCode
@@ -155,8 +155,8 @@ lERROR:
 
         On Error GoTo lERROR
 
-        ' SE is read from EligibilityResponseBatch, the same batch as BHT.
-        cSE = mcRTCResp.EligibilityResponseBatch.Item(1).Transaction.SE
+        ' SE is read from NewReferralResponseBatch, the same batch as BHT.
+        cSE = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.SE
         With cSE
             sArray(1) = .NumberOfIncludedSegments
             sArray(2) = .TransactionSetControlNumber
@@ -570,9 +570,8 @@ lERROR:
                 cPRV_2010B = Nothing
 
             Case eCurrentLoop.e2010E
-                ' This branch always reads the first 2000E and the first 2010E. It does not use
-                ' mi2000E or mi2010E, unlike the branches below it.
-                cPRV_2010E = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.loop_2000C.Item(1).Loop_2000E.Item(1).Loop_2010E.Item(1).PRV
+                ' This branch uses mi2000E and mi2010E, like the branches below it.
+                cPRV_2010E = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.loop_2000C.Item(1).Loop_2000E.Item(mi2000E).Loop_2010E.Item(mi2010E).PRV
                 With cPRV_2010E
                     sArray(1) = .ProviderCode
                     sArray(2) = .ReferenceIdentificationQualifier
