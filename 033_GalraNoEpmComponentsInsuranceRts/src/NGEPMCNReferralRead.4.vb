@@ -156,6 +156,8 @@ Partial Friend Class NGEPMCNReferralRead
                             lsArray(3) = .RejectReasonCode
                             lsArray(4) = .FollowUpActionCode
                         End With
+                        CreateResponseString(lsArray, "AAA")
+                        Array.Clear(lsArray, 0, lsArray.Length)
                     Next
                 End With
             Case eCurrentLoop.e2010EC
@@ -168,6 +170,8 @@ Partial Friend Class NGEPMCNReferralRead
                             lsArray(3) = .RejectReasonCode
                             lsArray(4) = .FollowUpActionCode
                         End With
+                        CreateResponseString(lsArray, "AAA")
+                        Array.Clear(lsArray, 0, lsArray.Length)
                     Next
                 End With
             Case eCurrentLoop.e2010FA
@@ -180,6 +184,8 @@ Partial Friend Class NGEPMCNReferralRead
                             lsArray(3) = .RejectReasonCode
                             lsArray(4) = .FollowUpActionCode
                         End With
+                        CreateResponseString(lsArray, "AAA")
+                        Array.Clear(lsArray, 0, lsArray.Length)
                     Next
                 End With
             Case eCurrentLoop.e2000A
@@ -321,7 +327,7 @@ ErrHandler:
                     lsArray(11) = .EntityIdentifierCode2
                 End With
             Case eCurrentLoop.e2010EA
-                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(1).LOOP_2010EA(mi2010EA).NM1
+                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).LOOP_2010EA(mi2010EA).NM1
                     lsArray(1) = .EntityIdentifierCode
                     lsArray(2) = .EntityTypeQualifier
                     lsArray(3) = .Name
@@ -335,7 +341,7 @@ ErrHandler:
                     lsArray(11) = .EntityIdentifierCode2
                 End With
             Case eCurrentLoop.e2010EB
-                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(1).LOOP_2010EB(1).NM1
+                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).LOOP_2010EB(1).NM1
                     lsArray(1) = .EntityIdentifierCode
                     lsArray(2) = .EntityTypeQualifier
                     lsArray(3) = .Name
@@ -349,7 +355,7 @@ ErrHandler:
                     lsArray(11) = .EntityIdentifierCode2
                 End With
             Case eCurrentLoop.e2010EC
-                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(1).LOOP_2010EC(1).NM1
+                With mcRTCResp.NewReferralResponseBatch(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).LOOP_2010EC(1).NM1
                     lsArray(1) = .EntityIdentifierCode
                     lsArray(2) = .EntityTypeQualifier
                     lsArray(3) = .Name
@@ -432,15 +438,14 @@ ErrHandler:
                     ' even if the amount or quantity is present.
                     If Len(.CompositeMedicalProcedureIdentifier.ProductServiceId) > 0 Then
                         lbOk2Write = True
-                        ' Nine parts are joined with ":" into slot 1, and empty parts keep their
+                        ' Eight parts are joined with ":" into slot 1, and empty parts keep their
                         ' separators. For example, qualifier HC and id 99213 with every other part
-                        ' empty gives "HC:99213:::::::".
+                        ' empty gives "HC:99213::::::".
                         lsReturn = .CompositeMedicalProcedureIdentifier.ProductServiceIdQualifier
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProductServiceId
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProcedureModifier1
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProcedureModifier2
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProcedureModifier3
-                        lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProcedureModifier4
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProcedureModifier4
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.Description
                         lsReturn = lsReturn & ":" & .CompositeMedicalProcedureIdentifier.ProductServiceId2
