@@ -152,7 +152,7 @@ Partial Friend Class NGEPMCNReferralRead
                 Next
         End Select
 
-        CreateResponseString(saTemp, "REF")
+        If Len(Trim(saTemp(2))) > 0 Then CreateResponseString(saTemp, "REF")
 ' The normal path and the error handler both pass through here, so the buffer is cleared and
 ' ReRaiseError runs either way.
 ExitHere:
