@@ -350,10 +350,10 @@ ErrHandler:
         LoadPERSegment(eCurrentLoop.e2010EB)
 
         '-- name = operating provider
-        LoadNM1Segment(eCurrentLoop.e2010EA)
-        LoadN3Segment(eCurrentLoop.e2010EA)
-        LoadN4Segment(eCurrentLoop.e2010EA)
-        LoadAAASegment(eCurrentLoop.e2010EA)
+        LoadNM1Segment(eCurrentLoop.e2010EC)
+        LoadN3Segment(eCurrentLoop.e2010EC)
+        LoadN4Segment(eCurrentLoop.e2010EC)
+        LoadAAASegment(eCurrentLoop.e2010EC)
 ExitHandler:
         mcMisc.ReRaiseError()
         Exit Sub
