@@ -97,19 +97,20 @@ Partial Friend Class NGEPMCNReferralRead5010
 
           LoadPRVSegment(eCurrentLoop.e2010FA)
 
-          ' LOOP_2010FB is read without an index, so its NM1, REF, N3, N4 and PER are written
-          ' again on every 2010FA pass, right after that pass's 2010FA segments.
-          LoadNM1Segment(eCurrentLoop.e2010FB)
-
-          LoadREFSegment(eCurrentLoop.e2010FB)
-
-          LoadN3Segment(eCurrentLoop.e2010FB)
-
-          LoadN4Segment(eCurrentLoop.e2010FB)
-
-          LoadPERSegment(eCurrentLoop.e2010FB)
-
         Next
+
+        ' LOOP_2010FB is read without an index, so its NM1, REF, N3, N4 and PER are written
+        ' once, after all of the 2010FA segments.
+        LoadNM1Segment(eCurrentLoop.e2010FB)
+
+        LoadREFSegment(eCurrentLoop.e2010FB)
+
+        LoadN3Segment(eCurrentLoop.e2010FB)
+
+        LoadN4Segment(eCurrentLoop.e2010FB)
+
+        LoadPERSegment(eCurrentLoop.e2010FB)
+
       End If
 
     Next
@@ -264,7 +265,7 @@ ErrorHandler:
 
     On Error GoTo ErrorHandler
 
-    cBHT = mcRTCResp.EligibilityResponseBatch.Item(1).Transaction.BHT
+    cBHT = CType(mcRTCResp.NewReferralResponseBatch.Item(1).Transaction, ReferralTransaction).BHT
 
     lsSegments(1) = cBHT.HierarchicalStructureCode
     lsSegments(2) = cBHT.TransactionSetPurposeCode
@@ -294,7 +295,7 @@ ErrorHandler:
 
     On Error GoTo ErrorHandler
 
-    cSE = mcRTCResp.EligibilityResponseBatch.Item(1).Transaction.SE
+    cSE = CType(mcRTCResp.NewReferralResponseBatch.Item(1).Transaction, ReferralTransaction).SE
 
     lsSegments(1) = cSE.NumberOfIncludedSegments
     lsSegments(2) = cSE.TransactionSetControlNumber
