@@ -146,8 +146,8 @@ ErrHandler:
                         sa(3) = .ReferenceIdentification
                     End With
                 Case eCurrentLoop.e2010EA
-                    ' This reads the first 2010EA occurrence, not the one at mi2010EA.
-                    With .Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).LOOP_2010EA(1).PRV
+                    ' This reads the 2010EA occurrence at mi2010EA.
+                    With .Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).LOOP_2010EA(mi2010EA).PRV
                         sa(1) = .ProviderCode
                         sa(2) = .ReferenceIdentificationQualifier
                         sa(3) = .ReferenceIdentification
