@@ -184,7 +184,7 @@ Partial Friend Class NGEPMCNReferralRead5010
 
         End Select
 
-        CreateResponseString(sData, "REF")
+        If Len(Trim(sData(2))) > 0 Then CreateResponseString(sData, "REF")
 
 ' Both paths reach this label: a normal fall-through and a Resume after an error. The cleanup here
 ' runs either way.
