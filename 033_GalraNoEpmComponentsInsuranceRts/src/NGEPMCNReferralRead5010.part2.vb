@@ -832,7 +832,7 @@ LoadCR5Segment_Error:
                     cCR62110E = Nothing
                 End With
         End Select
-        For miIndx = 1 To 20
+        For miIndx = 1 To 21
             If Len(Trim(scArrPtr(miIndx))) > 0 Then
                 '----------------------------------------------------------------------------------
                 '   Create a response string
