@@ -337,9 +337,10 @@ Partial Public Class NGEPMCRTTServer
                 xnlChildren = xmlDoc.SelectNodes("RESPONSES/VIEW_REFERRAL_LOOP/LEVEL/*")
                 ' The LEVEL children are walked in document order. bFlagA turns on at LEVEL_NAME
                 ' "SUBSCRIBER". The next LEVEL_NAME after that ends the pass, so a following level
-                ' cannot overwrite the subscriber fields. The loop cases in this pass do not test
-                ' bFlagA.
+                ' cannot overwrite the subscriber fields. Loops seen before the subscriber level
+                ' are skipped.
                 For Each Child In xnlChildren
+                    If Not bFlagA AndAlso Child.Name <> "LEVEL_NAME" Then Continue For
                     Select Case Child.Name
                         Case Is = "LEVEL_NAME"
                             SectionDet.Clear().Append("  Section :- Case LEVEL_NAME")
@@ -447,7 +448,7 @@ Partial Public Class NGEPMCRTTServer
                         Case Is = "DEPENDENT_ID_CODE"
                             msRDependentIdCode = Child.InnerText
                         Case Is = "DEPENDENT_TRACE_NUMBER"
-                            msRSubscriberTraceNbr = Child.InnerText
+                            msRDependentTraceNbr = Child.InnerText
                         Case Is = "DEPENDENT_DOB"
                             msRDependentDOB = Child.InnerText
                         Case Is = "DEPENDENT_GENDER"
