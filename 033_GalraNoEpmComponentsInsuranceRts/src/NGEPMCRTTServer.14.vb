@@ -584,6 +584,7 @@ SaveXMLImageExit:
         Exit Function
 SaveXMLImageErr:
         mcMisc.MMErrorMsg(Err, TypeName(Me), "SaveXMLImage" & csMsg.ToString.ToString)
+        FileClose(iFile)
         GoTo SaveXMLImageExit
     End Function
     ''' <summary>
