@@ -137,9 +137,9 @@ Partial Public Class NGEPMCRTTServer
       .BHT.ReferenceIdentification = oBatchInfo.Seg2100C_TRN(2)
         '20080521 There is not this function anymore! (YYYYMMDDHH)
         .BHT.TransactionDate = mcODBC.DBGetDateTime("YYYYMMDD")
-      ' In this format MM after HH means minutes. At 14:05:09 on the 23rd this yields 14050923:
-      ' hours, minutes, seconds, then day of month.
-      .BHT.TransactionTime = VB6.Support.Format(Now, "HHMMSSDD")
+      ' In this format MM after HH means minutes. At 14:05:09 this yields 140509:
+      ' hours, minutes, seconds.
+      .BHT.TransactionTime = VB6.Support.Format(Now, "HHMMSS")
 
       'Constants to LOOP_270_2000A class 'Information Source (AAA THROUGH 5 LOOPS)
       'Constants to LOOP_270_2100A class
@@ -567,55 +567,62 @@ Partial Public Class NGEPMCRTTServer
       If msVersion = ngCTVersion5010 Then
         m.Clear.Append("  Section :- Check rule to see if different CodeListQualifierCode is needed")
         With .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2000D.Item(1).Loop_2100D
+          If oBatchInfo.Seg2000Diag_HI(0).IndustryCode <> vbNullString Then
+            .HI.HealthCareCodeInformation1.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(0).CodeListQualifierCode
+            .HI.HealthCareCodeInformation1.IndustryCode = oBatchInfo.Seg2000Diag_HI(0).IndustryCode.Replace(".", "")
+          End If
           If oBatchInfo.Seg2000Diag_HI(1).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation1.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(1).CodeListQualifierCode
-            .HI.HealthCareCodeInformation1.IndustryCode = oBatchInfo.Seg2000Diag_HI(1).IndustryCode
+            .HI.HealthCareCodeInformation2.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(1).CodeListQualifierCode
+            .HI.HealthCareCodeInformation2.IndustryCode = oBatchInfo.Seg2000Diag_HI(1).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(2).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation2.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(2).CodeListQualifierCode
-            .HI.HealthCareCodeInformation2.IndustryCode = oBatchInfo.Seg2000Diag_HI(2).IndustryCode
+            .HI.HealthCareCodeInformation3.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(2).CodeListQualifierCode
+            .HI.HealthCareCodeInformation3.IndustryCode = oBatchInfo.Seg2000Diag_HI(2).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(3).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation3.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(3).CodeListQualifierCode
-            .HI.HealthCareCodeInformation3.IndustryCode = oBatchInfo.Seg2000Diag_HI(3).IndustryCode
+            .HI.HealthCareCodeInformation4.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(3).CodeListQualifierCode
+            .HI.HealthCareCodeInformation4.IndustryCode = oBatchInfo.Seg2000Diag_HI(3).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(4).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation4.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(4).CodeListQualifierCode
-            .HI.HealthCareCodeInformation4.IndustryCode = oBatchInfo.Seg2000Diag_HI(4).IndustryCode
+            .HI.HealthCareCodeInformation5.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(4).CodeListQualifierCode
+            .HI.HealthCareCodeInformation5.IndustryCode = oBatchInfo.Seg2000Diag_HI(4).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(5).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation5.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(5).CodeListQualifierCode
-            .HI.HealthCareCodeInformation5.IndustryCode = oBatchInfo.Seg2000Diag_HI(5).IndustryCode
+            .HI.HealthCareCodeInformation6.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(5).CodeListQualifierCode
+            .HI.HealthCareCodeInformation6.IndustryCode = oBatchInfo.Seg2000Diag_HI(5).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(6).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation6.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(6).CodeListQualifierCode
-            .HI.HealthCareCodeInformation6.IndustryCode = oBatchInfo.Seg2000Diag_HI(6).IndustryCode
+            .HI.HealthCareCodeInformation7.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(6).CodeListQualifierCode
+            .HI.HealthCareCodeInformation7.IndustryCode = oBatchInfo.Seg2000Diag_HI(6).IndustryCode.Replace(".", "")
           End If
           If oBatchInfo.Seg2000Diag_HI(7).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation7.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(7).CodeListQualifierCode
-            .HI.HealthCareCodeInformation7.IndustryCode = oBatchInfo.Seg2000Diag_HI(7).IndustryCode
-          End If
-          If oBatchInfo.Seg2000Diag_HI(8).IndustryCode <> vbNullString Then
-            .HI.HealthCareCodeInformation8.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(8).CodeListQualifierCode
-            .HI.HealthCareCodeInformation8.IndustryCode = oBatchInfo.Seg2000Diag_HI(8).IndustryCode
+            .HI.HealthCareCodeInformation8.CodeListQualifierCode = oBatchInfo.Seg2000Diag_HI(7).CodeListQualifierCode
+            .HI.HealthCareCodeInformation8.IndustryCode = oBatchInfo.Seg2000Diag_HI(7).IndustryCode.Replace(".", "")
           End If
         End With
       End If
 
     End If
     Dim iCnt2 As Integer
-    ' With CPT4 eligibility, any 2110C loops built above are cleared and rebuilt from the same
+    Dim oEQLoops As Object
+    ' With CPT4 eligibility, the 2110C or 2110D loops built above are cleared and rebuilt from the
     ' Seg2110C_EQ entries, sent as procedure codes instead of service type codes. This runs for
-    ' subscriber and dependent inquiries alike, and always writes under 2100C.
+    ' subscriber and dependent inquiries alike, and writes under 2100C for the subscriber or
+    ' 2100D for a dependent.
     If oBatchInfo.EligibilityWithCPT4 Then
-      .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2100C.Loop_2110C.Clear()
+      If oBatchInfo.Relationship = "99" Then
+        oEQLoops = .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2100C.Loop_2110C
+      Else
+        oEQLoops = .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2000D.Item(1).Loop_2100D.Loop_2110D
+      End If
+      oEQLoops.Clear()
       m.Clear.Append("  Section :- '2110C EQ CPT4 Benefit Inquiry Information")
-      For iCnt2 = 1 To .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2100C.Loop_2110C.MaxUse
+      For iCnt2 = 1 To oEQLoops.MaxUse
         If Len(oBatchInfo.Seg2110C_EQ(iCnt2)) > 0 Then
           If iCnt2 > 1 Then
-            .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2100C.Loop_2110C.Append()
+            oEQLoops.Append()
           End If
-          With .Loop_2000A.Item(1).Loop_2000B.Item(1).Loop_2000C.Item(1).Loop_2100C.Loop_2110C.Item(iCnt2).EQ
+          With oEQLoops.Item(iCnt2).EQ
             .CompositeMedicalProcedureIdentifier.ProductServiceIdQualifier = ngCTHealth_Care_Financing_Administration_Common_Procedural_Coding_System_Codes
               .CompositeMedicalProcedureIdentifier.ProductServiceId = oBatchInfo.Seg2110C_EQ(iCnt2)
                     ' Diagnosis pointers are nested, so pointer n is set only when entries 0
