@@ -75,6 +75,9 @@ Partial Public Class NGEPMCRTTServer
                 Else
                     GoTo EndSub
                 End If
+            Else
+                bResult = False
+                GoTo EndSub
             End If
             oReader = New IO.StreamReader(sRequestFile)
             ' Index 0 stays unused, which matches the arrays walked from 1 to UBound below.
