@@ -87,7 +87,7 @@ Partial Public Class NGEPMCRTTServer
             ' next line comes from the local clock. Near midnight, or with clocks out of step,
             ' the two can describe different moments.
             .BHT.TransactionDate = mcODBC.DBGetDateTime("YYYYMMDD")
-            .BHT.TransactionTime = VB6.Format(Now, "HHMMSSDD")
+            .BHT.TransactionTime = Now.ToString("HHmmssff")
             With .Loop_2000A.HL
 
             End With
@@ -312,7 +312,7 @@ Partial Public Class NGEPMCRTTServer
                 sSectionText.Clear().Append("  Section :-DTP Illness Date")
                 If oBatchInfo.Seg2000C_DTP4(3) <> Nothing Then
                     With .Loop_2000A.Loop_2000B.Loop_2000C.Item(1).DTP4
-                        .Qualifier = "421"
+                        .Qualifier = "431"
                         .FormatQualifier = "D8" 'D8
                         .Value = oBatchInfo.Seg2000C_DTP4(3)
                     End With
@@ -1268,6 +1268,7 @@ ErrorRoutine:
         ' "AddNewReferralTransaction  Section :- N4 CSZ". Keep the section marker in step with
         ' each new block, or errors will point at the wrong step.
         mcMisc.MMErrorMsg(Err, TypeName(Me), "AddNewReferralTransaction" & sSectionText.ToString.ToString)
+        If oRTCErr Is Nothing Then oRTCErr = New GalraNo.RT.ErrorManager.Error
         Call oRTCErr.Log(Err.Description, TypeName(Me), "AddNewReferralTransaction" & sSectionText.ToString.ToString)
 
         GoTo ExitRoutine
