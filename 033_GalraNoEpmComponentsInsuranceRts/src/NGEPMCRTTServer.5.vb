@@ -55,6 +55,9 @@ Partial Public Class NGEPMCRTTServer
                         ' still True.
                         GoTo ExitHandler
                     End If
+                Else
+                    SubmitNewReferralInquiry = False
+                    GoTo ExitHandler
                 End If
             End With
 
