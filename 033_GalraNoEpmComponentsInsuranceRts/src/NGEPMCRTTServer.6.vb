@@ -59,7 +59,7 @@ Partial Public Class NGEPMCRTTServer
             ' number below, so the BHT reference and the trace always match.
             .BHT.ReferenceIdentification = oBatchInfo.Seg2100C_TRN(2)
             .BHT.TransactionDate = mcODBC.DBGetDateTime("YYYYMMDD")
-            .BHT.TransactionTime = Support.Format(Now, "HHMMSSDD")
+            .BHT.TransactionTime = Now.ToString("HHmmssff")
 
             ' Hierarchical Level - Information Source Loop
             ' HL - Information Source Level
@@ -223,7 +223,7 @@ Partial Public Class NGEPMCRTTServer
 
                 If (oBatchInfo.Seg2000C_DTP4(3) <> Nothing) Then
                     With .Loop_2000A.Loop_2000B.Loop_2000C.Item(1).DTP4
-                        .Qualifier = "421"
+                        .Qualifier = "431"
                         .FormatQualifier = "D8"
                         .Value = oBatchInfo.Seg2000C_DTP4(3)      'Seg2000C_DTP4(3)
                     End With
