@@ -488,14 +488,14 @@ ErrorHandler:
                         .FirstName = oBatchInfo.Seg2100E_NM1(4)
                         .MiddleName = oBatchInfo.Seg2100E_NM1(5)
                         .IdentificationCodeQualifier = oBatchInfo.Seg2100E_NM1(8)
-                        .IdentificationCode = oBatchInfo.Seg2010E_NM1(9)
+                        .IdentificationCode = oBatchInfo.Seg2100E_NM1(9)
                     End With
 
                     'ngtLoops_2200E_TRN
                     sMissingFields.Clear.Append("  Section :-  2200E TRN Trace Number")
                     With .Loop_2100E.Loop_2200E.Item(1).TRN
                         .TraceTypeCode = oBatchInfo.Seg2200E_TRN(1)
-                        .ReferenceIdentification1 = oBatchInfo.Seg2200E_TRN(1)
+                        .ReferenceIdentification1 = oBatchInfo.Seg2200E_TRN(2)
                     End With
 
                     '2200E - Additional Claim Identification - REF*1L*
@@ -503,8 +503,8 @@ ErrorHandler:
                     sMissingFields.Clear.Append("  Section :-  2200E REF1 Claim Identification Number")
                     If (oBatchInfo.Seg2200E_REF1(1) <> vbNullString) Then
                         With .Loop_2100E.Loop_2200E.Item(1).REF1
-                            .Qualifier = oBatchInfo.Seg2000E_REF1(1)
-                            .Value = oBatchInfo.Seg2000E_REF1(2)
+                            .Qualifier = oBatchInfo.Seg2200E_REF1(1)
+                            .Value = oBatchInfo.Seg2200E_REF1(2)
                         End With
                     End If
                     ' 2200E - Additional Claim Identification - REF*BLT*
@@ -512,8 +512,8 @@ ErrorHandler:
                     sMissingFields.Clear.Append("  Section :-  2200E REF2 Bill Type Identification")
                     If (oBatchInfo.Seg2200E_REF2(1) <> vbNullString) Then
                         With .Loop_2100E.Loop_2200E.Item(1).REF2
-                            .Qualifier = oBatchInfo.Seg2000E_REF2(1)
-                            .Value = oBatchInfo.Seg2000E_REF2(2)
+                            .Qualifier = oBatchInfo.Seg2200E_REF2(1)
+                            .Value = oBatchInfo.Seg2200E_REF2(2)
                         End With
                     End If
                     ' 2200E - Additional Claim Identification - REF*EA*
@@ -521,8 +521,8 @@ ErrorHandler:
                     sMissingFields.Clear.Append("  Section :-  2200E REF3 Medical Record Identification")
                     If (oBatchInfo.Seg2200E_REF3(1) <> vbNullString) Then
                         With .Loop_2100E.Loop_2200E.Item(1).REF3
-                            .Qualifier = oBatchInfo.Seg2000E_REF3(1)
-                            .Value = oBatchInfo.Seg2000E_REF3(2)
+                            .Qualifier = oBatchInfo.Seg2200E_REF3(1)
+                            .Value = oBatchInfo.Seg2200E_REF3(2)
                         End With
                     End If
 
