@@ -30,6 +30,7 @@ Partial Public Class NGEPMCRTTServer
     Dim objEligibilityXML2 As MITAREXEligibilityXML
 
     Dim lCtr As Integer
+    Dim lStartTransCount As Integer
     Dim oRTCTrans As GalraNo.RT.Client.Transaction
     Dim oRTCError As GalraNo.RT.ErrorManager.Error
     Dim responseXML As System.Xml.XmlDocument
@@ -47,6 +48,7 @@ Partial Public Class NGEPMCRTTServer
     oRTCError = New GalraNo.RT.ErrorManager.Error
     RequestBatchResponse = False
     lError = 0
+    lStartTransCount = miTransCount
 
     subprocess.Clear().Append("  Section :-  ClearOldResponses")
     Call ClearOldResponses(sBatchID)
@@ -165,8 +167,8 @@ Partial Public Class NGEPMCRTTServer
                       ' without raising.
                       RequestBatchResponse = True
                       ' miTransCount is a class field that this function never resets. The test
-                      ' after the loop therefore sees every success counted on this instance so
-                      ' far.
+                      ' after the loop compares it with its value on entry, so only successes of
+                      ' this batch count.
                       miTransCount = miTransCount + 1
                     End If
                   End If
@@ -200,7 +202,7 @@ Partial Public Class NGEPMCRTTServer
         End If
 
         'Success if we got any responses correctly
-        If miTransCount > 0 Then RequestBatchResponse = True
+        If miTransCount > lStartTransCount Then RequestBatchResponse = True
       End If
 
     End If
@@ -370,7 +372,7 @@ HellHole:
                 gcBBPSupport.UpdatePackageHistoryDetails(Left("Error returned while requesting status of batch Error: " & sErrDescription & " - " & sAction & sErrorDesc, 240))
               End If
 
-              BatchesAreComplete = False
+              If sTemp = "P" Then BatchesAreComplete = False
             Else
 
               Select Case meBatchStatus
@@ -538,12 +540,12 @@ HellHole:
 Hell:
     mcTrans = Nothing
     Erase sString
-    mcMisc.ReRaiseError()
     If Not gcMisc.SilentMode Then
       If frmStatus IsNot Nothing Then frmStatus.Hide()
     End If
     frmStatus = Nothing
     System.Windows.Forms.Application.DoEvents()
+    mcMisc.ReRaiseError()
     Exit Function
 HellHole:
     BatchesAreComplete = False
