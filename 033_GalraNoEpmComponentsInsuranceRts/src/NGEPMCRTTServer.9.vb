@@ -208,6 +208,7 @@ ErrHand:
                         ' On error paths trans_cnt is reset to 0.
                         UpdateDbReconReportXrefEntry("E", 0, sErrMsg)
                     Else
+                        msReconReportID = Guid.NewGuid.ToString
                         InsertDbReconReportXrefEntry("E", sMonth, sYear, , sErrMsg)
                     End If
 
@@ -233,7 +234,17 @@ ErrHand:
                 'execute the extract- go find results
 
                 sXML = oTrans.ExecuteReconciliationReport(Guid.Parse(msDatabaseID), msPracticeID, sMonth, sYear, lRC)
-                If sXML.Length > 0 Then
+                If lRC > 0 Then
+                    oErr = New [Error]
+                    oErr.LastError = lRC
+                    sErrMsg = Left("RTS Server-ExecuteReconciliationReport: " & oErr.Description, 255)
+                    If mbReconHasEntry Then
+                        UpdateDbReconReportXrefEntry("E", 0, sErrMsg)
+                    Else
+                        msReconReportID = Guid.NewGuid.ToString
+                        InsertDbReconReportXrefEntry("E", sMonth, sYear, , sErrMsg)
+                    End If
+                ElseIf sXML.Length > 0 Then
                     If InStr(sXML, "<errorMessage>") Then
                         sSuccessMsg = Replace(sXML, "<errorMessage>", String.Empty)
                         sSuccessMsg = Left(sSuccessMsg, InStr(sSuccessMsg, "<") - 1)
@@ -313,8 +324,8 @@ ErrHand:
             End With
 
             iElemCnt = mcMisc.Process(mcODBC.DBLoadArray(olTrans, sSQLReport, iSQLCols, iSQLCnt, Nothing))
-            ' Only exactly one row counts. With zero rows or several rows, msReconReportID and
-            ' mbReconHasEntry keep whatever values they already had.
+            ' Only exactly one row counts. With zero rows or several rows, msReconReportID is
+            ' cleared and mbReconHasEntry is False.
             If iSQLCnt = 1 Then
                 ' Array indexes are (column, row) and start at 1, in the order given in
                 ' Columns: 1 is status_code and 2 is report_id.
@@ -323,6 +334,9 @@ ErrHand:
                 End If
                 msReconReportID = sSQLReport(2, 1)
                 mbReconHasEntry = True
+            Else
+                msReconReportID = String.Empty
+                mbReconHasEntry = False
             End If
 
         Catch ex As Exception
