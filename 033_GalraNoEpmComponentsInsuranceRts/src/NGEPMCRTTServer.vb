@@ -297,9 +297,9 @@ Partial Public Class NGEPMCRTTServer
             sSupportInfo = "Please Contact Galrano Support if the corrective action does not fix the problem"
 
 
-            ' The arguments are joined into the markup exactly as given. If the joined text is not
-            ' well-formed XML, LoadXml throws and the catch below runs.
-            oDoc.LoadXml("<RESPONSES><ERROR><MESSAGE>" & sError & "</MESSAGE><ACTION>" & sAction & "</ACTION><OBJECT>" & sObject & "</OBJECT><SUPPORTINFO>" & sSupportInfo & "</SUPPORTINFO><SYSTEMERROR>" & sSystemError & "</SYSTEMERROR></ERROR></RESPONSES>")
+            ' The arguments are escaped as XML text before they are joined into the markup. If
+            ' LoadXml still throws, the catch below runs.
+            oDoc.LoadXml("<RESPONSES><ERROR><MESSAGE>" & System.Security.SecurityElement.Escape(sError) & "</MESSAGE><ACTION>" & System.Security.SecurityElement.Escape(sAction) & "</ACTION><OBJECT>" & System.Security.SecurityElement.Escape(sObject) & "</OBJECT><SUPPORTINFO>" & sSupportInfo & "</SUPPORTINFO><SYSTEMERROR>" & System.Security.SecurityElement.Escape(sSystemError) & "</SYSTEMERROR></ERROR></RESPONSES>")
             oErr = oDoc
             oDoc = Nothing
 
@@ -376,10 +376,11 @@ Partial Public Class NGEPMCRTTServer
 
             End If
         Else
-            ' In batch mode a non-zero lErr is not raised. oRulesDOM then stays the empty document
-            ' created above, not Nothing.
+            ' In batch mode a non-zero lErr is not raised, but Nothing is still returned rather
+            ' than the empty document created above.
+            oRulesDOM = Nothing
+
             If Not mbBatchMode Then
-                oRulesDOM = Nothing
 
                 ' LastError is set first so that Description describes this lErr code.
                 oRTError.LastError = lErr
