@@ -239,6 +239,10 @@ ProcError:
 		LoadAAASegment(eCurrentLoop.e2010C)
 		LoadDMGSegment(eCurrentLoop.e2010C)
 
+		If msVersion = "4010" Then
+			LoadINSSegment(eCurrentLoop.e2010C)
+		End If
+
 ProcExit:
 		mcMisc.ReRaiseError()
 		Exit Sub
