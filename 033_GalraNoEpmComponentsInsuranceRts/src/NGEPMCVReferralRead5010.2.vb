@@ -164,8 +164,8 @@ ErrorHandler:
 
 #Region " Load GS Segments "
     Private Sub LoadGSSegments()
-        ' Indexes 1 to 6 match the GS element positions. Index 0 stays empty.
-        Dim aArray(6) As String
+        ' Indexes 1 to 8 match the GS element positions. Index 0 stays empty.
+        Dim aArray(8) As String
         On Error GoTo ErrorHandler
 
         With mcRTCResp.ViewReferralResponseBatch.GS
@@ -175,6 +175,8 @@ ErrorHandler:
             aArray(4) = .TransactionDate
             aArray(5) = .TransactionTime
             aArray(6) = .GroupControlNumber
+            aArray(7) = .ResponsibleAgencyCode
+            aArray(8) = .VersionReleaseIndustryIdentifierCode
         End With
         CreateResponseString(aArray, "GS")
 ExitHere:
