@@ -37,6 +37,7 @@ Partial Friend Class NGEPMCVReferralRead5010
                     With CType(mcRTCResp.ViewReferralResponseBatch.Item(1).Transaction, ReferralTransaction).Loop_2000A.Loop_2000B.Loop_2000C.Item(mi2000C).Loop_2000E.Item(mi2000E).Loop_2000F.Item(mi2000F).TOO.Item(i)
                         sMsg(1) = .CodeListQualifierCode
                         sMsg(2) = .IndustryCode
+                        sMsg(3) = ""
                         ' The five surface codes are always joined with ":", so empty ones leave
                         ' colons, e.g. "M:O:::".
                         If Len(.ToothSurface.ToothSurfaceCode) > 0 Then
