@@ -200,15 +200,10 @@ Partial Friend Class NGEPMCVReferralRead5010
 				' The 2000D path hangs off the same 2000C entry, so both mi2000C and mi2000D must
 				' index existing items.
 				objHI = CType(Me.mcRTCResp.ViewReferralResponseBatch.Item(1).Transaction, ReferralTransaction).Loop_2000A.Loop_2000B.Loop_2000C.Item(mi2000C).Loop_2000D.Item(mi2000D).HI
-				' In this branch the qualifier is stored before the code is checked, unlike the
-				' 2000C, 2000E and 2000G branches. When the code is empty, the slot holds the bare
-				' qualifier, for example "Q1" with no colon. The Len test in the emit loop counts
-				' that slot as filled. So here the HI segment is added when a qualifier is present
-				' even if none of the twelve codes is. Aligning this branch with the others
-				' changes the output for responses that carry qualifiers without codes.
-				cHIStr(1) = objHI.HealthCareCodeInformation1.CodeListQualifierCode
+				' Slot building matches the 2000C branch: a slot is filled only when its code is
+				' present, and the qualifier appears only alongside a code.
 				If Len(objHI.HealthCareCodeInformation1.IndustryCode) > 0 Then
-					cHIStr(1) = cHIStr(1) & ":" & CStr(objHI.HealthCareCodeInformation1.IndustryCode)
+					cHIStr(1) = CStr(objHI.HealthCareCodeInformation1.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation1.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation1.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(1) = cHIStr(1) & ":" & CStr(objHI.HealthCareCodeInformation1.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation1.DateTimePeriod) > 0 Then
@@ -216,11 +211,9 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				' Slots 2 to 12 in this branch follow the same qualifier-first order as slot 1, so
-				' each of them can hold a bare qualifier.
-				cHIStr(2) = objHI.HealthCareCodeInformation2.CodeListQualifierCode
+				' Slots 2 to 12 in this branch follow the same rules as slot 1.
 				If Len(objHI.HealthCareCodeInformation2.IndustryCode) > 0 Then
-					cHIStr(2) = cHIStr(2) & ":" & CStr(objHI.HealthCareCodeInformation2.IndustryCode)
+					cHIStr(2) = CStr(objHI.HealthCareCodeInformation2.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation2.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation2.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(2) = cHIStr(2) & ":" & CStr(objHI.HealthCareCodeInformation2.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation2.DateTimePeriod) > 0 Then
@@ -228,9 +221,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(3) = objHI.HealthCareCodeInformation3.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation3.IndustryCode) > 0 Then
-					cHIStr(3) = cHIStr(3) & ":" & CStr(objHI.HealthCareCodeInformation3.IndustryCode)
+					cHIStr(3) = CStr(objHI.HealthCareCodeInformation3.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation3.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation3.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(3) = cHIStr(3) & ":" & CStr(objHI.HealthCareCodeInformation3.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation3.DateTimePeriod) > 0 Then
@@ -238,9 +230,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(4) = objHI.HealthCareCodeInformation4.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation4.IndustryCode) > 0 Then
-					cHIStr(4) = cHIStr(4) & ":" & CStr(objHI.HealthCareCodeInformation4.IndustryCode)
+					cHIStr(4) = CStr(objHI.HealthCareCodeInformation4.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation4.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation4.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(4) = cHIStr(4) & ":" & CStr(objHI.HealthCareCodeInformation4.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation4.DateTimePeriod) > 0 Then
@@ -248,9 +239,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(5) = objHI.HealthCareCodeInformation5.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation5.IndustryCode) > 0 Then
-					cHIStr(5) = cHIStr(5) & ":" & CStr(objHI.HealthCareCodeInformation5.IndustryCode)
+					cHIStr(5) = CStr(objHI.HealthCareCodeInformation5.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation5.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation5.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(5) = cHIStr(5) & ":" & CStr(objHI.HealthCareCodeInformation5.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation5.DateTimePeriod) > 0 Then
@@ -258,9 +248,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(6) = objHI.HealthCareCodeInformation6.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation6.IndustryCode) > 0 Then
-					cHIStr(6) = cHIStr(6) & ":" & CStr(objHI.HealthCareCodeInformation6.IndustryCode)
+					cHIStr(6) = CStr(objHI.HealthCareCodeInformation6.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation6.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation6.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(6) = cHIStr(6) & ":" & CStr(objHI.HealthCareCodeInformation6.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation6.DateTimePeriod) > 0 Then
@@ -268,9 +257,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(7) = objHI.HealthCareCodeInformation7.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation7.IndustryCode) > 0 Then
-					cHIStr(7) = cHIStr(7) & ":" & CStr(objHI.HealthCareCodeInformation7.IndustryCode)
+					cHIStr(7) = CStr(objHI.HealthCareCodeInformation7.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation7.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation7.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(7) = cHIStr(7) & ":" & CStr(objHI.HealthCareCodeInformation7.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation7.DateTimePeriod) > 0 Then
@@ -278,9 +266,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(8) = objHI.HealthCareCodeInformation8.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation8.IndustryCode) > 0 Then
-					cHIStr(8) = cHIStr(8) & ":" & CStr(objHI.HealthCareCodeInformation8.IndustryCode)
+					cHIStr(8) = CStr(objHI.HealthCareCodeInformation8.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation8.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation8.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(8) = cHIStr(8) & ":" & CStr(objHI.HealthCareCodeInformation8.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation8.DateTimePeriod) > 0 Then
@@ -288,9 +275,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(9) = objHI.HealthCareCodeInformation9.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation9.IndustryCode) > 0 Then
-					cHIStr(9) = cHIStr(9) & ":" & CStr(objHI.HealthCareCodeInformation9.IndustryCode)
+					cHIStr(9) = CStr(objHI.HealthCareCodeInformation9.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation9.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation9.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(9) = cHIStr(9) & ":" & CStr(objHI.HealthCareCodeInformation9.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation9.DateTimePeriod) > 0 Then
@@ -298,9 +284,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(10) = objHI.HealthCareCodeInformation10.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation10.IndustryCode) > 0 Then
-					cHIStr(10) = cHIStr(10) & ":" & CStr(objHI.HealthCareCodeInformation10.IndustryCode)
+					cHIStr(10) = CStr(objHI.HealthCareCodeInformation10.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation10.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation10.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(10) = cHIStr(10) & ":" & CStr(objHI.HealthCareCodeInformation10.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation10.DateTimePeriod) > 0 Then
@@ -308,9 +293,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(11) = objHI.HealthCareCodeInformation11.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation11.IndustryCode) > 0 Then
-					cHIStr(11) = cHIStr(11) & ":" & CStr(objHI.HealthCareCodeInformation11.IndustryCode)
+					cHIStr(11) = CStr(objHI.HealthCareCodeInformation11.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation11.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation11.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(11) = cHIStr(11) & ":" & CStr(objHI.HealthCareCodeInformation11.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation11.DateTimePeriod) > 0 Then
@@ -318,9 +302,8 @@ Partial Friend Class NGEPMCVReferralRead5010
 						End If
 					End If
 				End If
-				cHIStr(12) = objHI.HealthCareCodeInformation12.CodeListQualifierCode
 				If Len(objHI.HealthCareCodeInformation12.IndustryCode) > 0 Then
-					cHIStr(12) = cHIStr(12) & ":" & CStr(objHI.HealthCareCodeInformation12.IndustryCode)
+					cHIStr(12) = CStr(objHI.HealthCareCodeInformation12.CodeListQualifierCode) & ":" & CStr(objHI.HealthCareCodeInformation12.IndustryCode)
 					If Len(objHI.HealthCareCodeInformation12.DateTimePeriodFormatQualifier) > 0 Then
 						cHIStr(12) = cHIStr(12) & ":" & CStr(objHI.HealthCareCodeInformation12.DateTimePeriodFormatQualifier)
 						If Len(objHI.HealthCareCodeInformation12.DateTimePeriod) > 0 Then
