@@ -603,7 +603,7 @@ ErrHandler:
 
         ' Slots are tested as text only, with no numeric check, so a lone date, qualifier or
         ' yes/no code is enough to emit the segment.
-        For miIndx = 1 To 20
+        For miIndx = 1 To 21
             If Len(Trim(sElementValue(miIndx))) > 0 Then
                 CreateResponseString(sElementValue, "CR6")
                 Exit For
