@@ -118,6 +118,7 @@ ErrorHandler:
         ' Clearing CurrNode means CreateRoot is needed before more records are added.
         Document.Save(Path)
         CurrNode = Nothing
+        Save = True
     End Function
 
     Public Property Path() As String
