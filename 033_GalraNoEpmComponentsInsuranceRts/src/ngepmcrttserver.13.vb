@@ -218,6 +218,9 @@ Partial Public Class NGEPMCRTTServer
                 .Trans = "update"
                 .Where = "where practice_id = '" & Replace(msPracticeID, "'", "''") & "' " &
                              " and server_id = '" & Replace(msServerID, "'", "''") & "'"
+                If 0 < Len(msBatchID) And mbBatchMode Then
+                    .Where = .Where & " and batch_id = '" & Replace(msBatchID, "'", "''") & "'"
+                End If
                 .Table = "elig_ref_transactions"
                 .VarColumns =
                     "submit_number, error_count, status, resp_status, reject_reason, followup_action, error_desc, error_loc, copay_ind"
@@ -435,6 +438,8 @@ Partial Public Class NGEPMCRTTServer
 
         sSection.Clear().Append("  Section :-   Process update on elig_ref_transactions ")
         miRC = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
+
+        UpdateEligRefTransBatchSubmit = (miRC = -1)
 
         UpdateEligRefTransBatchSubmitExit:
         mcMisc.ReRaiseError()
