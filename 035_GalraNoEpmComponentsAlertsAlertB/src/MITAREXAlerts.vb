@@ -114,7 +114,7 @@ Public Class MITAREXAlerts
                 .ColumnStyle(1) = &H914
                 For Each oNewAlert In mcolAlerts
                     .AddItem(" ", -333)
-                    If mbBulletShow Then
+                    If mbBulletShow OrElse oNewAlert.BulletType = BulletTypeEnum.TextHeader Then
                         Select Case oNewAlert.BulletType
                             Case BulletTypeEnum.ImageBullet
                                 If (String.IsNullOrEmpty(oNewAlert.BulletImageName)) Then
@@ -132,7 +132,8 @@ Public Class MITAREXAlerts
                                 .CellText(iCurItem, 2) = 0
 
                             Case BulletTypeEnum.TextBullet
-                                .CellText(iCurItem, 1) = oNewAlert.BulletText
+                                .ColumnWidth(0) = mmDefBulletColWidth
+                                .CellText(iCurItem, 0) = oNewAlert.BulletText
                                 .CellText(iCurItem, 2) = 0
 
                             Case BulletTypeEnum.TextHeader
