@@ -173,6 +173,7 @@ Friend Class frmAlert
             If mlNewIndex < 0 Then mlNewIndex = 0
 
             mlWorkIndex = mlNewIndex
+            .ListIndex = mlNewIndex
             Call SelectAlert()
 
         End With
