@@ -37,7 +37,7 @@ Partial Public Class MITAREXMisc
 		End If
 
 		If sDates IsNot Nothing Then
-			For iIndex = 0 To UBound(sDates, 2) - 1
+			For iIndex = 0 To UBound(sDates, 2)
 				'Effective date range overlapping with previous history
 				If sBegin <> String.Empty And sEnd <> String.Empty Then
 					' Catches an entered range that encloses an earlier range entirely. Neither
