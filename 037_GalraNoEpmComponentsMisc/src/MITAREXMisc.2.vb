@@ -787,15 +787,15 @@ ErrHandler:
         '*Errors      : None
         '*Created     : 3/14/01
 
-        Dim sHour As New VB6.FixedLengthString(2)
+        Dim sHour As String
         Dim sMinute As New VB6.FixedLengthString(2)
 
         ' The arithmetic is the same as in ComputeEndTime, but the minute count is a Long, so it
         ' can go past the Short limit of 32767. CDbl throws on non-numeric text where Val would
         ' read 0. With no error handler here, that exception reaches the caller.
-        sHour.Value = CStr(VB6.Format(CDbl(VB.Left(Trim(sTime), 2)) + Int(ID / 60) + Int((CDbl(VB.Right(Trim(sTime), 2)) + (ID Mod 60)) / 60), "00"))
+        sHour = CStr(VB6.Format(CDbl(VB.Left(Trim(sTime), 2)) + Int(ID / 60) + Int((CDbl(VB.Right(Trim(sTime), 2)) + (ID Mod 60)) / 60), "00"))
         sMinute.Value = CStr(VB6.Format((CDbl(VB.Right(Trim(sTime), 2)) + (ID Mod 60)) Mod 60, "00"))
-        ComputeEndTime30DayIntervalHack = sHour.Value & sMinute.Value
+        ComputeEndTime30DayIntervalHack = sHour & sMinute.Value
 
     End Function
 
