@@ -160,10 +160,9 @@ PROC_ERR:
 
                     If (cCtrl.items(i).ToString = "All") Then Continue For
 
-                    ' In this branch the tag column is compared exactly, with no trim and no case
-                    ' change, while sMatch is already uppercased; only the text fallback below
-                    ' ignores case and spaces.
-                    If (StringParse(CStr(.Items(i).TagVariant), vbTab, iSearchColumn, iSearchColumn).Equals(sMatch)) Then
+                    ' The tag column is trimmed and uppercased before it is compared with sMatch,
+                    ' as is the text fallback below.
+                    If (StringParse(CStr(.Items(i).TagVariant), vbTab, iSearchColumn, iSearchColumn).Trim.ToUpper.Equals(sMatch)) Then
 
                         'Set the data in the combo box
                         If CBool(.SelectionMode = Windows.Forms.SelectionMode.MultiSimple) Or
@@ -240,7 +239,7 @@ PROC_ERR:
                     Next iIndex
 
                     ' Unlike the ComboBox branch, entries with the text "All" are not skipped
-                    ' here, and the tag side is trimmed and uppercased.
+                    ' here; in both branches the tag side is trimmed and uppercased.
                     If Not iMatch Then Ctrl.ListIndex = -1
                 End With
 
