@@ -71,7 +71,7 @@ Partial Public Class MITAREXMisc
 		
 		'1. Get the day of the week that the year begins
 		If (BeginMonth = "12") Then
-			ivar1 = Weekday(CDate("12/01/" & SetYear))
+			ivar1 = Weekday(CDate("01/01/" & SetYear))
 		Else
 			ivar1 = Weekday(CDate("01/01/" & Trim(CStr(Val(SetYear) - 1))))
 		End If
@@ -90,7 +90,7 @@ Partial Public Class MITAREXMisc
 				If (ivar1 = Microsoft.VisualBasic.FirstDayOfWeek.Friday) Then
 					newBeginDate = "53"
 				Else
-					If (Val(SetYear) Mod 4) = 0 Then
+					If (Val(IIf(BeginMonth = "12", SetYear, BeginYear)) Mod 4) = 0 Then
 						newBeginDate = "53"
 					Else
 						newBeginDate = "52"
