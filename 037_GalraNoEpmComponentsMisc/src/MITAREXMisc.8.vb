@@ -185,6 +185,8 @@ Partial Public Class MITAREXMisc
                         sEnd = MMGetFormattedDate(4, "q", 2, False, True)
                     Case 3
                         sEnd = MMGetFormattedDate(4, "q", 3, False, True)
+                    Case 4
+                        sEnd = MMGetFormattedDate(4, "q", 4, False, True)
                 End Select
                 ' Keeps the start from landing in the future. If the boundary falls after now, it
                 ' moves back one year, and the range runs to today.
