@@ -1493,11 +1493,15 @@ Partial Public Class MITAREXMisc
                 If Not String.IsNullOrEmpty(msErrorLogfile) Then
                     ' This keeps everything before the last backslash of ErrorLogfile. For
                     ' "C:\Logs\Error.log" it gives "C:\Logs", so the exception log becomes
-                    ' "C:\Logs\NGExceptions.log". ErrorLogfile must contain a backslash at
-                    ' this point, because LastIndexOf returns -1 otherwise and Substring does
-                    ' not accept a negative length.
-                    Dim sErrorLogPath As String = msErrorLogfile.Substring(0, msErrorLogfile.LastIndexOf("\"))
-                    msExceptionLogfile = sErrorLogPath & "\NGExceptions.log"
+                    ' "C:\Logs\NGExceptions.log". When ErrorLogfile has no backslash, the
+                    ' exception log is a bare file name in the same relative location.
+                    Dim iLastSlash As Integer = msErrorLogfile.LastIndexOf("\")
+                    If iLastSlash >= 0 Then
+                        Dim sErrorLogPath As String = msErrorLogfile.Substring(0, iLastSlash)
+                        msExceptionLogfile = sErrorLogPath & "\NGExceptions.log"
+                    Else
+                        msExceptionLogfile = "NGExceptions.log"
+                    End If
                 Else
                     ' This is reached only when ErrorLogfile is Nothing or empty. The file
                     ' then sits directly under LocalDirectory, so LocalDirectory should be set
