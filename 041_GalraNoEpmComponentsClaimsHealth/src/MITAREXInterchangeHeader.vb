@@ -157,7 +157,7 @@ Public Class MITAREXInterchangeHeader
 
     Public Property ControlStandardsID As String
         Get
-            If msRepetitionSep <> String.Empty Then
+            If msRepetitionSep = String.Empty Then
                 ControlStandardsID = "U"
             Else
                 ControlStandardsID = msRepetitionSep
