@@ -19,7 +19,7 @@ Module modASACrosswalk
             ' cpt4_code_mstr row is left out, and a library with no detail rows does not appear at
             ' all.
             .Table = "asa_crosswalk_lib ac, asa_crosswalk_detail acd, cpt4_code_mstr c,cpt4_code_mstr c1"
-            .Columns = "ac.description, ac.eff_date, ac.exp_date, ac.delete_ind, acd.anes_cpt4_code_id,c.description,acd.surg_cpt4_code_id,c1.description,acd.base_unit,acd.primary_ind,acd.time_ind, acd.cat_iii_ind, acd.delete_ind"
+            .Columns = "ac.delete_ind, ac.description, ac.eff_date, ac.exp_date, acd.anes_cpt4_code_id,c.description,acd.surg_cpt4_code_id,c1.description,acd.base_unit,acd.primary_ind,acd.time_ind, acd.cat_iii_ind, acd.delete_ind"
             .Where = "where ac.asa_crosswalk_lib_id = acd.asa_crosswalk_lib_id and acd.anes_cpt4_code_id = c.cpt4_code_id and acd.surg_cpt4_code_id = c1.cpt4_code_id "
             .OrderBy = "order by ac.description"
         End With
