@@ -145,7 +145,7 @@ Module modAdvSIMLibUpd
             .Init()
             .Trans = "SELECT"
             .Table = sSQL
-            .Columns = "service_item_lib_id, service_item_id, cpt4_code_id, service_item_desc, department_desc, " &
+            .Columns = "service_item_lib_id, service_item_lib_name, service_item_id, cpt4_code_id, service_item_desc, department_desc, modifier_1, modifier_2, " &
               "new_eff_date, new_exp_date, new_price, new_price_facility, " &
               "new_user_defined1_amt_price, new_user_defined1_amt_facility, " &
               "new_user_defined2_amt_price, new_user_defined2_amt_facility, " &
