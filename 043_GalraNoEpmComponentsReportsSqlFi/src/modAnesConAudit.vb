@@ -108,7 +108,7 @@ Module modAnesConAudit
             .Init()
             .Trans = "select"
             .Table = lcsTempTable1
-            .Columns = "description, " & "Creator, " & "create_timestamp, " & "Modifier, " & "modify_timestamp, " & "delete_ind, " & "MedDirProvSpeciality_list, " & "CRNAProvSpeciality_list, " & "ResProvSpeciality_list, " & "CRNAStuSpeciality_list, " & "CRNAAssistSpeciality_list"
+            .Columns = "description, " & "Creator, " & "create_timestamp, " & "Modifier, " & "modify_timestamp, " & "delete_ind, " & "MedDirProvSpeciality_list, " & "CRNAProvSpeciality_list, " & "CRNAAssistSpeciality_list, " & "Mem_Rpt_Desc"
             ' Rows come back sorted by library name, matching SortOrder on the first report
             ' column.
             .OrderBy = "ORDER BY description"
