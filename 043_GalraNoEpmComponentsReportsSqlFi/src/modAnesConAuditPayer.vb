@@ -151,7 +151,7 @@ Module modAnesConAuditPayer
             ' The select returns the description text rather than the code for claim break,
             ' rounding method and contract transaction. That is why steps 3 to 5 must have run
             ' before it.
-            .Columns = "library_id, library_name, ac_audit_lib_config_id,description,eff_date,exp_date," &
+            .Columns = "ac_audit_lib_id as library_id, library_name, ac_audit_lib_config_id,description,eff_date,exp_date," &
            "default_ind, md_performing_mod,md_direct_one_mod,crna_direct_one_mod,md_two_to_four_mod," &
            "crna_two_to_four_mod,md_over_five_mod,crna_over_five_mod,base_unit_reduction,crna_non_direct_mod," &
            "max_concurrent_procs,same_start_stop_ind,crna_multi_proc_ind,md_direct_render_ind," &
