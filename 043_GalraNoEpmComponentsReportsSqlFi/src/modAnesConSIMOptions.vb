@@ -107,8 +107,8 @@ Module modAnesConSIMOptions
             .Init()
             .Trans = "select"
             .Table = sWriteTempTable
-            .Columns = "library_id, library_name, ac_audit_lib_config_id,description,eff_date,exp_date,default_ind, from_sim, to_sim, anes_min_per_unit, min_per_unit_timespan_ind,flat_rate_ind, override_unit_price, include_on_claim_cd, contract_sim_allwd  "
-            .OrderBy = "ORDER BY description"
+            .Columns = "ac_audit_lib_id, library_name, ac_audit_lib_config_id,description,eff_date,exp_date,default_ind, from_sim, to_sim, anes_min_per_unit, min_per_unit_timespan_ind,flat_rate_ind, override_unit_price, include_on_claim_cd, contract_sim_allwd, contract_sim_exempt, contract_trans_desc, anes_sim_price_type  "
+            .OrderBy = "ORDER BY library_name, description"
         End With
         '*****************************
         '*	Setup column definitions
@@ -117,7 +117,7 @@ Module modAnesConSIMOptions
         ReDim gacColumns(14)
 
         ' The upper bound of 14 must equal the number of With blocks below. Each column starts as
-        ' a character filter, and only column 12 overrides that.
+        ' a character filter, and only columns 10 and 12 override that.
         For I = 1 To UBound(gacColumns)
             gacColumns(I) = New MITAREXReportColumns
             gacColumns(I).FilterType = modReport.FILTER_CHAR_FIELD
@@ -128,8 +128,8 @@ Module modAnesConSIMOptions
             .ColumnWidth = 240
             .FilterColumn = "library_name"
             .ColumnGroupByName = "library name"
-            ' Groups the rows by library, while the select itself orders only by configuration
-            ' description.
+            ' Groups the rows by library, and the select orders by library name, then by
+            ' configuration description.
             .ColumnGroupBy = True
             .SortOrder = 1
             .ColumnAlias = resAlias.LIBRARYNAME
@@ -196,6 +196,7 @@ Module modAnesConSIMOptions
         With gacColumns(10)
             .ColumnName = "SIM Override Unit Price"
             .ColumnWidth = 73
+            .FilterType = modReport.FILTER_NUM_FIELD
             .FilterColumn = "override_unit_price"
             .ColumnAlias = resAlias.SIMOVERRIDEPRICE
         End With
