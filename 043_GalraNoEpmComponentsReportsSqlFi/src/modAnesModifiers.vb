@@ -64,7 +64,7 @@ Module modAnesModifiers
             .Table = "anes_modifier_mstr a " & _
             "inner join library_mstr l on (a.library_id = l.library_id) " & _
             "left outer join code_tables c on (a.claim_mod_sim_type = c.code and c.code_type = 'claim_mod_sim_type') "
-            .Columns = "l.description, a.anes_modifier, a.unit_value,  a.delete_ind, l.library_id, c.description "
+            .Columns = "l.description, a.anes_modifier, a.unit_value, c.description, a.delete_ind, l.library_id "
             .OrderBy = "ORDER BY l.description, a.anes_modifier"
         End With
 
