@@ -167,7 +167,7 @@ Module modBHBilling
 
             .Columns = "bh_billing_lib_name, variance_service_item_id, variance_sim_desc, variance_calc_sec, variance_calc_tert, " & _
             "var_adj_trans_desc, claim_rollup_view_sec, claim_rollup_view_tert, delete_ind, create_timestamp, creator, modify_timestamp, " & _
-            "signature, sec_payer_name, tert_payer_name, CAS_reason_cd, "
+            "signature, sec_payer_name, tert_payer_name, pos_names, always_send_one_unit_ind, always_send_one_item_ind, CAS_reason_cd"
         End With
 
         'setup columns
