@@ -159,8 +159,8 @@ Module modCMNInfo
             .Init()
             .Trans = "select"
             .Table = sTemp
-            .Columns = " form_name,form_nbr,sim_code,sim_description ,question_nbr, description, answer_type,answer_description,eff_date, exp_date,delete_ind, "
-            .Columns = .Columns & "creator_name,create_timestamp,modify_name, modify_timestamp "
+            .Columns = " form_name,form_nbr,sim_code,sim_description ,question_nbr, description, answer_type,answer_description,eff_date, exp_date, "
+            .Columns = .Columns & "creator_name,create_timestamp,modify_name, modify_timestamp,delete_ind "
             ' Rows are ordered only by form_name. Any further order comes from the column
             ' SortOrder values.
             .OrderBy = "order by form_name"
