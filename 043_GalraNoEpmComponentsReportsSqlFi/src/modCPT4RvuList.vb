@@ -19,7 +19,7 @@ Module modCPT4RVUList
 		.Trans = "select"
 		' Inner joins drop RVU rows whose code or library is not found in the master tables.
 		.Table = "cpt4_rvu_mstr crm inner join cpt4_code_mstr ccm ON (ccm.cpt4_code_id = crm.cpt4_code_id) INNER JOIN library_mstr lm ON (lm.library_id = crm.cpt4_rvu_lib_id)"
-		.Columns = "lm.description, lm.delete_ind, crm.cpt4_code_id, ccm.description, crm.cpt4_code_id, crm.cpt4_rvu_code_id , c.description, crm.rvu1, crm.rvu2, crm.rvu3, crm.rvu4, crm.rvu5, crm.rvu6, crm.rvu7, crm.rvu8 "
+		.Columns = "lm.description, lm.delete_ind, crm.cpt4_code_id, ccm.description, crm.rvu1, crm.rvu2, crm.rvu3, crm.rvu4, crm.rvu5, crm.rvu6, crm.rvu7, crm.rvu8 "
 		' Sorting by library then code matches SortOrder 1 and 2 below, so each library's rows
 		' arrive together for grouping.
 		.OrderBy = "order by lm.description, crm.cpt4_code_id "
