@@ -222,7 +222,7 @@ Module modContractGlbUpd
 
         iColCtr = iColCtr + 1
         With gacColumns(iColCtr)
-            .ColumnName = sNewFacility & "Participating Allowed Amount"
+            .ColumnName = sNewFacility & "Reimbursement Allowed Amount"
             .ColumnWidth = 66
             .ColumnAlign = 2
             .ColumnFormat = "$#,##0.00;-$#,##0.00"
