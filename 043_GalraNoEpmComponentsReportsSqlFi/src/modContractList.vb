@@ -81,7 +81,7 @@ Public Sub NGSetupConractList()
                                 "fac_allowed_amt_par, fac_reimbursed_amt_par, " & _
                                 "fac_reimbursed_amt_nonpar, fac_percent_nonpar, fac_refer_ind, " & _
                                 "fac_auth_ind, fac_copay, fac_co_pay_ind, c.note ," & _
-                                MITAREXFileMaintRptsGlobals.gcODBC.GetDBConvert("c.contract_id", "varchar(40)", "") & " " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.cpt4_code_id " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.eff_date " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.exp_date, ml1.mstr_list_item_desc, ml2.mstr_list_item_desc, mult_proc_discount_code, null, base_cpt4_cd, percent_of_charge_ind, fac_percent_of_charge_ind, percent_par, fac_percent_par, copay, co_pay_ind , 0 , 0 "
+                                MITAREXFileMaintRptsGlobals.gcODBC.GetDBConvert("c.contract_id", "varchar(40)", "") & " " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.cpt4_code_id " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.eff_date " & MITAREXFileMaintRptsGlobals.gcODBC.GetDBConcat & " f.exp_date, ml1.mstr_list_item_desc, ml2.mstr_list_item_desc, mult_proc_discount_code, null, base_cpt4_cd, percent_of_charge_ind, fac_percent_of_charge_ind, fac_percent_par, percent_par, copay, co_pay_ind , 0 , 0 "
     ' LEFT JOIN to fee_schedules keeps contracts with no fee rows as a single row with NULL fee
     ' columns. A contract with n fee rows yields n rows. A subgrouping with no matching mstr_lists
     ' entry yields a NULL description.
