@@ -35,8 +35,8 @@ Module modDMEPayer
         End With
 
         Erase gacColumns
-        ' Index 0 stays unused, and columns run from 1 to 24.
-        ReDim gacColumns(24)
+        ' Index 0 stays unused, and columns run from 1 to 25.
+        ReDim gacColumns(25)
         For i = 1 To UBound(gacColumns)
             ' Each slot gets an instance before any property is set, and each starts unfiltered.
             gacColumns(i) = New GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns
@@ -44,7 +44,7 @@ Module modDMEPayer
         Next
 
         ' Setting Columns
-        With gacColumns(2)
+        With gacColumns(25)
             .ColumnName = "Hid"
             .ColumnWidth = 24
             .ColumnAlign = eHorizontalAlign.Center
