@@ -47,8 +47,8 @@ Module modDMEPayerPractice
 		'3/25/2013 PHXPAC-34030
 		Erase gacColumns
 		' The upper bound has to match the last column number assigned below; liCurCol
-		' finishes at 35. Slot 0 is never filled, because numbering starts at 1.
-		ReDim gacColumns(35)  'PHXPAC-34746
+		' finishes at 36. Slot 0 is never filled, because numbering starts at 1.
+		ReDim gacColumns(36)  'PHXPAC-34746
 		For liColCnt = 1 To UBound(gacColumns)
 			gacColumns(liColCnt) = New MITAREXReportColumns
 			' Every slot starts with no filter type, so a column that is never given one below
@@ -207,6 +207,7 @@ Module modDMEPayerPractice
 			.FilterColumn = "dm.dme_rc_provider_nbr"
 			.ColumnAlias = 2101
 		End With
+		liCurCol = liCurCol + 1
 		With gacColumns(liCurCol)
 			.ColumnName = "ERA Payer Nbr"
 			.ColumnWidth = 53
