@@ -8,7 +8,7 @@ Module modDMEPractice
 	
 	''' <summary>
 	''' Builds the region listing: one query that joins each region to its settings for the current
-	''' practice, plus 35 report columns. The results are left in gcTrans and gacColumns.
+	''' practice, plus 36 report columns. The results are left in gcTrans and gacColumns.
 	''' </summary>
 	Public Sub NGSetupDMEPractice()
 		
@@ -29,9 +29,9 @@ Module modDMEPractice
 		End With
 		
 		' Erase then ReDim rebuilds the shared array from scratch, so no column from an earlier
-		' report setup survives. Slot 0 stays Nothing and columns occupy 1 to 35.
+		' report setup survives. Slot 0 stays Nothing and columns occupy 1 to 36.
 		Erase gacColumns
-		ReDim gacColumns(35)
+		ReDim gacColumns(36)
 		
 		' Every column starts with FilterType 6, so the blocks below set only what differs.
 		For A = 1 To UBound(gacColumns)
@@ -169,7 +169,7 @@ Module modDMEPractice
 			.ColumnAlias = 1524
 		End With
 		
-		With gacColumns(15)
+		With gacColumns(36)
 			.ColumnName = "ERA Payer Nbr"
 			.ColumnWidth = 80
 			.ColumnAlign = 0
