@@ -489,13 +489,13 @@ Module modDefaultUserPrefsGeneral
             .Table = sFIName
             ' Every name here must exist in the FI temp table.
             .Columns = "practice_name, description, advisor_group_name, session_settings_ind, " _
-                       & "def_note_editor, toolbar_captions_ind, enc_display_desc, toolbar_tooltips_ind, " _
+                       & "def_note_editor_desc, toolbar_captions_ind, enc_display_desc, toolbar_tooltips_ind, " _
                        & "toolbar_background, alerts_showcontinuous_ind, fee_ticket_preview_ind, " _
                        & "fee_ticket_options_ind, appt_lookup_limit, acct_lookup_limit, claim_lookup_limit, " _
                        & "elig_lookup_limit, payer_lookup_limit, people_lookup_limit, enc_lookup_limit, " _
                        & "letters_lookup_limit, mapi_logon_ind, worklog_lookup_limit, " _
                        & "advisor_logon_ind, advisor_change_practice_ind, tasks_forecolor_desc, " _
-                       & "tasks_sort_col, tasks_sort_order, mail_default_outlook_ind, quick_index_name, " _
+                       & "tasks_sort_col, tasks_sort_order_desc, mail_default_outlook_ind, quick_index_name, " _
                        & "use_barcode_ind, preview_image_ind, tasks_refresh_worklog_ind, " _
                        & "tasks_real_time_data_ind, waitlist_lookup_limit, show_my_batches_ind, " _
                        & "active_batch_first_ind, batch_lookup_limit, use_windows_printer_only_ind, " _
