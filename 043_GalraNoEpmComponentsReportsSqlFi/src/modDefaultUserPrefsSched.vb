@@ -23,7 +23,7 @@ Module modDefaultUserPrefsSched
         ' These arrays run from index 0, but the report uses slots from 1. Slot 0 is never
         ' created.
         modReport.gacTempTbls = Nothing
-        modReport.gacTempTbls = New BelraVo(1) {}
+        modReport.gacTempTbls = New BelraVo(2) {}
         Dim start_control As Short
         For start_control = 1 To UBound(modReport.gacTempTbls)
             modReport.gacTempTbls(start_control) = New BelraVo
@@ -47,7 +47,7 @@ Module modDefaultUserPrefsSched
 
         ' Within this method, the process table name is used again only in the practice filter
         ' text.
-        With modReport.gacTempTbls(1)
+        With modReport.gacTempTbls(2)
             .TempTblName = lsProcessTbl
             .TempTblType = 6
             .TempTblAll = False
