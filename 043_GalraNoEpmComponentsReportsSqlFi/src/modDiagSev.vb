@@ -101,7 +101,7 @@ Module modDiagSev
             .FilterColumn = "um2.last_name, um2.first_name, um2.mi"
             .SQLColumn = "um2.first_name, um2.mi, um2.last_name"
             .FormatCol = 16
-            .ColumnAlias = 94
+            .ColumnAlias = 67
         End With
 
 
