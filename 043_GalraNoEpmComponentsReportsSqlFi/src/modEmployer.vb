@@ -12,7 +12,7 @@ Module modEmployer
 
             .Trans = "select"
             .Table = "employer_mstr e LEFT OUTER JOIN mstr_lists ml ON e.country_id = ml.mstr_list_item_id and ml.mstr_list_type = 'country' "
-            .Table &= "LEFT OUTER JOIN mstr_lists ml2 ON e.country_id = ml2.mstr_list_item_id and ml2.mstr_list_type = 'county'"
+            .Table &= "LEFT OUTER JOIN mstr_lists ml2 ON e.county_id = ml2.mstr_list_item_id and ml2.mstr_list_type = 'county'"
             ' Fields are listed in report-column order; city, state and zip together feed column
             ' 6, and the three contact names feed column 11, so the twelve columns below depend on
             ' this order.
