@@ -197,7 +197,7 @@ Module modEnterprise
         With gacColumns(19)
             .ColumnName = "Stored Proc Path"
             .ColumnWidth = 80
-            .FilterColumn = "stored_proc_display"
+            .FilterColumn = "stored_proc_path"
             .ColumnAlias = 1244
         End With
 
