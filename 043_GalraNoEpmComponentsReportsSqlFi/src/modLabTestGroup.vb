@@ -72,7 +72,6 @@ Module modLabTestGroup
 			.ColumnWidth = 60
             .FilterColumn = "lx.labtest_key"
             .DrillColumn = True
-            .SortOrder = ZENRERO_SORT_2nd
 			.ColumnAlias = A_LABTEST_KEY
         End With
 		
