@@ -118,6 +118,9 @@ Module modLocation
             "care_fac_id_nbr char(15) null, " &
             "note varchar(255) null, " &
             "delete_ind char(1) null, " &
+            "pl_contact_last_name varchar(18) null, " &
+            "pl_contact_first_name varchar(13) null, " &
+            "pl_contact_initial char(1) null, " &
             "pl_address_line_1 varchar(55) null, " &
             "pl_address_line_2 varchar(55) null, " &
             "pl_city varchar(35) null, " &
@@ -511,7 +514,7 @@ Module modLocation
                 "loc_tax_id, " &
                 "taxonomy_desc, " &
                 "location_schedulable_ind, " &
-                "facility_location_ind" &
+                "facility_location_ind, " &
                 " credentialing_type_desc, " &
                 "eff_date, " &
                 "exp_date, " &
