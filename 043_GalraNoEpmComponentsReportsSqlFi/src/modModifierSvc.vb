@@ -51,7 +51,7 @@ Module modModifierSvc
 		With gacColumns(3)
 			.ColumnName = "Srv ID"
 			.ColumnWidth = 27
-			.FilterColumn = "sx.svc_category_id"
+			.FilterColumn = "sx.cpt4_code_id"
 			.ColumnAlias = 985
 			.SortOrder = 2
 		End With
