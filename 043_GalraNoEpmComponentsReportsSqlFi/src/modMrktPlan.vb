@@ -132,7 +132,6 @@ Module modMrktPlan
 			.ColumnName = "Prac Name"
 			.ColumnWidth = 93
 			.FilterColumn = "practice_name"
-			.FormatCol = COL_BOOLEAN
 			.ColumnAlias = 1
 			.FilterType = OP_FILTER_SELECTION_SINGLE
 			.SortOrder = GSO_ASC
@@ -165,6 +164,7 @@ Module modMrktPlan
 			.ColumnWidth = 24
 			.ColumnAlign = GAL_CENTER
 			.FilterColumn = "delete_ind"
+			.FormatCol = COL_BOOLEAN
 			.ColumnAlias = 492
 		End With
 		
