@@ -83,7 +83,7 @@ Module modNCSIM
 			' Creator and signature arrive as finished text, so their columns need no
 			' full-name format and filter on a single column.
 			.Columns = "nc_sim_lib_name, create_timestamp, creator, modify_timestamp, signature"
-			.OrderBy = "ORDER BY description"
+			.OrderBy = "ORDER BY nc_sim_lib_name"
 		End With
 		
 		'setup columns
