@@ -128,8 +128,8 @@ Module modPricingRegion
 
 
             'Pricing Matrix (group)
-            .Columns = " pricing_region_id,description,lib_description,location_id,location_name,eff_date,exp_date,delete_ind,"
-            .Columns &= "creator_name,create_timestamp,modify_name, modify_timestamp "
+            .Columns = " description,lib_description,library_id,pricing_region_id,location_id,location_name,eff_date,exp_date,"
+            .Columns &= "creator_name,create_timestamp,modify_name, modify_timestamp,delete_ind "
 
             ' Regions are grouped by library, then listed by description within it.
             .OrderBy = "order by lib_description,description"
