@@ -105,7 +105,7 @@ Module modProvCredentList
                  "provider_type_provider12_ind char(1) null, " & _
                  "attending_ind char(1) null, " & _
                  "national_provider_id char(10) null, " & _
-                 "mstr_list_item_desc varchar(100) not null, " & _
+                 "mstr_list_item_desc varchar(100) null, " & _
                  "credentialing_type uniqueidentifier null, " & _
                  "eff_date varchar(8) null, " & _
                  "exp_date varchar(8) null, " & _
