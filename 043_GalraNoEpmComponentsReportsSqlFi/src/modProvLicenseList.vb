@@ -730,6 +730,9 @@ Module modProvLicenseList
     'BUILD TRANSACTION LAYOUTS
     '**************************************
 
+    sProvStr = ", epmprov, emrprov, EPMPTPROV, EPMMLPROV, EMRPTPROV, EMRMLPROV, PDAPROV, PATEDPROV, " &
+               "RTFFMPROV, PATSYNPROV, EASPROV, EASPTPROV, RTSPROV, NEXTMDPROV, FORMPROV, NEXTRTPROV, DASHPROV"
+
     gcTrans = New MITAREXTransType
     With gcTrans
       .Init()
@@ -737,7 +740,7 @@ Module modProvLicenseList
       ' The final select reads only the working table, so anything shown must already be copied or
       ' looked up by steps 2 to 21.
       .Table = sTmpFacLicTbl
-      ' The list runs in the order of gacColumns 1 to 87. Name takes three fields and Bus Phone
+      ' The list runs in the order of gacColumns 1 to 104, with 88 to 104 taken from sProvStr. Name takes three fields and Bus Phone
       ' takes two (phone and phone_ext). It reads the *_desc columns filled by the lookups rather
       ' than the raw id columns.
       .Columns = "prov_first_name, " &
