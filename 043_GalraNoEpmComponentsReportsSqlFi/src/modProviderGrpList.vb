@@ -131,12 +131,12 @@ Friend Module modProviderGrpList
            "LEFT OUTER JOIN provider_practice_types ppt " & _
            "ON ppp.practice_id = ppt.practice_id " & _
                 "AND ppp.provider_id = ppt.provider_id "
-        ' A payer row is kept when its suspension date is blank or null, or when it is on or
-        ' before today. Today is rendered as an eight-character YYYYMMDD string and compared
+        ' A payer row is kept when its suspension date is blank or null, or when it is
+        ' after today. Today is rendered as an eight-character YYYYMMDD string and compared
         ' as text with suspended_eff_date. Text order matches date order only while both sides
         ' are fixed-width year-month-day digits.
         lcTran2 = lcTran2 & _
-            "WHERE (ppp.suspended_eff_date <= " & gcODBC.GetDBConvert("getdate()", "char(8)", "YYYYMMDD") & " OR " & _
+            "WHERE (ppp.suspended_eff_date > " & gcODBC.GetDBConvert("getdate()", "char(8)", "YYYYMMDD") & " OR " & _
                      gcODBC.GetDBIsBlankOrNull("ppp.suspended_eff_date") & ") "
 
         gacTransTS(2).Sql = lcTran2
