@@ -104,7 +104,7 @@ Module modReasonCode
         ' The insert names its target columns, so their order need not follow the CREATE list, but
         ' every name must exist there. Lib_description, creator_name, modify_name and the
         ' description columns start null and are filled by slots 3 to 10.
-        sSql = "INSERT into " & sTempTbl & "(library_id, reazon_code, "
+        sSql = "INSERT into " & sTempTbl & "(library_id, reason_code_id, reazon_code, "
         sSql = sSql & "description, reason_code_type, trans_status_id, ovrd_rebill_ind, "
         sSql = sSql & "writeoff_ind, seq_nbr, nyhcra_exempt_ind, "
         sSql = sSql & "pt_statements_ind, delete_ind, "
@@ -113,7 +113,7 @@ Module modReasonCode
         sSql = sSql & "create_timestamp, created_by, modify_timestamp, modified_by ,"
         sSql = sSql & "tran_adj_code_id,NYHCRA_ind, skip_adj_code, remark_code_ind, "
         sSql = sSql & "def_era_credit_ind, cob_xref_reason_code, reason_code_subgrouping1_id, reason_code_subgrouping2_id) "
-        sSql = sSql & "SELECT library_id, reazon_code, "
+        sSql = sSql & "SELECT library_id, reason_code_id, reazon_code, "
         sSql = sSql & "description, reason_code_type, trans_status_id, ovrd_rebill_ind, "
         sSql = sSql & " writeoff_ind, seq_nbr, nyhcra_exempt_ind, "
         sSql = sSql & " pt_statements_ind, delete_ind, "
@@ -227,12 +227,12 @@ Module modReasonCode
             .Table = sTempTbl
             .Columns = " lib_description, description ,reazon_code,"
             .Columns = .Columns & "reason_code_type, seq_nbr, "
-            .Columns = .Columns & "nyhcra_exepmt_ind, "
+            .Columns = .Columns & "nyhcra_exempt_ind, "
             .Columns = .Columns & "delete_ind, library_id,"
             .Columns = .Columns & "reason_code_id, trans_status_id, "
             .Columns = .Columns & "ovrd_rebill_ind, writeoff_ind, "
             .Columns = .Columns & "pt_statements_ind, def_contract_allwd_amt_ind,"
-            .Columns = .Columns & "  skip_adj_code_desc then 'Skip ERA Adjustment' else 'Use $0 Adj Amount' end),ct_description,"
+            .Columns = .Columns & "  skip_adj_code_desc, ct_description,"
             .Columns = .Columns & " override_line_item_ind, tran_description, "
             .Columns = .Columns & "reason_code_subgrouping1_desc, reason_code_subgrouping2_desc, NYHCRA_ind,remark_code_ind,cob_xref_reason_code,creator_name,create_timestamp,modify_name, modify_timestamp "
             ' Matches SortOrder 1 and 2 set on the Library Name and Code Desc columns.
