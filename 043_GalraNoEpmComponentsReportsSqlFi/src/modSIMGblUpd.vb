@@ -64,7 +64,7 @@ Module modSIMGblUpd
 			.Init()
 			.Trans = "SELECT"
 			.Table = sTempTblP
-			.Columns = "service_item_lib_name, service_item_id, cpt4_code_id, service_item_desc, department_desc, new_eff_date, new_exp_date, new_price, new_price_facility, old_eff_date, old_exp_date, old_price, old_price_facility "
+			.Columns = "service_item_lib_name, service_item_id, modifier_1, modifier_2, cpt4_code_id, service_item_desc, department_desc, new_eff_date, new_exp_date, new_price, new_price_facility, old_eff_date, old_exp_date, old_price, old_price_facility "
 			.OrderBy = "ORDER BY service_item_lib_name, service_item_id, cpt4_code_id"
 		End With
 		
