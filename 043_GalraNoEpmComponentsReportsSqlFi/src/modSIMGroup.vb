@@ -172,7 +172,7 @@ Module modSIMGroup
 			.ColumnWidth = 93
 			.FilterColumn = "sig_name"
 			.ColumnAlias = 67
-			.SQLStatement = "4"
+			.SQLStatement = "5"
 		End With
 		With gacColumns(11)
 			.ColumnName = "Hid"
