@@ -98,7 +98,7 @@ Module modSIMRVUUpd
         ' The SELECT list must line up position by position with the INSERT list above.
         ' lm.description goes into service_item_lib_name and department goes into department.
         ' department_desc is left empty here and filled by transaction 3.
-        sSQL = sSQL & "SELECT service_item_lib_id, service_item_id, cpt4_code_id, description, eff_date, exp_date, old_rvu1, new_rvu1, old_rvu2, new_rvu2, old_rvu3, new_rvu3, old_rvu4, new_rvu4, old_rvu5, new_rvu5, old_rvu6, new_rvu6, old_rvu7, new_rvu7, old_rvu8, new_rvu8, lm.description, department "
+        sSQL = sSQL & "SELECT service_item_lib_id, service_item_id, cpt4_code_id, " & sTempTbl & ".description, eff_date, exp_date, old_rvu1, new_rvu1, old_rvu2, new_rvu2, old_rvu3, new_rvu3, old_rvu4, new_rvu4, old_rvu5, new_rvu5, old_rvu6, new_rvu6, old_rvu7, new_rvu7, old_rvu8, new_rvu8, lm.description, department "
         ' Only rows whose library is a library_mstr entry of type 'SI' are kept. Rows from
         ' sTempTbl with no such library are dropped from the report.
         sSQL = sSQL & "FROM " & sTempTbl & ", library_mstr lm WHERE service_item_lib_id = lm.library_id and library_type = 'SI'"
