@@ -274,7 +274,7 @@ Errout:
 
 ' Reports the error with the module and procedure names, then continues at Errout.
 ProcError:
-        gcMisc.MMErrorMsg(Err, "modStatementLibraryProfile", "NGStatementLibrary")
+        gcMisc.MMErrorMsg(Err, "modStatementLibrary", "NGStatementLibrary")
         GoTo Errout
 
     End Sub
