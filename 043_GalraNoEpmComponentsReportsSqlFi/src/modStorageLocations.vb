@@ -52,7 +52,7 @@ Module modStorageLocations
             .Init()
             .Trans = "select"
             .Table = strTempTbl
-            .Columns = "description, workgroup_desc, connection_info, ip_address, note, delete_ind , import_id  , practice_id , practice_name , import_archive , default_name , new_doc_ind  , max_doc_count"
+            .Columns = "description, workgroup_desc, connection_info, ip_address, note, delete_ind , import_ind , practice_name , import_archive , default_name , new_doc_ind  , max_doc_count"
             .Where = vbNullString
             .OrderBy = "order by description "
 
