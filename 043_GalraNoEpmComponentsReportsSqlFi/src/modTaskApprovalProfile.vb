@@ -132,8 +132,8 @@ Module modTaskApprovalProfile
             ' location_id is selected only to feed the hidden column that gives the second
             ' sort level.
             .Columns = " approval_profile_desc,assigned_to_user_desc,approval_profile_details_seqnbr,location_id ,location_desc, "
-            .Columns &= " email_address, email_ind,delete_ind, "
-            .Columns &= "creator_name,create_timestamp,modify_name," & " modify_timestamp "
+            .Columns &= " email_address, email_ind, "
+            .Columns &= "creator_name,create_timestamp,modify_name," & " modify_timestamp,delete_ind "
             .OrderBy = "order by approval_profile_desc"
         End With
 
