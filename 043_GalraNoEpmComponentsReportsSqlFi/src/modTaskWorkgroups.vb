@@ -63,7 +63,7 @@ Module modTaskWorkgroups
         ' "Ann B Lee", and Ann / empty / Lee gives "Ann Lee".
         sDropNPrepTriggerSQL &= "SELECT DISTINCT twm.practice_id, twm.workgroup_id, twm.workgroup_name, twm.workgroup_desc, ISNULL(LTRIM(RTRIM(first_name)),'') + ' ' + ISNULL(LTRIM(RTRIM(mi)),'') " & _
         " + CASE WHEN ISNULL(LTRIM(RTRIM(mi)),'') = '' THEN '' ELSE ' ' END + ISNULL(LTRIM(RTRIM(last_name)),'') ,twm.note, twm.delete_ind, twm.create_timestamp, twm.created_by, twm.modify_timestamp, twm.modified_by " &
-        "FROM task_workgroup_mstr twm LEFT OUTER JOIN task_workgroup_user_xref tx ON (twm.workgroup_id = tx.workgroup_id) INNER JOIN user_mstr um ON (um.user_id = tx.user_id ) "
+        "FROM task_workgroup_mstr twm LEFT OUTER JOIN task_workgroup_user_xref tx ON (twm.workgroup_id = tx.workgroup_id) LEFT OUTER JOIN user_mstr um ON (um.user_id = tx.user_id ) "
         gacTransTS(2).Sql = sDropNPrepTriggerSQL
 
         ' Step #3 - Update Creator and Modifier names
@@ -108,8 +108,8 @@ Module modTaskWorkgroups
             ' DISTINCT removes rows repeated across the selected columns.
             .Trans = "select distinct"
             .Table = sTempCriteriaTbl
-            .Columns = "workgroup_name, workgroup_desc, user_name, note, delete_ind, create_timestamp, created_by, modify_timestamp, modified_by"
-            .OrderBy = "ORDER BY description"
+            .Columns = "workgroup_name, workgroup_desc, user_name, note, delete_ind, create_timestamp, creator, modify_timestamp, signature, workgroup_id"
+            .OrderBy = "ORDER BY workgroup_name"
         End With
 
         ReDim gacColumns(10)
