@@ -30,7 +30,7 @@ Module modTaxRate
             ' The left outer join keeps libraries without rates; for them every tm column,
             ' including tm.delete_ind, is null.
             .Table = "library_mstr l left outer join tax_rate_mstr tm ON l.library_id = tm.library_id"
-            .Columns = "l.delete_ind, l.description, tm.description, cpt4_code_id, eff_date, exp_date, tax_rate_perc, payer_exclude_ind, sim_exclude_ind, seq_nbr, include_self_pay_enc_ind, self_pay_enc_mode, tm.delete_ind, l.library_id "
+            .Columns = "l.delete_ind, l.description, tm.description, cpt4_code_id, eff_date, exp_date, tax_rate_perc, include_self_pay_enc_ind, payer_exclude_ind, sim_exclude_ind, seq_nbr, self_pay_enc_mode, tm.delete_ind, l.library_id "
             ' Only libraries of type TX are listed.
             .Where = "where l.library_type = 'TX'"
             ' The three sort keys match SortOrder 1 to 3 on library name, rate description and
