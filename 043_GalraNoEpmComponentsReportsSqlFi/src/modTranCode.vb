@@ -96,7 +96,7 @@ Module modTranCode
                 "contracted_payers_ind, non_contracted_payers_ind "
             .Where = "where ct.code_type = 'sys_tran_f' and " & sTempTbl & ".type = ct.code and " & _
                 "ct2.code_type = 'sys_trsrc' and " & sTempTbl & ".source = ct2.code"
-            .OrderBy = "order by description"
+            .OrderBy = "order by " & sTempTbl & ".description"
             ' Positions count from 1 in the Columns list: 1 is delete_ind and 7 to 12 are the six
             ' indicator columns, so reordering the list means renumbering these.
             .FormatCol(1) = kFormatYesNo
