@@ -128,7 +128,6 @@ Module modStorageLocations
             .ColumnName = "Prac Name"
             .ColumnWidth = 93
             .FilterColumn = "practice_name"
-            .FormatCol = 45
             .ColumnAlias = 1
         End With ' gacCols(8)
 
