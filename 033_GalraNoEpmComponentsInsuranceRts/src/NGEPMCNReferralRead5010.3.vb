@@ -140,7 +140,7 @@ ErrHandler:
                     End With
 
                 Case eCurrentLoop.e2010E
-                    With .Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(1).Loop_2010E(1).PRV
+                    With .Loop_2000A.Loop_2000B.Loop_2000C(1).Loop_2000E(mi2000E).Loop_2010E(mi2010E).PRV
                         sa(1) = .ProviderCode
                         sa(2) = .ReferenceIdentificationQualifier
                         sa(3) = .ReferenceIdentification
