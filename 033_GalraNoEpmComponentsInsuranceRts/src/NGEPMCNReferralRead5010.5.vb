@@ -188,11 +188,10 @@ Partial Friend Class NGEPMCNReferralRead5010
                     Array.Clear(mSegString, 0, mSegString.Length)
                 Next
             Case eCurrentLoop.e2010EA
-                ' The 2010E occurrence comes from mi2010E, but only the first 2010EA under it is
-                ' read.
-                iAAACnt = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C.Item(1).Loop_2000E.Item(mi2000E).Loop_2010E.Item(mi2010E).LOOP_2010EA.Item(1).AAA.Count
+                ' The 2010E occurrence comes from mi2010E and the 2010EA occurrence from mi2010EA.
+                iAAACnt = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C.Item(1).Loop_2000E.Item(mi2000E).Loop_2010E.Item(mi2010E).LOOP_2010EA.Item(mi2010EA).AAA.Count
                 For i = 1 To iAAACnt
-                    mTmpAAA = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C.Item(1).Loop_2000E.Item(mi2000E).Loop_2010E.Item(mi2010E).LOOP_2010EA.Item(1).AAA.Item(i)
+                    mTmpAAA = mcRTCResp.NewReferralResponseBatch.Item(1).Transaction.Loop_2000A.Loop_2000B.Loop_2000C.Item(1).Loop_2000E.Item(mi2000E).Loop_2010E.Item(mi2010E).LOOP_2010EA.Item(mi2010EA).AAA.Item(i)
                     mSegString(1) = mTmpAAA.YesNoConditionOrResponseCode
                     mSegString(2) = mTmpAAA.AgencyQualifierCode
                     mSegString(3) = mTmpAAA.RejectReasonCode
