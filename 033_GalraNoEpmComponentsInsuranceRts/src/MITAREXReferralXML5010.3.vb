@@ -65,7 +65,7 @@ Partial Public Class MITAREXReferralXML5010
                             Call objXML.CreateRecordGrandchild("Certificate_Code_Def", modEligRef.GetCertificationTypeCode(oEntitySegment.UM_CertificationTypeCode))
                             Call objXML.CreateRecordGrandchild("Service_Code", oEntitySegment.UM_ServiceTypeCode)
                             Call objXML.CreateRecordGrandchild("Service_Code_Def", modEligRef.GetServiceType(oEntitySegment.UM_ServiceTypeCode))
-                            Call objXML.CreateRecordGrandchild("Location_Code", oEntitySegment.UM_CurrentHealthCode)
+                            Call objXML.CreateRecordGrandchild("Location_Code", oEntitySegment.UM_ServiceLocation)
                             Call objXML.CreateRecordGrandchild("Level_Service_Code", oEntitySegment.UM_LevelOfServiceCode)
                         End If
 
