@@ -247,7 +247,7 @@ Partial Public Class MITAREXReferralXML5010
                 objXML.CreateRecordGrandchild("Certificate_Code_Def", GetCertificationTypeCode(.UM_CertificationTypeCode))   'Description of the UM02
                 objXML.CreateRecordGrandchild("Service_Code", .UM_ServiceTypeCode)                 'UM03
                 objXML.CreateRecordGrandchild("Service_Code_Def", GetServiceType(.UM_ServiceTypeCode))          'Description of the UM03
-                objXML.CreateRecordGrandchild("Location_Code", .UM_CurrentHealthCode)               'UM07
+                objXML.CreateRecordGrandchild("Location_Code", .UM_ServiceLocation)                 'UM04
                 objXML.CreateRecordGrandchild("Level_Service_Code", .UM_LevelOfServiceCode)                  'UM10
               End If
 
@@ -515,7 +515,7 @@ Partial Public Class MITAREXReferralXML5010
                 objXML.CreateRecordGrandchild("Certificate_Code_Def", GetCertificationTypeCode(.UM_CertificationTypeCode))   'Description of the UM02
                 objXML.CreateRecordGrandchild("Service_Code", .UM_ServiceTypeCode)                 'UM03
                 objXML.CreateRecordGrandchild("Service_Code_Def", GetServiceType(.UM_ServiceTypeCode))          'Description of the UM03
-                objXML.CreateRecordGrandchild("Location_Code", .UM_CurrentHealthCode)               'UM07
+                objXML.CreateRecordGrandchild("Location_Code", .UM_ServiceLocation)                 'UM04
                 objXML.CreateRecordGrandchild("Level_Service_Code", .UM_LevelOfServiceCode)                  'UM10
               End If
 
