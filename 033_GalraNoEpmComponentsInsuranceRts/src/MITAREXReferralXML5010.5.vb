@@ -69,7 +69,7 @@ Partial Public Class MITAREXReferralXML5010
                             objXML.CreateRecordGrandchild("Certificate_Code_Def", GetCertificationTypeCode(.UM_CertificationTypeCode))
                             objXML.CreateRecordGrandchild("Service_Code", .UM_ServiceTypeCode)
                             objXML.CreateRecordGrandchild("Service_Code_Def", GetServiceType(.UM_ServiceTypeCode))
-                            objXML.CreateRecordGrandchild("Location_Code", .UM_CurrentHealthCode)
+                            objXML.CreateRecordGrandchild("Location_Code", .UM_ServiceLocation)
                             ' Location and level of service are written raw, with no "_Def" node.
                             objXML.CreateRecordGrandchild("Level_Service_Code", .UM_LevelOfServiceCode)
                         End If
