@@ -179,7 +179,7 @@ ErrHandler:
 					objXML.CreateRecord("LEVEL", " ", 0)
 					objXML.CreateRecordChild("LEVEL_NAME", LevelNameOf(CShort(Val(.HierarchicalLevel))))
 					objXML.CreateRecordChild("NM1_LOOP", " ")
-					objXML.CreateRecordGrandchild("FULL_NAME", MakeFullName(.FirstName, .MiddleName, .Name))
+					objXML.CreateRecordGrandchild("FULL_NAME", MakeFullName(.Name, .MiddleName, .FirstName))
 					objXML.CreateRecordGrandchild("ID_QUALIFIER", .IdentificationCodeQualifier)
 					objXML.CreateRecordGrandchild("ID_CODE", .IdentificationCode)
 					For i = 0 To .TraceCount - 1
