@@ -33,7 +33,7 @@ Partial Public Class MITAREXReferralXML5010
             Select Case mcseg.HierarchicalLevel
                 Case "3"
                     With mcseg
-                        FullName = MakeFullName(.Name, .FirstName, .MiddleName)
+                        FullName = MakeFullName(.Name, .MiddleName, .FirstName)
 
                         objXML.CreateRecord("FULL_NAME", FullName, 0)
                         objXML.CreateRecord("LAST_NAME", .Name, 0)
@@ -129,7 +129,7 @@ ERROR_HANDLER:
             Select Case mcseg.HierarchicalLevel
                 Case "4"
                     With mcseg
-                        FullName = MakeFullName(.Name, .FirstName, .MiddleName)
+                        FullName = MakeFullName(.Name, .MiddleName, .FirstName)
 
                         objXML.CreateRecord("FULL_NAME", FullName, 0)
                         objXML.CreateRecord("LAST_NAME", .Name, 0)
