@@ -250,7 +250,7 @@ Partial Public Class MITAREXReferralXML5010
                         Call objXML.CreateRecordChild("ENTITY_TYPE", modEligRef.GetEntityType(.EntityType))
                         ' The combined name and each name part are both written, so readers can
                         ' use either form.
-                        sTEMP1 = modEligRef.MakeFullName(.FirstName, .MiddleName, .Name)
+                        sTEMP1 = modEligRef.MakeFullName(.Name, .MiddleName, .FirstName)
                         Call objXML.CreateRecordChild("NM1_LOOP", " ")
                         Call objXML.CreateRecordGrandchild("FULL_NAME", sTEMP1)
                         Call objXML.CreateRecordGrandchild("LAST_NAME", .Name)
