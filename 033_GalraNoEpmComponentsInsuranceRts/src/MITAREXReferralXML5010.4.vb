@@ -60,7 +60,7 @@ Partial Public Class MITAREXReferralXML5010
             objXML.CreateRecordChild("NM1_LOOP", " ")
             ' FULL_NAME is built in first, middle, last order. The separate parts are also written
             ' below.
-            sTempString = MakeFullName(.firstName, .MiddleName, .name)
+            sTempString = MakeFullName(.name, .MiddleName, .firstName)
             objXML.CreateRecordGrandchild("FULL_NAME", sTempString)
             objXML.CreateRecordGrandchild("LAST_NAME", .name)
             objXML.CreateRecordGrandchild("FIRST_NAME", .firstName)
@@ -147,7 +147,7 @@ Partial Public Class MITAREXReferralXML5010
             objXML.CreateRecordChild("LEVEL_NAME", sTempString)
 
             objXML.CreateRecordChild("NM1_LOOP", " ")
-            sTempString = MakeFullName(.firstName, .MiddleName, .name)
+            sTempString = MakeFullName(.name, .MiddleName, .firstName)
             objXML.CreateRecordGrandchild("FULL_NAME", sTempString)
             objXML.CreateRecordGrandchild("LAST_NAME", .name)
             objXML.CreateRecordGrandchild("FIRST_NAME", .firstName)
@@ -393,7 +393,7 @@ Partial Public Class MITAREXReferralXML5010
               objXML.CreateRecordChild("ENTITY_TYPE", .EntityType)
               sTempString = MakeFullName(.name, .firstName, .MiddleName)
               objXML.CreateRecordChild("NM1_LOOP", " ")
-              sTempString = MakeFullName(.firstName, .MiddleName, .name)
+              sTempString = MakeFullName(.name, .MiddleName, .firstName)
               objXML.CreateRecordGrandchild("FULL_NAME", sTempString)
               objXML.CreateRecordGrandchild("LAST_NAME", .name)
               objXML.CreateRecordGrandchild("FIRST_NAME", .firstName)
@@ -688,7 +688,7 @@ Partial Public Class MITAREXReferralXML5010
               sTempString = MakeFullName(.FirstName, .MiddleName, .Name)
 
               objXML.CreateRecordChild("NM1_LOOP", " ")
-              sTempString = MakeFullName(.firstName, .MiddleName, .name)
+              sTempString = MakeFullName(.name, .MiddleName, .firstName)
               objXML.CreateRecordGrandchild("FULL_NAME", sTempString)
               objXML.CreateRecordGrandchild("LAST_NAME", .name)
               objXML.CreateRecordGrandchild("FIRST_NAME", .firstName)
