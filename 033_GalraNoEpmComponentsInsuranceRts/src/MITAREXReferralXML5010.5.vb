@@ -248,7 +248,7 @@ Partial Public Class MITAREXReferralXML5010
                             objXML.CreateRecordChild("NM1_LOOP", " ")
                             ' FULL_NAME is written alongside the separate name parts, so readers
                             ' can use either.
-                            strName = MakeFullName(.FirstName, .MiddleName, .Name)
+                            strName = MakeFullName(.Name, .MiddleName, .FirstName)
                             objXML.CreateRecordGrandchild("FULL_NAME", strName)
                             objXML.CreateRecordGrandchild("LAST_NAME", .Name)
                             objXML.CreateRecordGrandchild("FIRST_NAME", .FirstName)
