@@ -87,8 +87,8 @@ ErrorTrap:
 
 #Region "INS Segment"
     ''' <summary>
-    ''' cLoop is ignored here. INS always comes from the 2010D of the current 2000D repetition
-    ''' under the current 2000C.
+    ''' INS comes from the 2010C of the current 2000C when cLoop is e2010C, and otherwise from the
+    ''' 2010D of the current 2000D repetition under the current 2000C.
     ''' </summary>
     Private Sub LoadINSSegment(Optional ByRef cLoop As eCurrentLoop = 0)
 
@@ -99,9 +99,15 @@ ErrorTrap:
         On Error GoTo ErrorTrap
 
         Dim insSegment As INS
-        insSegment = CType(mcRTCResp.ViewReferralResponseBatch _
-                       .Item(1).Transaction, ReferralTransaction) _
-                .Loop_2000A.Loop_2000B.Loop_2000C(mi2000C).Loop_2000D(mi2000D).Loop_2010D.INS
+        If cLoop = eCurrentLoop.e2010C Then
+            insSegment = CType(mcRTCResp.ViewReferralResponseBatch _
+                           .Item(1).Transaction, ReferralTransaction) _
+                    .Loop_2000A.Loop_2000B.Loop_2000C(mi2000C).Loop_2010C.INS
+        Else
+            insSegment = CType(mcRTCResp.ViewReferralResponseBatch _
+                           .Item(1).Transaction, ReferralTransaction) _
+                    .Loop_2000A.Loop_2000B.Loop_2000C(mi2000C).Loop_2000D(mi2000D).Loop_2010D.INS
+        End If
 
         Data(1) = insSegment.InsuredIsSubscriber
         Data(2) = insSegment.IndividualRelationshipCode
