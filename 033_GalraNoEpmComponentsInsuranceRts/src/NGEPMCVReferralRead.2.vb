@@ -127,8 +127,8 @@ Err_Renamed:
 
         On Error GoTo Err_Renamed
 
-        ' Slot 0 is unused, and slots 1 to 6 map to GS elements 1 to 6.
-        Dim vInfo(6) As String
+        ' Slot 0 is unused, and slots 1 to 8 map to GS elements 1 to 8.
+        Dim vInfo(8) As String
 
         With mcRTCResp.ViewReferralResponseBatch.GS
             vInfo(1) = .FunctionalIdentifierCode
@@ -137,6 +137,8 @@ Err_Renamed:
             vInfo(4) = .TransactionDate
             vInfo(5) = .TransactionTime
             vInfo(6) = .GroupControlNumber
+            vInfo(7) = .ResponsibleAgencyCode
+            vInfo(8) = .VersionReleaseIndustryIdentifierCode
         End With
         CreateResponseString(vInfo, "GS")
 ExitSub:
