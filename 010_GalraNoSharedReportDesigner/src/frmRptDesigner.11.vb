@@ -611,7 +611,10 @@ Partial Public Class frmRptDesigner
                                     End If
                                 End If
                             Next iCol
-                            If mbRepeatingCols Then MMCheckRepeatingRow(iTotalsOnlyRowInstance + iOrigRow, iRow)
+                            If mbRepeatingCols Then
+                                mlRepeatingCalcRow = iTotalsOnlyRowInstance
+                                MMCheckRepeatingRow(iTotalsOnlyRowInstance + iOrigRow, iRow)
+                            End If
                             ' Progress is shown only for batches over 200 rows, every 10th row.
                             ' iRow and mlNumRows are per batch, so the percentage restarts with
                             ' each subset. For example, row 150 of 300 gives 49.5: CInt rounds it
