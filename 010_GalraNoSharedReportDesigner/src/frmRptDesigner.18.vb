@@ -44,11 +44,11 @@ Partial Public Class frmRptDesigner
 
         Dim iCalcTotalCol As Short = 0
 
-        ' The row index into masCalcData is the number of SubTotal, ColumnCount or CalcColumn
-        ' columns up to and including iCol. For example, if only columns 1 and 3 qualify and iCol
-        ' is 3, the index is 2.
+        ' The row index into masCalcData is the number of SubTotal, ReportTotal, ColumnCount or
+        ' CalcColumn columns up to and including iCol. For example, if only columns 1 and 3 qualify
+        ' and iCol is 3, the index is 2.
         For i = 1 To miColumns
-            If ((macColumns(i).SubTotal Or macColumns(i).ColumnCount) Or macColumns(i).CalcColumn) Then
+            If ((macColumns(i).SubTotal Or macColumns(i).ReportTotal Or macColumns(i).ColumnCount) Or macColumns(i).CalcColumn) Then
                 iCalcTotalCol += 1
             End If
             If i = iCol Then
