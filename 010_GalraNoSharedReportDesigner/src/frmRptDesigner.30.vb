@@ -328,8 +328,8 @@ Partial Public Class frmRptDesigner
 
                         ' Grab the date range and convert it to yyyymmdd format for the sql where clause
                         If Microsoft.VisualBasic.Strings.Trim(macFilterFields(iFields).DefaultData) = "'__/__/____' and '__/__/____'" Then
-                            sAsOf = "'__/__/____'"
-                            sAsOfPlusOne = "'__/__/____'"
+                            sAsOf = "__/__/____"
+                            sAsOfPlusOne = "__/__/____"
                         Else
 
                             sAsOf = VB.Right(VB.Left(macFilterFields(iFields).DefaultData, 9), 8)
