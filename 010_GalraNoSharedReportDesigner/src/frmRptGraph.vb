@@ -376,7 +376,7 @@ Friend Class frmRptGraph
         Dim lActiveRow As Object
         Dim cColumnsToTotal() As Object
         Dim bHasDataToGraph As Boolean
-        Dim i, dRow As Int16
+        Dim i As Int16, dRow As Integer
         Dim curTotal As Object = Nothing
         Dim oCurVal As Object
         Dim oGroupBy As Object
@@ -495,6 +495,7 @@ Friend Class frmRptGraph
             frmFloatingStatus.StopFloating()
 
         Catch ex As System.Exception
+            frmFloatingStatus.StopFloating()
             mcMisc.ShowMessageBox("Internal reporting error.  Graphing failed." & vbCrLf & "Please contact technical support if this problem persists.", MsgBoxStyle.Exclamation, "")
             If mcMisc.SilentMode Then
                 Throw ex
