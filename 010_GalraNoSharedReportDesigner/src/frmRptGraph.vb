@@ -588,7 +588,7 @@ Friend Class frmRptGraph
 
     Private Sub cmdSmallTool_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSmallTool.ClickEvent
         ' This blocks a second click from running while a toolbar action is still in progress. It
-        ' is cleared once the action returns.
+        ' is cleared once the action ends, also when it throws.
         Static mbExecuting As Boolean
 
         Dim Index As Short = cmdSmallTool.GetIndex(eventSender)
@@ -599,21 +599,23 @@ Friend Class frmRptGraph
         ' Resets the button to the up state so it does not stay pressed.
         cmdSmallTool.Item(Index).Value = False
 
-        Select Case Index
+        Try
+            Select Case Index
 
-            Case mmToolPrint 'Print
-                Dim ps As PrinterSettings = Nothing
-                Dim pgs As PageSettings = Nothing
-                chartRptGraph.PrintChart(ps, pgs)
+                Case mmToolPrint 'Print
+                    Dim ps As PrinterSettings = Nothing
+                    Dim pgs As PageSettings = Nothing
+                    chartRptGraph.PrintChart(ps, pgs)
 
-            Case mmToolPreferences
-                LoadChartConfiguration()
+                Case mmToolPreferences
+                    LoadChartConfiguration()
 
-            Case mmToolClose
-                Me.Close()
-        End Select
-
-        mbExecuting = False
+                Case mmToolClose
+                    Me.Close()
+            End Select
+        Finally
+            mbExecuting = False
+        End Try
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
