@@ -41,103 +41,106 @@ Partial Class frmRptDesigner
 		End If
 		Loading = True
 		
-		cmdSmallTool(Index).Value = False
-		'UPGRADE_WARNING (#2CD9D03F-D736-4918-AD39-7CB7ADC3E41A): Select Case has new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2CD9D03F-D736-4918-AD39-7CB7ADC3E41A"'
-		Select Case Index
-			Case 0
-				MMPreviewReport(False, 2)
-			Case 2
-				MMPreviewReport(True, 2)
-			Case 3
-				If Not mbIsReportSnapshot Then
-					If meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportFromEPMServer Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRFromEPMServer Then
-						SaveEMRReport()
+		Try
+			cmdSmallTool(Index).Value = False
+			'UPGRADE_WARNING (#2CD9D03F-D736-4918-AD39-7CB7ADC3E41A): Select Case has new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2CD9D03F-D736-4918-AD39-7CB7ADC3E41A"'
+			Select Case Index
+				Case 0
+					MMPreviewReport(False, 2)
+				Case 2
+					MMPreviewReport(True, 2)
+				Case 3
+					If Not mbIsReportSnapshot Then
+						If meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportFromEPMServer Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRFromEPMServer Then
+							SaveEMRReport()
+						Else
+							SaveReport()
+						End If
 					Else
-						SaveReport()
+						mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
 					End If
-				Else
-					mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
-				End If
-			Case 4
-				If Not mbIsReportSnapshot Then
-					MMLoadFilterDialog((True))
-				Else
-					mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
-				End If
-			Case 5
-				If Not mbIsReportSnapshot Then
-					MMLoadOptionsDialog()
-				Else
-					mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
-				End If
-			Case 6
-				MMLoadHeaderFooterDialog()
-			Case 7
-				MMAutoSizeReportColumns()
-			Case 8
-				MMFindText()
-			Case 9
-				If Not mbIsReportSnapshot Then
-					' Summary reports keep their columns as they are. Auto-size below still runs
-					' for the two EMR modes, even for a snapshot.
-					If gcEMRReportGlobal.TopReport.Reports.ReportType <> ZALRONIXReports.GlobalReportType.ngEMRSummaryRpt Then
-						MMCopyReportColumnsBack()
-						MMReduceReportColumns()
-						MMRefreshReport(False)
+				Case 4
+					If Not mbIsReportSnapshot Then
+						MMLoadFilterDialog((True))
+					Else
+						mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
 					End If
-				Else
-					mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
-				End If
-				If meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Then
+				Case 5
+					If Not mbIsReportSnapshot Then
+						MMLoadOptionsDialog()
+					Else
+						mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
+					End If
+				Case 6
+					MMLoadHeaderFooterDialog()
+				Case 7
 					MMAutoSizeReportColumns()
-				End If
-			Case 11
-				MMChartReport() 'issue 35158   7/17/07
-			Case 12
-				mbExportExcel = True
-				MMExportExcel(Nothing)
-			Case 13
-				mbExportHTML = True
-				MMExportHTML(Nothing)
-			Case 14
-				mbExportASCII = True
-				MMExportASCII(Nothing)
-			Case 16
-				PrintLabelAndFormTemplates(True)
-			Case 17
-				PrintLabelAndFormTemplates(False)
-			Case 18
-				PrintLetters()
-			Case 19
-				' Without a parent form the normal close path runs. With one, the form is closed
-				' the same way, then focus is handed back to the parent outside the EMR modes.
-				If moRptDesignerParent Is Nothing Then
-					Me.Close()
-				Else
-					Me.Close()
-					If meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML Then
-						'UPGRADE_WARNING (#2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D): Message queue constant QBCmdSelectForm was changed from 5073 to 5113. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D"'
-						mcPlaybook.MMPostMessage(QBCalls.QBCmdSelectForm, Me, moRptDesignerParent.hwnd)
-					End If
-				End If
-			Case 10
-				MMAssignTasks()
-			Case 15
-				If Not mbIsReportSnapshot Then
-					'UPGRADE_WARNING (#2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D): Constant OwnerSaveReportSnapShot was changed from 832 to 964. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D"'
-					If gcSecurity.CheckOperation(PermPosOperation.OwnerSaveReportSnapShot) Then
-						SaveReportSnapshot()
+				Case 8
+					MMFindText()
+				Case 9
+					If Not mbIsReportSnapshot Then
+						' Summary reports keep their columns as they are. Auto-size below still runs
+						' for the two EMR modes, even for a snapshot.
+						If gcEMRReportGlobal.TopReport.Reports.ReportType <> ZALRONIXReports.GlobalReportType.ngEMRSummaryRpt Then
+							MMCopyReportColumnsBack()
+							MMReduceReportColumns()
+							MMRefreshReport(False)
+						End If
 					Else
-						mcMisc.ShowMessageBox("User does not have access rights. ", MsgBoxStyle.Information, "")
+						mcMisc.ShowMessageBox("Option not available in a Snapshot. ", MsgBoxStyle.Information, "")
 					End If
-				Else
-					mcMisc.ShowMessageBox("Snapshot is already saved. ", MsgBoxStyle.Information, "")
-				End If
-			Case 1
-				MMAnesAuditDocPrefs()
-		End Select
+					If meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR Or meRDMode = SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR Then
+						MMAutoSizeReportColumns()
+					End If
+				Case 11
+					MMChartReport() 'issue 35158   7/17/07
+				Case 12
+					mbExportExcel = True
+					MMExportExcel(Nothing)
+				Case 13
+					mbExportHTML = True
+					MMExportHTML(Nothing)
+				Case 14
+					mbExportASCII = True
+					MMExportASCII(Nothing)
+				Case 16
+					PrintLabelAndFormTemplates(True)
+				Case 17
+					PrintLabelAndFormTemplates(False)
+				Case 18
+					PrintLetters()
+				Case 19
+					' Without a parent form the normal close path runs. With one, the form is closed
+					' the same way, then focus is handed back to the parent outside the EMR modes.
+					If moRptDesignerParent Is Nothing Then
+						Me.Close()
+					Else
+						Me.Close()
+						If meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowReportEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMR And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowEMRReportBBP And meRDMode <> SydeNia.ReportDesignerMode.ngReportDesignerShowMemorizedEMRXML Then
+							'UPGRADE_WARNING (#2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D): Message queue constant QBCmdSelectForm was changed from 5073 to 5113. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D"'
+							mcPlaybook.MMPostMessage(QBCalls.QBCmdSelectForm, Me, moRptDesignerParent.hwnd)
+						End If
+					End If
+				Case 10
+					MMAssignTasks()
+				Case 15
+					If Not mbIsReportSnapshot Then
+						'UPGRADE_WARNING (#2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D): Constant OwnerSaveReportSnapShot was changed from 832 to 964. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2F712F5B-8FAA-4DAE-B2C6-0E26FBE9195D"'
+						If gcSecurity.CheckOperation(PermPosOperation.OwnerSaveReportSnapShot) Then
+							SaveReportSnapshot()
+						Else
+							mcMisc.ShowMessageBox("User does not have access rights. ", MsgBoxStyle.Information, "")
+						End If
+					Else
+						mcMisc.ShowMessageBox("Snapshot is already saved. ", MsgBoxStyle.Information, "")
+					End If
+				Case 1
+					MMAnesAuditDocPrefs()
+			End Select
+		Finally
+			Loading = False
+		End Try
 		
-		Loading = False
 		' Whatever cursor a toolbar action left behind is reset to the default.
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
