@@ -2,7 +2,7 @@ Imports System.Data.Odbc
 Imports Galrano.Shared.MedNecAPI
 
 ' The medical-necessity check (012) on policies that the test writes for its own location (db/420): a code whose
-' policy lists no diagnosis, and two codes checked together.
+' policy lists no diagnosis, and two codes checked together; a failed connect and a check after a disconnect.
 Public Class MedNecPolicyLookupTests
     Implements IDisposable
 
@@ -67,6 +67,26 @@ Public Class MedNecPolicyLookupTests
         oMN.MNODBCDisconnect()
 
         Assert.Equal(MMCS_MN.eMNReturnCode.eFail, oOut.MNPass)
+    End Sub
+
+    ' A connect that fails says why.
+    <Fact>
+    Public Sub FailedConnectGivesItsReason()
+        Dim oMN As New MMCS_MN()
+        Assert.False(oMN.MNODBCConnect("T812NoSuchDsn", "testuser", "<password>"))
+        Assert.NotEqual(0, oMN.MNErrorCount())
+        Assert.False(String.IsNullOrWhiteSpace(oMN.MNErrorLast().Replace("0 - ", "")))
+    End Sub
+
+    ' After a disconnect a check reports that no database is open.
+    <Fact>
+    Public Sub CheckAfterDisconnectReportsNoDatabase()
+        Dim oMN As New MMCS_MN()
+        Assert.True(oMN.MNODBCConnect("Interface58UD2", "testuser", "<password>"))
+        oMN.MNODBCDisconnect()
+        Dim oOut As MMCS_MN_OUT = Nothing
+        Assert.Equal(MMCS_MN.eMNReturnCode.eFail, oMN.MNQuickCheck(Location, MMCS_MN.eMNPart.ePartB, oOut, "99213", "401.9"))
+        Assert.Contains("The database is not open", oMN.MNErrorAll())
     End Sub
 
 End Class
