@@ -26,10 +26,11 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   # Mono now and then hangs unloading the runner's test AppDomain after the last test: a run cut off by the
   # timeout is run again (up to three times in all).
   # A run whose screen did not start (xvfb-run now and then fails to open its display) is run again too, and so is
-  # one that Mono's own native code crashed (now and then a SIGSEGV while X11 maps a window).
+  # one that Mono's own native code crashed (now and then a SIGSEGV while X11 maps a window), and one that ended
+  # before it wrote its results at all (Xvfb itself failing to start is one such end).
   for attempt in 1 2 3; do
     timeout -k 10 300 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" 2>&1 | tee "TestResults/$name.log"; rc=${PIPESTATUS[0]}
-    [ $rc -ne 0 ] && { [ $rc -eq 124 ] || [ $rc -eq 137 ] || grep -q "Could not open display" "TestResults/$name.log" || grep -q "Native Crash Reporting" "TestResults/$name.log"; } || break
+    [ $rc -ne 0 ] && { [ ! -s "TestResults/$name.xml" ] || [ $rc -eq 124 ] || [ $rc -eq 137 ] || grep -q "Could not open display" "TestResults/$name.log" || grep -q "Native Crash Reporting" "TestResults/$name.log"; } || break
   done
   [ $rc -eq 0 ] || status=1
   # An assembly cut off before it wrote its results counts as one failure.
@@ -44,6 +45,8 @@ timeout 900 mono "$nunit" 064_GalraNoInterfaces/src/bin/Release/net48/GalraNo.In
   > TestResults/nunit.log || status=1
 # The failed tests by name, so that the end of the output says which ones they were.
 grep -h -e "\[FAIL\]" -e ") Failed : " -e ") Error : " TestResults/*.log 2>/dev/null | sort -u
+# An assembly cut off before its results, by name, with the last lines that its run printed.
+for n in $(cat TestResults/unfinished.txt 2>/dev/null); do echo "cut off: $n"; tail -n 15 "TestResults/$n.log"; done
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
 p = f = 0
