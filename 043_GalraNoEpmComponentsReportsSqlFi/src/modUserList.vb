@@ -95,8 +95,8 @@ Module modUserList
             ' The main select reads only the temp table, not user_mstr.
             .Table = userListTempTable
             .Columns = "first_name, mi, last_name, login_id, user_id, enterprise_name, practice_name, " _
-                        & "group_name, delete_ind, inactive_user_ind"
-            .OrderBy = "order by um.last_name"
+                        & "group_name, delete_ind, inactive_user_ind, practice_id"
+            .OrderBy = "order by last_name"
         End With
         ' Ticket#1898485 - Place column names in order that they should appear in columns list. Start with
         ' name, then login id, user id, enterprise, practice, group and inactive user 
