@@ -829,6 +829,7 @@ Public Class MITAREXCommonDialog
         Marshal.StructureToPtr(Fonts, ptrFont, False)
 
         Call CopyMemory(bRC, ptrFont.ToInt32, Len(Fonts))
+        Marshal.FreeHGlobal(ptrFont)
 
         cf.lStructSize = Len(cf)
         ' The dialog is owned by the first open form, not by Caller. At least one form must be
@@ -887,6 +888,7 @@ Public Class MITAREXCommonDialog
                     If gSharedFonts.ContainsKey(LF.lfFaceName) Then
                         Dim style As FontStyle = FontStyle.Regular
                         TextFont = New Font(gSharedFonts(LF.lfFaceName), myFont.SizeInPoints, myFont.Style)
+                        myFont.Dispose()
                         myFont = TextFont.Clone
                     End If
                 Else
@@ -900,8 +902,14 @@ Public Class MITAREXCommonDialog
 
             If TextFont IsNot Nothing Then
                 moReturnFont = TextFont.Clone
+                TextFont.Dispose()
+            End If
+            If myFont IsNot Nothing Then
+                myFont.Dispose()
             End If
         End If
+        GlobalUnlock(lpLogFont)
+        GlobalFree(lpLogFont)
     End Sub
     Public ReadOnly Property ReturnFont() As Font
         Get
@@ -966,6 +974,7 @@ Public Class MITAREXCommonDialog
         End If
         cldg.Dispose()
         cldg = Nothing
+        myFont.Dispose()
     End Sub
 
     Private Sub OLD_MMFontDialog_OLD()
