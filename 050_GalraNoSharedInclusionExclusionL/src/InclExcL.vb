@@ -175,7 +175,7 @@ Public Class InclExcL
             oModListDlg = New ModifyListDlg(iUserID, sEnterpriseID, sPracticeID, bAdmin, bUseIncl, bUseExcl, bPermModifyAll, bPermModifyOwnList, bPermModifyGroup)
             oModListDlg.ShowDialog(oParentForm)
         Finally
-            oModListDlg.Dispose()
+            If oModListDlg IsNot Nothing Then oModListDlg.Dispose()
             oModListDlg = Nothing
         End Try
     End Sub
@@ -198,7 +198,7 @@ Public Class InclExcL
             oModListDlg = New ModifyListDlg(iUserID, iListOwnerUserID, sEnterpriseID, sPracticeID, bAdmin, bUseIncl, bUseExcl, bPermModifyAll, bPermModifyOwnList, bPermModifyGroup)
             oModListDlg.ShowDialog(oParentForm)
         Finally
-            oModListDlg.Dispose()
+            If oModListDlg IsNot Nothing Then oModListDlg.Dispose()
             oModListDlg = Nothing
         End Try
     End Sub
@@ -218,7 +218,7 @@ Public Class InclExcL
     Public Sub ShareIncusionList(ByVal oParentForm As Form, ByVal iUserID As Integer, _
                ByVal sEnterpriseID As String, ByVal sPracticeID As String)
 
-        Dim oShareDlg As ShareInclusionListDlg
+        Dim oShareDlg As ShareInclusionListDlg = Nothing
 
         Dim oUser As New UserInfoStruct
         Dim oUserInfo As New List(Of UserInfoStruct)
@@ -233,6 +233,7 @@ Public Class InclExcL
         Catch ex As Exception
             MessageBox.Show(IDS_INCL_LIST_SHARING_PROBLEM, "GalraNo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If oShareDlg IsNot Nothing Then oShareDlg.Dispose()
             oUser = Nothing
             oUserInfo = Nothing
         End Try
