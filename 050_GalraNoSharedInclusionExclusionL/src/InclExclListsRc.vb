@@ -43,7 +43,7 @@ Module InclExclListsRc
     ''' FormatException.
     ''' </summary>
     Public Const IDS_DEL_SHARED_CONFIRM As String = "{0} is shared with other user(s):" + vbCrLf + "{1}" + vbCrLf _
-        + "\t\t\tAre you sure you want to delete this patient from the list?" + vbCrLf
+        + vbTab + vbTab + vbTab + "Are you sure you want to delete this patient from the list?" + vbCrLf
 
     ''' <summary>
     ''' {0} takes the record limit that applies when a search has no criteria.
