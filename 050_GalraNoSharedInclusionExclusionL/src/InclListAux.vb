@@ -109,11 +109,15 @@ Public Class InclListAux
             sSQL.Append("AND S.practice_id = @practice_id ")
 
             Using client As New DatabaseClient(InstanceMgr.ProcessInstance)
-                If Not String.IsNullOrEmpty(sShareList) = True Then
-                    sShareList = sShareList & ","
-                End If
+                Using dr As New SmartDataReader(sSQL.ToString, client, colParams.ToArray)
+                    Do While dr.Read
+                        If Not String.IsNullOrEmpty(sShareList) = True Then
+                            sShareList = sShareList & ","
+                        End If
 
-                sShareList = sShareList & CType(client.ExecuteSmartValue(sSQL.ToString, colParams.ToArray), NGValue).GetString
+                        sShareList = sShareList & CType(dr.Item("user_id"), NGValue).GetString
+                    Loop
+                End Using
             End Using
 
             Return sShareList
@@ -356,6 +360,8 @@ Public Class InclListAux
         sSQLStr = sSQLStr & "AND X.user_id = " & iUserID.ToString & " "
         sSQLStr = sSQLStr & "AND X.enterprise_id = '" & sEnterpriseID & "' "
         sSQLStr = sSQLStr & "AND X.practice_id = '" & sPracticeID & "' "
+        sSQLStr = sSQLStr & "AND X.enterprise_id = user_person_filter.enterprise_id "
+        sSQLStr = sSQLStr & "AND X.practice_id = user_person_filter.practice_id "
         sSQLStr = sSQLStr & ") "
         sSQLStr = sSQLStr & sPersonFilter
 
