@@ -713,6 +713,7 @@ Partial Public Class ModifyListDlg
             oClient.RollbackSmartTransaction()
             Throw
         Finally
+            oClient.Dispose()
         End Try
     End Function
 
