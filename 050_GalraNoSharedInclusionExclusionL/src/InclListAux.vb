@@ -706,13 +706,16 @@ Public Class InclListAux
         Dim colParams As New List(Of SmartParam)
         Dim iScopingLevel As Integer = -1
         Dim sSQL As String = String.Empty
+        Dim oLevel As NGValue
 
         Try
             sSQL = "SELECT scoping_level FROM sys_info"
 
             Using client As New DatabaseClient(InstanceMgr.ProcessInstance)
-                ' As with the row limit, any failure reaches the caller.
-                iScopingLevel = (CType(client.ExecuteSmartValue(sSQL, colParams.ToArray), NGValue).GetInt32)
+                ' As with the row limit, any failure reaches the caller. A level that is not set
+                ' reads as 0 (system), as the person lookup (094) reads it.
+                oLevel = CType(client.ExecuteSmartValue(sSQL, colParams.ToArray), NGValue)
+                iScopingLevel = If(oLevel.IsNull, 0, oLevel.GetInt32)
 
                 Return iScopingLevel
             End Using

@@ -32,7 +32,7 @@ Public Class SelectPatientDlg
     Private meDlgMode As FDLG_MODE = FDLG_MODE.enSearch
     Private moSearchParams As New List(Of GalraNo.Data.SmartParam)
 
-    Private miScopingLevel As Integer = SCOPING_LEVEL_SYSTEM
+    Private miScopingLevel As Integer = SCOPING_LEVEL_UNKNOWN
 
     ''' <summary>
     ''' Valid levels are 0 to 2. 3 is the exclusive upper bound, and -1 means not yet known.
@@ -132,6 +132,7 @@ Public Class SelectPatientDlg
             ' GenerateSearchSQL rebuilds moSearchParams through GetInputSearchFilter, so the
             ' parameters must be copied after it, never before.
             sSQLSelect = GenerateSearchSQL()
+            If String.IsNullOrEmpty(sSQLSelect) Then Exit Sub
             oParams.AddRange(moSearchParams)
 
             Me.lvwPatients.Items.Clear()
@@ -182,7 +183,7 @@ Public Class SelectPatientDlg
                             ' In add mode the Tag keeps only the exist_ind flag. ExistingRecord
                             ' reads it back in GetSelPatIds and UpdateExternalList to choose
                             ' between UPDATE and INSERT.
-                            lviTemp.Tag = GenerateListRecData(If(CType(drPatList.Item("exist_ind"), GalraNo.Core.NGValue).GetString = "Y", True, False))
+                            lviTemp.Tag = GenerateListRecData(If(CType(drPatList.Item("exist_ind"), GalraNo.Core.NGValue).GetString = "N", True, False))
                         End If
 
                         miCount += 1
@@ -287,16 +288,15 @@ Public Class SelectPatientDlg
             'our own filter list, we need to log it as well, even if
             'the list is not shared.  This is what the condition below 
             'is about.
-            If ((mbInclLst And miListOwnerUserID <> 0) = _
+            If ((mbInclLst And miListOwnerUserID <> 0) Or _
                     (miUserID <> 0 And mbAdd)) Then _
-            sSQLLogUpd = sSQLLogUpd & sSQLSharedLists : If Not String.IsNullOrEmpty(sSQLLogUpd) Then LogUpdate(sSQLLogUpd)
+            sSQLLogUpd = sSQLLogUpd & If(sSQLLogUpd <> "" AndAlso sSQLSharedLists <> "", ",", "") & sSQLSharedLists : If Not String.IsNullOrEmpty(sSQLLogUpd) Then LogUpdate(sSQLLogUpd)
 
             ' The log step above is a single-line If, so the concatenation and the LogUpdate call
             ' after the colon both run only when the condition holds. AddPatients runs only in add
-            ' mode, so mbAdd is True here and the test reduces to (mbInclLst And owner <> 0) =
-            ' (miUserID <> 0). For example, an inclusion list with owner 7 and user 7 gives True =
-            ' True and is logged, while an exclusion list with user 7 gives False = True and is
-            ' not.
+            ' mode, so mbAdd is True here and the test reduces to (mbInclLst And owner <> 0) Or
+            ' (miUserID <> 0). For example, an inclusion list with owner 7 and user 7 is logged,
+            ' and so is an exclusion list with user 7.
             Call UpdateExternalList()
 
         Catch oExp As Exception
@@ -401,7 +401,7 @@ Public Class SelectPatientDlg
                                         "WHERE user_id = {6} " & _
                                         "AND enterprise_id = '{7}' " & _
                                         "AND practice_id = '{8}'" & _
-                                        "AND person_id IN ({9})) ", _
+                                        "AND user_person_filter.person_id = person.person_id) ", _
                                     sEnterpriseID, _
                                     sPracticeID, _
                                     miListOwnerUserID, _
@@ -432,11 +432,11 @@ Public Class SelectPatientDlg
 
             'In case any of the patients selected for new or existing lists also belong to
             'lists shared by the user, we need to take care of those also.
-            asSQLList = InclListAux.GetAddPatToSharedListsSQL(sShareList, _
+            asSQLList.AddRange(InclListAux.GetAddPatToSharedListsSQL(sShareList, _
                                                           miListOwnerUserID, _
                                                           msEnterpriseID, _
                                                           msPracticeID, _
-                                                          sSelPatIds)
+                                                          sSelPatIds))
         End If
 
         Return asSQLList
@@ -475,9 +475,10 @@ Public Class SelectPatientDlg
             If Not lviPat.Checked Then Continue For
 
             'We check that a patient on the list has not been shared with executive/secretary.
+            sERespVal = String.Empty
             If Not TestUserDeletion(lviPat.Index, sERespVal) Then
                 sMsg = String.Format("{0} is shared with other user(s):" & vbCrLf & "{1}" & vbCrLf & _
-                                     "\t\t\tAre you sure you want to delete this patient from the list?" & vbCrLf, lviPat.SubItems(0).Text, sERespVal)
+                                     vbTab & vbTab & vbTab & "Are you sure you want to delete this patient from the list?" & vbCrLf, lviPat.SubItems(0).Text, sERespVal)
                 dlgResult = MessageBox.Show(sMsg, "GalraNo", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 If dlgResult = DialogResult.No Then
                     ' "No" skips only this patient. Unchecking it fires ItemChecked, which
@@ -807,9 +808,9 @@ Public Class SelectPatientDlg
 
         Static miMaxRowsAllowedWithNoSearchCriteria As Integer = -1
 
-        ' Any last-four-SSN input sends the non-admin search to the admin query instead. The
-        ' current user's own inclusion list then no longer limits the results.
-        If Not String.IsNullOrEmpty(Me.txtL4DSSN.Text) Then
+        ' Last-four-SSN input sends the search to the admin query only for an admin. Other users
+        ' stay limited to their own inclusion list.
+        If mbAdmin AndAlso Not String.IsNullOrEmpty(Me.txtL4DSSN.Text) Then
             Return GetAdminSearchPatSQL()
         End If
 
@@ -852,19 +853,19 @@ Public Class SelectPatientDlg
 
         If mbInclLst Then
             sSearchParams = String.Format("SELECT P.person_id, P.person_nbr, med_rec_nbr, last_name, first_name, middle_name, X.incl_ind AS exist_ind " & _
-                                          "FROM patient P " & _
+                                          "FROM person P " & _
                                            "LEFT OUTER JOIN patient T " & _
                                            "ON T.person_id = P.person_id " & _
                                            "AND T.enterprise_id = '{0}' AND T.practice_id = '{1}' " & _
                                           "LEFT OUTER JOIN user_person_filter X " & _
                                           "ON X.person_id = P.person_id " & _
                                           "AND X.user_id = {2} " & _
+                                          "AND X.enterprise_id = '{4}' " & _
+                                          "AND X.practice_id = '{5}' " & _
                                           "JOIN user_person_filter U " & _
                                           "ON U.person_id = P.person_id " & _
                                           "AND U.user_id = {3} " & _
                                           "AND (U.incl_ind = 'Y' AND U.excl_ind = 'N') " & _
-                                          "AND X.enterprise_id = '{4}' " & _
-                                          "AND X.practice_id = '{5}' " & _
                                           "WHERE (X.incl_ind = 'N' OR X.incl_ind IS NULL) " & _
                                           "{6} " & _
                                           "ORDER BY last_name, first_name, middle_name", _
@@ -874,20 +875,20 @@ Public Class SelectPatientDlg
                                           sWhere)
         Else
             sSearchParams = String.Format("SELECT P.person_id, P.person_nbr, med_rec_nbr, last_name, first_name, middle_name, X.excl_ind AS exist_ind " & _
-                                          "FROM patient P " & _
+                                          "FROM person P " & _
                                           "LEFT OUTER JOIN patient T " & _
                                           "ON T.person_id = P.person_id " & _
                                           "AND T.enterprise_id = '{0}' AND T.practice_id = '{1}' " & _
                                           "LEFT OUTER JOIN user_person_filter X " & _
                                           "ON X.person_id = P.person_id " & _
                                           "AND X.user_id = {2} " & _
+                                          "AND X.enterprise_id = '{4}' " & _
+                                          "AND X.practice_id = '{5}' " & _
                                           "JOIN user_person_filter U " & _
                                           "ON U.person_id = P.person_id " & _
                                           "AND U.user_id = {3} " & _
                                           "AND U.incl_ind = 'Y' " & _
                                           "AND U.excl_ind = 'N' " & _
-                                          "AND X.enterprise_id = '{4}' " & _
-                                          "AND X.practice_id = '{5}' " & _
                                           "WHERE (X.excl_ind = 'N' OR X.excl_ind IS NULL) " & _
                                           "{6} " & _
                                           "ORDER BY last_name, first_name, middle_name", _
@@ -960,6 +961,9 @@ Public Class SelectPatientDlg
                 If iWildIndex = -1 Then
                     sTemp = String.Format(" AND {0}person_nbr = {1} ", _
                                          sNamePart, AddSearchParam("@PersonNbr", sQueryString))
+                Else
+                    sTemp = String.Format(" AND UPPER({0}person_nbr) LIKE UPPER({1}) ", _
+                                          sNamePart, AddSearchParam("@PersonNbr", sQueryString))
                 End If
             End If
             sFilter = sFilter & sTemp
@@ -974,16 +978,23 @@ Public Class SelectPatientDlg
             If 12 <> sQueryString.Length Then
                 'We pad value entered with "0" where needed.
                 sUpper = "000000000000" & sQueryString
-                ' Short values are left-padded with zeros to 12 characters, and the column is
-                ' padded the same way in SQL. For example, "4567" becomes "000000004567" and is
-                ' compared with "=", while "45*" becomes "00000000045%" and is compared with LIKE.
-                sQueryString = sUpper.Substring(sUpper.Length - 12)
+                ' Short values without "*" are left-padded with zeros to 12 characters, and the
+                ' column is padded the same way in SQL. For example, "4567" becomes "000000004567"
+                ' and is compared with "=", while "45*" becomes "45%" and is compared with LIKE
+                ' against the trimmed column.
                 bLike = Not (sQueryString.IndexOf("%") = -1)
-                sTemp = String.Format(" AND RIGHT(CONCAT('000000000000', LTRIM(RTRIM(med_rec_nbr))), 12) {0} {1} ", _
-                                      CStr(IIf(bLike, "LIKE", "=")), AddSearchParam("@MedRecNbr", sQueryString))
+                If bLike Then
+                    sTemp = String.Format(" AND LTRIM(RTRIM(med_rec_nbr)) LIKE {0} ", AddSearchParam("@MedRecNbr", sQueryString))
+                Else
+                    sQueryString = sUpper.Substring(sUpper.Length - 12)
+                    sTemp = String.Format(" AND RIGHT(CONCAT('000000000000', LTRIM(RTRIM(med_rec_nbr))), 12) {0} {1} ", _
+                                          CStr(IIf(bLike, "LIKE", "=")), AddSearchParam("@MedRecNbr", sQueryString))
+                End If
             Else
                 If iWildIndex = -1 Then
                     sTemp = String.Format(" AND med_rec_nbr = {0} ", AddSearchParam("@MedRecNbr", sQueryString))
+                Else
+                    sTemp = String.Format(" AND med_rec_nbr LIKE {0} ", AddSearchParam("@MedRecNbr", sQueryString))
                 End If
             End If
             sFilter = sFilter & sTemp
