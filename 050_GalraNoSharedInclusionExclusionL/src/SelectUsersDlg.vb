@@ -206,7 +206,7 @@ Public Class SelectUsersDlg
                     sFromSQL.Append("WHERE P.user_id = M.user_id ")
                     sFromSQL.Append("AND M.group_id = ")
                     sFromSQL.Append(iGroupID)
-                    sFromSQL.Append("AND G.enterprise_id = '")
+                    sFromSQL.Append(" AND G.enterprise_id = '")
                     sFromSQL.Append(sEnterpriseID)
                     sFromSQL.Append("' ")
                     sFromSQL.Append("AND G.practice_id = '")
