@@ -299,12 +299,16 @@ Public Class ShareInclusionListDlg
         Catch oException As Exception
 
             ' The rollback is guarded because the client may not exist yet if the failure came
-            ' earlier. Throw rethrows the original exception to the caller.
+            ' earlier. An error message is then shown to the user.
             If oDatabaseClient IsNot Nothing Then
                 oDatabaseClient.RollbackSmartTransaction()
             End If
 
-            Throw
+            MessageBox.Show( _
+                "Problem occurred while removing users.", _
+                "GalraNo", _
+                MessageBoxButtons.OK, _
+                MessageBoxIcon.Error)
         Finally
 
             If oDatabaseClient IsNot Nothing Then
