@@ -37,6 +37,8 @@ Friend Class frmInsNbrFormat
         InitializeComponent()
     End Sub
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub SetTabOrder()
         ' The order of these calls sets the resulting tab sequence, so keep it when adding
         ' controls.
@@ -114,7 +116,9 @@ Friend Class frmInsNbrFormat
             ' Single quotes in the key are doubled so that it stays one string literal. Both
             ' tables are joined on the key, so a format with no detail rows returns no row and the
             ' popup is never shown.
-            .Where = "WHERE f.format_id = " & "'" & Replace(msKeyID, "'", "''") & "'" & "  AND " & "fd.format_id = " & "'" & Replace(msKeyID, "'", "''") & "'" & "  AND " & "u1.user_id = f.created_by and u2.user_id = fd.modified_by "
+            ' Only detail rows carrying the latest modify time are kept, so the row limit and the
+            ' grouping below both yield the last modifier and that time.
+            .Where = "WHERE f.format_id = " & "'" & Replace(msKeyID, "'", "''") & "'" & "  AND " & "fd.format_id = " & "'" & Replace(msKeyID, "'", "''") & "'" & "  AND " & "u1.user_id = f.created_by and u2.user_id = fd.modified_by " & " AND fd.modify_timestamp = (SELECT max(fd2.modify_timestamp) FROM format_detail fd2 WHERE fd2.format_id = fd.format_id) "
             ' Oracle has no TOP, so its row limit is added to the WHERE clause here instead.
             If mcODBC.DBMS = GalraNo.Epm.Components.Odbc.DBMSList.Oracle Then .Where = .Where & " and rownum = 1 "
             ' Every column outside max(fd.modify_timestamp) has to be listed here, because the max
@@ -190,7 +194,9 @@ Friend Class frmInsNbrFormat
 
         ' This builds the form icon from imgFormat, so it must run after SetupImage has loaded
         ' that picture. If Image is Nothing, the GetHicon call fails.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgFormat.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgFormat.Image, System.Drawing.Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
 		' *** Set MiscSetDefault list box to the Name listbox
 		mclstListing = lstListing
