@@ -504,7 +504,7 @@ Public Class ZENREROInsurance
             End If
 
             If (mbDestroyEventSettings = True) Then
-                mbDestroyEventSettings = False
+                mcEventSettings = Nothing
             End If
 
             If (mbDestroyPlayBook = True) Then
