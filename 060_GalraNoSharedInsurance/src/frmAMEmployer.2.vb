@@ -5,6 +5,8 @@ Partial Friend Class frmAMEmployer
 
 	'Class level variables
 
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "Windows Form Designer generated code "
 #End Region 
 
@@ -27,6 +29,8 @@ Partial Friend Class frmAMEmployer
 				Else
 					'cmdOK returned an error, can not unload
 					mcMisc.ShowMessageBox("An unexpected event has occurred." & vbNewLine & mcMisc.ErrorContactMsg, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly)
+					Cancel = True
+					Exit Sub
 				End If
 			End If
 			' The prompt is skipped when the employer frame is hidden or mbSecure is set, so those
@@ -341,7 +345,9 @@ Partial Friend Class frmAMEmployer
 
 		GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(cmdMenu, "")
 
-		Me.Icon = System.Drawing.Icon.FromHandle(CType(imgEmployer.Image, System.Drawing.Bitmap).GetHicon)
+		Dim hIcon As IntPtr = CType(imgEmployer.Image, System.Drawing.Bitmap).GetHicon
+		Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+		DestroyIcon(hIcon)
 
 		With mcEventSettings
 			.UseObject(Me.txtEmpPhone, Epm.Components.EventSettings.EventAction.numeric)
