@@ -205,13 +205,13 @@ Partial Friend Class frmAMEmployer
         End If
 
         With oPopupMenu
-            ' Open and Delete start disabled and are enabled only when the list has rows. Item(2)
-            ' and Item(3) depend on the order of the AddItem calls.
+            ' Open and Delete start disabled and are enabled only when a row of the list is
+            ' selected. Item(2) and Item(3) depend on the order of the AddItem calls.
             .AddItem("New...", 0, True, True, False)
             .AddItem("Open...", 0, True, False, False)
             .AddItem("Delete...", 0, True, False, False)
 
-            If mclstExternal.ListCount > 0 Then
+            If mclstExternal.ListCount > 0 AndAlso lstExternal.ListIndex > -1 Then
                 .Item(2).Enabled = True
                 .Item(3).Enabled = True
             End If
