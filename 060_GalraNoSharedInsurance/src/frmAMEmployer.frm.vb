@@ -169,6 +169,10 @@ Partial Friend Class frmAMEmployer
         ' executed.
         lResultCode = macTransTS(1).Procedure.Parm("po_result_code").ParmValue
         sResultMessage = macTransTS(1).Procedure.Parm("po_result_message").ParmValue
+        If lResultCode <> 0 Then
+            mcMisc.ShowMessageBox(sResultMessage, MsgBoxStyle.Exclamation)
+            GoTo PROC_EXIT
+        End If
         ' Runs when the box is Checked or Indeterminate, as a separate batch after the insert. If
         ' any earlier line raised, the error jump skips this and the primary flag is not moved.
         If chkPrimaryInd.CheckState <> CheckState.Unchecked Then MakePrimary()
