@@ -49,6 +49,8 @@ Partial Friend Class frmAMIns
                     System.Windows.Forms.Application.DoEvents()
                 Else
                     mcMisc.ShowMessageBox("An unexpected event has occurred." & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Critical, "")
+                    Cancel = True
+                    Exit Sub
                 End If
             End If
 
@@ -85,11 +87,13 @@ Partial Friend Class frmAMIns
                         'or the unload was called by ok processing
                         If mbDirty Then
                             Cancel = True
+                            Exit Sub
                         End If
                     Else
                         ' The zip entry could not be processed, so the form stays open and
                         ' cmdOK_Click is not run.
                         Cancel = True
+                        Exit Sub
                     End If
                 Else
                     Call cmdOK_Click(cmdOK, New System.EventArgs())
@@ -223,6 +227,7 @@ Partial Friend Class frmAMIns
         lstAuths.Dispose()
         lstCoPays.Dispose()
         lstEligibility.Dispose()
+        lstEligibilityBenefit.Dispose()
         lstExternal.Dispose()
         lstFinancialInfo.Dispose()
         lstInsCards.Dispose()
