@@ -584,7 +584,7 @@ Partial Friend Class frmAMIns
                 nError = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans))
 
                 Dim bTplExists As Boolean = False
-                If moTrans(35) IsNot Nothing Then
+                If Trim(txtTPLcode.Text) <> vbNullString Then
                     bTplExists = True
                 End If
 
@@ -1575,9 +1575,9 @@ Partial Friend Class frmAMIns
                         End If
 
                         ' Fields are tab separated and taken from the select list by index.
-                        ' aEligData(23, ...) is placed after field 18 and, when the preference is
-                        ' on, also inserted as the fourth field, which shifts every later list
-                        ' column by one.
+                        ' The joined procedure descriptions (column nMethod) are placed after
+                        ' field 18. When the preference is on, aEligData(23, ...) is inserted as
+                        ' the fourth field, which shifts every later list column by one.
                         sTempOutputData = sTempOutputData & Trim(aEligData(4, nCnt)) & vbTab & Trim(aEligData(5, nCnt)) & vbTab & _
                             Trim(aEligData(6, nCnt)) & vbTab & _
                             Trim(aEligData(7, nCnt)) & vbTab & _
@@ -1585,7 +1585,7 @@ Partial Friend Class frmAMIns
                             Trim(aEligData(11, nCnt)) & vbTab & Trim(aEligData(12, nCnt)) & vbTab & _
                             Trim(aEligData(13, nCnt)) & vbTab & Trim(aEligData(14, nCnt)) & vbTab & Trim(aEligData(15, nCnt)) & vbTab & _
                             Trim(aEligData(16, nCnt)) & vbTab & Trim(aEligData(17, nCnt)) & vbTab & _
-                            Trim(aEligData(18, nCnt)) & vbTab & Trim(aEligData(23, nCnt)) & vbTab & Trim(aEligData(19, nCnt)) & vbTab & _
+                            Trim(aEligData(18, nCnt)) & vbTab & Trim(aEligData(nMethod, nCnt)) & vbTab & Trim(aEligData(19, nCnt)) & vbTab & _
                             Trim(aEligData(20, nCnt)) & vbTab & Trim(aEligData(21, nCnt)) & vbTab & Trim(aEligData(22, nCnt)) & vbTab & Trim(aEligData(24, nCnt))
 
                         mclstEligibilityBenefit.AddItem(sTempOutputData)
