@@ -305,7 +305,7 @@ PlanNameOverrideIndErr:
                 bSwitch = .ListIndex > -1 And .ListIndex + 1 <> .ListCount
                 sError = "The selected item cannot be demoted further."
             Else
-                bSwitch = .ListCount > 0 And .ListIndex <> 0
+                bSwitch = .ListCount > 0 And .ListIndex > 0
                 sError = "The selected item cannot be promoted further."
             End If
 
