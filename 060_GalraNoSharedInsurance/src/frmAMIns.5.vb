@@ -448,6 +448,7 @@ ProcError:
                 Try
                     iResult_Renamed = mcODBC.DBReadBinary(msImage2ID, sPath, False, False, "")
                 Catch
+                    sPath = Nothing
                 End Try
                 msImage2 = Trim(sPath)
             Else
