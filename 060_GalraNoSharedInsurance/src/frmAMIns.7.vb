@@ -4,6 +4,8 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Class frmAMIns
 	Inherits GalraNo.Epm.Base.NGEPMBaseForm
 
+	Private Declare Function DestroyIconHandle Lib "user32" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Boolean
+
 	Private Sub FormUseObjects()
 
 		' Form defaults are applied before any button or input rule below is set up.
@@ -36,7 +38,11 @@ Partial Class frmAMIns
 		Images.MITAREXImages.SetupImage(imgBCBS, "")
 		' The form icon is built from imgBCBS's image, so this line has to stay after the
 		' SetupImage call for that control.
-		Me.Icon = System.Drawing.Icon.FromHandle((CType(Me.imgBCBS.Image, System.Drawing.Bitmap)).GetHicon)
+		Dim hIcon As IntPtr = (CType(Me.imgBCBS.Image, System.Drawing.Bitmap)).GetHicon
+		Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+			Me.Icon = CType(tmpIcon.Clone(), System.Drawing.Icon)
+		End Using
+		DestroyIconHandle(hIcon)
 
 
 		With mcEventSettings
