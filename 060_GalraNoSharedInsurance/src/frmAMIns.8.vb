@@ -20,7 +20,7 @@ Partial Friend Class frmAMIns
             Keys.NumPad3, Keys.NumPad4, Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9
                 ' Digits are refused once the text reaches 12 characters. The count includes any
                 ' "$", commas and period already present.
-                If Len(cboOverridePatCopay.[Text]) = 12 Then
+                If Len(cboOverridePatCopay.[Text]) >= 12 Then
                     eventArgs.SuppressKeyPress = True
                     eventArgs.Handled = True
                 End If
@@ -33,7 +33,7 @@ Partial Friend Class frmAMIns
                 End If
             ' Editing and navigation keys pass through unchanged. Every other key, including
             ' letters and minus, is swallowed.
-            Case Keys.Back, Keys.Tab, Keys.Delete, Keys.End, Keys.Home, Keys.Shift
+            Case Keys.Back, Keys.Tab, Keys.Delete, Keys.End, Keys.Home, Keys.ShiftKey, Keys.Left, Keys.Right
             Case Else
                 eventArgs.SuppressKeyPress = True
                 eventArgs.Handled = True
@@ -79,7 +79,7 @@ Partial Friend Class frmAMIns
                 mcEventSettings.UseObject(cboEncounterCopayAmt, EventAction.ngEADownArrowCombo)
             Case Keys.D0, Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8, Keys.D9, Keys.NumPad0, Keys.NumPad1, Keys.NumPad2, _
             Keys.NumPad3, Keys.NumPad4, Keys.NumPad5, Keys.NumPad6, Keys.NumPad7, Keys.NumPad8, Keys.NumPad9
-                If Len(cboEncounterCopayAmt.[Text]) = 12 Then
+                If Len(cboEncounterCopayAmt.[Text]) >= 12 Then
                     eventArgs.SuppressKeyPress = True
                     eventArgs.Handled = True
                 End If
@@ -89,7 +89,7 @@ Partial Friend Class frmAMIns
                 Else
                     eventArgs.SuppressKeyPress = False
                 End If
-            Case Keys.Back, Keys.Tab, Keys.Delete, Keys.End, Keys.Home, Keys.Shift
+            Case Keys.Back, Keys.Tab, Keys.Delete, Keys.End, Keys.Home, Keys.ShiftKey, Keys.Left, Keys.Right
             Case Else
                 eventArgs.SuppressKeyPress = True
                 eventArgs.Handled = True
@@ -196,8 +196,10 @@ Partial Friend Class frmAMIns
             ' copay as required.
             If RequirencounterCopay() Then
                 lblEncounterCopayAmt.Font = VB6.FontChangeBold(lblEncounterCopayAmt.Font, True)
+                If lblEncounterCopayAmt.ForeColor <> Color.Red Then
+                    lblEncounterCopayAmt.Width = lblEncounterCopayAmt.Width + 20
+                End If
                 lblEncounterCopayAmt.ForeColor = Color.Red
-                lblEncounterCopayAmt.Width = lblEncounterCopayAmt.Width + 20
             End If
             txtOverridePatCopay.Enabled = True
             cboOverridePatCopay.Enabled = True
