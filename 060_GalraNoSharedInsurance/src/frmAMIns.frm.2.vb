@@ -533,7 +533,7 @@ Partial Class frmAMIns
 		Select Case e.KeyCode
 
 			Case System.Windows.Forms.Keys.D0, System.Windows.Forms.Keys.D1, System.Windows.Forms.Keys.D2, System.Windows.Forms.Keys.D3, System.Windows.Forms.Keys.D4, System.Windows.Forms.Keys.D5, System.Windows.Forms.Keys.D6, System.Windows.Forms.Keys.D7, System.Windows.Forms.Keys.D8, System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad0, System.Windows.Forms.Keys.NumPad1, System.Windows.Forms.Keys.NumPad2, System.Windows.Forms.Keys.NumPad3, System.Windows.Forms.Keys.NumPad4, System.Windows.Forms.Keys.NumPad5, System.Windows.Forms.Keys.NumPad6, System.Windows.Forms.Keys.NumPad7, System.Windows.Forms.Keys.NumPad8, System.Windows.Forms.Keys.NumPad9, System.Windows.Forms.Keys.Delete, System.Windows.Forms.Keys.Back, System.Windows.Forms.Keys.Home
-				e.SuppressKeyPress = False
+				e.SuppressKeyPress = e.Shift AndAlso e.KeyCode >= System.Windows.Forms.Keys.D0 AndAlso e.KeyCode <= System.Windows.Forms.Keys.D9
 			Case System.Windows.Forms.Keys.Shift, System.Windows.Forms.Keys.ShiftKey
 				e.SuppressKeyPress = False
 			Case System.Windows.Forms.Keys.Decimal, System.Windows.Forms.Keys.OemPeriod
@@ -549,8 +549,8 @@ Partial Class frmAMIns
 		End Select
 		With txtOverridePatCopay
 			If .SelectionLength > 0 Then
-				If e.SuppressKeyPress = False Then
-					.SelectedText.Remove(.SelectionStart, .SelectionLength)
+				If e.SuppressKeyPress = False And Not (e.KeyCode = System.Windows.Forms.Keys.Delete Or e.KeyCode = System.Windows.Forms.Keys.Back Or e.KeyCode = System.Windows.Forms.Keys.Home Or e.KeyCode = System.Windows.Forms.Keys.ShiftKey) Then
+					.SelectedText = ""
 				End If
 			End If
 		End With
@@ -581,7 +581,7 @@ Partial Class frmAMIns
 		Select Case e.KeyCode
 
 			Case System.Windows.Forms.Keys.D0, System.Windows.Forms.Keys.D1, System.Windows.Forms.Keys.D2, System.Windows.Forms.Keys.D3, System.Windows.Forms.Keys.D4, System.Windows.Forms.Keys.D5, System.Windows.Forms.Keys.D6, System.Windows.Forms.Keys.D7, System.Windows.Forms.Keys.D8, System.Windows.Forms.Keys.D9, System.Windows.Forms.Keys.NumPad0, System.Windows.Forms.Keys.NumPad1, System.Windows.Forms.Keys.NumPad2, System.Windows.Forms.Keys.NumPad3, System.Windows.Forms.Keys.NumPad4, System.Windows.Forms.Keys.NumPad5, System.Windows.Forms.Keys.NumPad6, System.Windows.Forms.Keys.NumPad7, System.Windows.Forms.Keys.NumPad8, System.Windows.Forms.Keys.NumPad9, System.Windows.Forms.Keys.Delete, System.Windows.Forms.Keys.Back, System.Windows.Forms.Keys.Home
-				e.SuppressKeyPress = False
+				e.SuppressKeyPress = e.Shift AndAlso e.KeyCode >= System.Windows.Forms.Keys.D0 AndAlso e.KeyCode <= System.Windows.Forms.Keys.D9
 			Case System.Windows.Forms.Keys.Shift, System.Windows.Forms.Keys.ShiftKey
 				e.SuppressKeyPress = False
 			Case System.Windows.Forms.Keys.Decimal, System.Windows.Forms.Keys.OemPeriod
@@ -595,8 +595,8 @@ Partial Class frmAMIns
 		End Select
 		With txtEncounterCopayAmt
 			If .SelectionLength > 0 Then
-				If e.SuppressKeyPress = False Then
-					.SelectedText.Remove(.SelectionStart, .SelectionLength)
+				If e.SuppressKeyPress = False And Not (e.KeyCode = System.Windows.Forms.Keys.Delete Or e.KeyCode = System.Windows.Forms.Keys.Back Or e.KeyCode = System.Windows.Forms.Keys.Home Or e.KeyCode = System.Windows.Forms.Keys.ShiftKey) Then
+					.SelectedText = ""
 				End If
 			End If
 		End With
