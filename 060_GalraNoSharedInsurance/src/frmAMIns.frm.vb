@@ -209,10 +209,6 @@ Partial Friend Class frmAMIns
 				ShowInsCard(lstInsCards_ListIndex)
 			End If
 
-			If Button = 2 Then
-				ShowInsCardsPopupMenu(False)
-			End If
-
 			System.Windows.Forms.Cursor.Current = Cursors.Default
 
 		End If
@@ -370,9 +366,9 @@ ErrorHandler:
 			.AddItem("Open...", 0, True, False, False)
 			.AddItem("Delete...", 0, True, False, False)
 
-			' Open and Delete start disabled and are enabled only when the list has rows. Menu
-			' items are indexed from 1 in the order they were added.
-			If mclstExternal.ListCount > 0 Then
+			' Open and Delete start disabled and are enabled only when a row of the list is
+			' selected. Menu items are indexed from 1 in the order they were added.
+			If mclstExternal.ListCount > 0 AndAlso lstExternal.ListIndex > -1 Then
 				poPopupMenu(2).Enabled = True
 				poPopupMenu(3).Enabled = True
 			End If
@@ -498,6 +494,7 @@ ExitSub:
 			If Index = 0 Then 'Dollar
 
 				txtPracCoPay.Text = CStr(0)
+				cboPracCopayAmt.CtlText = vbNullString
 				txtPracCoPay.Visible = Not mbMultiCopay
 				cboPracCopayAmt.Visible = mbMultiCopay
 				txtPracCopayPercent.Text = CStr(0)
@@ -506,6 +503,7 @@ ExitSub:
 			Else 'Percent
 
 				txtPracCoPay.Text = CStr(0)
+				cboPracCopayAmt.CtlText = vbNullString
 				txtPracCoPay.Visible = False
 				cboPracCopayAmt.Visible = False
 				txtPracCopayPercent.Text = CStr(0)
