@@ -11,6 +11,8 @@ Friend Class frmDupePayer
     Private mnuPopup As New GalraNo.Epm.Components.PopupMenu.MITAREXPopupMenuList
     Private miStatus As Short
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     'properties
     Private msPayerID As String
     Private mlPayerCount As Integer
@@ -134,7 +136,11 @@ Friend Class frmDupePayer
         pnlInfo.BackColor = System.Drawing.ColorTranslator.FromOle(&HC0FFFF)
 
         ' Needs the image that SetupImage loaded above.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon)
+        Dim lhIcon As IntPtr = CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon
+        Using loIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(lhIcon)
+            Me.Icon = CType(loIcon.Clone, System.Drawing.Icon)
+        End Using
+        DestroyIcon(lhIcon)
         lblNumRecs.Text = CStr(mlPayerCount)
 
         ' With this preference on, the user can only open an existing payer or close the window.
