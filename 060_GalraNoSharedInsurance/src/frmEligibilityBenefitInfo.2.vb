@@ -271,6 +271,15 @@ Friend Partial Class frmEligibilityBenefitInfo
 		MITAREXImages.SetupCommandButton(cmdDrill, "MENU")
 		' Relies on SetupImage above having loaded a Bitmap into imgBCBS; CType throws if the
 		' image is missing or not a Bitmap.
-		Me.Icon = System.Drawing.Icon.FromHandle(CType(imgBCBS.Image, System.Drawing.Bitmap).GetHicon())
+		Dim hIcon As IntPtr = CType(imgBCBS.Image, System.Drawing.Bitmap).GetHicon()
+		Try
+			Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+				Me.Icon = CType(tmpIcon.Clone(), System.Drawing.Icon)
+			End Using
+		Finally
+			DestroyIcon(hIcon)
+		End Try
 	End Sub
+
+	Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 End Class
