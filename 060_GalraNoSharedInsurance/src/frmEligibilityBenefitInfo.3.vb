@@ -300,9 +300,9 @@ Partial Friend Class frmEligibilityBenefitInfo
         If sprInfo.Row > 2 And sprInfo.Row <> 16 And sprInfo.Row <> 5 _
         And sprInfo.Row <> 7 And sprInfo.Row <> 8 And sprInfo.Row <> 11 Then
             Select Case eventArgs.KeyCode
-                Case System.Windows.Forms.Keys.Y, System.Windows.Forms.Keys.Y + 32     ' Y, y
+                Case System.Windows.Forms.Keys.Y     ' Y, y
                     sprInfo.TypeComboBoxCurSel = 0
-                Case System.Windows.Forms.Keys.N, System.Windows.Forms.Keys.N + 32     ' N, n
+                Case System.Windows.Forms.Keys.N     ' N, n
                     sprInfo.TypeComboBoxCurSel = 1
             End Select
         End If
