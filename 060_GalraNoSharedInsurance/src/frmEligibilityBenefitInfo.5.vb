@@ -325,7 +325,7 @@ Partial Friend Class frmEligibilityBenefitInfo
         If iAnswer = DialogResult.OK Then
 
             With mcTrans
-                Init()
+                .Init()
 
                 .Trans = "update"
                 .Columns = Nothing
@@ -428,7 +428,9 @@ Partial Friend Class frmEligibilityBenefitInfo
             End With
             bSuccess = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, asTemp, aiCol, aiRows))
             ' This value gates the encounter prompt in cmdOK_Click.
-            msBenefitInfo = asTemp(1, 1)
+            If aiRows > 0 Then
+                msBenefitInfo = asTemp(1, 1)
+            End If
         End If
 
     End Sub
