@@ -249,6 +249,8 @@ Partial Friend Class frmFinancialInfo
 
     End Sub
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub FormUseObjects()
         With mcMisc
             .SetFormDefaults(Me, True)
@@ -259,7 +261,11 @@ Partial Friend Class frmFinancialInfo
 
         ' This depends on SetupImage having put a Bitmap into imgBCBS. The CType cast fails if the
         ' image is empty or of another type.
-        Me.Icon = Drawing.Icon.FromHandle(CType(imgBCBS.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgBCBS.Image, System.Drawing.Bitmap).GetHicon
+        Using oIcon As Drawing.Icon = Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
     End Sub
     'SYS2502 (Updated for structure)
