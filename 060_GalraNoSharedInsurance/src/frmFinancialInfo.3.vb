@@ -73,7 +73,7 @@ Inherits GalraNo.Epm.Base.NGEPMBaseForm
                     If lirows > 0 And Not lrsrecords(1, 1) = String.Empty Then
                         LoadEncFields(lrsrecords(1, 1), Nothing)
                     End If
-                ElseIf msFinancialInfoID = String.Empty Or (msBenefitInfo = "Y" And lstrshowencnum = "Y") Then
+                ElseIf (msFinancialInfoID = String.Empty Or msBenefitInfo = "Y") And lstrshowencnum = "Y" Then
                     grpEncNumber.Visible = True
                     cmdDrill.Enabled = True
                 End If
