@@ -227,7 +227,7 @@ Partial Friend Class frmFinancialInfo
         If sText1 <> String.Empty Then
             ' Accepts 0 through 100 inclusive. The focus is sent back to the cell without clearing
             ' it.
-            If CDbl(sText1) < 0 Or CDbl(sText1) > 100 Then
+            If CDbl(Replace(sText1, "%", "")) < 0 Or CDbl(Replace(sText1, "%", "")) > 100 Then
                 Call mcMisc.ShowMessageBox("Please enter a value greater than 0 and less than or equal to 100%", MsgBoxStyle.Question, "GalraNo")
                 Call sprInfo.SetActiveCell(2, 11)
                 Call sprInfo.Focus()
@@ -236,7 +236,7 @@ Partial Friend Class frmFinancialInfo
 
         sprInfo.GetText(2, 15, sText2)
         If sText2 <> String.Empty Then
-            If CDbl(sText2) < 0 Or CDbl(sText2) > 100 Then
+            If CDbl(Replace(sText2, "%", "")) < 0 Or CDbl(Replace(sText2, "%", "")) > 100 Then
                 Call mcMisc.ShowMessageBox("Please enter a value greater than 0 and less than or equal to 100%", MsgBoxStyle.Question, "GalraNo")
                 Call sprInfo.SetActiveCell(2, 15)
                 Call sprInfo.Focus()
