@@ -175,7 +175,7 @@ Partial Friend Class frmFinancialInfo
 
         ' Strips "$" and "," before Val, so "$1,500.00" compares as 1500. Val stops at the first
         ' character it cannot read and gives 0 for an empty cell.
-        If Val(Replace(Replace(strAnnualBen, "$", ""), ",", "")) > Val(Replace(Replace(strAnnualDed, "$", ""), ",", "")) Then
+        If Val(Replace(Replace(strAnnualBen, "$", ""), ",", "")) > Val(Replace(Replace(strLifetimeBen, "$", ""), ",", "")) Then
             mcMisc.ShowMessageBox("The amount of Annual Benefit Limit cannot be greater than the Lifetime Benefit Amount.", MsgBoxStyle.Question, "GalraNo")
             sprInfo.SetActiveCell(2, 7)
             sprInfo.Focus()
@@ -259,7 +259,7 @@ Partial Friend Class frmFinancialInfo
         ' AndAlso keeps CDbl away from an empty cell. CDbl throws on text it cannot parse, while
         ' Val would give 0. The accepted range is above 0 up to 100, so 0 and 100.5 are rejected
         ' and 100 passes.
-        If strPercentCoverage <> String.Empty AndAlso (CDbl(strPercentCoverage) <= 0 Or CDbl(strPercentCoverage) > 100) Then
+        If strPercentCoverage <> String.Empty AndAlso (CDbl(Replace(strPercentCoverage, "%", "")) <= 0 Or CDbl(Replace(strPercentCoverage, "%", "")) > 100) Then
             mcMisc.ShowMessageBox("Please enter a value greater than 0 and less than or equal to 100%", MsgBoxStyle.Question, "GalraNo")
             sprInfo.SetActiveCell(2, 11)
             sprInfo.Focus()
@@ -281,7 +281,7 @@ Partial Friend Class frmFinancialInfo
             End If
             Return False
         End If
-        If strPercentCoverage2 <> String.Empty AndAlso (CDbl(strPercentCoverage2) <= 0 Or CDbl(strPercentCoverage2) > 100) Then
+        If strPercentCoverage2 <> String.Empty AndAlso (CDbl(Replace(strPercentCoverage2, "%", "")) <= 0 Or CDbl(Replace(strPercentCoverage2, "%", "")) > 100) Then
             mcMisc.ShowMessageBox("Please enter a value greater than 0 and less than or equal to 100%", MsgBoxStyle.Question, "GalraNo")
             sprInfo.SetActiveCell(2, 15)
             sprInfo.Focus()
@@ -611,7 +611,7 @@ Partial Friend Class frmFinancialInfo
 
         nResult = mcMisc.Process(mcODBC.DBLoadArray(mcTrans, alData, nNoOfItem, nNoOfRows, Nothing))
         ' Takes new_benefit from the first returned row.
-        msBenefitInfo = alData(1, 1)
+        If nNoOfRows > 0 Then msBenefitInfo = alData(1, 1)
     End Sub
 
 #End Region
