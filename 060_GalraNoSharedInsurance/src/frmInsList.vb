@@ -221,6 +221,7 @@ Friend Class frmInsList
     Private msOriginalPayerId As String
     Private msOriginalEmployerPayerId As String
     Private msPayerName As String
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
 
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
 
@@ -421,6 +422,7 @@ Friend Class frmInsList
 				Case ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModePerson
 					SQL(SQLCallTypes.ngRemovePersonPayer)
 				Case ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModeEmployer
+					ToggleHideIndicator()
 					SQL(SQLCallTypes.ngRemoveEmployer)
 			End Select
 		End If
@@ -435,7 +437,14 @@ Friend Class frmInsList
 		If KeyAscii = 13 Then
 			With mclstRelations
 				If .ListIndex <> - 1 Then
-					If .ItemLevel(.ListIndex) = 1 Then OpenInsMaint()
+					If .ItemLevel(.ListIndex) = 1 Then
+						If (mbDirty) Then
+							SQL(SQLCallTypes.ngSaveNotAvailPayer)
+							mbDirty = False
+						End If
+						OpenInsMaint()
+						SQL(SQLCallTypes.ngGetNotAvailPayer)
+					End If
 				End If
 			End With
 		End If
@@ -1024,7 +1033,7 @@ PROC_ERR:
                 .ITEM(PopUpConstants.PUDemote).Enabled = bIsAnInsuranceRowSelected And mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)
             Else
                 .AddItem("&Open Insurance Information...", 0, False, mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure)) ''Is not settable
-                .AddItem("&Hide Insurance", Nothing, True, True, True) ''Is Checked
+                .AddItem("&Hide Insurance", PopUpConstants.PURemoveInsurance, True, True, True) ''Is Checked
 
                 If mclstRelations.ListIndex <> -1 Then
 
@@ -1253,7 +1262,7 @@ PROC_ERR:
             End If
             ' When the payer lookup was cancelled, the row is selected again, its picture cleared
             ' and delete_ind set back to 'N'.
-            If Not mbReplaceInsurance Then
+            If Not mbReplaceInsurance AndAlso Not (TypeOf (mclstRelations.CellPicture(iSelectedIndex, PayersListColumns.HIDDEN_COL)) Is MITAREXListBox.MITAREXNullImage) Then
                 mclstRelations.ListIndex = iSelectedIndex
                 ToggleHideIndicator()
                 SQL(SQLCallTypes.ngRemoveEmployer)
@@ -1332,7 +1341,9 @@ PROC_ERR:
         lstRelations.DragIcon = pDrag
 
         With Me
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(imgIns.Image, System.Drawing.Bitmap).GetHicon)
+            Dim hIcon As IntPtr = CType(imgIns.Image, System.Drawing.Bitmap).GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
             'UPGRADE_NOTE: Can't find #Min member Y. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="52BFCAF2-E103-4F49-8A3C-4D54FAB0F149"'
             fMinWidth = VB6.PixelsToTwipsX(.Width)
             'UPGRADE_NOTE: Can't find #Min member X. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="52BFCAF2-E103-4F49-8A3C-4D54FAB0F149"'
