@@ -618,6 +618,8 @@ Trap:
             .AddItem("&Select", MITAREXPopupMenuList.MenuItemSelect, True, True)
         End With
     End Sub
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub FormUseObjects()
         Images.MITAREXImages.SetupCommandButton(cmdClear)
         Images.MITAREXImages.SetupCommandButton(cmdClose)
@@ -627,8 +629,11 @@ Trap:
         Images.MITAREXImages.SetupImage(pSortDesc, "LISTSORTDESC")
 
         Images.MITAREXImages.SetupImage(imgEncounter, "BCBS")
-        Me.Icon = System.Drawing.Icon.FromHandle( _
-        CType(imgEncounter.Image, System.Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgEncounter.Image, System.Drawing.Bitmap).GetHicon()
+        Using oTempIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oTempIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
     End Sub
 
     Private Sub SetupControls()
