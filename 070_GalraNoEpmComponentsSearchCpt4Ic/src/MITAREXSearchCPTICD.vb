@@ -77,9 +77,8 @@ Public Class MITAREXSearchCPTICD
         ' Registration brackets the dialog, and the unregister runs only if the form's Go returns.
         mcPlaybook.MMRegObject(Me)
         Select Case mlGoMode
-            ' SIM mode is not in this list, so Go with mmModeGetSIMCode reaches Case Else and
-            ' opens no dialog.
-            Case mmGoModes.mmModeDataSearchOpen, mmGoModes.mmModeGetCPT4Code, mmGoModes.mmModeGetICD9Code, mmGoModes.mmModeGetFormularyProvider, mmGoModes.mmModeGetReasonCode
+            ' SIM mode is in this list, so Go with mmModeGetSIMCode opens the dialog.
+            Case mmGoModes.mmModeDataSearchOpen, mmGoModes.mmModeGetCPT4Code, mmGoModes.mmModeGetICD9Code, mmGoModes.mmModeGetSIMCode, mmGoModes.mmModeGetFormularyProvider, mmGoModes.mmModeGetReasonCode
                 ' Mode is held here and pushed to the form only at this point.
                 mfrmDataSearch.Mode = mlGoMode
                 mfrmDataSearch.Go()
