@@ -3,6 +3,7 @@ Imports GalraNo.Epm.Components.Playbook
 Imports GalraNo.Epm.Components.Search.Search
 Imports GalraNo.Epm.Components.Images
 Imports GalraNo.Epm.Components.Misc
+Imports System.Runtime.InteropServices
 
 
 Friend Class frmDataSearch
@@ -264,6 +265,19 @@ Friend Class frmDataSearch
         End With
     End Sub
 
+    <DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
+    Private Function IconFromImage(ByVal oImage As Image) As System.Drawing.Icon
+        Dim hIcon As IntPtr = CType(oImage, Bitmap).GetHicon()
+        Try
+            Return CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        Finally
+            DestroyIcon(hIcon)
+        End Try
+    End Function
+
     Private Sub InitForm()
         MITAREXImages.SetupCommandButton(cmdClose, "")
         MITAREXImages.SetupImage(imgHide, "LISTHIDE")
@@ -274,23 +288,23 @@ Friend Class frmDataSearch
             Case MITAREXSearchCPTICD.CodeListConstants.mmICD9
                 Text = "ICD-CM Code Search"
                 MITAREXImages.SetupImage(imgForm, "DOCTORBAG")
-                Icon = Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon())
+                Icon = IconFromImage(imgForm.Image)
             Case MITAREXSearchCPTICD.CodeListConstants.mmCPT4
                 Text = "CPT4 Code Search"
                 MITAREXImages.SetupImage(imgForm, "NEEDLE")
-                Icon = Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon())
+                Icon = IconFromImage(imgForm.Image)
             Case MITAREXSearchCPTICD.CodeListConstants.mmSIM
                 Text = "SIM Code Search"
                 MITAREXImages.SetupImage(imgForm, "SIMMAINT")
-                Icon = Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon())
+                Icon = IconFromImage(imgForm.Image)
             Case MITAREXSearchCPTICD.CodeListConstants.mmReasonCode
                 Text = "Reason Code Search"
                 MITAREXImages.SetupImage(imgForm, "REASONCODELIB")
-                Icon = Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon())
+                Icon = IconFromImage(imgForm.Image)
             Case MITAREXSearchCPTICD.CodeListConstants.mmFormularyProvider
                 Text = "Formulary Provider Search"
                 MITAREXImages.SetupImage(imgForm, "SIMMAINT")
-                Icon = Icon.FromHandle(CType(imgForm.Image, Bitmap).GetHicon())
+                Icon = IconFromImage(imgForm.Image)
                 ' The sizes are in VB6 twips, 1440 per inch. At 96 DPI, 6845 twips is 6845 * 96 /
                 ' 1440 ≈ 456 pixels. The formulary layout is wider, hides Close and moves OK and
                 ' Cancel into its place.
@@ -474,7 +488,7 @@ Friend Class frmDataSearch
                         .TransColumns = "service_item_id, description"
                         ' Doubling single quotes keeps a quote inside the practice ID from ending
                         ' the SQL string literal.
-                        .TransWhereBase = "WHERE (service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y' AND service_item_mstr.eff_date  <= '" & sCurrentDate & "' AND service_item_mstr.exp_date >= '" & sCurrentDate & "') AND (pm.practice_id = '" & Replace(msPracticeID, "'", "''") & "' AND pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
+                        .TransWhereBase = "WHERE ((service_item_mstr.delete_ind IS NULL OR service_item_mstr.delete_ind <> 'Y') AND service_item_mstr.eff_date  <= '" & sCurrentDate & "' AND service_item_mstr.exp_date >= '" & sCurrentDate & "') AND (pm.practice_id = '" & Replace(msPracticeID, "'", "''") & "' AND pm.service_item_lib_id = service_item_mstr.service_item_lib_id )"
                         .SearchColumn = 0
                         .Columns = 2
 
