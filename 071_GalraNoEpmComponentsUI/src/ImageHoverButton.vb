@@ -32,6 +32,7 @@ Public Class ImageHoverButton
 		End Get
 		Set(ByVal value As Font)
 			mfnt = value
+			Me.Invalidate()
 		End Set
 	End Property
 	Public Overloads Property ForeColor() As Color
@@ -68,7 +69,9 @@ Public Class ImageHoverButton
 			' centred text shifts 1 pixel left and 2 down.
 			rectText.Location = New Point(miOffsetX, miOffsetY)
 
-			pe.Graphics.DrawString(mtext, mfnt, New SolidBrush(mclrFore), rectText, mformat)
+			Using brText As New SolidBrush(mclrFore)
+				pe.Graphics.DrawString(mtext, mfnt, brText, rectText, mformat)
+			End Using
 
 		End If
 		If Me.ImageForeground IsNot Nothing Then
@@ -149,6 +152,7 @@ Public Class ImageHoverButton
 		End Get
 		Set(ByVal value As Image)
 			mimgForeground = value
+			Me.Invalidate()
 
 		End Set
 	End Property
@@ -159,6 +163,7 @@ Public Class ImageHoverButton
 		End Get
 		Set(ByVal value As String)
 			mtext = value
+			Me.Invalidate()
 		End Set
 	End Property
 	Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
