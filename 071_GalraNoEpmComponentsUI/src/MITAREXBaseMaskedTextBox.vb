@@ -58,5 +58,6 @@ Public Class MITAREXBaseMaskedTextBox
     Catch
       mbDoingTextChanged = False
     End Try
+    mbDoingTextChanged = False
   End Sub
 End Class
