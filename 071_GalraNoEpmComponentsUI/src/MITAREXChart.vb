@@ -60,6 +60,7 @@ Public Class MITAREXChart
 	End Enum
 	Private mafAxisY As AxisFormat = AxisFormat.None
 	Private mafAxisX As AxisFormat = AxisFormat.None
+	Private msAxisXFormat As String
 
 	Private msRowLabel As String
 
@@ -216,17 +217,17 @@ Public Class MITAREXChart
 		Set(ByVal Value As Integer)
 
 			miRow = Value
-			' This grows the table to at least Value rows and never removes rows. The Data setter
+			' This grows the table until a row exists at index Value and never removes rows. The Data setter
 			' indexes Rows(Row), which needs a row at that index.
-			Do While mdt.Rows.Count < Value
+			Do While mdt.Rows.Count <= Value
                 RowExtracted()
             Loop
 		End Set
     End Property 'Row
     ''' <summary>
     ''' Each pass adds one Double column, one Series, and then one DataPoint to every series,
-    ''' including the new one. Growing from 0 to 2 columns leaves the first series with 2 points and
-    ''' the second with 1.
+    ''' including the new one. The new series is then topped up so every series holds one point
+    ''' per column.
     ''' </summary>
     Private Sub ColumnCountExtracted(value As Integer)
         Dim objSeries As Series
@@ -241,6 +242,10 @@ Public Class MITAREXChart
                 objDataPoint = New DataPoint(mChart)
                 objSeries.DataPoints.Add(objDataPoint)
             Next
+            objSeries = Plot.SeriesCollection(Plot.SeriesCollection.Count - 1)
+            Do While objSeries.DataPoints.Count < mdt.Columns.Count
+                objSeries.DataPoints.Add(New DataPoint(mChart))
+            Loop
             objSeries = Nothing
         Loop
 
@@ -252,7 +257,10 @@ Public Class MITAREXChart
         Set(ByVal Value As Integer)
             ' Same rule as RowCount: a count no larger than the current one drops all columns, and
             ' ColumnCountExtracted then rebuilds them. Names restart at "0".
-            If Value <= mdt.Columns.Count Then mdt.Columns.Clear()
+            If Value <= mdt.Columns.Count Then
+                mdt.Columns.Clear()
+                Plot.SeriesCollection.Clear()
+            End If
             ColumnCountExtracted(Value)
  
         End Set
@@ -265,9 +273,9 @@ Public Class MITAREXChart
 		End Get
         Set(ByVal Value As Integer)
             miColumn = Value
-            ' Setting the current column also grows the table to at least that many columns. It
+            ' Setting the current column also grows the table until a column exists at that index. It
             ' never removes any.
-            ColumnCountExtracted(Value)
+            ColumnCountExtracted(Value + 1)
         End Set
 	End Property
 	<System.ComponentModel.Browsable(False), ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)> Public Property ColumnLabelCount() As Integer
@@ -315,13 +323,16 @@ Public Class MITAREXChart
 			Return mafAxisX
 		End Get
 		Set(ByVal Value As MITAREXChart.AxisFormat)
-			mafAxisX = Value
 			If Value = AxisFormat.Currency Then
-				' Only Currency changes the format. None or Number keeps whatever format string is
-				' already there. With "$#,###,###,00.##", 1234.5 shows as "$1,234.5" and 5 as
+				If mafAxisX <> AxisFormat.Currency Then msAxisXFormat = chrt.Axis.X.Labels.ItemFormatString
+				' Leaving Currency puts back the format string that was in place before it. With
+				' "$#,###,###,00.##", 1234.5 shows as "$1,234.5" and 5 as
 				' "$05".
 				chrt.Axis.X.Labels.ItemFormatString = "<DATA_VALUE:$#,###,###,00.##>"
+			ElseIf mafAxisX = AxisFormat.Currency Then
+				chrt.Axis.X.Labels.ItemFormatString = msAxisXFormat
 			End If
+			mafAxisX = Value
 		End Set
 	End Property 'FormatAxisX
 
@@ -419,7 +430,8 @@ Public Class MITAREXChart
 
         If Me.ParentForm IsNot Nothing Then
             Dim x = Me.ParentForm.ClientRectangle
-            If x.Bottom < Me.Bottom Then iBottom = Me.ParentForm.ClientRectangle.Bottom
+            Dim iFormBottom As Integer = Me.PointToClient(Me.ParentForm.PointToScreen(New Point(0, x.Bottom))).Y
+            If iFormBottom < iBottom Then iBottom = iFormBottom
         End If
         ' With the default height 516 and a link height of 13, Top becomes 500.
         llPrint.Top = iBottom - llPrint.Height - 3
@@ -530,6 +542,7 @@ Public Class MITAREXChart
 				mclrBrush = Value
                 ' A fresh brush is made whenever the color changes, so the color and the brush
                 ' stay matched.
+                mBrsh.Dispose()
                 mBrsh = New System.Drawing.SolidBrush(Value)
             End Set
 		End Property 'BrushColor
