@@ -421,7 +421,7 @@ Partial Public Class MITAREXComboEx
 	'''<returns>Color</returns>
 	Public Shadows Property BackColor() As Color
 		Get
-			Return AsCombo.DisplayLayout.Appearance.BackColor
+			Return AsCombo.Appearance.BackColor
 		End Get
 		Set(ByVal Value As Color)
 			' ActiveCombo is always ActiveCombo with no regard to state 
