@@ -277,7 +277,7 @@ Partial Public Class MITAREXComboEx
             ByVal Value As Boolean)
             AsCombo.DisplayLayout.Bands(0).Columns("CheckBox").Hidden = Not Value
             AsCombo.DisplayLayout.Bands(0).Columns("CheckBox").Width = 12
-            AsCombo.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
+            If Value Then AsCombo.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
 
             mgrid.DisplayLayout.Bands(0).Columns("CheckBox").Hidden = Not Value
             mgrid.DisplayLayout.Bands(0).Columns("CheckBox").Width = 12
@@ -646,7 +646,7 @@ Partial Public Class MITAREXComboEx
 
         ' The selection at open time is remembered so that AfterCloseUp can detect a re-pick
         ' of the same row. CShort throws OverflowException for a row index above 32767.
-        If Not mcbo.SelectedRow Is Nothing Then mshtPrevSelIndex = CShort(mcbo.SelectedRow.Index)
+        If Not mcbo.SelectedRow Is Nothing Then mshtPrevSelIndex = CShort(mcbo.SelectedRow.Index) Else mshtPrevSelIndex = -1
         mcbo.DisplayLayout.PerformAutoResizeColumns(False, PerformAutoSizeType.VisibleRows)
 
         Dim bProcessed As Boolean = mbProcessed
