@@ -46,7 +46,7 @@ Partial Public Class MITAREXComboEx
 
         bDone = False
         ' A list with more than 10 rows shows 10 rows, and a grouped list with 10 rows or
-        ' fewer shows 5; in both cases the grid only gets a horizontal scroll bar and loses 10
+        ' fewer shows 5; in both cases the grid gets both scroll bars and loses 10
         ' px of height further down.
         If iCnt > 10 Or mgrid.DisplayLayout.Bands.Count > 1 Then
             If iCnt > 10 Then
@@ -55,7 +55,7 @@ Partial Public Class MITAREXComboEx
                 iCnt = 5
             End If
             bDone = True
-            mgrid.DisplayLayout.Scrollbars = Scrollbars.Horizontal
+            mgrid.DisplayLayout.Scrollbars = Scrollbars.Both
         Else
             mgrid.DisplayLayout.Scrollbars = Scrollbars.Default
         End If
@@ -68,6 +68,10 @@ Partial Public Class MITAREXComboEx
             If iCnt < 10 Then mgrid.Height += 3
         End If
 
+        If Not mfrmGrid Is Nothing Then
+            mfrmGrid.Controls.Remove(mgrid)
+            mfrmGrid.Dispose()
+        End If
         mfrmGrid = New Form
         With mfrmGrid
             .StartPosition = FormStartPosition.Manual
@@ -227,7 +231,7 @@ Partial Public Class MITAREXComboEx
                             End If
                         Next
 
-                        If UGR.ChildBands Is Nothing = True Then mcbo.Text = Nothing
+                        If Not UGR Is Nothing AndAlso UGR.ChildBands Is Nothing = True Then mcbo.Text = Nothing
                     End If
                 Next
                 If coll.Count > 0 Then
@@ -522,7 +526,7 @@ Partial Public Class MITAREXComboEx
                             Next
                             If isAdded = False Then
                                 If mcbo.Text.Length > 0 Then mcbo.Text &= msSeparator
-                                collSelected.Add(mgrid.ActiveRow.Cells("Text").Text, CStr(collSelected.Count), Nothing, Nothing)
+                                collSelected.Add(mgrid.ActiveRow.Cells("Text").Text, Nothing, Nothing, Nothing)
                             End If
                         End If
                         SelectCboRow(mgrid.ActiveRow, True)
@@ -567,7 +571,7 @@ Partial Public Class MITAREXComboEx
                                         End If
                                     Next
                                     If isAdded = False Then
-                                        collSelected.Add(myChildRow.Cells("Text").Text, CStr(collSelected.Count), Nothing, Nothing)
+                                        collSelected.Add(myChildRow.Cells("Text").Text, Nothing, Nothing, Nothing)
                                     End If
                                 End If
                                 SelectCboRow(myChildRow, True)
