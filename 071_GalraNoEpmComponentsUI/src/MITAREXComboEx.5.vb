@@ -204,7 +204,7 @@ Partial Public Class MITAREXComboEx
                 ' Tabs become spaces, and the flag keeps this assignment from re-entering the
                 ' handler.
                 mcbo.Text = mcbo.Text.Replace(vbTab, " ")
-            Catch
+            Finally
                 mbDoingTextChanged = False
             End Try
         End If
@@ -510,15 +510,15 @@ Partial Public Class MITAREXComboEx
                             Dim bFoundFirstMatchingFirstChar As Boolean = False
                             If .ActiveRow IsNot Nothing Then
                                 If .ActiveRow.ParentRow IsNot Nothing Then 'childRow
-                                    If .ActiveRow.Index + 1 < .ActiveRow.ParentRow.ChildBands(0).Rows.Count - 1 Then
+                                    If .ActiveRow.Index + 1 <= .ActiveRow.ParentRow.ChildBands(0).Rows.Count - 1 Then
                                         ' The search starts after the active row. For each
                                         ' top-level row its children are tried before the row
                                         ' itself.
                                         For ctrParentIndx As Integer = .ActiveRow.ParentRow.Index To mgrid.Rows.Count - 1
-                                            For ctrRowIndex As Integer = .ActiveRow.Index + 1 To mgrid.Rows(ctrParentIndx).ChildBands(0).Rows.Count - 1
-                                                ' The pattern is the key name followed by "*", so
-                                                ' key A matches texts starting with "A".
-                                                If (mgrid.Rows(ctrParentIndx).ChildBands(0).Rows(ctrRowIndex).Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                            For ctrRowIndex As Integer = If(ctrParentIndx = .ActiveRow.ParentRow.Index, .ActiveRow.Index + 1, 0) To mgrid.Rows(ctrParentIndx).ChildBands(0).Rows.Count - 1
+                                                ' The pattern is the key's character followed by "*",
+                                                ' so key A matches texts starting with "A".
+                                                If (mgrid.Rows(ctrParentIndx).ChildBands(0).Rows(ctrRowIndex).Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                     .ActiveRow = mgrid.Rows(ctrParentIndx).ChildBands(0).Rows(ctrRowIndex)
                                                     bFoundFirstMatchingFirstChar = True
                                                     Exit For
@@ -527,7 +527,7 @@ Partial Public Class MITAREXComboEx
                                             If bFoundFirstMatchingFirstChar Then
                                                 Exit For
                                             End If
-                                            If (.Rows(ctrParentIndx).Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                            If (.Rows(ctrParentIndx).Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                 bFoundFirstMatchingFirstChar = True
                                                 .ActiveRow = .Rows(ctrParentIndx)
                                                 Exit For
@@ -538,7 +538,7 @@ Partial Public Class MITAREXComboEx
                                             For ctxParentIndx As Integer = .ActiveRow.ParentRow.Index + 1 To mgrid.Rows.Count - 1
                                                 If Not IsNothing(.Rows(ctxParentIndx).ChildBands) Then
                                                     For Each row As UltraGridRow In .Rows(ctxParentIndx).ChildBands(0).Rows
-                                                        If (row.Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                                        If (row.Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                             .ActiveRow = row
                                                             bFoundFirstMatchingFirstChar = True
                                                             Exit For
@@ -548,7 +548,7 @@ Partial Public Class MITAREXComboEx
                                                 If bFoundFirstMatchingFirstChar Then
                                                     Exit For
                                                 End If
-                                                If (.Rows(ctxParentIndx).Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                                If (.Rows(ctxParentIndx).Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                     .ActiveRow = .Rows(ctxParentIndx)
                                                     bFoundFirstMatchingFirstChar = True
                                                     Exit For
@@ -561,16 +561,17 @@ Partial Public Class MITAREXComboEx
                                         For ctxParentIndx As Integer = .ActiveRow.Index + 1 To mgrid.Rows.Count - 1
                                             If Not IsNothing(.Rows(ctxParentIndx).ChildBands) Then
                                                 For Each row As UltraGridRow In .Rows(ctxParentIndx).ChildBands(0).Rows
-                                                    If (row.Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                                    If (row.Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                         .ActiveRow = row
                                                         bFoundFirstMatchingFirstChar = True
+                                                        Exit For
                                                     End If
                                                 Next
                                             End If
                                             If bFoundFirstMatchingFirstChar Then
                                                 Exit For
                                             End If
-                                            If (.Rows(ctxParentIndx).Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                            If (.Rows(ctxParentIndx).Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                 .ActiveRow = .Rows(ctxParentIndx)
                                                 bFoundFirstMatchingFirstChar = True
                                                 Exit For
@@ -585,7 +586,7 @@ Partial Public Class MITAREXComboEx
                                 For Each row As UltraGridRow In .Rows
                                     If Not IsNothing(row.ChildBands) Then
                                         For Each row1 As UltraGridRow In row.ChildBands(0).Rows
-                                            If (row1.Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                            If (row1.Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                                 .ActiveRow = row1
                                                 bFoundFirstMatchingFirstChar = True
                                                 Exit For
@@ -595,7 +596,7 @@ Partial Public Class MITAREXComboEx
                                     If bFoundFirstMatchingFirstChar Then
                                         Exit For
                                     End If
-                                    If (row.Cells("Text").Text Like (e.KeyData.ToString() & "*")) Then
+                                    If (row.Cells("Text").Text Like (ChrW(CInt(e.KeyCode)) & "*")) Then
                                         .ActiveRow = row
                                         Exit For
                                     End If
