@@ -437,6 +437,7 @@ Public Class NGComboExImageCollection
 
 	Public Sub Clear()
 		mhtItems.Clear()
+		MyBase.Clear()
 		miTotalCount = -1
 	End Sub
 
@@ -446,7 +447,7 @@ Public Class NGComboExImageCollection
 
 	Public ReadOnly Property Count() As Integer
 		Get
-			Return mhtItems.Count
+			Return MyBase.Count
 		End Get
 	End Property
 
