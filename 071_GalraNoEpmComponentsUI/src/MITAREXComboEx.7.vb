@@ -262,15 +262,8 @@ Partial Public Class MITAREXComboEx
 
                 Dim row As Infragistics.Win.UltraWinGrid.UltraGridRow
 
-                If Index > -1 Then
-
-
-                    row = mcbo.GetRowByKey(miTotalCount.ToString, mcbo.mgrid.DisplayLayout)
-
-                Else
-                    ' An appended item's grid row sits at position miTotalCount.
-                    row = mcbo.mgrid.DisplayLayout.Rows(miTotalCount)
-                End If
+                ' The new item's grid row is found by its key, whether it was inserted or appended.
+                row = mcbo.GetRowByKey(drRow.Item("Key").ToString, mcbo.mgrid.DisplayLayout)
 
                 If Not row Is Nothing Then
                     row.Appearance.Image = img
@@ -307,8 +300,8 @@ Partial Public Class MITAREXComboEx
                         Exit Sub
                     End If
 
-                    ' The grid row's position, not Index, is where the dictionary shift starts.
-                    i = row.Index
+                    ' Index, not the grid row's position, is where the dictionary shift starts.
+                    i = Index
                     iCount = 0
                     ' Removing inside For Each is followed at once by Exit For, because the
                     ' enumerator must not advance over a changed collection. The same applies to
