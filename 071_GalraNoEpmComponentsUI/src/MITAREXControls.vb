@@ -33,7 +33,7 @@ Public Class MITAREXPanel
         ' included.
         If Me.mbShowBackground Then MyBase.OnPaint(e)
 
-        If PictureAnimationEnabled = True Then
+        If PictureAnimationEnabled = True AndAlso Me.malImages.Count > 0 Then
 
             ' Allowed only because SupportsTransparentBackColor is set in New. Without that style,
             ' Control rejects a transparent BackColor.
@@ -223,6 +223,7 @@ Public Class MITAREXPanel
             mbPictureAnimationEnabled = Value
 
             If Value Then
+                If mgraphics IsNot Nothing Then mgraphics.Dispose()
                 mgraphics = Me.CreateGraphics
             End If
 
@@ -257,6 +258,9 @@ Public Class MITAREXPanel
             ' A 400 px strip with 4 frames gives 100 px slices, each cut from x = i * 100.
             iImgWidth = mimgAnimated.Width / Value
 
+            For Each oOld As Bitmap In malImages
+                oOld.Dispose()
+            Next
             malImages.Clear()
             'create list of images
             For i = 0 To Value - 1
@@ -301,6 +305,7 @@ Public Class MITAREXPanel
         End Get
         Set(ByVal Value As Boolean)
             mbPictureUseMask = Value
+            If Not Value Then Exit Property
 
             If mclrPictureMaskColor = Color.Empty Then Exit Property
             If Me.malImages.Count <= 0 Then Exit Property
