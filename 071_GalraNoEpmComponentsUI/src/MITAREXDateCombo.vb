@@ -273,7 +273,7 @@ Public Class MITAREXDateCombo
                 mtxtDate.BackColor = Color.FromArgb(255, Value)
                 MyBase.BackColor = mtxtDate.BackColor
             End If
-            mclrEnabled = mtxtDate.BackColor
+            mclrEnabled = Color.FromArgb(255, Value)
         End Set
     End Property
 
@@ -456,6 +456,7 @@ Public Class MITAREXDateCombo
     Private Sub mtxtDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtxtDate.Validated
         If mtxtDate.Text.Length > 0 Then
             If mtxtDate.Text.Equals("  /  /") Then Exit Sub
+            If mtxtDate.Text.Equals("  -  -") Then Exit Sub
             ' Rewrites the text from the parsed value in the standard format. Setting ContextDate
             ' then raises ContextDateChange.
             mtxtDate.Text = mdtValue.ToString(DATE_FORMAT)
