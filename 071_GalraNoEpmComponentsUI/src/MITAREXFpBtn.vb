@@ -44,15 +44,18 @@ Public Class MITAREXFpBtn
 
 	''' <summary>
 	''' A copy of the assigned image is stored, so the getter returns that copy and not the object
-	''' passed in. Nothing clears it. Until the first assignment the image is a 1x1 bitmap.
+	''' passed in. Until the first assignment, and again after Nothing is assigned, the image is a
+	''' 1x1 bitmap.
 	''' </summary>
 	Public Overloads Property Image() As System.Drawing.Image
 		Get
 			Return moImageBitmap
 		End Get
 		Set(ByVal Value As System.Drawing.Image)
+			Dim oldBitmap As Bitmap = moImageBitmap
 			If Value Is Nothing Then
-				moImageBitmap = Nothing
+				moImageBitmap = New Bitmap(1, 1)
+				mbImageIsBigger = False
 			Else
 				' Size is compared only at assignment; resizing the button later does not update
 				' mbImageIsBigger.
@@ -62,6 +65,12 @@ Public Class MITAREXFpBtn
 					mbImageIsBigger = False
 				End If
 				moImageBitmap = New Bitmap(Value)
+			End If
+			If MyBase.Image Is oldBitmap Then
+				MyBase.Image = moImageBitmap
+			End If
+			If oldBitmap IsNot Nothing Then
+				oldBitmap.Dispose()
 			End If
 		End Set
 	End Property
@@ -126,7 +135,9 @@ Public Class MITAREXFpBtn
 				'デフォルト色で描画
 				Dim rect As Rectangle
 				rect = New Rectangle(0, 0, Me.Width, Me.Height)
-				pe.Graphics.FillRectangle(New SolidBrush(MyBase.BackColor), rect)
+				Using br As New SolidBrush(MyBase.BackColor)
+					pe.Graphics.FillRectangle(br, rect)
+				End Using
 
 				If (Me.FlatStyle = System.Windows.Forms.FlatStyle.Standard OrElse Me.FlatStyle = System.Windows.Forms.FlatStyle.System) = True _
 				 OrElse mbMouseOver = True Then
@@ -180,7 +191,7 @@ Public Class MITAREXFpBtn
 
 				Const lBorderWidth As Integer = 2
 
-				Dim img As New System.Drawing.Imaging.ImageAttributes()
+				Using img As New System.Drawing.Imaging.ImageAttributes()
 
 				Dim bmp As Bitmap = moImageBitmap
 				Dim sf As StringFormat = StringFormat.GenericTypographic
@@ -214,7 +225,7 @@ Public Class MITAREXFpBtn
 
 				' 画像の描画
 				pe.Graphics.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
-				pe.Graphics.DrawImage(bmp, rect)
+				pe.Graphics.DrawImage(bmp, rect, 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, img)
 
 				If msText.Length > 0 Then
 					' 代替テキストが設定されている場合
@@ -229,6 +240,7 @@ Public Class MITAREXFpBtn
 					' Text is always drawn in black, whatever ForeColor is set.
 					pe.Graphics.DrawString(msText, MyBase.Font, Brushes.Black, rectText, sf)
 				End If
+				End Using
 			Else
 				'デフォルトのImage描画処理に任せる
 				MyBase.Text = msText
