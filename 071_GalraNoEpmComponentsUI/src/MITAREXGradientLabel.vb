@@ -27,6 +27,7 @@ Public Class MITAREXGradientLabel
         b = New LinearGradientBrush(ClientRectangle, mclr1, mclr2, 2.0F, False)
 
         e.Graphics.FillRectangle(b, ClientRectangle)
+        b.Dispose()
 
         Dim sf As StringFormat = StringFormat.GenericTypographic
         sf.LineAlignment = StringAlignment.Center
@@ -44,6 +45,7 @@ Public Class MITAREXGradientLabel
         Dim sb As SolidBrush = New SolidBrush(Me.ForeColor)
 
         e.Graphics.DrawString(Text, Me.Font, sb, ClientRectangle, sf)
+        sb.Dispose()
 
     End Sub
 
