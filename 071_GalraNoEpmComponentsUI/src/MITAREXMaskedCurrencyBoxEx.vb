@@ -124,6 +124,7 @@ Public Class MITAREXMaskedCurrencyBoxEx
             RaiseEvent ClickEvent(Me, e)
 
         Catch
+            Throw
         End Try
 
     End Sub
@@ -210,7 +211,7 @@ Public Class MITAREXMaskedCurrencyBoxEx
 
             ' A second decimal point is refused unless the existing one lies within the selection.
             ' With "$12.50" fully selected the key is allowed; with the caret at 0 it is refused.
-            If piDot >= 0 AndAlso (piDot < Me.SelectionStart OrElse piDot > Me.SelectionStart + MyBase.SelectionLength) Then
+            If piDot >= 0 AndAlso (piDot < Me.SelectionStart OrElse piDot >= Me.SelectionStart + MyBase.SelectionLength) Then
 
                 mbDoKeyPress = False
                 Return
@@ -274,17 +275,11 @@ Public Class MITAREXMaskedCurrencyBoxEx
             ' with a length of 6, so it is cut back to "$1.23".
             If TextLength > 3 AndAlso Text.IndexOf(".") >= 0 AndAlso Text.IndexOf(".") < TextLength - 3 Then
                 'Some one is typing data after the decimal point. Truncate from the right of the decimal point.
-                If Val(Me.RawData) < 0 Then
-                    Text = Text.Substring(0, Text.IndexOf(".") + 4)
-                    SelectionStart = TextLength
-                    ' Finally still runs after Exit Sub and clears the flag. The flag also stops
-                    ' the Text assignment above from re-entering.
-                    Exit Sub
-                Else
-                    Text = Text.Substring(0, Text.IndexOf(".") + 3)
-                    SelectionStart = TextLength
-                    Exit Sub
-                End If
+                Text = Text.Substring(0, Text.IndexOf(".") + 3)
+                SelectionStart = TextLength
+                ' Finally still runs after Exit Sub and clears the flag. The flag also stops
+                ' the Text assignment above from re-entering.
+                Exit Sub
             ElseIf Me.TextLength <= 0 Then
                 Me.Text = "$0.00"
             End If
