@@ -119,7 +119,7 @@ Public Class MITAREXMaskedDoubleBoxEx
             If mbProcessing Then Exit Sub
             RaiseEvent ClickEvent(Me, e)
         Catch
-
+            Throw
         End Try
     End Sub
 
@@ -169,13 +169,13 @@ Public Class MITAREXMaskedDoubleBoxEx
 
             ' Fractions below one are kept out of the CInt check because CInt rounds them. For
             ' example, 0.4 would give 0 and be blanked.
-            If CDbl(Text) >= 0.001 And CDbl(Text) <= 0.999 Then
+            If CDbl(Text) > 0 And CDbl(Text) <= 0.999 Then
                 RawData = Text
             Else
                 RawData = Text
-                ' Any value that rounds to zero is shown blank. Text that CDbl or CInt cannot
+                ' Any value that rounds to zero is shown blank. Text that CDbl cannot
                 ' convert throws and lands in the Catch.
-                If RawData.Length = 0 OrElse CInt(RawData) = 0 Then
+                If RawData.Length = 0 OrElse Math.Round(CDbl(RawData)) = 0 Then
                     Text = String.Empty
                 End If
             End If
@@ -212,7 +212,7 @@ Public Class MITAREXMaskedDoubleBoxEx
             DecimalPosition = Me.Text.IndexOf(".")
             ' A second point is rejected when the existing one lies before the selection start
             ' or past its end.
-            If DecimalPosition >= 0 AndAlso (DecimalPosition < Me.SelectionStart OrElse DecimalPosition > Me.SelectionStart + Me.SelectionLength) Then
+            If DecimalPosition >= 0 AndAlso (DecimalPosition < Me.SelectionStart OrElse DecimalPosition >= Me.SelectionStart + Me.SelectionLength) Then
                 mbDoKeyPress = False
                 Exit Sub
             End If
