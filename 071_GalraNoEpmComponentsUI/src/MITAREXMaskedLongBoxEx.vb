@@ -130,7 +130,7 @@ Public Class MITAREXMaskedLongBoxEx
             If mbProcessing Then Exit Sub
             RaiseEvent ClickEvent(Me, e)
         Catch
-
+            Throw
         End Try
     End Sub
 
@@ -165,7 +165,7 @@ Public Class MITAREXMaskedLongBoxEx
             ' such as "99999999999" fails TryParse, then CInt throws and the Catch blanks the
             ' box.
             RawData = Text
-            If RawData.Length = 0 OrElse CInt(RawData) = 0 Then
+            If RawData.Length = 0 OrElse (CInt(RawData) = 0 AndAlso Not mbShowZero) Then
                 Text = String.Empty
             End If
 
