@@ -343,9 +343,9 @@ Public Class MITAREXMaskedNumericBoxEx
     ' before the range checks read it.
     Call DoShowZeroCheck()
 
-    ' Blank text counts as out of range. Without a handler, a message box appears and the box is
+    ' When ShowZero is True, blank text counts as out of range. Without a handler, a message box appears and the box is
     ' filled with MaxValue as text; the default gives "1.67E+308".
-    If String.IsNullOrEmpty(txtMaskedTextBoxEx.Text.Trim) Then
+    If mbShowZero AndAlso String.IsNullOrEmpty(txtMaskedTextBoxEx.Text.Trim) Then
       bValInRange = False
       If mbOutOfRangeHandled = False Then
         MessageBox.Show("Incorrect MaxValue value.", "Invalid Control Property", MessageBoxButtons.OK, MessageBoxIcon.Error)
