@@ -304,9 +304,8 @@ Public Class MITAREXMonthCal
             ' makes those nested calls skip SelChange and leave mdPreviousDate alone, so only the
             ' day the user reached counts as the previous date.
             mbRefreshingCalendar = True
-            ' Date.Parse reads this month-first string with the current culture, so that culture
-            ' must accept month/day/year order.
-            activeDayDate = Date.Parse("12/31/" & e.Day.Date.Year.ToString)
+            ' The year's last day is built from its parts, so no culture date order is involved.
+            activeDayDate = New Date(e.Day.Date.Year, 12, 31)
             calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(activeDayDate, True)
 
             activeDayDate = Date.Parse("1/1/" & e.Day.Date.Year.ToString.ToString)
@@ -377,9 +376,9 @@ Public Class MITAREXMonthCal
         If Not String.IsNullOrEmpty(mstrDayOfWeekFromPos) Then
             Return enWhereIs.ssYearWhereIsDayofWeek
         End If
-        Dim oDay As CalDay = DayFromPos(loc.X, loc.Y)
-        If oDay IsNot Nothing Then
-            If mhshDaysByDate.ContainsKey(oDay.[Date]) Then Return enWhereIs.ssWhereIsSelectedDateButton
+        Dim oCalDay As Infragistics.Win.UltraWinSchedule.Day = calMulti.GetDayFromPoint(loc.X, loc.Y)
+        If oCalDay IsNot Nothing Then
+            If mhshDaysByDate.ContainsKey(oCalDay.Date) Then Return enWhereIs.ssWhereIsSelectedDateButton
         End If
         Return enWhereIs.ssNone
     End Function
@@ -664,7 +663,7 @@ Public Class MITAREXMonthCal
         ' The year is absolute. It is the clock's current year plus the offset from the start
         ' position, not the shown year plus a step. With start value 6, Maximum 20 and LargeChange
         ' 1, positions 0 to 20 give the current year -6 to +14.
-        activeDayDate = Date.Parse("12/31/" & (System.DateTime.Now.Year + (e.NewValue - miScrollStartVal)).ToString)
+        activeDayDate = New Date(System.DateTime.Now.Year + (e.NewValue - miScrollStartVal), 12, 31)
         calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(activeDayDate, True)
 
         ' Ends on 1 January, after 31 December, so the active day is the first day of the chosen
@@ -698,8 +697,11 @@ Public Class MITAREXMonthCal
         Dim px, py As Single
         px = p.X
         py = p.Y
-        ' Passes the data of the first format the drag offers.
-        RaiseEvent DragDropEvent(e.Data.GetData(e.Data.GetFormats()(0)), px, py)
+        ' Passes the data of the first format the drag offers, when that data is a Control.
+        Dim oSource As Control = TryCast(e.Data.GetData(e.Data.GetFormats()(0)), Control)
+        If oSource IsNot Nothing Then
+            RaiseEvent DragDropEvent(oSource, px, py)
+        End If
     End Sub
 
     Private Sub calMulti_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles calMulti.MouseMove
@@ -728,7 +730,9 @@ Public Class MITAREXMonthCal
                     Dim oElem As Infragistics.Win.UltraWinSchedule.MonthViewMulti.DayUIElement = CType(drawParams.Element, Infragistics.Win.UltraWinSchedule.MonthViewMulti.DayUIElement)
                     If moOwner.mhshDaysByDate.ContainsKey(oElem.Date) Then
                         Dim oDay As CalDay = CType(moOwner.mhshDaysByDate(oElem.Date), CalDay)
-                        drawParams.Graphics.FillRectangle(New SolidBrush(oDay.BackColor), drawParams.Element.ClipRect)
+                        Using oBrush As New SolidBrush(oDay.BackColor)
+                            drawParams.Graphics.FillRectangle(oBrush, drawParams.Element.ClipRect)
+                        End Using
                         Return True
                     End If
                 End If
@@ -743,7 +747,9 @@ Public Class MITAREXMonthCal
                         oFormat.Alignment = StringAlignment.Center
                         ' Day text is redrawn centred horizontally in the day's ForeColor over the
                         ' whole clip rectangle.
-                        drawParams.Graphics.DrawString(oElem.Text, drawParams.Font, New SolidBrush(oDay.ForeColor), CType(drawParams.Element.ClipRect, RectangleF), oFormat)
+                        Using oBrush As New SolidBrush(oDay.ForeColor)
+                            drawParams.Graphics.DrawString(oElem.Text, drawParams.Font, oBrush, CType(drawParams.Element.ClipRect, RectangleF), oFormat)
+                        End Using
                         Return True
                     End If
                 ElseIf TypeOf drawParams.Element Is Infragistics.Win.UltraWinSchedule.MonthViewMulti.MonthHeaderAreaUIElement Then
