@@ -39,6 +39,7 @@ Public Class MITAREXMonthView
                     Me.tblMonth.Controls(8).Dispose()
                 End If
             Next
+            On Error GoTo 0
             Me.tblMonth.Controls.Clear()
             mhtDays.Clear()
             Me.lblMonthYear.Text = value.ToString("MMMM") & " " & value.Year.ToString
@@ -97,8 +98,9 @@ Public Class MITAREXMonthView
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
     Public Property SetDate() As DateTime
         Set(ByVal Value As DateTime)
+            Dim oNewDay As MITAREXMonthViewDay = Me.Day(Value.Date.ToString)
             If Not moSelectedDay Is Nothing Then moSelectedDay.Selected = False
-            moSelectedDay = Me.Day(Value.ToString)
+            moSelectedDay = oNewDay
             moSelectedDay.Selected = True
         End Set
         Get
