@@ -9,6 +9,8 @@ Public Class MITAREXMonthViewDay
     Private mbNoSlotData As Boolean = False
     Private mbDataShown As Boolean = False
     Private mbVisible As Boolean = True
+    Private msApptsPrefix As String = Nothing
+    Private mbLabelsShifted As Boolean = False
 
     'progress bar custom class inkluded here
     Friend Class MITAREXProgressBar
@@ -32,26 +34,31 @@ Public Class MITAREXMonthViewDay
             ' Value / 100, so 58 on a 142-pixel bar fills about 82 pixels, and values over 100 run
             ' past the right edge.
             If Value > 100 Then
-                e.Graphics.FillRectangle(New LinearGradientBrush(New Point(0, 0), _
-                                                                New Point(0, Height), _
-                                                                Color.Red, Color.White), 0, 0, _
-                                                                CSng(Width * (Value / 100)), Height)
+                Using br As New LinearGradientBrush(New Point(0, 0), _
+                                                    New Point(0, Height), _
+                                                    Color.Red, Color.White)
+                    e.Graphics.FillRectangle(br, 0, 0, CSng(Width * (Value / 100)), Height)
+                End Using
             ElseIf Value = 100 Then
-                e.Graphics.FillRectangle(New LinearGradientBrush(New Point(0, 0), _
-                                                                New Point(0, Height), _
-                                                                Color.Green, Color.White), 0, 0, _
-                                                                CSng(Width * (Value / 100)), Height)
+                Using br As New LinearGradientBrush(New Point(0, 0), _
+                                                    New Point(0, Height), _
+                                                    Color.Green, Color.White)
+                    e.Graphics.FillRectangle(br, 0, 0, CSng(Width * (Value / 100)), Height)
+                End Using
             Else
-                e.Graphics.FillRectangle(New LinearGradientBrush(New Point(0, 0), _
-                                                                New Point(0, Height), _
-                                                                ForeColor, Color.White), 0, 0, _
-                                                                CSng(Width * (Value / 100)), Height)
+                Using br As New LinearGradientBrush(New Point(0, 0), _
+                                                    New Point(0, Height), _
+                                                    ForeColor, Color.White)
+                    e.Graphics.FillRectangle(br, 0, 0, CSng(Width * (Value / 100)), Height)
+                End Using
             End If
             ' The text is measured so it can be centred on the bar.
             sz = e.Graphics.MeasureString(strTemp, Font, Width).ToSize
 
             If Value > 100 Then
-                e.Graphics.DrawString(strTemp, New Font(Font, FontStyle.Bold), Brushes.Black, Width / 2 - sz.Width / 2, Height / 2 - sz.Height / 2)
+                Using fntBold As New Font(Font, FontStyle.Bold)
+                    e.Graphics.DrawString(strTemp, fntBold, Brushes.Black, Width / 2 - sz.Width / 2, Height / 2 - sz.Height / 2)
+                End Using
             Else
                 e.Graphics.DrawString(strTemp, Font, Brushes.Black, Width / 2 - sz.Width / 2, Height / 2 - sz.Height / 2)
             End If
@@ -82,9 +89,10 @@ Public Class MITAREXMonthViewDay
 
     Public Property NumAppts() As String
         Set(ByVal Value As String)
-            ' The value is appended to the current text, so each set adds to it ("Appts: 3" then
-            ' "Appts: 3 4"). The getter returns the whole label text, prefix included.
-            Me.lblNumAppts.Text = Me.lblNumAppts.Text & " " & Value
+            ' The value follows the label's original text, so each set replaces the count ("Appts: 3"
+            ' then "Appts: 4"). The getter returns the whole label text, prefix included.
+            If msApptsPrefix Is Nothing Then msApptsPrefix = Me.lblNumAppts.Text
+            Me.lblNumAppts.Text = msApptsPrefix & " " & Value
             displaydayinfo(True)
         End Set
         Get
@@ -184,9 +192,10 @@ Public Class MITAREXMonthViewDay
                 Me.lblNumAppts.Left = Me.lblSlots.Left
                 MyRect = Screen.PrimaryScreen.Bounds
                 If MyRect.Width >= 1024 Then
-                    If Screen.PrimaryScreen.Bounds.Height <= 800 Then
-                        ' This shift is applied on every call, so each call to displaydayinfo,
-                        ' including each NumAppts set, moves these labels another 16 pixels right.
+                    If Screen.PrimaryScreen.Bounds.Height <= 800 AndAlso Not mbLabelsShifted Then
+                        ' This shift is applied once, so later calls to displaydayinfo,
+                        ' including each NumAppts set, leave these labels where they are.
+                        mbLabelsShifted = True
                         Me.lblNumAppts.Left = Me.lblNumAppts.Left + 16
                         Me.lblSlots.Left = Me.lblSlots.Left + 16
                         Me.lblAvail.Left = Me.lblAvail.Left + 16
