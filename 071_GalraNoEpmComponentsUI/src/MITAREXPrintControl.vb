@@ -299,10 +299,13 @@ Partial Public Class MITAREXPrintControl
         Dim fs As IO.FileStream
         Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
         fs = IO.File.Create(sFileName)
+        Try
 
-        bf.Serialize(fs, malPages)
+            bf.Serialize(fs, malPages)
 
-        fs.Close()
+        Finally
+            fs.Close()
+        End Try
     End Sub
 
 
@@ -969,7 +972,7 @@ Partial Public Class MITAREXPrintControl
                     If LineSpacing > 0 Then
                         hgt = LineSpacing + 7
                     Else
-                        For a As Integer = 0 To rows.Length - 1
+                        For a As Integer = 0 To Math.Min(rows.Length, alfmt.Count) - 1
                             Dim layoutSize As Size = gr.MeasureString(rows(a), Font, New SizeF(CInt(alfmt(a).Width), 1000), sf).ToSize()
                             If layoutSize.Height > hgt Then
                                 hgt = layoutSize.Height
@@ -982,7 +985,6 @@ Partial Public Class MITAREXPrintControl
                 Next
             End Using
             If Not mbOverlay Then
-                CurrentY = CurrentY + (col.Length * miCurrLineHeight)
 
                 CurrentY = CurrentY
             End If
@@ -1028,7 +1030,7 @@ Partial Public Class MITAREXPrintControl
                     If LineSpacing > 0 Then
                         hgt = LineSpacing + 7
                     Else
-                        For a As Integer = 0 To rows.Length - 1
+                        For a As Integer = 0 To Math.Min(rows.Length, alfmt.Count) - 1
                             Dim layoutSize As Size = gr.MeasureString(rows(a), Font, New SizeF(CInt(alfmt(a).Width), 1000), sf).ToSize()
                             If layoutSize.Height > hgt Then
                                 hgt = layoutSize.Height
@@ -1163,6 +1165,7 @@ Partial Public Class MITAREXPrintControl
     End Sub
     Public Sub EndOverlay()
         mbOverlay = False
+        malCurrPage = malPages(malPages.Count - 1)
     End Sub
     Public Sub PrintDoc(Optional ByVal bChoose As Boolean = False, Optional ByVal iStartPage As Integer = 0, Optional ByVal iEndPage As Integer = 0)
         If pprev.Document Is Nothing Then
@@ -1172,7 +1175,9 @@ Partial Public Class MITAREXPrintControl
 
         With CType(pprev.Document, PrintDocument)
             .PrintController = New StandardPrintController
-            AddHandler .PrintPage, AddressOf OnStartPage
+            If Not mbStartPageHandled Then
+                AddHandler .PrintPage, AddressOf OnStartPage
+            End If
 
             mbStartPageHandled = True
             .PrinterSettings.ToPage = malPages.Count
@@ -1194,6 +1199,7 @@ Partial Public Class MITAREXPrintControl
         pprev.Printing = True
         mbPrinting = True
         miOrigPrintPageNum = miPrintPageNum
+        miPrintPageNum = 1
         pprev.Document.Print()
         mbPrinting = False
 
@@ -1287,12 +1293,13 @@ Partial Public Class MITAREXPrintControl
                             Else
                                 Dim colIndex As Integer = 0
                                 For Each s In currs
+                                    If colIndex >= tblFmtObj.Columns.Count Then Exit For
                                     Dim fmt As ColumnFormat = tblFmtObj.Columns(colIndex)
                                     If fmt.Width > 0 Then
                                         sf.Alignment = StringAlignment.Near
                                         If fmt.AlignHorizontal = ColumnFormat.AlignHorizontalSettings.Left Then
                                             sf.Alignment = StringAlignment.Near
-                                        ElseIf fmt.AlignHorizontal = ColumnFormat.AlignHorizontalSettings.Center Or tblFmtObj.TextAlign = TextAlignSettings.taLeftTop Then
+                                        ElseIf fmt.AlignHorizontal = ColumnFormat.AlignHorizontalSettings.Center Then
                                             sf.Alignment = StringAlignment.Center
 
                                         ElseIf fmt.AlignHorizontal = ColumnFormat.AlignHorizontalSettings.Right Then
@@ -1326,6 +1333,7 @@ Partial Public Class MITAREXPrintControl
                             End If
                         Next currs
                         currs = Nothing
+                        lf.Dispose()
                         If mbPageOverflow Then
                             GoTo GoodExit
                         End If
@@ -1343,6 +1351,7 @@ GoodExit:
                             linePen.DashStyle = Drawing2D.DashStyle.Dash
                         End If
                         g.DrawLine(linePen, (.StartX - iLeft) * HunToPixel * currZoom, (.StartY - iTop) * HunToPixel * currZoom, (.EndX - iLeft) * HunToPixel * currZoom, (.EndY - iTop) * HunToPixel * currZoom)
+                        linePen.Dispose()
                     End With
                 ElseIf TypeOf t Is PrintRect Then
                     'Draw rect
@@ -1350,8 +1359,10 @@ GoodExit:
                     Dim r As New Rectangle((tx.rect.Left - iLeft) * HunToPixel * currZoom, (tx.rect.Top - iTop) * HunToPixel * currZoom, tx.rect.Width * HunToPixel * currZoom, tx.rect.Height * HunToPixel * currZoom)
 
                     With tx
-                        g.FillRectangle(New SolidBrush(.BrushColor), r)
-                        g.DrawRectangle(New Pen(.PenColor, .PenWidth), r)
+                        Using rb As New SolidBrush(.BrushColor), rp As New Pen(.PenColor, .PenWidth)
+                            g.FillRectangle(rb, r)
+                            g.DrawRectangle(rp, r)
+                        End Using
                     End With
                 ElseIf TypeOf t Is PrintImage Then
                     'Draw graphics
@@ -1396,7 +1407,9 @@ GoodExit:
                             e.Graphics.Transform = matOld
 
                             iNewY = iNewY + CInt(rf.Height * currZoom * HunToPixel)
-                            g.DrawString(sIn, fnt, New SolidBrush(.TextColor), iNewX * HunToPixel, iNewY * HunToPixel, sf)
+                            Using tb As New SolidBrush(.TextColor)
+                                g.DrawString(sIn, fnt, tb, iNewX * HunToPixel, iNewY * HunToPixel, sf)
+                            End Using
 
                             sf.FormatFlags = sf.FormatFlags And Not StringFormatFlags.DirectionVertical
 
@@ -1423,12 +1436,17 @@ GoodExit:
                                 sf.SetTabStops(0, mssTextTabStops)
                             End If
 
-                            g.DrawString(sIn, fnt, New SolidBrush(.TextColor), New RectangleF(iNewX * HunToPixel, iNewY * HunToPixel, Me.PageWidth * HunToPixel * currZoom - iNewX * HunToPixel, PageHeight * HunToPixel * currZoom - iNewY * HunToPixel), sf)
+                            Using tb As New SolidBrush(.TextColor)
+                                g.DrawString(sIn, fnt, tb, New RectangleF(iNewX * HunToPixel, iNewY * HunToPixel, Me.PageWidth * HunToPixel * currZoom - iNewX * HunToPixel, PageHeight * HunToPixel * currZoom - iNewY * HunToPixel), sf)
+                            End Using
 
                         End If
 
 
                         e.Graphics.Transform = mat
+                        mat.Dispose()
+                        matOld.Dispose()
+                        fnt.Dispose()
 
                     End With
 
@@ -1466,7 +1484,9 @@ GoodExit:
                             e.Graphics.Transform = matOld
 
                             iNewY = iNewY + CInt(rf.Height * currZoom * HunToPixel)
-                            g.DrawString(sIn, fnt, New SolidBrush(.TextColor), iNewX * HunToPixel, iNewY * HunToPixel, sf)
+                            Using tb As New SolidBrush(.TextColor)
+                                g.DrawString(sIn, fnt, tb, iNewX * HunToPixel, iNewY * HunToPixel, sf)
+                            End Using
                         Else
 
 
@@ -1475,11 +1495,16 @@ GoodExit:
                             sf.LineAlignment = StringAlignment.Near
 
 
-                            g.DrawString(sIn, fnt, New SolidBrush(.TextColor), New RectangleF(iNewX, iNewY, (MarginRight * HunToPixel - tx.IndentRight * HunToPixel) * currZoom, (miMarginBottom * HunToPixel - iNewY * HunToPixel) * currZoom), sf)
+                            Using tb As New SolidBrush(.TextColor)
+                                g.DrawString(sIn, fnt, tb, New RectangleF(iNewX, iNewY, (MarginRight * HunToPixel - tx.IndentRight * HunToPixel) * currZoom, (miMarginBottom * HunToPixel - iNewY * HunToPixel) * currZoom), sf)
+                            End Using
                         End If
 
 
                         e.Graphics.Transform = mat
+                        mat.Dispose()
+                        matOld.Dispose()
+                        fnt.Dispose()
 
                     End With
 
@@ -1562,6 +1587,9 @@ GoodExit:
 
                         mrtf.FormatRange(False, e, 0, mrtf.TextLength, New Rectangle(iNewX * HunToPixel, iNewY * HunToPixel, lineWidth * HunToPixel, pgHeight * HunToPixel * currZoom))
                         e.Graphics.Transform = mat
+                        mat.Dispose()
+                        matOld.Dispose()
+                        fnt.Dispose()
 
                     End With
 
@@ -1586,10 +1614,15 @@ GoodExit:
                     tmpSize.Height * HunToPixel * currZoom)
                 sf.Alignment = StringAlignment.Near
                 g.DrawString(msHeaderCols(0), fnt, Brushes.Black, rf, sf)
-                sf.Alignment = StringAlignment.Center
-                g.DrawString(msHeaderCols(1), fnt, Brushes.Black, rf, sf)
-                sf.Alignment = StringAlignment.Far
-                g.DrawString(msHeaderCols(2), fnt, Brushes.Black, rf, sf)
+                If msHeaderCols.Length > 1 Then
+                    sf.Alignment = StringAlignment.Center
+                    g.DrawString(msHeaderCols(1), fnt, Brushes.Black, rf, sf)
+                End If
+                If msHeaderCols.Length > 2 Then
+                    sf.Alignment = StringAlignment.Far
+                    g.DrawString(msHeaderCols(2), fnt, Brushes.Black, rf, sf)
+                End If
+                fnt.Dispose()
             End If
 
             If Not msFooterCols Is Nothing AndAlso msFooterCols.Length > 0 Then
@@ -1605,17 +1638,22 @@ GoodExit:
                 stoutstr = stoutstr.Replace("%d", miPrintPageNum.ToString)
                 stoutstr = stoutstr.Replace("%%", "%")
                 g.DrawString(stoutstr, fnt, Brushes.Black, rf, sf)
-                sf.Alignment = StringAlignment.Center
-                stoutstr = msFooterCols(1)
-                stoutstr = stoutstr.Replace("%d", miPrintPageNum.ToString)
-                stoutstr = stoutstr.Replace("%%", "%")
-                g.DrawString(stoutstr, fnt, Brushes.Black, rf, sf)
-                sf.Alignment = StringAlignment.Far
+                If msFooterCols.Length > 1 Then
+                    sf.Alignment = StringAlignment.Center
+                    stoutstr = msFooterCols(1)
+                    stoutstr = stoutstr.Replace("%d", miPrintPageNum.ToString)
+                    stoutstr = stoutstr.Replace("%%", "%")
+                    g.DrawString(stoutstr, fnt, Brushes.Black, rf, sf)
+                End If
+                If msFooterCols.Length > 2 Then
+                    sf.Alignment = StringAlignment.Far
 
-                stoutstr = msFooterCols(2)
-                stoutstr = stoutstr.Replace("%d", miPrintPageNum.ToString)
-                stoutstr = stoutstr.Replace("%%", "%")
-                g.DrawString(stoutstr, fnt, Brushes.Black, rf, sf)
+                    stoutstr = msFooterCols(2)
+                    stoutstr = stoutstr.Replace("%d", miPrintPageNum.ToString)
+                    stoutstr = stoutstr.Replace("%%", "%")
+                    g.DrawString(stoutstr, fnt, Brushes.Black, rf, sf)
+                End If
+                fnt.Dispose()
             End If
 
             If mbPageOverflow Then
@@ -1665,8 +1703,11 @@ GoodExit:
         Dim fs As IO.FileStream
         Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
         fs = IO.File.Open(sFileName, IO.FileMode.Open)
-        malPages = bf.Deserialize(fs)
-        fs.Close()
+        Try
+            malPages = bf.Deserialize(fs)
+        Finally
+            fs.Close()
+        End Try
         EndDoc()
     End Sub
     Public Sub OnBeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
@@ -2091,7 +2132,7 @@ GoodExit:
         On Error Resume Next
         Dim keyHit As Keys
         keyHit = m.WParam.ToInt32 And Keys.KeyCode
-        Select Case m.WParam.ToInt32
+        Select Case If(m.Msg = &H100, m.WParam.ToInt32, 0)
             Case Keys.Up
                 OnKeyDown(New KeyEventArgs(Keys.Up))
             Case Keys.Down
@@ -2106,7 +2147,7 @@ GoodExit:
                 OnKeyDown(New KeyEventArgs(Keys.PageDown))
 
         End Select
-        Return MyBase.ProcessKeyEventArgs(m)
+        Return MyBase.ProcessKeyPreview(m)
     End Function
     Private Sub printcontrol_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         mbMouseDown = False
