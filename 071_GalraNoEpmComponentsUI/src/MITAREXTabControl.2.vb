@@ -32,13 +32,13 @@ Public Class MITAREXTabControlDesigner
         Dim tc As MITAREXTabControl
         ' The base designer handles the message before any tab is chosen from it.
         MyBase.WndProc(m)
+        ' Calls that re-enter while a message is being handled return at once. Finally clears
+        ' the flag even when SetTabForPos throws.
+        If mbProcessing Then
+            Exit Sub
+        End If
+        mbProcessing = True
         Try
-            ' Calls that re-enter while a message is being handled return at once. Finally clears
-            ' the flag even when SetTabForPos throws.
-            If mbProcessing Then
-                Exit Sub
-            End If
-            mbProcessing = True
             ' &H201 is WM_LBUTTONDOWN. LParam carries X in the low word and Y in the high word.
             ' For example, &H00280064 gives nCharOffset 100 and nLineOffset 40.
             If m.Msg = &H201 Then
@@ -141,7 +141,7 @@ Public Class MITAREXTabPage
 			' The value is stored before the parent check, so Get returns it even when no parent
 			' is attached.
 			mbVisible = Value
-			If moParent Is Nothing Then Exit Property
+			If moParent Is Nothing OrElse moTabPage Is Nothing Then Exit Property
 			moParent.Processing = True
 			If Not Me.moTabPage.Controls.Count = 0 Then
 				If Not moTabPage.Tab.Visible = Value Then
