@@ -508,7 +508,10 @@ Public Class MITAREXTabControl
         ' fails.
         Me.ResumeLayout()
 
-        If AsTab.Tabs.Count <= 0 Then Exit Sub
+        If AsTab.Tabs.Count <= 0 Then
+            mbCanSize = True
+            Exit Sub
+        End If
 
         ' The last tab's RowNumber gives the number of rows. Example: 2 rows with TabSize height
         ' 18 and padding 0 give iTotal 36, so each page shrinks by 42 in height and 4 in width.
@@ -919,6 +922,7 @@ Public Class MITAREXTabControl
 
             End If
         Catch
+            Throw
         End Try
     End Sub
 
@@ -1015,7 +1019,11 @@ Public Class MITAREXTabControl
             Else
                 ' While Processing is set, no Switch is raised and miLastTab keeps its old value.
                 ' The next switch then reports the tab that was selected before processing began.
-                If mbProcessing Then Exit Sub
+                If mbProcessing Then
+                    galFireTabSwitch.Remove(moTabEventArgs)
+                    moTabEventArgs = Nothing
+                    Exit Sub
+                End If
 
                 'Needed to add this code to load shared controls when first loaded.
                 If miLastTab < 0 Then
@@ -1049,16 +1057,19 @@ Public Class MITAREXTabControl
                     ' Removes only the first entry this control queued and raises Switch once.
                     ' Exit For right after RemoveAt keeps the loop from reading past the shortened
                     ' list.
+                    Dim bRaised As Boolean = False
                     For i = 0 To galFireTabSwitch.Count - 1
 
                         If galFireTabSwitch(i).moTab.Equals(Me) Then
 
                             galFireTabSwitch.RemoveAt(i)
+                            bRaised = True
                             RaiseEvent Switch(Me, args)
 
                             Exit For
                         End If
                     Next
+                    If Not bRaised Then RaiseEvent Switch(Me, args)
 
                     ' A 1 ms interval defers focusing until the tab change and the window unlock
                     ' have finished.
