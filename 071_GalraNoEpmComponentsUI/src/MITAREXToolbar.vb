@@ -199,14 +199,14 @@ Partial Public Class MITAREXToolButton
                 rect = New Rectangle(nLeft, nTop, moImageBitmap.Width, moImageBitmap.Height)
             Else
                 ' Picture 16x16, text on right without border
-                rect = New Rectangle(-4, -4, _
+                rect = New Rectangle(nLeft, nTop, _
                                     moImageBitmap.Width, _
                                     moImageBitmap.Height)
             End If
 
             pe.Graphics.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
 
-            pe.Graphics.DrawImage(Me.Picture, rect)
+            pe.Graphics.DrawImage(Me.Picture, rect, 0, 0, moImageBitmap.Width, moImageBitmap.Height, GraphicsUnit.Pixel, attr)
 
 
             ' If text specified under image
