@@ -32,7 +32,7 @@ Public Class NGEPMMonthDropDown
         dtOwner = owner
         'Position the form to the lower left corner of the owner
         'PointToScreen converts local coordinates to screen coordinates
-        oLoc = owner.PointToScreen(owner.Location)
+        oLoc = owner.PointToScreen(New Point(0, 0))
         mnthCal.Location = New System.Drawing.Point(0, 0)
         mnthCal.Name = "mnthCal"
         mnthCal.ShowToday = False
@@ -58,11 +58,12 @@ Public Class NGEPMMonthDropDown
         'Add the calendar
         Me.Controls.Add(mnthCal)
         'Show the calendar
-        If (IsDate(dtOwner.Text)) Then
-            ' The owner's text is parsed with current culture rules. Text that is not a date falls
-            ' back to today.
-            mnthCal.SelectionStart = Convert.ToDateTime(dtOwner.Text)
-            mnthCal.SelectionEnd = Convert.ToDateTime(dtOwner.Text)
+        Dim selDate As Date
+        If (Date.TryParseExact(dtOwner.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, selDate)) Then
+            ' The owner's text is parsed in the same format the drop-down writes. Text that is not
+            ' a date falls back to today.
+            mnthCal.SelectionStart = selDate
+            mnthCal.SelectionEnd = selDate
         Else
             mnthCal.SelectionStart = Date.Today
             mnthCal.SelectionEnd = Date.Today
