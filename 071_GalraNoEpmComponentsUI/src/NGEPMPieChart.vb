@@ -107,7 +107,7 @@ Public Class NGEPMPieChart
 
         Exit Sub
 localErr:
-        MsgBox(Err, MsgBoxStyle.Critical, "LoadChart")
+        MsgBox(Err.Description, MsgBoxStyle.Critical, "LoadChart")
     End Sub
 
     Public Property LabelFormatString() As String
