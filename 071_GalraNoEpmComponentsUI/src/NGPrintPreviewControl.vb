@@ -93,6 +93,7 @@ Public Class NGPrintPreviewControl
         ' While printing the current page is kept, so a repaint during printing redraws the old
         ' image rather than a blank one.
         If mbPrinting = False Then
+            If mbmLastPage IsNot Nothing AndAlso mbmLastPage IsNot mbmCurrPage AndAlso mbmLastPage IsNot mbmCurrDisp Then mbmLastPage.Dispose()
             mbmLastPage = mbmCurrPage
             mbmCurrPage = Nothing
         End If
@@ -145,6 +146,7 @@ Public Class NGPrintPreviewControl
             mbProcessing = True
 
             Dim bmTemp As New Bitmap(1, 1)
+            bmTemp.Dispose()
             Dim blnPaint As Boolean = False
             Dim ctlTop As Control
             ' The control must sit two levels deep; the grandparent's size drives zoom, centring
@@ -181,6 +183,7 @@ Public Class NGPrintPreviewControl
                     mbmCurrPage = New Bitmap(CInt(mDefaultPageBounds.Width * HUNDREDTH_TO_PIXEL), CInt(mDefaultPageBounds.Height * HUNDREDTH_TO_PIXEL))
                     blnPaint = True
                 End If
+                If mbmCurrDisp IsNot Nothing AndAlso mbmCurrDisp IsNot mbmLastPage Then mbmCurrDisp.Dispose()
                 mbmCurrDisp = mbmCurrPage
             End If
 
@@ -234,6 +237,7 @@ Public Class NGPrintPreviewControl
                     End If
 
                     'Render the image
+                    Dim bmPrevPage As Bitmap = mbmCurrPage
                     mbmCurrPage = New Bitmap(CInt(nNewWidth * HUNDREDTH_TO_PIXEL), CInt(nNewHeight * HUNDREDTH_TO_PIXEL))
                     Using gTemp As Graphics = Graphics.FromImage(mbmCurrPage)
                         ' The white page background must be laid down before the document's
@@ -241,7 +245,7 @@ Public Class NGPrintPreviewControl
                         gTemp.FillRectangle(Brushes.White, mbmCurrPage.GetBounds(GraphicsUnit.Pixel))
                         gTemp.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                         Dim rectPage As New Rectangle(0, 0, nNewWidth, nNewHeight)
-                        Dim rectMargins As New Rectangle(mDefaultPageMargins.Left, mDefaultPageMargins.Top, mDefaultPageBounds.Right - mDefaultPageMargins.Right * 2, mDefaultPageBounds.Bottom - mDefaultPageMargins.Top * 2)
+                        Dim rectMargins As New Rectangle(mDefaultPageMargins.Left, mDefaultPageMargins.Top, mDefaultPageBounds.Right - mDefaultPageMargins.Right - mDefaultPageMargins.Left, mDefaultPageBounds.Bottom - mDefaultPageMargins.Top - mDefaultPageMargins.Bottom)
                         ' The page content is drawn by the document's own PrintPage handlers onto
                         ' the bitmap's graphics.
                         Dim printArgs As New PrintPageEventArgs(gTemp, rectMargins, mDefaultPageBounds, Me.Document.DefaultPageSettings)
@@ -252,6 +256,7 @@ Public Class NGPrintPreviewControl
                         blnPaint = True
                     End Using
                     mbmCurrDisp = mbmCurrPage
+                    If bmPrevPage IsNot Nothing AndAlso bmPrevPage IsNot mbmLastPage Then bmPrevPage.Dispose()
                 End If
 
             End If
@@ -296,12 +301,13 @@ Public Class NGPrintPreviewControl
                         pevent.Graphics.DrawImage(mbmCurrDisp, nLeft, nTop)
                         mbmLastGoodImage = mbmCurrDisp
                     Catch
-                        ' Steps the zoom down by one and repaints, only if an image has drawn
-                        ' before; the flag is cleared first so the nested paint is not skipped.
+                        ' Steps the zoom down by one and repaints if the zoom changed, only if an
+                        ' image has drawn before; the flag is cleared first so the nested paint is not skipped.
                         If mbmLastGoodImage IsNot Nothing Then
+                            Dim dPrevZoom As Double = Me.ZoomPercentage
                             Me.ZoomPercentage -= 1
                             mbProcessing = False
-                            Me.Refresh()
+                            If Me.ZoomPercentage <> dPrevZoom Then Me.Refresh()
                         End If
                     End Try 'Throws exception if size not > 0 or < 32767
                     mszLast = Me.Size
@@ -310,9 +316,10 @@ Public Class NGPrintPreviewControl
         Catch
             ' Any other failure takes the same step-down; the setter ignores results of zero or
             ' below.
+            Dim dZoomBefore As Double = Me.ZoomPercentage
             Me.ZoomPercentage -= 1
             mbProcessing = False
-            Me.Refresh()
+            If Me.ZoomPercentage <> dZoomBefore Then Me.Refresh()
         Finally
             If Me.TopLevelControl IsNot Nothing Then Me.TopLevelControl.Cursor = Cursors.Default
             mbProcessing = False
