@@ -97,12 +97,13 @@ Public Class TALBETRAHelp
             Dim lpenRed As New Pen(Color.FromArgb(255, 241, 13, 35))
             Dim lpenGrn1 As New Pen(Color.FromArgb(255, 123, 204, 176))
             Dim lpenGrn2 As New Pen(Color.FromArgb(255, 217, 233, 174))
+            Dim lbrYllw As New SolidBrush(lclrYllw)
 
             ' Mode 0 keeps an 18-pixel title band above the rule at 18/19. Any other Mode value
             ' hides the title.
             If miMode = 0 Then 'Normal Help
                 Using lg As Graphics = Graphics.FromImage(loImg)
-                    lg.FillRectangle(New SolidBrush(lclrYllw), 0, 0, .Size.Width, .Size.Height)
+                    lg.FillRectangle(lbrYllw, 0, 0, .Size.Width, .Size.Height)
 
                     lg.DrawLine(lpenGrn1, 0, 18, liWdth, 18)
                     lg.DrawLine(lpenGrn2, 0, 19, liWdth, 19)
@@ -126,7 +127,7 @@ Public Class TALBETRAHelp
                 lblTitle.Padding = New Padding(20, 0, 0, 0)
             Else
                 Using lg As Graphics = Graphics.FromImage(loImg)
-                    lg.FillRectangle(New SolidBrush(lclrYllw), 0, 0, .Size.Width, .Size.Height)
+                    lg.FillRectangle(lbrYllw, 0, 0, .Size.Width, .Size.Height)
 
                     ' Without a title the rules start at 9, matching the 9-pixel top padding given
                     ' to the detail text.
@@ -142,7 +143,14 @@ Public Class TALBETRAHelp
                 lblHelpDetail.Padding = New Padding(20, 9, 0, 0)
             End If
 
+            lbrYllw.Dispose()
+            lpenRed.Dispose()
+            lpenGrn1.Dispose()
+            lpenGrn2.Dispose()
+
+            Dim loOldImg As Image = pnlNote.BackgroundImage
             pnlNote.BackgroundImage = loImg
+            If loOldImg IsNot Nothing AndAlso loOldImg IsNot loImg Then loOldImg.Dispose()
 
         End With
     End Sub
