@@ -72,6 +72,8 @@ Public Class TextBox
       Me.Text = Me.Text.Replace(ControlChars.Tab, " ")
     Catch
       mbDoingTextChanged = False
+    Finally
+      mbDoingTextChanged = False
     End Try
 
   End Sub
