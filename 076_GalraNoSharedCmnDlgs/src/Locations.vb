@@ -69,7 +69,7 @@ Imports System.Runtime.InteropServices
         Dim i As Short
         For i = 1 To mCol.Count
             ' Because both sides are trimmed and lower-cased, " Main" matches "main".
-            If Trim(LCase(sKey)) = Trim(LCase(Item(i).ID)) Then
+            If Not IsDBNull(Item(i).ID) AndAlso Trim(LCase(sKey)) = Trim(LCase(Item(i).ID)) Then
                 ExistingKey = True
                 Exit For
             End If
