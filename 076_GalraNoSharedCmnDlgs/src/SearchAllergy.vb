@@ -62,7 +62,7 @@ Imports NGSearchDialogs = GalraNo.[Shared].Interfaces.Searches
     ''' This class's own RetXML is not changed here.
     ''' </summary>
     Public Sub Show(ByRef sXML As String)
-        Dim frmAllergyDialog As New frmAllergy
+        Using frmAllergyDialog As New frmAllergy
         'UPGRADE_WARNING: Couldn't resolve default property of object SearchAllergy.mcDBClient. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         'UPGRADE_WARNING: Couldn't resolve default property of object SearchAllergy.mvarSearchReturnMode. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         'UPGRADE_WARNING: Couldn't resolve default property of object HideCancelBtn. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -70,5 +70,6 @@ Imports NGSearchDialogs = GalraNo.[Shared].Interfaces.Searches
         ' ShowDialog blocks until the form closes, so the next line reads the final result.
         frmAllergyDialog.ShowDialog()
         sXML = frmAllergyDialog.RetXML
+        End Using
     End Sub
 End Class
