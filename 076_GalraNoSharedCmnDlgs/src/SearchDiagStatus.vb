@@ -109,6 +109,7 @@ Imports VB = Microsoft.VisualBasic
         frmDiagStatusDialog.ShowDialog()
         sXML = frmDiagStatusDialog.RetXML
 
+        frmDiagStatusDialog.Dispose()
         frmDiagStatusDialog = Nothing
 
     End Sub
