@@ -103,8 +103,9 @@ Imports VB = Microsoft.VisualBasic
 
         frmDiagnosisDialog.ShowDialog()
         sXML = frmDiagnosisDialog.RetXML
+        frmDiagnosisDialog.Dispose()
 
-        ' This only drops the local reference; the form is not disposed here.
+        ' The form has been disposed; this drops the local reference.
         frmDiagnosisDialog = Nothing
 
     End Sub
