@@ -130,6 +130,7 @@ Imports GalraNo.[Shared].Searches
         frmLabDialog.Init(mcDBClient, sXML, mvarSearchReturnMode, mbHideCancel)
         frmLabDialog.ShowDialog()
         sXML = frmLabDialog.RetXML
+        frmLabDialog.Dispose()
         frmLabDialog = Nothing
     End Sub
 End Class
