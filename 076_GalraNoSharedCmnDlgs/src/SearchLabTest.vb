@@ -142,6 +142,7 @@ Imports NGSearchDialogs = GalraNo.[Shared].Interfaces.Searches
 
         sXML = frmLabDialog.RetXML
         sXML_XREF = frmLabDialog.RetXML_XREF
+        frmLabDialog.Dispose()
         frmLabDialog = Nothing
     End Sub
 
