@@ -121,7 +121,8 @@ Imports VB = Microsoft.VisualBasic
 
         sXML = frmLocationsDialog.RetXML
 
-        ' This only drops the local reference; the form is not disposed here.
+        ' The form is disposed before the local reference is dropped.
+        frmLocationsDialog.Dispose()
         frmLocationsDialog = Nothing
 
     End Sub
