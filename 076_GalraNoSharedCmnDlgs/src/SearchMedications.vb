@@ -180,6 +180,7 @@ Imports VB = Microsoft.VisualBasic
             ' chose.
             mNameSrchMode = frmDrugsDialog.NameSrchMode
 
+            frmDrugsDialog.Dispose()
             frmDrugsDialog = Nothing
         Else
 
@@ -196,6 +197,7 @@ Imports VB = Microsoft.VisualBasic
             sXML = frmMedicationsDialog.RetXML
             mbUseGenerics = frmMedicationsDialog.GenericsUsed
 
+            frmMedicationsDialog.Dispose()
             frmMedicationsDialog = Nothing
         End If
     End Sub
