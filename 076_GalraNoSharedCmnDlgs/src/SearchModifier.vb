@@ -131,6 +131,7 @@ Imports VB = Microsoft.VisualBasic
         frmModifierDialog.ShowDialog()
 
         sXML = frmModifierDialog.RetXML
+        frmModifierDialog.Dispose()
         frmModifierDialog = Nothing
 
     End Sub
