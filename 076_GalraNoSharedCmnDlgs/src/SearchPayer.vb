@@ -109,6 +109,7 @@ Imports VB = Microsoft.VisualBasic
         frmPayerDialog.ShowDialog()
 
         sXML = frmPayerDialog.RetXML
+        frmPayerDialog.Dispose()
         frmPayerDialog = Nothing
 
     End Sub
