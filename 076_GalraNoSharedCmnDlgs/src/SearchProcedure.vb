@@ -106,7 +106,8 @@ Imports VB = Microsoft.VisualBasic
         ' ShowDialog blocks, so the next line sees the closed form's final result.
         frmProcedureDialog.ShowDialog()
         sXML = frmProcedureDialog.RetXML
-        ' This only drops the local reference; the form is not disposed here.
+        frmProcedureDialog.Dispose()
+        ' The form is disposed above; this drops the local reference.
         frmProcedureDialog = Nothing
 
     End Sub
