@@ -235,6 +235,7 @@ Public Class SearchProviders
         ' Copies the form's flag back, so the next Show starts from the value the dialog ended
         ' with.
         mbExcludeExistingBRILELIXProviders = form.ExcludeExistingBRILELIXProviders
+        form.Dispose()
         form = Nothing
     End Sub
 
