@@ -91,6 +91,7 @@ Public Class SearchSeverity
         form.Init(mcDBClient, sXML, mvarSearchReturnMode, mbHideCancel)
         form.ShowDialog()
         sXML = form.RetXML
+        form.Dispose()
         form = Nothing
     End Sub
 
