@@ -91,6 +91,7 @@ Public Class SearchUDS
 
         form.ShowDialog()
         sXML = form.RetXML
+        form.Dispose()
         form = Nothing
     End Sub
 
