@@ -210,6 +210,7 @@ Public Class SearchUsers
         sXML = form.RetXML
         ' Carries the form's final flag into the next Show.
         mbExcludeExistingBRILELIXUsers = CBool(form.ExcludeExistingBRILELIXUsers)
+        form.Dispose()
         form = Nothing
     End Sub
 
