@@ -22,12 +22,12 @@ Friend Module SrchDlgsAux
         ' Tags are searched in an upper-cased copy so any letter case matches, while the text is
         ' cut from the original string so its case is kept.
         Start = strfind(UCase(sXML), "<RESTORESQL>", 1)
-        If Not bSilent And Start = -1 Then
+        If Start = -1 Then
             msgBoxTitle = "QuaraVik Search Dialogs"
             sMsg = "Problem occurred in ExtractSQLFromXML()." & vbCrLf & _
                     "Unable to retrieve the initialization script." & vbCrLf & _
                     "Please contact the administrator."
-            MsgBox(sMsg, 0 & 48, msgBoxTitle)
+            If Not bSilent Then MsgBox(sMsg, 0 & 48, msgBoxTitle)
             Exit Function
         End If
         Start = Start + Len("<RESTORESQL>")
@@ -39,7 +39,7 @@ Friend Module SrchDlgsAux
             sMsg = "Problem occurred in ExtractSQLFromXML(). Unable to retrieve the" & _
                     " initialization script." & vbCrLf & _
                     "Please contact the administrator."
-            MsgBox(sMsg, 1 & 48, msgBoxTitle)
+            MsgBox(sMsg, 1 + 48, msgBoxTitle)
             Exit Function
         End If
         ' Start points just past the opening tag and Finish at the closing tag, so the result
@@ -99,6 +99,7 @@ Friend Module SrchDlgsAux
         End If
 
         If Len(sTag) > 0 Then
+            oLItem = Nothing
             ' Check among the Tag values for all list items
             For Each oTagItem As ListViewItem In pLst.Items
                 If oTagItem.Tag = sTag Then
@@ -483,10 +484,10 @@ ErrorHandler:
             'e.g usually when the Cancel button is pressed
             If i Mod 10000 = 0 Then Call System.Windows.Forms.Application.DoEvents()
 
-            If Len(sSQL) > 0 Then concat3(sSQL, " OR ", vbCrLf)
             ' The tag is the item data string built by CreateItemData, with one token per key
             ' column.
             sTmp = lw.Items.Item(nIdx).Tag
+            sWhereClause = String.Empty
 
             If Len(sTmp) > 0 Then
                 'Extract the key token column value
@@ -530,6 +531,7 @@ ErrorHandler:
                 End If
 
                 If Len(sWhereClause) > 0 Then
+                    If Len(sSQL) > 0 Then concat3(sSQL, " OR ", vbCrLf)
                     'assign the probably multi-segment where clause to the return variable
                     concat4(sSQL, "( ", sWhereClause, " )")
 
@@ -840,7 +842,7 @@ ErrorHandler:
     ''' The limit of 1000 covers the current and new items together. Example: 990 plus 10 passes;
     ''' 990 plus 11 shows the message and returns True.
     ''' </summary>
-    Public Function ExceedsSelectionLimit(ByRef nNewItems As Short, ByRef nItems As Short) As Boolean
+    Public Function ExceedsSelectionLimit(ByRef nNewItems As Integer, ByRef nItems As Integer) As Boolean
         Dim sTitle As String, sMsg As String, sLimit As String
 
         'Set ExceedsSelectionLimit function value
