@@ -247,8 +247,8 @@ Friend Class frmAllergy
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         On Error GoTo ErrHandler
         CreateDBCient(msDSN)
-        If mcDBClient Is Nothing Or selNode Is Nothing Then Exit Function
-        If selNode.GetNodeCount(0) = 0 Then Exit Function
+        If mcDBClient Is Nothing Or selNode Is Nothing Then GoTo Exit_Handler
+        If selNode.GetNodeCount(0) = 0 Then GoTo Exit_Handler
         chNode = selNode.FirstNode
         If chNode.Text <> "Loading..." Then
             AddIngredients = True
@@ -544,20 +544,20 @@ Exit_Handler:
 	End Sub
 	
 	Private Sub SetTabOrder()
-		cmdOK.TabIndex = 0
-		cmdCancel.TabIndex = 0
-		cmdAllFromSelected.TabIndex = 0
-		cmdFromSelected.TabIndex = 0
-		cmdFromSelected.TabIndex = 0
-		lvwSelItems.TabIndex = 0
-		cmdAllToSelected.TabIndex = 0
-		cmdToSelected.TabIndex = 0
-		tvwItems.TabIndex = 0
-		cmdClear.TabIndex = 0
-		cmdSearch.TabIndex = 0
-		txtName.TabIndex = 0
-		lblName.TabIndex = 0
-		cboType.TabIndex = 0
+		cmdOK.TabIndex = 13
+		cmdCancel.TabIndex = 12
+		cmdAllFromSelected.TabIndex = 11
+		cmdFromSelected.TabIndex = 10
+		cmdFromSelected.TabIndex = 10
+		lvwSelItems.TabIndex = 9
+		cmdAllToSelected.TabIndex = 8
+		cmdToSelected.TabIndex = 7
+		tvwItems.TabIndex = 6
+		cmdClear.TabIndex = 5
+		cmdSearch.TabIndex = 4
+		txtName.TabIndex = 3
+		lblName.TabIndex = 2
+		cboType.TabIndex = 1
 		lblLType.TabIndex = 0
 	End Sub
 
