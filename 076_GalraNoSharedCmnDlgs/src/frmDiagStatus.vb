@@ -33,11 +33,11 @@ Friend Class frmDiagStatus
         '
         ' Move all items to Selected list
         '
-        Dim iCount As Short
+        Dim iCount As Integer
         Dim iSelCount As Short
         Dim bCheckExisting As Boolean
         '
-        iCount = CShort(lvwItems.Items.Count)
+        iCount = lvwItems.Items.Count
         If iCount = 0 Then Exit Sub
         iSelCount = CShort(lvwSelItems.Items.Count)
         If ExceedsSelectionLimit(iCount, iSelCount) Then Exit Sub
@@ -122,7 +122,7 @@ Friend Class frmDiagStatus
         ' Move selected items to selected list
         '
         Dim lvwListItem, nuListItem As System.Windows.Forms.ListViewItem
-        Dim iFocusedIndex As Short
+        Dim iFocusedIndex As Integer
         '
         Dim iCount As Short = 1
         Dim iSelCount As Short
@@ -147,7 +147,7 @@ Friend Class frmDiagStatus
             Exit Sub
         End If
         '
-        iFocusedIndex = CShort(lvwListItem.Index)
+        iFocusedIndex = lvwListItem.Index
         '
         With lvwItems
             If .SelectedItems.Count < 2 Then
@@ -236,6 +236,7 @@ Friend Class frmDiagStatus
                 lRows = CInt(cDBRst.Item("rowsCount").GetString)
             Loop
             cDBRst.Dispose()
+            cDBRst = Nothing
             '
             If lRows > 10000 Then
                 sMsg = "There are " & lRows & " results for specified search criteria." & Chr(13) & Chr(10) & _
@@ -277,6 +278,7 @@ ExitPoint:
         Cursor = cWait
         Exit Function
 ErrHandler:
+        If Not cDBRst Is Nothing Then cDBRst.Dispose()
         If Len(sErrMsg) > 0 Then
             sMsg = sErrMsg & vbCrLf & "Error #" & Err.Number & " - " & Err.Description
             iStyle = MsgBoxStyle.Information
@@ -477,19 +479,19 @@ ErrHandler:
     End Sub
     '
     Private Sub SetTabOrder()
-        cmdCancel.TabIndex = 0
-        cmdOK.TabIndex = 0
-        cmdAllFromSelected.TabIndex = 0
-        cmdFromSelected.TabIndex = 0
-        lvwSelItems.TabIndex = 0
-        cmdAllToSelected.TabIndex = 0
-        cmdToSelected.TabIndex = 0
-        lvwItems.TabIndex = 0
-        cmdClear.TabIndex = 0
-        cmdSearch.TabIndex = 0
-        txtNote.TabIndex = 0
-        lblNote.TabIndex = 0
-        txtDescr.TabIndex = 0
+        cmdCancel.TabIndex = 13
+        cmdOK.TabIndex = 12
+        cmdAllFromSelected.TabIndex = 11
+        cmdFromSelected.TabIndex = 10
+        lvwSelItems.TabIndex = 9
+        cmdAllToSelected.TabIndex = 8
+        cmdToSelected.TabIndex = 7
+        lvwItems.TabIndex = 6
+        cmdClear.TabIndex = 5
+        cmdSearch.TabIndex = 4
+        txtNote.TabIndex = 3
+        lblNote.TabIndex = 2
+        txtDescr.TabIndex = 1
         lblDescr.TabIndex = 0
     End Sub
     '
