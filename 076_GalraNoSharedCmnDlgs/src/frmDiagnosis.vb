@@ -13,12 +13,13 @@ Friend Class frmDiagnosis
     Dim IsInitializing As Boolean
 		Private mbLockFlag As Boolean
 		Private msLastUsrSrchFilter As String
+		Private msLastUsrSrchSQL As String
 		Private mSelMode As NGSearchDialogs.SELECTION_MODE
 		Private msarrLibrary() As String
 		Private msarrCategory() As String
 		
-		Private mlCurItemIndex As Integer
-		Private mlCurSelItemIndex As Integer
+		Private mlCurItemIndex As Integer = -1
+		Private mlCurSelItemIndex As Integer = -1
 		Private mbCodeTypeChanged As Boolean
 		Private mbSelCodeTypeChanged As Boolean
 		Private mbOK As Boolean
@@ -139,7 +140,7 @@ L0:
 		
 		Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
 			Dim lvItem As System.Windows.Forms.ListViewItem
-			Dim Index As Short
+			Dim Index As Integer
 			Dim NewItemIndex As Short
 			If ExceedsSelectionLimit(1, lvwSelItems.Items.Count) = True Then Exit Sub
 			SetLockFlag()
@@ -340,6 +341,7 @@ L0:
 				concat3(sCountSQL, "WHERE ", sFltr)
 			End If
 			concat(sSQL, sOrderSQL)
+			msLastUsrSrchSQL = sSQL
 			
 			lvwItems.Items.Clear()
 			OnUserSearch = FetchData(sSQL, lvwItems, sCountSQL, False, "")
@@ -596,6 +598,7 @@ L0:
 				concat3(sSQL, "WHERE ", msLastUsrSrchFilter)
 			End If
 			concat(sSQL, sqlString)
+			If Len(msLastUsrSrchSQL) > 0 Then sSQL = msLastUsrSrchSQL
 			
 			MoveAllToSelLst = FetchData(sSQL, lvwSelItems, "", True, "")
 			UpdateSelItemsCount()
@@ -645,23 +648,23 @@ L0:
 		End Sub
 		
 		Private Sub SetTabOrder()
-			cmdCancel.TabIndex = 0
-			cmdOK.TabIndex = 0
+			cmdCancel.TabIndex = 16
+			cmdOK.TabIndex = 15
 			
-			cmdAllFromSelected.TabIndex = 0
-			cmdFromSelected.TabIndex = 0
-			lvwSelItems.TabIndex = 0
-			cmdAllToSelected.TabIndex = 0
-			cmdToSelected.TabIndex = 0
-			lvwItems.TabIndex = 0
-			cmdClear.TabIndex = 0
-			cmdSearch.TabIndex = 0
-			optICD9.TabIndex = 0
-			optDxCode.TabIndex = 0
-			txtCode.TabIndex = 0
-			txtDescr.TabIndex = 0
-			lblDescr.TabIndex = 0
-			cboLibrary.TabIndex = 0
+			cmdAllFromSelected.TabIndex = 14
+			cmdFromSelected.TabIndex = 13
+			lvwSelItems.TabIndex = 12
+			cmdAllToSelected.TabIndex = 11
+			cmdToSelected.TabIndex = 10
+			lvwItems.TabIndex = 9
+			cmdClear.TabIndex = 8
+			cmdSearch.TabIndex = 7
+			optICD9.TabIndex = 6
+			optDxCode.TabIndex = 5
+			txtCode.TabIndex = 4
+			txtDescr.TabIndex = 3
+			lblDescr.TabIndex = 2
+			cboLibrary.TabIndex = 1
 			lblLibrary.TabIndex = 0
 		End Sub
 		
@@ -706,7 +709,7 @@ L0:
 				If (mlCurItemIndex <> ix) Or (mbCodeTypeChanged = True) Then
 					mlCurItemIndex = ix
 					
-					If mlCurItemIndex = 0 Then
+					If mlCurItemIndex < 0 Then
 						ToolTip1.SetToolTip(lvwItems, "")
 					Else
 						If optICD9.Checked Then
@@ -743,7 +746,7 @@ L0:
 				If (mlCurSelItemIndex <> ix) Or (mbSelCodeTypeChanged = True) Then
 					mlCurSelItemIndex = ix
 					
-					If mlCurSelItemIndex = 0 Then
+					If mlCurSelItemIndex < 0 Then
 						ToolTip1.SetToolTip(lvwSelItems, "")
 					Else
 						If optICD9.Checked Then
@@ -787,7 +790,7 @@ L0:
 		Private Sub lvwSelItems_ColumnClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ColumnClickEventArgs) Handles lvwSelItems.ColumnClick
 			Dim ColumnHeader As System.Windows.Forms.ColumnHeader = lvwSelItems.Columns(eventArgs.Column)
 			With lvwSelItems
-				.Sorting = System.Math.Abs(Not (-1 * .Sorting))
+				.Sorting = If(.Sorting = System.Windows.Forms.SortOrder.Ascending, System.Windows.Forms.SortOrder.Descending, System.Windows.Forms.SortOrder.Ascending)
 				.Sort()
 				If Not .FocusedItem Is Nothing Then
 					.Items(.FocusedItem.Index).EnsureVisible()
