@@ -21,14 +21,14 @@ Partial Friend Class frmDrugs
     Private mNameSrchMode As SearchMedications.MedNameSearchType
 
     Private Sub SetTabOrder()
-        cmdOK.TabIndex = 0
-        cmdCancel.TabIndex = 0
-        tvwItems.TabIndex = 0
-        cmdSearch.TabIndex = 0
-        optBrNameAndGenerics.TabIndex = 0
-        optGenerics.TabIndex = 0
-        optBrName.TabIndex = 0
-        txtName.TabIndex = 0
+        cmdOK.TabIndex = 8
+        cmdCancel.TabIndex = 7
+        tvwItems.TabIndex = 6
+        cmdSearch.TabIndex = 5
+        optBrNameAndGenerics.TabIndex = 4
+        optGenerics.TabIndex = 3
+        optBrName.TabIndex = 2
+        txtName.TabIndex = 1
         lblName.TabIndex = 0
     End Sub
 
@@ -126,10 +126,11 @@ Partial Friend Class frmDrugs
             'Brand and Generic
             sSQL = "SELECT DISTINCT brand_name name, 'B' mode " & vbCrLf & " FROM fdb_med_single F " & vbCrLf & sFilter & " UNION " & vbCrLf & " SELECT DISTINCT generic_name name, 'G' mode " & vbCrLf & " FROM fdb_med_single F " & vbCrLf & sAltFilter
             sCountSQL = "SELECT count(*) rowsCount FROM " & vbCrLf & "( SELECT DISTINCT brand_name name " & vbCrLf & " FROM fdb_med_single F " & vbCrLf & sFilter & vbCrLf & " UNION " & vbCrLf & " SELECT DISTINCT generic_name name " & vbCrLf & " FROM fdb_med_single F " & vbCrLf & sAltFilter & ") TempTbl"
+            sOrderBy = " ORDER BY name"
             mNameSrchMode = SearchMedications.MedNameSearchType.ngBrandAndGeneric
         End If
 
-        SelectMedsSQL = sSQL
+        SelectMedsSQL = sSQL & sOrderBy
     End Function
 
     Private Function GetDynamicFilter(ByRef sAltFilter As String) As String
@@ -245,7 +246,9 @@ L1:
 			Exit Sub
 		End If
 
-        optBrName.Checked = True
+        If Not optGenerics.Checked AndAlso Not optBrNameAndGenerics.Checked Then
+            optBrName.Checked = True
+        End If
         cmdOK.Enabled = False
 
         'Initialize return string 
@@ -292,6 +295,14 @@ L1:
 			cmdOK.Enabled = selNode.GetNodeCount(False) = 0
 		End If
 
+	End Sub
+
+	Private Sub tvwItems_AfterSelect(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeViewEventArgs) Handles tvwItems.AfterSelect
+		If eventArgs.Node Is Nothing Then
+			cmdOK.Enabled = False
+		Else
+			cmdOK.Enabled = eventArgs.Node.GetNodeCount(False) = 0
+		End If
 	End Sub
 
 	Private Sub txtName_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtName.TextChanged
@@ -525,7 +536,7 @@ ExitProc:
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		'Return XML Code from selected Item
 		Select Case ReturnData()
-			Case OnOKResult.ngCANCEL
+			Case OnOKResult.ngCANCEL, OnOKResult.ngFALSE
 				Exit Sub
 			Case Else
 				Me.Hide()
