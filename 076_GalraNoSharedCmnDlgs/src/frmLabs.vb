@@ -61,8 +61,8 @@ Imports GalraNo.Core
 			
 			
 			Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
-				Dim lAllsCnt As Short
-				Dim lAllsSelCnt As Short
+				Dim lAllsCnt As Integer
+				Dim lAllsSelCnt As Integer
 				Dim bCheckExisting As Boolean
 				
 				'---------------------------------------------------------------------------
@@ -133,7 +133,7 @@ Imports GalraNo.Core
 			Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
 				Dim oAddItem As System.Windows.Forms.ListViewItem
 				Dim oItem As System.Windows.Forms.ListViewItem
-				Dim lCurIdx As Short
+				Dim lCurIdx As Integer
 				
 				If ExceedsSelectionLimit(1, lvwSelItems.Items.Count) Then Exit Sub
 				SetLockFlag()
@@ -494,16 +494,16 @@ NormalExit:
 			
 			
 			Private Sub SetTabOrder()
-				cmdCancel.TabIndex = 0
-				cmdOK.TabIndex = 0
-				cmdAllFromSelected.TabIndex = 0
-				cmdFromSelected.TabIndex = 0
-				lvwSelItems.TabIndex = 0
-				cmdAllToSelected.TabIndex = 0
-				cmdToSelected.TabIndex = 0
-				lvwItems.TabIndex = 0
-				cmdSearch.TabIndex = 0
-				txtName.TabIndex = 0
+				cmdCancel.TabIndex = 10
+				cmdOK.TabIndex = 9
+				cmdAllFromSelected.TabIndex = 8
+				cmdFromSelected.TabIndex = 7
+				lvwSelItems.TabIndex = 6
+				cmdAllToSelected.TabIndex = 5
+				cmdToSelected.TabIndex = 4
+				lvwItems.TabIndex = 3
+				cmdSearch.TabIndex = 2
+				txtName.TabIndex = 1
 				lblName.TabIndex = 0
 			End Sub
 			
