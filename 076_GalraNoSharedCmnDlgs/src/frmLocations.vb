@@ -36,7 +36,7 @@ Friend Class frmLocations
 
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
         Dim bCheckExisting As Boolean
-        Dim iListCount, iSelListCount As Short
+        Dim iListCount, iSelListCount As Integer
 
         iListCount = lvwItems.Items.Count
         If iListCount = 0 Then Exit Sub
@@ -119,7 +119,7 @@ Friend Class frmLocations
 
     Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
         Dim liNewItm As System.Windows.Forms.ListViewItem
-        Dim iItemIndex, iSelListCount As Short
+        Dim iItemIndex, iSelListCount As Integer
         Dim bIsItemAlreadyInList As Boolean
         Dim li As System.Windows.Forms.ListViewItem
 
@@ -148,7 +148,7 @@ Friend Class frmLocations
         iItemIndex = li.Index
 
         If lvwItems.SelectedItems.Count < 2 Then
-            bIsItemAlreadyInList = FindLstItem(lvwSelItems, li.Text, "", "") <> -1
+            bIsItemAlreadyInList = IsLocationInList(lvwSelItems, li.Text, ExtractXMLToken(CStr(li.Tag), "location_id", False))
 
             If bIsItemAlreadyInList = False Then
                 liNewItm = lvwSelItems.Items.Add(li.Text, 0)
@@ -262,14 +262,14 @@ Friend Class frmLocations
 
                 If Len(sData) = 0 Then GoTo NextRecord
 
+                sPost = "location_id"
+                sPre = rs("location_id").ToString()
+
                 If bCheckExisting = True Then
 
 
-                    If FindLstItem(pLst, sData, "", "") <> -1 Then GoTo NextRecord
+                    If IsLocationInList(pLst, sData, sPre) Then GoTo NextRecord
                 End If
-
-                sPost = "location_id"
-                sPre = rs("location_id").ToString()
 
                 sItemData = CreateItemData(sPost, sPre, "address", Trim(rs("address").ToString()), "city", CStr(rs("city").ToString()))
                 Concat(sItemData, CreateItemData("state", CStr(rs("state").ToString()), "zip", CStr(rs("zip").ToString()), "", ""))
@@ -455,6 +455,8 @@ FetchDataExit:
 
         CreateLocationXML = Len(msXmlBuff) > 0
 
+        Me.Cursor = crsCursor
+
     End Function
 
     Private Sub SetLockFlag()
@@ -551,6 +553,14 @@ FetchDataExit:
     Private Sub UpdateSelItemsCount()
         lblSelItmsNum.Text = "Selected " & CStr(lvwSelItems.Items.Count) & " items"
     End Sub
+
+    Private Function IsLocationInList(ByVal pLst As System.Windows.Forms.ListView, ByVal sText As String, ByVal sLocationId As String) As Boolean
+        Dim itm As System.Windows.Forms.ListViewItem
+        For Each itm In pLst.Items
+            If itm.Text = sText AndAlso ExtractXMLToken(CStr(itm.Tag), "location_id", False) = sLocationId Then Return True
+        Next
+        Return False
+    End Function
 
     Private Sub lvwItems_ItemSelectionChanged(sender As System.Object, e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvwItems.ItemSelectionChanged
         lvwItems_ItemClick(e.Item)
