@@ -32,23 +32,23 @@ Partial Friend Class frmMedication
     End Sub
 
     Private Sub SetTabOrder()
-        Me.cmdOK.TabIndex = 0
-        Me.cmdCancel.TabIndex = 0
-        Me.cmdAllFromSelected.TabIndex = 0
-        Me.cmdFromSelected.TabIndex = 0
-        Me.cmdFromSelected.TabIndex = 0
-        Me.lvwSelItems.TabIndex = 0
-        Me.cmdAllToSelected.TabIndex = 0
-        Me.cmdToSelected.TabIndex = 0
-        Me.tvwItems.TabIndex = 0
-        Me.cmdClear.TabIndex = 0
-        Me.cmdSearch.TabIndex = 0
-        Me.txtName.TabIndex = 0
-        Me.optName.TabIndex = 0
-        Me.cboClass.TabIndex = 0
-        Me.optClass.TabIndex = 0
-        Me.cboDEA.TabIndex = 0
-        Me.cboDEAGrp.TabIndex = 0
+        Me.cmdOK.TabIndex = 16
+        Me.cmdCancel.TabIndex = 15
+        Me.cmdAllFromSelected.TabIndex = 14
+        Me.cmdFromSelected.TabIndex = 13
+        Me.cmdFromSelected.TabIndex = 13
+        Me.lvwSelItems.TabIndex = 12
+        Me.cmdAllToSelected.TabIndex = 11
+        Me.cmdToSelected.TabIndex = 10
+        Me.tvwItems.TabIndex = 9
+        Me.cmdClear.TabIndex = 8
+        Me.cmdSearch.TabIndex = 7
+        Me.txtName.TabIndex = 6
+        Me.optName.TabIndex = 5
+        Me.cboClass.TabIndex = 4
+        Me.optClass.TabIndex = 3
+        Me.cboDEA.TabIndex = 2
+        Me.cboDEAGrp.TabIndex = 1
         Me.optDEA.TabIndex = 0
     End Sub
 
@@ -81,7 +81,7 @@ Partial Friend Class frmMedication
         If IsInitializing Then
             Return
         End If
-        If mbLockFlag = False And cboClass.SelectedIndex = -1 Then
+        If mbLockFlag = False And cboClass.SelectedIndex <> -1 Then
             cmdSearch.Enabled = True
         End If
     End Sub
@@ -231,7 +231,7 @@ Partial Friend Class frmMedication
                         sFilter = " {fn LCase(brand_name)}  LIKE {fn LCase('" & sFilter & "%')} OR {fn LCase(generic_name)}  LIKE {fn LCase('" & sFilter & "%')}" & vbCrLf
                     End If
 
-                    sFilter = " ndc_id in (select ndc_id from fdb_med_single where " & sFilter & " ) OR gcn in (select gcn from fdb_med_single where " & sFilter & " )"
+                    sFilter = " (ndc_id in (select ndc_id from fdb_med_single where " & sFilter & " ) OR gcn in (select gcn from fdb_med_single where " & sFilter & " )) "
                 Else
                     If strfind(sFilter, "%", 1) <> -1 Then 'user gave some wildcards..dont append any
                         sFilter = " {fn LCase(brand_name)}  LIKE {fn LCase('" & sFilter & "')}" & vbCrLf
@@ -475,8 +475,8 @@ EndLabel:
 
         Dim Button As Short = eventArgs.Button \ &H100000
         Dim Shift As Short = System.Windows.Forms.Control.ModifierKeys \ &H10000
-        Dim X As Single = VB6.PixelsToTwipsX(eventArgs.X)
-        Dim Y As Single = VB6.PixelsToTwipsY(eventArgs.Y)
+        Dim X As Single = eventArgs.X
+        Dim Y As Single = eventArgs.Y
 
         Dim nodex As Windows.Forms.TreeNode
         Dim sNdcID As String
@@ -629,9 +629,9 @@ EndLabel:
         On Error GoTo ErrHandler
 
         CreateDBCient(msDSN)
-        If mcDBClient Is Nothing Or selNode Is Nothing Then Return False
+        If mcDBClient Is Nothing Or selNode Is Nothing Then GoTo EndLabel
 
-        If selNode.GetNodeCount(False) = 0 Then Return False
+        If selNode.GetNodeCount(False) = 0 Then GoTo EndLabel
 
         pNode = selNode.FirstNode
 
@@ -1119,7 +1119,7 @@ ErrHandler:
         With Me.lvwSelItems
             Dim clickHeader As ColumnHeader = .Columns(eventArgs.Column)
 
-            .Sorting = CType(System.Math.Abs(Not (-1 * .Sorting)), SortOrder)
+            .Sorting = If(.Sorting = SortOrder.Ascending, SortOrder.Descending, SortOrder.Ascending)
             .Sort()
 
             If Not .FocusedItem Is Nothing Then
@@ -1136,5 +1136,6 @@ ErrHandler:
 
 		tvwItems.Nodes.Clear()
 		lvwSelItems.Items.Clear()
+		UpdateSelItemsCount()
     End Sub
 End Class
