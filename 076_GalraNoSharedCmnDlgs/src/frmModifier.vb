@@ -58,7 +58,7 @@ Friend Class frmModifier
 
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
         Dim bCheckExisting As Boolean
-        Dim iItemsNumToAdd As Short
+        Dim iItemsNumToAdd As Integer
         Dim iSelItemsNum As Short
 
         iItemsNumToAdd = lvwItems.Items.Count
@@ -124,7 +124,7 @@ Friend Class frmModifier
         Dim pItm As System.Windows.Forms.ListViewItem
         Dim pNewItm As System.Windows.Forms.ListViewItem
         Dim iItmsNumToAdd, iSelItemsNum As Short
-        Dim iIndex As Short
+        Dim iIndex As Integer
 
         iItmsNumToAdd = 1
         iSelItemsNum = lvwSelItems.Items.Count
@@ -324,6 +324,8 @@ CleanUp:
         sItemsCountSQL = System.String.Empty
         If chbDisplayName.Checked Then
             meSearchType = SearchTypeDialog.VaccineDisplayName
+        ElseIf meSearchType = SearchTypeDialog.VaccineDisplayName Then
+            meSearchType = SearchTypeDialog.Vaccine
         End If
 
         sOrderBy = GetSQLOrder()
@@ -679,19 +681,19 @@ CleanUp:
     End Sub
 
     Private Sub SetTabOrder()
-        cmdCancel.TabIndex = 0
-        cmdOK.TabIndex = 0
+        cmdCancel.TabIndex = 10
+        cmdOK.TabIndex = 9
         '   Order
-        cmdAllFromSelected.TabIndex = 0
-        cmdFromSelected.TabIndex = 0
-        lvwSelItems.TabIndex = 0
+        cmdAllFromSelected.TabIndex = 8
+        cmdFromSelected.TabIndex = 7
+        lvwSelItems.TabIndex = 6
 
-        cmdAllToSelected.TabIndex = 0
-        cmdToSelected.TabIndex = 0
-        lvwItems.TabIndex = 0
+        cmdAllToSelected.TabIndex = 5
+        cmdToSelected.TabIndex = 4
+        lvwItems.TabIndex = 3
 
-        cmdSearch.TabIndex = 0
-        txtDescr.TabIndex = 0
+        cmdSearch.TabIndex = 2
+        txtDescr.TabIndex = 1
         lblDescr.TabIndex = 0
 
     End Sub
