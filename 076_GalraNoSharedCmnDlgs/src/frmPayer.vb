@@ -22,7 +22,7 @@ Friend Class frmPayer
     End Sub
 
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
-        Dim lExistingCount As Short
+        Dim lExistingCount As Integer
         Dim lSelectedCount As Short
         Dim bCheckExisting As Boolean
 
@@ -105,7 +105,7 @@ Friend Class frmPayer
         Dim litmfrom As System.Windows.Forms.ListViewItem
         'move to right
         Dim iPos As Integer
-        Dim lFromIdx As Short
+        Dim lFromIdx As Integer
         'insert selected items, but check for limit
         If ExceedsSelectionLimit(1, lvwSelItems.Items.Count) Then Exit Sub
         'set global flag to prevent event firing before data load
