@@ -29,8 +29,8 @@ Friend Class frmProcedures
 
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
 
-        Dim lSelItmsCnt As Short
-        Dim lAllItmsCnt As Short
+        Dim lSelItmsCnt As Integer
+        Dim lAllItmsCnt As Integer
         Dim bCheckExisting As Boolean
 
         lAllItmsCnt = lvwItems.Items.Count
@@ -104,7 +104,7 @@ Friend Class frmProcedures
 
         Dim newItem As ListViewItem
         Dim firstItem As ListViewItem
-        Dim iCurIdx As Short
+        Dim iCurIdx As Integer
         Dim iNewIdx As Integer
 
         If ExceedsSelectionLimit(1S, lvwSelItems.Items.Count) Then
@@ -493,7 +493,7 @@ FetchData_Exit:
     Private Sub lvwSelItems_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwSelItems.ColumnClick
         Dim column As ColumnHeader = lvwSelItems.Columns(e.Column)
         With lvwSelItems
-            .Sorting = Math.Abs(Not (-1 * CInt(.Sorting)))
+            .Sorting = If(.Sorting = SortOrder.Ascending, SortOrder.Descending, SortOrder.Ascending)
             .Sort()
             If Not (.FocusedItem Is Nothing) Then
                 .Items.Item(.FocusedItem.Index).EnsureVisible()
