@@ -93,7 +93,7 @@ Friend Class frmProvider
         End If
 
         sXML = sXML & ""
-        mbCancel = sXML.Length = 0
+        mbCancel = True
         msXmlBuff = sXML
 
         mRetMode = RetMode
@@ -191,6 +191,12 @@ Friend Class frmProvider
 
     'UPGRADE_WARNING: Event cmdOK.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
+        Dim oNewItem As System.Windows.Forms.ListViewItem
+        If mSelMode = SELECTION_MODE.ngSingleSelect AndAlso Not lvwItems.FocusedItem Is Nothing Then
+            lvwSelItems.Items.Clear()
+            oNewItem = lvwSelItems.Items.Add(lvwItems.FocusedItem.Text, 0)
+            oNewItem.Tag = lvwItems.FocusedItem.Tag
+        End If
         If lvwSelItems.Items.Count = 0 Then
             msXmlBuff = ""
         Else
@@ -216,7 +222,7 @@ Friend Class frmProvider
 
     'UPGRADE_WARNING: Event cmdToSelected.Click may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
     Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
-        Dim lSelIdx As Short 'UPGRADE_WARNING: Dim has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="9B7D5ADD-D8FE-4819-A36C-6DEC0AE7B25F"'
+        Dim lSelIdx As Integer 'UPGRADE_WARNING: Dim has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="9B7D5ADD-D8FE-4819-A36C-6DEC0AE7B25F"'
         Dim oItem As System.Windows.Forms.ListViewItem
         Dim oNewItem As System.Windows.Forms.ListViewItem
 
@@ -436,7 +442,7 @@ Exit_Init:
                 End If
 
                 If bCheckExisting Then
-                    If SrchDlgsAux.FindLstItem(pLst, sDisplay, "", "") <> -1 Then Continue Do
+                    If SrchDlgsAux.FindLstItem(pLst, "", "", GetXMLToken(mcmDataReader.Item("prov_id").ToString(), "provider_id")) <> -1 Then Continue Do
                 End If
                 sId = mcmDataReader.Item("prov_id").ToString()
                 sIDFieldName = "provider_id"
@@ -824,11 +830,11 @@ EXIT_HANDLER:
             sTempElem = LChangeFilterSpecialChars((txtSpec.Text))
             If sTempElem.Length > 0 Then
                 If strfind(sTempElem, "%", 1) <> -1 Then
-                    sElem = "{fn LCase(" & sProvTable & ".specialty_code_1)}  LIKE '" & sTempElem & "'" & vbCrLf _
-                    & " OR {fn LCase(" & sProvTable & ".specialty_code_2)}  LIKE '" & sTempElem & "'" & vbCrLf
+                    sElem = "({fn LCase(" & sProvTable & ".specialty_code_1)}  LIKE '" & sTempElem & "'" & vbCrLf _
+                    & " OR {fn LCase(" & sProvTable & ".specialty_code_2)}  LIKE '" & sTempElem & "')" & vbCrLf
                 Else
-                    sElem = "{fn LCase(" & sProvTable & ".specialty_code_1)}  LIKE '" & sTempElem & "%'" & vbCrLf _
-                    & " OR {fn LCase(" & sProvTable & ".specialty_code_2)}  LIKE '" & sTempElem & "%'" & vbCrLf
+                    sElem = "({fn LCase(" & sProvTable & ".specialty_code_1)}  LIKE '" & sTempElem & "%'" & vbCrLf _
+                    & " OR {fn LCase(" & sProvTable & ".specialty_code_2)}  LIKE '" & sTempElem & "%')" & vbCrLf
                 End If
                 If sText.Length = 0 Then
                     sText = sElem
