@@ -22,8 +22,8 @@ Private Sub cmdAllFromSelected_Click(ByVal eventSender As System.Object, ByVal e
 	
 Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
 		
-		Dim nAllItems As Short
-		Dim nSelItems As Short
+		Dim nAllItems As Integer
+		Dim nSelItems As Integer
 		Dim bCheckExisting As Boolean
 		
 		nAllItems = lvwItems.Items.Count
@@ -111,7 +111,7 @@ Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventA
 		
 		Dim Item As System.Windows.Forms.ListViewItem
 		Dim SelItem As System.Windows.Forms.ListViewItem
-		Dim nIndex As Short
+		Dim nIndex As Integer
 		
 		If SrchDlgsAux.ExceedsSelectionLimit(1, lvwSelItems.Items.Count) Then
 			Exit Sub
@@ -486,19 +486,19 @@ Private Sub lvwItems_DoubleClick(ByVal eventSender As System.Object, ByVal event
 	
 	Private Sub SetTabOrder()
 		
-		cmdCancel.TabIndex = 0
-		cmdOK.TabIndex = 0
-		cmdAllFromSelected.TabIndex = 0
-		cmdFromSelected.TabIndex = 0
-		lvwSelItems.TabIndex = 0
-		cmdAllToSelected.TabIndex = 0
-		cmdToSelected.TabIndex = 0
-		lvwItems.TabIndex = 0
-		cmdClear.TabIndex = 0
-		cmdSearch.TabIndex = 0
-		txtNote.TabIndex = 0
-		lblNote.TabIndex = 0
-		txtDescr.TabIndex = 0
+		cmdCancel.TabIndex = 13
+		cmdOK.TabIndex = 12
+		cmdAllFromSelected.TabIndex = 11
+		cmdFromSelected.TabIndex = 10
+		lvwSelItems.TabIndex = 9
+		cmdAllToSelected.TabIndex = 8
+		cmdToSelected.TabIndex = 7
+		lvwItems.TabIndex = 6
+		cmdClear.TabIndex = 5
+		cmdSearch.TabIndex = 4
+		txtNote.TabIndex = 3
+		lblNote.TabIndex = 2
+		txtDescr.TabIndex = 1
 		lblDescr.TabIndex = 0
 		
 	End Sub
