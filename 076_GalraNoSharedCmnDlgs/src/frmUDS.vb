@@ -34,7 +34,7 @@ Friend Class frmUDS
 
     ' Add All Items to Selected Items List
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
-        Dim iAllCount As Short
+        Dim iAllCount As Integer
         Dim iSelCount As Short
         Dim bCheckExisting As Boolean
 
@@ -107,7 +107,7 @@ Friend Class frmUDS
         Dim nAllItemsCount As Short
         Dim nSelCount As Short
         Dim lItem As System.Windows.Forms.ListViewItem
-        Dim iListViewItemIndex As Short
+        Dim iListViewItemIndex As Integer
         Dim lSelItem As System.Windows.Forms.ListViewItem
 
         nAllItemsCount = 1
@@ -569,16 +569,16 @@ Cleanup:
     End Sub
 
     Private Sub SetTabOrder()
-        cmdCancel.TabIndex = 0
-        cmdOK.TabIndex = 0
-        cmdAllFromSelected.TabIndex = 0
-        cmdFromSelected.TabIndex = 0
-        lvwSelItems.TabIndex = 0
-        cmdAllToSelected.TabIndex = 0
-        cmdToSelected.TabIndex = 0
-        lvwItems.TabIndex = 0
-        cmdSearch.TabIndex = 0
-        txtName.TabIndex = 0
+        cmdCancel.TabIndex = 10
+        cmdOK.TabIndex = 9
+        cmdAllFromSelected.TabIndex = 8
+        cmdFromSelected.TabIndex = 7
+        lvwSelItems.TabIndex = 6
+        cmdAllToSelected.TabIndex = 5
+        cmdToSelected.TabIndex = 4
+        lvwItems.TabIndex = 3
+        cmdSearch.TabIndex = 2
+        txtName.TabIndex = 1
         lblName.TabIndex = 0
     End Sub
 
