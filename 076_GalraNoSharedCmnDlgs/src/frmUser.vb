@@ -84,7 +84,7 @@ Friend Class frmUser
         UpdateSelItemsCount()
     End Sub
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
-        Dim lItemCount As Short
+        Dim lItemCount As Integer
         Dim bCheckExisting As Boolean
         Dim lSelItemCount As Short
         lItemCount = lvwItems.Items.Count
@@ -105,6 +105,7 @@ Friend Class frmUser
     Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 
         'User does not want to return any data
+        lvwSelItems.Items.Clear()
         Me.Close()
 
     End Sub
@@ -161,7 +162,7 @@ Friend Class frmUser
     Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
         Dim Item1 As System.Windows.Forms.ListViewItem
         Dim Item2 As System.Windows.Forms.ListViewItem
-        Dim lSelNdx As Short
+        Dim lSelNdx As Integer
         Dim lItemCnt As Short
         Dim lSelItemCount As Short
         lItemCnt = 1
@@ -558,7 +559,11 @@ Cleanup:
         If Len(sWhere) > 0 Then
 
             concat3(sSQL, "WHERE ", sWhere)
-            concat3(sCountSQL, "WHERE ", sWhere)
+            If mCurrSystem = SearchUsers.CURRENT_SYSTEM.ngNG Then
+                concat3(sCountSQL, "WHERE ", sWhere)
+            Else
+                sCountSQL = "SELECT COUNT(*) rowsCount FROM ( " & vbCrLf & sSQL & ") Temp"
+            End If
             If mbSrchByPractice And Len(cboPract.Text) And Not mcolPract Is Nothing Then
                 oPract = New NGPractice
                 oPract.ID = GetSelCbxItemData(cboPract, msarrPractice)
@@ -613,7 +618,7 @@ Cleanup:
 
 
         sFilter = String.Empty
-        sTbl = IIf(mCurrSystem = SearchUsers.CURRENT_SYSTEM.ngBRILELIX, "brilelix_user", "user_mstr")
+        sTbl = IIf(mCurrSystem = SearchUsers.CURRENT_SYSTEM.ngBRILELIX, "Pv", "user_mstr")
 
         sCriteria = LChangeFilterSpecialChars((txtLName.Text))
         If Len(sCriteria) > 0 Then
@@ -771,7 +776,7 @@ ErrHnd:
         "                       )} " & vbCrLf & _
         "          )} user_data " & vbCrLf & _
         "FROM user_mstr" & vbCrLf
-        sCountSQL = "SELECT count(DISTINCT user_mstr.last_name) rowsCount" & vbCrLf & _
+        sCountSQL = "SELECT count(DISTINCT user_mstr.user_id) rowsCount" & vbCrLf & _
         "FROM user_mstr " & vbCrLf
 
 
