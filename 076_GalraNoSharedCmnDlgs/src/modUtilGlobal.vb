@@ -326,8 +326,8 @@ ByVal str4 As String) As String
 
                 sTemp = "Problem occurred in ExtractSQLFromXML(). Unable to retrieve " & sTokenName & " node." & vbNewLine & "Please contact the administrator."
 
-                ' The style string "1" & "48" converts to 148.
-                MsgBox(sTemp, CInt(CStr(1) & CStr(vbExclamation)), sMainMsg)
+                ' The style 1 + 48 adds to 49.
+                MsgBox(sTemp, CInt(1 + vbExclamation), sMainMsg)
             End If
             Exit Function
         End If
@@ -459,7 +459,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim itm As System.Windows.Forms.ListViewItem
         Dim itm2 As System.Windows.Forms.ListViewItem
-        Dim idx As Short
+        Dim idx As Integer
 
         For Each itm In lvwItems.Items
 
