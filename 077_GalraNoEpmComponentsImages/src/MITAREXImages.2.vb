@@ -369,13 +369,13 @@ Partial Public Class MITAREXImages
                         End If
                     Case "ACCOUNT ENABLED"
                         If UseLowResImage() Then
-                            imgImage = LoadImageIcon(IconType.ApptBookLee95)
+                            imgImage = LoadImageIcon(IconType.AccountLookupLee)
                         Else
                             imgImage = LoadImageIcon(IconType.AccountLookupLee)
                         End If
                     Case "ACCOUNT NEUTRAL"
                         If UseLowResImage() Then
-                            imgImage = LoadImageIcon(IconType.ApptBookNeutralLee95)
+                            imgImage = LoadImageIcon(IconType.AccountLookupNeutralLee)
                         Else
                             imgImage = LoadImageIcon(IconType.AccountLookupNeutralLee)
                         End If
