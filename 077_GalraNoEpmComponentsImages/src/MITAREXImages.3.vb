@@ -84,15 +84,23 @@ Partial Public Class MITAREXImages
     Public Sub COMSetupImage(ByRef oCtrl As Object, Optional ByVal sType As String = "")
         Call SetupImage(oCtrl, sType)
     End Sub
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     'Get Icon for whatever
     Public Sub COMSetupIcon(ByRef oCtrl As Object, Optional ByVal sType As String = "")
-        Dim oIcon As System.Drawing.Icon
+        Dim oIcon As System.Drawing.Icon = Nothing
         Dim oImage As Object
         Dim Pix As New PictureBox
+        Dim hIcon As IntPtr = IntPtr.Zero
         oImage = Pix
-        Call SetupImage(oImage, sType)
-        ' Pix.Image must be a Bitmap after SetupImage, or the cast throws.
-        oIcon = System.Drawing.Icon.FromHandle((CType(Pix.Image, Bitmap).GetHicon))
+        Try
+            Call SetupImage(oImage, sType)
+            ' Pix.Image must be a Bitmap after SetupImage, or the cast throws.
+            hIcon = CType(Pix.Image, Bitmap).GetHicon
+            oIcon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        Finally
+            If hIcon <> IntPtr.Zero Then DestroyIcon(hIcon)
+            Pix.Dispose()
+        End Try
 
         ' The Icon property is tried first and Picture only if that fails. Errors are swallowed,
         ' so a control with neither is left unchanged.
