@@ -16,6 +16,7 @@ Partial Public Class MITAREXImages
       Dim oTemp As Image
       Dim oIcon As Icon
       Dim oBitmap As Bitmap
+      Dim hIcon As IntPtr
 
       ' This is the fallback when no Case matches. An empty, unknown or misspelled key raises no
       ' error: the control still receives this blank 1x1 bitmap, which replaces any image it
@@ -1769,9 +1770,11 @@ Partial Public Class MITAREXImages
             oCtrl.Image = oTemp
          Case Else
             ' Any type not listed above is treated as one that takes an icon. The cast needs oTemp
-            ' to be a Bitmap at run time, which the 1x1 default satisfies. GetHicon builds a new
-            ' icon handle from the bitmap on every call that reaches this branch.
-            oIcon = Icon.FromHandle(CType(oTemp, Bitmap).GetHicon())
+            ' to be a Bitmap at run time, which the 1x1 default satisfies. The icon is a copy that
+            ' owns its handle, so the handle GetHicon builds is destroyed at once.
+            hIcon = CType(oTemp, Bitmap).GetHicon()
+            oIcon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+            DestroyIcon(hIcon)
             ' Three setters are tried in turn: Icon with an IPicture, then Picture with an
             ' IPicture, then Picture with a plain bitmap. Each Catch takes any exception, so both
             ' a member the late-bound control lacks and a value it rejects move on to the next
@@ -1799,6 +1802,8 @@ Partial Public Class MITAREXImages
                   ' Bitmap rather than an IPicture.
                   oCtrl.picture = oBitmap
                End Try
+            Finally
+               oTemp.Dispose()
             End Try
       End Select
       ' This clears only the local reference. The image now held by the control is not disposed
