@@ -451,7 +451,8 @@ Module modAuthorization
                            "national_provider_id, " &
                            "practice_id, " &
                            "location_id, " &
-                           "lineitemauth "
+                           "line_item_auth_ind, " &
+                           "practice_name "
             .Where = Nothing
             .OrderBy = "order by auth_code"
         End With
@@ -627,7 +628,7 @@ Module modAuthorization
             .FilterType = 3
             .FormatCol = 67
             .ColumnAlias = 2200
-            .SQLStatement = "12"
+            .SQLStatement = "13"
         End With
 
         With gacColumns(19)
