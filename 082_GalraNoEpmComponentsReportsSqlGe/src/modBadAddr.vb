@@ -63,18 +63,18 @@ Module modBadAddr
             ' Both users are joined with equality tests. A row whose created_by or modified_by is
             ' NULL or has no user_mstr match does not appear in the report.
             .Table = TempTableName & " a, " & "user_mstr um1, " & "user_mstr um2"
-            .Columns = "a.practice_id, " & "a.acct_nbr, " & "a.full_name, " & "a.address_line_1, " & "a.address_line_2, " & "a.city, " & "a.state, " & "a.zip, " & "a.run_info, " & "a.create_timestamp, " & "um1.last_name, " & "a.modify_timestamp, " & "um2.last_name "
+            .Columns = "a.practice_id, " & "a.acct_nbr, " & "a.full_name, " & "a.address_line_1, " & "a.address_line_2, " & "a.city, " & "a.state, " & "a.zip, " & "a.message, " & "a.run_info, " & "a.create_timestamp, " & "um1.last_name, " & "a.modify_timestamp, " & "um2.last_name "
             .Where = "WHERE a.created_by = um1.user_id and a.modified_by = um2.user_id "
             If Len(sRunInfo) > 0 Then
                 ' This repeats the run filter from step 2 with the same quote doubling.
                 .Where = .Where & "and a.run_info = '" & Replace(sRunInfo, "'", "''") & "' "
             End If
             .OrderBy = "order by a.full_name "
-            ' FormatCol indexes are 1-based positions in the column list above. 6 is a.city, 10 is
-            ' a.create_timestamp and 12 is a.modify_timestamp.
+            ' FormatCol indexes are 1-based positions in the column list above. 6 is a.city, 11 is
+            ' a.create_timestamp and 13 is a.modify_timestamp.
             .FormatCol(6) = Odbc.TransTypeFormat.eTT_CityStateZip
-            .FormatCol(10) = Odbc.TransTypeFormat.eTT_TimeDate
-            .FormatCol(12) = Odbc.TransTypeFormat.eTT_TimeDate
+            .FormatCol(11) = Odbc.TransTypeFormat.eTT_TimeDate
+            .FormatCol(13) = Odbc.TransTypeFormat.eTT_TimeDate
         End With
 
 
