@@ -216,7 +216,7 @@ Module modDataInteg
 
 
 		''   Third Party transaction should have source ="P"
-		sSql = "INSERT INTO " & lsFAFile & " (practice_id, source_id, error_description, table_name, closing_date, tran_amt, enc_id, sp_name) "
+		sSql = "INSERT INTO " & lsFAFile & " (practice_id, source_id, error_description, table_name, enc_id, closing_date, tran_amt, sp_name) "
 		sSql = sSql & "SELECT t.practice_id, t.trans_id, 'Third party transaction identified with invalid source.', 'transactions', t.source_id, t.closing_date, t.tran_amt, 'ng_dm_invalid_source' "
 		sSql = sSql & "FROM transactions t (nolock), " & lsPRFile & " pra "
 		sSql = sSql & "WHERE t.practice_id = pra.practice_id and payer_id is not null and source_type = 'V' and source = 'P'"
@@ -385,7 +385,7 @@ Module modDataInteg
 		sSql += CStr(12) & ", tr.closing_date, tr.tran_amt, 'N'"
 		sSql += " FROM transactions tr (nolock), batches bat (nolock), " & lsPRFile & " pra "
 		sSql += "WHERE tr.practice_id = bat.practice_id and tr.practice_id = pra.practice_id and tr.batch_nbr = bat.batch_nbr and tr.batch_date = bat.batch_date and "
-		sSql += "tr.post_ind = 'Y'  and (bat.batch_status = NULL or " & gcODBC.GetDBIsBlankOrNull("bat.posted_date") & ") " & " AND tr.source_id not in (select enc_id from " & lsApprovals & " where tr.practice_id = " & lsApprovals & ".practice_id) "
+		sSql += "tr.post_ind = 'Y'  and (bat.batch_status is NULL or " & gcODBC.GetDBIsBlankOrNull("bat.posted_date") & ") " & " AND tr.source_id not in (select enc_id from " & lsApprovals & " where tr.practice_id = " & lsApprovals & ".practice_id) "
 		gacTransTS(liTransSN).Sql = sSql
 		liTransSN = liTransSN + 1
 
