@@ -156,7 +156,7 @@ Module modDataIntegAudit
             .CaptionInfo = "Process Date"
             .SQLStatement = 3
             .DateType = 5
-            .IncludeFilter = True
+            .IncludeFilter = False
         End With
 
         gcTrans = New GalraNo.Epm.Components.Odbc.MITAREXTransType()
