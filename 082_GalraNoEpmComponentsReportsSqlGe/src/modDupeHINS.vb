@@ -111,7 +111,11 @@ Module modDupeHINS
             End If
             ' Same idea for months. Born on the 20th with today the 5th, the current month is not
             ' yet complete, so subtract 1.
-            sSelect = sSelect & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+            If MITAREXGeneralRptsGlobals.gcODBC.DBMS = DBMSList.Oracle Then
+                sSelect = sSelect & " FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))), "
+            Else
+                sSelect = sSelect & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+            End If
             sSelect = sSelect & "  per.prior_last_name, per.ssn, pt.med_rec_nbr, pt.guar_id, "
             ' The trailing null fills enc_count, which step 4 computes.
             sSelect = sSelect & " pt.guar_type , um.first_name, um.last_name, um.mi, per.create_timestamp, per.create_timestamp_tz, per.person_nbr, null"
@@ -145,7 +149,11 @@ Module modDupeHINS
             Else
                 sSelect = sSelect & "DATEDIFF(YY, per.date_of_birth, getdate()) - CASE WHEN( (MONTH(per.date_of_birth)*100 + DAY(per.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END,"
             End If
-            sSelect = sSelect & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+            If MITAREXGeneralRptsGlobals.gcODBC.DBMS = DBMSList.Oracle Then
+                sSelect = sSelect & " FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))), "
+            Else
+                sSelect = sSelect & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+            End If
             sSelect = sSelect & " per.prior_last_name, per.ssn, pt.med_rec_nbr, "
             sSelect = sSelect & " pt.guar_id , pt.guar_type, um.first_name, um.last_name, um.mi, per.create_timestamp, per.create_timestamp_tz, per.person_nbr, null"
             ' A person matched by both SSN and name/birth date is inserted by both steps. DISTINCT
