@@ -663,14 +663,16 @@ Module modEMRManChg
         strSQL = "UPDATE " & strTable & " " & _
                  "SET sec_payer_ind = p.contracted_payer_ind~" & _
                      "fin_class_id = p.financial_class " & _
-                 "FROM payer_mstr p " & _
-                 "WHERE " & strTable & ".payer_id = p.payer_id"
+                 "FROM encounter_payer ep, payer_mstr p " & _
+                 "WHERE " & strTable & ".enc_id = ep.enc_id and " & _
+                       strTable & ".practice_id = ep.practice_id and " & _
+                       "ep.cob = 2 and ep.payer_id = p.payer_id"
 
         strSQL = gcODBC.OracleUpdateStatementConversion(strSQL, "~")
 
-        ' Step 29 reads the same payer_mstr row as step 4, matched on the primary payer_id, and
-        ' fills sec_payer_ind for column 16. Its fin_class_id write comes after step 11 has
-        ' already read fin_class_id.
+        ' Step 29 reads the secondary payer's payer_mstr row, found through the encounter_payer
+        ' row with cob = 2 as in step 21, and fills sec_payer_ind for column 16. Its fin_class_id
+        ' write comes after step 11 has already read fin_class_id.
         gacTransTS(29).Sql = strSQL
 
         ' Archive mode adds a fourth filter on ch.begin_date_of_service. The ch alias exists only
