@@ -197,7 +197,7 @@ Module modEligRefProc
             .Trans = "select"
             .Table = sFATmpTbl
             .Columns = "pat_firstname, pat_midname, pat_lastname, mcs_inquiry, mcs_status, payer_name, pcp_firstname, pcp_midname, pcp_lastname, scp_name, sentdate, processdate, trans_id "
-            .OrderBy = "order by pat_last_name"
+            .OrderBy = "order by pat_lastname"
         End With
 
         'temp engine cols
@@ -246,7 +246,7 @@ Module modEligRefProc
         With gacColumns(4) 'payer name
             .ColumnName = "Payer Name"
             .ColumnWidth = 106
-            .FilterColumn = "payername"
+            .FilterColumn = "payer_name"
             .ColumnAlias = 579
         End With
 
