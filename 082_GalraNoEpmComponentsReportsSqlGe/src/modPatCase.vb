@@ -784,7 +784,6 @@ Module modPatCase
             .ColumnName = "County"
             .ColumnWidth = 0
             .FilterColumn = "county"
-            .SQLStatement = "16"
             .ColumnAlias = 15
         End With
 
@@ -891,7 +890,6 @@ Module modPatCase
             .ColumnName = "Case Desc"
             .ColumnWidth = 80
             .FilterColumn = "case_desc"
-            .SQLStatement = "26"
             .ColumnAlias = 2256
         End With
 
@@ -900,7 +898,6 @@ Module modPatCase
             .ColumnName = "Referring"
             .ColumnWidth = 0
             .FilterColumn = " description "
-            .SQLStatement = "26"
             .ColumnAlias = 3309
         End With
 
