@@ -805,11 +805,11 @@ Friend Module modPatRecall
 
         'Set next_appt_id - this trans can not be run through the ODBC update function
         If gcODBC.DBMS = DBMSList.Oracle Then
-            ' The two branches pick the first row in different ways: rank() over the same
+            ' The two branches pick the first row in different ways: row_number() over the same
             ' ordering, keeping rnk <= 1, here, and TOP 1 with ORDER BY below.
             sSQL = "UPDATE " & sTempTbl_act_rms & " "
             sSQL = sSQL & "SET " & sTempTbl_act_rms & ".next_appt_id = (select appt_id from"
-            sSQL = sSQL & " (select a.appt_id, rank() over (ORDER BY a.appt_date, begintime) rnk from appointments a where a.practice_id = " & sTempTbl_act_rms & ".practice_id "
+            sSQL = sSQL & " (select a.appt_id, row_number() over (ORDER BY a.appt_date, begintime) rnk from appointments a where a.practice_id = " & sTempTbl_act_rms & ".practice_id "
             sSQL = sSQL & "and a.person_id = " & sTempTbl_act_rms & ".person_id and a.appt_date > '" & gcODBC.DBGetDateTime("YYYYMMDD") & "' and a.delete_ind = 'N' and a.cancel_ind = 'N' and (a.appt_type is null or a.appt_type <> 'D')) c where rnk <= 1 ) "
         Else
             sSQL = "UPDATE " & sTempTbl_act_rms & " "
@@ -915,7 +915,7 @@ Friend Module modPatRecall
         sSQL = "UPDATE " & sTempTbl_act_rms & " "
         sSQL = sSQL & "SET last_kept_appt = (SELECT top 1 appt_date FROM appointments ap WHERE " &
                sTempTbl_act_rms & ".practice_id = ap.practice_id and " &
-               sTempTbl_act_rms & ".person_id = ap.person_id and not enc_id is null and appt_kept_ind = 'Y'and appt_type <> 'D' ORDER BY appt_date desc) "
+               sTempTbl_act_rms & ".person_id = ap.person_id and not enc_id is null and appt_kept_ind = 'Y'and (appt_type is null or appt_type <> 'D') ORDER BY appt_date desc) "
 
         ' Trans 33 takes the latest kept appointment date that has an encounter, skipping
         ' appt_type 'D'. A patient with none keeps the null set in trans 2.
