@@ -274,7 +274,8 @@ Friend Module modPatientInsurance
                "gabetterhealth_ind = p.gabetterhealth_ind~ " &
                "require_policy_nbr_ind = p.require_policy_nbr_ind~ " &
                "require_group_nbr_ind = p.require_group_nbr_ind~ " &
-               "policy_nbr_format_id = p.policy_nbr_format_id~ "
+               "policy_nbr_format_id = p.policy_nbr_format_id~ " &
+               "group_nbr_format_id = p.group_nbr_format_id~ "
         sSql = sSql & "active_ind = per.active_ind~ " &
                "copay_amt = per.copay_amt~ " &
                "deductible_amt = per.deductible_amt~ " &
@@ -523,11 +524,11 @@ Friend Module modPatientInsurance
                 "CASE WHEN (" & gcODBC.GetDBIsNotBlankOrNull("nickname") & ") THEN isnull(per.middle_name,'')" &
                 gcODBC.GetDBConcat() & "' ('" & gcODBC.GetDBConcat() & "isnull(per.nickname,'')" &
                 gcODBC.GetDBConcat() & "')' else isnull(per.middle_name,'') end, " &
-                "per.last_name, person_nbr = per.person_nbr, per.address_line_1, per.address_line_2, per.city, per.state, " &
+                "per.last_name, per.address_line_1, per.address_line_2, per.city, per.state, " &
                 "per.zip, per.country_id, per.county_id, per.home_phone, per.day_phone, per.day_phone_ext, per.alt_phone, " &
                 "per.alt_phone_ext, per.sec_home_phone, per.cell_phone, per.sex, per.date_of_birth, " &
                 "per.date_of_birth, per.email_address, per.person_nbr, " &
-                "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12), per.ssn) FROM person per WHERE " & csTempTable & ".person_id = per.person_id)"
+                "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))/12)), per.ssn FROM person per WHERE " & csTempTable & ".person_id = per.person_id)"
         Else
             ' SQL Server path. patient_age_unformatted starts from DATEDIFF(YY), which only counts
             ' year boundaries crossed, so one is subtracted when this year's birthday has not come
@@ -677,12 +678,11 @@ Friend Module modPatientInsurance
             sSql = "UPDATE " & csTempTable & " "
             sSql = sSql & "SET last_encounter =  "
             sSql = sSql & "( "
-            sSql = sSql & "SELECT enc_nbr "
+            sSql = sSql & "SELECT MAX(enc_nbr) KEEP (DENSE_RANK FIRST ORDER BY billable_timestamp desc) "
             sSql = sSql & "FROM patient_encounter pe "
             sSql = sSql & "WHERE pe.person_id = " & csTempTable & ".person_id "
-            sSql = sSql & "AND pe.billable_ind = 'Y' AND practice_id = " & csTempTable & ".practice_id ORDER BY " &
-                   "billable_timestamp desc"
-            sSql = sSql & ") and rownum = 1 "
+            sSql = sSql & "AND pe.billable_ind = 'Y' AND practice_id = " & csTempTable & ".practice_id"
+            sSql = sSql & ") "
         End If
 
         gacTransTS(37).Sql = sSql
@@ -971,7 +971,7 @@ Friend Module modPatientInsurance
             ' These are the fields read back for display. A new report column whose FilterColumn
             ' names a field must have that field in this list.
             .Columns = "practice_name, payer_name, payer_subgrouping1_desc, payer_subgrouping2_desc, " &
-                       "contracted_payer_ind, first_name, middle_name, last_name, insured_first_name, " &
+                       "contracted_payer_ind, first_name, middle_name, last_name, person_nbr, insured_first_name, " &
                        "insured_middle_name, insured_last_name, relation_desc, cob, per_address_line_1, " &
                        "per_address_line_2, per_city, per_state, per_zip, per_country_desc, per_county_desc, " &
                        "home_phone, day_phone, day_phone_ext, alt_phone, alt_phone_ext, sec_home_phone, cell_phone, " &
@@ -1817,7 +1817,8 @@ Friend Module modPatientInsurance
         With gacColumns(lItm)
             .ColumnName = "Sub Lib"
             .ColumnWidth = 0
-            .FilterColumn = "submitter_profile_lib_id"
+            .FilterColumn = "submitter_profile_lib_desc"
+            .SQLStatement = "19"
             .ColumnAlias = 662
             lItm = lItm + 1
         End With
@@ -1825,7 +1826,8 @@ Friend Module modPatientInsurance
         With gacColumns(lItm)
             .ColumnName = "UB92 Sub Lib"
             .ColumnWidth = 0
-            .FilterColumn = "ub92_submitter_profile_lib_id"
+            .FilterColumn = "ub92_submitter_prof_lib_desc"
+            .SQLStatement = "20"
             .ColumnAlias = 663
             lItm = lItm + 1
         End With
