@@ -141,8 +141,8 @@ Module modPersonEmployer
             ' as month*100+day: a birthday of 1215 against a current 601 gives the boundary count
             ' minus 1. The month form counts month boundaries, minus 1 when the birth day of month
             ' is later than today's, e.g. born on the 20th and today is the 5th. On Oracle the
-            ' year age comes from MONTHS_BETWEEN/12 rounded down, reads date_of_birth as a
-            ' yyyymmdd string, and is returned as text.
+            ' ages come from MONTHS_BETWEEN rounded down (divided by 12 for years, which is
+            ' returned as text), reading date_of_birth as a yyyymmdd string.
             .Table = "person_employers pe JOIN person p " & _
                 "ON p.person_id = pe.person_id " & _
                 enterpriseLimit & _
@@ -158,10 +158,10 @@ Module modPersonEmployer
                 "ON um.user_id = pe.Modified_by " & _
                 "JOIN user_mstr um2 " & _
                 "ON um2.user_id = pe.created_by, " & _
-                " (select pe.person_id, " & _
+                " (select p.person_id, " & _
                 IIf(gcODBC.DBMS = DBMSList.ORACLE, "TO_CHAR(FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(p.date_of_birth,'yyyymmdd'))/12))", "DATEDIFF(YY, p.date_of_birth, getdate()) - CASE WHEN( (MONTH(p.date_of_birth)*100 + DAY(p.date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END") & _
-                " as patient_age_unformatted,(DATEDIFF(MM, p.date_of_birth, getdate()) - CASE WHEN (DAY(p.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END) as patient_age_in_months " & _
-                "from person p, person_employers pe where pe.person_id = p.person_id ) a "
+                " as patient_age_unformatted," & IIf(gcODBC.DBMS = DBMSList.ORACLE, "FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(p.date_of_birth,'yyyymmdd')))", "(DATEDIFF(MM, p.date_of_birth, getdate()) - CASE WHEN (DAY(p.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END)") & " as patient_age_in_months " & _
+                "from person p ) a "
             ' This condition is the only link between "a" and the rest of the FROM list, which are
             ' separated by a comma. Without it every row would pair with every row of "a".
             .Where = "where pe.person_id = a.person_id "
@@ -179,7 +179,7 @@ Module modPersonEmployer
                 " em.sec_con_first_name, em.sec_con_middle_name, em.sec_con_last_name, " & _
                 "   em.sec_con_phone, em.sec_con_phone_ext, em.sec_address_line_1, em.sec_address_line_2, em.sec_city, " & _
                 "  em.sec_state,  em.sec_zip , em.sec_country_id, em.sec_county_id, em.type_of_business, " & _
-                " p.date_of_birth, p.date_of_birth, patient_age_unformatted, p.sex, p.ssn, ct.description, pe.retire_date, " & _
+                " p.date_of_birth, p.date_of_birth, patient_age_unformatted, patient_age_in_months, p.sex, p.ssn, ct.description, pe.retire_date, " & _
                 "pe.primary_ind, " & _
                 " em.external_id, em.note, em.delete_ind, um2.first_name, um2.mi, um2.last_name, " & _
                 "  um.first_name, um.mi, um.last_name, " & _
@@ -522,8 +522,8 @@ Module modPersonEmployer
         With gacColumns(column)
             .ColumnName = "Created By"
             .ColumnWidth = 80
-            .FilterColumn = "um.last_name, um.first_name, um.mi"
-            .SQLColumn = "um.first_name, um.mi, um.last_name"
+            .FilterColumn = "um2.last_name, um2.first_name, um2.mi"
+            .SQLColumn = "um2.first_name, um2.mi, um2.last_name"
             .FormatCol = 16
             .ColumnAlias = 202
         End With
@@ -532,8 +532,8 @@ Module modPersonEmployer
         With gacColumns(column)
             .ColumnName = "Modified By"
             .ColumnWidth = 93
-            .FilterColumn = "um2.first_name, um2.mi, um2.last_name "
-            .SQLColumn = "um2.last_name, um2.first_name, um2.mi"
+            .FilterColumn = "um.last_name, um.first_name, um.mi"
+            .SQLColumn = "um.first_name, um.mi, um.last_name"
             .FormatCol = 16
             .ColumnAlias = 204
         End With
