@@ -304,7 +304,7 @@ Module modPersonPayer
                     "additional_tran5_code, additional_tran6_code, national_plan_id, copay_ind, ins_location, " &
                     "payer_id_nbr, kenpak_maid, " &
                     "copay_percent_ind, claim_sub_type, refer_auth_req, refer_form_format, lab_fac_used, rad_fac_used, diag_code_used, dflt_accept_assgn, " &
-                    "default_deductible, plan_type, max_claim_charges, gabetterhealth_ind, require_policy_nbr_ind, require_group_nbr_ind, policy_nbr_format_id, " &
+                    "default_deductible, plan_type, max_claim_charges, gabetterhealth_ind, require_policy_nbr_ind, require_group_nbr_ind, policy_nbr_format_id, group_nbr_format_id, " &
                     "person_id, "
 
         lcl_update_sql = "active_ind, copay_amt, deductible_amt, copay_type, copay_percent, " &
@@ -326,7 +326,7 @@ Module modPersonPayer
         lcl_select_sql = lcl_select_sql & "pp.additional_tran3_code, pp.additional_tran4_code, pp.additional_tran5_code, pp.additional_tran6_code, p.national_plan_id, p.copay_ind, p.ins_location, " &
                     "p.payer_id_nbr, per.kenpak_maid, p.copay_percent_ind, p.claim_sub_type, p.refer_auth_req, p.refer_form_format, p.lab_fac_used, p.rad_fac_used, " &
                     "p.diag_code_used, p.dflt_accept_assgn, p.default_deductible, p.plan_type, p.max_claim_charges, p.gabetterhealth_ind, p.require_policy_nbr_ind, p.require_group_nbr_ind, " &
-                    "p.policy_nbr_format_id, per.person_id, "
+                    "p.policy_nbr_format_id, p.group_nbr_format_id, per.person_id, "
         lcl_select_sql = lcl_select_sql & "per.active_ind, per.copay_amt, per.deductible_amt, per.copay_type, per.copay_percent, " &
                     "per.policy_eff_date, per.policy_exp_date, per.policy_nbr, per.plan_nbr, per.notify_ind, per.verify_ind, per.precert_ind, per.group_name, per.group_nbr, per.msp_reason, " &
                     "per.medigap_id_nbr, per.sig_source, per.mstr_payer_name, per.medical_cov_ind, per.dental_cov_ind, per.prescription_cov_ind, per.eye_cov_ind, per.workmens_comp_cov_ind, per.def_cob, " &
