@@ -280,7 +280,7 @@ Module modReferral
 
         ' This fills the temp table's altclmsendauthref. Statements 18 to 21 branch on it, so it
         ' must run before them.
-        strWork = "UPDATE " & sFACurrTempTable & " SET contracted_payer_ind = pm.contracted_payer_ind, altclmsendauthref = pm.altclmsendauthref FROM person_payer pp left join payer_mstr pm on pp.payer_id = pm.payer_id " & _
+        strWork = "UPDATE " & sFACurrTempTable & " SET contracted_payer_ind = pm.contracted_payer_ind~ altclmsendauthref = pm.altclmsendauthref FROM person_payer pp left join payer_mstr pm on pp.payer_id = pm.payer_id " & _
             "WHERE " & sFACurrTempTable & ".person_payer_id = pp.person_payer_id"
         strWork = gcODBC.OracleUpdateStatementConversion(strWork, "~")
         gacTransTS(16).Sql = strWork
@@ -458,7 +458,7 @@ Module modReferral
             "ins_first_name, ins_middle_name, ins_last_name, prov_first_name, prov_middle_name, prov_last_name, start_date, " & _
             "end_date, from_cpt4_code_id, to_cpt4_code_id, encounters, encounters_left, encounters_pending, number_of_units, number_of_units_left, " & _
             "enc_nbr, location_desc, create_timestamp, creator_name, modify_timestamp, signature_name, f.provider_id, " & _
-            "auth_code_id, provider_nbr, national_provider_id, location_id, line_item_ref_ind "
+            "auth_code_id, provider_nbr, national_provider_id, location_id, line_item_ref_ind, practice_name "
 
             .Where = vbNullString
 
@@ -636,7 +636,7 @@ Module modReferral
             .FilterType = MITAREXGeneralRptsGlobals.enumFilterStringType.IsNumericPlus
             .FormatCol = 67
             .ColumnAlias = 2200
-            .SQLStatement = "12"
+            .SQLStatement = "13"
         End With
         With gacColumns(19)
             .ColumnName = "Un"
