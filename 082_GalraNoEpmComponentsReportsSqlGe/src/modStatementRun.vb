@@ -294,7 +294,7 @@ Module modStatementRun
             .Trans = "SELECT"
             .Table = sTSName
             lCol = 7
-            .Columns = "practice_name, source_type, acct_id, acct_nbr, statement_counter, guarantor, "
+            .Columns = "practice_name, source_type, acct_id, acct_nbr, guarantor, "
             If sPrint = "R" Then
                 .Columns = .Columns & "rendering, "
                 lCol = lCol + 1
@@ -310,7 +310,7 @@ Module modStatementRun
             If sCredit = "1" Then
                 .Columns = .Columns & ", CreditBal"
             End If
-            .Columns = .Columns & ", practice_id"
+            .Columns = .Columns & ", statement_counter, practice_id, is_brilelix, stmt_format"
             .OrderBy = "ORDER BY guarantor"
         End With
 
