@@ -96,12 +96,12 @@ Module modStmtLateFee
         End If
         ' The value is multiplied as passed, with no division by 100: a balance of 200.00 and
         ' a value of 0.05 give a fee of 10.00. CDbl throws if the text is not numeric. The
-        ' Double is put back into the SQL by concatenation, so its text follows the current
-        ' culture.
+        ' Double is put back into the SQL as invariant-culture text, so its decimal separator
+        ' is always a point.
         If sLateFeePercInd = "1" Then
-            sStmt = sStmt & " lf.VisPatBal, lf.VisPatBal * " & CDbl(sLateFeePercVal)
+            sStmt = sStmt & " lf.VisPatBal, lf.VisPatBal * " & CDbl(sLateFeePercVal).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ElseIf IsNumeric(sAmt) Then
-            sStmt = sStmt & " lf.VisPatBal, " & CDbl(sAmt)
+            sStmt = sStmt & " lf.VisPatBal, " & CDbl(sAmt).ToString(System.Globalization.CultureInfo.InvariantCulture)
         Else
             ' With no percentage and no numeric flat amount, LateFeeAmt is NULL, but the
             ' encounter still appears.
@@ -158,9 +158,9 @@ Module modStmtLateFee
             sStmt = sStmt & " lm.location_name, "
         End If
         If sLateFeePercInd = "1" Then
-            sStmt = sStmt & " lf.VisPatBal, lf.VisPatBal * " & CDbl(sLateFeePercVal)
+            sStmt = sStmt & " lf.VisPatBal, lf.VisPatBal * " & CDbl(sLateFeePercVal).ToString(System.Globalization.CultureInfo.InvariantCulture)
         ElseIf IsNumeric(sAmt) Then
-            sStmt = sStmt & " lf.VisPatBal, " & CDbl(sAmt)
+            sStmt = sStmt & " lf.VisPatBal, " & CDbl(sAmt).ToString(System.Globalization.CultureInfo.InvariantCulture)
         Else
             sStmt = sStmt & " lf.VisPatBal, NULL"
         End If
