@@ -64,6 +64,22 @@ Public Class EntryFormTests
     End Sub
 
     <Fact>
+    Public Sub SecondDecimalPointIsRefusedInTheCurrencyBox()
+        mfrm.ActiveControl = mtxtCopay
+        mtxtCopay.Text = ".50"
+        ' The caret goes back to the start, just before the point, with nothing selected.
+        mtxtCopay.DeselectAll()
+
+        Dim oKeyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim oKeyPress As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim ePress As New KeyPressEventArgs("."c)
+        oKeyDown.Invoke(mtxtCopay, {New KeyEventArgs(Keys.OemPeriod)})
+        oKeyPress.Invoke(mtxtCopay, {ePress})
+
+        Assert.True(ePress.Handled)
+    End Sub
+
+    <Fact>
     Public Sub ComboFilledWithItemsSelectsTheItemItsTextNames()
         Dim iChanges As Integer = 0
         AddHandler mcboState.Change, Sub(s, e) iChanges += 1
