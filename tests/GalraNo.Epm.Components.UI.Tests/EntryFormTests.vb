@@ -80,6 +80,20 @@ Public Class EntryFormTests
     End Sub
 
     <Fact>
+    Public Sub LargeAmountTypedIntoTheDoubleBoxIsKept()
+        Dim txtCharge As New MITAREXMaskedDoubleBoxEx With {.Name = "txtCharge"}
+        txtCharge.SetBounds(140, 40, 120, 21)
+        mfrm.Controls.Add(txtCharge)
+
+        mfrm.ActiveControl = txtCharge
+        txtCharge.Text = "3000000000.00"
+        MoveOn()
+
+        Assert.Equal("3000000000.00", txtCharge.Text)
+        Assert.Equal("3000000000.00", txtCharge.RawData)
+    End Sub
+
+    <Fact>
     Public Sub ComboFilledWithItemsSelectsTheItemItsTextNames()
         Dim iChanges As Integer = 0
         AddHandler mcboState.Change, Sub(s, e) iChanges += 1
