@@ -63,8 +63,8 @@ Friend Class frmCmnDlgs
         ' Appending an empty string turns a Nothing argument into "", so Length below cannot fail.
         ' Because sXML is ByRef, the caller's variable also becomes "".
         sXML = sXML & ""
-        ' mbCancel starts True only when no XML was passed in.
-        mbCancel = (sXML.Length = 0)
+        ' mbCancel starts True, so closing without OK returns the XML passed in.
+        mbCancel = True
         msXmlBuff = sXML
 
         mRetMode = RetMode
