@@ -20,8 +20,8 @@ Public Class CommonDialogsTests
     End Sub
 
     ' Opens the severity search through the facade, as a caller does, and picks as a person would:
-    ' types the start of a description, searches, moves the first hit across and presses OK.
-    Private Function PickSeverity(ByVal eMode As NGSearchDialogs.RETURN_MODE, ByVal sXmlIn As String, ByVal sTyped As String, ByVal found As List(Of String)) As String
+    ' types the start of a description, searches, moves the first hit across and presses OK (or sButton).
+    Private Function PickSeverity(ByVal eMode As NGSearchDialogs.RETURN_MODE, ByVal sXmlIn As String, ByVal sTyped As String, ByVal found As List(Of String), Optional ByVal sButton As String = "cmdOK") As String
         Dim facade As New NGSearchDialogs
         facade.Init(db)
         Dim search As SearchSeverity = facade.SearchSeverity
@@ -47,7 +47,7 @@ Public Class CommonDialogsTests
                     If lvwItems.Items.Count > 0 Then UiDriver.Find(Of Button)(form, "cmdToSelected").PerformClick()
                 Else
                     found.AddRange(lvwSelItems.Items.Cast(Of ListViewItem).Select(Function(i) "picked: " & i.Text))
-                    UiDriver.Find(Of Button)(form, "cmdOK").PerformClick()
+                    UiDriver.Find(Of Button)(form, sButton).PerformClick()
                 End If
             End Sub)
     End Function
@@ -73,6 +73,16 @@ Public Class CommonDialogsTests
         Dim sAgain As String = PickSeverity(NGSearchDialogs.RETURN_MODE.ngReturnData, sFirst, Nothing, found)
 
         Assert.Equal(New String() {"picked: tmild076"}, found.ToArray())
+        Assert.Equal(sFirst, sAgain)
+    End Sub
+
+    ' Cancel hands back the pick the dialog was opened with, not what was moved across meanwhile.
+    <Fact>
+    Public Sub CancelKeepsTheEarlierPick()
+        Dim sFirst As String = PickSeverity(NGSearchDialogs.RETURN_MODE.ngReturnData, "", "tmild", New List(Of String))
+
+        Dim sAgain As String = PickSeverity(NGSearchDialogs.RETURN_MODE.ngReturnData, sFirst, "tmoder", New List(Of String), "cmdCancel")
+
         Assert.Equal(sFirst, sAgain)
     End Sub
 
