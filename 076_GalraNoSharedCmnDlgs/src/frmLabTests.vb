@@ -46,8 +46,8 @@ Class frmLabTests
         End With
     End Sub
     Private Sub cmdAllToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAllToSelected.Click
-        Dim nTotal As Short, bCheckForDuplicates As Boolean
-        Dim nSelCount As Short
+        Dim nTotal As Integer, bCheckForDuplicates As Boolean
+        Dim nSelCount As Integer
 
         nTotal = Me.lvwItems.Items.Count
         If (nTotal = 0) Then Exit Sub
@@ -106,7 +106,7 @@ Class frmLabTests
         Call OnUserSearch()
     End Sub
     Private Sub cmdToSelected_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToSelected.Click
-        Dim nSelItem As Short, li As System.Windows.Forms.ListViewItem
+        Dim nSelItem As Integer, li As System.Windows.Forms.ListViewItem
         Dim nFocusedItem As System.Windows.Forms.ListViewItem
 
         If ExceedsSelectionLimit(1, Me.lvwSelItems.Items.Count) Then _
@@ -551,19 +551,19 @@ EventExit:
         Call cmdToSelected_Click(cmdToSelected, New System.EventArgs())
     End Sub
     Private Sub SetTabOrder()
-        Me.cmdCancel.TabIndex = 0
-        Me.cmdOK.TabIndex = 0
-        Me.cmdAllFromSelected.TabIndex = 0
-        Me.cmdFromSelected.TabIndex = 0
-        Me.lvwSelItems.TabIndex = 0
-        Me.cmdAllToSelected.TabIndex = 0
-        Me.cmdToSelected.TabIndex = 0
-        Me.lvwItems.TabIndex = 0
-        Me.cmdClear.TabIndex = 0
-        Me.cmdSearch.TabIndex = 0
-        Me.txtDescr.TabIndex = 0
-        Me.lblDescr.TabIndex = 0
-        Me.txtKey.TabIndex = 0
+        Me.cmdCancel.TabIndex = 13
+        Me.cmdOK.TabIndex = 12
+        Me.cmdAllFromSelected.TabIndex = 11
+        Me.cmdFromSelected.TabIndex = 10
+        Me.lvwSelItems.TabIndex = 9
+        Me.cmdAllToSelected.TabIndex = 8
+        Me.cmdToSelected.TabIndex = 7
+        Me.lvwItems.TabIndex = 6
+        Me.cmdClear.TabIndex = 5
+        Me.cmdSearch.TabIndex = 4
+        Me.txtDescr.TabIndex = 3
+        Me.lblDescr.TabIndex = 2
+        Me.txtKey.TabIndex = 1
         Me.lblKey.TabIndex = 0
     End Sub
     Private Sub frmLabTests_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
