@@ -90,6 +90,40 @@ Public Class InsuranceMaintenanceSaveTests
         End Using
     End Sub
 
+    ' Opens a patient's saved insurance, reads from the screen what read takes and closes it
+    ' unsaved.
+    Private Shared Function OpenedInsurance(ByVal oIns As ZENREROInsurance, ByVal read As Func(Of Form, String)) As String
+        Dim value As String = Nothing
+        EpmSession.Messages(Sub() oIns.Go(),
+            Sub(form)
+                If value Is Nothing Then value = read(form)
+                form.Close()
+            End Sub, Function(text) If(text = "Do you want to save your changes?", "No", Nothing))
+        Return value
+    End Function
+
+    ' A patient's insurance with no TPL code of its own shows the payer's TPL code.
+    <Fact>
+    Public Sub InsuranceWithNoTplCodeShowsThePayersCode()
+        Using s As New EpmSession("9545")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9545001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type, tpl_code) VALUES (@p0, 'Zebra Mutual 9545', 'CI', 'TPL9545')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9545', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
+                oIns.PersonPayerID = personPayer
+                Assert.Equal("TPL9545", OpenedInsurance(oIns, Function(form) Member(form, "txtTPLcode").Text))
+            Finally
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
     ' A new insurance for a Medicare payer (claim and insurance type MB): the screen offers the MSP reason and the
     ' Medigap id that Medicare insurance takes, and OK adds the patient's insurance with them.
     <Fact>
