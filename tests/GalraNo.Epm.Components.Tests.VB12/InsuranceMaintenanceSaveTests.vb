@@ -124,6 +124,38 @@ Public Class InsuranceMaintenanceSaveTests
         End Using
     End Sub
 
+    ' A benefit noted for the insurance lists the services it needs approved for under its procedure codes column
+    ' (the field after the procedure approval).
+    <Fact>
+    Public Sub BenefitListShowsTheBenefitsProcedureCodes()
+        Using s As New EpmSession("9546")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Dim benefit = Guid.NewGuid().ToString().ToUpper()
+            Dim library = Guid.NewGuid().ToString()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9546001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Zebra Mutual 9546', 'CI')", payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Zebra Mutual 9546', '1', @p3, 'Y', 'POL1')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO person_payer_benefit_info (benefit_info_id, person_payer_id, person_id, payer_id, spoke_with, modified_by) VALUES (@p0, @p1, @p2, @p3, 'Bea', @p4)", benefit, personPayer, person, payer, s.UserId)
+                s.Exec("INSERT INTO service_item_mstr (service_item_lib_id, service_item_id, description) VALUES (CAST(@p0 AS uuid), '9546', 'Knee brace 9546')", library)
+                s.Exec("INSERT INTO person_payer_benefit_cpt4 (benefit_info_id, service_item_id, service_item_library_id) VALUES (@p0, '9546', @p1)", benefit, library)
+                Dim oIns = Insurance(s, ZENREROInsurance.InsuranceMaintenanceMode.ngInsuranceModify, person, payer)
+                oIns.PersonPayerID = personPayer
+                Dim row = OpenedInsurance(oIns, Function(form) CStr(CObj(Member(form, "lstEligibilityBenefit")).List(0)))
+                Assert.Equal(New String() {benefit, "Bea", "Knee brace 9546"}, {row.Split(CChar(vbTab))(0), row.Split(CChar(vbTab))(3), row.Split(CChar(vbTab))(18)})
+            Finally
+                s.Exec("DELETE FROM person_payer_benefit_cpt4 WHERE benefit_info_id = @p0", benefit)
+                s.Exec("DELETE FROM service_item_mstr WHERE service_item_lib_id = CAST(@p0 AS uuid)", library)
+                s.Exec("DELETE FROM person_payer_benefit_info WHERE benefit_info_id = @p0", benefit)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
     ' A new insurance for a Medicare payer (claim and insurance type MB): the screen offers the MSP reason and the
     ' Medigap id that Medicare insurance takes, and OK adds the patient's insurance with them.
     <Fact>
