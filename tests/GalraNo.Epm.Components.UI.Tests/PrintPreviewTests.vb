@@ -50,4 +50,22 @@ Public Class PrintPreviewTests
         Assert.True(pages > 0)
     End Sub
 
+    ' Painted before its document is set, the preview has no page to lay out: it shows its gray background and
+    ' returns, at the zoom it had.
+    <Fact>
+    Public Sub PreviewWithoutADocumentPaintsAndReturns()
+        Using frm As New Form With {.Width = 800, .Height = 600}
+            Dim pnlScrollParent As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True}
+            Dim pnlScroll As New Panel With {.AutoScroll = True, .Size = New Size(643, 490)}
+            Dim pprev As New NGPrintPreviewControl With {.Dock = DockStyle.Fill}
+            pnlScroll.Controls.Add(pprev)
+            pnlScrollParent.Controls.Add(pnlScroll)
+            frm.Controls.Add(pnlScrollParent)
+            frm.Show()
+            pprev.Refresh()
+            pprev.Refresh()
+            Assert.Equal(1.0, pprev.ZoomPercentage)
+        End Using
+    End Sub
+
 End Class
