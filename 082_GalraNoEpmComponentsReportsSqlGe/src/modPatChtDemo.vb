@@ -526,10 +526,14 @@ Module modPatChtDemo
 		Else
 			sSql = sSql & "DATEDIFF(YY, date_of_birth, getdate()) - CASE WHEN( (MONTH(date_of_birth)*100 + DAY(date_of_birth)) > (MONTH(getdate())*100 + DAY(getdate())) ) THEN 1 ELSE 0 END,"
 		End If
-		' Age in whole months. Month boundaries minus 1 when the birth day-of-month is later
-		' than today's. Born on the 20th, today the 5th, three boundaries gives 2. This line
-		' is added for every DBMS.
-		sSql = sSql & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+		' Age in whole months. Oracle floors months-between. SQL Server counts month boundaries
+		' minus 1 when the birth day-of-month is later than today's. Born on the 20th, today
+		' the 5th, three boundaries gives 2.
+		If gcODBC.DBMS = ODBCDBMS_ORACLE Then
+			sSql = sSql & " FLOOR(MONTHS_BETWEEN(SYSDATE,to_date(per.date_of_birth,'yyyymmdd'))), "
+		Else
+			sSql = sSql & " DATEDIFF(MM, per.date_of_birth, getdate()) - CASE WHEN (DAY(per.date_of_birth) > DAY(getdate())) THEN 1 ElSE 0 END, "
+		End If
 
 		' Each branch must supply exactly 11 values, in this order: pat_prov_id, pat_prov_nbr,
 		' prov_eff_date, prov_exp_date, prov_exp_reason_id, sliding_fee_id,
@@ -564,11 +568,11 @@ Module modPatChtDemo
 		gacTransTS(2).Sql = sSql
 
 		If bSlidingFee Then
-			' Step 3 keeps, per person, only the rows carrying the latest
+			' Step 3 keeps, per practice and person, only the rows carrying the latest
 			' max_slide_create_timestamp. Rows tied on that timestamp all remain, and a NULL
 			' timestamp never compares less, so those rows stay too. Without sliding fee the
 			' step is empty.
-			sSQLb1 = "delete from a from " & sFSTempTable & "  a join (select practice_id, person_id, max(max_slide_create_timestamp) max_sf_ts from " & sFSTempTable & " group by practice_id, person_id having count(*) > 1) as b on a.person_id = b.person_id and a.max_slide_create_timestamp < b.max_sf_ts"
+			sSQLb1 = "delete from a from " & sFSTempTable & "  a join (select practice_id, person_id, max(max_slide_create_timestamp) max_sf_ts from " & sFSTempTable & " group by practice_id, person_id having count(*) > 1) as b on a.practice_id = b.practice_id and a.person_id = b.person_id and a.max_slide_create_timestamp < b.max_sf_ts"
 		Else
 			sSQLb1 = vbNullString
 		End If
@@ -612,11 +616,11 @@ Module modPatChtDemo
 			sSql = "UPDATE " & sFSTempTable & " "
 			sSql = sSql & "SET enc_nbr =  " & _
 							"( " & _
-								"SELECT enc_nbr " & _
+								"SELECT MAX(enc_nbr) KEEP (DENSE_RANK FIRST ORDER BY billable_timestamp desc) " & _
 								"FROM patient_encounter pe " & _
 								"WHERE pe.person_id = " & sFSTempTable & ".person_id " & _
-								"AND pe.billable_ind = 'Y' ORDER BY billable_timestamp desc" & _
-							") and rownum = 1 "
+								"AND pe.billable_ind = 'Y'" & _
+							") "
 
 		End If
 		gacTransTS(6).Sql = sSql
@@ -1298,7 +1302,7 @@ Module modPatChtDemo
 
 		'get the head of household name for slidingfee
 		sSql = "UPDATE " & sFATempTable & " " & _
-			   "SET hoh_first_name = per.first_name, hoh_middle_name = per.middle_name, hoh_last_name = per.last_name " & _
+			   "SET hoh_first_name = per.first_name~ hoh_middle_name = per.middle_name~ hoh_last_name = per.last_name " & _
 			   "FROM person per " & _
 				"WHERE " & sFATempTable & ".head_of_household_id = per.person_id "
 		sSql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
@@ -1659,7 +1663,7 @@ Module modPatChtDemo
 			"''),1,1,'') "
 		sSql = sSql & " From " & sNPTempTable & ""
 		sSql = sSql & " where " & sFATempTable & ". person_id= " & sNPTempTable & ".person_id"
-		sSql = gcODBC.OracleUpdateStatementConversion(sSql, ",")
+		sSql = gcODBC.OracleUpdateStatementConversion(sSql, "~")
 		gacTransTS(111).Sql = sSql
 
 		'US 89244
