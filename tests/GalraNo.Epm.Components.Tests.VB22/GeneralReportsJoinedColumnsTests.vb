@@ -24,8 +24,9 @@ Public Class GeneralReportsJoinedColumnsTests
         For Each table In {"claims", "encounter_payer", "charges", "patient_encounter", "patient", "bad_address", "address_changes"}
             Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
         Next
-        Exec("DELETE FROM person_employers WHERE employer_id = 'b1111111-0000-0000-0000-000000009494'")
-        Exec("DELETE FROM employer_mstr WHERE employer_id = 'b1111111-0000-0000-0000-000000009494'")
+        Exec("DELETE FROM person_employers WHERE employer_id IN ('b1111111-0000-0000-0000-000000009494', 'b2222222-0000-0000-0000-000000009494')")
+        Exec("DELETE FROM employer_mstr WHERE employer_id IN ('b1111111-0000-0000-0000-000000009494', 'b2222222-0000-0000-0000-000000009494')")
+        Exec("DELETE FROM user_mstr WHERE user_id = 94941")
         Exec("DELETE FROM person_association_xref WHERE association_id = 'a9999999-0000-0000-0000-000000009494'")
         Exec("DELETE FROM person WHERE practice_id = @p0", Practice)
         Exec("DELETE FROM provider_mstr WHERE provider_id IN (@p0, @p1)", Alpha, Beta)
@@ -159,6 +160,24 @@ Public Class GeneralReportsJoinedColumnsTests
         Assert.Equal("Springfield, IL 62701", report.Rows.Single()(report.Columns.IndexOf("City, State Zip")))
         Assert.Equal({"2175550101 x5"}, report.Column("Emp Phone"))
         Assert.Equal({"2175554321 x77"}, report.Column("Comp Phone"))
+    End Sub
+
+    ' Person employer: a person with two employers is listed once for each, with the user who created the record and
+    ' the one who last changed it.
+    <Fact>
+    Public Sub PersonEmployerListsEachEmployerOnceWithItsCreatorAndModifier()
+        Exec("INSERT INTO user_mstr (user_id, login_id, delete_ind, last_name, first_name) VALUES (94941, 'editor.94904', 'N', 'Editor', 'Ed')")
+        Exec("INSERT INTO person (enterprise_id, practice_id, person_id, person_nbr, last_name, first_name) VALUES (@p0, @p1, 'c1111111-0000-0000-0000-000000009494', '949401', 'Worker', 'Wes')", Enterprise, Practice)
+        Exec("INSERT INTO person_association_xref (person_id, association_id) VALUES ('c1111111-0000-0000-0000-000000009494', 'a9999999-0000-0000-0000-000000009494')")
+        Exec("INSERT INTO employer_mstr (employer_id, name, delete_ind) VALUES ('b1111111-0000-0000-0000-000000009494', 'Acme Mills', 'N'), ('b2222222-0000-0000-0000-000000009494', 'Best Foods', 'N')")
+        Exec("INSERT INTO person_employers (person_id, employer_id, primary_ind, created_by, modified_by) VALUES ('c1111111-0000-0000-0000-000000009494', 'b1111111-0000-0000-0000-000000009494', 'Y', @p0, 94941), " &
+             "('c1111111-0000-0000-0000-000000009494', 'b2222222-0000-0000-0000-000000009494', 'N', @p0, 94941)", CInt(Practice))
+        modCommon.gcMisc.AssociationID = "a9999999-0000-0000-0000-000000009494"
+        Dim report = RunReport(Sub() modReportListings.MMRptPersonEmployers(), Sub(filter) AllColumns(filter))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Y", ""}, report.Column("Prm Emp"))
+        Assert.Equal({"Rita Reporter", "Rita Reporter"}, report.Column("Created By"))
+        Assert.Equal({"Ed Editor", "Ed Editor"}, report.Column("Modified By"))
     End Sub
 
     ' Data maintenance report: a billed encounter whose primary claim is not accepted is listed to be rebilled; one with an
