@@ -136,6 +136,26 @@ Public Class InclusionExclusionListTests
         Assert.Equal(1, Count("SELECT COUNT(*) FROM user_person_filter WHERE enterprise_id = @e AND person_id = @person AND user_id = 5003 AND incl_ind = 'Y'", p))
     End Sub
 
+    ' A list shared with two users reaches both of their lists in this practice; the row one of them keeps for the
+    ' patient in another practice of the enterprise is left as it was.
+    <Fact>
+    Public Sub AddingAPatientSharesItWithEachUserInThisPracticeOnly()
+        Dim personId As Guid = Guid.NewGuid()
+        For Each iUser As Integer In {5001, 5003}
+            db.ExecuteNonQuery("INSERT INTO user_patient_share (enterprise_id, practice_id, from_user_id, user_id) VALUES (@e, @p, 5002, @u)",
+                               New SmartParam("@e", Enterprise), New SmartParam("@p", Practice), New SmartParam("@u", iUser))
+        Next
+        db.ExecuteNonQuery("INSERT INTO user_person_filter (enterprise_id, practice_id, user_id, person_id, incl_ind, excl_ind, share_ind) VALUES (@e, '0051', 5003, @person, 'N', 'Y', 'N')",
+                           New SmartParam("@e", Enterprise), New SmartParam("@person", personId))
+
+        Assert.True(New InclExcL().AddPatientToInclList(Enterprise, Practice, 5002, personId.ToString()))
+
+        Assert.Equal(2, Count("SELECT COUNT(*) FROM user_person_filter WHERE enterprise_id = @e AND practice_id = @p AND person_id = @person AND user_id IN (5001, 5003) AND incl_ind = 'Y'",
+                              New SmartParam("@e", Enterprise), New SmartParam("@p", Practice), New SmartParam("@person", personId)))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM user_person_filter WHERE enterprise_id = @e AND practice_id = '0051' AND person_id = @person AND user_id = 5003 AND incl_ind = 'N' AND share_ind = 'N'",
+                              New SmartParam("@e", Enterprise), New SmartParam("@person", personId)))
+    End Sub
+
     ' A patient on the user's exclusion list is refused, and nothing is written.
     <Fact>
     Public Sub AnExcludedPatientIsNotAdded()
