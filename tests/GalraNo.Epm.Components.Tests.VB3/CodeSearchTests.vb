@@ -15,6 +15,8 @@ Public Class CodeSearchTests
 
     Private Sub Clean()
         m_Session.Exec("DELETE FROM cpt4_code_mstr WHERE cpt4_code_id LIKE 'T35%'")
+        m_Session.Exec("DELETE FROM service_item_mstr WHERE service_item_id LIKE 'T35%'")
+        m_Session.Exec("DELETE FROM practice_misc WHERE practice_id = '9354'")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -71,6 +73,46 @@ Public Class CodeSearchTests
         Assert.Equal({"T3501", "T3502"}, listed)
         Assert.Equal("T3502", code)
         Assert.Equal("Home visit T35", label)
+    End Sub
+
+    ' The SIM code search that a host opens through Go in its SIM mode: the practice's current service items are
+    ' listed, and one that has expired is not, though its delete flag is empty.
+    <Fact>
+    Public Sub SimCodeSearchOpensAndListsOnlyCurrentItems()
+        Dim library As Guid = Guid.NewGuid()
+        m_Session.Exec("INSERT INTO practice_misc (practice_id, service_item_lib_id) VALUES ('9354', @p0)", library)
+        m_Session.Exec("INSERT INTO service_item_mstr (service_item_lib_id, service_item_id, description, eff_date, exp_date, delete_ind) VALUES " &
+                       "(@p0, 'T35S1', 'Current item T35', '20000101', '20991231', NULL), (@p0, 'T35S2', 'Expired item T35', '20000101', '20010101', NULL)", library)
+        Dim search As New MITAREXSearchCPTICD(m_Session.Misc, m_Session.Odbc, New GalraNo.Epm.Components.Playbook.MITAREXPlayBook())
+        search.Mode = MITAREXSearchCPTICD.mmGoModes.mmModeGetSIMCode
+        search.PracticeID = "9354"
+        Dim typed As Boolean
+        Dim listed As New List(Of String)
+        UiDriver.Run(Function()
+                         search.Go()
+                         Return True
+                     End Function,
+                     Sub(form)
+                         If form.GetType().Name <> "frmDataSearch" Then
+                             listed.Add(EpmSession.MessageText(form))
+                             form.Close()
+                             Return
+                         End If
+                         Dim box = UiDriver.Find(Of MITAREXMaskedTextBoxEx)(form, "txtSearch")
+                         If Not typed Then
+                             typed = True
+                             box.Focus()
+                             TypeKeys(box, "T35S")
+                             Return
+                         End If
+                         Dim list = UiDriver.Find(Of GalraNo.Epm.Components.ListBox.MITAREXListBox)(form, "lstSearch")
+                         If list.ListCount = 0 Then Return
+                         For i As Integer = 0 To list.ListCount - 1
+                             listed.Add(list.TextMatrix(i, 0))
+                         Next
+                         UiDriver.Find(Of Button)(form, "cmdCancel").PerformClick()
+                     End Sub)
+        Assert.Equal({"T35S1"}, listed)
     End Sub
 
 End Class
