@@ -38,7 +38,8 @@ Public Class InclusionExclusionListTests
         db.ExecuteNonQuery("DELETE FROM user_group_xref WHERE group_id = 5050")
         db.ExecuteNonQuery("DELETE FROM security_groups WHERE group_id = 5050")
         db.ExecuteNonQuery("DELETE FROM user_mstr WHERE user_id BETWEEN 5001 AND 5004")
-        For Each sTable As String In {"user_filter", "user_person_filter", "incl_list_audit", "user_patient_share"}
+        db.ExecuteNonQuery("DELETE FROM preference_list WHERE user_id = -1 AND preference_id = 121")
+        For Each sTable As String In {"user_filter", "user_person_filter", "incl_list_audit", "user_patient_share", "person"}
             db.ExecuteNonQuery("DELETE FROM " & sTable & " WHERE enterprise_id = @e", New SmartParam("@e", Enterprise))
         Next
     End Sub
@@ -154,6 +155,61 @@ Public Class InclusionExclusionListTests
                               New SmartParam("@e", Enterprise), New SmartParam("@p", Practice), New SmartParam("@person", personId)))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM user_person_filter WHERE enterprise_id = @e AND practice_id = '0051' AND person_id = @person AND user_id = 5003 AND incl_ind = 'N' AND share_ind = 'N'",
                               New SmartParam("@e", Enterprise), New SmartParam("@person", personId)))
+    End Sub
+
+    ' The list editor's patient picker (admin, as ModifyListDlg opens it) adding two patients to a shared inclusion
+    ' list: one already on the owner's exclusion list and a new one both reach the owner's inclusion list and the list
+    ' of the user it is shared with.
+    <Fact>
+    Public Sub PickedPatientsAreAddedToASharedInclusionList()
+        ' Person ids as SQL Server writes them (upper case), as the picker keys its rows.
+        Dim asPersons As String() = {Guid.NewGuid().ToString().ToUpper(), Guid.NewGuid().ToString().ToUpper()}
+        For i As Integer = 0 To 1
+            db.ExecuteNonQuery("INSERT INTO person (person_id, enterprise_id, practice_id, person_nbr, last_name, first_name) VALUES (@id, @e, @p, @nbr, 'Zzpick', @first)",
+                               New SmartParam("@id", asPersons(i)), New SmartParam("@e", Enterprise), New SmartParam("@p", Practice),
+                               New SmartParam("@nbr", "50500000000" & i), New SmartParam("@first", "Pat" & i))
+        Next
+        db.ExecuteNonQuery("INSERT INTO user_person_filter (enterprise_id, practice_id, user_id, person_id, incl_ind, excl_ind, share_ind) VALUES (@e, @p, 5002, @person, 'N', 'Y', 'N')",
+                           New SmartParam("@e", Enterprise), New SmartParam("@p", Practice), New SmartParam("@person", New Guid(asPersons(0))))
+        db.ExecuteNonQuery("INSERT INTO user_patient_share (enterprise_id, practice_id, from_user_id, user_id) VALUES (@e, @p, 5002, 5003)",
+                           New SmartParam("@e", Enterprise), New SmartParam("@p", Practice))
+        ' The picker's row limit (system preference 121).
+        db.ExecuteNonQuery("INSERT INTO preference_list (user_id, preference_id, preference_value) VALUES (-1, 121, '200')")
+
+        Dim iStep As Integer = 0
+        Dim shown As New List(Of String)
+        UiDriver.Run(
+            Function()
+                Dim modList As New ModifyListDlg(5001, 5002, Enterprise, Practice, True, True, False, True, True, True)
+                Using dlg As New SelectPatientDlg(5001, 5002, Enterprise, Practice, True, False, True, True, modList)
+                    dlg.ShowDialog()
+                End Using
+                modList.Dispose()
+                Return True
+            End Function,
+            Sub(form)
+                If Not TypeOf form Is SelectPatientDlg Then
+                    shown.Add(form.Text)
+                    form.Close()
+                ElseIf iStep = 0 Then
+                    iStep = 1
+                    UiDriver.Find(Of TextBox)(form, "txtLastName").Text = "zzpick"
+                    UiDriver.Find(Of Button)(form, "btnPerform").PerformClick()
+                ElseIf iStep = 1 AndAlso UiDriver.Find(Of ListView)(form, "lvwPatients").Items.Count = 2 Then
+                    iStep = 2
+                    UiDriver.Find(Of CheckBox)(form, "chkSelectAll").Checked = True
+                    UiDriver.Find(Of Button)(form, "btnPerform").PerformClick()
+                Else
+                    form.Close()
+                End If
+            End Sub)
+
+        Assert.Empty(shown)
+        Assert.Equal(2, iStep)
+        For Each iUser As Integer In {5002, 5003}
+            Assert.Equal(2, Count("SELECT COUNT(*) FROM user_person_filter WHERE enterprise_id = @e AND practice_id = @p AND user_id = @u AND incl_ind = 'Y'",
+                                  New SmartParam("@e", Enterprise), New SmartParam("@p", Practice), New SmartParam("@u", iUser)))
+        Next
     End Sub
 
     ' A patient on the user's exclusion list is refused, and nothing is written.
