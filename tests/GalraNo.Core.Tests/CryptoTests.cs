@@ -37,7 +37,11 @@ namespace GalraNo.Core.Tests
             string cipher = NGEncrypt.EncryptAES("user name", NGEncrypt.sNG_USER_KEY);
             Assert.Equal("user name", NGEncrypt.DecryptAES(cipher, NGEncrypt.sNG_USER_KEY));
             Assert.NotEqual(cipher, NGEncrypt.EncryptAES("user name", NGEncrypt.sNG_USER_KEY));
-            Assert.ThrowsAny<CryptographicException>(() => NGEncrypt.DecryptAES(cipher, NGEncrypt.sNG_PASSWORD_KEY));
+            // Another key mostly fails on the padding, but now and then (about one time in 256) the padding of the wrong
+            // plain text happens to be valid: then it must still not give the text back.
+            string other = null;
+            try { other = NGEncrypt.DecryptAES(cipher, NGEncrypt.sNG_PASSWORD_KEY); } catch (CryptographicException) { }
+            Assert.NotEqual("user name", other);
         }
     }
 }
