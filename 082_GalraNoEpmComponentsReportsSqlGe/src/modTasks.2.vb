@@ -473,10 +473,10 @@ Partial Module modTasks
             & psTempTasks & ".practice_id = pe.practice_id AND pe.guar_type = 'P' AND pe.practice_id = c.practice_id AND pe.enc_id = c.source_id) where source_type = 'AA' and (source_amt is null)"
         gacTransTS(31).Sql = lsSQL
 
-        lsSQL = "Update " & psTempTasks & " set source_amt = source_amt + ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
+        lsSQL = "Update " & psTempTasks & " set source_amt = isnull(source_amt,0) + ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
         lsSQL = lsSQL & "FROM charges c WHERE " & psTempTasks & ".source_type in ('AA') AND " _
             & psTempTasks & ".source1_id = c.source_id AND " _
-            & psTempTasks & ".practice_id = c.practice_id) where source_type = 'AA' AND (source_amt is null)"
+            & psTempTasks & ".practice_id = c.practice_id) where source_type = 'AA' AND exists (select * from charges c where " & psTempTasks & ".source1_id = c.source_id AND " & psTempTasks & ".practice_id = c.practice_id)"
         gacTransTS(32).Sql = lsSQL
         ' 'DD' charges are matched on the encounter id kept in source2_id.
         lsSQL = "Update " & psTempTasks & " set source_amt = ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
@@ -569,7 +569,7 @@ Partial Module modTasks
         gacTransTS(48).Sql = lsSQL
 
         lsSQL = "Update " & psTempTasks & " set source_amt = ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
-        lsSQL = lsSQL & "FROM charges c WHERE " & psTempTasks & ".source1_id = c.source_id and "
+        lsSQL = lsSQL & "FROM charges c WHERE " & psTempTasks & ".source2_id = c.source_id and "
         lsSQL = lsSQL & psTempTasks & ".practice_id = c.practice_id and "
         lsSQL = lsSQL & psTempTasks & ".source_type = 'JJ') where source_type = 'JJ'"
         gacTransTS(49).Sql = lsSQL
@@ -1529,8 +1529,8 @@ Partial Module modTasks
             ' The approver filter matches a selected user on any of the ten stages whose queue is
             ' below 2. The same text is used for SQLStatement 2, 5, 3, 6, 4 and 7 in filters 90 to
             ' 95, so a change must go into all six copies.
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
 
@@ -1538,24 +1538,24 @@ Partial Module modTasks
             .DataType = 21
             .TabType = NGEPMRptTempTableTypes.eApprovalMstr
             .SQLStatement = 5
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
         With gacFilterFields(92)
             .DataType = 21
             .TabType = NGEPMRptTempTableTypes.eApprovalMstr
             .SQLStatement = 3
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
         With gacFilterFields(93)
             .DataType = 21
             .TabType = NGEPMRptTempTableTypes.eApprovalMstr
             .SQLStatement = 6
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
 
@@ -1563,8 +1563,8 @@ Partial Module modTasks
             .DataType = 21
             .TabType = NGEPMRptTempTableTypes.eApprovalMstr
             .SQLStatement = 4
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
 
@@ -1572,8 +1572,8 @@ Partial Module modTasks
             .DataType = 21
             .TabType = NGEPMRptTempTableTypes.eApprovalMstr
             .SQLStatement = 7
-            .TempTableSQL = "AND (tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
-            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2') "
+            .TempTableSQL = "AND ((tt.Approval_user_id1 = " & psTempApproval & ".user_id and tt.approval_queue1 < '2') or (tt.Approval_user_id2 = " & psTempApproval & ".user_id and tt.approval_queue2 < '2') or (tt.Approval_user_id3 = " & psTempApproval & ".user_id and tt.approval_queue3 < '2') or (tt.Approval_user_id4 = " & psTempApproval & ".user_id and tt.approval_queue4 < '2') or (tt.Approval_user_id5 = " & psTempApproval & ".user_id and tt.approval_queue5 < '2') or " _
+            & " (tt.Approval_user_id6 = " & psTempApproval & ".user_id and tt.approval_queue6 < '2') or (tt.Approval_user_id7 = " & psTempApproval & ".user_id and tt.approval_queue7 < '2') or (tt.Approval_user_id8 = " & psTempApproval & ".user_id and tt.approval_queue8 < '2') or (tt.Approval_user_id9 = " & psTempApproval & ".user_id and tt.approval_queue9 < '2') or (tt.Approval_user_id10 = " & psTempApproval & ".user_id and tt.approval_queue10 < '2')) "
             .IncludeFilter = True
         End With
 
@@ -1837,7 +1837,7 @@ Partial Module modTasks
             .ColumnName = "Loc Name"
             .ColumnWidth = 0
             .FilterColumn = "location_name"
-            .SQLStatement = "16,17,36,49"
+            .SQLStatement = "16,17,36,50"
             .ColumnAlias = NGEPMRptColumnDef.eScheduleLocationName
         End With
 
