@@ -556,11 +556,11 @@ Partial Friend Module modTasks
                             ltblFA & ".practice_id = pe.practice_id AND " & _
                             "pe.guar_type = 'P' AND pe.practice_id = c.practice_id AND pe.enc_id = c.source_id) where source_type = 'AA' and (source_amt is null)"
         ' Second AA source: charges whose source_id equals source1_id, the account id set by
-        ' statements 16 and 17. It also requires source_amt to be null.
-        gacTransTS(29).Sql = "Update " & ltblFA & " set source_amt = source_amt + ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
+        ' statements 16 and 17, added to the encounter total. Rows without such charges keep it.
+        gacTransTS(29).Sql = "Update " & ltblFA & " set source_amt = isnull(source_amt,0) + ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
         gacTransTS(29).Sql = gacTransTS(29).Sql & "FROM charges c WHERE " & ltblFA & ".source_type in ('AA') AND " & _
                             ltblFA & ".source1_id = c.source_id AND " & _
-                            ltblFA & ".practice_id = c.practice_id) where source_type = 'AA' AND (source_amt is null)"
+                            ltblFA & ".practice_id = c.practice_id) where source_type = 'AA' AND exists (select * from charges c where " & ltblFA & ".source1_id = c.source_id AND " & ltblFA & ".practice_id = c.practice_id)"
         ' DD rows: charges of the encounter stored in source2_id by statement 14.
         gacTransTS(30).Sql = "Update " & ltblFA & " set source_amt = ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
         gacTransTS(30).Sql = gacTransTS(30).Sql & "FROM charges c WHERE " & ltblFA & ".source2_id = c.source_id and " & _
@@ -629,7 +629,7 @@ Partial Friend Module modTasks
         '' Task Trans Approval
 
         gacTransTS(46).Sql = "Update " & ltblFA & " set source_amt = ( select sum(isnull(c.cob1_amt,0)) + sum(isnull(c.cob2_amt,0)) + sum(isnull(c.cob3_amt,0)) + sum(isnull(c.pat_amt,0)) "
-        gacTransTS(46).Sql = gacTransTS(46).Sql & "FROM charges c WHERE " & ltblFA & ".source1_id = c.source_id and " & _
+        gacTransTS(46).Sql = gacTransTS(46).Sql & "FROM charges c WHERE " & ltblFA & ".source2_id = c.source_id and " & _
                         ltblFA & ".practice_id = c.practice_id and " & _
                         ltblFA & ".source_type = 'JJ') where source_type = 'JJ'"
         ' JJ location comes from the encounter named by the approval row's source_id. This also
@@ -728,7 +728,7 @@ Partial Friend Module modTasks
         gacTransTS(56).Sql = "UPDATE " & ltblFA & " SET current_approver_age = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date8", "GETDATE()", "") & "WHERE approval_queue9 = '1' " & "and isnull(approval_status9,'') = '' " & "and isnull(approval_date9,'') = '' "
         gacTransTS(57).Sql = "UPDATE " & ltblFA & " SET current_approver_age = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date9", "GETDATE()", "") & "WHERE approval_queue10 = '1' " & "and isnull(approval_status10,'') = '' " & "and isnull(approval_date10,'') = '' "
 
-        gacTransTS(58).Sql = "UPDATE " & ltblFA & " SET approval_age6 = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "create_timestamp", "approval_date6", "") & "WHERE isnull(approval_date6,'') <> '' "
+        gacTransTS(58).Sql = "UPDATE " & ltblFA & " SET approval_age6 = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date5", "approval_date6", "") & "WHERE isnull(approval_date6,'') <> '' "
         gacTransTS(59).Sql = "UPDATE " & ltblFA & " SET approval_age7 = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date6", "approval_date7", "") & "WHERE isnull(approval_date7,'') <> '' "
         gacTransTS(60).Sql = "UPDATE " & ltblFA & " SET approval_age8  = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date7", "approval_date8", "") & "WHERE isnull(approval_date8,'') <> '' "
         gacTransTS(61).Sql = "UPDATE " & ltblFA & " SET approval_age9 = " & MITAREXGeneralRptsGlobals.gcODBC.GetDBDateDiff("dd", "approval_date8", "approval_date9", "") & "WHERE isnull(approval_date9,'') <> '' "
@@ -1428,7 +1428,7 @@ Partial Friend Module modTasks
             .Columns = "practice_name, source_type_desc, source_nbr, name, location_name, " & _
                        "person_nbr, task_type_desc, approval_amt, approval_user1, approval_user_id1, approval_status1_desc, " & _
                        "approval_queue1, approval_date1,  approval_age1, approval_user2, " & _
-                       "approval_user_id2, approval_status_desc, approval_queue2, " & _
+                       "approval_user_id2, approval_status2_desc, approval_queue2, " & _
                        "approval_date2, approval_age2, approval_user3, approval_user_id3, " & _
                        "approval_status3_desc, approval_queue3, approval_date3, approval_age3, approval_user4, " & _
                        "approval_user_id4, approval_status4_desc, approval_queue4, approval_date4, approval_age4, " & _
@@ -1519,7 +1519,7 @@ Partial Friend Module modTasks
             .ColumnName = "Loc Name"
             .ColumnWidth = 0
             .FilterColumn = "location_name"
-            .SQLStatement = "13,14,33,46"
+            .SQLStatement = "13,14,33,47"
             .ColumnAlias = 73
         End With
         i = i + 1
