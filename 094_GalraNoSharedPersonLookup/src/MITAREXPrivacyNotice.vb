@@ -96,6 +96,9 @@ PROC_EXIT:
 
 PROC_ERR:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "MMLogSigEvents")
+        On Error GoTo -1
+        On Error Resume Next
+        If Not oMMLayer Is Nothing Then gcSigEvents.MMLayers.Remove(oMMLayer.Index)
         GoTo PROC_EXIT
 
     End Sub
