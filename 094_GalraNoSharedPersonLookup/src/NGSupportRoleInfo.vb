@@ -120,7 +120,7 @@ Partial Public Class NGSupportRoleInfo
 
 
         ' Errors jump to LocalError and are shown through MMErrorMsg. This routine does not raise
-        ' them again, so callers such as cmdOK_Click carry on and close the form.
+        ' them again; it resets miStatus to 0, which callers such as cmdOK_Click check before closing.
         On Error GoTo LocalError
 
         Select Case eMode
@@ -497,6 +497,7 @@ Partial Public Class NGSupportRoleInfo
 
 LocalError:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "SQL")
+        miStatus = 0
 
 ' Reached on both the normal and the error path.
 ExitSub:
@@ -637,7 +638,7 @@ ExitSub:
 
     ''' <summary>
     ''' 3011 after OK is pressed or a save is confirmed on close, 3006 on Cancel or when the save is
-    ''' declined, and 0 if neither happened.
+    ''' declined, and 0 if neither happened or a database step failed.
     ''' </summary>
     Public ReadOnly Property Status() As Short
         Get
@@ -720,10 +721,12 @@ ExitSub:
             If mbSupportRoleExists And Not mbDirty Then
                 Me.SQL(SQLConstants.ngSQLDelete)
                 Me.SQL(SQLConstants.ngSQLUpdate)
+                If miStatus <> 3011 Then Exit Sub
             ElseIf Not mbSupportRoleExists Then
                 ' mbDirty is cleared after the insert so the FormClosing raised by Me.Close below
                 ' does not ask to save a second time.
                 Me.SQL(SQLConstants.ngSQLInsert)
+                If miStatus <> 3011 Then Exit Sub
                 'Change mode to updating
                 mbDirty = False
             End If
@@ -826,7 +829,7 @@ ExitSub:
                             miStatus = 3011
                             Me.SQL(SQLConstants.ngSQLDelete)
                             Me.SQL(SQLConstants.ngSQLUpdate)
-                            mbDirty = False
+                            If miStatus = 3011 Then mbDirty = False
                         Else 'inserting support role
                             'IF they hit the small 'X' instead of the cancel button then call the cmdOK_Click then unload
                             cmdOK_Click(cmdOK, New System.EventArgs())
