@@ -107,21 +107,23 @@ Block_Exit:
         '---------------------------------------------------------------------------------------
         If mcolActiveObjects.Count > 0 Then
             Dim ayRemove As New ArrayList
+            Dim iPos As Int16 = 0
 
             For Each oActiveObject In mcolActiveObjects
                 ' A match on either the account or the person ID counts as already listed. Only
-                ' the first match is removed, using sKey as the key.
+                ' the first match is removed, using its position in the list.
                 If oActiveObject.AccountID = sKey Or oActiveObject.PersonID = sKey Then
-                    ayRemove.Add(sKey)
+                    ayRemove.Add(iPos)
                     Exit For
                 End If
+                iPos = iPos + 1
             Next
             oActiveObject = Nothing
 
             If Not mcolActiveObjects Is Nothing Then
                 For Each vItem In ayRemove
                     If Not vItem Is Nothing Then
-                        Call mcolActiveObjects.Remove(vItem)
+                        Call mcolActiveObjects.Remove(CShort(vItem))
                     End If
                 Next
                 vItem = Nothing
@@ -142,7 +144,7 @@ Block_Exit:
         End If
         '---------------------------------------------------------------------------------------
         mcolActiveObjects.Add(cActiveObject, sKey)
-        cActiveObject.Index = Me.Count
+        cActiveObject.Index = Me.Count - 1
         Add = cActiveObject
 
 Block_Exit:
