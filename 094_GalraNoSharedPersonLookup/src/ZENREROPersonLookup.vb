@@ -2451,9 +2451,9 @@ PROC_ERR:
                         sResult = gcEMPI.ExternalID
                         gcEMPI.CreatePatientLink(sPersonID, sResult)
                     ElseIf oQRF.Status = ValidatorResponseStatus.CancelledStatus Then
-                        Exit Sub
+                        GoTo PROC_EXIT
                     ElseIf oQRF.Status = ValidatorResponseStatus.IgnoredStatus Then
-                        Exit Sub
+                        GoTo PROC_EXIT
                     End If
                 End If
             Else 'since we have an external id and its a trusted link update the gcperson and gcpatient object so there is no matching process
