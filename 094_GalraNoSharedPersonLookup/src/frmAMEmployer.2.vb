@@ -240,9 +240,8 @@ Partial Friend Class frmAMEmployer
                         cmdOK_Click(cmdOK,
                             New System.EventArgs())
 
-                        ' In this branch only the duplicate flag keeps the form open after the
-                        ' save attempt.
-                        If mbDupFlag Then
+                        ' A form that is still dirty after the save attempt is kept open.
+                        If mbDirty Then
                             Cancel = True
                         End If
 
@@ -539,6 +538,8 @@ Partial Friend Class frmAMEmployer
 
     End Function
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private Sub InitForm()
         With gcMisc
             .SetFormDefaults((Me))
@@ -564,7 +565,11 @@ Partial Friend Class frmAMEmployer
 
 
         ' The form icon is built from the employer picture, so SetupImage must run first.
-        Me.Icon = Drawing.Icon.FromHandle(DirectCast(imgEmployer.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = DirectCast(imgEmployer.Image, Bitmap).GetHicon
+        Using icoTemp As Drawing.Icon = Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = DirectCast(icoTemp.Clone(), Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         'Events UseObject
         With gcEventsSettings
