@@ -65,6 +65,7 @@ Partial Friend Class frmAMEmployer
 
         Dim lErrorCode As Short
         Dim sName As String
+        Dim bUpdate As Boolean
 
         Select Case Activity
             Case "LOAD", "SELECT", "UPDATE", "INSERT"
@@ -111,6 +112,7 @@ Partial Friend Class frmAMEmployer
                         ' An employer that already has an ID in update mode is rewritten, not
                         ' inserted. On every other path a new row with a fresh GUID is created.
                         If msEmployerID <> vbNullString And meMode = EmployerModificationMode.ngUpdateEmployer Then
+                            bUpdate = True
                             UpdateSQL()
                         Else
                             ' Checking billing first swaps the billing address back into the
@@ -152,14 +154,14 @@ Partial Friend Class frmAMEmployer
                         lErrorCode = gcODBC.DBTransSingle((moTrans), mcTrans, Nothing)
                         'UPGRADE_WARNING: Couldn't resolve default property of object gcODBC.mmErrorDupeKey. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                         lErrorCode = gcMisc.Process(lErrorCode)
-                        ' After a duplicate key the ID is cleared, so the next attempt takes the
+                        ' After a duplicate key on an insert the ID is cleared, so the next attempt takes the
                         ' insert path with a new GUID rather than updating a row that was never
                         ' written. mbDupFlag records whether this save hit a duplicate.
                         If lErrorCode = gcODBC.mmErrorDupeKey Then
                             sName = txtEmployer.Text
                             lErrorCode = gcMisc.ShowMessageBox(sName & " already exists in this list.", MsgBoxStyle.Information, "")
                             'UPGRADE_WARNING: Couldn't resolve default property of object mEmployerID. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                            msEmployerID = vbNullString
+                            If Not bUpdate Then msEmployerID = vbNullString
                             mbDupFlag = True
                         Else
                             mbDupFlag = False
