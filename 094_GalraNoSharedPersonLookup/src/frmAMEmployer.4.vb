@@ -243,8 +243,11 @@ Partial Friend Class frmAMEmployer
 						If .StatusIntLink = CStr(3011) Then LoadExternal()
 					End If
 				Case 2 'Open
-					OpenExternalMstrTable()
+					If lstExternal.ListIndex > -1 Then OpenExternalMstrTable()
 				Case 3   ' Delete
+					If lstExternal.ListIndex < 0 Then
+						GoTo Cleanup
+					End If
 					If gcMisc.ShowMessageBox("Confirm delete of this External ID?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, "") <> MsgBoxResult.Ok Then
 						GoTo Cleanup
 					End If
