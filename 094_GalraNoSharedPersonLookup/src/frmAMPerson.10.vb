@@ -630,6 +630,7 @@ Partial Friend Class frmAMPerson
                     If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.ActivateMultipleRacesForChart, False) _
                             Or gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.DisplayRaceForChartInd, False) Then
                         ibc = 0
+                        liColID = 0
                         ' Slot 0 is unused; slot 1 holds the delete.
                         ReDim maoTrans(1)
                         maoTrans(1) = New MITAREXTransTSType()
