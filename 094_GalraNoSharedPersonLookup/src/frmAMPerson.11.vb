@@ -14,6 +14,8 @@ Partial Friend Class frmAMPerson
     Public Sub Go()
         '-- go to the form...
 
+        Dim bRegistered As Boolean
+
         On Error GoTo PROC_ERR
 
 
@@ -28,6 +30,7 @@ Partial Friend Class frmAMPerson
 
         '-- register the form with the playbook...
         gcPlaybook.MMRegObject(Me)
+        bRegistered = True
 
         '-- set the required private consts for this form...
         If geSource <> SourceApplication.MPI Then mbKeepPLOpen = False
@@ -53,6 +56,7 @@ Partial Friend Class frmAMPerson
         Me.ShowDialog()
 
         '-- unregister the form with the playbook...
+        bRegistered = False
         gcPlaybook.MMUnRegObject(Me)
 
 
@@ -62,6 +66,10 @@ PROC_EXIT:
 PROC_ERR:
         ' Reports the error under this form's type name and "GO", then leaves.
         gcMisc.MMErrorMsg(Err, TypeName(Me), "GO")
+        If bRegistered Then
+            bRegistered = False
+            gcPlaybook.MMUnRegObject(Me)
+        End If
         GoTo PROC_EXIT
     End Sub
 
