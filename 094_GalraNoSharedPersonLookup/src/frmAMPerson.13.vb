@@ -27,6 +27,8 @@ Partial Friend Class frmAMPerson
 
 #End Region
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "Form Specific Routines"
     ''' <summary>
     ''' Sets up buttons, icons, field handlers, captions and the patient picture viewer when the
@@ -139,7 +141,11 @@ Partial Friend Class frmAMPerson
         miEMPIStatus = 1
 
         'need to call this just like thePMA has always
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon
+        Using tmpIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(tmpIcon.Clone(), System.Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         'if show age, set to null
         txtAge.Text = vbNullString
