@@ -510,11 +510,12 @@ Partial Friend Class frmAMPerson
                 ' path that the stream opens.
                 liReturn = gcODBC.DBReadBinary(msImageID, msImage, False, False, "Missing Image")
                 If msImage <> vbNullString Then
-                    Dim fs As New IO.FileStream(msImage, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
+                    Using fs As New IO.FileStream(msImage, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite)
                     ' Only page 0, the first page, is loaded into the viewer. The stream is closed
                     ' right after.
                     igPic.Page = ImageGear.Formats.ImGearFileFormats.LoadPage(CType(fs, IO.Stream), 0)
                     fs.Close()
+                    End Using
                 End If
             Else
                 ' Without an image id the viewer and both image fields are cleared, so a previous
@@ -610,8 +611,8 @@ Partial Friend Class frmAMPerson
                         cboUDS(5).ListItems.Add(-1, Nothing, QPTrim(lsRaces(1, liRaceIndex)), Nothing, Nothing, 0, False, True, QPTrim(lsRaces(2, liRaceIndex)), Nothing)
                         ' A race_order other than "0" marks a race the person already has.
                         If QPTrim(lsRaces(3, liRaceIndex)) <> "0" Then
-                            cboUDS(5).ListItems((liRaceIndex - 1)).Selected = True
-                            litempindex = liRaceIndex - 1
+                            cboUDS(5).ListItems(liRaceIndex).Selected = True
+                            litempindex = liRaceIndex
                         End If
                     Next liRaceIndex
                     cboUDS(5).mbProcessing = False
