@@ -39,7 +39,7 @@ Partial Friend Class frmAMPerson
 
 			If gcPerson IsNot Nothing Then
 				If msExternalID <> vbNullString Then
-					gcEMPI.GetPerson(msExternalID)
+					gcPerson.ExternalID = msExternalID
 				Else
 					gcPerson.ExternalID = gcEMPI.ReturnExternalID(gcEMPI.SelectedIndex)
 				End If
