@@ -100,7 +100,7 @@ Partial Friend Class frmAMPerson
         'Loop through the dictionary collection of current support roles for this person
         'and match up the support role to the person that is currently being worked with in the 
         'support roles listbox on this screen.  
-        For iRows = 0 To lstSupportRoleInfo.ListCount
+        For iRows = 0 To lstSupportRoleInfo.ListCount - 1
 
             'Loop through the dictionary collection of current support roles for this person
             For Each lst In mdAllRecords
@@ -156,9 +156,8 @@ ErrHnd:
                 .MiddleName = txtMiddle.Text
                 .DOB = txtBirthDate.Text
                 .Gender = cboSex.Text
-                ' Phones are read from fixed positions in the array (0, 1, 3, 5). Comments are
-                ' read by the description constants, so those constants must match the keys the
-                ' array was built with.
+                ' Phones and comments are read from their positions in the arrays: home 0, day
+                ' (work) 1, secondary home 3, cell phone 4 with its comment in box 5.
                 .HomePhone = txtContactPhone(0).Text
                 ' Only the first address (index 0) is sent to the external index.
                 .Address1 = txtAddress1(0).Text
@@ -172,12 +171,12 @@ ErrHnd:
                 .WorkPhone = txtContactPhone(1).Text
                 .Age = txtAge.Text
                 .MothersMaidenName = txtMothersMaidenName.Text
-                .HomePhoneComment = txtContactComment(ngHomePhoneDesc).Text
+                .HomePhoneComment = txtContactComment(0).Text
                 .SecondHomePhone = txtContactPhone(3).Text
-                .SecondHomePhoneComment = txtContactComment(ngSecHomePhoneDesc).Text
-                .MobilePhone = txtContactPhone(5).Text
-                .MobilePhoneComment = txtContactComment(ngCellPhoneDesc).Text
-                .WorkPhone = txtContactComment(ngAltPhoneDesc).Text
+                .SecondHomePhoneComment = txtContactComment(3).Text
+                .MobilePhone = txtContactPhone(4).Text
+                .MobilePhoneComment = txtContactComment(5).Text
+                .WorkPhoneComment = txtContactComment(1).Text
 
                 .Email = txtContactEmail.Text
             End With
