@@ -55,7 +55,7 @@ Partial Class frmAMPerson
                         "city, email_address, day_phone_ext, sec_address_line_1, sec_address_line_2, sec_city, " & _
                         "zip, sec_zip, nickname, int_work_phone, int_home_phone, other_id_number, alt_phone_ext, home_phone_comment, " & _
                         "day_phone_comment, alt_phone_comment, sec_home_phone_comment, email_address_comment, cell_phone, cell_phone_comment"
-            .Columns = .Columns & ", church, religion, country, county, country, county, language"
+            .Columns = .Columns & ", church, religion, country, country, county, county, language"
             iInput = 1
             moTrans(iInput) = txtFirst
             iInput = iInput + 1
@@ -257,8 +257,8 @@ Partial Class frmAMPerson
                             ' A race_order other than "0" marks a race recorded for this person,
                             ' so that item is preselected.
                             If QPTrim(asRaceData(3, i)) <> "0" Then
-                                cboRace.ListItems(i - 1).Selected = True
-                                imageFlag = i - 1
+                                cboRace.ListItems(cboRace.ListItems.Count - 1).Selected = True
+                                imageFlag = cboRace.ListItems.Count - 1
                             End If
                         Next
                         cboRace.mbProcessing = False
@@ -372,6 +372,7 @@ Partial Class frmAMPerson
                             cboRace.mbProcessing = True
                             cboRace.ListItems.Add(-1, Nothing, Trim(asUDSData(1, i)), Nothing, Nothing, 0, False, True, Trim(asUDSData(2, i)), Nothing)
                         Next
+                        cboRace.mbProcessing = False
                     End If
                 End If
 
@@ -381,6 +382,7 @@ Partial Class frmAMPerson
                             cboUDS(5).mbProcessing = True
                             cboUDS(5).ListItems.Add(-1, Nothing, Trim(asUDSData(1, i)), Nothing, Nothing, 0, False, True, Trim(asUDSData(2, i)), Nothing)
                         Next
+                        cboUDS(5).mbProcessing = False
                     End If
                 End If
             End If
@@ -613,16 +615,18 @@ Partial Class frmAMPerson
                 For iArrayIndex As Integer = 1 To msNumOfNoticPrefchecked
                     Select Case asNotific(1, iArrayIndex).ToString()
                         Case "EM"
-                            msIsNotifPrefIconVisible("IsEmailSelected") = True
-                            chkEmail.Visible = True
-                            imgEmailChk.Visible = True
-                            ' The email checkbox keeps its own position; only its icon is placed
-                            ' from locationField.
-                            imgEmailChk.Left = locationField + chkEmail.Width
-                            locationField = imgEmailChk.Left + imgEmailChk.Width + 5
-                            ' With this practice preference on, each shown option starts checked.
-                            If gcODBC.GetPracticePref(PreferenceKeyID.CommunicationSelChkbx, False) Then
-                                chkEmail.Checked = True
+                            If Not msIsNotifPrefIconVisible("IsEmailSelected") Then
+                                msIsNotifPrefIconVisible("IsEmailSelected") = True
+                                chkEmail.Visible = True
+                                imgEmailChk.Visible = True
+                                ' The email checkbox and its icon are placed from locationField.
+                                chkEmail.Left = locationField
+                                imgEmailChk.Left = locationField + chkEmail.Width
+                                locationField = imgEmailChk.Left + imgEmailChk.Width + 5
+                                ' With this practice preference on, each shown option starts checked.
+                                If gcODBC.GetPracticePref(PreferenceKeyID.CommunicationSelChkbx, False) Then
+                                    chkEmail.Checked = True
+                                End If
                             End If
                             imgEmail.Visible = True
                             mstooltipNotificRef.SetToolTip(imgEmail, ngEmailToolTipMessage)
