@@ -243,7 +243,7 @@ ErrHandler:
         ' labels ending in a 2 to 24 character label. An empty string never matches.
         pattern = "^(?(" & Chr(34) & ")(" & Chr(34) & ".+?(?<!\\)" & Chr(34) & "@)|(([0-9a-z]((\.(?!\.))|[-!#\$%&'\*\+/=\?\^`\{\}\|~\w])*)(?<=[0-9a-z])@))(?(\[)" & _
                     "(\[(\d{1,3}\.){3}\d{1,3}\])|(([0-9a-z][-\w]*[0-9a-z]*\.)+[a-z0-9][\-a-z0-9]{0,22}[a-z0-9]))$"
-        match = System.Text.RegularExpressions.Regex.Match(sEmailAddrs, pattern)
+        match = System.Text.RegularExpressions.Regex.Match(sEmailAddrs, pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
         If match.Success Then
             ValidateEmail = True
@@ -356,7 +356,7 @@ ErrHandler:
                 If Not ValidateEmail(txtContactEmail.Text) Then
                     gcMisc.ShowMessageBox("The Email is invalid. " & vbCrLf, MsgBoxStyle.Exclamation)
                     cmdContact(4).ForeColor = System.Drawing.Color.Red
-                    cmdContact(4).Font = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeBold(cmdContact(0).Font, True)
+                    cmdContact(4).Font = Microsoft.VisualBasic.Compatibility.VB6.Support.FontChangeBold(cmdContact(4).Font, True)
                     txtContactEmail.Text = String.Empty
                     FormatPhone = -2
                     txtContactEmail.Focus()
