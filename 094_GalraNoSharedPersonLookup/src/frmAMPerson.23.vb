@@ -93,9 +93,9 @@ Partial Friend Class frmAMPerson
             .ListItems = 8
             .SearchMode = .mmSearchModeBegin
             .TransTables = "provider_mstr"
-            ' This uses the same table, provider_type_pcp_ind filter, columns and layout as the
-            ' primary care search above.
-            .TransWhereBase = " where provider_type_pcp_ind = 'Y' and " & "(delete_ind is null or delete_ind <> 'Y') "
+            ' This uses the same table, columns and layout as the primary care search above, but
+            ' without the provider_type_pcp_ind filter.
+            .TransWhereBase = " where (delete_ind is null or delete_ind <> 'Y') "
             .TransColumns = "provider_id,description, address_line_1, address_line_2,city,state,zip,country_id"
             .TransFormat(3) = 63
             .TransMaxRecords = 30
