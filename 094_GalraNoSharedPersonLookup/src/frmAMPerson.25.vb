@@ -1140,10 +1140,10 @@ Partial Friend Class frmAMPerson
 
 
                 If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_PATIENT_STATUS) And (mbPatient Or bCreateChart) Then
-                    ' When this preference applies, slot 4 takes patient status in place of the
+                    ' When this preference applies, patient status goes in slot 27, alongside the
                     ' first address line set above.
-                    saMandatoryFields(4) = cboPatientStatus
-                    saMandatoryLabels(4) = lblPatientStatus
+                    saMandatoryFields(27) = cboPatientStatus
+                    saMandatoryLabels(27) = lblPatientStatus
                     bPatientStatus = True
                 End If
                 If gcODBC.GetPracticePref(PreferenceKeyID.MANDATORY_GUARANTOR_DOB_SEX_SELFONLY) Then
@@ -1160,22 +1160,22 @@ Partial Friend Class frmAMPerson
                     'Validation For UD1
                     If (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD1_MANDATORY) Or (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USEMANDEPCOLL) And mbPatient)) Or (gcODBC.GetPracticePref(PreferenceKeyID.UD_COLL_UD1_MANDATORY) And mbPatient) And gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD1_LABEL) <> Nothing Then
                         ' Same condition shape again. The guarantor modes put the UD fields in
-                        ' slots 5 to 14 and 54 to 57, the same numbers the address fields use just
+                        ' slots 38 to 40, 8 to 14 and 54 to 57, clear of the address slots just
                         ' above.
-                        saMandatoryFields(5) = txtSearchUD(0)
-                        saMandatoryLabels(5) = lblUD(0)
+                        saMandatoryFields(38) = txtSearchUD(0)
+                        saMandatoryLabels(38) = lblUD(0)
                         bZip_valid = True
                     End If
                     'Validation For UD2
                     If (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD2_MANDATORY) Or (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USEMANDEPCOLL) And mbPatient)) Or (gcODBC.GetPracticePref(PreferenceKeyID.UD_COLL_UD2_MANDATORY) And mbPatient) And gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD2_LABEL) <> Nothing Then
-                        saMandatoryFields(6) = txtSearchUD(1)
-                        saMandatoryLabels(6) = lblUD(1)
+                        saMandatoryFields(39) = txtSearchUD(1)
+                        saMandatoryLabels(39) = lblUD(1)
                         bZip_valid = True
                     End If
                     'Validation For UD3
                     If (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD3_MANDATORY) Or (gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.USEMANDEPCOLL) And mbPatient)) Or (gcODBC.GetPracticePref(PreferenceKeyID.UD_COLL_UD3_MANDATORY) And mbPatient) And gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.PERSONLU_UD3_LABEL) <> Nothing Then
-                        saMandatoryFields(7) = txtSearchUD(2)
-                        saMandatoryLabels(7) = lblUD(2)
+                        saMandatoryFields(40) = txtSearchUD(2)
+                        saMandatoryLabels(40) = lblUD(2)
                         bZip_valid = True
                     End If
                     'Validation For UD4
@@ -1402,7 +1402,7 @@ Partial Friend Class frmAMPerson
                     saMandatoryFields(3) = txtBirthDate
                     saMandatoryLabels(3) = lblLabel(5)
                 Else
-                    If Not IsDate(txtBirthDate.ToString) Then
+                    If Not IsDate(txtBirthDate.Text) Then
                         ' Only label slot 3 is filled, and only when the value tested is not a
                         ' date. Field slot 3 stays Nothing unless the birth-date preference is on.
                         saMandatoryLabels(3) = lblLabel(5)
@@ -1690,11 +1690,10 @@ Partial Friend Class frmAMPerson
 
             If bRace_lang_rel_und = True Then
                 If lblLabel(16).Font.Bold = True Or lblLabel(31).Font.Bold = True Or lblLabel(18).Font.Bold = True Or
-                    lblLabel(19).Font.Bold = True Then
-                    ' This runs after the tab 0 decision above and replaces it whenever a race,
-                    ' language, religion, church or lookup-ethnicity field was made mandatory. In
-                    ' that case only these four labels decide whether tab 0 shows the icon, so
-                    ' moving this block above the earlier one changes which check wins.
+                    lblLabel(19).Font.Bold = True Or tabPerson.TabPicture(0) IsNot Nothing Then
+                    ' This runs after the tab 0 decision above and keeps the icon that decision
+                    ' set. Whenever a race, language, religion, church or lookup-ethnicity field
+                    ' was made mandatory, these four labels can also add the icon to tab 0.
                     tabPerson.TabPicture(0) = iImage
                 Else
                     tabPerson.TabPicture(0) = Nothing
@@ -1725,10 +1724,11 @@ Partial Friend Class frmAMPerson
 
 
         Else
-            ' On success tabs 0, 1 and 2 lose their icons. Tab 7 is not changed in this branch.
+            ' On success tabs 0, 1, 2 and 7 lose their icons.
             tabPerson.TabPicture(0) = Nothing
             tabPerson.TabPicture(1) = Nothing
             tabPerson.TabPicture(2) = Nothing
+            tabPerson.TabPicture(7) = Nothing
         End If
 
         ' The result is stored before the arrays are cleared, so clearing cannot change what is
