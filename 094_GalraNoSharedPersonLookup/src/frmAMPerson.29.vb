@@ -109,6 +109,8 @@ Partial Friend Class frmAMPerson
                     ' When the employer coach returns 3006, this form stays open and no 5093
                     ' message is posted.
                     If .Status = CStr(3006) Then
+                        empComp.Dispose()
+                        Cursor.Current = Cursors.Default
                         Exit Sub
                     End If
 
