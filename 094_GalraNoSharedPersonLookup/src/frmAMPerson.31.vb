@@ -523,6 +523,12 @@ Partial Friend Class frmAMPerson
                     vaEnable(2) = "Y"
                 End If
 
+                If ReqFieldInUDS() Then
+                    vaEnable(7) = "Y"
+                Else
+                    vaEnable(7) = "N"
+                End If
+
             End If
         Else
             If CBool(gcODBC.GetPracticePref(PreferenceKeyId.PN_WANT_PRIVACY_TAB, False)) Then
@@ -667,7 +673,8 @@ Partial Friend Class frmAMPerson
                     sControl = vaTab(lCount)
                     Select Case sControl
                         Case "Race"
-                            If (CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_WANT_RACE, False))) Then
+                            If (CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_WANT_RACE, False))) AndAlso
+                               Not CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_ENABLE_UD_20, False)) Then
                                 lblLabel(16).Left = VB6.TwipsToPixelsX(lLoc)
                                 cboRace.Left = VB6.TwipsToPixelsX(lLoc)
                                 lLoc = (lLoc + 1395) + 90
@@ -688,7 +695,8 @@ Partial Friend Class frmAMPerson
                             lLoc = (lLoc + 1395) + 90
 
                         Case "Ethnicity"
-                            If (CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_WANT_ETHNICITY, False))) Then
+                            If (CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_WANT_ETHNICITY, False))) AndAlso
+                               Not CBool(gcODBC.GetEnterprisePref(EnterprisePreferenceKeyId.PN_ENABLE_UD_21, False)) Then
                                 lblLabel(58).Left = VB6.TwipsToPixelsX(lLoc)
                                 cboEthnicity.Left = VB6.TwipsToPixelsX(lLoc)
                                 lLoc = (lLoc + 1395) + 90
