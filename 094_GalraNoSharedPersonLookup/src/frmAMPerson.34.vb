@@ -450,8 +450,9 @@ ErrorHandler:
             MessageBox.Show("An external ID was not found.", "GalraNo Error Message", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
-        Dim tempForm = New Consent.Forms.HieConsent(gcMisc.EnterpriseID, gcMisc.PracticeID, sExternalId, patientId)
-        tempForm.ShowDialog()
+        Using tempForm = New Consent.Forms.HieConsent(gcMisc.EnterpriseID, gcMisc.PracticeID, sExternalId, patientId)
+            tempForm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub lstPatStatusDesignation_ItemDblClick(ByVal Index As Integer, ByVal ColNum As Short, ByVal AreaType As Short, ByVal Button As Short, ByVal Shift As Short) Handles lstPatStatusDesignation.ItemDblClick
