@@ -34,7 +34,7 @@ Partial Friend Class frmAMPerson
 
         ' Index 0 is the set-race-order entry and the decline entry is handled further down, so
         ' only ordinary races are added here, each as "tag<Tab>text" with the tag in column 0.
-        If (_cboUDS_5.ListIndex <> 0 And (_cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant <> ngDeclineToSpecify)) Then
+        If (_cboUDS_5.ListIndex > 0 AndAlso (_cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant <> ngDeclineToSpecify)) Then
             If _cboUDS_5.Items(_cboUDS_5.ListIndex).Selected = True Then
                 Dim strTag As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant
                 Dim strText As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).Text
@@ -61,11 +61,11 @@ Partial Friend Class frmAMPerson
 
         ' A cleared item removes every order row whose column-0 tag matches it, so the order list
         ' follows the combo's selection.
-        If _cboUDS_5.Items(_cboUDS_5.ListIndex).Selected = False Then
+        If _cboUDS_5.ListIndex > -1 AndAlso _cboUDS_5.Items(_cboUDS_5.ListIndex).Selected = False Then
             Dim strTag As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant
             Dim strText As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).Text
             If _cboUDS_5.ListItems(_cboUDS_5.ListIndex).Selected = False Then
-                For i = 0 To mclstSelectRaceOrder.ListCount - 1
+                For i = mclstSelectRaceOrder.ListCount - 1 To 0 Step -1
                     If strTag = mclstSelectRaceOrder.TextMatrix(i, 0, Nothing) Then
                         mclstSelectRaceOrder.RemoveItem(i, Nothing, False)
                     End If
@@ -80,7 +80,7 @@ Partial Friend Class frmAMPerson
         ' The index and checked state are captured before the exclusivity passes below change
         ' selections, so the clicked item can be restored afterward.
         lcboindex = _cboUDS_5.ListIndex
-        lFlag = _cboUDS_5.Items(lcboindex).Selected
+        If lcboindex > -1 Then lFlag = _cboUDS_5.Items(lcboindex).Selected
 
         ' With no current item, any checked decline entry is found by scanning, and it then clears
         ' all other checks.
@@ -174,7 +174,7 @@ Partial Friend Class frmAMPerson
         End If
 
         ' When decline is chosen, the order list holds only the decline row.
-        If _cboUDS_5.ListIndex <> 0 And _cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant = ngDeclineToSpecify And _
+        If _cboUDS_5.ListIndex > 0 AndAlso _cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant = ngDeclineToSpecify AndAlso _
             _cboUDS_5.Items(_cboUDS_5.ListIndex).Selected = True Then
             Dim strTag As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).TagVariant
             Dim strText As String = _cboUDS_5.Items(_cboUDS_5.ListIndex).Text
