@@ -746,6 +746,7 @@ ErrorHandler:
                     .ID = SignificantEvents.EventIDConstants.gcDef14Chg
                 ' A field outside udsList1 to udsList14 ends here, and no event is saved.
                 Case Else
+                    gcSigEvents.MMLayers.Remove(oLayer.Index)
                     GoTo Exit_Sub
             End Select
             If sOldValue <> vbNullString Then
