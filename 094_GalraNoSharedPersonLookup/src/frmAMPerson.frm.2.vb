@@ -106,6 +106,7 @@ Partial Friend Class frmAMPerson
 
 				' While no chart exists, a next step flagged "Y" is not opened from this row.
 				If Not mbChartCreated And Trim(masFlowActions(4, iRow + 1)) = "Y" Then
+					miNextFlow = masFlowActions(1, iRow + 1)
 					Continue For
 				End If
 
@@ -321,8 +322,10 @@ Partial Friend Class frmAMPerson
 					End If
 				End With
 
-				LoadSupportRoles()
 		End Select
+
+		LoadSupportRoles()
+		frmNew.Dispose()
 	End Sub
 
 	''' <summary>
