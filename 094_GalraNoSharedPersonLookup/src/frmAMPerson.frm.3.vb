@@ -290,7 +290,7 @@ Partial Friend Class frmAMPerson
 
         Dim lReturnVal As Short
         Dim cScanner As New MITAREXScanner(gcMisc, gcODBC)
-        Dim oFileStream As FileStream
+        Dim oFileStream As FileStream = Nothing
         ' Create new instance of the Scanner
         InitPass(cScanner)
 
@@ -333,6 +333,7 @@ Partial Friend Class frmAMPerson
 ' Reached both by falling through and from CheckError, so the scanner reference is released on
 ' every path.
 Err_Handler:
+        If Not oFileStream Is Nothing Then oFileStream.Close()
         cScanner = Nothing
         Exit Sub
 
