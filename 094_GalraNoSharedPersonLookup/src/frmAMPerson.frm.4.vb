@@ -286,10 +286,14 @@ PROC_ERR:
         Next
     End Sub
     Private Sub cmdContact_DragOver(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.DragEventArgs) Handles cmdContact.DragOverEvent
-        Dim ImgCUp As System.Drawing.Image = New System.Drawing.Bitmap(1, 1)
-        Dim ImgNo As System.Drawing.Image = New System.Drawing.Bitmap(1, 1)
-        Call MITAREXImages.SetupImage(ImgCUp, "CURSOR_UPDOWN")
-        Call MITAREXImages.SetupImage(ImgNo, "CURSOR_NO")
+        Static ImgCUp As System.Drawing.Image = Nothing
+        Static ImgNo As System.Drawing.Image = Nothing
+        If ImgCUp Is Nothing Then
+            ImgCUp = New System.Drawing.Bitmap(1, 1)
+            ImgNo = New System.Drawing.Bitmap(1, 1)
+            Call MITAREXImages.SetupImage(ImgCUp, "CURSOR_UPDOWN")
+            Call MITAREXImages.SetupImage(ImgNo, "CURSOR_NO")
+        End If
         ' Contact buttons get the up-down cursor. Any other source gets the no-drop cursor.
         If TypeOf eventSender Is MITAREXFpBtn Then
             eventSender.DragIcon = ImgCUp
