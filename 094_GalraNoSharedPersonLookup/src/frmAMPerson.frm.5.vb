@@ -244,7 +244,7 @@ Partial Friend Class frmAMPerson
 				bMovePossible = ((.ListIndex > -1) And (.ListIndex + 1 <> .ListCount))
 				sErrorMsg = "The selected item cannot be demoted further."
 			Else
-				bMovePossible = ((.ListCount > 0) And (.ListIndex <> 0))
+				bMovePossible = ((.ListCount > 0) And (.ListIndex > 0))
 				sErrorMsg = "The selected item cannot be promoted further."
 			End If
 
@@ -270,6 +270,7 @@ Partial Friend Class frmAMPerson
 					'save picture
 					If .CellPicture(.ListIndex, 1) IsNot Nothing Then
 						bPicture = True
+						pic = .CellPicture(.ListIndex, 1)
 					Else
 						bPicture = False
 					End If
@@ -282,7 +283,7 @@ Partial Friend Class frmAMPerson
 					'reset the item data
                        .AddItem(sNewItem, nSwapWith)
                        .ItemDataString(nSwapWith) = sItemData
-                       .CellPicture(nSwapWith, 0) = pic
+                       If bPicture Then .CellPicture(nSwapWith, 1) = pic
                        .ItemLevel(nSwapWith) = nItemLevel
                        .Selected(nSwapWith) = True
                        If bPicture Then
