@@ -496,6 +496,7 @@ Partial Friend Class frmAMPerson
 
             Dim scode As Short = maobjTransTS(1).Procedure.Parm("po_result_code").ParmValue
             Dim smsg As String = maobjTransTS(1).Procedure.Parm("po_result_message").ParmValue
+            If scode <> 0 Then Return Nothing
             Return nId
         End If
         Return Nothing
@@ -551,8 +552,9 @@ Partial Friend Class frmAMPerson
         End With
         iCount1 = gcODBC.DBLoadArray(mcTrans, sPerson, iNbrColumns, iCount2, Nothing)
         iError = ProcessPersonError(iCount1)
-        ' iCount2 is the number of rows returned. Any row at all means the number is taken.
-        If iCount2 > 0 Then
+        ' iCount2 is the number of rows returned. Any row at all means the number is taken. A failed
+        ' lookup is also treated as taken.
+        If iCount2 > 0 Or iError <> PersonErrorCodes.ngPersonNoErrors Then
             DupeMedRecNbr = True
         Else
             DupeMedRecNbr = False
@@ -561,10 +563,11 @@ Partial Friend Class frmAMPerson
         ' Exit here so a successful run does not fall into the error handler.
         Exit Function
 
-' After the error message is shown, the function returns False unless the result was already set,
-' so a failed query reads as "not a duplicate".
+' After the error message is shown, the function returns True, so a failed query reads as a
+' duplicate.
 CatchAnyException:
         gcMisc.MMErrorMsg(Err, TypeName(Me), "DupeMedRecNbr")
+        DupeMedRecNbr = True
     End Function
     ''' <summary>
     ''' A typed change runs through the click handler, so typing and clicking follow the same path.
@@ -697,7 +700,7 @@ CatchAnyException:
             If gcPatient Is Nothing Then
                 CreatePatientObject(msPersonID)
             Else
-                gcPerson.PopulateProperties()
+                gcPatient.PopulateProperties()
             End If
 
             ' A patient without a person ID is not checked when patient synchronisation is on.
