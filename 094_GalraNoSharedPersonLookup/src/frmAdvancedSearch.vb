@@ -72,6 +72,8 @@ Friend Class frmAdvancedSearch
     Const ngOCRLikeSearchID As String = "A4D41620-F503-47B8-84CA-FCC493F27BDE"
     Const ngOCRFreeTextID As String = "8BF4313D-8ED7-4E99-B30B-59F4A2B83722"
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ' Assisting controls vertical distance
     Const VERT_CTRL_SPACE As Short = 5
     Const VERT_LBL_SPACE As Short = 1
@@ -529,7 +531,7 @@ Friend Class frmAdvancedSearch
 
                         ' Get doc field id
                         objNodeParent = objXMLDoc.CreateNode(System.Xml.XmlNodeType.Element, "DocFieldID", "")
-                        objNodeParent.InnerText = CStr(cboPickList.Item(lCurrentControl).Tag)
+                        objNodeParent.InnerText = ngRenderingDTGuid
                         objElement.AppendChild(objNodeParent)
 
                         ' Get field value
@@ -727,7 +729,9 @@ ErrorHandler:
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(CType(cmdOK, System.Object), "")
         GalraNo.Epm.Components.Images.MITAREXImages.SetupCommandButton(CType(cmdCancel, System.Object), "")
         ' The icon is taken from the image loaded just above, so SetupImage must run first.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgAdvanced.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgAdvanced.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
         With txtBeginning.Item(0)
             ' The date limits are set on the index-0 templates only.
             .MinDate = CDate("1/1/1900")
@@ -1569,7 +1573,7 @@ ErrorHandler:
                 ' iHaving counts only text-box and OCR conditions. Pick lists, payer and dates
                 ' never raise HavingCount.
                 iHaving = iHaving + 1
-                sSearchString = sSearchString & " and exists (select 1 from index_value ivx (nolock) where ivx.value like ('%" & gcODBC.DBCheckSingleQuotes(txtField.Item(lCurrentControl).Text) & "%') and iv.doc_field_id='" & CStr(txtField.Item(lCurrentControl).Tag) & "' and ivx.document_id=d.document_id)"
+                sSearchString = sSearchString & " and exists (select 1 from index_value ivx (nolock) where ivx.value like ('%" & gcODBC.DBCheckSingleQuotes(txtField.Item(lCurrentControl).Text) & "%') and ivx.doc_field_id='" & CStr(txtField.Item(lCurrentControl).Tag) & "' and ivx.document_id=d.document_id)"
             ElseIf txtField.Item(lCurrentControl).Text <> vbNullString And txtField(lCurrentControl).Tag <> ngOCRLikeSearchID Then
                 iHaving = iHaving + 1
                 sTemp = Replace(txtField.Item(lCurrentControl).Text, Chr(34), vbNullString)
@@ -1579,9 +1583,9 @@ ErrorHandler:
                     ' The text is wrapped in double quotes so that CONTAINS treats it as one
                     ' phrase. Both branches build the same fragment whether or not earlier
                     ' conditions exist.
-                    sSearchString = sSearchString & " and exists (SELECT 1 FROM ocr_header_mstr om (nolock) join ocr_detail od (nolock) on od.ocr_id=om.ocr_id WHERE CONTAINS(ocr_data, '" & Chr(34) & gcODBC.DBCheckSingleQuotes(txtField.Item(lCurrentControl).Text) & Chr(34) & "') and om.document_id =d.document_id)"
+                    sSearchString = sSearchString & " and exists (SELECT 1 FROM ocr_header_mstr om (nolock) join ocr_detail od (nolock) on od.ocr_id=om.ocr_id WHERE CONTAINS(ocr_data, '" & Chr(34) & gcODBC.DBCheckSingleQuotes(sTemp) & Chr(34) & "') and om.document_id =d.document_id)"
                 Else
-                    sSearchString = sSearchString & " and exists (SELECT 1 FROM ocr_header_mstr om (nolock) join ocr_detail od (nolock) on od.ocr_id=om.ocr_id WHERE CONTAINS(ocr_data, '" & Chr(34) & gcODBC.DBCheckSingleQuotes(txtField.Item(lCurrentControl).Text) & Chr(34) & "') and om.document_id =d.document_id)"
+                    sSearchString = sSearchString & " and exists (SELECT 1 FROM ocr_header_mstr om (nolock) join ocr_detail od (nolock) on od.ocr_id=om.ocr_id WHERE CONTAINS(ocr_data, '" & Chr(34) & gcODBC.DBCheckSingleQuotes(sTemp) & Chr(34) & "') and om.document_id =d.document_id)"
                 End If
             ElseIf txtField.Item(lCurrentControl).Text <> vbNullString And txtField(lCurrentControl).Tag <> ngOCRFreeTextID Then
                 ' Only the like-search field fills OCRSearchString. Other fields leave it as it
