@@ -8,6 +8,8 @@ Partial Friend Class frmChartDtl
 
     Private mcPrivacyNotice As MITAREXPrivacyNotice = New MITAREXPrivacyNotice
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     Public Sub New()
         MyBase.New()
         InitializeComponent()
@@ -146,7 +148,11 @@ Partial Friend Class frmChartDtl
         ' Setup picture...
         Epm.Components.Images.MITAREXImages.SetupImage(Me.imgMedical, "")
         ' The window icon is built from the same bitmap as imgMedical.
-        Icon = Icon.FromHandle((CType(imgMedical.Image, Drawing.Bitmap)).GetHicon)
+        Dim hIcon As IntPtr = (CType(imgMedical.Image, Drawing.Bitmap)).GetHicon
+        Using icoTemp As Drawing.Icon = Drawing.Icon.FromHandle(hIcon)
+            Icon = CType(icoTemp.Clone, Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         ' The who/when button is hidden and disabled while a chart is being created.
         If mbChartCreate Then
