@@ -152,7 +152,7 @@ Partial Friend Class frmChartDtl
 			 "Not enough information collected.  All fields with Red Labels require an entry.", MsgBoxStyle.Exclamation, "")
 			bResult = False
 		Else
-			bResult = gcMisc.ValidateForm(Controls, Labels, bShowMsg)
+			bResult = gcMisc.ValidateForm(Controls, Labels, bShowMsg) And Not bPlanReq
 		End If
 
 		Erase Controls, Labels
@@ -215,7 +215,7 @@ Partial Friend Class frmChartDtl
 		If txtCtrl.Text = vbNullString Then
 			msReferringID = vbNullString
 		Else
-			If (lstCtrl.ListCount > 0) And (txtCtrl.Text <> vbNullString) Then
+			If (lstCtrl.ListCount > 0) And (txtCtrl.Text <> vbNullString) AndAlso (lstCtrl.ListIndex > -1) Then
 				msReferringID = lstCtrl.List(lstCtrl.ListIndex, 0).Text
 			Else
 				msReferringID = vbNullString
