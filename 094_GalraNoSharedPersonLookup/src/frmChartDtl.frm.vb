@@ -99,6 +99,7 @@ Partial Friend Class frmChartDtl
                 Case 0 ' physician
                     msPlanSourceID = trans.Vars(1)
                     txtMarketData.Text = gcODBC.DBGetCodeFileDesc("mf_provider_mstr,description,provider_id", msPlanSourceID, 0, Nothing)
+                    MMGetApptMrktInfo = True
 
                 Case 1 ' Patient
                     msPlanSourceID = trans.Vars(1)
