@@ -24,6 +24,8 @@ Friend Class frmCoach
     Private msInputValue As String
     Private mbDirty As Boolean
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ''' <summary>
     ''' Shows the dialog modally. Afterwards the caller reads Status to see which button closed it,
     ''' and InputValue in record number mode.
@@ -145,7 +147,11 @@ Friend Class frmCoach
 
         MITAREXImages.SetupImage(imgCoach, "")
         ' Assumes SetupImage left a bitmap in imgCoach; the window icon is built from it.
-        Me.Icon = Drawing.Icon.FromHandle(CType(imgCoach.Image, Drawing.Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgCoach.Image, Drawing.Bitmap).GetHicon()
+        Using oIcon As Drawing.Icon = Drawing.Icon.FromHandle(hIcon)
+            Me.Icon = CType(oIcon.Clone(), Drawing.Icon)
+        End Using
+        DestroyIcon(hIcon)
 
         FormatForm()
         PopulateControls()
