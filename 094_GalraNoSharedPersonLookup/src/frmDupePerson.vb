@@ -18,6 +18,8 @@ Friend Class frmDupePerson
     Private pFolder As Image = New System.Drawing.Bitmap(1, 1)
     Private mnuPopup As New GalraNo.Epm.Components.PopupMenu.MITAREXPopupMenuList
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
     Private miStatus As Short
     Private msPersonID As String
     Private mbPatient As Boolean
@@ -72,8 +74,8 @@ Friend Class frmDupePerson
         msPersonID = Trim(mclstListing.TextMatrix(mclstListing.ListIndex, ngListPersonID, Nothing))
 
         ' Patient is taken from the row's picture, not its data. Image does not override Equals,
-        ' so this only matches rows that were given the same pEarth instance in LoadPictures.
-        If mclstListing.CellPicture(mclstListing.ListIndex, ngListPicture, Nothing).Equals(pEarth) = True Then
+        ' so this only matches rows that were given the same pFolder instance in LoadPictures.
+        If mclstListing.CellPicture(mclstListing.ListIndex, ngListPicture, Nothing).Equals(pFolder) = True Then
             mbPatient = True
         Else
             mbPatient = False
@@ -254,14 +256,16 @@ Friend Class frmDupePerson
             .Go()
         End With
 
-        ' The form icon comes from the image set by SetupImage above, so this line has to stay
+        ' The form icon comes from the image set by SetupImage above, so these lines have to stay
         ' after it.
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgLookup.Image, System.Drawing.Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
     End Sub
 
     Private Sub LoadPictures()
-        Dim X As Short
+        Dim X As Integer
 
         For X = 0 To mclstListing.ListCount - 1
             ' Rows with a patient person ID get the folder picture, and rows without one get the
