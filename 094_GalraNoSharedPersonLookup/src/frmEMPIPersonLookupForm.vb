@@ -110,6 +110,8 @@ Friend Class frmEMPIPersonLookupForm
     Private pFolder As System.Drawing.Image = New Bitmap(1, 1)
     Private pEntChart As System.Drawing.Image = New Bitmap(1, 1)
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ''' <summary>
     ''' Accepts the highlighted row. The row index is taken once, before Close, so both reads use
     ''' the same row.
@@ -142,7 +144,7 @@ Friend Class frmEMPIPersonLookupForm
 
         Dim sEMPIAttributes() As String = Nothing
 
-        ' Errors here are not reported. Control jumps to L0, which only restores the cursor.
+        ' Errors here are reported, then control jumps to L0, which restores the cursor.
         On Error GoTo L1
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -189,6 +191,7 @@ L0:
         Exit Sub
 
 L1:
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "FindItems")
         Resume L0
     End Sub
     ''' <summary>
@@ -544,7 +547,9 @@ L1:
             Call Images.MITAREXImages.SetupCommandButton(cmdIgnore, "")
         End With
 
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgLookup.Image, Bitmap).GetHicon)
+        Dim hIcon As IntPtr = CType(imgLookup.Image, Bitmap).GetHicon
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
 L0:
         Exit Sub
@@ -838,9 +843,11 @@ L0:
                 lstListing.List(lElement, ngColSex) = .ReturnGender(CShort(i))
                 ' Format 13 produces the displayed date. Sorting does not use this text.
                 lstListing.List(lElement, ngColBirthDate) = gcODBC.DBFormat(.ReturnDOB(CShort(i)), CType(13, TransTypeFormat), True)
+                lstListing.List(lElement, ngColBirthDateUnformatted) = .ReturnDOB(CShort(i))
                 lstListing.List(lElement, ngColSSN) = .ReturnSSN(CShort(i))
                 lstListing.List(lElement, ngColPhoneNumber) = .ReturnHomePhone(CShort(i))
                 lstListing.List(lElement, ngColMedRec) = .ReturnMRN(CShort(i))
+                lstListing.List(lElement, ngColMedRecSort) = .ReturnMRN(CShort(i))
                 lstListing.List(lElement, ngColExternalID) = .ReturnExternalID(CShort(i))
                 ' Both this column and ngOriginalIndex hold the 1-based result position.
                 ' SelectItem reads ngOriginalIndex.
