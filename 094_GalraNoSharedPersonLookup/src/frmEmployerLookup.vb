@@ -22,6 +22,8 @@ Friend Class frmEmployerLookup
 	Private mbLoading As Boolean 'is form being loaded
 	Private mbColumnPreferencesDirty As Boolean 'have the column preferences been changed
 
+	Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 	'-Form Search Info
 	Private meSearchStatus As LookupSearchStatus
 	Private meMode As EmployerLookupSearchMode
@@ -291,6 +293,8 @@ Friend Class frmEmployerLookup
 					meSearchStatus = LookupSearchStatus.lssSelected
 				Else
                gcMisc.ShowMessageBox("This employer is already attached to this person.  Please select another.", MsgBoxStyle.Exclamation, "")
+               Cursor.Current = System.Windows.Forms.Cursors.Default
+               Exit Sub
 				End If
 			ElseIf meMode = EmployerLookupSearchMode.ngEmployerLookupSearchChartGuar Then
 				With eleMod
@@ -620,7 +624,11 @@ Friend Class frmEmployerLookup
       Epm.Components.Images.MITAREXImages.SetupImage(pSortDesc, "LISTSORTDESC")
       ' The form icon comes from the employer picture, so SetupImage must run on imgEmployer
       ' first.
-      Me.Icon = System.Drawing.Icon.FromHandle(CType(imgEmployer.Image, System.Drawing.Bitmap).GetHicon)
+      Dim hIcon As IntPtr = CType(imgEmployer.Image, System.Drawing.Bitmap).GetHicon
+      Using oIcon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+         Me.Icon = CType(oIcon.Clone(), System.Drawing.Icon)
+      End Using
+      DestroyIcon(hIcon)
 
       FormatListBox()
 
@@ -655,14 +663,14 @@ Friend Class frmEmployerLookup
 
             'Determine which column was selected.
             If Not .ColumnPicture(ColNum) Is Nothing AndAlso .ColumnPicture(ColNum).Equals(pSortAsc) Then
-               .SortDependents(-1, ColNum, ListBoxSort.lbLabelSorting, False, "")
+               .SortDependents(-1, ColNum, ListBoxSort.sortDescending, False, "")
                .ColumnPicture(ColNum) = pSortDesc
             Else
                ' mSortColNum is Static and starts at 0, so the first header click clears the
                ' picture column's header image.
                .ColumnPicture(mSortColNum) = Nothing
                'sort the listbox
-               .SortDependents(-1, ColNum, ListBoxSort.lbNumericSorting, False, "")
+               .SortDependents(-1, ColNum, ListBoxSort.sortAscending, False, "")
                .ColumnPicture(ColNum) = pSortAsc
                mSortColNum = ColNum
             End If
@@ -706,7 +714,7 @@ Friend Class frmEmployerLookup
       '          the database.
       Dim siRetVal As Short
       Dim ssQualifier As String
-      Dim x As Short
+      Dim x As Integer
       Dim moSearch As New Epm.Components.Search.Parse.MITAREXSearchParse
       With Me
          Select Case Activity
@@ -823,7 +831,6 @@ Friend Class frmEmployerLookup
                   ' Bulk updates wrap the icon loop so the list redraws once after all rows are
                   ' set.
                   mclstListing.BulkUpdate = True
-                  ' x is a Short, so the loop cannot index past 32767 rows.
                   For x = 0 To mclstListing.ListCount - 1
                      ' A non-blank column 2 means the employer is linked to the person.
                      ' SelectEmployer relies on the same test to refuse re-attaching an employer.
