@@ -81,6 +81,10 @@ Friend Class frmPeopleAddressChange
     ' Boolean variable used to mark the column preferences of the list box as dirty, so
     ' that they can be saved on form close.
     Private mbColumnPreferencesDirty As Boolean
+    ' Set when SqlUpdate reports an error, so OK does not report the address as changed.
+    Private mbUpdateFailed As Boolean
+
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
     '********************************************************************************
     ' Methods
     '********************************************************************************
@@ -379,6 +383,8 @@ ErrHandler:
         Dim dTimeStamp As New ServerDateTime
         Dim lngModifyTimestampRefID As Integer = 0
 
+        mbUpdateFailed = False
+
         On Error GoTo ErrHandler
 
         ' When Time Zones are enabled, pass the reference ID of the current server date.
@@ -588,6 +594,7 @@ ExitHandler:
 
 ErrHandler:
 
+        mbUpdateFailed = True
         gcMisc.MMErrorMsg(Err, TypeName(Me), "SQLUpdate")
         GoTo ExitHandler
 
@@ -611,7 +618,9 @@ ErrHandler:
 
         End With
 
-        Icon = Icon.FromHandle(CType(ImageIcon, Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(ImageIcon, Bitmap).GetHicon()
+        Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+        DestroyIcon(hIcon)
 
         With ctlHelp
             .Mode = GalraNo.Epm.Components.UI.TALBETRAHelp.HelpModes.Warning
@@ -621,6 +630,7 @@ ErrHandler:
         End With
 
 
+        ImageIcon.Dispose()
         ImageIcon = Nothing
 
     End Sub
@@ -793,11 +803,13 @@ ErrHandler:
         'Update data
         SqlUpdate()
 
+        ' SqlUpdate reports its own errors and returns normally; on an error the form stays open
+        ' so the user can try again or cancel.
+        If mbUpdateFailed Then Exit Sub
+
         'Set status variable (address changed)
         miStatus = 3011
 
-        ' SqlUpdate reports its own errors and returns normally, so this status is set whether or
-        ' not the update succeeded.
         Me.Close()
 
     End Sub
