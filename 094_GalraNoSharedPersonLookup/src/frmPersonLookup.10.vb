@@ -194,10 +194,10 @@ ErrHnd:
       End If
       lsWHERE = lsWHERE & " iv.document_id=d.document_id and  d.delete_ind<>'Y' and iv.person_id=per.person_id and d.doc_number=" & Val(txtDocNbr.Text).ToString(System.Globalization.CultureInfo.InvariantCulture) & " "
       lsWHERE = lsWHERE & " and d.practice_id='" & gcMisc.PracticeID & "' and d.enterprise_id='" & gcMisc.EnterpriseID & "'"
-      lsWHERE = lsWHERE & " and exists (select 1 from batch b (nolock) where b.batch_id = d.batch_id and b.status = 'closed')"
-      lsWHERE = lsWHERE & " and d.doc_type_id in (SELECT  cast(sd.doc_type_id as uniqueidentifier) FROM  security_dynamic sd (nolock) "
-      lsWHERE = lsWHERE & " JOIN user_group_xref ugx (nolock)  ON (ugx.group_id = sd.group_id and ugx.user_id ='" & gcMisc.User & "')"
-      lsWHERE = lsWHERE & " JOIN security_groups sg (nolock)  ON  (sg.group_id = ugx.group_id and sg.enterprise_id = '" & gcMisc.EnterpriseID & "')"
+      lsWHERE = lsWHERE & " and exists (select 1 from batch b " & IIf(gcODBC.DBMS = DBMSList.OLEDB, "(nolock)", Nothing) & " where b.batch_id = d.batch_id and b.status = 'closed')"
+      lsWHERE = lsWHERE & " and d.doc_type_id in (SELECT  cast(sd.doc_type_id as uniqueidentifier) FROM  security_dynamic sd " & IIf(gcODBC.DBMS = DBMSList.OLEDB, "(nolock)", Nothing) & " "
+      lsWHERE = lsWHERE & " JOIN user_group_xref ugx " & IIf(gcODBC.DBMS = DBMSList.OLEDB, "(nolock)", Nothing) & "  ON (ugx.group_id = sd.group_id and ugx.user_id ='" & gcMisc.User & "')"
+      lsWHERE = lsWHERE & " JOIN security_groups sg " & IIf(gcODBC.DBMS = DBMSList.OLEDB, "(nolock)", Nothing) & "  ON  (sg.group_id = ugx.group_id and sg.enterprise_id = '" & gcMisc.EnterpriseID & "')"
       lsWHERE = lsWHERE & " WHERE sd.perm_value & 2 = 2 AND sg.practice_id= '" & gcMisc.PracticeID & "')"
       If gcODBC.DBMS = DBMSList.DB2 Then
         lsWHERE = lsWHERE & " and rownum = 1 "
