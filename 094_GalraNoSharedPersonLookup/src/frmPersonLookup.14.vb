@@ -27,6 +27,8 @@ Partial Class frmPersonLookup
     Implements System.Windows.Forms.IMessageFilter
 
 
+    Private Declare Function DestroyIconHandle Lib "user32" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Boolean
+
     ' Popup menu and sub-menu objects
 
 #Region "FormUseObjects"
@@ -123,7 +125,9 @@ Partial Class frmPersonLookup
         ' The icon is built from the image loaded just above, so this must follow
         ' MITAREXImages.SetupImage(imgLookup). A non-Bitmap image throws here and jumps to the handler, which
         ' skips the search-field setup and FormatForm.
-        Me.Icon = System.Drawing.Icon.FromHandle(DirectCast(Me.imgLookup.Image, Bitmap).GetHicon())
+        Dim hLookupIcon As IntPtr = DirectCast(Me.imgLookup.Image, Bitmap).GetHicon()
+        Me.Icon = DirectCast(System.Drawing.Icon.FromHandle(hLookupIcon).Clone(), System.Drawing.Icon)
+        DestroyIconHandle(hLookupIcon)
 
         msUDSearchField = gcAppHelper.GetUDSearchFieldCaption()
 
@@ -247,6 +251,8 @@ UseObjects_Error:
 
         End If
 
+        Me.ResumeLayout()
+
         ' In silent mode the form is never shown, so the Load event never fires. Load is called by
         ' hand first so the form is set up before the OK click runs.
         If gbCustomChartSilentMode Then
@@ -263,7 +269,8 @@ UseObjects_Error:
             gcPlaybook.MMUnRegObject(Me)
         End If
 
-' The error path jumps back here too, so ResumeLayout always balances the SuspendLayout above.
+' The error path jumps here, so ResumeLayout balances the SuspendLayout above when an error came before
+' the ResumeLayout that precedes the dialog; after that one, it only lays the form out again.
 GoDone:
         Me.ResumeLayout()
 
