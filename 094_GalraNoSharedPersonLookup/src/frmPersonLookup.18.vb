@@ -67,7 +67,7 @@ Partial Friend Class frmPersonLookup
                 gcPerson = Nothing
                 gcPerson = New ZENREROPerson
             End If
-            If Not gcPerson Is Nothing Then
+            If Not gcPatient Is Nothing Then
                 gcPatient = Nothing
                 gcPatient = New ZENREROPatient
             End If
@@ -189,14 +189,19 @@ Partial Friend Class frmPersonLookup
                     ' entered.
                     If cmdFind.Text = "EAD &Find" And Not txtBirthDate.RawData = vbNullString Then
                         ' +++ We are in MPI processing, and have enter DOB +++
-                        dTempDate = Convert.ToDateTime(txtBirthDate.Text)
-                        If IsDate(Format(dTempDate, "MM/dd/yyy")) Or txtBirthDate.RawData = vbNullString Then
+                        If IsDate(txtBirthDate.Text) Then dTempDate = Convert.ToDateTime(txtBirthDate.Text)
+                        If IsDate(txtBirthDate.Text) Or txtBirthDate.RawData = vbNullString Then
                             ' +++ Format the DOB for query +++
                             sEncounterBirthDate = Mid$(txtBirthDate.RawData, 5, 4) & Mid$(txtBirthDate.RawData, 1, 2) & Mid$(txtBirthDate.RawData, 3, 2)
                             ' +++ Format the max DOB for query +++
                             sMaxBirthDate = Date.Today.ToString("yyyMMdd")
                             ' +++ Format the min DOB for query +++
                             sMinBirthDate = Format(txtBirthDate.MinDate, "yyyMMdd")
+                        Else
+                            gcMisc.ShowMessageBox(txtBirthDate.Text & " is not a valid date.  The valid date range is " & CStr(txtBirthDate.MinDate) & " to " & CStr(Date.Today) & ".", MsgBoxStyle.Critical, "")
+                            .BirthDate = Nothing
+                            oPerson.Dispose()
+                            Exit Sub
                         End If
                         ' An out-of-range birth date shows the valid range and exits before Go
                         ' and before Close. The lookup stays open and meSearchStatus stays
@@ -205,6 +210,7 @@ Partial Friend Class frmPersonLookup
                             ' +++ Not a valid date entered by the user +++
                             gcMisc.ShowMessageBox(Format(dTempDate, "MM/dd/yyy").ToString & " is not a valid date.  The valid date range is " & CStr(txtBirthDate.MinDate) & " to " & CStr(Date.Today) & ".", MsgBoxStyle.Critical, "")
                             .BirthDate = Nothing
+                            oPerson.Dispose()
                             Exit Sub
                         End If
                     End If
