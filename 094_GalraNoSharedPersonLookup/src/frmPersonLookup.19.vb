@@ -87,10 +87,9 @@ Partial Class frmPersonLookup
                                 End Select
                                 .ColumnPicture(ColNum) = pSortAsc
                             End If
+                            miSortCol = ColNum
                         End If
                     End With
-                    ' Set even when the column had no picture and no sort ran.
-                    miSortCol = ColNum
                 Case Else
                     With mclstListing
                         ' Columns 1 to 3 never sort.
