@@ -525,6 +525,7 @@ LoadDataError:
 
             eList = xDoc.GetElementsByTagName("NonPerson")
             For Each node In eList
+                txtIcsSearch.Text = Nothing
                 For Each pnode In node.ChildNodes
                     If pnode.LocalName = "NonPersonInd" And pnode.InnerText = "Y" Then
                         chkNonPerson.CheckState = CheckState.Checked
@@ -533,8 +534,6 @@ LoadDataError:
                     End If
                     If pnode.LocalName = "NonPersonValue" Then
                         txtIcsSearch.Text = pnode.InnerText
-                    Else
-                        txtIcsSearch.Text = Nothing
                     End If
                 Next
                 pnode = Nothing
