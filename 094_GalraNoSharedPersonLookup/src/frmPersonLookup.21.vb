@@ -359,12 +359,12 @@ ErrHandler:
 
     Private Sub txtZipCode_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtZipCode.TextChanged
 
-        ' Search validation runs again only while the address text is shorter than two characters.
-        If Len(txtAddress1.Text) < 2 Then
+        ' Search validation runs again only while the zip code text is shorter than two characters.
+        If Len(txtZipCode.Text) < 2 Then
             Call ValidateSearch()
         End If
 
-        gcEventsSettings.CapitalizeFirstCharacter(txtAddress1)
+        gcEventsSettings.CapitalizeFirstCharacter(txtZipCode)
 
         ' Marks that search text has changed since this flag was last cleared.
         mbTextValueChanged = True
