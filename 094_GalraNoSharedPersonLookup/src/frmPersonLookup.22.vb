@@ -330,9 +330,9 @@ ValidateQRFExternalID_Error:
         ElseIf meSearchMode = SearchMode.ngSearchWaitlist Then
             AOSource = ActiveObjectSource.mmAOWaitlistSource
             Call MMActiveObjPatientShowMenuHK(AOSource, Me.cmdArrow, Nothing, Nothing, True, True, sReturnedID)
-            ' In waitlist mode msPersonID takes the returned value, empty included, whatever
+            ' In waitlist mode msPersonID takes a non-empty returned value, whatever
             ' geSource is.
-            msPersonID = sReturnedID
+            If sReturnedID <> vbNullString Then msPersonID = sReturnedID
         Else
             AOSource = ActiveObjectSource.mmAOPatientSource
             MMActiveObjPatientShowMenuHK(AOSource, Me.cmdArrow, Nothing, Nothing, True, True, sReturnedID)
