@@ -172,12 +172,12 @@ Partial Friend Class frmPersonLookup
 
         Else
             'Secure tab checks
-            If txtLast.Text = vbNullString Or IIf(InStr(txtFirst.Text, "*") = 0 And InStr(txtFirst.Text, "%") = 0, False, True) Then
+            If txtLast.Text = vbNullString Or IIf(InStr(txtLast.Text, "*") = 0 And InStr(txtLast.Text, "%") = 0, False, True) Then
                 ' Both names must be filled and free of the * and % wildcards, so a secure lookup
                 ' can't be widened to a pattern match.
                 gcMisc.ShowMessageBox("The Secured Lookup functionality requires a valid alpha-numeric value for the first name and last name to properly ensure security.", MsgBoxStyle.Information, "Secured Lookup")
                 txtLast.Focus()
-            ElseIf txtFirst.Text = vbNullString Or IIf(InStr(txtLast.Text, "*") = 0 And InStr(txtLast.Text, "%") = 0, False, True) Then
+            ElseIf txtFirst.Text = vbNullString Or IIf(InStr(txtFirst.Text, "*") = 0 And InStr(txtFirst.Text, "%") = 0, False, True) Then
                 gcMisc.ShowMessageBox("The Secured Lookup functionality requires a valid alpha-numeric value for the first name and last name to properly ensure security.", MsgBoxStyle.Information, "Secured Lookup")
                 txtFirst.Focus()
             ElseIf Len(Trim(txtL4DSSN.Text)) < 4 And Not (txtL4DSSN.Text = vbNullString) Then
