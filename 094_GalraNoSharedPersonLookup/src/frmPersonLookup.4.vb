@@ -515,9 +515,11 @@ Partial Friend Class frmPersonLookup
 
 		txtAddress1.BackColor = System.Drawing.Color.FromArgb(y)
 		txtAddress1.ReadOnly = False
+		txtAddress1.TabStop = True
 
 		txtZipCode.BackColor = System.Drawing.Color.FromArgb(y)
 		txtZipCode.ReadOnly = False
+		txtZipCode.TabStop = True
 
 		txtUDSearch.BackColor = System.Drawing.Color.FromArgb(y)
 		txtUDSearch.ReadOnly = False
