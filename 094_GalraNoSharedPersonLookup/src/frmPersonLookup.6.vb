@@ -484,7 +484,7 @@ cmdClean:
         End With
 
         iRetVal = gcMisc.Process(gcODBC.DBLoadArray(mcTrans, asQuery, miNumCols, mlNumRows))
-        If mlNumRows > 0 Then
+        If mlNumRows > 0 AndAlso Val(Trim(asQuery(1, 1))) > 0 Then
             bHasChart = True
         End If
         Return bHasChart
