@@ -76,8 +76,8 @@ Partial Friend Class frmPersonLookup
             Case CStr(ViewByDefaultValues.ngViewByAppointment)
                 sCondition = " and per.person_id = ap.person_id and ap.practice_id = '" & gcMisc.PracticeID & "' "
                 ' The expected-appointments view is handled inside this case and is chosen by
-                ' geViewBy, not by the combo value. It differs only by also requiring appt_date to
-                ' be today or later.
+                ' geViewBy, not by the combo value. It differs only by also requiring the appointment
+                ' date to be today or later.
                 If geViewBy = ViewByDefaultValues.ngViewByAppointmentsExpected Then
                     If Len(txtApptDate.RawData) > 0 Then
                         ' With this preference on, appt_date is compared directly with the
@@ -86,7 +86,7 @@ Partial Friend Class frmPersonLookup
                         If gcODBC.GetPracticePref(PreferenceKeyID.LicenseAppointmentDateAsString, False) Then
                             sCondition = sCondition & " and appt_date = '" & gcODBC.DBFormat(txtApptDate.Text, TransTypeFormat.dbDate, False) & "' and appt_date >= '" & gcODBC.DBGetDateTime("NOW") & "'"
                         Else
-                            sCondition = sCondition & " and " & gcODBC.GetDBConvert("appointment_date", "char(8)", "YYYYMMDD") & " = '" & gcODBC.DBFormat(txtApptDate.Text, TransTypeFormat.dbDate, False) & "' and appt_date >= '" & gcODBC.DBGetDateTime("NOW") & "'"
+                            sCondition = sCondition & " and " & gcODBC.GetDBConvert("appointment_date", "char(8)", "YYYYMMDD") & " = '" & gcODBC.DBFormat(txtApptDate.Text, TransTypeFormat.dbDate, False) & "' and appointment_date >= '" & gcODBC.DBGetDateTime("NOW") & "'"
                         End If
                     End If
                 Else
@@ -134,9 +134,12 @@ Partial Friend Class frmPersonLookup
                         sCondition = sCondition & " and ap.provider_id = pm.provider_id "
                     End If
                 ElseIf Len(txtRoom.Text) > 0 Then
+                    sCondition = " and per.person_id = ap.person_id and ap.practice_id = pt.practice_id "
                     If gcODBC.GetPracticePref(PreferenceKeyID.LicenseAppointmentDateAsString, False) Then
+                        sCondition = sCondition & " and ap.rendering_provider_id = pm.provider_id "
                         sCondition = sCondition & " and workflow_room = '" & gcODBC.DBCheckSingleQuotes(Trim(txtRoom.Text)) & "' "
                     Else
+                        sCondition = sCondition & " and ap.provider_id = pm.provider_id "
                         sCondition = sCondition & " and room = '" & gcODBC.DBCheckSingleQuotes(Trim(txtRoom.Text)) & "' "
                     End If
                 Else
