@@ -941,6 +941,8 @@ ExitSub:
         Exit Sub
 
 ErrorHandler:
+        LockWindowUpdate(0)
+        gcMisc.MMErrorMsg(Err, TypeName(Me), "FindItems")
         GoTo ExitSub
 
     End Sub
