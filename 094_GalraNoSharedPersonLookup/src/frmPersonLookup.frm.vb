@@ -429,10 +429,10 @@ ErrorHandler:
             .FormCancel = cmdClose
             .SetDefault()
             ' The search offsets are in twips, so the form's pixel position is converted first. At
-            ' 96 DPI, a Left of 100 px gives 1500 twips. CShort caps the result at 32767 twips,
-            ' about 2184 px, and a larger value overflows.
-            .TextBoxLeftOffset = CShort(VB6.Support.PixelsToTwipsX(Me.Left))
-            .TextBoxTopOffset = CShort(VB6.Support.PixelsToTwipsY(Me.Top))
+            ' 96 DPI, a Left of 100 px gives 1500 twips. The result is held at 32767 twips,
+            ' about 2184 px, so a larger value does not overflow.
+            .TextBoxLeftOffset = CShort(Math.Min(VB6.Support.PixelsToTwipsX(Me.Left), Short.MaxValue))
+            .TextBoxTopOffset = CShort(Math.Min(VB6.Support.PixelsToTwipsY(Me.Top), Short.MaxValue))
             .SelectFromList = False
             .ListItems = 8
             .SearchMode = .mmSearchModeBegin
@@ -490,8 +490,8 @@ ErrorHandler:
             .Timer = tmrUDSearch
             .FormCancel = cmdClose
             .SetDefault()
-            .TextBoxLeftOffset = CShort(VB6.Support.PixelsToTwipsX(Me.Left))
-            .TextBoxTopOffset = CShort(VB6.Support.PixelsToTwipsY(Me.Top))
+            .TextBoxLeftOffset = CShort(Math.Min(VB6.Support.PixelsToTwipsX(Me.Left), Short.MaxValue))
+            .TextBoxTopOffset = CShort(Math.Min(VB6.Support.PixelsToTwipsY(Me.Top), Short.MaxValue))
             .SelectFromList = False
             .ListItems = 3
             .SearchMode = .mmSearchModeBegin
