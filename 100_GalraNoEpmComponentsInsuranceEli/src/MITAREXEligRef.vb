@@ -1239,7 +1239,7 @@ ErrHnd:
             .Init()
             .Trans = "SELECT"
             .Table = "elig_ref_batch_info"
-            .Columns = "batch_id, submit_id,"
+            .Columns = "batch_id, submit_id"
         End With
 
         'Process SQL statement.
