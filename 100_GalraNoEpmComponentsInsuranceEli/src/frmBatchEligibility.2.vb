@@ -265,6 +265,7 @@ Partial Class frmBatchEligibility
                                     ' This takes back the count added above, because this
                                     ' patient's inquiry failed.
                                     iSubmitCount -= 1
+                                    miSubmitCount -= 1
                                 End If
                             End If
                         End If
