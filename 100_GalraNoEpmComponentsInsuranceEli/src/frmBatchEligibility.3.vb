@@ -110,6 +110,7 @@ Partial Friend Class frmBatchEligibility
                 .Where = "where (ap.appt_id = '" & Replace(oBatchInfo.AppointmentID, "'", "''") & "' AND ep.practice_id = '" & _
                     Replace(sPracticeID, "'", "''") & "') " & _
                 "AND per.person_id = ap.person_id AND per.active_ind = 'Y' AND ap.casemgt_case_id = ep.enc_id " & _
+                "AND per.person_payer_id = ep.person_payer_id " & _
                 "and ep.cob = '1' AND (pp.payer_id = ep.payer_id AND pp.practice_id = ep.practice_id)"
 
                 ' With the BenefitsPayerSetup enterprise preference on, only payers listed in the
@@ -276,6 +277,7 @@ Partial Friend Class frmBatchEligibility
                             .Where = "where (ep.enc_id = '" & Replace(oBatchInfo.EncounterID, "'", "''") & "' AND ep.practice_id = '" & _
                                 Replace(sPracticeID, "'", "''") & "') " & _
                                 "AND per.person_id = pe.person_id AND per.active_ind = 'Y' AND per.delete_ind <> 'Y' " & _
+                                "AND per.person_payer_id = ep.person_payer_id " & _
                                 "AND ((ISNULL(policy_exp_date,'') = '') " & _
                                 "OR (ISNULL(policy_exp_date,'') <> '' " & _
                                 "AND policy_exp_date >= CONVERT(VARCHAR(8), GETDATE(), 112) " & _
@@ -383,7 +385,7 @@ Partial Friend Class frmBatchEligibility
                                     If UCase(sTemp(7, x)) = "Y" Then 'Payer must be eligible
                                         mcolBatchInfo.Add(oAdd)
                                     Else
-                                        UpdateTempRptTable(oBatchInfo, "Insurance not setup for eligibility transactions", sMODULE_NAME)
+                                        UpdateTempRptTable(oAdd, "Insurance not setup for eligibility transactions", sMODULE_NAME)
                                     End If
                                     oAdd = Nothing
                                 Else
