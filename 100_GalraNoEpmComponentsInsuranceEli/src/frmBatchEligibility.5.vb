@@ -73,9 +73,9 @@ Partial Friend Class frmBatchEligibility
             UpdateTempRptTable(oBatchInfo, "Payer not found in cross-reference table", "ValidateProfileValues")
             bRetVal = False
         Else
-            ' Column 4 matches version in the select list. It is read from row 0, while the rule
-            ' rows below are read from rows 1 to iCount.
-            msVersion = asReturnData(4, 0)
+            ' Column 4 matches version in the select list. It is read from row 1, the first of the
+            ' rule rows read below from rows 1 to iCount.
+            msVersion = asReturnData(4, 1)
             ' CShort raises an overflow above 32767 rows, which goes to ErrHandler and fails the
             ' batch.
             For i = 1 To CShort(iCount)
