@@ -103,8 +103,8 @@ Partial Friend Class frmBatchEligibility
 
         For Each oPayer In oPayerList
             sSql = Nothing
-            ' These fields are reset once per payer, not once per request. A request that
-            ' lacks an element keeps that value from the previous request of the same payer.
+            ' These fields are reset once per payer. The request fields are reset again for
+            ' each request below, so a request that lacks an element stores it empty.
             sPayerID = Nothing
             sLoop = Nothing
             sUsage = Nothing
@@ -122,6 +122,11 @@ Partial Friend Class frmBatchEligibility
             ' its LOOP, SEGMENT, DATA_ELEMENT, USAGE_IND and VALUES_ALLOWED children.
             oRequestList = oPayer.SelectNodes("Eligibility_Request/*")
             For Each oRequest In oRequestList
+                sLoop = Nothing
+                sUsage = Nothing
+                sSegment = Nothing
+                sDataElement = Nothing
+                sValuesAllowed = Nothing
                 oElementList = oRequest.SelectNodes("./*")
                 For Each oElement In oElementList
                     ' The element name is upper-cased before matching, so tag case in the
@@ -159,9 +164,9 @@ Partial Friend Class frmBatchEligibility
         oPayer = Nothing
 
         iRet = mcMisc.Process(mcODBC.DBExecManyTS(aInsertTS, False, False))
+        CreateTempRulesTable = True
 
 Error_Trap:
-        CreateTempRulesTable = True
         mcMisc.ReRaiseError()
         Exit Function
 
@@ -196,7 +201,11 @@ Error_Handler:
         sSql &= ", error_desc char(254)"
         sSql &= ", error_loc char(100)"
         sSql &= ", appt_date char(10)"
-        sSql &= ", server_id uniqueidentifier null"
+        If mcODBC.DBMS = DBMSList.SQLServer Then
+            sSql &= ", server_id uniqueidentifier null"
+        Else
+            sSql &= ", server_id varchar2(36) null"
+        End If
         sSql &= ")"
         sSql &= mcODBC.CreateTempTableOnCommitPreserveRows()
 
@@ -204,9 +213,9 @@ Error_Handler:
         aCreateTS(1).Sql = sSql
 
         lRet = mcMisc.Process(mcODBC.DBExecManyTS(aCreateTS, False, False))
+        CreateRptTempTable = True
 
 Error_Trap:
-        CreateRptTempTable = True
         mcMisc.ReRaiseError()
         Exit Function
 
