@@ -22,9 +22,8 @@ Partial Friend Class frmBatchEligibility
         Dim sImage As String
 
         ' The image is built as one string, so every element opened below must be closed in this
-        ' same order before RESPONSES is closed at the end. Nothing here escapes the values taken
-        ' from oBatchInfo, so the result is only well-formed XML when those values contain no
-        ' markup characters.
+        ' same order before RESPONSES is closed at the end. The values taken from oBatchInfo are
+        ' escaped for XML as they are inserted.
         sImage = "<RESPONSES>" 'WIN0000002959
 
         '<TRANSACTION_INFORMATION>
@@ -37,7 +36,7 @@ Partial Friend Class frmBatchEligibility
 
         '<PAYER_INFORMATION>
         sImage = sImage & "<PAYER_INFORMATION>" & _
-            "<PAYER_NAME>" & oBatchInfo.Seg2100A_NM1(3) & "</PAYER_NAME>" & _
+            "<PAYER_NAME>" & XmlText(oBatchInfo.Seg2100A_NM1(3)) & "</PAYER_NAME>" & _
             "<PAYER_IDENTIFICATION_QUALIFIER>" & "PI" & "</PAYER_IDENTIFICATION_QUALIFIER>" & _
             "<PAYER_IDENTIFICATION_DEFINITION>" & "Payor Identification" & "</PAYER_IDENTIFICATION_DEFINITION>" & _
             "<PAYER_IDENTIFICATION_VALUE>" & "00002" & "</PAYER_IDENTIFICATION_VALUE>" & _
@@ -45,23 +44,23 @@ Partial Friend Class frmBatchEligibility
 
         '<REQUESTER_INFORMATION>
         sImage = sImage & "<REQUESTER_INFORMATION>" & _
-            "<REQUESTER_NAME>" & oBatchInfo.Seg2100B_NM1(3) & "</REQUESTER_NAME>" & _
+            "<REQUESTER_NAME>" & XmlText(oBatchInfo.Seg2100B_NM1(3)) & "</REQUESTER_NAME>" & _
             "<REQUESTER_IDENTIFICATION_QUALIFIER>" & "FI" & "</REQUESTER_IDENTIFICATION_QUALIFIER>" & _
             "<REQUESTER_IDENTIFICATION_DEFINITION>" & "Federal Taxpayers Identification Number" & "</REQUESTER_IDENTIFICATION_DEFINITION>" & _
-            "<REQUESTER_IDENTIFICATION_VALUE>" & oBatchInfo.Seg2100B_NM1(9) & "</REQUESTER_IDENTIFICATION_VALUE>" & _
+            "<REQUESTER_IDENTIFICATION_VALUE>" & XmlText(oBatchInfo.Seg2100B_NM1(9)) & "</REQUESTER_IDENTIFICATION_VALUE>" & _
             "</REQUESTER_INFORMATION>"
 
         '2100C
         '<SUBSCRIBER_INFORMATION>
         sImage = sImage & "<SUBSCRIBER_INFORMATION>" & _
-            "<SUBSCRIBER_NAME>" & oBatchInfo.Seg2100C_NM1(3) & " " & oBatchInfo.Seg2100C_NM1(4) & "</SUBSCRIBER_NAME>" & _
-            "<SUBSCRIBER_LAST_NAME>" & oBatchInfo.Seg2100C_NM1(3) & "</SUBSCRIBER_LAST_NAME>" & _
-            "<SUBSCRIBER_FIRST_NAME>" & oBatchInfo.Seg2100C_NM1(4) & "</SUBSCRIBER_FIRST_NAME>" & _
-            "<SUBSCRIBER_MIDDLE_NAME>" & oBatchInfo.Seg2100C_NM1(5) & "</SUBSCRIBER_MIDDLE_NAME>" & _
-            "<SUBSCRIBER_TRACE_NUMBER>" & oBatchInfo.Seg2100C_TRN(2) & "</SUBSCRIBER_TRACE_NUMBER>" & _
+            "<SUBSCRIBER_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(3)) & " " & XmlText(oBatchInfo.Seg2100C_NM1(4)) & "</SUBSCRIBER_NAME>" & _
+            "<SUBSCRIBER_LAST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(3)) & "</SUBSCRIBER_LAST_NAME>" & _
+            "<SUBSCRIBER_FIRST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(4)) & "</SUBSCRIBER_FIRST_NAME>" & _
+            "<SUBSCRIBER_MIDDLE_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(5)) & "</SUBSCRIBER_MIDDLE_NAME>" & _
+            "<SUBSCRIBER_TRACE_NUMBER>" & XmlText(oBatchInfo.Seg2100C_TRN(2)) & "</SUBSCRIBER_TRACE_NUMBER>" & _
             "<SUBSCRIBER_ID_QUALIFIER>" & "MI" & "</SUBSCRIBER_ID_QUALIFIER>" & _
             "<SUBSCRIBER_ID_DEFINITION>" & "Member Identification Number" & "</SUBSCRIBER_ID_DEFINITION>" & _
-            "<SUBSCRIBER_ID_CODE>" & oBatchInfo.Seg2100C_NM1(9) & "</SUBSCRIBER_ID_CODE>"
+            "<SUBSCRIBER_ID_CODE>" & XmlText(oBatchInfo.Seg2100C_NM1(9)) & "</SUBSCRIBER_ID_CODE>"
 
         '<SUBSCRIBER_ADDITIONAL_IDENTIFICATION>
         sImage = sImage & "<SUBSCRIBER_ADDITIONAL_IDENTIFICATION>" & _
@@ -72,7 +71,7 @@ Partial Friend Class frmBatchEligibility
             "</ADDITIONAL_IDENTIFICATION>" & _
             "<ADDITIONAL_IDENTIFICATION>" & _
             "<QUALIFIER>" & "Social Security Number" & "</QUALIFIER>" & _
-            "<IDENTIFICATION>" & oBatchInfo.Seg2100C_REF1(2) & "</IDENTIFICATION>" & _
+            "<IDENTIFICATION>" & XmlText(oBatchInfo.Seg2100C_REF1(2)) & "</IDENTIFICATION>" & _
             "</ADDITIONAL_IDENTIFICATION>" & _
             "</SUBSCRIBER_ADDITIONAL_IDENTIFICATION>"
 
@@ -472,7 +471,7 @@ ErrorHandler:
         ' first.
         FileClose(hFile)
 
-        lrtn = mcODBC.DBWriteBinary("INSERT", sImageID, sFileName, False, False)
+        lrtn = mcMisc.Process(mcODBC.DBWriteBinary("INSERT", sImageID, sFileName, False, False))
 
 ExitHandler:
 
@@ -728,5 +727,9 @@ ErrorHandler:
         End Set
     End Property
 #End Region
+
+    Private Function XmlText(ByVal sValue As String) As String
+        Return System.Security.SecurityElement.Escape(sValue)
+    End Function
 
 End Class
