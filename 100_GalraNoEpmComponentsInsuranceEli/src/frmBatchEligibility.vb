@@ -519,11 +519,19 @@ Partial Friend Class frmBatchEligibility
         ' This depends on SetupImage having already put a Bitmap into imgImage. If it were moved
         ' earlier, or the image were Nothing or not a Bitmap, the CType or GetHicon would throw
         ' during Load.
-        Me.Icon = Icon.FromHandle(CType(imgImage.Image, Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgImage.Image, Bitmap).GetHicon()
+        Using oTempIcon As Icon = Icon.FromHandle(hIcon)
+            Me.Icon = CType(oTempIcon.Clone(), Icon)
+        End Using
+        DestroyIcon(hIcon)
         ' Batch mode starts checked on every load, even when the checkbox is hidden for a batch
         ' request.
         chkBatchMode.CheckState = CheckState.Checked
     End Sub
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
 
     Private Sub SetTabOrder()
         Call SetToTopTabIndex(cmdCancel)
