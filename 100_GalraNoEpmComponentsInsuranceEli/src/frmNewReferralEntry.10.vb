@@ -40,13 +40,14 @@ Partial Friend Class frmNewReferralEntry
 
         Dim sXMLImage As String = String.Empty
         Dim sImageId As String = String.Empty
+        Dim fResult As frmResultDisplay = Nothing
         
         pbProgress.Value = 35
         lblStatus.Text = "Submitting New Referral Request..."
 
         With moEligRefRTT
             mx.Clear().Append("  Section :-  Intializing frmResultDisplayForm ")
-            Dim fResult As New frmResultDisplay(mcMisc, mcODBC, mcPlaybook, mcSigEvents)
+            fResult = New frmResultDisplay(mcMisc, mcODBC, mcPlaybook, mcSigEvents)
 
             ' Only an exact "5010" match counts; any other or empty version gives False.
             mbIs5010Transaction = IIf(msVersion = ng5010, True, False)
@@ -112,8 +113,9 @@ Partial Friend Class frmNewReferralEntry
                     'NOTE: XML Image has been retrieved by RTT, ImageId returned by RTT, DO NOT CHANGE
 
                     mx.Clear().Append("  Section :-  Saving XML Image")
-                    ' The image is saved under msImageId, the same ID handed to the result form as
-                    ' EligRefImageID below.
+                    ' The image is saved under msImageId, now set to the ImageID the RTT server
+                    ' returned, the same ID handed to the result form as EligRefImageID below.
+                    msImageId = sImageId
                     SaveXMLImage(msImageId, sXMLImage)
 
                     'Update RefReqResponses with ImageId
@@ -142,11 +144,13 @@ Partial Friend Class frmNewReferralEntry
             ' disposed on close, hence the explicit Dispose.
             fResult.ShowDialog()
             fResult.Dispose()
+            fResult = Nothing
 
         End With
 ' Both the normal path and the error handler end here, so the RTT server and transaction
 ' references are released either way.
 LeaveSub:
+        If Not fResult Is Nothing Then fResult.Dispose()
         moEligRefRTT = Nothing
         mcRTCTransaction = Nothing
         mcMisc.ReRaiseError()
