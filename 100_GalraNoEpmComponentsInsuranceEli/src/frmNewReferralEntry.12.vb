@@ -37,21 +37,21 @@ Partial Friend Class frmNewReferralEntry
             sbText.Clear().Append("  Section :-  Adding Payer Info")
             ' A Nothing oBatchInfo fails on this first segment read. The exception is reported
             ' under the payer label, and sImageText keeps only the transaction block.
-            sImageText = sImageText & "<PAYER_INFORMATION><PAYER_NAME>" & oBatchInfo.Seg2100A_NM1(3) & "</PAYER_NAME><PAYER_IDENTIFICATION_QUALIFIER>PI</PAYER_IDENTIFICATION_QUALIFIER><PAYER_IDENTIFICATION_DEFINITION>Payor Identification</PAYER_IDENTIFICATION_DEFINITION><PAYER_IDENTIFICATION_VALUE>00002</PAYER_IDENTIFICATION_VALUE></PAYER_INFORMATION>"
+            sImageText = sImageText & "<PAYER_INFORMATION><PAYER_NAME>" & XmlText(oBatchInfo.Seg2100A_NM1(3)) & "</PAYER_NAME><PAYER_IDENTIFICATION_QUALIFIER>PI</PAYER_IDENTIFICATION_QUALIFIER><PAYER_IDENTIFICATION_DEFINITION>Payor Identification</PAYER_IDENTIFICATION_DEFINITION><PAYER_IDENTIFICATION_VALUE>00002</PAYER_IDENTIFICATION_VALUE></PAYER_INFORMATION>"
             sbText.Clear().Append("  Section :-  Adding Requester Info")
-            ' Segment values are pasted in as they stand. Index 3 of the 2100B NM1 fills the name
+            ' Segment values are escaped for XML as they are inserted. Index 3 of the 2100B NM1 fills the name
             ' and index 9 fills the identification value.
-            sImageText = sImageText & "<REQUESTER_INFORMATION><REQUESTER_NAME>" & oBatchInfo.Seg2100B_NM1(3) & "</REQUESTER_NAME><REQUESTER_IDENTIFICATION_QUALIFIER>FI</REQUESTER_IDENTIFICATION_QUALIFIER><REQUESTER_IDENTIFICATION_DEFINITION>Federal Taxpayers Identification Number</REQUESTER_IDENTIFICATION_DEFINITION><REQUESTER_IDENTIFICATION_VALUE>" & oBatchInfo.Seg2100B_NM1(9) & "</REQUESTER_IDENTIFICATION_VALUE></REQUESTER_INFORMATION>"
+            sImageText = sImageText & "<REQUESTER_INFORMATION><REQUESTER_NAME>" & XmlText(oBatchInfo.Seg2100B_NM1(3)) & "</REQUESTER_NAME><REQUESTER_IDENTIFICATION_QUALIFIER>FI</REQUESTER_IDENTIFICATION_QUALIFIER><REQUESTER_IDENTIFICATION_DEFINITION>Federal Taxpayers Identification Number</REQUESTER_IDENTIFICATION_DEFINITION><REQUESTER_IDENTIFICATION_VALUE>" & XmlText(oBatchInfo.Seg2100B_NM1(9)) & "</REQUESTER_IDENTIFICATION_VALUE></REQUESTER_INFORMATION>"
             sbText.Clear().Append("  Section :-  Adding Subscriber Info")
             ' SUBSCRIBER_NAME is index 3, a single space, then index 4, so it repeats the last and
             ' first name tags that follow. SUBSCRIBER_INFORMATION is left open here and closed by
             ' the next append, so the two appends must stay together and in this order.
-            sImageText = sImageText & "<SUBSCRIBER_INFORMATION><SUBSCRIBER_NAME>" & oBatchInfo.Seg2100C_NM1(3) & " " & oBatchInfo.Seg2100C_NM1(4) & "</SUBSCRIBER_NAME><SUBSCRIBER_LAST_NAME>" & oBatchInfo.Seg2100C_NM1(3) & "</SUBSCRIBER_LAST_NAME><SUBSCRIBER_FIRST_NAME>" & oBatchInfo.Seg2100C_NM1(4) & "</SUBSCRIBER_FIRST_NAME><SUBSCRIBER_MIDDLE_NAME>" & oBatchInfo.Seg2100C_NM1(5) & "</SUBSCRIBER_MIDDLE_NAME><SUBSCRIBER_TRACE_NUMBER>" & oBatchInfo.Seg2100C_TRN(2) & "</SUBSCRIBER_TRACE_NUMBER><SUBSCRIBER_ID_QUALIFIER>MI</SUBSCRIBER_ID_QUALIFIER><SUBSCRIBER_ID_DEFINITION>Member Identification Number</SUBSCRIBER_ID_DEFINITION><SUBSCRIBER_ID_CODE>" & oBatchInfo.Seg2100C_NM1(9) & "</SUBSCRIBER_ID_CODE>"
+            sImageText = sImageText & "<SUBSCRIBER_INFORMATION><SUBSCRIBER_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(3)) & " " & XmlText(oBatchInfo.Seg2100C_NM1(4)) & "</SUBSCRIBER_NAME><SUBSCRIBER_LAST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(3)) & "</SUBSCRIBER_LAST_NAME><SUBSCRIBER_FIRST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(4)) & "</SUBSCRIBER_FIRST_NAME><SUBSCRIBER_MIDDLE_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(5)) & "</SUBSCRIBER_MIDDLE_NAME><SUBSCRIBER_TRACE_NUMBER>" & XmlText(oBatchInfo.Seg2100C_TRN(2)) & "</SUBSCRIBER_TRACE_NUMBER><SUBSCRIBER_ID_QUALIFIER>MI</SUBSCRIBER_ID_QUALIFIER><SUBSCRIBER_ID_DEFINITION>Member Identification Number</SUBSCRIBER_ID_DEFINITION><SUBSCRIBER_ID_CODE>" & XmlText(oBatchInfo.Seg2100C_NM1(9)) & "</SUBSCRIBER_ID_CODE>"
             sbText.Clear().Append("  Section :-  Adding Subscriber additional info")
             ' The group number and plan description are fixed. Only the second identification,
             ' labelled Social Security Number, comes from the batch (REF1 index 2). The closing
             ' SUBSCRIBER_INFORMATION tag here belongs to the block opened above.
-            sImageText = sImageText & "<SUBSCRIBER_ADDITIONAL_IDENTIFICATION><ADDITIONAL_IDENTIFICATION><QUALIFIER>Group Number</QUALIFIER><IDENTIFICATION>BI00AA000010</IDENTIFICATION><DESCRIPTION>SAMPLE-PLAN</DESCRIPTION></ADDITIONAL_IDENTIFICATION><ADDITIONAL_IDENTIFICATION><QUALIFIER>Social Security Number</QUALIFIER><IDENTIFICATION>" & oBatchInfo.Seg2100C_REF1(2) & "</IDENTIFICATION></ADDITIONAL_IDENTIFICATION></SUBSCRIBER_ADDITIONAL_IDENTIFICATION></SUBSCRIBER_INFORMATION>"
+            sImageText = sImageText & "<SUBSCRIBER_ADDITIONAL_IDENTIFICATION><ADDITIONAL_IDENTIFICATION><QUALIFIER>Group Number</QUALIFIER><IDENTIFICATION>BI00AA000010</IDENTIFICATION><DESCRIPTION>SAMPLE-PLAN</DESCRIPTION></ADDITIONAL_IDENTIFICATION><ADDITIONAL_IDENTIFICATION><QUALIFIER>Social Security Number</QUALIFIER><IDENTIFICATION>" & XmlText(oBatchInfo.Seg2100C_REF1(2)) & "</IDENTIFICATION></ADDITIONAL_IDENTIFICATION></SUBSCRIBER_ADDITIONAL_IDENTIFICATION></SUBSCRIBER_INFORMATION>"
             sbText.Clear().Append("  Section :-  Adding COPAYMENT INFORMATION")
             ' INFO_HEADING holds its heading text as a leading text node, followed by its
             ' INFO_LOOP children. Each heading is opened with its text in one append and closed in
@@ -206,5 +206,9 @@ Partial Friend Class frmNewReferralEntry
             mcMisc.MMErrorMsg(Err, TypeName(Me), "CreateEligDemoRecord" & sbText.ToString.ToString)
         End Try
     End Sub
+
+    Private Function XmlText(ByVal sValue As String) As String
+        Return System.Security.SecurityElement.Escape(sValue)
+    End Function
 
 End Class
