@@ -59,7 +59,7 @@ Partial Class frmNewReferralEntry
          sbTrace.Clear.Append("  Section :-  Adding payer information")
          sTemp = sTemp & _
               "<PAYER_INFORMATION>" & _
-                 "<PAYER_NAME>" & oBatchInfo.Seg2100A_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100A.ngPayer) & "</PAYER_NAME>" & _
+                 "<PAYER_NAME>" & XmlText(oBatchInfo.Seg2100A_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100A.ngPayer)) & "</PAYER_NAME>" & _
                  "<PAYER_IDENTIFICATION_QUALIFIER>PI</PAYER_IDENTIFICATION_QUALIFIER>" & _
                  "<PAYER_IDENTIFICATION_DEFINITION>Payor Identification</PAYER_IDENTIFICATION_DEFINITION>" & _
                  "<PAYER_IDENTIFICATION_VALUE>00002</PAYER_IDENTIFICATION_VALUE>" & _
@@ -68,10 +68,10 @@ Partial Class frmNewReferralEntry
          sbTrace.Clear.Append("  Section :-  Adding requester information")
          sTemp = sTemp & _
               "<REQUESTER_INFORMATION>" & _
-                 "<REQUESTER_NAME>" & oBatchInfo.Seg2100B_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100B.ngProvider) & "</REQUESTER_NAME>" & _
+                 "<REQUESTER_NAME>" & XmlText(oBatchInfo.Seg2100B_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100B.ngProvider)) & "</REQUESTER_NAME>" & _
                  "<REQUESTER_IDENTIFICATION_QUALIFIER>FI</REQUESTER_IDENTIFICATION_QUALIFIER>" & _
                  "<REQUESTER_IDENTIFICATION_DEFINITION>Federal Taxpayers Identification Number</REQUESTER_IDENTIFICATION_DEFINITION>" & _
-                 "<REQUESTER_IDENTIFICATION_VALUE>" & oBatchInfo.Seg2100B_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100B.ngTaxId) & "</REQUESTER_IDENTIFICATION_VALUE>" & _
+                 "<REQUESTER_IDENTIFICATION_VALUE>" & XmlText(oBatchInfo.Seg2100B_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100B.ngTaxId)) & "</REQUESTER_IDENTIFICATION_VALUE>" & _
               "</REQUESTER_INFORMATION>"
 
          sbTrace.Clear.Append("  Section :-  Adding subscriber information")
@@ -79,14 +79,14 @@ Partial Class frmNewReferralEntry
          ' only in its own element.
          sTemp = sTemp & _
               "<SUBSCRIBER_INFORMATION>" & _
-                 "<SUBSCRIBER_NAME>" & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngFirstName) & " " & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngLastName) & "</SUBSCRIBER_NAME>" & _
-                 "<SUBSCRIBER_LAST_NAME>" & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngLastName) & "</SUBSCRIBER_LAST_NAME>" & _
-                 "<SUBSCRIBER_FIRST_NAME>" & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngFirstName) & "</SUBSCRIBER_FIRST_NAME>" & _
-                 "<SUBSCRIBER_MIDDLE_NAME>" & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngMiddleName) & "</SUBSCRIBER_MIDDLE_NAME>" & _
-                 "<SUBSCRIBER_TRACE_NUMBER>" & oBatchInfo.Seg2100C_TRN(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C_TRN.ngSubcriberTrace) & "</SUBSCRIBER_TRACE_NUMBER>" & _
+                 "<SUBSCRIBER_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngFirstName)) & " " & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngLastName)) & "</SUBSCRIBER_NAME>" & _
+                 "<SUBSCRIBER_LAST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngLastName)) & "</SUBSCRIBER_LAST_NAME>" & _
+                 "<SUBSCRIBER_FIRST_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngFirstName)) & "</SUBSCRIBER_FIRST_NAME>" & _
+                 "<SUBSCRIBER_MIDDLE_NAME>" & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngMiddleName)) & "</SUBSCRIBER_MIDDLE_NAME>" & _
+                 "<SUBSCRIBER_TRACE_NUMBER>" & XmlText(oBatchInfo.Seg2100C_TRN(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C_TRN.ngSubcriberTrace)) & "</SUBSCRIBER_TRACE_NUMBER>" & _
                  "<SUBSCRIBER_ID_QUALIFIER>MI</SUBSCRIBER_ID_QUALIFIER>" & _
                  "<SUBSCRIBER_ID_DEFINITION>Member Identification Number</SUBSCRIBER_ID_DEFINITION>" & _
-                 "<SUBSCRIBER_ID_CODE>" & oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngIDCode) & "</SUBSCRIBER_ID_CODE>" & _
+                 "<SUBSCRIBER_ID_CODE>" & XmlText(oBatchInfo.Seg2100C_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2100C.ngIDCode)) & "</SUBSCRIBER_ID_CODE>" & _
               "</SUBSCRIBER_INFORMATION>"
 
          sbTrace.Clear.Append("  Section :-  Adding service provider information")
@@ -94,7 +94,7 @@ Partial Class frmNewReferralEntry
          sTemp = sTemp & _
               "<SERVICE_PROVIDER_INFORMATION>" & _
                     "<SERVICE_PROVIDER>" & _
-                       "<PROVIDER_NAME>" & oBatchInfo.Seg2010E_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2010E.ngFirstName) & " " & oBatchInfo.Seg2010E_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2010E.ngLastName) & "</PROVIDER_NAME>"
+                       "<PROVIDER_NAME>" & XmlText(oBatchInfo.Seg2010E_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2010E.ngFirstName)) & " " & XmlText(oBatchInfo.Seg2010E_NM1(GalraNo.Epm.Components.Insurance.Rts.MITAREXBatchInfo.eSeg2010E.ngLastName)) & "</PROVIDER_NAME>"
          sTemp = sTemp & _
                       "<NM1_QUALIFIER_DEF>Electronic Transmitter Identification Number (ETIN)</NM1_QUALIFIER_DEF>" & _
                       "<NM1_QUALIFIER>46</NM1_QUALIFIER>" & _
@@ -512,6 +512,10 @@ Err_Handler:
 
    Private Sub _optBenefitCPT4_CheckedChanged(sender As Object, e As EventArgs) Handles _optBenefitCPT4.CheckedChanged
       If _optBenefitCPT4.Checked Then
+         For Each oControl As Control In lstCPT4.Controls
+            oControl.Enabled = True
+         Next
+
          cboTypeOfService.Enabled = False
 
          _cmdDrill_0.Enabled = True
