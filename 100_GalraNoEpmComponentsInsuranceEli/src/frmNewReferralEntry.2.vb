@@ -172,7 +172,7 @@ Partial Friend Class frmNewReferralEntry
                     ElseIf aoNewHLs(i).SubSegment = "REF" Then
                         oBatchInfo.Seg2000G_REF(CShort(aoNewHLs(i).oIndex)) = asValues(i)
                     ElseIf aoNewHLs(i).SubSegment = "REF1" Then
-                        oBatchInfo.Seg2000G_REF2(CShort(aoNewHLs(i).oIndex)) = asValues(i)
+                        oBatchInfo.Seg2000G_REF1(CShort(aoNewHLs(i).oIndex)) = asValues(i)
                     ElseIf aoNewHLs(i).SubSegment = "REF2" Then
                         oBatchInfo.Seg2000G_REF2(CShort(aoNewHLs(i).oIndex)) = asValues(i)
                     ElseIf aoNewHLs(i).SubSegment = "REF3" Then
