@@ -15,6 +15,8 @@ Partial Friend Class frmNewReferralEntry
 
 
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ' MM-4862
 
     ''' <summary>
@@ -80,7 +82,7 @@ Partial Friend Class frmNewReferralEntry
         ' entry the loop below can add.
         If hlsCount > 0 Then
             ReDim ValidHLS(UBound(RQD))
-            For iCnt = 1 To UBound(RQD)
+            For iCnt = 0 To UBound(RQD)
 
                 ' HL sub-segments are skipped because the system fills them. Any sub-segment not
                 ' listed in a branch is never checked and never reported.
@@ -388,7 +390,9 @@ LocalError:
             End If
             ' The icon is built from the image set just above, so SetupImage must run first. If
             ' that image is not a Bitmap, the cast fails and control jumps to the error handler.
-            Me.Icon = System.Drawing.Icon.FromHandle(CType(imgNewReferralEntry.Image, System.Drawing.Bitmap).GetHicon)
+            Dim hIcon As IntPtr = CType(imgNewReferralEntry.Image, System.Drawing.Bitmap).GetHicon
+            Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+            DestroyIcon(hIcon)
 
             ' mcMisc is the same object handed to both lists below, so silent mode set here
             ' applies there too.
