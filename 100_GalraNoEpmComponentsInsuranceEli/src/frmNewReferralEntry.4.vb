@@ -265,7 +265,7 @@ ModuleError:
 
         ' Column 6 is person_payer.payer_id. Only the first three rows are compared, and the
         ' ElseIf chain means the first matching row alone sets the flags.
-        If msPayerName = laArray(6, 1) Then
+        If liTop2 >= 1 AndAlso msPayerName = laArray(6, 1) Then
 
             ' Column 2 is last_name, 16 is policy_nbr and 17 is date_of_birth. A blank value
             ' disables the search options that would need it.
@@ -279,7 +279,7 @@ ModuleError:
                 mbDisableDOBOptions = True
             End If
 
-        ElseIf msPayerName = laArray(6, 2) Then
+        ElseIf liTop2 >= 2 AndAlso msPayerName = laArray(6, 2) Then
 
             If laArray(2, 2) = vbNullString Then
                 Me.mbDisableLastNameOptions = True
@@ -291,7 +291,7 @@ ModuleError:
                 mbDisableDOBOptions = True
             End If
 
-        ElseIf msPayerName = laArray(6, 3) Then
+        ElseIf liTop2 >= 3 AndAlso msPayerName = laArray(6, 3) Then
             If laArray(2, 3) = vbNullString Then
                 Me.mbDisableLastNameOptions = True
             End If
