@@ -329,6 +329,8 @@ Partial Friend Class frmNewReferralEntry
                     cboTypeOfService.Visible = False
                     lblDateOfService.Visible = False
                     dcbDateOfService.Visible = False
+                    lblFromDate.Visible = False
+                    lblThruDate.Visible = False
                     dcbFromDate.Visible = False
                     dcbThruDate.Visible = False
                     optDateRange(0).Visible = False
