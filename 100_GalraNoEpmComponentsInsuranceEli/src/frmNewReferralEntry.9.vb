@@ -236,7 +236,7 @@ Partial Friend Class frmNewReferralEntry
 
 		sbLogMessage.Clear().Append("  Section :-  Writing XML Image to Database")
 
-		iAct = CShort(mcODBC.DBWriteBinary("INSERT", sImageID, sFName, False, False))
+		iAct = mcMisc.Process(CShort(mcODBC.DBWriteBinary("INSERT", sImageID, sFName, False, False)))
 
 Ret:
 		mcMisc.ReRaiseError()
@@ -440,8 +440,10 @@ Man_Err:
 			sbLogMessage.Clear().Append("  Section :-  Starting frmResultDisplayForm ")
 			frmResults.Go()
 			frmResults.Dispose()
+			frmResults = Nothing
 		End With
 Ret:
+		If Not frmResults Is Nothing Then frmResults.Dispose()
 		oRTTServer = Nothing
 		mcRTCTransaction = Nothing
 		mcMisc.ReRaiseError()
@@ -595,8 +597,10 @@ Man_Err:
 			' The referral results are shown modally, whereas the eligibility path uses Go().
 			frmResults.ShowDialog()
 			frmResults.Dispose()
+			frmResults = Nothing
 		End With
 Ret:
+		If Not frmResults Is Nothing Then frmResults.Dispose()
 		oRTTServer = Nothing
 		mcRTCTransaction = Nothing
 		vParams = Nothing
