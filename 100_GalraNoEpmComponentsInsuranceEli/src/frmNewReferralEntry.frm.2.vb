@@ -340,9 +340,8 @@ ErrorHandler:
                 'Check data entered compared with rules
                 msLog.Clear.Append("  Section :-  Validating Rules for batch Info")
                 oRules = ValidateRules(oBatchInfo)
-                ' An upper bound of 0 counts as nothing missing; the wizard opens only when the
-                ' array reaches index 1 or more.
-                If UBound(oRules) > 0 Then
+                ' With nothing missing the only entry is Nothing; one missing rule fills entry 0.
+                If Not oRules(0) Is Nothing Then
                     lblStatus.Text = "Request needs more information..."
                     pbProgress.Value = 40
                     asNR = MMShowWizard(oRules)
@@ -369,6 +368,7 @@ ErrorHandler:
 ' Every path except an incomplete wizard ends here and closes the form, including a failed rule
 ' check, a failed rule load, or GetAllData returning False.
 ExitSub:
+        imgEnvelope.Dispose()
         imgEnvelope = Nothing
         oXMLDoc = Nothing
 
@@ -429,7 +429,7 @@ ErrorHandler:
                 oRules = ValidateRules(oBatchInfo)
                 ' In demo mode the wizard is never shown, and the request goes out with whatever
                 ' GetAllData gathered.
-                If UBound(oRules) > 0 And Not mbDemoMode Then
+                If Not oRules(0) Is Nothing And Not mbDemoMode Then
                     lblStatus.Text = "Request needs more information..."
                     pbProgress.Value = 40
                     asNR = MMShowWizard(oRules)
@@ -452,6 +452,7 @@ ErrorHandler:
 
 ' This exit leaves the form open and resets the status line, so the user can submit again.
 ExitSub:
+        imgEnvelope.Dispose()
         lblStatus.Text = "Ready To Submit..."
         pbProgress.Value = 0
         mcMisc.ReRaiseError()
@@ -508,7 +509,7 @@ ErrorHandler:
                 'Check data entered compared with rules
                 msLog.Clear.Append("  Section :-  Validating Rules ")
                 oRules = ValidateRules(oBatchInfo)
-                If UBound(oRules) > 0 Then
+                If Not oRules(0) Is Nothing Then
                     lblStatus.Text = "Request needs more information..."
                     pbProgress.Value = 40
                     asNR = MMShowWizard(oRules)
@@ -528,6 +529,7 @@ ErrorHandler:
             End If
         End If
 ExitSub:
+        imgEnvelope.Dispose()
         imgEnvelope = Nothing
         oXMLDoc = Nothing
 
