@@ -71,7 +71,7 @@ Partial Friend Class frmRulesWizard
                     dcBox1(iSt3).Visible = True
                     dcBox1(iSt3).Left = VB6.TwipsToPixelsX(120.0#)
                     oFV.PageControl_Renamed = 2
-                    maoReq(iRows + 1) = dcBox1(iSt3)
+                    maoReq(iRows) = dcBox1(iSt3)
                     maoLabels(iSt3 + 1) = lbl(iSt3)
                     dcBox1(iSt3).TabIndex = iSt3
                     'default to todays date (unless already set)
@@ -382,6 +382,7 @@ ErrorHandler:
                 Exit Sub
             Else
                 Cancel = True
+                eventArgs.Cancel = Cancel
                 Exit Sub
             End If
         Else
