@@ -25,6 +25,7 @@ Friend Class frmSearch
 	Private masICD9() As Object
 	Private masCPT4() As Object
 	Private mbForceUnload As Boolean
+	Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As System.IntPtr) As Boolean
 	''' <summary>
 	''' These values, 0 and 1, are what callers pass through Mode.
 	''' </summary>
@@ -126,7 +127,9 @@ Friend Class frmSearch
                 _lblLabel_2.Text = "Selected ICD-CM Codes"
                 ' Only ICD mode replaces the window icon, building it from the image just loaded
                 ' into imgDiag.
-                Me.Icon = System.Drawing.Icon.FromHandle(CType(imgDiag.Image, System.Drawing.Bitmap).GetHicon)
+                Dim hIcon As System.IntPtr = CType(imgDiag.Image, System.Drawing.Bitmap).GetHicon
+                Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+                DestroyIcon(hIcon)
 
                 ' UBound fails on an array that was never allocated, so LoadDataList must be set
                 ' before Go. Loading stops at the first empty slot; under late binding Nothing
@@ -200,7 +203,6 @@ Friend Class frmSearch
 		' the message is empty.
 		If (miCount >= iMaxListItems) Then
 			Call mcMisc.ShowMessageBox(sMessage, MsgBoxStyle.Information, "")
-			miCount = miCount - 1
 			Exit Sub
 		End If
 		
@@ -208,7 +210,6 @@ Friend Class frmSearch
 		iCsrLine = mcSearch.ListIndex
 		If iCsrLine < 0 Then
 			Call mcMisc.ShowMessageBox("Please select a code.", MsgBoxStyle.Exclamation, "")
-			miCount = miCount - 1
 			Exit Sub
 		End If
 		
@@ -223,7 +224,6 @@ Friend Class frmSearch
                     If (mclstSelectDiag.TextMatrix(iCtr, 0, Nothing) = sTempCode) Then
                         '      Display a message that this diag is already in the list
                         mcMisc.ShowMessageBox("This code is already in the selected list.", MsgBoxStyle.Information, "")
-                        miCount = miCount - 1
                         Exit Sub
                     End If
                 Next iCtr
@@ -241,7 +241,6 @@ Friend Class frmSearch
                     If (mclstSelectDiag.TextMatrix(iCtr, 0, Nothing) = sTempCode) Then
                         ' Display a message that this diag is already in the list
                         mcMisc.ShowMessageBox("This code is already in the selected list.", MsgBoxStyle.Information, "")
-                        miCount = miCount - 1
                         Exit Sub
                     End If
                 Next iCtr
@@ -256,6 +255,7 @@ Friend Class frmSearch
 		
 		' When iCsrLine equals the row count, the search cursor moves back one row; otherwise it
 		' stays on the row just added.
+		miCount = mclstSelectDiag.ListCount
 		mcSearch.ListIndex = IIf(mcSearch.ListCount = iCsrLine, iCsrLine - 1, iCsrLine)
 		
 		With txtSearch
