@@ -163,13 +163,13 @@ Partial Public Class ZENREROUserAccessToken
                 Else
 
                     myParams.Add(New SmartParam("@external_rec_id", msGSMExternalUserIDChild, ParameterDirection.Input))
-                    myParams.Add(New SmartParam("@external_gsm_id", msAuthServName, ParameterDirection.Input))
+                    myParams.Add(New SmartParam("@UserIDExternalSystem", msUserIDExternalSystem, ParameterDirection.Input))
                     mySql.Append("SELECT internal_rec_id NGUserID FROM external_user_xref i ")
                     mySql.Append("INNER JOIN user_mstr u on i.internal_rec_id = u.user_id ")
                     mySql.Append("WHERE external_rec_id = @external_rec_id ")
-                    ' In this branch the auth server name is compared with external_system_id
+                    ' In this branch the user's external system id is compared with external_system_id
                     ' itself, not with external_gsm_id.
-                    mySql.Append("and external_system_id = @external_gsm_id ")
+                    mySql.Append("and external_system_id = @UserIDExternalSystem ")
                     mySql.Append("and u.delete_ind = 'N' ")
                     Using cn As Object = UserSecurityDBClient.GetDatabaseClient
                         msGSMNGUserID = cn.ExecuteSmartValue(mySql.ToString(), myParams.ToArray).GetString
