@@ -197,7 +197,7 @@ Partial Public Class ZENREROUserAccessToken
                 sb.Append("FROM security_groups sg ")
                 sb.Append("JOIN user_group_xref ugx ON sg.group_id = ugx.group_id ")
                 sb.Append("WHERE ugx.user_id = @user_id and sg.practice_id = @practice_id and sg.enterprise_id = @enterprise_id ")
-            ElseIf Not String.IsNullOrEmpty(iUserID) Then
+            ElseIf iUserID <> 0 Then
                 smpList.Add(New SmartParam("@user_id", Convert.ToInt32(iUserID), ParameterDirection.Input))
                 sb.Append("SELECT distinct sg.enterprise_id, sg.practice_id ")
                 sb.Append("FROM security_groups sg ")
