@@ -107,7 +107,7 @@ Partial Public Class ZENREROUserAccessToken
         Dim alParamList As List(Of SmartParam)
 
         Dim sqlCmd As System.Text.StringBuilder
-        Dim oDb As DatabaseClient
+        Dim oDb As DatabaseClient = Nothing
 
         sReportName = String.Empty
         sExtPatID = String.Empty
@@ -268,6 +268,7 @@ Partial Public Class ZENREROUserAccessToken
 
                     ' Only the first row is used. If several cross-references exist, which one
                     ' wins depends on the query's row order.
+                    If sqlCmd.Length > 0 Then
                     Using dr = New SmartDataReader(sqlCmd.ToString, oDb, alParamList.ToArray)
                         If dr.Read Then
                             If dr("external_id").IsDBNull Then
@@ -278,6 +279,7 @@ Partial Public Class ZENREROUserAccessToken
                             msExternalPersonID = sExtPatID
                         End If
                     End Using
+                    End If
 
                 End If
 
@@ -374,7 +376,9 @@ Partial Public Class ZENREROUserAccessToken
             bReturn = True
 
         Finally
-
+            If oDb IsNot Nothing Then
+                oDb.Dispose()
+            End If
         End Try
 
         Return bReturn
