@@ -71,7 +71,13 @@ Partial Public Class ZENREROUserAccessToken
         Try
             'Make server call to retrieve user_id from AD/User Mapper
             Dim client = CreateGalraNoGatewaySSOClient()
-            msUserID = client.VerifyToken(sToken)
+            Try
+                msUserID = client.VerifyToken(sToken)
+                client.Close()
+            Catch
+                client.Abort()
+                Throw
+            End Try
             If msUserID = "-1" Then
                 SSOError("Unable to Authenticate Single Sign on", New Exception("AMA SSO Token rejected: " & sToken))
                 Return USER_VALIDATION_ERROR_CODES.VALIDATION_FAILED
@@ -187,6 +193,7 @@ Partial Public Class ZENREROUserAccessToken
         msPracticeID = sPracticeID
 
         LoadSecurityAndPermissions()
+        Return True
     End Function
     ''' <summary>
     ''' 
@@ -440,6 +447,8 @@ Partial Public Class ZENREROUserAccessToken
         Dim sGroupToken As String
         Dim sSecurityItemToken As String
         Dim iLoop As Short
+        Dim bHasRow As Boolean
+        Dim sRowGroupID As String
         Dim iColPos As Short
         Dim lMaxColPos As Short
         Dim uParentSecItem As ZENREROSecurityItem
@@ -489,10 +498,12 @@ Partial Public Class ZENREROUserAccessToken
 
             Using db As DatabaseClient = UserSecurityDBClient.GetDatabaseClient
                 Using dr = New SmartDataReader(it.ToString, db, pars.ToArray())
-                    Do While dr.Read
+                    bHasRow = dr.Read
+                    Do While bHasRow
                         'For all group permissions
                         psUserTempPerms = New GalraNo.[Shared].PermissionSets.PermissionSet
-                        For iLoop = 1 To lMaxColPos
+                        sRowGroupID = dr("group_id").GetString
+                        Do
                             iColPos = dr("seqno").GetInt32Safe()
                             If iColPos < 5 Then
                                 iColPos = iColPos - 1
@@ -503,10 +514,8 @@ Partial Public Class ZENREROUserAccessToken
                             End If
 
                             psUserTempPerms.MergePermissionString(iColPos, ePositionType, dr("info").GetString)
-                            If iLoop < lMaxColPos Then
-                                dr.Read()
-                            End If
-                        Next 'go to next field in permission set
+                            bHasRow = dr.Read()
+                        Loop While bHasRow AndAlso dr("group_id").GetString = sRowGroupID 'go to next field in permission set
 
                         'for all security items, set the group portion of permissions based on security structure
                         For Each uSecItem In mcolSecurityItems.Values
