@@ -167,10 +167,11 @@ Partial Public Class ZENREROUserAccessToken
             moLocationOverrides.AllPreferredLocations = allPrefLocations
 
         Catch ex As Exception
-            ' Errors are shown and swallowed, not rethrown. If the failure comes before the
-            ' overrides object is built, moLocationOverrides keeps whatever it held before. If it
-            ' comes after, the preferred-location lists are not assigned.
+            ' Errors are shown, the overrides are cleared so no partial or earlier data is used,
+            ' and the error is rethrown to the caller.
             MessageBox.Show(ex.Message)
+            moLocationOverrides = Nothing
+            Throw
         Finally
         End Try
 
@@ -304,9 +305,12 @@ Partial Public Class ZENREROUserAccessToken
             End If
 
             ' Every item, whatever its level, goes into the flat mcolSecurityItems keyed by item
-            ' type and trimmed position, so "S" and 12 give "S12". colSecurityItems is only
-            ' checked for Nothing; when it is Nothing, no item is built and Nothing is returned.
+            ' type and trimmed position, so "S" and 12 give "S12". A child item also goes into the
+            ' passed colSecurityItems; when it is Nothing, no item is built and Nothing is returned.
             mcolSecurityItems.Add(oZENREROSecurityItem.ItemType & Convert.ToString(oZENREROSecurityItem.PermissionPosition).Trim, oZENREROSecurityItem)
+            If Not colSecurityItems Is mcolSecurityItems Then
+                colSecurityItems.Add(oZENREROSecurityItem.ItemType & Convert.ToString(oZENREROSecurityItem.PermissionPosition).Trim, oZENREROSecurityItem)
+            End If
         End If
 
         UpdateCollections = oZENREROSecurityItem
