@@ -61,7 +61,7 @@ Partial Public Class ZENREROUserAccessToken
     End Function
 
     Public Function GetLoginScreen(connectionString As String, Optional initialLogon As Boolean = False) As Boolean Implements IUserAccessToken.GetLoginScreen
-        Dim oFrmLogin As New frmLogonSecure
+        Using oFrmLogin As New frmLogonSecure
         Dim bReturn As Boolean
         Dim sProductDescription As String = ""
 
@@ -217,6 +217,7 @@ Partial Public Class ZENREROUserAccessToken
         Finally
         End Try
         Return bReturn
+        End Using
     End Function
 
     Public Function GetLoginScreenBySessionId(sID As String) As Boolean
@@ -230,7 +231,7 @@ Partial Public Class ZENREROUserAccessToken
     End Function
 
     Public Function GetLoginScreen(initialLogon As Boolean) As Boolean
-        Dim oFrmLogin As New frmLogonSecure
+        Using oFrmLogin As New frmLogonSecure
         Dim bReturn As Boolean
         Dim sProductDescription As String = ""
         ClearSecurity()
@@ -377,6 +378,7 @@ Partial Public Class ZENREROUserAccessToken
 
         End Try
         Return bReturn
+        End Using
     End Function
 
     Private Function GetUserName(UserID As String) As String
@@ -448,6 +450,7 @@ Partial Public Class ZENREROUserAccessToken
             End If
         End If
 
+        oFrmLogin.Dispose()
         Return bReturn
     End Function
 
