@@ -116,6 +116,7 @@ Partial Public Class ZENREROUserAccessToken
             frm_chg_eml_pwd.UserAccessToken = Me
             frm_chg_eml_pwd.ShowDialog()
             bReturnValue = frm_chg_eml_pwd.EmailPwdChanged
+            frm_chg_eml_pwd.Dispose()
             frm_chg_eml_pwd = Nothing
         End If
 
@@ -164,7 +165,9 @@ Partial Public Class ZENREROUserAccessToken
 
                 PasswordMode = "Self"
 
-                GetUserInfo()
+                If GetUserInfo() = False Then
+                    Return False
+                End If
 
                 bReturnValue = True
 
@@ -286,7 +289,7 @@ Partial Public Class ZENREROUserAccessToken
                         Last_Enterprise = IniHelper.ReadString("LOGON", "Last_Enterprise", "", INIPath)
                         Last_Practice = IniHelper.ReadString("LOGON", "Last_Provider", "", INIPath)
 
-                        If GetPracticeList(Last_Enterprise, Last_Practice, CInt(msUserID)) = False Then
+                        If goodID AndAlso GetPracticeList(Last_Enterprise, Last_Practice, CInt(msUserID)) = False Then
 
                             ccowValidated = False
                             result = MsgBox("User does not exist in default enterprise/practice.  " & vbCrLf & "Would you like to continue and not participate in CCOW with other applications?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "GalraNo CCOW Single Sign-On")
@@ -303,7 +306,7 @@ Partial Public Class ZENREROUserAccessToken
                                     mbCCOWTerminateAppLogon = True
                                     Return False
                             End Select
-                        Else
+                        ElseIf goodID Then
                             msEnterpriseID = msGSMEnterpriseID
                             msPracticeID = msGSMPracticeID
                         End If
