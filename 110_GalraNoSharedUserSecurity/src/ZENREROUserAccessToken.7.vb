@@ -212,10 +212,11 @@ Partial Public Class ZENREROUserAccessToken
             End Using
         End Using
         ' The stored date is yyyyMMdd: characters 5-6 are the month, 7-8 the day and 1-4 the year,
-        ' so this rebuilds it as MM/dd/yyyy for CDate.
+        ' so this rebuilds it as MM/dd/yyyy, read in the invariant culture.
+        If String.IsNullOrWhiteSpace(lastLogOnDate) Then lastLogOnDate = DateTime.Now.ToString("yyyyMMdd")
         lastLogOnDate = Mid(lastLogOnDate, 5, 2) & "/" & Mid(lastLogOnDate, 7, 2) & "/" & Mid(lastLogOnDate, 1, 4)
         'Determine if the user should be deactivated
-        If CInt(inactiveUserDaysCount) > 0 And CInt(inactiveUserDaysCount) < (DateDiff(DateInterval.Day, CDate(VB6.Format(lastLogOnDate, "MM/DD/YYYY")), CDate(VB6.Format(Now(), "MM/DD/YYYY")))) Then
+        If CInt(inactiveUserDaysCount) > 0 And CInt(inactiveUserDaysCount) < (DateDiff(DateInterval.Day, DateTime.ParseExact(lastLogOnDate, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), DateTime.Today)) Then
             isUserDeactivated = True
         End If
         Return isUserDeactivated
@@ -493,13 +494,14 @@ Partial Public Class ZENREROUserAccessToken
                 End If
             End Using
 
-            ' The practice-scoped lookup runs only when the first lookup finds no user with this
+            ' The practice-scoped lookup runs only when the first lookup finds a user with this
             ' PIN.
-            If Not bUserVerified Then
-                'The PIN ID wasn't in the user table - possibly a new pin with an old logon ID
+            If bUserVerified Then
+                'The PIN ID is in the user table - load its details for this practice
                 sParam.Add(New SmartParam("@practice_id", sPracticeID, ParameterDirection.Input))
                 sParam.Add(New SmartParam("@pin_id", sEncryptedPIN, ParameterDirection.Input))
 
+                sSqlToExecute.Clear()
                 sSqlToExecute.Append("SELECT sg.enterprise_id, sg.practice_id, um.user_id, ug.group_id, ")
                 sSqlToExecute.Append("um.pin_id, um.login_id, um.password, um.privacy_level, um.last_logon_date, deact_invalid_login_user_ind ")
                 sSqlToExecute.Append("FROM security_groups sg, user_group_xref ug, user_mstr um ")
