@@ -717,7 +717,7 @@ ErrorHandler:
         ' ErrorHandler
 ErrorHandler:
         MsgBox("Error: " & Err.Description, MsgBoxStyle.Critical)
-        Return bRetVal
+        Return False
 
     End Function
 
@@ -745,23 +745,31 @@ ErrorHandler:
             If iRetVal = 0 Then
                 If gsmMode = 2 Then ' Launch Workflow in external system
                     iRetVal = GsmDecryptData(mlSessionHandleCrypto, msEncryptedCommandLine, msUnencryptedCommandLine)
+                    If iRetVal <> 0 Then
+                        GSMErrorMsg = iRetVal
+                        bRetVal = False
+                    End If
+                    GsmTerminateCryptography(mlSessionHandleCrypto)
                 Else ' Set up Workflow to be launched in host PSs
                     ' With no setup URL nothing is hashed, and msHashedURL keeps whatever
                     ' value it had.
                     If msExtSystemSetupURL <> vbNullString Then
                         iRetVal = GsmCreateHash(mlSessionHandleCrypto, msExtSystemSetupURL, msHashedURL)
                     End If
-                    'UPGRADE_WARNING: Couldn't resolve default property of object msHashedURL. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    If msExtSystemTypeParent = "SIGNATURE" Then
-                        ' For the SIGNATURE type the unencrypted parameters go between the
-                        ' hash and the additional parameters.
-                        iRetVal = GsmEncryptData(mlSessionHandleCrypto, "GSH=" & msHashedURL & msGSMUnencryptedParms & msGSMEncryptedAddlParms, msEncryptedHashedURL)
-                    Else
-                        iRetVal = GsmEncryptData(mlSessionHandleCrypto, "GSH=" & msHashedURL & msGSMEncryptedAddlParms, msEncryptedHashedURL)
+                    If iRetVal = 0 Then
+                        'UPGRADE_WARNING: Couldn't resolve default property of object msHashedURL. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
+                        If msExtSystemTypeParent = "SIGNATURE" Then
+                            ' For the SIGNATURE type the unencrypted parameters go between the
+                            ' hash and the additional parameters.
+                            iRetVal = GsmEncryptData(mlSessionHandleCrypto, "GSH=" & msHashedURL & msGSMUnencryptedParms & msGSMEncryptedAddlParms, msEncryptedHashedURL)
+                        Else
+                            iRetVal = GsmEncryptData(mlSessionHandleCrypto, "GSH=" & msHashedURL & msGSMEncryptedAddlParms, msEncryptedHashedURL)
+                        End If
                     End If
                     If iRetVal <> 0 Then
                         GSMErrorMsg = iRetVal
                         bRetVal = False
+                        GsmTerminateCryptography(mlSessionHandleCrypto)
                     Else
                         iRetVal = GsmTerminateCryptography(mlSessionHandleCrypto)
                     End If
@@ -769,6 +777,7 @@ ErrorHandler:
             Else
                 GSMErrorMsg = iRetVal
                 bRetVal = False
+                GsmTerminateCryptography(mlSessionHandleCrypto)
             End If
         Else
             GSMErrorMsg = iRetVal
