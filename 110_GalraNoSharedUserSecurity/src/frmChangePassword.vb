@@ -446,7 +446,7 @@ Friend Class frmChangePassword
 
         For iCount = 1 To Len(sValue)
             sCharacter = Mid(sValue, iCount, 1)
-            If sCharacter Like "[a-z A-Z]" Then
+            If sCharacter Like "[a-zA-Z]" Then
                 fCheckIfAlphabetical = True
                 Exit Function
             End If
@@ -703,7 +703,7 @@ Friend Class frmChangePassword
                     If Not InformationValid() Then
                         Exit Sub
                     End If
-                    If Not SaveInformation() Then
+                    If Not mbPinDirty AndAlso Not SaveInformation() Then
                         Exit Sub
                     End If
 
@@ -1042,9 +1042,8 @@ Friend Class frmChangePassword
                     sSQL = sSQL.Clear.Append("SELECT date_pwd_expires ")
                     sSQL.Append("FROM user_mstr ")
                     sSQL.Append("WHERE user_id = @User_id ")
-                    sSQL.Append("AND date_pwd_expires < '")
-                    sSQL.Append(Format(Now, "MM/dd/yyyy"))
-                    sSQL.Append("'")
+                    sSQL.Append("AND date_pwd_expires < @Date_today ")
+                    p_colParams.Add(New SmartParam("@Date_today", DateTime.Today, ParameterDirection.Input))
 
                     Using oSmartReader As New SmartDataReader(sSQL.ToString, oDataClient, p_colParams.ToArray)
 
@@ -1084,7 +1083,7 @@ Friend Class frmChangePassword
             End If
 
             ' Add the current password to the archived list
-            UpdatePasswordArchive()
+            If mbPwdDirty Then UpdatePasswordArchive()
 
             If mbPinDirty Then
 
@@ -1146,7 +1145,7 @@ Friend Class frmChangePassword
                 End If
 
                 'Note:  If the system requires a new password for all users then this needs to be updated.
-                If Me.moUserAccessToken.PasswordExpires Then
+                If Me.moUserAccessToken.PasswordExpires And mbPasswordExpiration Then
 
                     p_colParams.Clear()
 
