@@ -382,6 +382,7 @@ Partial Friend Class frmLogonSecure
             Else
                 lclDomainContext = New PrincipalContext(ContextType.Domain, sDomainName)
             End If
+            Using lclDomainContext
 
             '******************************************************************************
             'query AD for the computer object
@@ -391,11 +392,11 @@ Partial Friend Class frmLogonSecure
             lclComputer.Name = sComputerName
 
             'Create the principalsearcher object
-            Dim searcher As New PrincipalSearcher()
+            Using searcher As New PrincipalSearcher()
             ' Search for the computer in the directory
             searcher.QueryFilter = lclComputer
             ' Get the results of the search
-            Dim results As PrincipalSearchResult(Of Principal) = searcher.FindAll()
+            Using results As PrincipalSearchResult(Of Principal) = searcher.FindAll()
 
             ' Zero matches or more than one match are both treated as not in the group.
             If results.Count = 1 Then
@@ -404,14 +405,18 @@ Partial Friend Class frmLogonSecure
 
                 ' GetGroups returns only groups the computer belongs to directly, so membership
                 ' through a nested group does not count.
-                Dim groups As PrincipalSearchResult(Of Principal) = foundComputer.GetGroups()
+                Using groups As PrincipalSearchResult(Of Principal) = foundComputer.GetGroups()
 
                 For Each lclGroup As GroupPrincipal In groups
                     If lclGroup.Name = sGroupName Then
                         Return True
                     End If
                 Next
+                End Using
             End If
+            End Using
+            End Using
+            End Using
         Catch ex As Exception
         End Try
 
