@@ -93,7 +93,7 @@ Partial Friend Class frmLogonSecure
             Else
                 ' Under Option Strict Off this compares numerically, so "1" is the only bypass
                 ' value that reaches this line.
-                If sPrefBypassEntPract = 1 Then
+                If IsNumeric(sPrefBypassEntPract) AndAlso sPrefBypassEntPract = 1 Then
                     mbBypassEntPract = True
                 Else
                     mbBypassEntPract = False
@@ -228,7 +228,7 @@ Partial Friend Class frmLogonSecure
             lblDatabase.Text = "Database: " & dbClient.ExecuteSmartValue(sSqlQuery, parameters.ToArray()).GetString()
         Finally
             mbLoading = False
-            dbClient.Dispose()
+            If dbClient IsNot Nothing Then dbClient.Dispose()
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         End Try
         ' Runs outside the Try block, so it is skipped if any load step throws.
@@ -265,7 +265,7 @@ Partial Friend Class frmLogonSecure
         ' MM/dd/yyyy.
         dtLastLogon = Mid(dtLastLogon, 5, 2) & "/" & Mid(dtLastLogon, 7, 2) & "/" & Mid(dtLastLogon, 1, 4) ' format data to date format
         'UPGRADE_WARNING: Couldn't resolve default property of object Microsoft.VisualBasic.Compatibility.VB6.Support.Format().
-        If CShort(gsEntityInactiveDays) > 0 And CShort(gsEntityInactiveDays) < DateDiff(Microsoft.VisualBasic.DateInterval.Day, CDate(Microsoft.VisualBasic.Compatibility.VB6.Support.Format(dtLastLogon, "MM/DD/YYYY")), CDate(Microsoft.VisualBasic.Compatibility.VB6.Support.Format(Now, "MM/DD/YYYY"))) Then
+        If CShort(gsEntityInactiveDays) > 0 And CShort(gsEntityInactiveDays) < DateDiff(Microsoft.VisualBasic.DateInterval.Day, DateTime.ParseExact(dtLastLogon, "MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), DateTime.Today) Then
             bLoginOK = False
         End If
 
@@ -506,7 +506,7 @@ skipOnError:
                 cboEnterprise.SelectedIndex = iLastEnterpriseSelectIndex
             End If
         Finally
-            dbClient.Dispose()
+            If dbClient IsNot Nothing Then dbClient.Dispose()
         End Try
     End Sub
 
