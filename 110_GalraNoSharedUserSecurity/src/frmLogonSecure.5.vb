@@ -322,7 +322,7 @@ Partial Friend Class frmLogonSecure
                         MessageBox.Show("The number of invalid login attempts has been exceeded.", MESSAGE_BOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         'Deactivate user account if enabled
                         If gbInvalidLoginDeactivate And txtUserName.Text <> Nothing Then
-                            sUserId = GetUser(txtUserName.Text, "GET_USER_FROM_LOGINID", txtPassword.Text)
+                            sUserId = GetUser(txtUserName.Text, "GET_USER_FROM_LOGINID_ONLY", Nothing)
                             If sUserId <> Nothing Then
                                 MessageBox.Show("The user account - " & txtUserName.Text & " - has been deactivated." & vbNewLine &
                                                 "Please contact your Administrator to activate this user account.", MESSAGE_BOX_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -751,7 +751,11 @@ Partial Friend Class frmLogonSecure
         ' The WinNT provider reports MaxPasswordAge in seconds, so dividing by 86400 gives days,
         ' for example 3628800 / 86400 = 42. Without a proxy password, the binding uses the current
         ' process credentials.
-        Return objDirEntry.InvokeGet("MaxPasswordAge") / 86400
+        Try
+            Return objDirEntry.InvokeGet("MaxPasswordAge") / 86400
+        Finally
+            objDirEntry.Dispose()
+        End Try
 
     End Function
 
