@@ -65,9 +65,10 @@ Partial Friend Class frmLogonSecure
 
                 End If
 
-                Dim ps As New PrincipalSearcher()
+                Using PrincipalContextRef
+                Using ps As New PrincipalSearcher()
                 ps.QueryFilter = domainObject
-                Dim psresult As PrincipalSearchResult(Of Principal) = ps.FindAll()
+                Using psresult As PrincipalSearchResult(Of Principal) = ps.FindAll()
                 If psresult.Count = 0 Then
                     ' Username not found.
                     lsErrorDescription += "Username not found." & Environment.NewLine
@@ -125,11 +126,14 @@ Partial Friend Class frmLogonSecure
                                 lsErrorDescription += "The account password has expired." & Environment.NewLine
                                 lvAdded = False
                             ElseIf daysUntilPasswordExpires < 10 Then
-                                lsErrorDescription += "The account password will expire in " + (daysUntilPasswordExpires - 1).ToString + " days." + Environment.NewLine
+                                lsErrorDescription += "The account password will expire in " + daysUntilPasswordExpires.ToString + " days." + Environment.NewLine
                             End If
                         End If
                     End If
                 End If
+                End Using
+                End Using
+                End Using
 
 
             Catch ex As Exception
@@ -143,7 +147,7 @@ Partial Friend Class frmLogonSecure
 CheckLDAPDone:
 
         If lvAdded Then
-            Dim dirEntry As System.DirectoryServices.DirectoryEntry
+            Dim dirEntry As System.DirectoryServices.DirectoryEntry = Nothing
             Dim oNative As Object
 
             Try
@@ -168,6 +172,8 @@ CheckLDAPDone:
                 lvAdded = False
                 lsErrorDescription += "Error authenticating user. " & ex.Message & Environment.NewLine
 
+            Finally
+                If dirEntry IsNot Nothing Then dirEntry.Dispose()
             End Try
 
         End If
@@ -463,7 +469,7 @@ LDAPCheckDone:
             End If
         End If
 
-        If bAllowMultipleStationLogon = False Then
+        If bSettingNotEnteredYet Then
             If GetPreferenceValue(185, "") = "0" Then
                 bAllowMultipleStationLogon = False
             Else
@@ -500,7 +506,7 @@ LDAPCheckDone:
                 'No threshold has been entered
                 Return False
             Else
-                If iStationsAlreadyLoggedIn > sActiveStationThreshold Then
+                If iStationsAlreadyLoggedIn >= sActiveStationThreshold Then
                     MsgBox("You have hit the threshold for maximum workstation/session logons.  Please log off from on of the other workstations or sessions.", vbOKCancel + vbCritical + vbQuestion, "Multiple station logon error")
                     LogSigEvents(CInt(EventIDConstants.mmSystemMultStaLogonsExceeded), sUserID, Nothing, sPracticeID, sEnterpriseID, miLoginAttempts, moUserAccessToken)
                     'Already logged in this "simultaneous" time
@@ -588,7 +594,7 @@ Error_Handler:
             ' Find the location of the start of the key in the commandline string
             loBeginLocation = sCommandline.IndexOf(sBegin)
             Try
-                If loBeginLocation > 0 Then
+                If loBeginLocation >= 0 Then
 
                     ' Create a substring between the start of the Begin key and the end of the command line
                     loReturn = sCommandline.Substring(loBeginLocation + sBegin.Length, sCommandline.Length - loBeginLocation - sBegin.Length)
