@@ -258,6 +258,7 @@ Module modUtilityModule
         iFileNum = FreeFile()
         iRetryCount = 0
         Do
+            Err.Clear()
             FileOpen(iFileNum, sFileName, OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite)
             iErrNum = Err.Number
             If iErrNum = 0 Then
@@ -334,6 +335,7 @@ Module modUtilityModule
         iFileNum = FreeFile()
         iRetryCount = 0
         Do
+            Err.Clear()
             FileOpen(iFileNum, LoginLogPath & "GalraNoLoginLog.txt", OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite)
             iErrNum = Err.Number
             If iErrNum = 0 Then
