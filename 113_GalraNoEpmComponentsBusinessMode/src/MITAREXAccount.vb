@@ -340,7 +340,7 @@ Public Class MITAREXAccount
                     iRetVal = .Process(gcODBC.DBLoadArray(nTrans, aData, iNewIndex, iNumberOfRecords, Nothing))
                     ' An aggregate without GROUP BY always returns one row, so aData(1, 1) exists.
                     ' It is empty when no transactions match.
-                    If Len(aData(1, 1)) > 0 AndAlso IsNumeric(aData(1, 1)) Then
+                    If iRetVal = -1 AndAlso Len(aData(1, 1)) > 0 AndAlso IsNumeric(aData(1, 1)) Then
                         mvUnappliedAmount = CDec(aData(1, 1))
                         ' These codes are expected to sum to zero or less. A positive sum is
                         ' reported to the user but is still cached and returned.
@@ -986,6 +986,8 @@ ErrorHandler:
                                     objEncounter.Status = MITAREXBusinessEnums.EncounterStatusConstants.mmEncounterStatusHistory
                                 Case "B"
                                     objEncounter.Status = MITAREXBusinessEnums.EncounterStatusConstants.mmEncounterStatusBilled
+                                Case "I"
+                                    objEncounter.Status = MITAREXBusinessEnums.EncounterStatusConstants.mmEncounterStatusInProgress
                             End Select
                             objEncounter.PatientResponsibilityDate = (aData(26, I))
                         End If
@@ -1055,10 +1057,10 @@ ErrorHandler:
                     .TimeStamp = aData(15, I)
                     .RenderingID = aData(20, I)
                     .RenderingName = aData(21, I)
-                    .SetCheckPoint(Nothing)
-                    .Loading = False
                     .Description1 = aData(25, I)
                     .Description2 = aData(26, I)
+                    .SetCheckPoint(Nothing)
+                    .Loading = False
                 End With
                 ' Large-account mode comes from an earlier ExpressLoadCharges. The charge stays in
                 ' its collection, and the event only notifies listeners.
