@@ -418,7 +418,7 @@ Public Class MITAREXBatch
         marPropName = New Object() {"ID", "BatchDate", "Index", "Description", "DefaultTracking", "DefaultDate", "PostedBy", "PostDate", "TimeStamp", "AdjudicationDate"}
         marPropSQL = New Object() {"batch_date + batch_nbr", "batch_date", "batch_nbr", "description", "def_tracking_desc_40", "def_tran_date", "posted_by", "posted_date", "row_timestamp", "def_adjudication_date"}
 
-        For iPCount = 1 To UBound(marPropName)
+        For iPCount = 0 To UBound(marPropName)
             objProp = New MITAREXProperty
             With objProp
                 .Name = marPropName(iPCount)
