@@ -482,7 +482,7 @@ Public Class MITAREXBatchGroup
 
     ''' <summary>
     ''' Names and columns are paired by index, so both arrays must keep the same order and length.
-    ''' The loop starts at 1, so the first pair, ID, is never added and Properties("ID") raises. A
+    ''' The loop starts at 0, so every pair, including ID, is added. A
     ''' repeated name would make Collection.Add throw.
     ''' </summary>
     Private Sub BuildPropertyCollection()
@@ -505,7 +505,7 @@ Public Class MITAREXBatchGroup
         Dim pasSQLColumn As Object = New Object() {"batch_date + batch_nbr", "batch_date", "batch_nbr", "description", "def_tracking_desc_40", "def_tran_date", "posted_by", "posted_date", "row_timestamp"} 'pb4 batch upgrade
 
         'Build the collection of properties
-        For lCount = 1 To UBound(pasPropertyName)
+        For lCount = 0 To UBound(pasPropertyName)
             'pb4 batch
             oProperty = New MITAREXProperty
             With oProperty
