@@ -770,7 +770,7 @@ error_Renamed:
 					End If
 					' GROUP BY and HAVING are passed through OrderBy here as well.
 					.OrderBy = "group by bt.batch_group_date, bt.batch_group_nbr, bt.batch_date, bt.batch_nbr, bt.practice_id" & _
-								" having count(*) = 0" & _
+								" having count(tr.batch_nbr) = 0" & _
 								" order by bt.batch_group_date desc, bt.batch_group_nbr"
 				End With
 				iStatus = modPass.gcMisc.Process(modPass.gcODBC.DBLoadArray(mobjTrans, asSQLData, iCols, lRows))
