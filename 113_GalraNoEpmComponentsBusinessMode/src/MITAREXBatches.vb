@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Ordered set of MITAREXBatch objects with a cursor, Current, used by First, Previous, Next_ and
-''' Last. Navigation uses a batch's BatchNumber as its integer key in mcolBatches, so numbers have
-''' to stay in step with positions. Remove renumbers the later batches to keep them that way.
+''' Last. Navigation finds batch number n at the zero-based position n - 1 in mcolBatches, so
+''' numbers have to stay in step with positions. Remove renumbers the later batches to keep them
+''' that way.
 ''' </summary>
 Public Class MITAREXBatches
     Implements System.Collections.IEnumerable
@@ -172,11 +173,11 @@ tryByString:
                 If Count > 0 Then
                     If Not Current Is Nothing Then
                         If CInt(Current.BatchNumber) > 1 Then
-                            Previous = mcolBatches.Item(CInt(Current.BatchNumber) - 1)
+                            Previous = mcolBatches.Item(CInt(Current.BatchNumber) - 2)
                             ' Current still holds the old batch here, so this selects the same
                             ' element as the line above. Swapping the two lines would make
                             ' Previous step back twice.
-                            Current = mcolBatches(CInt(Current.BatchNumber) - 1)
+                            Current = mcolBatches(CInt(Current.BatchNumber) - 2)
                         Else
                             Previous = Nothing
                         End If
@@ -203,8 +204,8 @@ tryByString:
                 If Count > 0 Then
                     If Not Current Is Nothing Then
                         If CInt(Current.BatchNumber) < Count Then
-                            Next_ = mcolBatches.Item(CInt(Current.BatchNumber) + 1)
-                            Current = mcolBatches(CInt(Current.BatchNumber) + 1)
+                            Next_ = mcolBatches.Item(CInt(Current.BatchNumber))
+                            Current = mcolBatches(CInt(Current.BatchNumber))
                         Else
                             Next_ = Nothing
                         End If
@@ -221,7 +222,7 @@ tryByString:
         End Get
     End Property
     ''' <summary>
-    ''' Reading this moves Current to the element keyed by Count as a side effect.
+    ''' Reading this moves Current to the last element, at position Count - 1, as a side effect.
     ''' </summary>
     Public ReadOnly Property Last() As MITAREXBatch
         Get
@@ -439,8 +440,8 @@ tryByNo:
     End Function
     ''' <summary>
     ''' Only Short and String keys remove anything. Other key types, Integer included, leave the set
-    ''' unchanged and still return True. After a removal, the later batches are renumbered from the
-    ''' removed number up to Count - 1; removing number 2 of 5 rewrites the numbers keyed 2 and 3.
+    ''' unchanged and still return True. After a removal, each later batch is numbered its position
+    ''' plus one; removing number 2 of 5 renumbers the batches at positions 1 to 3 as 2 to 4.
     ''' </summary>
     Public Function Remove(ByVal vValue As Object) As Boolean
 
@@ -477,8 +478,8 @@ tryByNo:
 
             'Renumber
             If sSequence Then
-                For iIterator = sSequence To Count - 1
-                    Item(iIterator).BatchNumber = iIterator
+                For iIterator = sSequence - 1 To Count - 1
+                    Item(iIterator).BatchNumber = iIterator + 1
                 Next iIterator
             End If
 
