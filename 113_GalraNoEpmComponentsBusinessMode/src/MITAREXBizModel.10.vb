@@ -396,6 +396,7 @@ Partial Public Class MITAREXBizModel
             If mcPatProc.NationalDrugCode <> "~" Then .NationalDrugCode = mcPatProc.NationalDrugCode
             If String.IsNullOrEmpty(mcPatProc.NationalDrugCode) Then
                 mcPatProc.NationalDrugCode = GetDefaultNDC(mcPatProc.CPT4CodeID)
+                .NationalDrugCode = mcPatProc.NationalDrugCode
             End If
 
             If mcPatProc.SurgicalCPT4Cd <> "~" Then .SurgicalCPT4Cd = mcPatProc.SurgicalCPT4Cd
