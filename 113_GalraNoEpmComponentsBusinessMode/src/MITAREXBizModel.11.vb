@@ -287,6 +287,7 @@ Partial Public Class MITAREXBizModel
                     Case 2 To 4
                         mySuffix = "_" & i
                 End Select
+                myDiagnosisCodeID = String.Empty
                 myDiag = mcCharge.Diagnoses(i)
                 If Not myDiag Is Nothing Then
                     With myDiag
