@@ -427,6 +427,7 @@ Partial Public Class MITAREXBizModel
                 .AddParmVar("pi_Rx_on_file_ind", "~", Odbc.TransTypeFormat.mmTransTypeFormatDefault)
             End If
             ''''''''''''''''''''''''''''''''''''
+            If String.IsNullOrEmpty(mcPatProc.NationalDrugCode) Then mcPatProc.NationalDrugCode = GetDefaultNDC(mcPatProc.CPT4CodeID)
             If mcPatProc.NationalDrugCode <> "~" Then
                 .AddParmVar("pi_national_drug_code", mcPatProc.NationalDrugCode, Odbc.TransTypeFormat.mmTransTypeFormatDefault)
             Else
