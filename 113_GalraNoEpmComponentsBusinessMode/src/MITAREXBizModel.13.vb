@@ -516,13 +516,13 @@ Partial Public Class MITAREXBizModel
             ' CreateOptikPayment having succeeded, OptikPayTrans is the payment that the sale is
             ' built on. When it is Nothing there is nothing to process.
             If OptikPayTrans Is Nothing Then
-               Exit Function
+               Exit Try
             End If
 
             ' check for the settings on the transaction that we are about to process
             ' retrieve the merchant id and regkey from either the user's or the practice's preferences
             If Not oEtran.IConnectionAvail Then
-               Exit Function
+               Exit Try
             End If
 
             ' Processing continues only when both AllowCCProcessing and AllowACH return True for
@@ -532,7 +532,7 @@ Partial Public Class MITAREXBizModel
                            "It appears a payment method(s) in Practice Preference has been recently unchecked Or There is no" + _
                            " value for Merchant ID/RegKey.  At least one payment method must be checked and" + _
                            " Merchant ID/RegKey must have values in order to process electronic payments")
-               Exit Function
+               Exit Try
             End If
 
             gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCheckPayment --  creating Etran Object ")
@@ -578,7 +578,7 @@ Partial Public Class MITAREXBizModel
 
             ' Check to see if the etran object passes all screens for processing.
             If oEtran.ValidateParentTran(eTranObj) <> ETReturnCodeConstants.mmEtranTransactionProcess Then
-               Exit Function
+               Exit Try
             End If
 
             gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCheckPayment --   OptikPayTrans validated")
