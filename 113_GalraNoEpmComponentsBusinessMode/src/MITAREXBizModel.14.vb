@@ -37,12 +37,12 @@ Partial Public Class MITAREXBizModel
             If CreateOptikPayment(EncounterID, OptikOrderID, PaymentAmount, True) = ReturnCodeConstants.mmReturnCodeSuccess Then
                 gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikPayment -- END")
                 Dim oPayProc As New MITAREXProcessEtran(gcMisc, gcODBC, gcSigEvents)
-                If OptikPayTrans Is Nothing Then Exit Function
-                If oPayProc.IConnectionAvail = False Then Exit Function
+                If OptikPayTrans Is Nothing Then Exit Try
+                If oPayProc.IConnectionAvail = False Then Exit Try
                 ' Or does not short-circuit, so both checks always run against the same amount.
                 If oPayProc.AllowCCProcessing(OptikPayTrans.DBAmount) = False Or oPayProc.AllowCC(OptikPayTrans.DBAmount) = False Then
                     gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCreditCardPayment -- It appears a payment method(s) in Practice Preference has been recently unchecked Or There is no value for Merchant ID/RegKey.  At least one payment method must be checked and Merchant ID/RegKey must have values in order to process electronic payments")
-                    Exit Function
+                    Exit Try
                 End If
 
                 gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCreditCardPayment --  creating Etran Object ")
@@ -80,7 +80,7 @@ Partial Public Class MITAREXBizModel
                 gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCreditCardPayment --   Etran Object created")
                 ' Posting happens only if the parent transaction validates; otherwise nothing is
                 ' sent to the payment service.
-                If oPayProc.ValidateParentTran(eTran) <> ETReturnCodeConstants.gcERCSuccess Then Exit Function
+                If oPayProc.ValidateParentTran(eTran) <> ETReturnCodeConstants.gcERCSuccess Then Exit Try
                 gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateOptikCreditCardPayment --   OptikPayTrans validated")
 
                 oPayProc.WebSvcPost(eTran)
