@@ -454,7 +454,7 @@ ERR_PROC:
             Return mfinancialTransactionManager.GetSimLibIdForEncounter(encounterId, enterpriseId, practiceId, providerId, payerId, locationId, pricingRegionLibraryId, serviceDate, simLibSource)
 
         Catch ex As System.Exception
-
+            Throw
         End Try
     End Function
     Public Function BizGetSimLibIdByEncounterCall(ByVal encounterId As System.Guid, ByRef simLibSource As ServiceItemLibrarySource) As Guid
@@ -462,11 +462,11 @@ ERR_PROC:
 
             Dim mfinancialTransactionManager = New EpmFinancialTransactionManager()
 
-            ' As above, a failure returns Guid.Empty and is not reported.
+            ' As above, a failure is passed on to the caller.
             Return mfinancialTransactionManager.GetSimLibIdByEncounter(encounterId, simLibSource)
 
         Catch ex As System.Exception
-
+            Throw
         End Try
     End Function
     Public Function BizGetBehavioralHealthMinuteUnits(ByVal sBHRounding As String, ByVal iValidMinutes As Integer, ByVal iBHMinPerUnit As Integer) As Decimal
