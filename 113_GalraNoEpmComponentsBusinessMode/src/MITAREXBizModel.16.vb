@@ -204,9 +204,13 @@ Partial Public Class MITAREXBizModel
                     ' Column 14 is td.adj_amt, the discount amount adjusted on this charge.
                     .DiscAmt = aChargeInfo(14, i)
                 End With
-                ' Dictionary.Add throws on a repeated key, so each charge_id may appear only once
-                ' in the loaded rows.
-                hshCharges.Add(oCharge.Id, oCharge)
+                ' A charge_id already loaded from an earlier row gets this row's discount amount
+                ' added to it instead of a second entry.
+                If hshCharges.ContainsKey(oCharge.Id) Then
+                    hshCharges(oCharge.Id).DiscAmt = hshCharges(oCharge.Id).DiscAmt + CDec(oCharge.DiscAmt)
+                Else
+                    hshCharges.Add(oCharge.Id, oCharge)
+                End If
             Next
 
             For Each oCharge As KeyValuePair(Of String, MITAREXCharge) In hshCharges
