@@ -270,6 +270,7 @@ Partial Public Class MITAREXBizModel
                     If Not RefreshODBCMasters() Then
                         gsErrorMessage = gsErrorMessage & _
                             vbNewLine & "Code tables could not be refreshed.  Could not save the EPM charge."
+                        ProcessEPMEMRProcedure = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeFailure
                         GoTo ProcessEPMEMRProcedureExit
                     End If
                     Call ProcessCharge()
