@@ -105,6 +105,8 @@ Partial Public Class MITAREXBizModel
 
         End With
 
+        SetTaxRateInd = True
+
         cEPMDB = Nothing
         alParms = Nothing
 
@@ -368,16 +370,20 @@ L1:
                             .Init()
                             .Trans = "SELECT"
                             .Table = "service_item_mstr"
-                            ' Units goes in as a literal column, so a plain service item comes
-                            ' back in the same three-column shape as a group member: item,
-                            ' quantity, and the item ID again in the group-name slot.
-                            .Columns = "service_item_id, " & mcPatProc.Units & ", service_item_id"
+                            ' A plain service item comes back in the same three-column shape as
+                            ' a group member: item, quantity, and the item ID again in the
+                            ' group-name slot. The quantity slot is filled with Units after the
+                            ' load, so the value never goes into the SQL text.
+                            .Columns = "service_item_id, service_item_id, service_item_id"
                             .Where = "WHERE service_item_lib_id = '" & Replace(mcPatProc.ServiceItemLibID, "'", "''") & "' and service_item_id = '" & Replace(mcPatProc.ServiceItemID, "'", "''") & "'"
                             If mcPatProc.ServiceDate <> vbNullString Then
                                 .Where = .Where & " AND (eff_date <= '" & Replace(mcPatProc.ServiceDate, "'", "''") & "' AND exp_date >= '" & Replace(mcPatProc.ServiceDate, "'", "''") & "')"
                             End If
                         End With
                         lStatus = gcMisc.Process(CShort(gcODBC.DBLoadArray(cEPMDB, asSQLData, iStatus, lNumRows, Nothing)))
+                        For lRows = 1 To lNumRows
+                            asSQLData(2, lRows) = mcPatProc.Units
+                        Next lRows
 
                         ' True here even when this single-item lookup finds no rows; lNumRows then
                         ' carries the count the caller must check.
@@ -624,10 +630,10 @@ L0:
                 InsertHoldingTankCharge = True
 
                 'BUG#4641 -- log an event for encounter locked.
-                If (gcODBC.GetPracticePref(PreferenceKeyID.Post_EOB_To_Locked_Encounter, False) AndAlso (geSource = SourceApplication.epmPayPost OrElse geSource = SourceApplication.epmPayPostX)) OrElse
-                   (gcODBC.GetPracticePref(PreferenceKeyID.Allow_posting_charge_to_locked_enc, False) AndAlso (geSource = SourceApplication.epmPostngChrg OrElse geSource = SourceApplication.epmPostingEOB)) Then
-                    ' Logged whenever the preference for the current source is on. The lock state
-                    ' is not read again in this branch.
+                If EncounterLocked(mcPatProc.EncID) AndAlso ((gcODBC.GetPracticePref(PreferenceKeyID.Post_EOB_To_Locked_Encounter, False) AndAlso (geSource = SourceApplication.epmPayPost OrElse geSource = SourceApplication.epmPayPostX)) OrElse
+                   (gcODBC.GetPracticePref(PreferenceKeyID.Allow_posting_charge_to_locked_enc, False) AndAlso (geSource = SourceApplication.epmPostngChrg OrElse geSource = SourceApplication.epmPostingEOB))) Then
+                    ' Logged whenever the preference for the current source is on and the
+                    ' encounter is locked.
                     Call LogLockedEncSigEvent(mcPatProc.EncID, mcPatProc.PersonID, mcPatProc.ServiceItemID, mcPatProc.ServiceDate, CStr(GetEncNbr(mcPatProc.EncID)), ActionModes.ngActionInsert)
                 End If
             End If
