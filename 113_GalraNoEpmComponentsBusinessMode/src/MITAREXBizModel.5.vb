@@ -31,7 +31,7 @@ Partial Public Class MITAREXBizModel
     ''' Reads service_date and service_item_id for one patient_procedure row. When no row matches,
     ''' both parameters keep their passed values.
     ''' </summary>
-    Private Sub GetProcedureDetails(ByVal sUniqID As String, ByVal sPOS As String, ByVal sServiceItemID As String)
+    Private Sub GetProcedureDetails(ByVal sUniqID As String, ByRef sPOS As String, ByRef sServiceItemID As String)
         Dim sInfo(,) As String
         Dim cTransSQL As GalraNo.Epm.Components.Odbc.MITAREXTransType
         Dim lRows As Long
@@ -268,6 +268,7 @@ Partial Public Class MITAREXBizModel
                     'UPGRADE_WARNING: Couldn't resolve default property of object gsOptikMessage. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     gsOptikMessage = "All charges were deleted/voided successfully.  At least one charge had posted transaction(s) that will have to be manually reversed."
                 ElseIf bOtherFailure Then
+                    DeleteOptikCharge = False
                     geOptikReturnStatus = MITAREXBusinessEnums.OptikReturnCodeConstants.mmReturnOptikCodeFailure
                     'UPGRADE_WARNING: Couldn't resolve default property of object gsOptikMessage. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                     gsOptikMessage = "An unexpected error occurred deleting/voiding charges on this order.  Not all charges could be deleted/voided."
