@@ -46,7 +46,7 @@ Partial Public Class MITAREXBizModel
                 .Table = "practice_payers"
                 .Columns = "anes_modifiers_lib_id"
                 ' Single quotes in the payer id are doubled before it is placed in the SQL text.
-                .Where = "where practice_id = '" & modPass.gcMisc.PracticeID & "' and payer_id = '" & sPayerID.Replace("'", "''") & "'"
+                .Where = "where practice_id = '" & modPass.gcMisc.PracticeID & "' and payer_id = '" & Trim(sPayerID).Replace("'", "''") & "'"
             End With
 
             'GetLibraryID
@@ -315,18 +315,19 @@ GetAnesModifierLibId_Exit:
                 gcMisc.WriteToDebugLogFile("Argument Exception after GetServiceItemDataByEncounterWith = '" & x.Message & "'")
                 gcMisc.MMErrorMsg(Err, TypeName(Me), "GetSimData")
                 gsErrorMessage &= vbCrLf & x.Message & " Argument Exception:  " & TypeName(Me) & ".GetSimData"
+                Throw
             Catch ex As System.Exception
                 gcMisc.WriteToDebugLogFile("Normal Exception after GetServiceItemDataByEncounterWith = '" & ex.Message & "'")
                 gcMisc.MMErrorMsg(Err, TypeName(Me), "GetSimData")
                 gsErrorMessage &= vbCrLf & ex.Message & " General Exception:  " & TypeName(Me) & ".GetSimData"
+                Throw
 
             Finally
                 gcMisc.WriteToDebugLogFile("      In NGEPMEncounter::GetSimData -- " & "gsErrorMessage = " & gsErrorMessage)
                 gcMisc.ClearError()
                 ' Errors from GetServiceItemDataByEncounterWith are appended to gsErrorMessage and
-                ' then cleared here, so the caller never sees them. Only the debug log line above
-                ' records them. On failure [return] stays the empty ServiceItemData created above,
-                ' and the price fill below still runs from it.
+                ' then cleared here. On failure the exception is thrown on to the outer Catch,
+                ' which records it for the caller, and the price fill below does not run.
                 gsErrorMessage = Nothing
             End Try
 
@@ -351,13 +352,13 @@ GetAnesModifierLibId_Exit:
                         ' facility location. The answer picks facility or non-facility pricing.
                         If GetPlaceOfServiceFacilityInd([return].PlaceOfService, .LocationID, .LocationID) Then 'name temp as lLocProviderID for time being
                             sUnitPrice = [return].FacilityPrice.ToString
-                            sUserDefinedPrice1 = [return].UserDefinedNonFacilityPrice1.ToString
-                            sUserDefinedPrice2 = [return].UserDefinedNonFacilityPrice2.ToString
+                            sUserDefinedPrice1 = [return].UserDefinedFacilityPrice1.ToString
+                            sUserDefinedPrice2 = [return].UserDefinedFacilityPrice2.ToString
                             gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::GetSimData --" & "POS Fac True sUnitPrice = " & sUnitPrice)
                         Else
                             sUnitPrice = [return].NonFacilityPrice.ToString
-                            sUserDefinedPrice1 = [return].UserDefinedFacilityPrice1.ToString
-                            sUserDefinedPrice2 = [return].UserDefinedFacilityPrice2.ToString
+                            sUserDefinedPrice1 = [return].UserDefinedNonFacilityPrice1.ToString
+                            sUserDefinedPrice2 = [return].UserDefinedNonFacilityPrice2.ToString
                             gcMisc.WriteToDebugLogFile("      In MITAREXBizModel::GetSimData --" & "POS Fac False sUnitPrice = " & sUnitPrice)
                         End If
 
@@ -398,12 +399,12 @@ GetAnesModifierLibId_Exit:
                     With mcPatProc
                         If GetPlaceOfServiceFacilityInd([return].PlaceOfService, .LocationID, .LocationID) Then 'name temp as lLocProviderID for time being
                             sUnitPrice = [return].FacilityPrice.ToString
-                            sUserDefinedPrice1 = [return].UserDefinedNonFacilityPrice1.ToString
-                            sUserDefinedPrice2 = [return].UserDefinedNonFacilityPrice2.ToString
-                        Else
-                            sUnitPrice = [return].NonFacilityPrice.ToString
                             sUserDefinedPrice1 = [return].UserDefinedFacilityPrice1.ToString
                             sUserDefinedPrice2 = [return].UserDefinedFacilityPrice2.ToString
+                        Else
+                            sUnitPrice = [return].NonFacilityPrice.ToString
+                            sUserDefinedPrice1 = [return].UserDefinedNonFacilityPrice1.ToString
+                            sUserDefinedPrice2 = [return].UserDefinedNonFacilityPrice2.ToString
                         End If
 
                         ' In insert mode only fields that are still Nothing are filled, so values
