@@ -373,14 +373,16 @@ ErrorHandler:
 
         End If
 
-CleanUp:
-        ' CleanUp always sets True, so this function returns True whether or not rows were found
-        ' and even after an error goes through ErrorHandler.
+        ' This function returns True whether or not rows were found. An error that goes through
+        ' ErrorHandler leaves it False.
         RejectHoldingTankCharges = True
+
+CleanUp:
         siCommand = Nothing
         Exit Function
 
 ErrorHandler:
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         gcMisc.MMErrorMsg(Err, TypeName(Me), "RejectHoldingTankCharges")
         gsErrorMessage += vbCrLf & Err.Description & ":  " & TypeName(Me) & ".RejectHoldingTankCharges"
         GoTo CleanUp
