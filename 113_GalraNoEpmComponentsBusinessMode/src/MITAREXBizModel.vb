@@ -748,11 +748,13 @@ Partial Public Class MITAREXBizModel
 
                             If Not .LoginForChargeInterface(sPracticeID, sPracticeName, sEnterpriseID, sEnterpriseName, sPracticesByOperation) Then
                                 Call gcMisc.ShowMessageBox("Internal coding error for user -101." & vbNewLine & "Unable to access security module.", MsgBoxStyle.Exclamation, "")
+                                gcSecurity = Nothing
                                 Exit Try
                             End If
                         Else 'This code will run for every other user, except -101.
                             If Not .LoginByPass(gcMisc.User, gcMisc.PracticeID) Then
                                 Call gcMisc.ShowMessageBox("Internal coding error." & vbNewLine & "Unable to access security module.", MsgBoxStyle.Exclamation, "")
+                                gcSecurity = Nothing
                                 Exit Try
                             End If
                         End If
