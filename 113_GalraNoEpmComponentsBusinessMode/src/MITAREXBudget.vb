@@ -170,7 +170,7 @@ Err_Prop:
         v = New Object() {"BudgetDate", "DelinquentDate", "DueDate", "Enabled", "PaymentCount", "PaymentAmount", "TerminationDate", "Total", "BudgetCycle", "DayOfMonth"}
         v2 = New Object() {"budget_date", "budget_deliquent_date", "budget_due_date", "budget_enabled_ind", "budget_num_payments", "budget_payment_amt", "budget_termination_date", "budget_total", "budget_cycle", "budget_day_of_month"}
 
-        For iAttribNumData = 0 To CShort((UBound(v) - 1))
+        For iAttribNumData = 0 To CShort(UBound(v))
             oProp = New MITAREXProperty
             With oProp
                 .Name = v(iAttribNumData)
