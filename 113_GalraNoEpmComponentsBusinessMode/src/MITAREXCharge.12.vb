@@ -358,19 +358,19 @@ ErrHandler:
                 End If
             End If
             .FormatCol(1) = TransTypeFormat.tsString
-            .FormatCol(2) = TransTypeFormat.tsStringDTFUse
-            .FormatCol(3) = TransTypeFormat.tsString
             .FormatCol(4) = TransTypeFormat.tsStringDTFUse
+            .FormatCol(6) = TransTypeFormat.tsString
+            .FormatCol(9) = TransTypeFormat.tsStringDTFUse
         End With
         iRetVal = gcMisc.Process(gcODBC.DBLoadArray(aobjTrans, saTemp, iMaxD, iMaxR, Nothing))
 
         ' The fields are set only when exactly one row comes back; otherwise they keep their
         ' earlier values.
         If iMaxR = 1 Then
-            Creator = Trim$(saTemp(1, 1))
-            CreateDate = Trim$(saTemp(2, 1))
-            Signature = Trim$(saTemp(3, 1))
-            ModDate = Trim$(saTemp(4, 1))
+            Creator = Trim$(Replace(Trim$(saTemp(1, 1)) & " " & Trim$(saTemp(2, 1)) & " " & Trim$(saTemp(3, 1)), "  ", " "))
+            CreateDate = Trim$(saTemp(4, 1))
+            Signature = Trim$(Replace(Trim$(saTemp(6, 1)) & " " & Trim$(saTemp(7, 1)) & " " & Trim$(saTemp(8, 1)), "  ", " "))
+            ModDate = Trim$(saTemp(9, 1))
         End If
 
         aobjTrans = Nothing
