@@ -375,7 +375,7 @@ Partial Public Class MITAREXCharge
         Else
             ' The batch is handed back in its 1-based layout instead of being run.
             ReDim RetaobjTransTS(UBound(asqlTransTS))
-            For lTransCount = 1 To UBound(asqlTransTS) - 1
+            For lTransCount = 1 To UBound(asqlTransTS)
                 RetaobjTransTS(lTransCount) = asqlTransTS(lTransCount)
             Next
             ' -1 lets the success branch run as if the batch had executed.
