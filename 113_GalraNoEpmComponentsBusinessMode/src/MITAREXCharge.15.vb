@@ -108,7 +108,7 @@ Block_Err:
         lRet = gcMisc.Process(gcODBC.DBLoadArray(goTransSingle, sCharges, iLoadOption, lNumRecords, Nothing))
 
         ' Returns True only when the count in the first cell is 1 or more.
-        If lNumRecords > 0 And Not IsNothing(sCharges) And sCharges(1, 1) >= 1 Then
+        If lNumRecords > 0 AndAlso Not IsNothing(sCharges) AndAlso sCharges(1, 1) >= 1 Then
             CheckTransExistforTaxCharges = True
         End If
     End Function
