@@ -375,10 +375,10 @@ Partial Public Class MITAREXCharge
             End If
 
             If Not bSQLRefresh Then
-                ' Posted detail amounts are already inside dHistoricAmount and are added again
-                ' here. For example, Amount 100 with a posted detail of -30 and an unposted one of
-                ' -20 gives 50 + -30 = 20, which is compared against BucketTotal.
-                If (dHistoricPostedDetailsAmount + dHistoricAmount) <> dBucketTotal Then
+                ' Only the charge amount and the posted detail amounts are compared with the
+                ' buckets. For example, Amount 100 with a posted detail of -30 and an unposted one of
+                ' -20 gives 100 + -30 = 70, which is compared against BucketTotal.
+                If (dHistoricPostedDetailsAmount + Amount) <> dBucketTotal Then
                     Balanced = False
                 Else
                     Balanced = True
@@ -546,7 +546,7 @@ ErrorHandler:
         Set(ByVal Value As String)
             ' The event fires only when the trimmed new value differs from the current one.
             If msLocationID <> Trim(Value) Then
-                msLocationID = Value
+                msLocationID = Trim(Value)
                 RaiseEvent LocationChanged(Value)
             End If
         End Set
