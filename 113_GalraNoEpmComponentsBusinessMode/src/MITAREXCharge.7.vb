@@ -556,7 +556,7 @@ ErrorHandler:
         If mbCOBChangeFlag Then
             If SQLTransType = SQLTransTypeConstants.mmSQLTransTypeInsert Then
                 If Amount + PendingTransactions <> COB1Amount + COB2Amount + COB3Amount + PatientAmount Then
-                    Return True
+                    Return False
                 End If
             ElseIf SQLTransType = SQLTransTypeConstants.mmSQLTransTypeUpdate Then
                 If Dirty("Amount") Then
