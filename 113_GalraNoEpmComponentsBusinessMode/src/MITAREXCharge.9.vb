@@ -303,7 +303,9 @@ Partial Public Class MITAREXCharge
 
                 'Update Invoice status
                 If Save = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccess _
-                        Or Save = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccessWithAutoAdj Or 10 Then
+                        Or Save = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccessWithAutoAdj _
+                        Or Save = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccessWithAutoPatResp _
+                        Or Save = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccessWithAutoSlidingFee Then
 
                     'Check for the balance status of the charge and refresh the charge object
                     'If the balance flag changes.
