@@ -553,6 +553,7 @@ Partial Public Class MITAREXChargeDiscount
                     sDiscAmt = "0"
                 End If
                 dTotalDiscAmt = dTotalDiscAmt + Convert.ToDecimal(sDiscAmt)
+                sDiscAmt = String.Empty
 
             Next pChargeEntry
 
@@ -796,6 +797,7 @@ Partial Public Class MITAREXChargeDiscount
                 End If
 
                 oDiscTransTS(3).Sql = sSql_cg
+                oDiscTransTS(4).Sql = sSql_rev
 
                 iRtn = gcMisc.Process(gcODBC.DBExecManyTS(oDiscTransTS, False, False))
                 If iRtn <> MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeActionInitiated Then
@@ -1351,7 +1353,7 @@ Partial Public Class MITAREXChargeDiscount
     End Function
 
     Public Function ReapplyDiscounts(ByVal sData(,) As String, ByVal mRows As Integer, ByVal sEncounterID As String) As Boolean
-        ReapplyDiscounts(sData, mRows, sEncounterID, True)
+        Return ReapplyDiscounts(sData, mRows, sEncounterID, True)
     End Function
 
     Public Sub LogCreateSigEvent(ByVal sEncounterID As String, ByRef sTranCode As String, Optional ByRef sType As String = "")
@@ -1403,6 +1405,11 @@ Partial Public Class MITAREXChargeDiscount
         End With
 
 ErrorHandler:
+        If Err.Number <> 0 Then
+            gcMisc.MMErrorMsg(Err.GetException(), "ChargeDiscount", "LogCreateSigEvent")
+            On Error Resume Next
+            If Not objLayer Is Nothing Then gcSigEvents.MMLayers.Remove(objLayer.Index)
+        End If
         objSigEvent = Nothing
         colSigEvents = Nothing
         objLayer = Nothing
