@@ -472,6 +472,7 @@ ErrorHandler:
                    If objSource IsNot Nothing Then
                        Parent = objSource
                    Else
+                       mcolCharges.Remove(objChargeNew)
                        sMsg = "Internal error: A valid Parent object is required by this procedure (" & TypeName(Me) & ".Load)." & vbNewLine & gcMisc.ErrorContactMsg
                        gsErrorMessage = gsErrorMessage & vbNewLine & sMsg
                        If gcMisc.SilentMode Then
@@ -903,10 +904,10 @@ ErrorHandler:
                    .FormatCol(23) = ttfDate
                    .FormatCol(47) = ttfDecimal
                    .FormatCol(49) = ttfNumber
-                   .FormatCol(51) = ttfBinary
-                   .FormatCol(52) = ttfDateTime
-                   .FormatCol(53) = ttfBinary
-                   .FormatCol(54) = ttfDateTime
+                   .FormatCol(51) = TransTypeFormat.mmFormatFullName
+                   .FormatCol(52) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                   .FormatCol(53) = TransTypeFormat.mmFormatFullName
+                   .FormatCol(54) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
                    .FormatCol(58) = ttfDate
                    .Where = "WHERE c.practice_id = '" & objSource.PracticeID & "' "
                    .Where = .Where & "AND c.source_id = '" & objSource.EncounterID & "' "
@@ -947,10 +948,10 @@ ErrorHandler:
                    .FormatCol(23) = ttfDate
                    .FormatCol(47) = ttfDecimal
                    .FormatCol(49) = ttfNumber
-                   .FormatCol(53) = ttfBinary
-                   .FormatCol(54) = ttfDateTime
-                   .FormatCol(55) = ttfBinary
-                   .FormatCol(56) = ttfDateTime
+                   .FormatCol(53) = TransTypeFormat.mmFormatFullName
+                   .FormatCol(54) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
+                   .FormatCol(55) = TransTypeFormat.mmFormatFullName
+                   .FormatCol(56) = TransTypeFormat.mmFormatDateTimeDateTimeTZ
                    .FormatCol(60) = ttfDate
                    .Where = "WHERE c.practice_id = '" & objSource.PracticeID & "' "
                    .Where = .Where & "AND c.source_id = '" & objSource.Id & "' "
@@ -1455,7 +1456,7 @@ ErrorHandler:
                If VarType(vValue) = VariantType.Short Then
                    objCharge = Item(CShort(vValue))
                ElseIf VarType(vValue) = VariantType.Integer Then
-                   objCharge = Item(CLng(vValue))
+                   objCharge = Item(CInt(vValue))
                ElseIf VarType(vValue) = VariantType.String Then
                    objCharge = Item(CStr(vValue))
                    If (Not Current Is Nothing) AndAlso Current.Id = CStr(vValue) Then
