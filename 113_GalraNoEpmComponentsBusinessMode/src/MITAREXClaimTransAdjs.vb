@@ -77,6 +77,7 @@ Public Class MITAREXClaimTransAdjs
 				.GroupCode = vDBArray(4, i)
 				.ReasonCode = vDBArray(5, i)
 				.ReasonCodeAmount = vDBArray(6, i)
+				.Quantity = vDBArray(7, i)
 				.IncludeInd = vDBArray(8, i)
 				' The checkpoint is taken after every field is set, so it holds the values as
 				' loaded.
@@ -425,10 +426,10 @@ ErrHandler:
 		
 		If mcolClaimTransAdjustments.Count > 0 Then
             ' Current is moved to the following entry before the removal, which also raises Index
-            ' by one. Only a Short position or a String key removes anything.
+            ' by one. Only a Short or Integer position or a String key removes anything.
             Current = Next_
 'UPGRADE_WARNING: Couldn't resolve default property of object vValue. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			If VarType(vValue) = VariantType.Short Then
+			If VarType(vValue) = VariantType.Short Or VarType(vValue) = VariantType.Integer Then
 'UPGRADE_WARNING: Couldn't resolve default property of object mcolClaimTransAdjustments().Destroy. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 'UPGRADE_WARNING: Couldn't resolve default property of object vValue. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				mcolClaimTransAdjustments.Item(CShort(vValue)).Destroy()
@@ -441,6 +442,14 @@ ErrHandler:
 				mcolClaimTransAdjustments.Item(CStr(vValue)).Destroy()
 'UPGRADE_WARNING: Couldn't resolve default property of object vValue. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				mcolClaimTransAdjustments.Remove(CStr(vValue))
+			End If
+			' Index is lowered when the removal shifted Current down by one position.
+			If Not Current Is Nothing Then
+				If Index >= Count Then
+					Index = Index - 1
+				ElseIf Not mcolClaimTransAdjustments.Item(Index) Is Current Then
+					Index = Index - 1
+				End If
 			End If
 		End If
 		' Set even when the collection is empty and nothing was removed.
