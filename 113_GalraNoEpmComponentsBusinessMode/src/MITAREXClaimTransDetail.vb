@@ -265,7 +265,7 @@ Public Class MITAREXClaimTransDetail
             Next
         Else
             vColumns = {"ClaimTransID", "TransID", "ChargeID", "HCPCSProcedureCode", _
-                             "Modifer1", "Modifier2", "Modifier3", _
+                             "Modifier1", "Modifier2", "Modifier3", _
                              "Modifier4", "BilledAmount", "PayerPaidAmount", "RevenueCode", "Quantity", "AllowedAmount"}
 
             ' Only mcolProperties carries SQL metadata. Process reads the column and format from
