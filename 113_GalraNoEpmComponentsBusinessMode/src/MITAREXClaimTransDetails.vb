@@ -538,8 +538,8 @@ ErrorHandler:
             End If
 
             If lmIndex Then
-                For lmCtr = lmIndex To Count - 1
-                    Item(lmCtr).Index = lmCtr
+                For lmCtr = lmIndex - 1 To Count - 1
+                    Item(lmCtr).Index = lmCtr + 1
                 Next lmCtr
             End If
 
