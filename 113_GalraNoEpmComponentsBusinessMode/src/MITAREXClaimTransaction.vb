@@ -514,7 +514,7 @@ ClearErr:
         On Error GoTo SaveErr
 
         Dim iAnswer As Short
-        Dim objDetail As MITAREXTransDetail
+        Dim objDetail As MITAREXClaimTransDetail
         Dim eReturnCode As MITAREXBusinessEnums.ReturnCodeConstants
         Dim dblTotAllowed As Decimal
 
@@ -695,6 +695,9 @@ SaveErr:
                     Case "PerDayLimitAmount"
                         PerDayLimitAmount = objProperty.Value
 
+                    Case "PayerPaidAmount"
+                        PayerPaidAmount = objProperty.Value
+
                     Case "TaxAmount"
                         TaxAmount = objProperty.Value
 
@@ -810,9 +813,8 @@ ClearSQLTS_Error:
         ' Insert/Update appropriate table
         If mbNewTransaction Then
             SQLTransType = MITAREXBusinessEnums.SQLTransTypeConstants.mmSQLTransTypeInsert
-            ' The flag is cleared as soon as an insert is chosen, before any statement is built or
-            ' run. A second call therefore builds an UPDATE against the same keys.
-            mbNewTransaction = False
+            ' The flag is cleared only after the statements are built and, when requested, run
+            ' successfully.
         Else
             SQL.Where = "where practice_id = '" & modPass.gcODBC.DBCheckSingleQuotes(PracticeID) & "' and trans_id = '" & modPass.gcODBC.DBCheckSingleQuotes(TransID) & "' and claim_trans_id = '" & modPass.gcODBC.DBCheckSingleQuotes(ClaimTransId) & "'"
             SQLTransType = MITAREXBusinessEnums.SQLTransTypeConstants.mmSQLTransTypeUpdate
@@ -1010,6 +1012,7 @@ ClearSQLTS_Error:
                 ' them through SQLTS and runs them.
                 Process = True
             End If
+            If Process Then mbNewTransaction = False
         End If
 
         ' At this point, the BDO has generated the SQL statements in mobjTransTS.
@@ -1118,6 +1121,11 @@ IntegrityCheck_CleanUp:
         modPass.gcODBC.mmTSEnableFlag = True
         iDBReturnCode = modPass.gcODBC.DBExecManyTS(aobjTransTS, False, False)
         eReturnCode = modPass.gcMisc.Process(iDBReturnCode)
+        If eReturnCode = True Then
+            Delete = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccess
+        Else
+            Delete = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeFailure
+        End If
         modPass.gcODBC.mmTSEnableFlag = False
 
 Delete_CleanUp_Bypass:
@@ -1242,6 +1250,7 @@ ExecuteSQL_CleanUp:
         Dim iCharge As Short
         Dim objClaimTrans As MITAREXClaimTransaction
         Dim objClaimTransDetails As MITAREXClaimTransDetails
+        Dim bLoaded As Boolean = True
 
         Try
             mbNewTransaction = False
@@ -1287,6 +1296,7 @@ ExecuteSQL_CleanUp:
                 mbNewTransaction = True
             ElseIf iRowsReturned > 1 Then
                 ' Error condition...
+                bLoaded = False
                 Exit Try
             Else
                 ' Restore existing record
@@ -1346,6 +1356,7 @@ ExecuteSQL_CleanUp:
                 End If
             End If
         Catch ex As Exception
+            bLoaded = False
             modPass.gcMisc.MMErrorMsg(Err, TypeName(Me), "Load")
             modBusinessModel.gsErrorMessage = modBusinessModel.gsErrorMessage & vbNewLine & Err.Description & ":  " & TypeName(Me) & ".Load"
 
@@ -1353,9 +1364,8 @@ ExecuteSQL_CleanUp:
             objDBSelectTrans = Nothing
             avDBBuffer = Nothing
             modPass.gcMisc.ReRaiseError()
-            ' Load returns True on every path, including after an exception or when more than one
-            ' row is found.
-            Load = True
+            ' Load returns False after an exception or when more than one row is found.
+            Load = bLoaded
         End Try
     End Function
 End Class
