@@ -94,7 +94,7 @@ Public Class MITAREXDiagnoses
                 If Count > 0 Then
                     ' When Current is already the last item this returns Nothing. Otherwise it
                     ' returns the last item and moves Current there.
-                    If Not Current.Equals(mcolDiagnoses.Item(Count)) Then
+                    If Current Is Nothing OrElse Not Current.Equals(mcolDiagnoses.Item(Count)) Then
                         Last = mcolDiagnoses.Item(Count)
                         mobjCurrent = mcolDiagnoses.Item(Count)
                     Else
@@ -127,14 +127,24 @@ Public Class MITAREXDiagnoses
 		
 		GetEnumerator = mcolDiagnoses.GetEnumerator()
 	End Function
+	Private Function PositionOf(ByVal objDiagnosis As MITAREXDiagnosis) As Short
+		Dim iLoop As Short
+		For iLoop = 1 To Count
+			If mcolDiagnoses.Item(iLoop) Is objDiagnosis Then
+				PositionOf = iLoop
+				Exit Function
+			End If
+		Next iLoop
+		PositionOf = 0
+	End Function
 	Public ReadOnly Property Next_() As MITAREXDiagnosis
 		Get
 			If Not mcolDiagnoses Is Nothing Then
 				If Count > 0 Then
 					If Not Current Is Nothing Then
-						If Current.Index < (Count - 1) Then
-							Next_ = mcolDiagnoses.Item(Current.Index + 1)
-							Current = mcolDiagnoses.Item(Current.Index + 1)
+						If PositionOf(Current) < Count Then
+							Next_ = mcolDiagnoses.Item(PositionOf(Current) + 1)
+							Current = mcolDiagnoses.Item(PositionOf(Current) + 1)
 						Else
 							Next_ = Nothing
 						End If
@@ -156,9 +166,9 @@ Public Class MITAREXDiagnoses
 			If Not mcolDiagnoses Is Nothing Then
 				If Count > 0 Then
 					If Not Current Is Nothing Then
-						If Current.Index > 1 Then
-							Previous = mcolDiagnoses.Item(Current.Index - 1)
-							Current = mcolDiagnoses.Item(Current.Index - 1)
+						If PositionOf(Current) > 1 Then
+							Previous = mcolDiagnoses.Item(PositionOf(Current) - 1)
+							Current = mcolDiagnoses.Item(PositionOf(Current) - 1)
 						Else
 							Previous = Nothing
 						End If
@@ -768,9 +778,8 @@ Refresh_SQL_Error:
                     GoTo Remove_Clean_Up
                 Else
                     sICD9 = objDiag.ICD9
-                    ' The entry removed is at the found item's Index plus one, not at the position
-                    ' passed in. The two agree only when Index is the item's zero-based position.
-                    iKey = CShort(Item(CShort(vValue)).Index) + 1
+                    ' The entry removed is at the position passed in, where objDiag was found.
+                    iKey = CShort(vValue)
                     mcolDiagnoses.Item(iKey).Destroy()
                     mcolDiagnoses.Remove(iKey)
                 End If
