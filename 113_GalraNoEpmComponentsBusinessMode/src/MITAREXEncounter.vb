@@ -418,7 +418,6 @@ ErrorHandler:
             If gcMisc IsNot Nothing Then
                 PracticeID = gcMisc.PracticeID
             Else
-                gcMisc.MMErrorMsg(Err, TypeName(Me), "PracticeID")
                 PracticeID = String.Empty
             End If
         End Get
@@ -1263,10 +1262,10 @@ ErrorHandler:
                     .CurrentCharge = objManagedCare.Charge
                     .Prompt = False
                     .SuppressAlerts = True
-                    .ProcessEPMEMRProcedure()
+                    lReturnCode = .ProcessEPMEMRProcedure()
                 End With
 
-                If lReturnCode = -1 Then
+                If lReturnCode = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccess Then
                     If Not gcMisc.SilentMode Then
                         retCode = AutoUtilizeCredit(.Charge.Parent, .Charge)
                     End If
@@ -1580,10 +1579,10 @@ ErrorHandler:
                         .CurrentCharge = objManagedCare.Charge
                         .Prompt = False
                         .SuppressAlerts = True
-                        .ProcessEPMEMRProcedure()
+                        iAnswer = .ProcessEPMEMRProcedure()
                     End With
 
-                    If iAnswer = -1 Then
+                    If iAnswer = MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeSuccess Then
                         If Not gcMisc.SilentMode Then
                             retCode = AutoUtilizeCredit(.Charge.Parent, .Charge)
                         End If
@@ -1928,13 +1927,13 @@ ErrorHandler:
             PendingApprovalExist = False
             Exit Function
         Else
-            If Not GetSysInfoHideValues() Then
+            If GetSysInfoHideValues() Then
                 PendingApprovalExist = False
-                bSecuGranted = PendingApprovalExist
+                bSecuGranted = True
             End If
-            If chkTransApprTaskType() = False Then
+            If chkTransApprTaskType() Then
                 PendingApprovalExist = False
-                bSecuGranted2 = PendingApprovalExist
+                bSecuGranted2 = True
             End If
         End If
         If bSecuGranted = False _
