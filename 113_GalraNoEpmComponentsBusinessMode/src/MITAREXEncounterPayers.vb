@@ -798,6 +798,8 @@ Public Class MITAREXEncounterPayers
                             gcMisc.ShowMessageBox("There are outstanding transactions for this payer.  Transactions must sum to zero to allow the payer to be deleted.", vbInformation, "")
                             Exit Function
                         End If
+                    Else
+                        Exit Function
                     End If
                 Else
                     ' A nonzero sum with no unreversed AADJ rows ends the removal with no message
@@ -1445,6 +1447,8 @@ ErrHandler:
                 bFlag(1) = mabSet(mmAssignBenefits)
                 bFlag(2) = mabSet(mmReleaseOfInfo)
                 bFlag(17) = mabSet(mmAuthCodeID)
+                bFlag(16) = mabSet(mmUseRemainingEncounterAuth)
+                bFlag(20) = mabSet(mmUseRemainingEncounterRef)
 
                 'PT  64790 - 
                 bFlag(19) = mabSet(mmRefCodeID)
@@ -1603,7 +1607,7 @@ ErrHandler:
                 .AddParmVar("pi_precert_nbr", msPreCertNbr, TransTypeFormat.DBText)
                 .AddParmVar("pi_assign_benefits_code", msAssignBenefitsCode, TransTypeFormat.DBText)
                 .AddParmVar("pi_release_of_info", msReleaseOfInfo, TransTypeFormat.DBText)
-                .AddParmVar("pi_pro_date", Nothing, TransTypeFormat.DBNullIfEmpty)
+                .AddParmVar("pi_pro_date", msProDate, TransTypeFormat.DBNullIfEmpty)
                 .AddParmVar("pi_pro_procedure", msProProcedure, TransTypeFormat.DBText)
                 .AddParmVar("pi_pro_state", msProState, TransTypeFormat.DBText)
                 .AddParmVar("pi_opt_claim_value_1", msOptClaimVal1, TransTypeFormat.DBText)
