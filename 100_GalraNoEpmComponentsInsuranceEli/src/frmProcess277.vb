@@ -323,9 +323,15 @@ Partial Friend Class frmProcess277
         End With
 
         'assign the icon to the form
-        Me.Icon = System.Drawing.Icon.FromHandle(CType(imgImage.Image, Bitmap).GetHicon())
+        Dim hIcon As IntPtr = CType(imgImage.Image, Bitmap).GetHicon()
+        Me.Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(hIcon)
 
     End Sub
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
 
     Private Sub SetTabOrder()
         'set the tab order of the controls on the screen
