@@ -2,8 +2,8 @@ Imports GalraNo.Epm.Shared
 
 ' The tasks listing (082) narrowed by a task type picked on its tab (an id with letters,
 ' held in lower case; the pick reaches the filter in capitals, as SQL Server gives ids); its tasks that have no
-' recipient; the balance of an account task and of a transaction approval task; the general statements' encounter
-' number.
+' recipient; the balance of an account task and of a transaction approval task (on the task approval report too); the
+' general statements' encounter number.
 Public Class TasksAndStatementNumberTests
     Implements IDisposable
 
@@ -128,6 +128,19 @@ Public Class TasksAndStatementNumberTests
                                                                                           End Sub)
         Assert.Empty(report.Messages)
         Assert.Equal({"60", "60"}, report.Column("Bal Amt")) ' the task's row and the report's total
+    End Sub
+
+    ' The same task on the task approval report, which lists the tasks that have an approval.
+    <Fact>
+    Public Sub TransactionApprovalTaskBalanceOnTheApprovalReport()
+        ChargedTask("JJ")
+        Exec("INSERT INTO task_trans_approval_xref (task_id, practice_id, source_id, person_id) VALUES ('d1111111-0000-0000-0000-000000009460', @p0, 'e1111111-0000-0000-0000-000000009460', 'c1111111-0000-0000-0000-000000009460')", Practice)
+        Dim report = RunReport(Sub() modReportListings.MMRptTasks("Task Approval"), Sub(filter)
+                                                                                     In2025(filter)
+                                                                                     ShowColumns(filter, "Bal Amt")
+                                                                                 End Sub)
+        Assert.Empty(report.Messages)
+        Assert.Equal("$60.00", report.Column("Bal Amt").First())
     End Sub
 
     ' General statements: the encounter number as the other setups show it, with no thousands separators.
