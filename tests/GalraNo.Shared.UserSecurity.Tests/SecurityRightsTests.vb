@@ -84,4 +84,36 @@ Public Class SecurityRightsTests
             Assert.Empty(closer.Messages)
         End Using
     End Sub
+
+    ' A user in two groups of the practice, the first with one permission row and the second with two: each
+    ' group's rows make its own set, so the second group's claim printing (its module closed there) is not
+    ' read into the first group's set, where the module is open.
+    <Fact>
+    Public Sub LoginByPass_KeepsEachGroupsRowsToItsOwnGroup()
+        Const TwoGroups As Integer = 91005
+        Const SecondGroup As Integer = 91006
+        Using db = Database.Open()
+            Database.AddUser(db, TwoGroups, "rights.twogroups", "TwoGroups#1", TwoGroups)
+            Database.Execute(db, "DELETE FROM security_groups WHERE group_id = @p0", SecondGroup)
+            Database.Execute(db, "INSERT INTO security_groups (group_id, enterprise_id, practice_id, group_name) VALUES (@p0, '00001', '0001', 'Group 91006')", SecondGroup)
+            Database.Execute(db, "INSERT INTO user_group_xref (user_id, group_id) VALUES (@p0, @p1)", TwoGroups, SecondGroup)
+            Database.Execute(db, "DELETE FROM gperms WHERE group_id IN (@p0, @p1)", TwoGroups, SecondGroup)
+            Database.Execute(db, "INSERT INTO gperms (group_id, seqno, info) VALUES (@p0, 1, @p1)", TwoGroups,
+                             Rights(New KeyValuePair(Of Integer, Char)(PermPosModule.ngChartsSecure, "A"c)))
+            Database.Execute(db, "INSERT INTO gperms (group_id, seqno, info) VALUES (@p0, 1, @p1)", SecondGroup,
+                             Rights(New KeyValuePair(Of Integer, Char)(PermPosOperation.ngClaimPrintingSecure, "A"c)))
+            Database.Execute(db, "INSERT INTO gperms (group_id, seqno, info) VALUES (@p0, 2, @p1)", SecondGroup, Rights())
+        End Using
+        Using closer As New DialogCloser()
+            Dim security As New MITAREXSecurity()
+            security.DSN = Database.Dsn
+            security.DBUser = Database.DbUser
+            security.DBPwd = Database.DbPassword
+            Assert.True(security.LoginByPass(TwoGroups, "0001"))
+
+            Assert.True(security.CheckModuleViewAccess(PermPosModule.ngChartsSecure))
+            Assert.False(security.CheckOperation(PermPosOperation.ngClaimPrintingSecure))
+            Assert.Empty(closer.Messages)
+        End Using
+    End Sub
 End Class
