@@ -51,4 +51,19 @@ Public Class SignOnTests
         Assert.Equal("00001", token.EnterpriseID)
         Assert.Equal(Codes.VALIDATION_FAILED, token.VerifyUser(Login, Password, "0999", True))
     End Sub
+
+    ' A PIN that the user table holds signs on (credentials only); another is refused.
+    <Fact>
+    Public Sub VerifyUserPIN_AuthOnlyAcceptsTheUsersPin()
+        Using db = Database.Open()
+            Database.Execute(db, "UPDATE user_mstr SET pin_id = @p0 WHERE user_id = @p1",
+                             New GalraNo.Shared.Crypto.SHA1().GetHash("nghash" & "9100", GalraNo.Shared.Crypto.HashType.SHA1), UserId)
+        End Using
+        Dim token As New ZENREROUserAccessToken()
+        token.ProductType = Product.ngEPM
+        Assert.Equal(Codes.VALIDATION_SUCCESSFUL, token.VerifyUserPIN("9100", "0001", True))
+        Assert.Equal(CStr(UserId), token.UserID)
+        Assert.Equal("00001", token.EnterpriseID)
+        Assert.Equal(Codes.VALIDATION_FAILED, New ZENREROUserAccessToken().VerifyUserPIN("9199", "0001", True))
+    End Sub
 End Class
