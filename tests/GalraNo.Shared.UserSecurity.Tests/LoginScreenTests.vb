@@ -88,4 +88,29 @@ Public Class LoginScreenTests
             Database.Execute(db, "DELETE FROM sig_events WHERE pre_mod = @p0", Login)
         End Using
     End Sub
+
+    ' With one invalid attempt allowed and deactivation on, a login name with no password reaches the limit
+    ' and deactivates the account of that login name.
+    <Fact>
+    Public Sub LoginScreen_DeactivatesTheLoginNameAtTheLimitWithoutAPassword()
+        Using db = Database.Open()
+            Database.Execute(db, "UPDATE sys_info SET nbr_invalid_login = 1, deactivate_invalid_login_ind = 'Y'")
+        End Using
+        Try
+            Using closer As New DialogCloser()
+                Dim attempt As Attempt = SignOn("")
+                Assert.False(attempt.Result)
+                Assert.Null(attempt.Failure)
+                Assert.Contains(closer.Messages, Function(m) m.Contains("has been deactivated"))
+            End Using
+            Using db = Database.Open()
+                Assert.Equal("Y", db.ExecuteSmartValue("SELECT deact_invalid_login_user_ind FROM user_mstr WHERE user_id = @p0", New GalraNo.Data.SmartParam("@p0", UserId)).GetString())
+            End Using
+        Finally
+            Using db = Database.Open()
+                Database.Execute(db, "UPDATE sys_info SET nbr_invalid_login = NULL, deactivate_invalid_login_ind = NULL")
+                Database.Execute(db, "DELETE FROM sig_events WHERE pre_mod = @p0", Login)
+            End Using
+        End Try
+    End Sub
 End Class
