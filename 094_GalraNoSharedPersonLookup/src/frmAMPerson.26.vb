@@ -360,7 +360,7 @@ Partial Friend Class frmAMPerson
         gcEventsSettings.UseObject(cboRace, EventAction.ngEAClickCombo, Nothing)
         ' Only real race rows go into the order list, so row 0 (the order command) and the decline
         ' row are left out here.
-        If Not cboRace.ListIndex = 0 And cboRace.Items.Item(cboRace.ListIndex).TagVariant <> ngDeclineToSpecify Then
+        If cboRace.ListIndex > 0 AndAlso cboRace.Items.Item(cboRace.ListIndex).TagVariant <> ngDeclineToSpecify Then
             If cboRace.Items.Item(cboRace.ListIndex).Selected Then
 
                 Dim oTag As String
@@ -386,13 +386,13 @@ Partial Friend Class frmAMPerson
             End If
         End If
         ' Unchecking a race removes its entry from the order list, matched by tag.
-        If Not cboRace.Items.Item(cboRace.ListIndex).Selected Then
+        If cboRace.ListIndex > -1 AndAlso Not cboRace.Items.Item(cboRace.ListIndex).Selected Then
             Dim oTag As String
             Dim sRaceText As String
             oTag = cboRace.Items.Item(cboRace.ListIndex).TagVariant
             sRaceText = cboRace.Items.Item(cboRace.ListIndex).Text
             If Not Me.cboRace.ListItems.Item(Me.cboRace.ListIndex).Selected Then
-                For i = 0 To mclstSelectRaceOrder.ListCount - 1
+                For i = mclstSelectRaceOrder.ListCount - 1 To 0 Step -1
                     If oTag = mclstSelectRaceOrder.TextMatrix(i, 0) Then
                         mclstSelectRaceOrder.RemoveItem(i)
                     End If
@@ -405,7 +405,8 @@ Partial Friend Class frmAMPerson
         Dim ind As Integer = cboRace.ListIndex
         ' The current row and its check state are taken before the decline rules below change any
         ' checks, so the clicked row can be put back as it was.
-        Dim sel As Boolean = cboRace.Items.Item(ind).Selected
+        Dim sel As Boolean
+        If ind > -1 Then sel = cboRace.Items.Item(ind).Selected
         ' With no current row, look for a checked decline item and remember its index. Then clear
         ' every check and restore only that item.
         If Me.cboRace.ListIndex = -1 Then
@@ -486,7 +487,7 @@ Partial Friend Class frmAMPerson
 
         ' Checking decline resets the order list to just the decline entry. For example, an order
         ' list holding two races ends up with one decline entry.
-        If Not cboRace.ListIndex = 0 And cboRace.Items.Item(cboRace.ListIndex).TagVariant = ngDeclineToSpecify And cboRace.Items.Item(cboRace.ListIndex).Selected Then
+        If cboRace.ListIndex > 0 AndAlso cboRace.Items.Item(cboRace.ListIndex).TagVariant = ngDeclineToSpecify AndAlso cboRace.Items.Item(cboRace.ListIndex).Selected Then
             Dim oTag As String
             Dim sRaceText As String
             oTag = cboRace.Items.Item(cboRace.ListIndex).TagVariant
