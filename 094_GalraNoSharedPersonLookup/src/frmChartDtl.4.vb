@@ -96,6 +96,9 @@ ExitSub:
 		
 ErrHandler: 
 		gcMisc.MMErrorMsg(Err, TypeName(Me), "LogChartUDSigEvents")
+		On Error GoTo -1
+		On Error Resume Next
+		If Not cLayer Is Nothing Then gcSigEvents.MMLayers.Remove(cLayer.Index)
 		GoTo ExitSub
 	End Sub
 	
