@@ -71,4 +71,27 @@ Public Class PersonLookupTests
         Assert.Contains("Zzlookup", asItems(0))
     End Sub
 
+    ' A medical record number typed locks the address and zip code; cleared, the search fields open again, and tabbing
+    ' reaches the address and zip code as before.
+    <Fact>
+    Public Sub AClearedMedicalRecordNumberLetsTabbingReachTheAddressAndZipCodeAgain()
+        Dim oLookup = Lookup(SearchMode.ngSearchPatients)
+        Dim abLocked(1) As Boolean
+        Dim abReset(1) As Boolean
+        EpmSession.Messages(Sub() oLookup.Go(),
+            Sub(form)
+                Dim txtMedRec = UiDriver.Find(Of TextBox)(form, "txtMedRec")
+                Dim txtAddress1 = UiDriver.Find(Of TextBox)(form, "txtAddress1")
+                Dim txtZipCode = UiDriver.Find(Of TextBox)(form, "txtZipCode")
+                txtMedRec.Text = "9"
+                abLocked = {txtAddress1.TabStop, txtZipCode.TabStop}
+                txtMedRec.Text = ""
+                abReset = {txtAddress1.TabStop, txtZipCode.TabStop}
+                form.Close()
+            End Sub)
+
+        Assert.Equal({False, False}, abLocked)
+        Assert.Equal({True, True}, abReset)
+    End Sub
+
 End Class
