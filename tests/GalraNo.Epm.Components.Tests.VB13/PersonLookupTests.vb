@@ -94,4 +94,29 @@ Public Class PersonLookupTests
         Assert.Equal({True, True}, abReset)
     End Sub
 
+    ' The lookup on a second monitor, right of the first beyond 2184 px (32767 twips): picking a view (Referred By) sets
+    ' up the view's provider search as on the first monitor, with no error.
+    <Fact>
+    Public Sub PickingAViewOnASecondMonitorSetsUpTheProviderSearch()
+        Dim oLookup = Lookup(SearchMode.ngSearchPatients)
+        Dim oError As Exception = Nothing
+        Dim shown = EpmSession.Messages(Sub() oLookup.Go(),
+            Sub(form)
+                form.Left = 3000
+                Dim cboViewBy = UiDriver.Find(Of GalraNo.Epm.Components.UI.MITAREXComboEx)(form, "cboViewBy")
+                For j As Integer = 0 To cboViewBy.ListCount - 1
+                    If CStr(cboViewBy.List(j).Text) = "Referred By" Then cboViewBy.ListIndex = j
+                Next
+                Try
+                    cboViewBy.DoClick()
+                Catch ex As Exception
+                    oError = ex
+                End Try
+                form.Close()
+            End Sub)
+
+        Assert.Null(oError)
+        Assert.Empty(shown)
+    End Sub
+
 End Class
