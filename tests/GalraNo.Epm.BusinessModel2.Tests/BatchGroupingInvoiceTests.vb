@@ -1,6 +1,7 @@
 Imports GalraNo.Epm.Components.BusinessModel
 
-' The cursors of 113's enterprise batch groupings and an account's invoices (both held in a zero-based collection),
+' The cursors of 113's enterprise batch groupings, a batch group's batches and an account's invoices (all held in a
+' zero-based collection),
 ' and a patient's name with its middle initial.
 Public Class BatchGroupingInvoiceTests
 
@@ -25,6 +26,31 @@ Public Class BatchGroupingInvoiceTests
                                 End Sub)
             Assert.True(removed)
             Assert.Null(previous)
+        End Using
+    End Sub
+
+    ' A batch group's batches step from the first to the next and back, and Last is the last; once the first is
+    ' removed, the others are numbered from 1 again and step through in order.
+    <Fact>
+    Public Sub BatchesStepThroughTheirBatches()
+        Using s As New EpmSession("9691")
+            Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
+            Dim batches As New MITAREXBatches()
+            Dim first As MITAREXBatch = batches.Add()
+            Dim second As MITAREXBatch = batches.Add()
+            Dim third As MITAREXBatch = batches.Add()
+            Assert.Same(first, batches.First)
+            Assert.Same(second, batches.Next_)
+            Assert.Same(third, batches.Next_)
+            Assert.Same(second, batches.Previous)
+            Assert.Same(third, batches.Last)
+            Dim removed As Boolean
+            EpmSession.Messages(Sub() removed = batches.Remove(CShort(0)))
+            Assert.True(removed)
+            Assert.Equal("0001", second.BatchNumber)
+            Assert.Equal("0002", third.BatchNumber)
+            Assert.Same(second, batches.First)
+            Assert.Same(third, batches.Next_)
         End Using
     End Sub
 
