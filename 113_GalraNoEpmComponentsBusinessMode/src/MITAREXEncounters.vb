@@ -161,7 +161,7 @@ DeclError:
 
     End Property
     ''' <summary>
-    ''' Returns Nothing when Current is already the entry at position Count2. Otherwise it returns
+    ''' Returns Nothing when Current is already the entry at position Count2 - 1. Otherwise it returns
     ''' that entry and makes it current.
     ''' </summary>
     Public ReadOnly Property Last() As MITAREXEncounter
@@ -226,7 +226,7 @@ DeclError:
             If mcolEncounters Is Nothing = False Then
                 If Count2 > 0 Then
                     If Current Is Nothing = False Then
-                        If Current.Index > 1 Then
+                        If Current.Index > 0 Then
                             Previous = CType(mcolEncounters(Current.Index - 1), MITAREXEncounter)
                             Current = CType(mcolEncounters(Current.Index - 1), MITAREXEncounter)
                         Else
@@ -394,7 +394,7 @@ DeclError:
             End If
             ' Entries after the removed one shift down, so their Index values are rewritten to
             ' their new positions to keep Next_ and Previous in step.
-            If nCount <> 0 Then
+            If VarType(vValue) = VariantType.Short Or VarType(vValue) = vbString Then
                 For nwIndex = nCount To (Count2 - 1)
                     Item(nwIndex).Index = nwIndex
                 Next
