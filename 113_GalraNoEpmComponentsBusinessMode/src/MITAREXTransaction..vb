@@ -509,10 +509,10 @@ L1:
         End With
         miRetVal = gcMisc.Process(gcODBC.DBLoadArray(objTrans, vUserArray, miNumRows, lTotRows, Nothing))
         If lTotRows = 1 Then
-            Creator = vUserArray(1, 1)
-            CreateDate = vUserArray(2, 1)
-            Signature = vUserArray(3, 1)
-            ModDate = vUserArray(4, 1)
+            Creator = Trim$(Replace(Trim$(vUserArray(1, 1)) & " " & Trim$(vUserArray(2, 1)) & " " & Trim$(vUserArray(3, 1)), "  ", " "))
+            CreateDate = vUserArray(4, 1)
+            Signature = Trim$(Replace(Trim$(vUserArray(5, 1)) & " " & Trim$(vUserArray(6, 1)) & " " & Trim$(vUserArray(7, 1)), "  ", " "))
+            ModDate = vUserArray(8, 1)
         End If
         vUserArray = Nothing
         objTrans = Nothing
