@@ -287,7 +287,7 @@ ProcError:
 
             ' Accounts after the removed one shift down a position, so their Index values are
             ' rewritten to match.
-            If lIndex Then
+            If VarType(vValue) = VariantType.Short Or VarType(vValue) = VariantType.String Then
                 For i = lIndex To Count - 1
                     Item(i).Index = i
                 Next i
