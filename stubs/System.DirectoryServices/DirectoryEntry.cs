@@ -31,7 +31,7 @@ namespace System.DirectoryServices
         ServerBind = 512
     }
 
-    public class DirectoryEntry : IDisposable
+    public class DirectoryEntry : System.ComponentModel.Component
     {
         public DirectoryEntry() : this(null, null, null, AuthenticationTypes.Secure) { }
 
@@ -153,8 +153,6 @@ namespace System.DirectoryServices
             return File.ReadAllLines(file).Where(l => l.Trim().Length > 0 && !l.TrimStart().StartsWith("#"))
                 .Select(l => l.Split('\t').Select(f => f.Trim()).ToArray()).ToArray();
         }
-
-        public void Dispose() { }
     }
 
     /// <summary>The attributes of a directory object, by name (any case).</summary>
