@@ -39,7 +39,7 @@ done
 # The engine's own NUnit tests (part 064), with the NUnit console runner; three tests that need what is not here
 # (a file not in the repository, Windows paths, a logger the library makes optional) are left out by the filter.
 nunit="${packages%/}/nunit.consolerunner/3.16.3/tools/nunit3-console.exe"
-timeout 900 mono "$nunit" 064_GalraNoInterfaces/src/bin/Release/net48/GalraNo.Interfaces.UnitTests.dll --noheader \
+timeout 900 mono "$nunit" GalraNo.Interfaces.UnitTests/src/bin/Release/net48/GalraNo.Interfaces.UnitTests.dll --noheader \
   --result=TestResults/GalraNo.Interfaces.UnitTests.nunit.xml \
   --where "test != GalraNo.Interfaces.UnitTest.TestXmlHelpers.Test_Transform && test != GalraNo.Interfaces.UnitTests.Interfaces.MRI.Services.TestDefaultWindowsServiceProvider.Test_Get_Containing_Directory && test != GalraNo.Interfaces.UnitTests.Interfaces.Common.Remoting.Client.TestClientEventHandler.Test_Null_Logger_Throws_Exception" \
   > TestResults/nunit.log || status=1

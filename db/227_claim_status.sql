@@ -1,4 +1,4 @@
--- 277 claim-status import (227_GalraNoEpmComponentsClaimsStatus): one claim_status row per converted
+-- 277 claim-status import (GalraNo.Epm.Components.Claims.Status): one claim_status row per converted
 -- transaction, a claim_status_claim row per claim in it, and a claim_status_claim_data row per
 -- status code of a claim or service line (ids are GUID text; amounts and dates as the file gives them).
 CREATE TABLE IF NOT EXISTS claim_status (

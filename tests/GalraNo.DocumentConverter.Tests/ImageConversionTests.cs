@@ -27,7 +27,7 @@ namespace GalraNo.DocumentConverter.Tests
             string bin = Path.GetDirectoryName(new Uri(typeof(ImageConversionTests).Assembly.CodeBase).LocalPath);
             string configuration = Path.GetFileName(Path.GetDirectoryName(bin));
             string root = Path.GetFullPath(Path.Combine(bin, "..", "..", "..", "..", ".."));
-            return Path.Combine(root, "193_ASPOSEWrapper", "src", "bin", configuration, "net48", "ASPOSEWrapper.exe");
+            return Path.Combine(root, "ASPOSEWrapper", "src", "bin", configuration, "net48", "ASPOSEWrapper.exe");
         }
 
         private static int Run(string fileName, string arguments)

@@ -31,11 +31,11 @@ namespace GalraNo.Hie.Admin.Tests
         public AdminSite()
         {
             string root = Path.GetDirectoryName(new Uri(typeof(AdminSite).Assembly.CodeBase).LocalPath);
-            while (!Directory.Exists(Path.Combine(root, "271_GalraNoHieGatewayAdministration")))
+            while (!Directory.Exists(Path.Combine(root, "GalraNo.Hie.Gateway.Administration")))
             {
                 root = Path.GetDirectoryName(root);
             }
-            string siteFolder = Path.Combine(root, "271_GalraNoHieGatewayAdministration", "src");
+            string siteFolder = Path.Combine(root, "GalraNo.Hie.Gateway.Administration", "src");
 
             // The gateway is where the site's setting points: the discovery address, the admin channel beside it.
             string discovery = XDocument.Load(Path.Combine(siteFolder, "Web.config")).Descendants("add")

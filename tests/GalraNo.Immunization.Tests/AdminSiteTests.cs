@@ -21,7 +21,7 @@ namespace GalraNo.Immunization.Tests
         {
             string here = Path.GetDirectoryName(typeof(AdminSite).Assembly.Location);
             string repo = Path.GetFullPath(Path.Combine(here, "..", "..", "..", "..", ".."));
-            string root = Path.Combine(repo, "151_GalraNoInterfacesImmServiceAdmin", "src");
+            string root = Path.Combine(repo, "GalraNo.Interfaces.ImmServiceAdmin", "src");
             int port = LocalDatabase.FreePort();
             BaseUrl = "http://127.0.0.1:" + port + "/";
 
