@@ -96,9 +96,7 @@ Public Class NGEPMCPRVAttendingProv
         Get
             ' Every PRV role class hands itself and the caller's delimiter to the same shared
             ' routine.
-            Dim sRetVal As String = modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
-
-            Return sRetVal
+            Return modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
@@ -183,8 +181,7 @@ Public Class NGEPMCPRVAttendingProv
     Private ReadOnly Property NGEPMIPRVSegment_SegName() As String Implements _NGEPMIPRVSegment.SegName
         Get
             ' The segment name is the same "PRV" for every provider role.
-            Dim sRetVal As String = "PRV"
-            Return sRetVal
+            Return "PRV"
         End Get
     End Property
 End Class

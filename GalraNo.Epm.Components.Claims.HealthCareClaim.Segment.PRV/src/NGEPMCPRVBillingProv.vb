@@ -107,9 +107,7 @@ Public Class NGEPMCPRVBillingProv
         Get
             ' Every PRV role class hands itself and the caller's delimiter to the same shared
             ' routine.
-            Dim sRetVal As String = modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
-
-            Return sRetVal
+            Return modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
@@ -196,8 +194,7 @@ Public Class NGEPMCPRVBillingProv
     Private ReadOnly Property NGEPMIPRVSegment_SegName() As String Implements _NGEPMIPRVSegment.SegName
         Get
             ' The segment name is the same "PRV" for every provider role.
-            Dim sRetVal As String = "PRV"
-            Return sRetVal
+            Return "PRV"
         End Get
     End Property
 End Class

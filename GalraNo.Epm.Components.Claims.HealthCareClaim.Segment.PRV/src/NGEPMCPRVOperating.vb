@@ -92,9 +92,7 @@ Public Class NGEPMCPRVOperating
         Get
             ' Every PRV role class hands itself and the caller's delimiter to the same shared
             ' routine.
-            Dim sRetVal As String = modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
-
-            Return sRetVal
+            Return modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
@@ -159,8 +157,7 @@ Public Class NGEPMCPRVOperating
 
     Private ReadOnly Property NGEPMIPRVSegment_SegName() As String Implements _NGEPMIPRVSegment.SegName
         Get
-            Dim sRetVal As String = "PRV"
-            Return sRetVal
+            Return "PRV"
         End Get
     End Property
 End Class

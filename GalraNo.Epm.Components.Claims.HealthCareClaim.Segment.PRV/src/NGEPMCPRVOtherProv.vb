@@ -96,9 +96,7 @@ Public Class NGEPMCPRVOtherProv
         Get
             ' Every PRV role class hands itself and the caller's delimiter to the same shared
             ' routine.
-            Dim sRetVal As String = modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
-
-            Return sRetVal
+            Return modPRVSegment.SuppressPrintFields(Me, sFieldDelimiter)
         End Get
     End Property
 
@@ -182,8 +180,7 @@ Public Class NGEPMCPRVOtherProv
 
     Private ReadOnly Property NGEPMIPRVSegment_SegName() As String Implements _NGEPMIPRVSegment.SegName
         Get
-            Dim sRetVal As String = "PRV"
-            Return sRetVal
+            Return "PRV"
         End Get
     End Property
 End Class

@@ -7,16 +7,13 @@ Public Class NGEPMIPRVSegment
     Implements _NGEPMIPRVSegment
     Public ReadOnly Property SegName() As String Implements _NGEPMIPRVSegment.SegName
         Get
-            Dim sRetVal As String = String.Empty
-
-            Return sRetVal
+            Return String.Empty
         End Get
     End Property
 
     Default Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIPRVSegment.Item
         Get
-            Dim sRetVal As String = String.Empty
-            Return sRetVal
+            Return String.Empty
         End Get
     End Property
 
@@ -30,9 +27,7 @@ Public Class NGEPMIPRVSegment
 
     Public Property PRV01() As String Implements _NGEPMIPRVSegment.PRV01
         Get
-            Dim sRetVal As String = String.Empty
-
-            Return sRetVal
+            Return String.Empty
         End Get
         Set(ByVal Value As String)
 
@@ -41,17 +36,13 @@ Public Class NGEPMIPRVSegment
 
     Public ReadOnly Property PRV02() As String Implements _NGEPMIPRVSegment.PRV02
         Get
-            Dim sRetVal As String = String.Empty
-
-            Return sRetVal
+            Return String.Empty
         End Get
     End Property
 
     Public Property PRV03() As String Implements _NGEPMIPRVSegment.PRV03
         Get
-            Dim sRetVal As String = String.Empty
-
-            Return sRetVal
+            Return String.Empty
         End Get
         Set(ByVal Value As String)
 
@@ -60,9 +51,7 @@ Public Class NGEPMIPRVSegment
 
     Public Property PRV05() As String Implements _NGEPMIPRVSegment.PRV05
         Get
-            Dim sRetVal As String = String.Empty
-
-            Return sRetVal
+            Return String.Empty
         End Get
         Set(ByVal Value As String)
 
