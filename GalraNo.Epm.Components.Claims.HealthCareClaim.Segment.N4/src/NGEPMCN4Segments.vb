@@ -14,8 +14,7 @@ Public Class NGEPMIN4Segment
 
     Public ReadOnly Property SegName() As String Implements _NGEPMIN4Segment.SegName
         Get
-            Dim sReturn = String.Empty
-            Return sReturn
+            Return String.Empty
         End Get
     End Property
 
@@ -25,9 +24,7 @@ Public Class NGEPMIN4Segment
     ''' </summary>
     Public ReadOnly Property PrintString(ByVal sFieldDelimiter As String) As String Implements _NGEPMIN4Segment.SuppressPrintFields
         Get
-            Dim sReturn As String = String.Empty
-
-            Return sReturn
+            Return String.Empty
         End Get
     End Property
 
@@ -47,18 +44,14 @@ Public Class NGEPMIN4Segment
 
     Public Property N401() As String Implements _NGEPMIN4Segment.N401
         Get
-            Dim sReturn = String.Empty
-            Return sReturn
+            Return String.Empty
         End Get
         Set(ByVal value As String)
         End Set
     End Property
     Public Property N402() As String Implements _NGEPMIN4Segment.N402
         Get
-            Dim sReturn As String = String.Empty
-
-
-            Return sReturn
+            Return String.Empty
         End Get
         Set(ByVal value As String)
         End Set
@@ -66,10 +59,7 @@ Public Class NGEPMIN4Segment
 
     Public Property N403() As String Implements _NGEPMIN4Segment.N403
         Get
-            Dim sReturn As String = String.Empty
-
-
-            Return sReturn
+            Return String.Empty
         End Get
         Set(ByVal value As String)
         End Set
