@@ -633,9 +633,7 @@ ERROR_HANDLER:
 
 
     Private Function MMCheckOverlappingDates() As Boolean
-        Dim bExists As Boolean = False
-
-        Return bExists
+        Return False
     End Function
 
     Private Function MMCheckForSlides() As Boolean

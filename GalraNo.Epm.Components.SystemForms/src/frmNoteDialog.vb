@@ -305,15 +305,13 @@ Public Class frmNoteDialog
     ''' This always returns False.
     ''' </summary>
     Public Function CCOWDirtyFlag() As Boolean
-        Dim VaultState As Boolean = False
-        Return VaultState
+        Return False
     End Function
 
     ''' <summary>
     ''' This always returns Nothing.
     ''' </summary>
     Public Function CCOWDefinedMessage() As String
-        Dim VaultText As String = Nothing
-        Return VaultText
+        Return Nothing
     End Function
 End Class
