@@ -390,7 +390,7 @@ Partial Friend Class frmAMNotes
                 If iAns = 3006 Then
                     Cancel = True
                     Exit Sub
-                ElseIf iAns = 7 Then
+                ElseIf iAns = MsgBoxResult.No Then
                     miReturn = 3006
                     Exit Sub
                 Else
