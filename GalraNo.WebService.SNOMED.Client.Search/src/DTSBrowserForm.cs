@@ -2625,7 +2625,7 @@ namespace GalraNo.WebService.SNOMED.Client.Search
                     {
                         // create a context menu
                         newMenuItem = new MenuItem(
-                            "&" + ((int)(i + 1)).ToString() + 
+                            "&" + (i + 1).ToString() + 
                             " " + cInfo.Name, 
                             new EventHandler(this.OnHistoryContextMenuClicked));
 
@@ -2639,7 +2639,7 @@ namespace GalraNo.WebService.SNOMED.Client.Search
                     {
                         // create a context menu
                         newMenuItem = new MenuItem(
-                            "&" + ((int)(i + 1)).ToString() + 
+                            "&" + (i + 1).ToString() + 
                             " " + cInfo.Name, 
                             new EventHandler(this.OnHistoryContextMenuClicked));
 
