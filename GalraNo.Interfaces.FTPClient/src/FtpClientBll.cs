@@ -83,16 +83,16 @@ namespace GalraNo.Interfaces.FTPClient
                 responseStream = response.GetResponseStream();
                 using (var responseReader = new StreamReader(responseStream))
                 {
-                    var filenames = responseReader.ReadLine();
-                    while (filenames != null)
+                    var filename = responseReader.ReadLine();
+                    while (filename != null)
                     {
                         // Entries without a dot are skipped, so subfolders and files with no
                         // extension are never returned.
-                        if (filenames != string.Empty && filenames.Contains("."))
+                        if (filename != string.Empty && filename.Contains("."))
                         {
-                            files.Add(filenames);
+                            files.Add(filename);
                         }
-                        filenames = responseReader.ReadLine();
+                        filename = responseReader.ReadLine();
                     }
                     responseReader.Close();
                 }
