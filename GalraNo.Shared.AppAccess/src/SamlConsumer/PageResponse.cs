@@ -103,25 +103,25 @@ namespace GalraNo.Shared.AppAccess.SamlConsumer
 
             // Both values are expected to be URL-encoded Base64 of UTF-8 XML; bad input throws
             // here.
-            string str1 = HttpUtility.UrlDecode(SAMLRequestEncodedString);
-            byte[] decbuff = Convert.FromBase64String(str1);
-            string str2 = (new UTF8Encoding(false)).GetString(decbuff);
-            _SAMLRequest = XDocument.Parse(str2);
+            string samlRequestBase64 = HttpUtility.UrlDecode(SAMLRequestEncodedString);
+            byte[] decbuff = Convert.FromBase64String(samlRequestBase64);
+            string samlRequestXml = (new UTF8Encoding(false)).GetString(decbuff);
+            _SAMLRequest = XDocument.Parse(samlRequestXml);
             _SAMLRequest = AddAssertionData(_SAMLRequest, assertions);
 
-            string str3 = HttpUtility.UrlDecode(RelayStateEncodedString);
-            byte[] decbuff2 = Convert.FromBase64String(str3);
+            string relayStateBase64 = HttpUtility.UrlDecode(RelayStateEncodedString);
+            byte[] decbuff2 = Convert.FromBase64String(relayStateBase64);
             RelayStateEncodedString = (new UTF8Encoding(false)).GetString(decbuff2);
             _RelayState = XDocument.Parse(RelayStateEncodedString);
 
             byte[] encbuff = System.Text.Encoding.UTF8.GetBytes(_SAMLRequest.ToString());
-            string str4 = Convert.ToBase64String(encbuff);
-            string encodedSAMLRequest = HttpUtility.UrlEncode(str4);
+            string base64 = Convert.ToBase64String(encbuff);
+            string encodedSAMLRequest = HttpUtility.UrlEncode(base64);
 
             // Only the text of the relay state's root element is encoded again, not its XML.
             byte[] encbuff2 = System.Text.Encoding.UTF8.GetBytes(_RelayState.Root.Value);
-            str4 = Convert.ToBase64String(encbuff2);
-            string encodedRelayState = HttpUtility.UrlEncode(str4);
+            base64 = Convert.ToBase64String(encbuff2);
+            string encodedRelayState = HttpUtility.UrlEncode(base64);
 
             return string.Format("SAMLRequest={0}&RelayState={1}", encodedSAMLRequest, encodedRelayState);
         }
