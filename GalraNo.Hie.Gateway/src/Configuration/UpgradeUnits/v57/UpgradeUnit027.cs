@@ -38,12 +38,12 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
             {
                 var node = nodes[i];
                 // The path starts with .//, so it searches only within this Security node.
-                var temp = node.XPathSelectElement(".//CertificatePath");
+                var certPathElement = node.XPathSelectElement(".//CertificatePath");
 
-                if (temp != null)
+                if (certPathElement != null)
                 {
                     string certName = null;
-                    var certPath = temp.Value;
+                    var certPath = certPathElement.Value;
                     if (File.Exists(certPath))
                     {
                         var localRhioCertificate = new X509Certificate2(certPath);
@@ -96,7 +96,7 @@ namespace GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57
                     }
                     else
                     {
-                        temp.ReplaceWith(new XElement("CertificateName", certName));
+                        certPathElement.ReplaceWith(new XElement("CertificateName", certName));
                     }
                 }
             }
