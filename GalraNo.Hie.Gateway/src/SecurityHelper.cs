@@ -17,33 +17,33 @@ namespace GalraNo.Hie.Gateway
         {
             // An empty string is returned when the security configuration is null or the requested
             // detail is not handled by this switch.
-            string isSentCertSetting = string.Empty;
+            string certSetting = string.Empty;
 
             if (security != null)
             {
                 switch (certificateDetail)
                 {
                     case CertificateDetail.PrivateLocalThumbPrint:
-                        isSentCertSetting = security.CertificateThumbPrint;
+                        certSetting = security.CertificateThumbPrint;
                         break;
                     case CertificateDetail.CertificateName:
-                        isSentCertSetting = security.CertificateName;
+                        certSetting = security.CertificateName;
                         break;
                     case CertificateDetail.Issuername:
                         // These three cases read RemoteCertificateDetails, which must be
                         // configured whenever these details are requested.
-                        isSentCertSetting = security.RemoteCertificateDetails.IssuerName;
+                        certSetting = security.RemoteCertificateDetails.IssuerName;
                         break;
                     case CertificateDetail.ThumbPrint:
-                        isSentCertSetting = security.RemoteCertificateDetails.Thumprint;
+                        certSetting = security.RemoteCertificateDetails.Thumprint;
                         break;
                     case CertificateDetail.RemoteCertificateName:
-                        isSentCertSetting = security.RemoteCertificateDetails.TargetCn;
+                        certSetting = security.RemoteCertificateDetails.TargetCn;
                         break;
                 }
             }
             
-            return isSentCertSetting;
+            return certSetting;
         }
 
         /// <summary>
