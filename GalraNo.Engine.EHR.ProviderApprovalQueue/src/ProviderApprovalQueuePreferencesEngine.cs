@@ -782,12 +782,12 @@ namespace GalraNo.Engine.EHR.ProviderApprovalQueue
         /// <summary>
         /// Checks if a user has a permission.
         /// </summary>
-        private bool HasPermission(int permPos, int hasPermission)
+        private bool HasPermission(int permPos, int requiredPermission)
         {
-            // The 'S' permission value is a bitmask, and every bit in hasPermission must be
+            // The 'S' permission value is a bitmask, and every bit in requiredPermission must be
             // present for this to return true.
             int perm = SecurityHelper.GetPermission(permPos, 'S');
-            return (perm & hasPermission) == hasPermission;
+            return (perm & requiredPermission) == requiredPermission;
         }
     }
 }
