@@ -182,7 +182,7 @@ Friend Class frmAllergy
 		Dim KeyAscii As Short
 		
 		KeyAscii = Asc(eventArgs.KeyChar)
-		If KeyAscii = 13 Then
+		If KeyAscii = System.Windows.Forms.Keys.Return Then
 			Select Case Me.ActiveControl.Name
 				Case "cboType", "txtName"
 					If cmdSearch.Enabled Then cmdSearch_Click(cmdSearch, New System.EventArgs())

@@ -617,7 +617,7 @@ L0:
 		
 		Private Sub frmDiagnosis_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
 			Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-			If KeyAscii = 13 Then
+			If KeyAscii = System.Windows.Forms.Keys.Return Then
 				Select Case Me.ActiveControl.Name
 					Case "txtDescr", "txtCode", "cboLibrary", "optICD9", "optDxCode"
 						If cmdSearch.Enabled = True Then cmdSearch_Click(cmdSearch, New System.EventArgs())

@@ -544,7 +544,7 @@ EventExit:
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
-        If KeyCode = 46 And Me.ActiveControl.Name = "lvwSelItems" Then _
+        If KeyCode = System.Windows.Forms.Keys.Delete And Me.ActiveControl.Name = "lvwSelItems" Then _
             Call cmdFromSelected_Click(cmdFromSelected, New System.EventArgs())
     End Sub
     Private Sub lvwItems_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lvwItems.DoubleClick

@@ -460,7 +460,7 @@ NormalExit:
 			
 			Private Sub frmLabs_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 				Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-				If KeyAscii = 13 Then
+				If KeyAscii = System.Windows.Forms.Keys.Return Then
 					Select Case Me.ActiveControl.Name
 						Case "txtName"
 							If cmdSearch.Enabled Then cmdSearch_Click(cmdSearch, New System.EventArgs())
@@ -481,7 +481,7 @@ NormalExit:
 			Private Sub frmLabs_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 				Dim KeyCode As Short = eventArgs.KeyCode
 				Dim Shift As Short = eventArgs.KeyData \ &H10000
-				If KeyCode = 46 And Me.ActiveControl.Name = "lvwSelItems" Then
+				If KeyCode = System.Windows.Forms.Keys.Delete And Me.ActiveControl.Name = "lvwSelItems" Then
 					'Del. Key remove selected items
 					cmdFromSelected_Click(cmdFromSelected, New System.EventArgs())
 				End If

@@ -490,7 +490,7 @@ FetchDataExit:
     Private Sub frmLocations_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Return Then
             Select Case Me.ActiveControl.Name
                 Case "txtName", "txtAddr", "txtCity", "txtState", "txtZip"
                     If cmdSearch.Enabled = True Then cmdSearch_Click(cmdSearch, New System.EventArgs())

@@ -750,7 +750,7 @@ EndLabel:
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Return Then
             Select Case Me.ActiveControl.Name
                 Case "cboDEA", "cboDEAGrp", "txtName"
                     If Me.cmdSearch.Enabled Then

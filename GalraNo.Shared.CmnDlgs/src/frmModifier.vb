@@ -630,7 +630,7 @@ CleanUp:
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         Dim sCtl As String
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Return Then
             sCtl = Me.ActiveControl.Name
 
             If sCtl = "txtDescr" Then

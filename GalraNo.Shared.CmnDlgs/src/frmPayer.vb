@@ -161,7 +161,7 @@ Friend Class frmPayer
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
         'del to remove
-        If (KeyCode = 46) And Me.ActiveControl.Name = "lvwSelItems" Then
+        If (KeyCode = System.Windows.Forms.Keys.Delete) And Me.ActiveControl.Name = "lvwSelItems" Then
             cmdFromSelected_Click(cmdFromSelected, New System.EventArgs())
         End If
     End Sub
@@ -465,7 +465,7 @@ EndOfFunc:
     Private Sub frmPayer_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Return Then
 
             'prevent enter beep on most
             Select Case Me.ActiveControl.Name

@@ -275,7 +275,7 @@ Friend Class frmProvider
     Private Sub frmProvider_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then 'Enter key
+        If KeyAscii = System.Windows.Forms.Keys.Return Then 'Enter key
             Select Case Me.ActiveControl.Name
                 Case "txtLName", "txtFName", "chkReferring", "chkRendering", "txtSpec", "cboEnterpr", "cboPract", "cboLocation", "txtDesc", "chkExcludeExisting"
                     If (cmdSearch.Enabled) Then cmdSearch_Click(cmdSearch, New System.EventArgs())
@@ -312,7 +312,7 @@ Friend Class frmProvider
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
 
-        If KeyCode = 46 And Me.ActiveControl.Name = "lvwSelItems" Then
+        If KeyCode = System.Windows.Forms.Keys.Delete And Me.ActiveControl.Name = "lvwSelItems" Then
             cmdFromSelected_Click(cmdFromSelected, New System.EventArgs())
         End If
     End Sub

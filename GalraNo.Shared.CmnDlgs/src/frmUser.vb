@@ -993,7 +993,7 @@ ErrHnd:
     Private Sub frmUser_KeyDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As Short = eventArgs.KeyCode
         Dim Shift As Short = eventArgs.KeyData \ &H10000
-        If KeyCode = 46 And Me.ActiveControl.Name = "lvwSelItems" Then
+        If KeyCode = System.Windows.Forms.Keys.Delete And Me.ActiveControl.Name = "lvwSelItems" Then
             cmdFromSelected_Click(cmdFromSelected, New System.EventArgs())
         End If
     End Sub
