@@ -121,7 +121,7 @@ Partial Friend Class frmAMIns
 
     Private Sub cboSigSource_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboSigSource.KeyDownEvent
         ' 40 is the Down arrow key code.
-        If eventArgs.KeyCode = 40 Then
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
             mcEventSettings.UseObject(cboSigSource, EventAction.ngEADownArrowCombo)
         End If
     End Sub
@@ -147,7 +147,7 @@ Partial Friend Class frmAMIns
     End Sub
 
     Private Sub cboState_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
-        If eventArgs.KeyCode = 40 Then
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then
             mcEventSettings.UseObject(cboState, EventAction.ngEADownArrowCombo)
         End If
     End Sub

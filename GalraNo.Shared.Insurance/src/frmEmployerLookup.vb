@@ -783,7 +783,7 @@ Friend Class frmEmployerLookup
 
         If cmdFind.Visible Then
             ' 13 is Enter. Find runs only while the Find button is visible.
-            If KeyAscii = 13 Then
+            If KeyAscii = System.Windows.Forms.Keys.Return Then
                 cmdFind_Click(cmdFind, New System.EventArgs())
             End If
         End If

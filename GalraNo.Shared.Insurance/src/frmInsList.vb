@@ -417,7 +417,7 @@ Friend Class frmInsList
 		If Not mcSecurity.CheckModuleDeleteAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 		
 		' 46 is the Delete key code.
-		If mclstRelations.ListIndex > -1 And KeyCode = 46 Then
+		If mclstRelations.ListIndex > -1 And KeyCode = System.Windows.Forms.Keys.Delete Then
 			Select Case meInsList
 				Case ZENREROInsurance.InsurancePersonEmployer.ngInsurancePersonEmployerModePerson
 					SQL(SQLCallTypes.ngRemovePersonPayer)
@@ -434,7 +434,7 @@ Friend Class frmInsList
         If Not mcSecurity.CheckModuleUpdateAccess(PermPosModule.ngInsListingSecure) Then Exit Sub
 
 		' 13 is Enter, and it opens only plan rows at level 1.
-		If KeyAscii = 13 Then
+		If KeyAscii = System.Windows.Forms.Keys.Return Then
 			With mclstRelations
 				If .ListIndex <> - 1 Then
 					If .ItemLevel(.ListIndex) = 1 Then
