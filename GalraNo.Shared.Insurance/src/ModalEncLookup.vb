@@ -1665,8 +1665,8 @@ Partial Public Class ModalEncLookup
 
                         ' remove a trailing " AND " left by the last operation
                         sConditional = sConditional & " AND " & SearchParse.MMParse(CStr(mvDestData(0)(iLooper)), CStr(mvDestData(1)(iLooper)))
-                        If UCase(CStr(sConditional).Substring(CStr(sConditional).Length - 5)) = " AND " Then
-                            sConditional = CStr(sConditional).Substring(0, CStr(sConditional).Length - 5)
+                        If UCase(sConditional.Substring(sConditional.Length - 5)) = " AND " Then
+                            sConditional = sConditional.Substring(0, sConditional.Length - 5)
                         End If
                     End If
                 Next iLooper
