@@ -1868,12 +1868,10 @@ PROC_ERR:
     ''' Always returns False on this form.
     ''' </summary>
     Public Function CCOWDirtyFlag() As Boolean
-        Dim sRetVal As Boolean = False
-        Return sRetVal
+        Return False
     End Function
     Public Function CCOWDefinedMessage() As String
-        Dim sRetVal As String = Nothing
-        Return sRetVal
+        Return Nothing
     End Function
     Public Sub MMCallMCEligRef(ByRef sPayerID As String, ByRef sPersonID As String, ByRef sMode As String, ByRef sRelationPersonID As String, ByRef sPriorTransID As String, ByRef sPersonPayerID As String)
         On Error GoTo PROC_ERR
