@@ -263,8 +263,7 @@ Partial Public Class MITAREXComboEx
 	''' <remarks></remarks>
 	Public Property AddSelectedItemTextToCombo() As Boolean
 		Get
-			Dim b As Boolean = mbAddSelected
-			Return b
+			Return mbAddSelected
 		End Get
 		Set(ByVal value As Boolean)
 			mbAddSelected = value
@@ -523,8 +522,7 @@ Partial Public Class MITAREXComboEx
 
 	Public Property GrandeItemList() As Boolean
 		Get
-			Dim b As Boolean = mbGrandeCboList
-			Return b
+			Return mbGrandeCboList
 		End Get
 		Set(ByVal value As Boolean)
 			mbGrandeCboList = value
