@@ -88,8 +88,7 @@ namespace GalraNo.EMR.ExternalReferences.LDMNet
             // Each match takes a closing ';' but only looks ahead at any other character after the
             // entity, so back-to-back entities are each scanned. "<br>" is
             // then turned into "<br/>" so it parses as a closed element.
-            string r = amps.Replace(xml, callback).Replace("<br>", "<br/>");
-            return r;
+            return amps.Replace(xml, callback).Replace("<br>", "<br/>");
         }
 
         public static string FixEntity(Match m)
