@@ -3082,9 +3082,9 @@ Partial Public Class MITAREXSpread
 
             Dim clr As Color = spreadCtl.ActiveSheet.DefaultStyle.BackColor
             If Row >= 0 And Col >= 0 Then
-                Dim iKey As String = GetRowColKey(Row, Col)
-                If (mshCellBackColors.ContainsKey(iKey)) Then
-                    clr = CType(mshCellBackColors(iKey), Color)
+                Dim sKey As String = GetRowColKey(Row, Col)
+                If (mshCellBackColors.ContainsKey(sKey)) Then
+                    clr = CType(mshCellBackColors(sKey), Color)
                 End If
             End If
             Return clr
