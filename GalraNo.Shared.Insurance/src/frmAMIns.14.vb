@@ -118,7 +118,7 @@ Partial Friend Class frmAMIns
 	
 	Private Function ValidateData(ByRef bFlag As Boolean) As Boolean
         Dim iValidateFields As Short
-        Dim iResult As Boolean
+        Dim bResult As Boolean
         Dim objControls() As Object
         Dim objCaptions() As Object
         Dim bRequirePat As Boolean
@@ -141,7 +141,7 @@ Partial Friend Class frmAMIns
 		' Returns True without running ValidateForm only when nothing is required and the plan
 		' name is not blank.
 		If (Not mbReqPolNbr) And (Not mbReqPatPolNbr) And (Not mbReqGrpNbr) And (Not bRequirePat) And (Trim(txtPlanName.Text) <> vbNullString) Then
-			iResult = True
+			bResult = True
 		Else
 			If Not mbReqPolNbr Then
 				' Slot 2 holds the policy number when it is required; otherwise the group number
@@ -187,11 +187,11 @@ Partial Friend Class frmAMIns
 				objCaptions(5) = lblOverridePolNbr
 			End If
 			
-			iResult = mcMisc.ValidateForm(objControls, objCaptions, bFlag)
+			bResult = mcMisc.ValidateForm(objControls, objCaptions, bFlag)
 			Array.Clear(objControls, 0, objControls.Length)
 			Array.Clear(objCaptions, 0, objCaptions.Length)
 		End If
-		ValidateData = iResult
+		ValidateData = bResult
 	End Function
 	
 	Private Sub SetReqFormatData()
