@@ -551,16 +551,16 @@ namespace Galrano.Rosetta.ImmunizationService
 
 		private string ParseCVXcode(IMessageElement codeGroup)
 		{
-			string isCVXCode = codeGroup.GetElementAt("NZCode").Value;
-			if (isCVXCode == "CVX")
+			string codeSystem = codeGroup.GetElementAt("NZCode").Value;
+			if (codeSystem == "CVX")
 				return codeGroup.GetElementAt("Code").Value;
 
 			return string.Empty;
 		}
 		private string ParseCPT4code(IMessageElement codeGroup)
 		{
-			string isCPT4Code = codeGroup.GetElementAt("AltNZCode").Value;
-			if (isCPT4Code == "CPT")
+			string altCodeSystem = codeGroup.GetElementAt("AltNZCode").Value;
+			if (altCodeSystem == "CPT")
 				return codeGroup.GetElementAt("AltId").Value;
 			else
 				return string.Empty;
