@@ -119,7 +119,7 @@ Partial Friend Class frmAMIns
             End If
 
             'save the name of the payer for the create event
-            msPayerName = CStr(txtPlanName.Text)
+            msPayerName = txtPlanName.Text
             ' This must stay after txtPlanName.Text is read above, because
             ' ReleaseControlsFromMemory disposes txtPlanName.
             ReleaseControlsFromMemory()
