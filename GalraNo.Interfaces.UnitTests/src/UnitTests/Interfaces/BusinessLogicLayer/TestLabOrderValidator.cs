@@ -76,12 +76,11 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
 			Guid personId = DBHelpers.AddPatient( agentInfo, Helpers.LastName, "Mismatch_Patient", false );
 			iRem.SetNodeValue( "/iREM/demographics/patientInfo/ids/ngPersonID", personId.ToString() );
 
-			// Despite the name, this list holds labOrder nodes, not encounters.
-			EZNodeList encNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
-			encNodes[0].SetNodeValue( "orderNumber", orderId.ToString() );
+			EZNodeList orderNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
+			orderNodes[0].SetNodeValue( "orderNumber", orderId.ToString() );
 			// With a placer number present and no cross reference, there is no filler number to
 			// check, hence false below.
-			encNodes[0].SetNodeValue( "placerOrderNum", "NGUTTest" );
+			orderNodes[0].SetNodeValue( "placerOrderNum", "NGUTTest" );
 
 			try
 			{
@@ -106,8 +105,8 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
 			Guid personId = DBHelpers.AddPatient( agentInfo, Helpers.LastName, "Mismatch_Patient", false );
 			iRem.SetNodeValue( "/iREM/demographics/patientInfo/ids/ngPersonID", personId.ToString() );
 
-			EZNodeList encNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
-			encNodes[0].SetNodeValue( "placerOrderNum", "NGUTTest" );
+			EZNodeList orderNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
+			orderNodes[0].SetNodeValue( "placerOrderNum", "NGUTTest" );
 
 
 			LabOrderValidator.Validate( iRem, agentInfo );
@@ -118,12 +117,12 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.BusinessLogicLayer
 		public void TestLabResults_PlacerNum_Test_OrderMismatch__Throws_HoldingTank_Exception()
 		{
 			Guid orderId = SetupOrderIrem( "Right_Patient" );
-			EZNodeList encNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
-			encNodes[0].SetNodeValue( "orderNumber", orderId.ToString() );
+			EZNodeList orderNodes = iRem.GetNodes( "/iREM/encounters/encounter/labs/labOrder" );
+			orderNodes[0].SetNodeValue( "orderNumber", orderId.ToString() );
 
 			// The ordered test id is set to the order id, which is not a test on that order, so
 			// the panel fails to match.
-			encNodes[0].GetNode( "panels/panel" ).SetNodeValue( "galraNoTestId/orderedTestId", orderId.ToString() );
+			orderNodes[0].GetNode( "panels/panel" ).SetNodeValue( "galraNoTestId/orderedTestId", orderId.ToString() );
 
 
 			LabOrderValidator.Validate( iRem, agentInfo );
