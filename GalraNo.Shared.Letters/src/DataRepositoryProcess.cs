@@ -81,9 +81,9 @@ namespace GalraNo.Shared.Letters
             bool _IsAliasError = false;
 
             int _TokenFieldCount = 0;
-            int _PrevQueryNbr    = 0;
+            int _NextQueryNbr    = 0;
             int _QueryNbr        = 0;
-            int _PrevGroup       = 0;
+            int _NextGroup       = 0;
             int _GroupNumber     = 0;
             int _ProcessGroup    = 0;
             int _GroupFields     = 0;
@@ -314,18 +314,18 @@ namespace GalraNo.Shared.Letters
                         _GroupFields++;
                     } // For
 
-                    // Despite the name, this points at the next query, or at the current one when
+                    // This points at the next query, or at the current one when
                     // it is the last. A query's SQL is queued only when the next row has a
                     // different query number or group, so each query's SQL runs once even when it
                     // serves several fields.
-                    _PrevQueryNbr  = _QFld < _SQLQueries.Count - 1 ? _QFld + 1 : _QFld;
-                    QueryModel _PrevQuery = _SQLQueries[_PrevQueryNbr];
+                    _NextQueryNbr  = _QFld < _SQLQueries.Count - 1 ? _QFld + 1 : _QFld;
+                    QueryModel _NextQuery = _SQLQueries[_NextQueryNbr];
                     _QueryNbr      = Convert.ToInt32(_Query.query_number);
-                    _PrevQueryNbr  = Convert.ToInt32(_PrevQuery.query_number);
+                    _NextQueryNbr  = Convert.ToInt32(_NextQuery.query_number);
                     _GroupNumber   = Convert.ToInt32(_Query.process_group);
-                    _PrevGroup     = Convert.ToInt32(_PrevQuery.process_group);
+                    _NextGroup     = Convert.ToInt32(_NextQuery.process_group);
 
-                    if (_QueryNbr != _PrevQueryNbr || _GroupNumber != _PrevGroup || _QFld == _SQLQueries.Count - 1 )
+                    if (_QueryNbr != _NextQueryNbr || _GroupNumber != _NextGroup || _QFld == _SQLQueries.Count - 1 )
                     {
                         _SB.Add(_Query.sql);
                     }
@@ -333,7 +333,7 @@ namespace GalraNo.Shared.Letters
                     // A group is flushed when the next row starts a new process group. All aliases
                     // and columns gathered for the group are substituted into every queued
                     // statement, and then the accumulators are reset.
-                    if (_GroupNumber != _PrevGroup || _QFld == _SQLQueries.Count - 1)
+                    if (_GroupNumber != _NextGroup || _QFld == _SQLQueries.Count - 1)
                     {
                         for (_Seek = 0; _Seek < _SB.Count; _Seek++)
                         {
