@@ -60,7 +60,7 @@ Public Class ZENREROInsurance
     ' Open Relations tab
     Public Enum RelationsColumns
         ''' <summary>
-        ''' These start at 1. mbOpenTab stays 0, which is no member here, unless OpenTab is set. It
+        ''' These start at 1. meOpenTab stays 0, which is no member here, unless OpenTab is set. It
         ''' is handed to the form only in Modify mode.
         ''' </summary>
         ngPolicyNbr = 1
@@ -71,13 +71,13 @@ Public Class ZENREROInsurance
         ngRefer = 6
         ngElig = 7
     End Enum
-    Private mbOpenTab As RelationsColumns
+    Private meOpenTab As RelationsColumns
 #End Region
 
 #Region "Public Properties"
     Public WriteOnly Property OpenTab() As RelationsColumns
         Set(ByVal Value As RelationsColumns)
-            mbOpenTab = Value
+            meOpenTab = Value
         End Set
     End Property
     ''' <summary>
@@ -678,7 +678,7 @@ ProcError:
                     .COB = msCOB
                     .EncounterOpenInsurance = mbEncounterOpenIns
                     .CalledFromEncounterPayer = mbCalledFromEncounterPayer
-                    .OpenTab = mbOpenTab
+                    .OpenTab = meOpenTab
                     .Go()
                     If Not msPayerName = .PayerName Then
                         msPayerName = .PayerName

@@ -24,10 +24,10 @@ Partial Friend Class frmAMIns
 #Region "Methods"
     Public Property OpenTab() As RelationsColumns
         Get
-            OpenTab = mbOpenTab
+            OpenTab = meOpenTab
         End Get
         Set(ByVal value As RelationsColumns)
-            mbOpenTab = value
+            meOpenTab = value
         End Set
     End Property
     ''' <summary>

@@ -153,11 +153,7 @@ Partial Friend Class frmAMIns
 	Dim mbImageDirty As Boolean
 
 	Dim mbCalledFromEncounterPayer As Boolean
-	''' <summary>
-	''' Despite the mb prefix, this holds a RelationsColumns value, not a Boolean. Treat it by its
-	''' declared type.
-	''' </summary>
-	Dim mbOpenTab As RelationsColumns
+	Dim meOpenTab As RelationsColumns
 
 	''' <summary>
 	''' The "A" alias binds the ANSI export, so the path comes back as single-byte characters. The
