@@ -296,17 +296,17 @@ Partial Friend Class frmAMIns
 	End Sub
 
 	Private Sub cmdDrill_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDrill.ClickEvent
-		Dim msEmpStat As Integer
+		Dim iEmpStat As Integer
 		If chkEmployer.CheckState = System.Windows.Forms.CheckState.Checked Then
 			' The Using block disposes the lookup form, even after it has been closed below.
 			Using frmEmployerLookup As frmEmployerLookup = New frmEmployerLookup(mcMisc, mcODBC, mcEventSettings, mcPlaybook, mcSecurity, mcLicense, mcSigEvents)
 				With frmEmployerLookup
 					.Mode = GalraNo.Epm.Components.Misc.EmployerLookupSearchMode.ngEmployerLookupSearchLookup
 					.Go()
-					msEmpStat = .EmployerStatus
+					iEmpStat = .EmployerStatus
 					' Only status 3011 takes the chosen employer. Any other status keeps the
 					' previous ID and name.
-					If msEmpStat = 3011 Then
+					If iEmpStat = 3011 Then
 						msEmpID = .EmployerID
 						msEmpName = .EmployerName
 						lblEmployer.Text = msEmpName
