@@ -144,10 +144,10 @@ Friend Partial Class frmEligibilityBenefitInfo
 
 	Public Property EncounterMode() As Boolean
 		Get
-			Return msEncounterMode
+			Return mbEncounterMode
 		End Get
 		Set(ByVal Value As Boolean)
-			msEncounterMode = Value
+			mbEncounterMode = Value
 		End Set
 	End Property
 

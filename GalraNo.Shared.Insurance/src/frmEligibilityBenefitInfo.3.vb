@@ -144,7 +144,7 @@ Partial Friend Class frmEligibilityBenefitInfo
         If lRows > 0 Then
             ' DBLoadArray results are read 1-based here, so (1, 1) is the first column of the
             ' first row.
-            If Trim(aQuery(1, 1)) <> String.Empty And msEncounterMode And mbPatResponsibiltyEnabled Then
+            If Trim(aQuery(1, 1)) <> String.Empty And mbEncounterMode And mbPatResponsibiltyEnabled Then
 
                 If (msBenefitInfoID <> String.Empty) And msBenefitInfo = "Y" Then
                     With mcTrans
@@ -270,7 +270,7 @@ Partial Friend Class frmEligibilityBenefitInfo
         ' Once a new or non-encounter record is edited in open mode, the encounter group
         ' appears. This only happens when encounter mode and patient responsibility are both
         ' on.
-        If msEncounterMode Then
+        If mbEncounterMode Then
             If msBenefitInfo <> "Y" And mbPatResponsibiltyEnabled = True Then
                 If meMode = InsListMode.ngModeOpen Then
                     grpEncBenefitInfo.Visible = True

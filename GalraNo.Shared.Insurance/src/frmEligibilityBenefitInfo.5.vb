@@ -46,7 +46,7 @@ Partial Friend Class frmEligibilityBenefitInfo
             ' The prompt appears only when the display preference is Y, no encounter is linked,
             ' encounter mode is on and the loaded new_benefit value is not Y. Returning here keeps
             ' the form open with mbDirty still set.
-            If sCodeDesc = "Y" And msEncounterID = String.Empty And msEncounterMode = True And Not msBenefitInfo = "Y" Then
+            If sCodeDesc = "Y" And msEncounterID = String.Empty And mbEncounterMode = True And Not msBenefitInfo = "Y" Then
                 vbAccept = mcMisc.ShowMessageBox("You must create a new Eligibility & Benefit Info form that can be associated to an encounter", MsgBoxStyle.Information, "GalraNo")
                 If vbAccept = MsgBoxResult.Ok Then
                     grpEncBenefitInfo.Visible = True

@@ -56,7 +56,7 @@ Friend Partial Class frmEligibilityBenefitInfo
     Private mRow As Integer
     Private msEncounterID As String
     Private msBenefitInfo As String
-    Private msEncounterMode As Boolean
+    Private mbEncounterMode As Boolean
     Private mbPatResponsibiltyEnabled As Boolean
 
     <System.Diagnostics.DebuggerNonUserCode()> _

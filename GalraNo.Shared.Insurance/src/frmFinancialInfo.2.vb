@@ -120,10 +120,10 @@ Partial Friend Class frmFinancialInfo
 
     Public Property EncounterMode() As Boolean
         Get
-            Return msEncounterMode
+            Return mbEncounterMode
         End Get
         Set(ByVal Value As Boolean)
-            msEncounterMode = Value
+            mbEncounterMode = Value
         End Set
     End Property
 

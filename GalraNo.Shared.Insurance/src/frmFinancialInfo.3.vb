@@ -50,7 +50,7 @@ Inherits GalraNo.Epm.Base.NGEPMBaseForm
         If lirows > 0 Then
             ' The array is one-based; (1, 1) is payer_id of the first row. Encounter mode and
             ' patient responsibility must both be on.
-            If Not Trim(lrsrecords(1, 1)) = String.Empty And msEncounterMode = True And mbPatResponsibiltyEnabled = True Then
+            If Not Trim(lrsrecords(1, 1)) = String.Empty And mbEncounterMode = True And mbPatResponsibiltyEnabled = True Then
                 If Not msFinancialInfoID = String.Empty And msBenefitInfo = "Y" Then
                     With mcTrans
                         .Init()

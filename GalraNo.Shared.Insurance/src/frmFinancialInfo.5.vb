@@ -73,7 +73,7 @@ Partial Friend Class frmFinancialInfo
 
                 ' Updating in place is refused when the practice is encounter-driven, no encounter
                 ' is linked, the form was opened in encounter mode and this is not benefit info.
-                If sPracEncdriven = "Y" And msEncounterID = String.Empty And msEncounterMode = True And msBenefitInfo <> "Y" Then
+                If sPracEncdriven = "Y" And msEncounterID = String.Empty And mbEncounterMode = True And msBenefitInfo <> "Y" Then
                     val = mcMisc.ShowMessageBox("You must create a new Financial Information form that can be associated to an encounter", MsgBoxStyle.Information, "GalraNo")
                     ' A result of 1 is OK. The form stays open with the encounter fields shown so
                     ' an encounter can be chosen.
@@ -111,7 +111,7 @@ Partial Friend Class frmFinancialInfo
         ' Saved for FormatCell, which works on this cell rather than the spread's current one.
         mCol = col
         mRow = row
-        If (msEncounterMode = True And msBenefitInfo <> "Y") Then
+        If (mbEncounterMode = True And msBenefitInfo <> "Y") Then
             If mbPatResponsibiltyEnabled = True Then
                 If meMode = InsListMode.ngModeOpen Then
                     grpEncNumber.Visible = True

@@ -65,7 +65,7 @@ Partial Friend Class frmFinancialInfo
     'A string which will hold mbrID and grpNbr to display on frame
     Private msBenefitInfo As String
 
-    Private msEncounterMode As Boolean
+    Private mbEncounterMode As Boolean
 
     Private mbPatResponsibiltyEnabled As Boolean
 
