@@ -1615,12 +1615,11 @@ namespace GalraNo.Interfaces.UnitTest
         public void Test_CCHIT_AllergyCode_Compliance()
         {
             Helpers.SetC32Options(agentInfo);
-            // These arrays are inputs despite their names. "10011" and "1605" are internal allergy
-            // codes. expectedDisplayNameArray holds the expected UNII Code, and
-            // expectedDisplayName holds the display text.
-            string[] expectedCodeArray = { "10011", "1605" };
-            string[] expectedDisplayNameArray = { "TGD87RII2U", "362O9ITL9D" };
-            string[] expectedDisplayName = { "FIG", "ACETAMINOPHEN" };
+            // "10011" and "1605" are internal allergy codes. expectedCodes holds the expected UNII
+            // Code, and expectedDisplayNames holds the display text.
+            string[] allergyCodes = { "10011", "1605" };
+            string[] expectedCodes = { "TGD87RII2U", "362O9ITL9D" };
+            string[] expectedDisplayNames = { "FIG", "ACETAMINOPHEN" };
             // Sets the Code_Set_For_Allergy_Ingredient option to the allergy ingredient Code
             // in the agent configuration
             agentInfo.Options["Code_Set_For_Allergy_Ingredient"] = new NGValue("2.16.840.1.113883.4.9");
@@ -1629,15 +1628,15 @@ namespace GalraNo.Interfaces.UnitTest
             // Calls FindCodingSystemCode to get the Coding System Codes 
             // associated with this Code and Code Set
             CodingSystemCode codingSystemCode;
-            for (int i = 0; i < expectedCodeArray.Length; i++)
+            for (int i = 0; i < allergyCodes.Length; i++)
             {
                 codingSystemCode = agentInfo.CrossReferenceManager.FindCodingSystemCode(
-                    new NGValue(expectedCodeArray[i]),
+                    new NGValue(allergyCodes[i]),
                     CrossReferenceManager.CrossReferenceType.AllergyCode, true);
                 // Checks the Code
-                Assert.AreEqual(expectedDisplayNameArray[i], codingSystemCode.Code);
+                Assert.AreEqual(expectedCodes[i], codingSystemCode.Code);
                 // Checks the Display Name
-                Assert.AreEqual(expectedDisplayName[i], codingSystemCode.DisplayName);
+                Assert.AreEqual(expectedDisplayNames[i], codingSystemCode.DisplayName);
                 // Checks the Code Set
                 Assert.AreEqual("2.16.840.1.113883.4.9", codingSystemCode.CodingSystem.Identifier);
                 // Checks the Code Set Name
@@ -1646,12 +1645,12 @@ namespace GalraNo.Interfaces.UnitTest
 
             //According to USHIK IP specification, only the 2 codes above follow the rule,
             //all the remainder codes should not be supported
-            expectedCodeArray = new string[]{"10010", "4015" };
+            allergyCodes = new string[]{"10010", "4015" };
 
-            for (int i = 0; i < expectedCodeArray.Length; i++)
+            for (int i = 0; i < allergyCodes.Length; i++)
             {
                 codingSystemCode = agentInfo.CrossReferenceManager.FindCodingSystemCode(
-                    new NGValue(expectedCodeArray[i]),
+                    new NGValue(allergyCodes[i]),
                     CrossReferenceManager.CrossReferenceType.AllergyCode, true);
                 // Checks the Code
                 Assert.IsTrue(codingSystemCode.Code == null);
