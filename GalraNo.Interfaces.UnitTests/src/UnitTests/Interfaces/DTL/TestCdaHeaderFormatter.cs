@@ -193,9 +193,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestThatIfPatientDeclinedToSpecifyLanguage_LanguageCodeNodeIsASKU()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = DBHelpers.GetMstrListsID("language", "Declined to specify");
+            var declinedToSpecifyLanguageID = DBHelpers.GetMstrListsID("language", "Declined to specify");
             var ethnicity = new EZiREM(agentInfo);
-            ethnicity.LoadXml($"<iREM><demographics><patientInfo><languageID>{declinedToSpecifyEthnicityID}</languageID></patientInfo></demographics></iREM>");
+            ethnicity.LoadXml($"<iREM><demographics><patientInfo><languageID>{declinedToSpecifyLanguageID}</languageID></patientInfo></demographics></iREM>");
             cdaHeaderFormatterTest.SetIrem(ethnicity);
 
             var patientNode = new EZDom();
@@ -235,11 +235,10 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestThatIfEtthnicityIsGuidDotEmpty_EthnicityCodeNodeIsUNK()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = Guid.Empty;
+            var emptyEthnicityID = Guid.Empty;
             var ethnicity = new EZiREM(agentInfo);
-            // Guid.Empty is expected to map to UNK, not ASKU, even though the variable name
-            // suggests otherwise.
-            ethnicity.LoadXml($"<iREM><demographics><patientInfo><ethnicityID>{declinedToSpecifyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
+            // Guid.Empty is expected to map to UNK, not ASKU.
+            ethnicity.LoadXml($"<iREM><demographics><patientInfo><ethnicityID>{emptyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
             cdaHeaderFormatterTest.SetIrem(ethnicity);
 
             var patientNode = new EZDom();
@@ -258,11 +257,11 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestSetDocumentId_FindsExternalIDActivePractice_NoException()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = Guid.Empty;
+            var emptyEthnicityID = Guid.Empty;
             var ethnicity = new EZiREM(agentInfo);
             // The practice is active and its id carries an externalID attribute, so SetDocumentID
             // should complete without throwing. The test passes only if no exception is raised.
-            ethnicity.LoadXml($"<iREM><header><practices><practice active='Y'><id externalID='1234'>5</id></practice></practices></header><demographics><patientInfo><ethnicityID>{declinedToSpecifyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
+            ethnicity.LoadXml($"<iREM><header><practices><practice active='Y'><id externalID='1234'>5</id></practice></practices></header><demographics><patientInfo><ethnicityID>{emptyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
             var ccd = new EZDom();
             ccd.LoadXml("<patient></patient>");
             //Act
@@ -274,9 +273,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestSetDocumentId_DoesntFindExternalIDInactivePractice_Exception()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = Guid.Empty;
+            var emptyEthnicityID = Guid.Empty;
             var ethnicity = new EZiREM(agentInfo);
-            ethnicity.LoadXml($"<iREM><header><practices><practice active='N'><id externalID='1234'>5</id><name>TestName</name></practice></practices></header><demographics><patientInfo><ethnicityID>{declinedToSpecifyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
+            ethnicity.LoadXml($"<iREM><header><practices><practice active='N'><id externalID='1234'>5</id><name>TestName</name></practice></practices></header><demographics><patientInfo><ethnicityID>{emptyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
             var ccd = new EZDom();
             ccd.LoadXml("<patient></patient>");
             //Act
@@ -288,9 +287,9 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestSetDocumentId_DoesntFindExternalIDInactivePracticeWithNoName_Exception()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = Guid.Empty;
+            var emptyEthnicityID = Guid.Empty;
             var ethnicity = new EZiREM(agentInfo);
-            ethnicity.LoadXml($"<iREM><header><practices><practice active='N'><id externalID='1234'>5</id></practice></practices></header><demographics><patientInfo><ethnicityID>{declinedToSpecifyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
+            ethnicity.LoadXml($"<iREM><header><practices><practice active='N'><id externalID='1234'>5</id></practice></practices></header><demographics><patientInfo><ethnicityID>{emptyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
             var ccd = new EZDom();
             ccd.LoadXml("<patient></patient>");
             //Act
@@ -302,11 +301,11 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL
         public void TestSetDocumentId_NoExternalIDActivePractice_Exception()
         {
             //Arrange
-            var declinedToSpecifyEthnicityID = Guid.Empty;
+            var emptyEthnicityID = Guid.Empty;
             var ethnicity = new EZiREM(agentInfo);
             // The id element has no externalID attribute, which triggers the missing external ID
             // error for an active practice.
-            ethnicity.LoadXml($"<iREM><header><practices><practice active='Y'><id>5</id><name>TestName</name></practice></practices></header><demographics><patientInfo><ethnicityID>{declinedToSpecifyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
+            ethnicity.LoadXml($"<iREM><header><practices><practice active='Y'><id>5</id><name>TestName</name></practice></practices></header><demographics><patientInfo><ethnicityID>{emptyEthnicityID}</ethnicityID></patientInfo></demographics></iREM>");
             var ccd = new EZDom();
             ccd.LoadXml("<patient></patient>");
             //Act
