@@ -132,7 +132,7 @@ Partial Friend Class frmAMIns
 			If lblEncounterCopayAmt.Visible = True Then
 				' The encounter copay is required only for encounter plans with the amount shown
 				' and the exempt box unchecked.
-				If chkCopayExempt.CheckState = 0 Then
+				If chkCopayExempt.CheckState = CheckState.Unchecked Then
 					bRequirePat = RequirencounterCopay()
 				End If
 			End If

@@ -162,7 +162,7 @@ Partial Friend Class frmAMIns
         ' CheckState 1 is Checked. Exempt clears both copay amounts and the stored
         ' msEncounterCopayAmt, and sets the practice copay to 0. Unchecking does not restore any
         ' of these values.
-        If chkCopayExempt.CheckState = 1 Then
+        If chkCopayExempt.CheckState = CheckState.Checked Then
             'checked
             txtEncounterCopayAmt.Text = vbNullString
             cboEncounterCopayAmt.CtlText = vbNullString
@@ -220,7 +220,7 @@ Partial Friend Class frmAMIns
 		' While checked, the drill button and label are visible, and the label shows a prompt
 		' until an employer is chosen. Unchecking clears both the ID and the name, which drops the
 		' employer link.
-		If chkEmployer.CheckState = 1 Then
+		If chkEmployer.CheckState = CheckState.Checked Then
 			'checked
 			If cmdDrill.Visible = False Then
 				cmdDrill.Visible = True
