@@ -2028,7 +2028,7 @@ GoodExit:
         On Error Resume Next
 
         Select Case e.KeyValue
-            Case 38
+            Case Keys.Up
                 'Up
                 If pnlScrollParent.VerticalScroll.Value - scrollAmountV > pnlScrollParent.VerticalScroll.Minimum Then
                     pnlScrollParent.VerticalScroll.Value = pnlScrollParent.VerticalScroll.Value - scrollAmountV
@@ -2037,7 +2037,7 @@ GoodExit:
                     pnlScrollParent.VerticalScroll.Value = pnlScrollParent.VerticalScroll.Minimum
                     pnlScrollParent.VerticalScroll.Value = pnlScrollParent.VerticalScroll.Minimum
                 End If
-            Case 40
+            Case Keys.Down
                 'Down
                 If pnlScrollParent.VerticalScroll.Value + scrollAmountV < pnlScrollParent.VerticalScroll.Maximum Then
                     pnlScrollParent.VerticalScroll.Value = pnlScrollParent.VerticalScroll.Value + scrollAmountV
@@ -2046,7 +2046,7 @@ GoodExit:
                 Else
                     pnlScrollParent.VerticalScroll.Value = pnlScrollParent.VerticalScroll.Maximum
                 End If
-            Case 37
+            Case Keys.Left
                 'Left
                 If pnlScrollParent.HorizontalScroll.Value - scrollAmountH > pnlScrollParent.HorizontalScroll.Minimum Then
                     pnlScrollParent.HorizontalScroll.Value = pnlScrollParent.HorizontalScroll.Value - scrollAmountH
@@ -2056,7 +2056,7 @@ GoodExit:
                     pnlScrollParent.HorizontalScroll.Value = pnlScrollParent.HorizontalScroll.Minimum
                 End If
 
-            Case 39
+            Case Keys.Right
                 'Right
                 If pnlScrollParent.HorizontalScroll.Value + scrollAmountH < pnlScrollParent.HorizontalScroll.Maximum Then
                     pnlScrollParent.HorizontalScroll.Value = pnlScrollParent.HorizontalScroll.Value + scrollAmountH
