@@ -524,7 +524,7 @@ EventExit:
 	Private Sub frmLabTests_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 		Select Case KeyAscii
-			Case 13
+			Case System.Windows.Forms.Keys.Return
 				Select Case Me.ActiveControl.Name
                     Case "txtDescr", "txtKey"
                         If (Me.cmdSearch.Enabled) Then Call cmdSearch_Click(cmdSearch, New System.EventArgs())
