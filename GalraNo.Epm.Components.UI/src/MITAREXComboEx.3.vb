@@ -109,27 +109,27 @@ Partial Public Class MITAREXComboEx
             Return miListIndex
         End Get
         Set(
-            ByVal isVal As Integer)
+            ByVal Value As Integer)
             ' mbProcessing marks this selection as programmatic, so mcbo_RowSelected raises no
             ' Change or ClickEvent for it. Finally clears the flag even when an exception is
             ' thrown.
             mbProcessing = True
             Try
-                miListIndex = isVal
+                miListIndex = Value
                 ' miListIndex keeps the given value even when it is out of range. For example,
                 ' ListIndex = 5 with 3 rows clears Text and leaves miListIndex at 5. A
                 ' negative value clears the selection through SelectedIndex.
-                If isVal >= 0 Then
-                    If AsCombo.Rows.Count > isVal Then
+                If Value >= 0 Then
+                    If AsCombo.Rows.Count > Value Then
                         ' The item and the row are selected by the same index, which assumes
                         ' item indexes match row positions.
-                        Items.Item(isVal).Selected = True
-                        AsCombo.Rows(isVal).Selected = True
+                        Items.Item(Value).Selected = True
+                        AsCombo.Rows(Value).Selected = True
                     Else
                         [Text] = String.Empty
                     End If
                 Else
-                    SelectedIndex = isVal
+                    SelectedIndex = Value
                 End If
 
             Catch exception As Exception
