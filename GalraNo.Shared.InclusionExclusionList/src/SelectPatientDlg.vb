@@ -478,7 +478,7 @@ Public Class SelectPatientDlg
             sERespVal = String.Empty
             If Not TestUserDeletion(lviPat.Index, sERespVal) Then
                 sMsg = String.Format("{0} is shared with other user(s):" & vbCrLf & "{1}" & vbCrLf & _
-                                     vbTab & vbTab & vbTab & "Are you sure you want to delete this patient from the list?" & vbCrLf, lviPat.SubItems(0).Text, sERespVal)
+                                     vbTab & vbTab & vbTab & "Are you sure you want to delete this patient from the list?" & vbCrLf, lviPat.SubItems(InclListAux.LIST_COLUMNS_PERSON_NAME).Text, sERespVal)
                 dlgResult = MessageBox.Show(sMsg, "GalraNo", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 If dlgResult = DialogResult.No Then
                     ' "No" skips only this patient. Unchecking it fires ItemChecked, which
@@ -499,7 +499,7 @@ Public Class SelectPatientDlg
             Else
                 sPatList = sPatList & ",'"
             End If
-            sPatList = sPatList & lviPat.SubItems(3).Text
+            sPatList = sPatList & lviPat.SubItems(InclListAux.LIST_COLUMNS_PERSON_ID).Text
             sPatList = sPatList & "'"
         Next
 
@@ -538,9 +538,9 @@ Public Class SelectPatientDlg
                             Me.moModifyListDlg.UpdateListRec(sPatId, mbInclLst)
                         Else
                             'Patient added to Modify List UI
-                            Me.moModifyListDlg.AddPatToList(lviPat.SubItems(3).Text, _
-                                                            lviPat.SubItems(1).Text, lviPat.SubItems(2).Text, _
-                                                            lviPat.SubItems(0).Text, mbInclLst)
+                            Me.moModifyListDlg.AddPatToList(lviPat.SubItems(InclListAux.LIST_COLUMNS_PERSON_ID).Text, _
+                                                            lviPat.SubItems(InclListAux.LIST_COLUMNS_PERSON_NBR).Text, lviPat.SubItems(InclListAux.LIST_COLUMNS_MED_REC_NBR).Text, _
+                                                            lviPat.SubItems(InclListAux.LIST_COLUMNS_PERSON_NAME).Text, mbInclLst)
                         End If
                     Else
                         'Patient is removed from Modify List UI
@@ -577,7 +577,7 @@ Public Class SelectPatientDlg
         Dim lvi As System.Windows.Forms.ListViewItem
 
         lvi = Me.lvwPatients.SelectedItems(0)
-        Me.moModifyListDlg.AddPatToList(lvi.SubItems(3).Text, lvi.SubItems(1).Text, lvi.SubItems(2).Text, lvi.SubItems(0).Text, True)
+        Me.moModifyListDlg.AddPatToList(lvi.SubItems(InclListAux.LIST_COLUMNS_PERSON_ID).Text, lvi.SubItems(InclListAux.LIST_COLUMNS_PERSON_NBR).Text, lvi.SubItems(InclListAux.LIST_COLUMNS_MED_REC_NBR).Text, lvi.SubItems(InclListAux.LIST_COLUMNS_PERSON_NAME).Text, True)
         Me.lvwPatients.Items.Remove(lvi)
         lvi = Nothing
     End Sub
@@ -671,7 +671,7 @@ Public Class SelectPatientDlg
         Try
             oParams.Add(New SmartParam("@ListOwnerUserID", Me.miListOwnerUserID, ParameterDirection.Input))
             ' @Patients holds a single person ID, taken from sub item 3.
-            oParams.Add(New SmartParam("@Patients", Me.lvwPatients.Items.Item(iIndex).SubItems(3).Text, ParameterDirection.Input))
+            oParams.Add(New SmartParam("@Patients", Me.lvwPatients.Items.Item(iIndex).SubItems(InclListAux.LIST_COLUMNS_PERSON_ID).Text, ParameterDirection.Input))
 
             sSQLSelect.Append("SELECT P.user_id, login_id, last_name, first_name, mi ")
             sSQLSelect.Append("FROM user_mstr P ")
