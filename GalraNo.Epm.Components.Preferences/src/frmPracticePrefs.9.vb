@@ -14,9 +14,9 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboNumOfDXOnClaims_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboNumOfDXOnClaims.KeyDownEvent
-		' Key code 40 is the Down arrow, which opens the list. It is recorded as a click, not a
+		' The Down arrow opens the list. It is recorded as a click, not a
 		' change, and it does not mark the settings dirty.
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboNumOfDXOnClaims, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboNumOfDXOnClaims, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	''' <summary>
@@ -48,7 +48,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboPatSIMExc_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboPatSIMExc.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboPatSIMExc, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboPatSIMExc, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	''' <summary>
@@ -89,7 +89,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboSourceAdmission_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboSourceAdmission.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboSourceAdmission, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboSourceAdmission, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboStmtAging_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboStmtAging.Change
@@ -119,7 +119,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboVoidChargeAdjust_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboVoidChargeAdjust.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboVoidChargeAdjust, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboVoidChargeAdjust, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboVoidChargeAdjust_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboVoidChargeAdjust.Leave
@@ -140,7 +140,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAccountPayment_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAccountPayment.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboAccountPayment, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAccountPayment, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAccountPayment_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAccountPayment.Leave
@@ -157,7 +157,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctCr_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppAcctCr.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboAppAcctCr, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppAcctCr, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppAcctCr_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctCr.Leave
@@ -174,7 +174,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctDeb_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppAcctDeb.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboAppAcctDeb, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppAcctDeb, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppAcctDeb_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctDeb.Leave
@@ -191,7 +191,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisCr_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppVisCr.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboAppVisCr, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppVisCr, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppVisCr_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisCr.Leave
@@ -208,7 +208,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisDeb_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppVisDeb.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboAppVisDeb, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppVisDeb, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppVisDeb_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisDeb.Leave
@@ -235,7 +235,7 @@ Partial Friend Class frmPracticePrefs
 
 	Private Sub cboBadDebt_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboBadDebt.KeyDownEvent
 		Dim Index As Short = cboBadDebt.GetIndex(eventSender)
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboBadDebt.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboBadDebt.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboBadDebt_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboBadDebt.Leave
@@ -272,7 +272,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboDiagCodeLib_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboDiagCodeLib.KeyDownEvent
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboDiagCodeLib, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboDiagCodeLib, Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboDiagCodeLib_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDiagCodeLib.Leave
@@ -307,7 +307,7 @@ Partial Friend Class frmPracticePrefs
 
 	Private Sub cboFeeTicketUser_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboFeeTicketUser.KeyDownEvent
 		Dim Index As Short = cboFeeTicketUser.GetIndex(eventSender)
-		If eventArgs.KeyCode = 40 Then gcEventSettings.UseObject(CType(cboFeeTicketUser.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboFeeTicketUser.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboFeeTicketUser_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFeeTicketUser.Leave
