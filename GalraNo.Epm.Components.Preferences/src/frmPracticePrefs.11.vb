@@ -349,7 +349,7 @@ ErrorHandler:
                 If lResponse = MsgBoxResult.Cancel Then
                     bCancel = True
                     Exit Sub
-                ElseIf lResponse = 7 Then
+                ElseIf lResponse = MsgBoxResult.No Then
                     Exit Sub
                 Else
                     ' Any other answer saves through the OK handler. If the form or the patient
