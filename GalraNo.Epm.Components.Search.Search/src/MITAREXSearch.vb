@@ -2556,7 +2556,7 @@ Partial Public Class MITAREXSearch
                         UpdateText()
                     End If
                 End If
-            ElseIf iKeyCode = 8 Then                      ' If a backspace pressed.
+            ElseIf iKeyCode = Keys.Back Then              ' If a backspace pressed.
                 ' Backspace always searches from row 0, since a shorter prefix can match an
                 ' earlier row.
                 mctlTimer.Enabled = False
@@ -2592,7 +2592,7 @@ Partial Public Class MITAREXSearch
                 Else                                ' else If Text Matches Find Result.
                     If mctlTextBox.Text <> Nothing Then UpdateText()
                 End If
-            ElseIf iKeyCode = 13 Then        ' If An Enter
+            ElseIf iKeyCode = Keys.Enter Then ' If An Enter
                 If miStyle = mmStyleCombo Then
                     If Not mobjListBox.Visible Then
                         ' VB Or evaluates both sides, so ForceRead queries the database even when
@@ -2614,7 +2614,7 @@ Partial Public Class MITAREXSearch
                         CloseListBoxForm()
                     End If
                 End If
-            ElseIf iKeyCode = 27 Then                      ' If an ESC key pressed.
+            ElseIf iKeyCode = Keys.Escape Then             ' If an ESC key pressed.
                 If miStyle = mmStyleCombo Then
                     mobjListBox.Visible = False
                     CloseListBoxForm()
@@ -2966,7 +2966,7 @@ Partial Public Class MITAREXSearch
             End If
         End If
 
-        If iKeyCode = 8 Then                                    ' If backspace key pressed.
+        If iKeyCode = Keys.Back Then                            ' If backspace key pressed.
             ' Backspace with text only to the left of the selection, or with a plain caret past
             ' position 0, deletes one character before the selection. With typed "AB" and
             ' auto-completed "CD" selected, the result is "A": the completion and the last typed
