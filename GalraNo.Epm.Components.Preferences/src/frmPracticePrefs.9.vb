@@ -16,7 +16,7 @@ Partial Friend Class frmPracticePrefs
 	Private Sub cboNumOfDXOnClaims_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboNumOfDXOnClaims.KeyDownEvent
 		' The Down arrow opens the list. It is recorded as a click, not a
 		' change, and it does not mark the settings dirty.
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboNumOfDXOnClaims, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboNumOfDXOnClaims, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	''' <summary>
@@ -32,12 +32,12 @@ Partial Friend Class frmPracticePrefs
 	''' even during loading.
 	''' </summary>
 	Private Sub cboInvoiceSort_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboInvoiceSort.ClickEvent
-		gcEventSettings.UseObject(CType(cboInvoiceSort, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboInvoiceSort, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then Call SetTabDirty(True)
 	End Sub
 
 	Private Sub cboPatSIMExc_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPatSIMExc.ClickEvent
-		gcEventSettings.UseObject(CType(cboPatSIMExc, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboPatSIMExc, EventSettings.EventAction.eaChange, Nothing)
 		' This combo sets mbDirty directly instead of calling SetTabDirty. Whatever else
 		' SetTabDirty does is skipped for this control.
 		If Not mbLoading Then mbDirty = True
@@ -48,7 +48,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboPatSIMExc_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboPatSIMExc.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboPatSIMExc, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboPatSIMExc, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	''' <summary>
@@ -68,7 +68,7 @@ Partial Friend Class frmPracticePrefs
 	''' do not go through SetTabDirty.
 	''' </summary>
 	Private Sub cboSort_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSort.ClickEvent
-		gcEventSettings.UseObject(CType(cboSort, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboSort, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then Call SetTabDirty(True)
 	End Sub
 
@@ -81,7 +81,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboSourceAdmission_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSourceAdmission.ClickEvent
-		gcEventSettings.UseObject(CType(cboSourceAdmission, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboSourceAdmission, EventSettings.EventAction.eaChange, Nothing)
 	End Sub
 
 	Private Sub cboSourceAdmission_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboSourceAdmission.CloseUp
@@ -89,7 +89,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboSourceAdmission_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboSourceAdmission.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboSourceAdmission, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboSourceAdmission, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboStmtAging_Change(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboStmtAging.Change
@@ -97,7 +97,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboStmtAging_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboStmtAging.ClickEvent
-		gcEventSettings.UseObject(CType(cboStmtAging, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboStmtAging, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then Call SetTabDirty(True)
 	End Sub
 
@@ -110,7 +110,7 @@ Partial Friend Class frmPracticePrefs
 	''' set mbDirty more than once.
 	''' </summary>
 	Private Sub cboVoidChargeAdjust_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboVoidChargeAdjust.ClickEvent
-		gcEventSettings.UseObject(CType(cboVoidChargeAdjust, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboVoidChargeAdjust, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -119,7 +119,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboVoidChargeAdjust_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboVoidChargeAdjust.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboVoidChargeAdjust, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboVoidChargeAdjust, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboVoidChargeAdjust_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboVoidChargeAdjust.Leave
@@ -131,7 +131,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAccountPayment_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAccountPayment.ClickEvent
-		gcEventSettings.UseObject(CType(cboAccountPayment, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboAccountPayment, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -140,7 +140,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAccountPayment_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAccountPayment.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAccountPayment, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboAccountPayment, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAccountPayment_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAccountPayment.Leave
@@ -148,7 +148,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctCr_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctCr.ClickEvent
-		gcEventSettings.UseObject(CType(cboAppAcctCr, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboAppAcctCr, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -157,7 +157,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctCr_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppAcctCr.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppAcctCr, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboAppAcctCr, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppAcctCr_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctCr.Leave
@@ -165,7 +165,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctDeb_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctDeb.ClickEvent
-		gcEventSettings.UseObject(CType(cboAppAcctDeb, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboAppAcctDeb, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -174,7 +174,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppAcctDeb_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppAcctDeb.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppAcctDeb, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboAppAcctDeb, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppAcctDeb_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppAcctDeb.Leave
@@ -182,7 +182,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisCr_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisCr.ClickEvent
-		gcEventSettings.UseObject(CType(cboAppVisCr, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboAppVisCr, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -191,7 +191,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisCr_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppVisCr.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppVisCr, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboAppVisCr, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppVisCr_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisCr.Leave
@@ -199,7 +199,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisDeb_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisDeb.ClickEvent
-		gcEventSettings.UseObject(CType(cboAppVisDeb, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboAppVisDeb, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -208,7 +208,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboAppVisDeb_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboAppVisDeb.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboAppVisDeb, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboAppVisDeb, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboAppVisDeb_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboAppVisDeb.Leave
@@ -224,7 +224,7 @@ Partial Friend Class frmPracticePrefs
 
 	Private Sub cboBadDebt_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboBadDebt.ClickEvent
 		Dim Index As Short = cboBadDebt.GetIndex(eventSender)
-		gcEventSettings.UseObject(CType(cboBadDebt.Item(Index), Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboBadDebt.Item(Index), EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then Call SetTabDirty(True)
 	End Sub
 
@@ -235,7 +235,7 @@ Partial Friend Class frmPracticePrefs
 
 	Private Sub cboBadDebt_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboBadDebt.KeyDownEvent
 		Dim Index As Short = cboBadDebt.GetIndex(eventSender)
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboBadDebt.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboBadDebt.Item(Index), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboBadDebt_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboBadDebt.Leave
@@ -248,22 +248,22 @@ Partial Friend Class frmPracticePrefs
 	''' Closing the list, the Down arrow and leaving the combo do not mark them dirty.
 	''' </summary>
 	Private Sub cboDefApptReminder_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDefApptReminder.ClickEvent
-		gcEventSettings.UseObject(CType(cboDefApptReminder, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboDefApptReminder, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
 	Private Sub cboDefEndTime_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDefEndTime.ClickEvent
-		gcEventSettings.UseObject(CType(cboDefEndTime, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboDefEndTime, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
 	Private Sub cboDefStartTime_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDefStartTime.ClickEvent
-		gcEventSettings.UseObject(CType(cboDefStartTime, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboDefStartTime, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
 	Private Sub cboDiagCodeLib_ClickEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDiagCodeLib.ClickEvent
-		gcEventSettings.UseObject(CType(cboDiagCodeLib, Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboDiagCodeLib, EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then mbDirty = True
 	End Sub
 
@@ -272,7 +272,7 @@ Partial Friend Class frmPracticePrefs
 	End Sub
 
 	Private Sub cboDiagCodeLib_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboDiagCodeLib.KeyDownEvent
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboDiagCodeLib, Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboDiagCodeLib, EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboDiagCodeLib_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboDiagCodeLib.Leave
@@ -289,7 +289,7 @@ Partial Friend Class frmPracticePrefs
 		' This handler returns before recording anything while loading. Most other combos here
 		' record the change even during load.
 		If mbLoading = True Then Exit Sub
-		gcEventSettings.UseObject(CType(cboExport.Item(Index), Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboExport.Item(Index), EventSettings.EventAction.eaChange, Nothing)
 		If Not mbLoading Then Call SetTabDirty(True)
 	End Sub
 
@@ -297,7 +297,7 @@ Partial Friend Class frmPracticePrefs
 		' Same control-array lookup as cboBadDebt, so each element records its own change.
 		Dim Index As Short = cboFeeTicketUser.GetIndex(eventSender)
 		If Not mbLoading Then Call SetTabDirty(True)
-		gcEventSettings.UseObject(CType(cboFeeTicketUser.Item(Index), Object), EventSettings.EventAction.eaChange, Nothing)
+		gcEventSettings.UseObject(cboFeeTicketUser.Item(Index), EventSettings.EventAction.eaChange, Nothing)
 	End Sub
 
 	Private Sub cboFeeTicketUser_CloseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFeeTicketUser.CloseUp
@@ -307,7 +307,7 @@ Partial Friend Class frmPracticePrefs
 
 	Private Sub cboFeeTicketUser_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles cboFeeTicketUser.KeyDownEvent
 		Dim Index As Short = cboFeeTicketUser.GetIndex(eventSender)
-		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(CType(cboFeeTicketUser.Item(Index), Object), EventSettings.EventAction.eaClick, Nothing)
+		If eventArgs.KeyCode = System.Windows.Forms.Keys.Down Then gcEventSettings.UseObject(cboFeeTicketUser.Item(Index), EventSettings.EventAction.eaClick, Nothing)
 	End Sub
 
 	Private Sub cboFeeTicketUser_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboFeeTicketUser.Leave
