@@ -471,7 +471,7 @@ Partial Friend Class frmReportFilter
 				
 				If (col.GetIndex(item)) <> 0 Then
 					
-					colItems.Add(CType(item, Object))
+					colItems.Add(item)
 					
 				End If
 				
