@@ -58,7 +58,7 @@ Partial Friend Class frmApptPref
     Dim sCurrentItem As String
 
     'Check if this multi-view group exists
-    sCurrentItem = CStr(cboMultiview.Text)
+    sCurrentItem = cboMultiview.Text
     ' Only the new name is trimmed here; renaming to the current name, ignoring case, does
     ' nothing.
     If UCase(Trim(sNewID)) = UCase(sCurrentItem) Then
@@ -136,7 +136,7 @@ Partial Friend Class frmApptPref
     Dim iFunctResult As Short
     Dim sCurrGroup As String
 
-    sCurrGroup = CStr(cboMultiview.Text)
+    sCurrGroup = cboMultiview.Text
 
     ' DefaultButton2 makes Cancel the default, so pressing Enter keeps the group.
     iFunctResult = modPass.gcMisc.ShowMessageBox("Confirm delete of " & sCurrGroup & "?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.DefaultButton2, "")
@@ -156,7 +156,7 @@ Partial Friend Class frmApptPref
       ' After the reload the first group becomes current, and its resources are loaded while
       ' mbLoading is still set.
       cboMultiview.ListIndex = 0
-      msCurrMultiGroup = CStr(cboMultiview.Text)
+      msCurrMultiGroup = cboMultiview.Text
 
       MMLoadResources(msCurrMultiGroup)
       mbLoading = False
@@ -336,7 +336,7 @@ Partial Friend Class frmApptPref
       iClassCount = .ListCount
       For iRow = 1 To mlNumRows
         Dim sResourceID As String
-        sResourceID = CStr(Trim(masSQLData(1, iRow)))
+        sResourceID = Trim(masSQLData(1, iRow))
         For iClassCnt = 0 To iClassCount - 1
           If .TextMatrix(iClassCnt, 0, Nothing) = sResourceID Then
             .Checked(iClassCnt) = True
@@ -366,7 +366,7 @@ Partial Friend Class frmApptPref
       iClassCount = .ListCount
       For iRow = 1 To mlNumRows
         Dim sResourceID As String
-        sResourceID = CStr(Trim(masSQLData(1, iRow)))
+        sResourceID = Trim(masSQLData(1, iRow))
         For iClassCnt = 0 To iClassCount - 1
           If .TextMatrix(iClassCnt, 0, Nothing) = sResourceID AndAlso .TextMatrix(iClassCnt, 3, Nothing) = "C" Then
             .Checked(iClassCnt) = True

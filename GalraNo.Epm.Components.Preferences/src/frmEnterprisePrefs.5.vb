@@ -768,7 +768,7 @@ ErrorHandler:
         ' An enabled batch transaction with an empty value gets a red bold label. This is
         ' evaluated only at load.
         If chkBatchTransaction.Checked Then
-            If String.IsNullOrEmpty(CStr(txtBatchTransaction.Text)) Then
+            If String.IsNullOrEmpty(txtBatchTransaction.Text) Then
                 lblBatchTransaction.ForeColor = Color.Red
                 lblBatchTransaction.Font = New Font(lblBatchTransaction.Font, FontStyle.Bold)
             Else
