@@ -216,8 +216,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
                 ServiceDate = serviceDate
             };
 
-            var result = GetSimLibIdsByServiceItemData(normalizedServiceItemData, ref resultAudit, out librarySource);
-            return result;
+            return GetSimLibIdsByServiceItemData(normalizedServiceItemData, ref resultAudit, out librarySource);
         }
 
         /// <summary>
@@ -292,8 +291,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
                 ServiceDate = serviceDate
             };
 
-            var result = GetSimLibIdsByServiceItemData(normalizedServiceItemData, ref resultAudit, out librarySource);
-            return result;
+            return GetSimLibIdsByServiceItemData(normalizedServiceItemData, ref resultAudit, out librarySource);
 
         }
 
@@ -470,8 +468,7 @@ namespace GalraNo.Manager.EPM.FinancialTransaction
 
         public ServiceItemData GetSIMDataByServiceItemIdWithoutDeleteIndicator(string serviceItemId, DateTime serviceDate, Guid libraryId)
         {
-            var price = ServiceItemEngine.GetServiceItemWithoutDeleteIndicator(serviceItemId, serviceDate, libraryId);
-            return price;
+            return ServiceItemEngine.GetServiceItemWithoutDeleteIndicator(serviceItemId, serviceDate, libraryId);
         }
 
         public ServiceItemData GetSIMDataAndLibIdByServiceItemIdWithoutDeleteIndicator(string serviceItemId, DateTime serviceDate, Guid libraryId, string enterpriseId, string practiceId, Guid encounterId)
