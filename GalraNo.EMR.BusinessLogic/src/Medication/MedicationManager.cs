@@ -1035,8 +1035,7 @@ namespace GalraNo.EMR.BusinessLogic.Medication
             {
                 // Errors from the stored procedure are rewrapped; its own false result is returned
                 // unchanged.
-                var success = GalraNo.EMR.Data.StoredProcedures.SetNoActiveMedsInd(sCurrentPersonId, sPracticeId, Flag, sEnterpriseId, bIsEnterpriseChart);
-                return success;
+                return GalraNo.EMR.Data.StoredProcedures.SetNoActiveMedsInd(sCurrentPersonId, sPracticeId, Flag, sEnterpriseId, bIsEnterpriseChart);
             }
             catch (Exception ex)
             {
