@@ -81,15 +81,13 @@ namespace GalraNo.EMR.Dialogs
 
         public string GetIngredient(int index)
         {
-            string result = null;
-            return result;
+            return null;
         }
 
         public bool IsMed()
         {
             // A type id of 2 marks a medication allergy.
-            bool result = m_Allergy.AllergyTypeID == 2;
-            return result;
+            return m_Allergy.AllergyTypeID == 2;
         }
 
         public void Dispose()

@@ -80,8 +80,7 @@ namespace GalraNo.EMR.Dialogs.ERx
             // The comma is added only when a first name exists, so the "<All Providers>" entry
             // shows its last name alone and "Smith","Ann" shows as "Smith, Ann". A null FirstName
             // assigned later would throw here.
-            string stringReturned = string.Format("{0}{1}{2}", LastName, (FirstName.Length > 0 ? ", " : ""), FirstName);
-            return stringReturned;
+            return string.Format("{0}{1}{2}", LastName, (FirstName.Length > 0 ? ", " : ""), FirstName);
         }
     }
 }

@@ -26,8 +26,7 @@ namespace GalraNo.EMR.Dialogs.Medications.Model
         public override string ToString()
         {
             // Throws if TreeData is null.
-            var s = String.Format("{0}; Node:{1}", DisplayString, TreeData.ToString());
-            return s;
+            return String.Format("{0}; Node:{1}", DisplayString, TreeData.ToString());
         }
 
         public override int GetHashCode()
