@@ -659,8 +659,7 @@ namespace GalraNo.Erx.SureScripts
 			try
 			{
 				// A null part throws on .Length and the whole address becomes "".
-				string formatted = string.Format("{0}\n{1}{2}{3}{4}{5} {6}{7}{8}", PharmacyName, PharmacyAddress1, PharmacyCity.Length > 0 ? ",\n" : "\n", PharmacyCity, PharmacyState.Length > 0 ? ", " : "", PharmacyState, PharmacyZip, PharmacyPhone.Length > 0 ? "    " : "", this.PhoneString(PharmacyPhone));
-				return formatted;
+				return string.Format("{0}\n{1}{2}{3}{4}{5} {6}{7}{8}", PharmacyName, PharmacyAddress1, PharmacyCity.Length > 0 ? ",\n" : "\n", PharmacyCity, PharmacyState.Length > 0 ? ", " : "", PharmacyState, PharmacyZip, PharmacyPhone.Length > 0 ? "    " : "", this.PhoneString(PharmacyPhone));
 			}
 			catch(Exception e)
 			{

@@ -1203,8 +1203,7 @@ namespace GalraNo.Erx.SureScripts
                 // Example: ("1 Main St","","Town","ST","12345","") gives "1 Main St, Town, ST
                 // 12345". A null part other than the first throws, and then the bare first line is
                 // returned.
-                string retVal = string.Format("{0}{1}{2}{3}{4}{5}", strAddress1, strAddress2.Length > 0 ? ", " + strAddress2 : "", strCity.Length > 0 ? ", " + strCity : "", strState.Length > 0 ? ", " + strState : "", sZip.Length > 0 ? " " + sZip : "", strPhone.Length > 0 ? "   " + PhoneString(strPhone) : "");
-                return retVal;
+                return string.Format("{0}{1}{2}{3}{4}{5}", strAddress1, strAddress2.Length > 0 ? ", " + strAddress2 : "", strCity.Length > 0 ? ", " + strCity : "", strState.Length > 0 ? ", " + strState : "", sZip.Length > 0 ? " " + sZip : "", strPhone.Length > 0 ? "   " + PhoneString(strPhone) : "");
             }
             catch (Exception Ex)
             {
@@ -2096,8 +2095,7 @@ namespace GalraNo.Erx.SureScripts
             {
                 // Example: "Smith" and "Ann" show as "Smith, Ann". With an empty first name only
                 // the last name shows, which is how "<All Providers>" appears.
-                string retVal = string.Format("{0}{1}{2}", LastName, FirstName.Length > 0 ? ", " : "", FirstName);
-                return retVal;
+                return string.Format("{0}{1}{2}", LastName, FirstName.Length > 0 ? ", " : "", FirstName);
             }
         }
 

@@ -811,8 +811,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                 if (dateTime == Utility.DefaultDate())
                     return string.Empty;
 
-                string strRet = String.Format( "{0:MM/dd/yyyy}", dateTime );
-                return strRet;
+                return String.Format( "{0:MM/dd/yyyy}", dateTime );
             } 
             catch (Exception eEx) 
             {
