@@ -77,8 +77,7 @@ namespace GalraNo.Interfaces.AgentsConfigUpgrade.WorkUnits
                 ? "{[External Location ID]}"
                 : "{[Location GUID]}";
 
-         string activity = ReplaceLocationXrefOptionWithLocationIdOption(dbClient,  instanceName, defaultOption);
-            return activity;
+            return ReplaceLocationXrefOptionWithLocationIdOption(dbClient,  instanceName, defaultOption);
         }
 
      
