@@ -195,8 +195,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
 
             // Example: base "C:\repo\acme_app_1\" with MetaData and module "m" gives
             // "C:\repo\acme_app_1\\metadata\m\".
-            string path = _RepositoryPath + "\\" + repositoryType.ToString().ToLower(CultureInfo.InvariantCulture) + "\\" + moduleName + "\\";
-            return path;
+            return _RepositoryPath + "\\" + repositoryType.ToString().ToLower(CultureInfo.InvariantCulture) + "\\" + moduleName + "\\";
         }
 
         private static string MakeKey(RepositoryType repositoryType, string moduleName)

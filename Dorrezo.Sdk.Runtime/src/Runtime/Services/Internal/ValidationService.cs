@@ -933,8 +933,7 @@ namespace Dorrezo.Sdk.Runtime.Services.Internal
             }
 
             // return the result
-            ValidationResult validationResult = new ValidationResult(violations.ToArray());
-            return validationResult;
+            return new ValidationResult(violations.ToArray());
         }
 
         /// <summary>
