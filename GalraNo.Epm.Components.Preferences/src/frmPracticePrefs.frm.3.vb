@@ -216,95 +216,95 @@ DB_ERROR:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
 
-        If mabTabDirty(0) Then
+        If mabTabDirty(mmTabGeneral) Then
             ' A failure on tab 0 validation stops the save before any tab is written.
             If Not ValidateData(True) Then GoTo FINISH
         End If
 
         ' Each dirty tab index maps to its own SQL statement number, so the two numbers are not
         ' the same. Keep this mapping in line with the SQL routine when adding a tab.
-        If mabTabDirty(6) Then
-            SQL(2)
+        If mabTabDirty(mmTabBudget) Then
+            SQL(mmSQLSaveBudgetInfo)
         End If
 
-        If mabTabDirty(3) Then
-            SQL(4)
+        If mabTabDirty(mmTabState) Then
+            SQL(mmSQLSaveStateInfo)
         End If
 
-        If mabTabDirty(4) Then
-            SQL(10)
+        If mabTabDirty(mmTabInvoice) Then
+            SQL(mmSQLSaveInvInfo)
         End If
 
-        If mabTabDirty(5) Then
-            SQL(6)
+        If mabTabDirty(mmTabBill) Then
+            SQL(mmSQLSaveBillInfo)
         End If
 
-        If mabTabDirty(7) Then
-            SQL(12)
+        If mabTabDirty(mmTabForms) Then
+            SQL(mmSQLSaveFormsInfo)
         End If
 
-        If mabTabDirty(8) Then
-            SQL(8)
+        If mabTabDirty(mmTabTranCodes) Then
+            SQL(mmSQLSaveTransInfo)
         End If
-        If mabTabDirty(9) Then
-            SQL(14)
+        If mabTabDirty(mmTabReport) Then
+            SQL(mmSQLSaveReportInfo)
         End If
 
-        If mabTabDirty(11) Then
+        If mabTabDirty(mmTabAutoFlow) Then
             MMSaveAutoFlowInfo()
         End If
 
-        If mabTabDirty(38) Then
+        If mabTabDirty(mmTabPatientNotification) Then
             MMSavePatientNotification()
         End If
 
-        If mabTabDirty(12) Then
-            SQL(19)
+        If mabTabDirty(mmTabAlerts) Then
+            SQL(mmSQLSaveAlertsInfo)
         End If
 
-        If mabTabDirty(13) Then
-            SQL(21)
+        If mabTabDirty(mmTabData) Then
+            SQL(mmSQLSaveDataInfo)
         End If
 
-        If mabTabDirty(14) Then
-            SQL(23)
+        If mabTabDirty(mmTabTasks) Then
+            SQL(mmSQLSaveTasksInfo)
         End If
 
-        If mabTabDirty(2) Then
-            SQL(26)
+        If mabTabDirty(mmTabApptSched) Then
+            SQL(mmSQLSaveASRequireInfo)
         End If
 
-        If mabTabDirty(1) Then
-            SQL(27)
+        If mabTabDirty(mmTabChart) Then
+            SQL(mmSQLSaveChartRequireInfo)
         End If
 
 
-        If mabTabDirty(29) Then
-            SQL(30)
+        If mabTabDirty(mmTabGalraNoEDI) Then
+            SQL(mmSQLSaveEDIInfo)
         End If
 
-        If mabTabDirty(30) Then
-            SQL(31)
+        If mabTabDirty(mmTabEMR) Then
+            SQL(mmSQLSaveEMRInfo)
         End If
 
-        If mabTabDirty(36) Then
-            SQL(38)
+        If mabTabDirty(mmTabResources) Then
+            SQL(mmSQLSaveResourcesInfo)
         End If
 
-        If mabTabDirty(31) Then
-            SQL(33)
+        If mabTabDirty(mmTabMedications) Then
+            SQL(mmSQLSaveMedicationInfo)
         End If
 
-        If mabTabDirty(32) Then
-            SQL(36)
+        If mabTabDirty(mmTabOrderModule) Then
+            SQL(mmSQLSaveOrderModuleInfo)
         End If
 
-        If mabTabDirty(33) Then
-            SQL(37)
+        If mabTabDirty(mmTabTax) Then
+            SQL(mmSQLSaveTaxInfo)
         End If
 
-        If mabTabDirty(22) Then
-            SQL(41)
+        If mabTabDirty(mmTabExternal) Then
+            SQL(mmSQLSaveRHIOs)
 
         End If
 
@@ -373,7 +373,7 @@ DB_ERROR:
             End If
         End If
 
-        If mabTabDirty(19) Then
+        If mabTabDirty(mmTabPrinting) Then
             If tmpPrinterPrefsList IsNot Nothing Then
                 For Each MyPrinterPrefs In tmpPrinterPrefsList
                     GalraNo.Epm.Components.Printer.PrinterPreferences.SavePrintingPreferences(MyPrinterPrefs)
@@ -381,13 +381,13 @@ DB_ERROR:
             End If
         End If
 
-        If mabTabDirty(16) Then
+        If mabTabDirty(mmTabContractEdits) Then
             MMContractEditsSQL()
         End If
 
-        ' SQL 15 and SQL 29 run on every save that gets this far, whatever tabs are dirty.
-        SQL(15)
-        SQL(29)
+        ' Both run on every save that gets this far, whatever tabs are dirty.
+        SQL(mmSQLUpdate)
+        SQL(mmSQLSaveRelationRequireInfo)
 
         ' Encounter status is updated only when the bad-debt prevention option was changed and is
         ' now off.
