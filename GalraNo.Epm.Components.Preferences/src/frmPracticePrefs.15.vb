@@ -173,7 +173,7 @@ Partial Friend Class frmPracticePrefs
 		' Otherwise the tab stays dirty.
 		If nRet <> 0 Then
 			' Clear the dirty flag.
-			mabTabDirty(16) = False
+			mabTabDirty(mmTabContractEdits) = False
 		End If
 		
 MMExit: 
@@ -208,50 +208,50 @@ MMErrorHandler:
 		End If
 		
 		Select Case eventArgs.newTab
-			Case 6 ' Budget tab
+			Case mmTabBudget ' Budget tab
 				LoadBudgetInfo()
-			Case 3 ' State tab
+			Case mmTabState ' State tab
 				LoadStateInfo()
-			Case 4 ' Contract tab
-				SQL(9)
-			Case 5 ' Encounter tab
-				SQL(5)
-			Case 7 ' Claims tab
-				SQL(11)
-			Case 8 ' Charges tab
-				SQL(7)
-			Case 9 ' Statements tab
-				SQL(13)
-			Case 11 ' Flow tab
+			Case mmTabInvoice ' Contract tab
+				SQL(mmSQLLoadInvInfo)
+			Case mmTabBill ' Encounter tab
+				SQL(mmSQLLoadBillInfo)
+			Case mmTabForms ' Claims tab
+				SQL(mmSQLLoadFormsInfo)
+			Case mmTabTranCodes ' Charges tab
+				SQL(mmSQLLoadTransInfo)
+			Case mmTabReport ' Statements tab
+				SQL(mmSQLLoadReportInfo)
+			Case mmTabAutoFlow ' Flow tab
 				MMLoadAutoFlowInfo()
-			Case 12 ' Payments tab
-				SQL(18)
-			Case 13 ' Electronic Remits
-				SQL(20)
-			Case 14 ' Tickets and Tasks
+			Case mmTabAlerts ' Payments tab
+				SQL(mmSQLLoadAlertsInfo)
+			Case mmTabData ' Electronic Remits
+				SQL(mmSQLLoadDataInfo)
+			Case mmTabTasks ' Tickets and Tasks
 				' Tasks are reloaded only when the tab has no unsaved changes, so pending edits
 				' are not overwritten.
-				If (mabTabDirty(14) = False) Then
+				If (mabTabDirty(mmTabTasks) = False) Then
 					MMLoadTasks()
 				End If
-			Case 17 ' Time
-				SQL(24)
+			Case mmTabERA ' Time
+				SQL(mmSQLLoadERAInfo)
 			' The appointments tab has no loader here.
-			Case 18 ' Appointments tab
-			Case 19 ' Printing
+			Case mmTabLibraries ' Appointments tab
+			Case mmTabPrinting ' Printing
 				BuildPrintingTree(gcMisc.PracticeID, "P", mclstPrinting)
 				RefreshPrintingTree(Me, "P")
-			Case 24 ' Holidays
+			Case mmTabHolidays ' Holidays
 				LoadHolidays()
-			Case 30 ' Claims Inactivate
-				SQL(32)
-			Case 31 ' Inventory tab
-				SQL(34)
-			Case 32 ' Items tab
-				SQL(35)
-			Case 36 ' Image Docu Scan tab
-				SQL(39)
-			Case 38 ' Patient Notification
+			Case mmTabEMR ' Claims Inactivate
+				SQL(mmSQLLoadEMRInfo)
+			Case mmTabMedications ' Inventory tab
+				SQL(mmSQLLoadMedicationInfo)
+			Case mmTabOrderModule ' Items tab
+				SQL(mmSQLLoadOrderModuleInfo)
+			Case mmTabResources ' Image Docu Scan tab
+				SQL(mmSQLLoadResourcesInfo)
+			Case mmTabPatientNotification ' Patient Notification
 				MMLoadPatientNotificationInfo()
 		End Select
 		
