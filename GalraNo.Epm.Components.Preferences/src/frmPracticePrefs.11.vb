@@ -237,8 +237,8 @@ ErrorHandler:
         Erase mabTabDirty
         ' This gives indexes 0 to 38, 39 flags. The loop below indexes by tab number, so NumTabs
         ' must not exceed 39.
-        ReDim mabTabLoaded(38)
-        ReDim mabTabDirty(38)
+        ReDim mabTabLoaded(mmMaxTabs)
+        ReDim mabTabDirty(mmMaxTabs)
 
         'Setup the misc module access for some of the SQLs
         SQL(SingleQueryEnum.qSQLSetPrefChargePreview) '16

@@ -136,7 +136,7 @@ Partial Friend Class frmPracticePrefs
             ' These flags are set only when every query succeeded. The Catch below ignores all
             ' errors, so a failed load leaves the tab marked not loaded.
             Me.mabTabLoaded(6) = True
-            Me.mabTabDirty(6) = False
+            Me.mabTabDirty(mmTabBudget) = False
         Catch oExcept As System.Exception
             'Don't complain if we don't find a record.
         Finally
@@ -327,7 +327,7 @@ Partial Friend Class frmPracticePrefs
 
 
         Me.mabTabLoaded(3) = True
-        Me.mabTabDirty(3) = False
+        Me.mabTabDirty(mmTabState) = False
         mbLoading = False
 
     End Sub

@@ -299,7 +299,7 @@ Partial Friend Class frmPracticePrefs
 
         ' In a single-line If, every colon-separated statement belongs to the Then branch, so
         ' mabTabDirty(6) and mbDirty are both set only when mbLoading is False.
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboBudgetAgency, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -334,7 +334,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterFirst_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterFirst.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterFirst, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -363,7 +363,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterNormal_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterNormal.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterNormal, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -392,7 +392,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterFinal_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterFinal.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterFinal, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -421,7 +421,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterDeliquent_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterDeliquent.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterDeliquent, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -450,7 +450,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterDefunct_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterDefunct.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterDefunct, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -479,7 +479,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterUnderpay_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterUnderpay.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterUnderpay, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -508,32 +508,32 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub cboLetterDeliquent_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterDeliquent.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub cboLetterFinal_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterFinal.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub cboLetterFirst_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterFirst.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub cboLetterMissed_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterMissed.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub cboLetterNormal_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterNormal.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub cboLetterMissed_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboLetterMissed.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboLetterMissed, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -586,14 +586,14 @@ Partial Friend Class frmPracticePrefs
 
         ' The approval profile belongs to tab index 14, unlike the budget and letter combos, which
         ' mark tab 6.
-        If Not mbLoading Then mabTabDirty(14) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabTasks) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboApprovalProfile, EventAction.eaSetFocus, Nothing)
 
     End Sub
 
     Private Sub cboApprovalProfile_SelectedIndexChanged(sender As Object, e As EventArgs)
 
-        If Not mbLoading Then mabTabDirty(14) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabTasks) = True : mbDirty = True
     End Sub
 
 
@@ -621,45 +621,45 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub optBudget_Click(Index As Integer)
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
 
     End Sub
 
     Private Sub txtMinPay_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtMinPay.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
 
     End Sub
 
     Private Sub txtPercentOfSelfPay_Change(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtPercentOfSelfPay.Change
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
 
     End Sub
 
     Private Sub optBudget1_Click(sender As Object, e As EventArgs) Handles optBudget1.Click
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
 
     End Sub
 
 
     Private Sub optBudget2_Click(sender As Object, e As EventArgs) Handles optBudget2.Click
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
 
     End Sub
 
 
     Private Sub cboBudgetDunning_SelectedIndexChanged(sender As Object, e As EventArgs)
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
 
     'UPGRADE_WARNING: Event cboBudgetDunning.ClickEvent may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="AD380692-107C-476D-BAB5-26B19149C5E3"'
     Private Sub cboBudgetDunning_ClickEvent(eventSender As System.Object, eventArgs As System.EventArgs) Handles cboBudgetDunning.ClickEvent
 
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
         modPreferences.gcEventSettings.UseObject(cboBudgetDunning, EventAction.eaSetFocus, Nothing)
 
     End Sub
@@ -672,19 +672,19 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub txtEDIAccount_Change(sender As Object, e As EventArgs) Handles txtEDIAccount.Change
         ' The EDI account, user name, practice ID and password fields all mark tab index 29.
-        If Not mbLoading Then mabTabDirty(29) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabGalraNoEDI) = True : mbDirty = True
     End Sub
 
     Private Sub txtEDIUsername_Change(sender As Object, e As EventArgs) Handles txtEDIUsername.Change
-        If Not mbLoading Then mabTabDirty(29) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabGalraNoEDI) = True : mbDirty = True
     End Sub
 
     Private Sub txtEDIPracticeID_Change(sender As Object, e As EventArgs) Handles txtEDIPracticeID.Change
-        If Not mbLoading Then mabTabDirty(29) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabGalraNoEDI) = True : mbDirty = True
     End Sub
 
     Private Sub txtEDIPassword_Change(sender As Object, e As EventArgs) Handles txtEDIPassword.Change
-        If Not mbLoading Then mabTabDirty(29) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabGalraNoEDI) = True : mbDirty = True
     End Sub
 
     Private Sub chkAutoAdjChargeOvr_CheckStateChanged(sender As Object, e As EventArgs) Handles chkAutoAdjChargeOvr.CheckStateChanged
@@ -696,16 +696,16 @@ Partial Friend Class frmPracticePrefs
     ''' only ever set True, so the order does not matter.
     ''' </summary>
     Private Sub txtMinPay_TextChanged(sender As Object, e As EventArgs) Handles txtMinPay.TextChanged
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub txtPercentOfSelfPay_TextChanged(sender As Object, e As EventArgs) Handles txtPercentOfSelfPay.TextChanged
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
     Private Sub _spnData_2_ValueChanged(sender As Object, e As EventArgs) Handles _spnData_2.ValueChanged
         ' The spinner's ValueChanged counts as a tab 6 edit only outside loading.
-        If Not mbLoading Then mabTabDirty(6) = True : mbDirty = True
+        If Not mbLoading Then mabTabDirty(mmTabBudget) = True : mbDirty = True
     End Sub
 
 End Class

@@ -24,28 +24,28 @@ Partial Friend Class frmPracticePrefs
         If mbLoading = False Then
             ' All four spinners mark tab 6; index 2 is used by the user-defined grid and 11 by the
             ' auto flow grids.
-            mabTabDirty(6) = True
+            mabTabDirty(mmTabBudget) = True
             mbDirty = True
         End If
     End Sub
 
     Private Sub _spnData_16_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _spnData_16.ValueChanged
         If mbLoading = False Then
-            mabTabDirty(6) = True
+            mabTabDirty(mmTabBudget) = True
             mbDirty = True
         End If
     End Sub
 
     Private Sub _spnData_18_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _spnData_18.ValueChanged
         If mbLoading = False Then
-            mabTabDirty(6) = True
+            mabTabDirty(mmTabBudget) = True
             mbDirty = True
         End If
     End Sub
 
     Private Sub _spnData_17_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _spnData_17.ValueChanged
         If mbLoading = False Then
-            mabTabDirty(6) = True
+            mabTabDirty(mmTabBudget) = True
             mbDirty = True
         End If
     End Sub
@@ -62,7 +62,7 @@ Partial Friend Class frmPracticePrefs
 
         If Col > 1 Then Exit Sub
         If mbLoading = False Then
-            mabTabDirty(2) = True
+            mabTabDirty(mmTabApptSched) = True
             mbDirty = True
 
             With sprASUserDefined
@@ -104,7 +104,7 @@ Partial Friend Class frmPracticePrefs
         Dim vbText As Object
 
         If mbLoading = False Then
-            mabTabDirty(2) = True
+            mabTabDirty(mmTabApptSched) = True
             mbDirty = True
 
             With sprASUserDefined
@@ -134,7 +134,7 @@ Partial Friend Class frmPracticePrefs
         If lCol = 2 Then Exit Sub
         If lRow = 0 Then Exit Sub
         If mbLoading = False Then
-            mabTabDirty(2) = True
+            mabTabDirty(mmTabApptSched) = True
             mbDirty = True
 
             With sprASUserDefined
@@ -418,13 +418,13 @@ Partial Friend Class frmPracticePrefs
 
     Private Sub _sprAutoFlow_0_ComboSelChange(ByVal eventSender As Object, ByVal eventArgs As MITAREXSpread.SpreadComboSelChangeArgs) Handles _sprAutoFlow_0.ComboSelChange
         Dim Index As Short = sprAutoFlow.GetIndex(eventSender)
-        mabTabDirty(11) = True
+        mabTabDirty(mmTabAutoFlow) = True
         mbDirty = True
     End Sub
 
     Private Sub _sprAutoFlow_1_ComboSelChange(ByVal eventSender As Object, ByVal eventArgs As MITAREXSpread.SpreadComboSelChangeArgs) Handles _sprAutoFlow_1.ComboSelChange
         Dim Index As Short = sprAutoFlow.GetIndex(eventSender)
-        mabTabDirty(11) = True
+        mabTabDirty(mmTabAutoFlow) = True
         mbDirty = True
     End Sub
 

@@ -433,7 +433,7 @@ Partial Friend Class frmPracticePrefs
 		' Page 32 is flagged after the reload so the change is kept. This happens only outside
 		' loading.
 		If mbLoading = False Then
-			mabTabDirty(32) = True
+			mabTabDirty(mmTabOrderModule) = True
 			mbDirty = True
 		End If
 		
@@ -443,7 +443,7 @@ Partial Friend Class frmPracticePrefs
 		
 		' SQL(36) runs on leaving the group only while page 32 is flagged. The flag is not cleared
 		' here, so every later Leave runs it again.
-		If mabTabDirty(32) = True Then
+		If mabTabDirty(mmTabOrderModule) = True Then
 			Call SQL(36)
 		End If
 		
@@ -545,7 +545,7 @@ Partial Friend Class frmPracticePrefs
 		
 		If mbLoading = False Then
 			' Printer changes flag page 32 so that leaving the report group runs SQL(36).
-			mabTabDirty(32) = True
+			mabTabDirty(mmTabOrderModule) = True
 			mbDirty = True
 		End If
 		
@@ -692,7 +692,7 @@ Partial Friend Class frmPracticePrefs
 	
 	Private Sub chkLgRptBypass_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkLgRptBypass.CheckStateChanged
 		If Not mbLoading Then
-			mabTabDirty(9) = True
+			mabTabDirty(mmTabReport) = True
 			mbDirty = True
 			' The floor box's enabled state is set only on user changes, not while loading.
 			txtLgRptBypassFloor.Enabled = chkLgRptBypass.Checked
@@ -701,7 +701,7 @@ Partial Friend Class frmPracticePrefs
 	
 	Private Sub txtLgRptBypassFloor_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLgRptBypassFloor.TextChanged
 		If Not mbLoading Then
-			mabTabDirty(9) = True
+			mabTabDirty(mmTabReport) = True
 			mbDirty = True
 		End If
 	End Sub

@@ -698,14 +698,14 @@ ERROR_HANDLER:
         If mbLoading = False Then
             ' Marks tab slot 31 and the form dirty directly, alongside the SetTabDirty call made
             ' by the CheckedChanged handler for the same box.
-            mabTabDirty(31) = True
+            mabTabDirty(mmTabMedications) = True
             mbDirty = True
         End If
     End Sub
 
     Private Sub cboUsersSuppressDUR_CheckStateChanged(sender As Object, e As EventArgs) Handles cboUsersSuppressDUR.CheckStateChanged
         If mbLoading = False Then
-            mabTabDirty(31) = True
+            mabTabDirty(mmTabMedications) = True
             mbDirty = True
         End If
     End Sub

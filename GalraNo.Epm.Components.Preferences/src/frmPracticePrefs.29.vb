@@ -23,7 +23,7 @@ Partial Friend Class frmPracticePrefs
         ' The form is marked dirty before the AreaType and Button test, so even a click that
         ' changes no cell counts as an edit.
         mbDirty = True
-        mabTabDirty(22) = True
+        mabTabDirty(mmTabExternal) = True
 
         If (AreaType = 5) And (Button = 1) Then
 
@@ -391,7 +391,7 @@ l_ErrHandler:
         If (Me._chkExternal_4.CheckState = System.Windows.Forms.CheckState.Unchecked) Then Exit Sub
 
         mbDirty = True
-        mabTabDirty(22) = True
+        mabTabDirty(mmTabExternal) = True
 
         If (AreaType = 5) And (Button = 1) Then
             Dim liCount As Integer
@@ -518,7 +518,7 @@ l_ErrHandler:
         ' The tab is marked dirty before the search, so closing the dialog without changes still
         ' counts as an edit.
         mbDirty = True
-        mabTabDirty(22) = True 'rhio
+        mabTabDirty(mmTabExternal) = True 'rhio
 
         With gcAddRemove
             ' The dialog gets the grid's own list object, so additions and removals show up in

@@ -286,7 +286,7 @@ ErrorHandler:
         ' Only popup changes mark tab 19 dirty and rebuild the tree. Expanding or collapsing never
         ' counts as an edit.
         If dirtyFlag Then
-            mabTabDirty(19) = True
+            mabTabDirty(mmTabPrinting) = True
             mbDirty = True
             RefreshPrintingTree(Me, "P")
         End If
@@ -345,7 +345,7 @@ ErrorHandler:
         If mbLoading = True Then Exit Sub
 
         ' AutoFlow combo changes mark only tab 11 and do not set mbDirty.
-        mabTabDirty(11) = True
+        mabTabDirty(mmTabAutoFlow) = True
     End Sub
 
     Private Sub sprContractEdits_ClickEvent(eventSender As Object, eventArgs As UI.MITAREXSpread.SpreadMouseClickArgs) Handles sprContractEdits.ClickEvent

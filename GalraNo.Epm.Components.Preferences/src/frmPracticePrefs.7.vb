@@ -134,7 +134,7 @@ Partial Friend Class frmPracticePrefs
                             End If
                             ' Only this checked path reruns ValidateData. The unchecked path marks
                             ' tab 0 dirty without validating.
-                            mabTabDirty(0) = True
+                            mabTabDirty(mmTabGeneral) = True
                             ValidateData(False)
                         End If
                     ElseIf .Row = 10 And .TypePictPicture Is Nothing Then
@@ -162,7 +162,7 @@ Partial Friend Class frmPracticePrefs
 
 
                             'Bug #47010: for the same non displaying extra tab
-                            mabTabDirty(0) = True
+                            mabTabDirty(mmTabGeneral) = True
                             ' This clears the tab's marker picture in the tab strip and in
                             ' lstTabs, entry 13.
                             Me.tabPreferences.TabPicture(0) = Nothing

@@ -94,7 +94,7 @@ Partial Friend Class frmPracticePrefs
                             End If
                             ' mabTabDirty(0) is set directly here as well as through SetTabDirty
                             ' below.
-                            mabTabDirty(0) = True
+                            mabTabDirty(mmTabGeneral) = True
                             ' The extra parentheses pass a copy of cancel, so any value
                             ' ValidateData sets is not seen here.
                             ValidateData((cancel))
@@ -117,7 +117,7 @@ Partial Friend Class frmPracticePrefs
                             chkExcludeSSNAll.CheckState = System.Windows.Forms.CheckState.Unchecked
                             txtExcludeSSN.Enabled = False
                             CType(txtExcludeSSN, System.Windows.Forms.MaskedTextBox).Text = vbNullString
-                            mabTabDirty(0) = True
+                            mabTabDirty(mmTabGeneral) = True
                             ' This clears the marker picture on tab 0 and on row 13, column 0 of
                             ' lstTabs.
                             tabPreferences.TabPicture(0) = Nothing

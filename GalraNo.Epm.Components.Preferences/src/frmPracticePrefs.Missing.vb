@@ -288,7 +288,7 @@ Partial Friend Class frmPracticePrefs
                     New String() {Nothing, If(cboBudgetTypeDefault.SelectedIndex = 1, "N", "P"),
                         If(cboBudgetCycle.ListIndex >= 0 AndAlso cboBudgetCycle.ListIndex <= 6, New String() {"7D", "10D", "12D", "15D", "20D", "25D", "30D"}(cboBudgetCycle.ListIndex), ""),
                         If(optBudget1.Checked, "Y", "N")})
-                mabTabDirty(6) = False
+                mabTabDirty(mmTabBudget) = False
 
             Case 4
                 ' Statements page: what LoadStateInfo reads, written back.
@@ -309,7 +309,7 @@ Partial Friend Class frmPracticePrefs
                         If(chkState(7).CheckState = CheckState.Checked, "B", "")})
                 txtStmtCountPercent.Text = txtStmtCountPercent.Text & "%"
                 SavePracticeRow("practice_misc", StmtMiscColumns, New Object() {Nothing, cboDngMsgMstr, cboPrintOne})
-                mabTabDirty(3) = False
+                mabTabDirty(mmTabState) = False
 
             Case 5
                 ' Item billing page (5).
@@ -320,7 +320,7 @@ Partial Friend Class frmPracticePrefs
             Case 6
                 SavePracticeRow("practice_misc", "auto_item_bill_ind, sup_zerobal_item_bill_ind", New Object() {Nothing, chkAutoItemBill, chkSupZeroItmBill})
                 SavePracticeRow("practice_defaults", "def_item_bill_msg, def_item_bill_info", New Object() {Nothing, txtItemBillUD1, txtItemBillUD2})
-                mabTabDirty(5) = False
+                mabTabDirty(mmTabBill) = False
 
             Case 7
                 ' Accounting page (8): the transaction code lists (those that LoadUtilizeCreditTransCodes
@@ -338,7 +338,7 @@ Partial Friend Class frmPracticePrefs
             Case 8
                 SavePracticeRow("practice_defaults", AcctDefaultsColumns, AcctDefaultsControls())
                 SavePracticeRow("practice_misc", "bad_debt_credit, bad_debt_debit", New Object() {Nothing, cboBadDebt(0), cboBadDebt(1)})
-                mabTabDirty(8) = False
+                mabTabDirty(mmTabTranCodes) = False
 
             Case 9
                 ' Invoices page (4): the minimum amount.
@@ -347,7 +347,7 @@ Partial Friend Class frmPracticePrefs
 
             Case 10
                 SavePracticeRow("practice_forms", "invoice_min_amt_ind, invoice_min_amt", New Object() {Nothing, chkInvoice(0), txtMinInvAmt})
-                mabTabDirty(4) = False
+                mabTabDirty(mmTabInvoice) = False
 
             Case 11
                 ' Inkjet stock page (7).
@@ -358,7 +358,7 @@ Partial Friend Class frmPracticePrefs
             Case 12
                 SavePracticeRow("practice_forms", InkjetFormsColumns, InkjetFormsControls())
                 SavePracticeRow("practice_misc", "export_stock_id", New Object() {Nothing, txtStockId})
-                mabTabDirty(7) = False
+                mabTabDirty(mmTabForms) = False
 
             Case 13
                 ' Reports page (9).
@@ -367,7 +367,7 @@ Partial Friend Class frmPracticePrefs
 
             Case 14
                 SavePracticeRow("practice_misc", ReportsMiscColumns, ReportsMiscControls())
-                mabTabDirty(9) = False
+                mabTabDirty(mmTabReport) = False
 
             Case 15
                 ' General and electronic billing pages: saved.
@@ -379,8 +379,8 @@ Partial Friend Class frmPracticePrefs
                     SavePracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
                     SavePracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode})
                 End If
-                mabTabDirty(0) = False
-                mabTabDirty(20) = False
+                mabTabDirty(mmTabGeneral) = False
+                mabTabDirty(mmTabClaims) = False
 
             Case 16
                 ' General and electronic billing pages: their combos' code lists, then their values.
@@ -440,7 +440,7 @@ Partial Friend Class frmPracticePrefs
 
             Case 19
                 SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
-                mabTabDirty(12) = False
+                mabTabDirty(mmTabAlerts) = False
 
             Case 20
                 ' Fee ticket page (13): the assignment of benefits message, the third user defined
@@ -452,7 +452,7 @@ Partial Friend Class frmPracticePrefs
             Case 21
                 SavePracticeRow("practice_misc", "assign_benefits_msg", New Object() {Nothing, txtAssignment})
                 SavePracticeRow("practice_forms", "fee_ticket_udf_3_name, last_enc_diags_ind", New Object() {Nothing, txtFeeTicketUser3Name, chkLastEncDiags})
-                mabTabDirty(13) = False
+                mabTabDirty(mmTabData) = False
 
             Case 23
                 ' Tasks page (14): MMLoadTasks' grid rows (2 to 11, 13 to 20 and 22, a flag set where
@@ -478,7 +478,7 @@ Partial Friend Class frmPracticePrefs
                     & "require_comp_by_ind, require_comp_date_ind, require_comp_reason_ind, default_comp_by_ind, default_comp_date_ind, " _
                     & "no_past_comp_date_ind, no_modification_comp_date_ind, no_modification_comp_user_ind, skip_claim_edit_task_ind",
                     asTasks)
-                mabTabDirty(14) = False
+                mabTabDirty(mmTabTasks) = False
 
             Case 24
                 ' EFTs page (17).
@@ -489,12 +489,12 @@ Partial Friend Class frmPracticePrefs
             Case 26
                 ' Scheduling page (2): the appointment requirements grid.
                 SavePracticeRow("practice_as", "", New Object() {Nothing}, ASRequireFlagColumns, GridFlags(sprASRequire, 2, 45, 4))
-                mabTabDirty(2) = False
+                mabTabDirty(mmTabApptSched) = False
 
             Case 27
                 ' Patient information page (1): the chart requirements grid.
                 SavePracticeRow("practice_misc", "", New Object() {Nothing}, ChartRequireFlagColumns, GridFlags(sprChartRequire, 2, 46))
-                mabTabDirty(1) = False
+                mabTabDirty(mmTabChart) = False
 
             Case 29
                 ' The general page's relationship requirements (MMLoadRelationRequire's rows 2 to 7):
@@ -526,12 +526,12 @@ Partial Friend Class frmPracticePrefs
             Case 30
                 ' e-Rx page (29): the EDI login.
                 SavePracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
-                mabTabDirty(29) = False
+                mabTabDirty(mmTabGalraNoEDI) = False
 
             Case 31
                 ' EHR page (30): the practice's encounter flags.
                 SavePracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
-                mabTabDirty(30) = False
+                mabTabDirty(mmTabEMR) = False
 
             Case 32
                 ' EHR page (30): the title bar and application look choices, then the practice's
@@ -544,7 +544,7 @@ Partial Friend Class frmPracticePrefs
             Case 33
                 ' Prescription module page (31).
                 SavePracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
-                mabTabDirty(31) = False
+                mabTabDirty(mmTabMedications) = False
 
             Case 34
                 LoadPracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
@@ -593,12 +593,12 @@ Partial Friend Class frmPracticePrefs
             Case 37
                 ' Taxes page (33).
                 SavePracticeRow("practice_tax", TaxColumns, TaxControls())
-                mabTabDirty(33) = False
+                mabTabDirty(mmTabTax) = False
 
             Case 38
                 ' Resources page (36).
                 SaveResourcesInfo()
-                mabTabDirty(36) = False
+                mabTabDirty(mmTabResources) = False
 
             Case 39
                 LoadResourcesInfo()
@@ -648,7 +648,7 @@ Partial Friend Class frmPracticePrefs
                     End With
                 Next
                 If iCtr > 0 Then iRet = gcMisc.Process(gcOdbc.DBExecManyTS(bTrans))
-                mabTabDirty(22) = False
+                mabTabDirty(mmTabExternal) = False
         End Select
 
 MMExit:

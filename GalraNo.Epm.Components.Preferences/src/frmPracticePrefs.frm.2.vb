@@ -544,7 +544,7 @@ Partial Friend Class frmPracticePrefs
 			End If
 			' Tab 0 is flagged whenever this box is enabled, even during load; the mbLoading check
 			' below guards only SetTabDirty.
-			mabTabDirty(0) = True
+			mabTabDirty(mmTabGeneral) = True
 			ValidateData(False)
 		End If
 		
@@ -556,7 +556,7 @@ Partial Friend Class frmPracticePrefs
 		' Cell changes made while the grids are filled during load are ignored.
 		If mbLoading = True Then Return
 		' All five resource grids share tab 36 and also set mbDirty.
-		mabTabDirty(36) = True
+		mabTabDirty(mmTabResources) = True
 		mbDirty = True
 	End Sub
 	
@@ -566,7 +566,7 @@ Partial Friend Class frmPracticePrefs
 			' Indexes 1 and 3 flag tab 22 by number instead of going through SetTabDirty, and
 			' mbDirty is not set here for them.
 			If Index = 1 Or Index = 3 Then
-				mabTabDirty(22) = True
+				mabTabDirty(mmTabExternal) = True
 			Else
 				SetTabDirty(True)
 			End If

@@ -547,7 +547,7 @@ ErrHandler:
     Private Sub lvPatientNotification_ItemChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckedEventArgs) Handles lvPatientNotification.ItemChecked
         ' Slot 38 of mabTabDirty is the patient-notification tab flag. Every check change reloads
         ' all rows.
-        mabTabDirty(38) = True 'r3735
+        mabTabDirty(mmTabPatientNotification) = True 'r3735
         Call LoadPatNotificationData() 'R3735
         mbDirty = True 'R3735
 
