@@ -278,7 +278,7 @@ Partial Friend Class frmPracticePrefs
         On Error GoTo LocalError
 
         Select Case iMode
-            Case 2
+            Case mmSQLSaveBudgetInfo
                 ' Budget plans page (6): what LoadBudgetInfo reads, written back.
                 SavePracticeRow("practice_budget", "budget_min_month_pay, print_lead_days, grace_period_days, budget_min_percent_pay, budget_max_months, " _
                         & "budget_days_till_defunct, budget_days_till_term, budget_dunning_mstr_id, budget_def_agency_id",
@@ -290,7 +290,7 @@ Partial Friend Class frmPracticePrefs
                         If(optBudget1.Checked, "Y", "N")})
                 mabTabDirty(mmTabBudget) = False
 
-            Case 4
+            Case mmSQLSaveStateInfo
                 ' Statements page: what LoadStateInfo reads, written back.
                 SavePracticeRow("practice_defaults", StmtDefaultsColumns, New Object() {Nothing, txtStateUD1, txtStateUD2, txtStateUD3})
                 txtStmtCountPercent.Text = Replace(txtStmtCountPercent.Text, "%", "")
@@ -311,18 +311,18 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_misc", StmtMiscColumns, New Object() {Nothing, cboDngMsgMstr, cboPrintOne})
                 mabTabDirty(mmTabState) = False
 
-            Case 5
+            Case mmSQLLoadBillInfo
                 ' Item billing page (5).
                 LoadPracticeRow("practice_misc", "auto_item_bill_ind, sup_zerobal_item_bill_ind", New Object() {Nothing, chkAutoItemBill, chkSupZeroItmBill})
                 LoadPracticeRow("practice_defaults", "def_item_bill_msg, def_item_bill_info", New Object() {Nothing, txtItemBillUD1, txtItemBillUD2})
                 mabTabLoaded(5) = True
 
-            Case 6
+            Case mmSQLSaveBillInfo
                 SavePracticeRow("practice_misc", "auto_item_bill_ind, sup_zerobal_item_bill_ind", New Object() {Nothing, chkAutoItemBill, chkSupZeroItmBill})
                 SavePracticeRow("practice_defaults", "def_item_bill_msg, def_item_bill_info", New Object() {Nothing, txtItemBillUD1, txtItemBillUD2})
                 mabTabDirty(mmTabBill) = False
 
-            Case 7
+            Case mmSQLLoadTransInfo
                 ' Accounting page (8): the transaction code lists (those that LoadUtilizeCreditTransCodes
                 ' does not set take every code), then the practice's codes.
                 Dim asLists(13) As String
@@ -335,41 +335,41 @@ Partial Friend Class frmPracticePrefs
                 LoadPracticeRow("practice_misc", "bad_debt_credit, bad_debt_debit", New Object() {Nothing, cboBadDebt(0), cboBadDebt(1)}, New String() {Nothing, "mfTCM1,A,P", "mfTCM1,A,P"})
                 mabTabLoaded(8) = True
 
-            Case 8
+            Case mmSQLSaveTransInfo
                 SavePracticeRow("practice_defaults", AcctDefaultsColumns, AcctDefaultsControls())
                 SavePracticeRow("practice_misc", "bad_debt_credit, bad_debt_debit", New Object() {Nothing, cboBadDebt(0), cboBadDebt(1)})
                 mabTabDirty(mmTabTranCodes) = False
 
-            Case 9
+            Case mmSQLLoadInvInfo
                 ' Invoices page (4): the minimum amount.
                 LoadPracticeRow("practice_forms", "invoice_min_amt_ind, invoice_min_amt", New Object() {Nothing, chkInvoice(0), txtMinInvAmt})
                 mabTabLoaded(4) = True
 
-            Case 10
+            Case mmSQLSaveInvInfo
                 SavePracticeRow("practice_forms", "invoice_min_amt_ind, invoice_min_amt", New Object() {Nothing, chkInvoice(0), txtMinInvAmt})
                 mabTabDirty(mmTabInvoice) = False
 
-            Case 11
+            Case mmSQLLoadFormsInfo
                 ' Inkjet stock page (7).
                 LoadPracticeRow("practice_forms", InkjetFormsColumns, InkjetFormsControls())
                 LoadPracticeRow("practice_misc", "export_stock_id", New Object() {Nothing, txtStockId})
                 mabTabLoaded(7) = True
 
-            Case 12
+            Case mmSQLSaveFormsInfo
                 SavePracticeRow("practice_forms", InkjetFormsColumns, InkjetFormsControls())
                 SavePracticeRow("practice_misc", "export_stock_id", New Object() {Nothing, txtStockId})
                 mabTabDirty(mmTabForms) = False
 
-            Case 13
+            Case mmSQLLoadReportInfo
                 ' Reports page (9).
                 LoadPracticeRow("practice_misc", ReportsMiscColumns, ReportsMiscControls())
                 mabTabLoaded(9) = True
 
-            Case 14
+            Case mmSQLSaveReportInfo
                 SavePracticeRow("practice_misc", ReportsMiscColumns, ReportsMiscControls())
                 mabTabDirty(mmTabReport) = False
 
-            Case 15
+            Case mmSQLUpdate
                 ' General and electronic billing pages: saved.
                 SavePracticeRow("practice_misc", GeneralMiscColumns, GeneralMiscControls())
                 SavePracticeRow("practice_defaults", GeneralDefaultsColumns, GeneralDefaultsControls())
@@ -382,7 +382,7 @@ Partial Friend Class frmPracticePrefs
                 mabTabDirty(mmTabGeneral) = False
                 mabTabDirty(mmTabClaims) = False
 
-            Case 16
+            Case mmSQLLoad
                 ' General and electronic billing pages: their combos' code lists, then their values.
                 moTrans = GeneralMiscControls()
                 With mcTrans
@@ -429,32 +429,32 @@ Partial Friend Class frmPracticePrefs
                 mabTabLoaded(33) = True
                 mabTabLoaded(29) = True
 
-            Case 17
+            Case mmSQLSelect
                 ' The medical necessity advisor message of the general page (saved by step 15).
                 MMAdvisorMsg(True)
 
-            Case 18
+            Case mmSQLLoadAlertsInfo
                 ' Alerts page (12): the appointment and authorization prompts.
                 LoadPracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
                 mabTabLoaded(12) = True
 
-            Case 19
+            Case mmSQLSaveAlertsInfo
                 SavePracticeRow("practice_as", AlertsAsColumns, AlertsAsControls())
                 mabTabDirty(mmTabAlerts) = False
 
-            Case 20
+            Case mmSQLLoadDataInfo
                 ' Fee ticket page (13): the assignment of benefits message, the third user defined
                 ' field's name and the last encounter's diagnoses.
                 LoadPracticeRow("practice_misc", "assign_benefits_msg", New Object() {Nothing, txtAssignment})
                 LoadPracticeRow("practice_forms", "fee_ticket_udf_3_name, last_enc_diags_ind", New Object() {Nothing, txtFeeTicketUser3Name, chkLastEncDiags})
                 mabTabLoaded(13) = True
 
-            Case 21
+            Case mmSQLSaveDataInfo
                 SavePracticeRow("practice_misc", "assign_benefits_msg", New Object() {Nothing, txtAssignment})
                 SavePracticeRow("practice_forms", "fee_ticket_udf_3_name, last_enc_diags_ind", New Object() {Nothing, txtFeeTicketUser3Name, chkLastEncDiags})
                 mabTabDirty(mmTabData) = False
 
-            Case 23
+            Case mmSQLSaveTasksInfo
                 ' Tasks page (14): MMLoadTasks' grid rows (2 to 11, 13 to 20 and 22, a flag set where
                 ' the cell shows a picture) and the default approval profile, written back.
                 Dim asTasks(19) As String
@@ -480,23 +480,23 @@ Partial Friend Class frmPracticePrefs
                     asTasks)
                 mabTabDirty(mmTabTasks) = False
 
-            Case 24
+            Case mmSQLLoadERAInfo
                 ' EFTs page (17).
                 LoadPracticeRow("practice_misc", EftMiscColumns, EftMiscControls())
                 LoadPracticeRow("practice_defaults", "def_pat_pay_tran", New Object() {Nothing, cboPatPayTransCode}, New String() {Nothing, "mfTCM1,A,P"})
                 mabTabLoaded(17) = True
 
-            Case 26
+            Case mmSQLSaveASRequireInfo
                 ' Scheduling page (2): the appointment requirements grid.
                 SavePracticeRow("practice_as", "", New Object() {Nothing}, ASRequireFlagColumns, GridFlags(sprASRequire, 2, 45, 4))
                 mabTabDirty(mmTabApptSched) = False
 
-            Case 27
+            Case mmSQLSaveChartRequireInfo
                 ' Patient information page (1): the chart requirements grid.
                 SavePracticeRow("practice_misc", "", New Object() {Nothing}, ChartRequireFlagColumns, GridFlags(sprChartRequire, 2, 46))
                 mabTabDirty(mmTabChart) = False
 
-            Case 29
+            Case mmSQLSaveRelationRequireInfo
                 ' The general page's relationship requirements (MMLoadRelationRequire's rows 2 to 7):
                 ' a checked row is one whose flag cell shows a picture.
                 Dim asRelat(6) As String
@@ -523,17 +523,17 @@ Partial Friend Class frmPracticePrefs
                 ReDim moTrans(0)
                 iRet = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
 
-            Case 30
+            Case mmSQLSaveEDIInfo
                 ' e-Rx page (29): the EDI login.
                 SavePracticeRow("practice_forms", EdiFormsColumns, EdiFormsControls())
                 mabTabDirty(mmTabGalraNoEDI) = False
 
-            Case 31
+            Case mmSQLSaveEMRInfo
                 ' EHR page (30): the practice's encounter flags.
                 SavePracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
                 mabTabDirty(mmTabEMR) = False
 
-            Case 32
+            Case mmSQLLoadEMRInfo
                 ' EHR page (30): the title bar and application look choices, then the practice's
                 ' encounter flags.
                 LoadTitleBarChoices()
@@ -541,16 +541,16 @@ Partial Friend Class frmPracticePrefs
                 LoadPracticeRow("practice_misc", "set_enc_dt_billable_dt_ind, pat_proc_act_lck_enc_ind", New Object() {Nothing, chkSetEncTSBillableDate, chkAllowActLckEnc})
                 mabTabLoaded(30) = True
 
-            Case 33
+            Case mmSQLSaveMedicationInfo
                 ' Prescription module page (31).
                 SavePracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
                 mabTabDirty(mmTabMedications) = False
 
-            Case 34
+            Case mmSQLLoadMedicationInfo
                 LoadPracticeRow("practice_misc", RxMiscColumns, RxMiscControls())
                 mabTabLoaded(31) = True
 
-            Case 35
+            Case mmSQLLoadOrderModuleInfo
                 ' Order management page (32): its lists that no other step fills.
                 LoadSelectedPerformingEntities()
                 LoadPracticeFavoriteTests()
@@ -558,7 +558,7 @@ Partial Friend Class frmPracticePrefs
                 LoadAutoReleaseOption()
                 mabTabLoaded(32) = True
 
-            Case 36
+            Case mmSQLSaveOrderModuleInfo
                 ' Order management page (32): the report system's default reports (the list's
                 ' columns 1 and 2, report name and system) with the default printer, replaced for
                 ' the system that msDeleteID names, or else the selected one.
@@ -590,21 +590,21 @@ Partial Friend Class frmPracticePrefs
                 End If
                 msDeleteID = Nothing
 
-            Case 37
+            Case mmSQLSaveTaxInfo
                 ' Taxes page (33).
                 SavePracticeRow("practice_tax", TaxColumns, TaxControls())
                 mabTabDirty(mmTabTax) = False
 
-            Case 38
+            Case mmSQLSaveResourcesInfo
                 ' Resources page (36).
                 SaveResourcesInfo()
                 mabTabDirty(mmTabResources) = False
 
-            Case 39
+            Case mmSQLLoadResourcesInfo
                 LoadResourcesInfo()
                 mabTabLoaded(36) = True
 
-            Case 40
+            Case mmSQLLoadRHIOs
                 ' The practice's health information exchanges (external systems), as the enterprise
                 ' preferences list the enterprise's.
                 With mcTrans
@@ -617,7 +617,7 @@ Partial Friend Class frmPracticePrefs
                 End With
                 iRet = gcMisc.Process(gcOdbc.DBTransMulti(mclstMultipleRHIOs, mcTrans, miNumCols, mlNumRows))
 
-            Case 41
+            Case mmSQLSaveRHIOs
                 ' External interface page (22): the exchanges are replaced wholesale, one row per list
                 ' entry; columns 9 to 14 show the six flags (a blank picture is 'N').
                 Dim bTrans() As MITAREXTransTSType
