@@ -47,7 +47,7 @@ Partial Friend Class frmPracticePrefs
         ' follows 31). An index with no case here, such as 15, 16, 34 to 37 or anything above 38,
         ' gets only Cancel, OK and lstTabs.
         Select Case iTab
-            Case 0     'General
+            Case mmTabGeneral     'General
                 SetToTopTabIndex(chkRequireDobSexForGuar)
                 SetToTopTabIndex(txtCustomStatusBarText)
                 SetToTopTabIndex(sprRelationReq)
@@ -91,7 +91,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkSSNDup)
                 SetToTopTabIndex(chkSuffPrefixes)
                 SetToTopTabIndex(chkEligSecTer)
-            Case 1     'Patient Information
+            Case mmTabChart     'Patient Information
                 SetToTopTabIndex(chkBirthMothersFullName)
                 SetToTopTabIndex(chkVisitPayerCopayInd)
                 SetToTopTabIndex(chkDefGuar)
@@ -130,7 +130,7 @@ Partial Friend Class frmPracticePrefs
             ' This page turns off TabStop on the page strip before placing its fields. Nothing in
             ' this method sets it back to True, so after this page has been shown it stays False
             ' when other pages are shown.
-            Case 10     'Encounter Information
+            Case mmTabEncounter     'Encounter Information
                 tabPreferences.TabStop = False
                 SetToTopTabIndex(chkClinical)
                 SetToTopTabIndex(chkOptical)
@@ -174,11 +174,11 @@ Partial Friend Class frmPracticePrefs
                 ' A second assignment of the same value after the fields; the strip ends with
                 ' TabStop False either way.
                 tabPreferences.TabStop = False
-            Case 11   'Workable Tasks
+            Case mmTabAutoFlow   'Workable Tasks
                 SetToTopTabIndex(chkWorkableTasks)
                 SetToTopTabIndex(sprAutoFlow(0))
                 SetToTopTabIndex(sprAutoFlow(1))
-            Case 2     'Scheduling
+            Case mmTabApptSched     'Scheduling
                 SetToTopTabIndex(sprASUserDefined)
                 SetToTopTabIndex(sprASRequire)
                 ' Only index 0 of chkSchedViewOptions is placed in this method.
@@ -214,7 +214,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkSchedAppts(1))
                 SetToTopTabIndex(chkAllowCheckinCancelAppts)
                 SetToTopTabIndex(chkSchedAppts(0))
-            Case 3     'Statements
+            Case mmTabState     'Statements
                 SetToTopTabIndex(txtStmtCountPercent)
                 SetToTopTabIndex(chkState(9))
                 SetToTopTabIndex(txtStmtCountDollar)
@@ -256,7 +256,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(txtMaxAmt)
                 SetToTopTabIndex(txtMinAmt)
                 SetToTopTabIndex(chkState(0))
-            Case 4     'Invoices
+            Case mmTabInvoice     'Invoices
                 SetToTopTabIndex(txtInvUD2)
                 SetToTopTabIndex(txtInvUD1)
                 SetToTopTabIndex(chkInvoice(3))
@@ -267,7 +267,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(cboInvoiceSort)
                 SetToTopTabIndex(txtMinInvAmt)
                 SetToTopTabIndex(chkInvoice(0))
-            Case 5     'Item Billing
+            Case mmTabBill     'Item Billing
                 SetToTopTabIndex(chkBillMod(2))
                 SetToTopTabIndex(chkBillMod(1))
                 SetToTopTabIndex(chkBillMod(0))
@@ -280,7 +280,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(txtItemBillUD2)
                 SetToTopTabIndex(txtItemBillUD1)
                 SetToTopTabIndex(cboAccountRcptBottom)
-            Case 6     'Budget Plans
+            Case mmTabBudget     'Budget Plans
                 SetToTopTabIndex(cboBudgetDunning)
                 SetToTopTabIndex(spnData(18))
                 SetToTopTabIndex(spnData(16))
@@ -301,7 +301,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(cboLetterNormal)
                 SetToTopTabIndex(cboLetterFirst)
                 SetToTopTabIndex(optBudget1)
-            Case 7     'Inkjet Stock
+            Case mmTabForms     'Inkjet Stock
                 SetToTopTabIndex(txtStockId)
                 SetToTopTabIndex(cboExport(1))
                 SetToTopTabIndex(cboExport(0))
@@ -322,7 +322,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(spnData(6))
                 SetToTopTabIndex(spnData(5))
                 SetToTopTabIndex(spnData(4))
-            Case 8     'Accounting
+            Case mmTabTranCodes     'Accounting
                 SetToTopTabIndex(cboVoidChargeAdjust)
                 SetToTopTabIndex(cboBadDebt(1))
                 SetToTopTabIndex(cboBadDebt(0))
@@ -338,7 +338,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(cboAccountPayment)
                 SetToTopTabIndex(cboSelfAdjust)
                 SetToTopTabIndex(cboSelfPayment)
-            Case 9     'Reports
+            Case mmTabReport     'Reports
                 SetToTopTabIndex(chkRptPrefLimitPrompt)
                 SetToTopTabIndex(chkRptTypeSec)
                 SetToTopTabIndex(txtLgRptBypassFloor)
@@ -347,7 +347,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkRepLineWrap)
                 SetToTopTabIndex(txtDocuScanAgent)
                 SetToTopTabIndex(lstRptSvrRpts)
-            Case 12     'Alerts
+            Case mmTabAlerts     'Alerts
                 ' chkAlerts indexes are placed in screen order, not numeric order (18, 21, 20 near
                 ' the top; 25, 24, 19 and 23 mixed among the lower indexes). A new alert index
                 ' needs its call put where its checkbox sits, not at the end of the run.
@@ -384,7 +384,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkAlerts(2))
                 SetToTopTabIndex(chkAlerts(1))
                 SetToTopTabIndex(chkAlerts(0))
-            Case 13     'Fee Ticket
+            Case mmTabData     'Fee Ticket
                 SetToTopTabIndex(optFeeTicketEnc(1))
                 SetToTopTabIndex(optFeeTicketEnc(0))
                 SetToTopTabIndex(optFeeTicketAppt(1))
@@ -407,10 +407,10 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(optFeeTicket(0))
                 SetToTopTabIndex(txtAssignment)
             ' Insurance places no controls of its own, so it behaves like an index with no case.
-            Case 14     'Insurance
+            Case mmTabTasks     'Insurance
             ' Each payment type's tran code combo is placed as its own step; the three patient-pay
             ' options and their code combo follow.
-            Case 17  'EFTs
+            Case mmTabERA  'EFTs
                 SetToTopTabIndex(cboPPCheckTranCode)
                 SetToTopTabIndex(cboPPAmerExpTranCode)
                 SetToTopTabIndex(cboPPOtherTranCode)
@@ -421,7 +421,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkPatPayBudget)
                 SetToTopTabIndex(chkPatPayBadDebt)
                 SetToTopTabIndex(cboPatPayTransCode)
-            Case 18  'Billing
+            Case mmTabLibraries  'Billing
                 SetToTopTabIndex(txtNYHCRASurSIM)
                 SetToTopTabIndex(chkSimFields)
                 SetToTopTabIndex(cboClmStatusProfileLib)
@@ -436,9 +436,9 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(cboNDC)
                 SetToTopTabIndex(cboBHBilling)
                 SetToTopTabIndex(cboNonCoordinated)
-            Case 19  'Printing
+            Case mmTabPrinting  'Printing
                 SetToTopTabIndex(lstPrinting)
-            Case 20  'Electronic Billing
+            Case mmTabClaims  'Electronic Billing
                 SetToTopTabIndex(txtClaims(0))
                 SetToTopTabIndex(cboSourceAdmission)
                 SetToTopTabIndex(cboBillClassification)
@@ -454,26 +454,26 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkSpecialtyBilling(3))
                 SetToTopTabIndex(chkSpecialtyBilling(2))
                 SetToTopTabIndex(chkSpecialtyBilling(1))
-            Case 21  'Document Management
+            Case mmTabImaging  'Document Management
                 SetToTopTabIndex(chkDupCheck)
                 SetToTopTabIndex(chkSendAnnotationsWithImage)
                 SetToTopTabIndex(chkDeleteRefiledPAQEntry)
                 SetToTopTabIndex(cboHardDeletePath)
                 SetToTopTabIndex(cboCachePath)
                 SetToTopTabIndex(cboArchivePath)
-            Case 22  'External Interface
+            Case mmTabExternal  'External Interface
                 ' chkExternal is split across two pages: 2, 4 and 0 here, 1 and 3 under Look &
                 ' Feel (30).
                 SetToTopTabIndex(chkExternal(2))
                 SetToTopTabIndex(chkExternal(4))
                 SetToTopTabIndex(chkExternal(0))
-            Case 23  'Waitlist
+            Case mmTabWaitList  'Waitlist
                 SetToTopTabIndex(spnData(15))
                 SetToTopTabIndex(cboWLInterimApptCancelReason)
                 SetToTopTabIndex(chkWaitlistProcessing)
-            Case 24  'Holidays
+            Case mmTabHolidays  'Holidays
                 SetToTopTabIndex(lstHolidays)
-            Case 26   'Charge Entry
+            Case mmTabChargeEntry   'Charge Entry
                 SetToTopTabIndex(chkSingleBaseUnitEncInd)
                 SetToTopTabIndex(spnEncLimit)
                 SetToTopTabIndex(chkAllowDiscounts)
@@ -504,7 +504,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkCharges(16))
                 SetToTopTabIndex(chkCharges(11))
                 SetToTopTabIndex(chkCharges(0))
-            Case 27   'Transaction Entry
+            Case mmTabTrans   'Transaction Entry
                 ' chkTransactionNotes is placed twice in this case. chkBalAdj and chkBatchGroups
                 ' are shared with General (0).
                 SetToTopTabIndex(chkTransactionNotes)
@@ -532,7 +532,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(OptFIFOPRD)
                 SetToTopTabIndex(optFIFO)
                 SetToTopTabIndex(cboTranSpreadSource)
-            Case 28 'Electronic Transactions
+            Case mmTabETProcessing 'Electronic Transactions
 
                 SetToTopTabIndex(txtETRegKeyID)
                 SetToTopTabIndex(txtETMerchantID)
@@ -550,14 +550,14 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkElectPayMethod(3))
                 SetToTopTabIndex(cboVisaTranCode)
                 SetToTopTabIndex(chkElectPayMethod(0))
-            Case 29 'e-Rx
+            Case mmTabGalraNoEDI 'e-Rx
                 ' The test-login button is placed before the four credential text boxes.
                 SetToTopTabIndex(cmdTestLogin)
                 SetToTopTabIndex(txtEDIPassword)
                 SetToTopTabIndex(txtEDIPracticeID)
                 SetToTopTabIndex(txtEDIUsername)
                 SetToTopTabIndex(txtEDIAccount)
-            Case 32   'Order Management
+            Case mmTabOrderModule   'Order Management
                 ' Cancel and OK are placed a second time here, on top of the placement shared by
                 ' all pages. On this page their position is set by these two calls, not by the two
                 ' at the top of the method.
@@ -605,7 +605,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(txtFutureRecurringOrderExpireAfterMonths)
                 SetToTopTabIndex(txtAutoRelaseTimeFrameExpireAfterDays)
                 SetToTopTabIndex(chkOMIgnorePediatricRecommendationInd)
-            Case 30  'Look & Feel
+            Case mmTabEMR  'Look & Feel
                 SetToTopTabIndex(cboApplicationLook)
                 SetToTopTabIndex(chkEnableMdiTabs)
                 SetToTopTabIndex(cboTitleBarAttribute4)
@@ -631,7 +631,7 @@ Partial Friend Class frmPracticePrefs
                 ' External Interface (22).
                 SetToTopTabIndex(chkExternal(1))
                 SetToTopTabIndex(chkExternal(3))
-            Case 31  'Prescription Module
+            Case mmTabMedications  'Prescription Module
                 SetToTopTabIndex(cboMinGerPrecaution)
                 SetToTopTabIndex(cboMinPedPrecaution)
                 SetToTopTabIndex(cboMinDrugProblem)
@@ -650,7 +650,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(cboUseNewMedModule)
             ' Placed after Prescription Module (31) in the Select, but reached only when iTab is
             ' 25.
-            Case 25  'Sliding Fee
+            Case mmTabSlidingFee  'Sliding Fee
                 SetToTopTabIndex(cboSlideType)
                 SetToTopTabIndex(cboSlideRounding)
                 SetToTopTabIndex(sprSlidingFeeAlerts)
@@ -660,7 +660,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkSlidingFee(2))
                 SetToTopTabIndex(chkSlidingFee(1))
                 SetToTopTabIndex(chkSlidingFee(0))
-            Case 33  'Taxes
+            Case mmTabTax  'Taxes
                 SetToTopTabIndex(chkApplyTaxByLine)
                 SetToTopTabIndex(txtRollCaption)
                 SetToTopTabIndex(chkRollUpTax)
@@ -670,7 +670,7 @@ Partial Friend Class frmPracticePrefs
                 SetToTopTabIndex(chkEnbTxEx)
                 SetToTopTabIndex(cboTaxRateLib)
                 SetToTopTabIndex(chkEnbTaxCharges)
-            Case 38     'Patient Notification
+            Case mmTabPatientNotification     'Patient Notification
                 ' Patient Notification is the highest index with a case; only its list view is
                 ' placed.
                 SetToTopTabIndex(lvPatientNotification)
