@@ -207,7 +207,7 @@ Partial Friend Class frmUserPrefs
                     .Init()
                     .Trans = "DELETE"
                     .Table = "ics_custom_chart"
-                    .Where = "WHERE user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and custom_chart_id='" & mclstCustomCharts.TextMatrix(mclstCustomCharts.ListIndex, _
+                    .Where = "WHERE user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and custom_chart_id='" & mclstCustomCharts.TextMatrix(mclstCustomCharts.ListIndex, _
                                                                                                                                                      0) & "'" & " and user_pref_id = '" & msKeyID & "'"
                 End With
                 gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans))
@@ -219,7 +219,7 @@ Partial Friend Class frmUserPrefs
                     .Trans = "select"
                     .Table = "ics_custom_chart "
                     .Columns = "custom_chart_id, description, user_id"
-                    .Where = " where user_id=" & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
+                    .Where = " where user_id=" & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
                     .OrderBy = "order by seq_nbr"
                 End With
                 iResult = gcOdbc.DBLoadArray(mcTrans, asUserIDs, Times, MaskedRow)
@@ -254,7 +254,7 @@ Partial Friend Class frmUserPrefs
                     .Columns &= " , ac_rpt_main_title, ac_show_prac_title_ind, ac_show_rpt_type_ind, ac_show_date_ind, ac_show_target_enc_info_ind "
                     .VarColumns = "user_id, enc_display, tasks_sort_order, mail_default_outlook_ind"
                     .VarColumns &= " ,viewer_fit_to_value,default_task_user_id,default_task_group_id,toolbar_annotation_1,toolbar_annotation_2, single_click_signature_ind, annotation_color, use_default_rendering_prov_id, ics_signature_color "
-                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
+                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
 
                     moTrans(1) = cboEditor
                     moTrans(2) = chkSessionSetting
@@ -488,7 +488,7 @@ Partial Friend Class frmUserPrefs
                     .Trans = "select"
                     .Table = "advisor_user_views av"
                     .Columns = "user_id"
-                    .Where = "where av.user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and user_pref_id = '" & msKeyID & "' and " & _
+                    .Where = "where av.user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and user_pref_id = '" & msKeyID & "' and " & _
                              " av.practice_id = '" & gcMisc.PracticeID() & "'"
                 End With
                 iResult = gcOdbc.DBLoadArray(mcTrans, asAdvisorView, Times, MaskedRow)
@@ -503,9 +503,9 @@ Partial Friend Class frmUserPrefs
                     .Init()
                     .Trans = "select distinct"
                     .Table = "advisor_groups ag left join advisor_user_views av on (ag.group_id = av.group_id and av.user_id = " & _
-                        IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and av.practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " & _
+                        IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and av.practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " & _
                         "left join advisor_metrics am on (ag.group_id = am.group_id and (" & _
-                         IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & _
+                         IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & _
                         " = 0 or " & "(am.perm_pos in (" & _
                         GetAdvisorPermissions() & ") or am.perm_pos = 0))) "
 
@@ -513,11 +513,11 @@ Partial Friend Class frmUserPrefs
                     .Where = "where ag.group_id <> '" & 8 & "' and " _
                              & " ag.group_id NOT IN (select distinct group_id from advisor_range_groups where group_id NOT IN (" _
                              & " select ag.group_id from advisor_range_groups ag , advisor_user_views av " _
-                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "'" _
+                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "'" _
                              & " UNION select min(group_id) from advisor_range_groups " _
                              & " where range_group_id NOT IN " _
                              & " (select range_group_id from advisor_range_groups ag , advisor_user_views av " _
-                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " _
+                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " _
                              & " group by range_group_id " _
                              & ")) "
 
@@ -560,9 +560,9 @@ Partial Friend Class frmUserPrefs
                     .Init()
                     .Trans = "select distinct"
                     .Table = "advisor_groups ag left join advisor_user_views av on (ag.group_id = av.group_id and av.user_id = " & _
-                        IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and av.practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " & _
+                        IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and av.practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " & _
                         "left join advisor_metrics am on (ag.group_id = am.group_id and (" & _
-                         IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " = 0 or (am.perm_pos in " & _
+                         IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " = 0 or (am.perm_pos in " & _
                         "(" & GetAdvisorPermissions() & ") or am.perm_pos = 0))) "
 
 
@@ -570,11 +570,11 @@ Partial Friend Class frmUserPrefs
                     .Where = "where ag.group_id <> '" & 8 & "' and " _
                              & " ag.group_id NOT IN (select distinct group_id from advisor_range_groups where group_id NOT IN (" _
                              & " select ag.group_id from advisor_range_groups ag , advisor_user_views av " _
-                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "' " _
+                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "' " _
                              & " UNION select min(group_id) from advisor_range_groups " _
                              & " where range_group_id NOT IN " _
                              & " (select range_group_id from advisor_range_groups ag , advisor_user_views av " _
-                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " _
+                             & "where ag.group_id = av.group_id and user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and practice_id = '" & gcMisc.PracticeID() & "' and av.user_pref_id = '" & msKeyID & "') " _
                              & " group by range_group_id " _
                              & ")) "
                     .OrderBy = "GROUP BY ag.group_id, ag.group_desc, av.display_row, av.display_column, av.user_id, ag.display_row, ag.display_column ORDER BY av.user_id DESC, av.display_column DESC, av.display_row ASC, ag.display_column DESC, ag.display_row ASC"
@@ -646,7 +646,7 @@ Partial Friend Class frmUserPrefs
 
                     .VarColumns = "enc_display, tasks_sort_order, mail_default_outlook_ind, viewer_fit_to_value,default_task_user_id,default_task_group_id,toolbar_annotation_1,toolbar_annotation_2,annotation_color,use_default_rendering_prov_id,ics_signature_color"
 
-                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
+                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and user_pref_id = '" & msKeyID & "'"
                     .Signature = SignatureFormat.ngTimestampk
 
                     moTrans(1) = cboEditor
@@ -847,7 +847,7 @@ Partial Friend Class frmUserPrefs
                     .VarColumns = "acct_bal_display_ind, appt_date_display_ind, cob1_bal_display_ind, cob2_bal_display_ind, cob3_bal_display_ind, enc_ins_bal_display_ind, " & _
                                   "enc_pat_pay_display_ind, enc_bal_display_ind, financial_class_display_ind, location_display_ind, primary_payer_display_ind, referring_display_ind, rendering_display_ind "
                     .Table = "user_wl_mgr_display_prefs"
-                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & _
+                    .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & _
                                     " and user_pref_id = '" & msKeyID & "'"
                     With sprWLMgrColumnDisplay
                         For Times = 1 To 13
@@ -872,7 +872,7 @@ Partial Friend Class frmUserPrefs
                     msaSQLs(Times) = New MITAREXTransTSType()
                 Next
                 sOrderBy = "DELETE FROM advisor_user_views "
-                sOrderBy = sOrderBy & "where user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and " & _
+                sOrderBy = sOrderBy & "where user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and " & _
                             "user_pref_id = '" & msKeyID & "' and practice_id = '" & gcMisc.PracticeID() & "' "
                 'Sending clear advisor view sql
                 msaSQLs(1).Sql = sOrderBy
@@ -880,7 +880,7 @@ Partial Friend Class frmUserPrefs
 
                 sOrderBy = "INSERT advisor_user_views "
                 sOrderBy = sOrderBy & "(practice_id, user_id, group_id, display_row, display_column, user_pref_id) "
-                sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & "'" & ", '" & "8" & "'" & ", '0'" & ", '1', '" & msKeyID & "') "
+                sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & "'" & ", '" & "8" & "'" & ", '0'" & ", '1', '" & msKeyID & "') "
                 Times = 2
                 msaSQLs(2).Sql = sOrderBy
                 msaSQLs(2).Signature = SignatureFormat.ngTimestampk
@@ -892,7 +892,7 @@ Partial Friend Class frmUserPrefs
 
                         sOrderBy = "INSERT advisor_user_views "
                         sOrderBy = sOrderBy & "(practice_id, user_id, group_id, display_row, display_column, user_pref_id) "
-                        sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & "'" & ", '" & mclstTableLeft.TextMatrix(MaskedTime, 0) & "'" & ", '" & MaskedTime + 1 & "'" & ", '1', '" & msKeyID & "') "
+                        sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & "'" & ", '" & mclstTableLeft.TextMatrix(MaskedTime, 0) & "'" & ", '" & MaskedTime + 1 & "'" & ", '1', '" & msKeyID & "') "
                         msaSQLs(Times).Sql = sOrderBy
                         msaSQLs(Times).Signature = SignatureFormat.ngTimestampk
                     End If
@@ -905,7 +905,7 @@ Partial Friend Class frmUserPrefs
 
                         sOrderBy = "INSERT advisor_user_views "
                         sOrderBy = sOrderBy & "(practice_id, user_id, group_id, display_row, display_column, user_pref_id) "
-                        sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & "'" & ", '" & mclstTableRight.TextMatrix(MaskedTime, 0) & "'" & ", '" & MaskedTime + 1 & "'" & ", '2', '" & msKeyID & "') "
+                        sOrderBy = sOrderBy & "VALUES ('" & gcMisc.PracticeID() & "'" & ", '" & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & "'" & ", '" & mclstTableRight.TextMatrix(MaskedTime, 0) & "'" & ", '" & MaskedTime + 1 & "'" & ", '2', '" & msKeyID & "') "
                         msaSQLs(Times).Sql = sOrderBy
                         msaSQLs(Times).Signature = SignatureFormat.ngTimestampk
                     End If
@@ -925,7 +925,7 @@ Partial Friend Class frmUserPrefs
                     sOrderBy = sOrderBy & " where custom_chart_id='" _
                             & mclstCustomCharts.TextMatrix(BlockID_Renamed, 0) _
                             & "' and user_id=" _
-                            & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User)
+                            & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User)
                     sOrderBy = sOrderBy & " and user_pref_id = '" & msKeyID & "'"
                     msaSQLs(BlockID_Renamed + 1).Sql = sOrderBy
                     msaSQLs(BlockID_Renamed + 1).Signature = SignatureFormat.ngTimestampAlt
@@ -1121,7 +1121,7 @@ Partial Friend Class frmUserPrefs
                     mcTrans.Vars(11) = cboDefaultRendering.ListIndex
                 End If
 
-                mcTrans.Vars(1) = IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User)
+                mcTrans.Vars(1) = IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User)
 
                 If optByVDate.Checked = True Then
                     mcTrans.Vars(2) = "D"
@@ -1159,7 +1159,7 @@ Partial Friend Class frmUserPrefs
 
                     .Table = "user_wl_mgr_display_prefs"
                     .Where = "where user_id = " _
-                             & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) _
+                             & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) _
                              & " and user_pref_id = '" & msKeyID & "'"
 
 
@@ -1176,7 +1176,7 @@ Partial Friend Class frmUserPrefs
                         Next
 
                     End With
-                    mcTrans.Vars(BlockID_Renamed) = IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User)
+                    mcTrans.Vars(BlockID_Renamed) = IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User)
                     mcTrans.Vars(BlockID_Renamed + 1) = msKeyID   'used the user_pref_id to store the preference key id
 
                     mcTrans.Signature = SignatureFormat.ngTimestampk

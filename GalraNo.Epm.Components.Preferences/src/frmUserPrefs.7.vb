@@ -226,7 +226,7 @@ Partial Friend Class frmUserPrefs
             ' Default-preference mode queries user_id -97 instead of the signed-in user.
             ' Single quotes in msKeyID are doubled so the key stays inside the SQL literal,
             ' e.g. O'Neil becomes O''Neil.
-            .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, CShort(-97), gcMisc.User) & " and user_pref_id = '" & Replace(msKeyID, "'", "''") & "'"
+            .Where = "where user_id = " & IIf(mbDefaultUserPrefMode, mmDefaultUserPrefID, gcMisc.User) & " and user_pref_id = '" & Replace(msKeyID, "'", "''") & "'"
         End With
 
         lErrNum = gcMisc.Process(gcOdbc.DBLoadArray(z, vData, lSelectWLMgrColumnDisplay, lRecCnt))
