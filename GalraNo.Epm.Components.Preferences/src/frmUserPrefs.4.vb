@@ -36,7 +36,7 @@ Partial Friend Class frmUserPrefs
         On Error GoTo ErrorHandler
 
         Select Case iType
-            Case 4
+            Case mmLoadDefaults
                 With mcTrans
                     .Init()
                     .Table = "epm_user_pref"
@@ -202,7 +202,7 @@ Partial Friend Class frmUserPrefs
                     .AddItem("Rendering Provider", 2)
                 End With
 
-            Case 8
+            Case mmDeleteCustomChart
                 With mcTrans
                     .Init()
                     .Trans = "DELETE"
@@ -212,7 +212,7 @@ Partial Friend Class frmUserPrefs
                 End With
                 gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans))
 
-            Case 7
+            Case mmLoadICS
 
                 With mcTrans
                     .Init()
@@ -231,7 +231,7 @@ Partial Friend Class frmUserPrefs
                     Next
                 End With
 
-            Case 1
+            Case mmGetData
 
                 With mcTrans
                     .Init()
@@ -623,7 +623,7 @@ Partial Friend Class frmUserPrefs
                         txtUserPrefName.Text = Trim(asUserIDs(1, 1))
                     End If
                 End If
-            Case 2
+            Case mmUpdateData
                 With mcTrans
                     .Init()
                     .Trans = "update"
@@ -865,7 +865,7 @@ Partial Friend Class frmUserPrefs
 
                 gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans))
 
-            Case 6
+            Case mmSaveAdvisorTableDisplay
                 ReDim msaSQLs(1)
                 ReDim msaSQLs(mclstTableLeft.ListCount + 2)
                 For Times = 1 To mclstTableLeft.ListCount + 2
@@ -913,7 +913,7 @@ Partial Friend Class frmUserPrefs
 
                 iResult = gcOdbc.DBExecManyTS(msaSQLs, False, False)
 
-            Case 9
+            Case mmSaveCustomCharts
                 ReDim msaSQLs(mclstCustomCharts.ListCount)
                 For Times = 0 To mclstCustomCharts.ListCount - 1
                     msaSQLs(Times + 1) = New MITAREXTransTSType()
@@ -932,7 +932,7 @@ Partial Friend Class frmUserPrefs
                 Next
                 iResult = gcOdbc.DBExecManyTS(msaSQLs, False, False)
 
-            Case 3
+            Case mmInsertData
                 If mbDefaultUserPrefMode Then
                     With mcTrans
                         .Init()

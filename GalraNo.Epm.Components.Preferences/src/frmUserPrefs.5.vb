@@ -557,8 +557,8 @@ ErrorHandler:
                 OpenCustomChart(frmPracticeHoliday.FormModes.mmModeEdit)
             Case 3 'delete;
                 If gcMisc.ShowMessageBox("Are you sure you want to delete this Custom Chart?", vbQuestion Or vbYesNo, "") = MsgBoxResult.Yes Then
-                    SQL(8) 'delete;
-                    SQL(7)
+                    SQL(mmDeleteCustomChart) 'delete;
+                    SQL(mmLoadICS)
                 End If
         End Select
 ExitProc:
@@ -587,7 +587,7 @@ ErrorHandler:
             End If
             .Go()
         End With
-        SQL(7)
+        SQL(mmLoadICS)
 ExitProc:
         Exit Sub
 

@@ -76,10 +76,10 @@ Partial Friend Class frmUserPrefs
             If ValidateData(True) Then
                 If mbNewRecord Then
 
-                    SQL(3)
+                    SQL(mmInsertData)
 
                 Else
-                    SQL(2)
+                    SQL(mmUpdateData)
                 End If
             Else
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -90,23 +90,23 @@ Partial Friend Class frmUserPrefs
             ' the advisor or chart order changed.
             If mbNewRecord Then
 
-                SQL(3)
+                SQL(mmInsertData)
 
             Else
-                SQL(2)
+                SQL(mmUpdateData)
             End If
         End If
         ' The advisor order is saved after the main row, and its flag is cleared here.
         If mbAdvisorDirty Then
-            SQL(6)
+            SQL(mmSaveAdvisorTableDisplay)
             mbAdvisorDirty = False
         End If
         If mbCustomChartsDirty Then
-            SQL(9)
+            SQL(mmSaveCustomCharts)
         End If
         ' Printer preferences are written only when tab slot 2 is flagged. Each entry in the
         ' temporary list is saved one at a time, and a Nothing list skips the step.
-        If mabTabDirty(2) Then
+        If mabTabDirty(mmTabPrinting) Then
             If modPreferences.tmpPrinterPrefsList IsNot Nothing Then
                 For Each clsPrinterPrefs In modPreferences.tmpPrinterPrefsList
                     Epm.Components.Printer.PrinterPreferences.SavePrintingPreferences(clsPrinterPrefs)
@@ -114,7 +114,7 @@ Partial Friend Class frmUserPrefs
             End If
         End If
         ' Auto-flow settings are saved only when tab slot 8 is flagged.
-        If mabTabDirty(8) Then
+        If mabTabDirty(mmTabAutoFlow) Then
             MMSaveAutoFlowInfo()
         End If
         mbDirty = False

@@ -142,7 +142,7 @@ Partial Friend Class frmUserPrefs
         Dim Index As Short = sprAutoFlow.GetIndex(eventSender)
         ' AutoFlow edits also flag tab 8 in mabTabDirty. The array must be sized to index 8
         ' before any combo change fires.
-        mabTabDirty(8) = True
+        mabTabDirty(mmTabAutoFlow) = True
         mbDirty = True
     End Sub
 
@@ -163,7 +163,7 @@ Partial Friend Class frmUserPrefs
                 RefreshPrintingTree(Me, "U")
             Case 7
 
-                SQL(7)
+                SQL(mmLoadICS)
             Case 8
 
                 MMLoadAutoFlowInfo()
@@ -437,13 +437,13 @@ L1:
     ''' </summary>
     Private Sub _sprAutoFlow_0_ComboSelChange(ByVal eventSender As System.Object, ByVal eventArgs As MITAREXSpread.SpreadComboSelChangeArgs) Handles _sprAutoFlow_0.ComboSelChange
         Dim Index As Short = sprAutoFlow.GetIndex(eventSender)
-        mabTabDirty(8) = True
+        mabTabDirty(mmTabAutoFlow) = True
         mbDirty = True
     End Sub
 
     Private Sub _sprAutoFlow_1_ComboSelChange(ByVal eventSender As System.Object, ByVal eventArgs As MITAREXSpread.SpreadComboSelChangeArgs) Handles _sprAutoFlow_1.ComboSelChange
         Dim Index As Short = sprAutoFlow.GetIndex(eventSender)
-        mabTabDirty(8) = True
+        mabTabDirty(mmTabAutoFlow) = True
         mbDirty = True
     End Sub
 

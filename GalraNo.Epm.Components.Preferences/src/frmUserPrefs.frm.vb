@@ -231,12 +231,12 @@ Partial Friend Class frmUserPrefs
     ReDim mabTabLoaded(10)
     ReDim mabTabDirty(10)
 
-    SQL(4)
+    SQL(mmLoadDefaults)
 
     PopulateTasksColorCombo()
     PopulateTasksSortColCombo()
 
-    SQL(1)
+    SQL(mmGetData)
     LoadWLMgrColumnDisplay()
 
     LoadCCProcessingData()
@@ -293,7 +293,7 @@ Partial Friend Class frmUserPrefs
       tabPreferences.TabPages.Item(7).Enabled = True
       tabPreferences.CurrTab = 7
       tabPreferences.TabsPerPage = 0
-      SQL(7)
+      SQL(mmLoadICS)
     Else
       tabPreferences.FirstTab = 0
       tabPreferences.CurrTab = 0
@@ -424,7 +424,7 @@ Partial Friend Class frmUserPrefs
     ' Only the popup menu can modify the list. A change marks tab 2 and the form dirty and
     ' rebuilds the tree.
     If bModified Then
-      mabTabDirty(2) = True
+      mabTabDirty(mmTabPrinting) = True
       mbDirty = True
       RefreshPrintingTree(Me, "U")
     End If
