@@ -155,16 +155,16 @@ Partial Friend Class frmUserPrefs
         End If
 
         Select Case eventArgs.newTab
-            Case 2
+            Case mmTabPrinting
 
                 ' The tree is built before RefreshPrintingTree runs, so the refresh works on
                 ' this practice's "U" entries. Tabs other than 2, 7 and 8 load nothing here.
                 BuildPrintingTree(gcMisc.PracticeID, "U", mclstPrinting)
                 RefreshPrintingTree(Me, "U")
-            Case 7
+            Case mmTabICS
 
                 SQL(mmLoadICS)
-            Case 8
+            Case mmTabAutoFlow
 
                 MMLoadAutoFlowInfo()
         End Select
