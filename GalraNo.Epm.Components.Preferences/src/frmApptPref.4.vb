@@ -217,7 +217,7 @@ Partial Friend Class frmApptPref
         ' there is nothing stored yet to keep. An existing record rewrites only the sections whose
         ' flag is set.
         If mbNewRecord Then
-            SQL(3)
+            SQL(mmSQLInsert)
             MMUpdateDailyFields()
             MMUpdateMultiGroups(msCurrMultiGroup)
             If mbSearchAheadResDirty Then
@@ -228,7 +228,7 @@ Partial Friend Class frmApptPref
             If mbPrefEventChainsDirty Then MMUpdatePreferredEventChains()
             If mbCustomToolTipsDirty Then MMUpdateCustomToolTips()
         Else
-            SQL(2)
+            SQL(mmSQLUpdate)
             If mbGroupsDirty Then
                 MMUpdateMultiGroups(msCurrMultiGroup)
             End If
@@ -360,7 +360,7 @@ Partial Friend Class frmApptPref
         MMAddComboViewItems()
         MMLoadStatusCombo()
         MMLoadDefEndTimeCombo()
-        SQL(1)
+        SQL(mmSQLGetPrefs)
         MMFormUseObjects()
         MMLoadDailyItems()
         MMLoadResources(msDefMultiviewID)

@@ -131,7 +131,7 @@ Partial Friend Class frmApptPref
         Dim iNumRows As Integer
         Dim iStatus As Short
         Select Case iMode
-            Case 1 'Load
+            Case mmSQLGetPrefs 'Load
                 With mcTrans
                     .Init()
                     .Trans = "select"
@@ -234,7 +234,7 @@ Partial Friend Class frmApptPref
                     End If
                 End If
                 SetDefaultStatusPref()
-            Case 3 'Insert
+            Case mmSQLInsert 'Insert
                 If mbDefaultUserPrefMode Then
                     ' A new GUID replaces the key compared here before either insert, so the
                     ' default_user_prefs row and the as_prefs row share the same user_pref_id.
@@ -311,7 +311,7 @@ Partial Friend Class frmApptPref
                 mcTrans.Vars(3) = msKeyID
                 mcTrans.Vars(4) = msDefApptStatus
                 iStatus = gcMisc.Process(gcOdbc.DBTransSingle(moTrans, mcTrans, Nothing))
-            Case 2 'Update
+            Case mmSQLUpdate 'Update
 
                 With mcTrans
                     .Init()
