@@ -117,11 +117,11 @@ Partial Friend Class frmApptPref
             .Visible = True
             .Sorted = False
             .Separator = ";"
-            .ListItems.Add(-1, vbNullString, "Cancelled", , , 0, False, True, CShort(2))
-            .ListItems.Add(-1, vbNullString, "Expected", , , 0, False, True, CShort(6))
-            .ListItems.Add(-1, vbNullString, "Kept", , , 0, False, True, CShort(4))
-            .ListItems.Add(-1, vbNullString, "No Show", , , 0, False, True, CShort(3))
-            .ListItems.Add(-1, vbNullString, "Pending", , , 0, False, True, CShort(5))
+            .ListItems.Add(-1, vbNullString, "Cancelled", , , 0, False, True, mmStatusCancel)
+            .ListItems.Add(-1, vbNullString, "Expected", , , 0, False, True, mmStatusExpected)
+            .ListItems.Add(-1, vbNullString, "Kept", , , 0, False, True, mmStatusKept)
+            .ListItems.Add(-1, vbNullString, "No Show", , , 0, False, True, mmStatusNoShow)
+            .ListItems.Add(-1, vbNullString, "Pending", , , 0, False, True, mmStatusPending)
         End With
     End Sub
 
