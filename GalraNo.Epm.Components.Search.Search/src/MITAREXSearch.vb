@@ -2473,7 +2473,7 @@ Partial Public Class MITAREXSearch
     ''' </summary>
     Public Sub TextBoxKeyPress(ByRef oKeyPressArgs As KeyEventArgs)
         Dim iKeyCode As Short
-        Dim iSelStart As Short
+        Dim iSelLength As Short
         Dim iResult As Integer
         Dim lSaveRow As Integer
 
@@ -2488,9 +2488,9 @@ Partial Public Class MITAREXSearch
                 oKeyPressArgs.Handled = True
             ElseIf (iKeyCode >= 32) And (iKeyCode <= 126) Then    ' If a valid data key pressed.
                 mctlTimer.Enabled = False             ' reset Timer on data entry.
-                ' iSelStart holds the selection length, not the start. Zero means nothing was
+                ' A zero selection length means nothing was
                 ' auto-completed, which the final branch below relies on.
-                iSelStart = mctlTextBox.SelectionLength
+                iSelLength = mctlTextBox.SelectionLength
 
                 ProcessKey(oKeyPressArgs)                         ' Set Search Text.
 
@@ -2539,7 +2539,7 @@ Partial Public Class MITAREXSearch
                     ' Same row found: it is selected, and the callback fires, only when the row
                     ' was not selected or nothing was auto-completed. Otherwise only the
                     ' completion is refreshed.
-                    If Not mobjListBox.Selected(mobjListBox.ListIndex) Or iSelStart = 0 Then
+                    If Not mobjListBox.Selected(mobjListBox.ListIndex) Or iSelLength = 0 Then
                         If mobjListBox.MultiSelect Then
                             mobjListBox.MultiSelect = False
                             mobjListBox.MultiSelect = True
