@@ -151,8 +151,8 @@ Partial Friend Class frmReportFilter
 
         'Check Media Type option if visible
         If pnlMediaType.Visible Then
-            mbPaper = chkMediaType(0).CheckState = CheckState.Checked
-            mbElectronic = chkMediaType(1).CheckState = CheckState.Checked
+            mbPaper = chkMediaType(mmPaper).CheckState = CheckState.Checked
+            mbElectronic = chkMediaType(mmElectronic).CheckState = CheckState.Checked
         End If
 
         'Hide more options if previously they weren't visible

@@ -559,10 +559,10 @@ Partial Friend Class frmReportFilter
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
                         ' Unlike most checkbox groups in this method, only a fully Checked box
                         ' counts here, so Indeterminate boxes are left out.
-                        If chkMediaType(0).CheckState = CheckState.Checked Then
+                        If chkMediaType(mmPaper).CheckState = CheckState.Checked Then
                             msReportFilters = msReportFilters & "Paper, "
                         End If
-                        If chkMediaType(1).CheckState = CheckState.Checked Then
+                        If chkMediaType(mmElectronic).CheckState = CheckState.Checked Then
                             msReportFilters = msReportFilters & "Electronic, "
                         End If
                     End If

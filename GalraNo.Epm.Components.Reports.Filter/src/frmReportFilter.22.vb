@@ -414,11 +414,11 @@ Partial Friend Class frmReportFilter
 		
 		MMGetMediaTypeFilterData = "('')"
 		sFilterData = "("
-		If chkMediaType(0).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkMediaType(mmPaper).CheckState = System.Windows.Forms.CheckState.Checked Then
 			'IR-7680 this is the Enc_media_type = Paper selected by the user matches p as data value
 			sFilterData = sFilterData & "'P'"
 		End If
-		If chkMediaType(1).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkMediaType(mmElectronic).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				'IR-7680 this is the Enc_media_type = Electronic selected by the user matches e as data value
 				sFilterData = sFilterData & ",'E'"

@@ -678,14 +678,14 @@ Partial Friend Class frmReportFilter
                             .Visible = True
                         End With 'pnlmediatype
                         If InStr(sFillField, "P") > 0 Then
-                            chkMediaType(0).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkMediaType(mmPaper).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkMediaType(0).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkMediaType(mmPaper).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "E") > 0 Then
-                            chkMediaType(1).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkMediaType(mmElectronic).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkMediaType(1).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkMediaType(mmElectronic).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                     Case 49 'security_item
                         With pnlSecurityItem
