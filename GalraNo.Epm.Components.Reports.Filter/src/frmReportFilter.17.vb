@@ -138,15 +138,15 @@ Partial Friend Class frmReportFilter
 
         'Check Request Status options
         If pnlRqStatus.Visible Then
-            mbPending = chkRqStatus(0).CheckState = CheckState.Checked
-            mbArchived = chkRqStatus(1).CheckState = CheckState.Checked
+            mbPending = chkRqStatus(mmPending).CheckState = CheckState.Checked
+            mbArchived = chkRqStatus(mmArchived).CheckState = CheckState.Checked
         End If
 
         'Check Balance Status option
         If pnlCOB.Visible Then
-            mbPrimary = chkCOB(0).CheckState = CheckState.Checked
-            mbSecondary = chkCOB(1).CheckState = CheckState.Checked
-            mbTertiary = chkCOB(2).CheckState = CheckState.Checked
+            mbPrimary = chkCOB(mmPrimary).CheckState = CheckState.Checked
+            mbSecondary = chkCOB(mmSecondary).CheckState = CheckState.Checked
+            mbTertiary = chkCOB(mmTertiary).CheckState = CheckState.Checked
         End If
 
         'Check Media Type option if visible

@@ -525,10 +525,10 @@ Partial Friend Class frmReportFilter
 
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
 
-                        If chkRqStatus(0).CheckState <> CheckState.Unchecked Then
+                        If chkRqStatus(mmPending).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Pending, "
                         End If
-                        If chkRqStatus(1).CheckState <> CheckState.Unchecked Then
+                        If chkRqStatus(mmArchived).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Archived, "
                         End If
                     End If
@@ -540,13 +540,13 @@ Partial Friend Class frmReportFilter
                 If pnlCOB.Visible Then
                     If InStr(1, msReportFilters, macFilterFields(iField).CaptionInfo) = 0 Then
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
-                        If chkCOB(0).CheckState <> CheckState.Unchecked Then
+                        If chkCOB(mmPrimary).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Primary, "
                         End If
-                        If chkCOB(1).CheckState <> CheckState.Unchecked Then
+                        If chkCOB(mmSecondary).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Secondary, "
                         End If
-                        If chkCOB(2).CheckState <> CheckState.Unchecked Then
+                        If chkCOB(mmTertiary).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Tertiary, "
                         End If
                     End If

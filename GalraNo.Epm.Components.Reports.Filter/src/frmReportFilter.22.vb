@@ -344,10 +344,10 @@ Partial Friend Class frmReportFilter
 		'BL-477
 		MMGetRequestStatusFilterData = "('')"
 		Dim sFilterData As String = "("
-		If chkRqStatus(0).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkRqStatus(mmPending).CheckState = System.Windows.Forms.CheckState.Checked Then
 			sFilterData = sFilterData & "'P'"
 		End If
-		If chkRqStatus(1).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkRqStatus(mmArchived).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				sFilterData = sFilterData & ",'A'"
 			Else
@@ -375,17 +375,17 @@ Partial Friend Class frmReportFilter
 		
 		MMGetCOBFilterData = "('')"
 		sFilterData = "("
-		If chkCOB(0).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkCOB(mmPrimary).CheckState = System.Windows.Forms.CheckState.Checked Then
 			sFilterData = sFilterData & "'1'"
 		End If
-		If chkCOB(1).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkCOB(mmSecondary).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				sFilterData = sFilterData & ",'2'"
 			Else
 				sFilterData = sFilterData & "'2'"
 			End If
 		End If
-		If chkCOB(2).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkCOB(mmTertiary).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				sFilterData = sFilterData & ",'3'"
 			Else

@@ -640,14 +640,14 @@ Partial Friend Class frmReportFilter
                             .Visible = True
                         End With ' pnlRqStatus
                         If InStr(sFillField, "P") > 0 Then
-                            chkRqStatus(0).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkRqStatus(mmPending).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkRqStatus(0).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkRqStatus(mmPending).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "A") > 0 Then
-                            chkRqStatus(1).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkRqStatus(mmArchived).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkRqStatus(1).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkRqStatus(mmArchived).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
 
 
@@ -657,19 +657,19 @@ Partial Friend Class frmReportFilter
                             .Visible = True
                         End With 'pnlcob
                         If InStr(sFillField, "1") > 0 Then
-                            chkCOB(0).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkCOB(mmPrimary).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkCOB(0).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkCOB(mmPrimary).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "2") > 0 Then
-                            chkCOB(1).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkCOB(mmSecondary).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkCOB(1).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkCOB(mmSecondary).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "3") > 0 Then
-                            chkCOB(2).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkCOB(mmTertiary).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkCOB(2).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkCOB(mmTertiary).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
 
                     Case 25
