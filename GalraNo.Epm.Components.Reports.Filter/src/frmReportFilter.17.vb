@@ -114,10 +114,10 @@ Partial Friend Class frmReportFilter
 
         'Loop through source options and set flags if Source options is visible
         If pnlSource.Visible Then
-            mbEncounters = chkSource(0).CheckState = CheckState.Checked
-            mbInvoices = chkSource(1).CheckState = CheckState.Checked
-            mbAccounts = chkSource(2).CheckState = CheckState.Checked
-            mbBudgets = chkSource(3).CheckState = CheckState.Checked
+            mbEncounters = chkSource(mmEncounter).CheckState = CheckState.Checked
+            mbInvoices = chkSource(mmInvoice).CheckState = CheckState.Checked
+            mbAccounts = chkSource(mmAccount).CheckState = CheckState.Checked
+            mbBudgets = chkSource(mmBudget).CheckState = CheckState.Checked
 
         End If
 

@@ -104,16 +104,16 @@ Partial Friend Class frmReportFilter
                         ' CheckState <> 0 treats Indeterminate the same as Checked. The
                         ' caption prefix has already been written, so if no box is set the
                         ' entry ends after the colon with no values.
-                        If chkSource(0).CheckState <> 0 Then
+                        If chkSource(mmEncounter).CheckState <> 0 Then
                             msReportFilters = msReportFilters & "Encounter, "
                         End If
-                        If chkSource(1).CheckState <> 0 Then
+                        If chkSource(mmInvoice).CheckState <> 0 Then
                             msReportFilters = msReportFilters & "Invoice, "
                         End If
-                        If chkSource(2).CheckState <> 0 Then
+                        If chkSource(mmAccount).CheckState <> 0 Then
                             msReportFilters = msReportFilters & "Account, "
                         End If
-                        If chkSource(3).CheckState <> 0 Then
+                        If chkSource(mmBudget).CheckState <> 0 Then
                             msReportFilters = msReportFilters & "Budget, "
                         End If
 

@@ -447,17 +447,17 @@ Partial Friend Class frmReportFilter
 		
 		MMGetTransSourceFilterData = "('')"
 		sFilterData = "("
-		If chkSource(0).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkSource(mmEncounter).CheckState = System.Windows.Forms.CheckState.Checked Then
 			sFilterData = sFilterData & "'V'"
 		End If
-		If chkSource(1).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkSource(mmInvoice).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				sFilterData = sFilterData & ",'I'"
 			Else
 				sFilterData = sFilterData & "'I'"
 			End If
 		End If
-		If chkSource(2).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkSource(mmAccount).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				'STP 13241 - added coverage for accounts
 				sFilterData = sFilterData & ",'A'"
@@ -470,7 +470,7 @@ Partial Friend Class frmReportFilter
 				End If
 			End If
 		End If
-		If chkSource(3).CheckState = System.Windows.Forms.CheckState.Checked Then
+		If chkSource(mmBudget).CheckState = System.Windows.Forms.CheckState.Checked Then
 			If Len(sFilterData) > 1 Then
 				'STP 13301 - added coverage for info transfers
 				sFilterData = sFilterData & ",'B'"

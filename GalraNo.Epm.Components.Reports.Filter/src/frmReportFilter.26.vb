@@ -202,24 +202,24 @@ Partial Friend Class frmReportFilter
                         ' and 3. InStr returns 0 on an empty or Nothing default, so every box is
                         ' cleared.
                         If InStr(sFillField, "V") > 0 Then
-                            chkSource(0).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkSource(mmEncounter).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkSource(0).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkSource(mmEncounter).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "I") > 0 Then
-                            chkSource(1).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkSource(mmInvoice).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkSource(1).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkSource(mmInvoice).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "A") > 0 Then
-                            chkSource(2).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkSource(mmAccount).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkSource(2).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkSource(mmAccount).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                         If InStr(sFillField, "B") > 0 Then
-                            chkSource(3).CheckState = System.Windows.Forms.CheckState.Checked
+                            chkSource(mmBudget).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
-                            chkSource(3).CheckState = System.Windows.Forms.CheckState.Unchecked
+                            chkSource(mmBudget).CheckState = System.Windows.Forms.CheckState.Unchecked
                         End If
                     Case 3
                         With pnlStatus
@@ -964,14 +964,14 @@ Partial Friend Class frmReportFilter
             ' Sources 2 and 3 are hidden only while unchecked, so a saved default that includes A
             ' or B keeps its box visible. The CHARGE test uses the source label text kept in
             ' sFillData, in any letter case.
-            If chkSource(2).CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            If chkSource(mmAccount).CheckState = System.Windows.Forms.CheckState.Unchecked Then
                 If mcReportProperties.ReportType = 2 Or InStr(UCase(sFillData), "CHARGE") > 0 Then
-                    chkSource(2).Visible = False
+                    chkSource(mmAccount).Visible = False
                 End If
             End If
-            If chkSource(3).CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            If chkSource(mmBudget).CheckState = System.Windows.Forms.CheckState.Unchecked Then
                 If mcReportProperties.ReportType = 2 Or InStr(UCase(sFillData), "CHARGE") > 0 Then
-                    chkSource(3).Visible = False
+                    chkSource(mmBudget).Visible = False
                 End If
             End If
 
