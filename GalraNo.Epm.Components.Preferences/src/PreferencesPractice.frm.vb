@@ -324,7 +324,7 @@ Partial Friend Class frmPracticePrefs
             Dim sMsg As String
 
             ' Only Checked counts as enabling, and any other state takes the disabling path.
-            If (chkPractPayerSpecInfo.CheckState = 1) Then
+            If (chkPractPayerSpecInfo.CheckState = System.Windows.Forms.CheckState.Checked) Then
                 'enabling
                 sMsg = "Enabling this option is database intensive.  Please make sure " & _
                     "that all users are out of this practice before enabling.  Do you " & _
@@ -578,7 +578,7 @@ Partial Friend Class frmPracticePrefs
         End With
 
         If bForceCE Then  ' Force on the alert
-            chkAlerts(17).CheckState = 1
+            chkAlerts(17).CheckState = System.Windows.Forms.CheckState.Checked
             chkAlerts(17).Enabled = False
 
             If mabTabLoaded(12) Then
@@ -664,7 +664,7 @@ Partial Friend Class frmPracticePrefs
         ' checked. After loading with either on, the field is checked only when exclude-all is
         ' enabled and unticked. Otherwise the COTS and inspections Required cells decide.
         If mbLoading And (gcOdbc.GetPracticePref(MITAREXPreferences.PREFERENCE_SSN_ENTRY_REQUIRED) Or gcOdbc.GetPracticePref(MITAREXPreferences.PREFERENCE_PREC_PROTECTED_SSN)) Then
-            If chkExcludeSSNAll.CheckState = 0 Then
+            If chkExcludeSSNAll.CheckState = System.Windows.Forms.CheckState.Unchecked Then
                 ReDim objControl(1)
                 ReDim sMsg(1)
                 objControl(UBound(objControl)) = txtExcludeSSN
@@ -679,7 +679,7 @@ Partial Friend Class frmPracticePrefs
         ElseIf Not mbLoading And (gcOdbc.GetPracticePref(MITAREXPreferences.PREFERENCE_SSN_ENTRY_REQUIRED) Or gcOdbc.GetPracticePref(MITAREXPreferences.PREFERENCE_PREC_PROTECTED_SSN)) Then
 
             If chkExcludeSSNAll.Enabled And _
-               chkExcludeSSNAll.CheckState = 0 Then
+               chkExcludeSSNAll.CheckState = System.Windows.Forms.CheckState.Unchecked Then
                 ReDim objControl(1)
                 ReDim sMsg(1)
                 objControl(UBound(objControl)) = txtExcludeSSN
@@ -716,7 +716,7 @@ Partial Friend Class frmPracticePrefs
                     .Col = MITAREXPatInfoData.cREQUIRED
                     If Not .TypePictPicture Is Nothing Then
                         If .TypePictPicture.Equals(imgCheck.Image) = True Then
-                            If chkExcludeSSNAll.CheckState = 0 Then
+                            If chkExcludeSSNAll.CheckState = System.Windows.Forms.CheckState.Unchecked Then
                                 ReDim objControl(1)
                                 ReDim sMsg(1)
                                 objControl(UBound(objControl)) = txtExcludeSSN
@@ -733,7 +733,7 @@ Partial Friend Class frmPracticePrefs
                     .Col = MITAREXPatInfoData.cREQUIRED
                     If Not .TypePictPicture Is Nothing Then
                         If .TypePictPicture.Equals(imgCheck.Image) = True Then
-                            If chkExcludeSSNAll.CheckState = 0 Then
+                            If chkExcludeSSNAll.CheckState = System.Windows.Forms.CheckState.Unchecked Then
                                 ReDim objControl(1)
                                 ReDim sMsg(1)
                                 objControl(UBound(objControl)) = txtExcludeSSN

@@ -325,18 +325,18 @@ Partial Friend Class frmEnterprisePrefs
         If Trim(txtCD.Item(Index).Text) = vbNullString Then
             chkCDReqAlways.Item(Index).Enabled = 0
             chkCDReqChart.Item(Index).Enabled = 0
-            chkCDReqAlways.Item(Index).CheckState = 0
-            chkCDReqChart.Item(Index).CheckState = 0
+            chkCDReqAlways.Item(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
+            chkCDReqChart.Item(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
         Else
             chkCDReqAlways.Item(Index).Enabled = 1
             chkCDReqChart.Item(Index).Enabled = 1
             ' Always is tested first, so if both are checked, for example from loaded data, Always
             ' wins and Chart is cleared and disabled.
-            If chkCDReqAlways.Item(Index).CheckState = 1 Then
-                chkCDReqChart.Item(Index).CheckState = 0
+            If chkCDReqAlways.Item(Index).CheckState = System.Windows.Forms.CheckState.Checked Then
+                chkCDReqChart.Item(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
                 chkCDReqChart.Item(Index).Enabled = 0
-            ElseIf chkCDReqChart.Item(Index).CheckState = 1 Then
-                chkCDReqAlways.Item(Index).CheckState = 0
+            ElseIf chkCDReqChart.Item(Index).CheckState = System.Windows.Forms.CheckState.Checked Then
+                chkCDReqAlways.Item(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
                 chkCDReqAlways.Item(Index).Enabled = 0
             End If
         End If

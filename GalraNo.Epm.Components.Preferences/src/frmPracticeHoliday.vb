@@ -69,7 +69,7 @@ Friend Class frmPracticeHoliday
     Private Sub chkApptProcess_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkApptProcess.CheckStateChanged
         mbDirty = True
 
-        If chkApptProcess.CheckState = 1 Then
+        If chkApptProcess.CheckState = System.Windows.Forms.CheckState.Checked Then
             lblResource.Enabled = True
             cboResource.Enabled = True
             lblCategory.Enabled = True

@@ -469,23 +469,23 @@ Partial Friend Class frmPracticePrefs
         If Index = 0 Then
             ' Only Unchecked counts as disabled; an Indeterminate index 0 takes the enabled
             ' branch.
-            If chk3dMRNbr(0).CheckState = 0 Then 'disabled
+            If chk3dMRNbr(0).CheckState = CheckState.Unchecked Then 'disabled
                 ' The dependent boxes are grayed and disabled rather than cleared, so they read
                 ' neither on nor off. Setting them raises this handler with index 1 or 2, which
                 ' only marks the form changed.
-                chk3dMRNbr(1).CheckState = 2 'gray
+                chk3dMRNbr(1).CheckState = CheckState.Indeterminate 'gray
                 chk3dMRNbr(1).Enabled = False
 
-                chk3dMRNbr(2).CheckState = 2 'gray
+                chk3dMRNbr(2).CheckState = CheckState.Indeterminate 'gray
                 chk3dMRNbr(2).Enabled = False
             Else    'enabled
                 ' Re-enabling always resets both dependents to unchecked, so their earlier choices
                 ' are not restored. This block also runs while mbLoading is set. If index 0 is
                 ' loaded after 1 and 2, it overwrites their loaded values.
-                chk3dMRNbr(1).CheckState = 0
+                chk3dMRNbr(1).CheckState = CheckState.Unchecked
                 chk3dMRNbr(1).Enabled = True
 
-                chk3dMRNbr(2).CheckState = 0
+                chk3dMRNbr(2).CheckState = CheckState.Unchecked
                 chk3dMRNbr(2).Enabled = True
             End If
         End If
@@ -742,13 +742,13 @@ Partial Friend Class frmPracticePrefs
             Case 4  'statement only
                 ' This rule is not guarded by mbLoading. If both boxes are unchecked at any moment
                 ' during a load, one of them is forced back on regardless of the stored value.
-                If chkInvoice(1).CheckState = 0 And chkInvoice(4).CheckState = 0 Then
-                    chkInvoice(1).CheckState = 1
+                If chkInvoice(1).CheckState = CheckState.Unchecked And chkInvoice(4).CheckState = CheckState.Unchecked Then
+                    chkInvoice(1).CheckState = CheckState.Checked
                 End If
 
             Case 1  'form
-                If chkInvoice(1).CheckState = 0 And chkInvoice(4).CheckState = 0 Then
-                    chkInvoice(4).CheckState = 1
+                If chkInvoice(1).CheckState = CheckState.Unchecked And chkInvoice(4).CheckState = CheckState.Unchecked Then
+                    chkInvoice(4).CheckState = CheckState.Checked
                 End If
         End Select
     End Sub

@@ -632,7 +632,7 @@ Partial Friend Class frmPracticePrefs
 		
 		If Index = 15 Then
 			' CheckState.Unchecked is 0, so both Checked and Indeterminate enable the limit.
-			If chkCharges(15).CheckState <> 0 Then
+			If chkCharges(15).CheckState <> System.Windows.Forms.CheckState.Unchecked Then
 				txtMaxExtChgAmt.Enabled = True
 			Else
 				' Unchecking resets the maximum amount to 0 before disabling it, so no old limit

@@ -104,16 +104,16 @@ Partial Friend Class frmReportFilter
                         ' CheckState <> 0 treats Indeterminate the same as Checked. The
                         ' caption prefix has already been written, so if no box is set the
                         ' entry ends after the colon with no values.
-                        If chkSource(mmEncounter).CheckState <> 0 Then
+                        If chkSource(mmEncounter).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Encounter, "
                         End If
-                        If chkSource(mmInvoice).CheckState <> 0 Then
+                        If chkSource(mmInvoice).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Invoice, "
                         End If
-                        If chkSource(mmAccount).CheckState <> 0 Then
+                        If chkSource(mmAccount).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Account, "
                         End If
-                        If chkSource(mmBudget).CheckState <> 0 Then
+                        If chkSource(mmBudget).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Budget, "
                         End If
 
@@ -127,19 +127,19 @@ Partial Friend Class frmReportFilter
 
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
 
-                        If chkStatus(0).CheckState <> 0 Then
+                        If chkStatus(0).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Bad Debt, "
                         End If
-                        If chkStatus(1).CheckState <> 0 Then
+                        If chkStatus(1).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Billed, "
                         End If
-                        If chkStatus(2).CheckState <> 0 Then
+                        If chkStatus(2).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "History, "
                         End If
-                        If chkStatus(3).CheckState <> 0 Then
+                        If chkStatus(3).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Rebilled, "
                         End If
-                        If chkStatus(4).CheckState <> 0 Then
+                        If chkStatus(4).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Unbilled, "
                         End If
 
@@ -151,22 +151,22 @@ Partial Friend Class frmReportFilter
                 If pnlPrimEncRateBillStatus.Visible Then
                     If InStr(1, msReportFilters, macFilterFields(iField).CaptionInfo) = 0 Then
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
-                        If chkPrimEncRateBillStatus(0).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(0).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "ER Appl, "
                         End If
-                        If chkPrimEncRateBillStatus(1).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(1).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Exmpt, "
                         End If
-                        If chkPrimEncRateBillStatus(2).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(2).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Mult No, "
                         End If
-                        If chkPrimEncRateBillStatus(3).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(3).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Mult Yes, "
                         End If
-                        If chkPrimEncRateBillStatus(4).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(4).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Non ER Pay, "
                         End If
-                        If chkPrimEncRateBillStatus(5).CheckState <> 0 Then
+                        If chkPrimEncRateBillStatus(5).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Undec, "
                         End If
                     End If
@@ -177,22 +177,22 @@ Partial Friend Class frmReportFilter
                 If pnlSecEncRateBillStatus.Visible Then
                     If InStr(1, msReportFilters, macFilterFields(iField).CaptionInfo) = 0 Then
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
-                        If chkSecEncRateBillStatus(0).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(0).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "ER Appl, "
                         End If
-                        If chkSecEncRateBillStatus(1).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(1).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Exmpt, "
                         End If
-                        If chkSecEncRateBillStatus(2).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(2).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Mult No, "
                         End If
-                        If chkSecEncRateBillStatus(3).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(3).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Mult Yes, "
                         End If
-                        If chkSecEncRateBillStatus(4).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(4).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Non ER Pay, "
                         End If
-                        If chkSecEncRateBillStatus(5).CheckState <> 0 Then
+                        If chkSecEncRateBillStatus(5).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Undec, "
                         End If
                     End If
@@ -202,10 +202,10 @@ Partial Friend Class frmReportFilter
                 If pnlPayerType.Visible Then
                     If InStr(1, msReportFilters, macFilterFields(iField).CaptionInfo) = 0 Then
                         msReportFilters = msReportFilters & "(" & macFilterFields(iField).CaptionInfo & "): "
-                        If chkPayerType(0).CheckState <> 0 Then
+                        If chkPayerType(0).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Primary, "
                         End If
-                        If chkPayerType(1).CheckState <> 0 Then
+                        If chkPayerType(1).CheckState <> CheckState.Unchecked Then
                             msReportFilters = msReportFilters & "Secondary, "
                         End If
                     End If
