@@ -287,7 +287,7 @@ ErrHandler:
                 If mclstMembers.ListCount > 0 Then Exit For
                 bAddThis = True
                 If .Selected(i) Then
-                    If GetItemValue(1, i) <> vbNullString Then
+                    If GetItemValue(ngIDPosition, i) <> vbNullString Then
                         mobjTrans = New MITAREXTransType
                         With mobjTrans
                             .Init()
@@ -296,7 +296,7 @@ ErrHandler:
                             .Columns = "twm.workgroup_id,twm.workgroup_name "
                             .Where = "where twm.enterprise_id = '" & Replace(gcMisc.EnterpriseID, "'", "''") & "'" &
                                     " and twm.practice_id = '" & Replace(gcMisc.MMGetCurrentComboValue(cboPractice, 1, cboPractice.ListIndex), "'", "''") & "'" &
-                                    " and twm.workgroup_id = '" & Replace(GetItemValue(1, i), "'", "''") & "'"
+                                    " and twm.workgroup_id = '" & Replace(GetItemValue(ngIDPosition, i), "'", "''") & "'"
                         End With
 
                         'Retrieve data from DB
@@ -346,9 +346,9 @@ ErrHandler:
         Dim sTmp2 As String = mclstAddress.ItemDataString(iIndex)
 
         Select Case iPos
-            Case 1
+            Case ngIDPosition
                 sTmp = gcMisc.StringParse(sTmp2, vbTab)
-            Case 2
+            Case ngMemberType
                 ' For "42<TAB>GROUP" this leaves "GROUP". With no tab, InStr gives 0, so Mid keeps
                 ' the whole string.
                 sTmp2 = Mid(sTmp2, InStr(sTmp2, vbTab) + 1)
