@@ -346,7 +346,7 @@ CheckInterfaceTaskError:
             mbDBConnect = InitODBC()
             ' On failure the result stays False, and mbDestroyODBC is already True.
             If mbDBConnect = False Then
-                gcMisc.ShowMessageBox("Internal coding error." & Chr(13) & Chr(10) & _
+                gcMisc.ShowMessageBox("Internal coding error." & vbCrLf & _
                                       "A valid database connection could not be made.", vbExclamation, "")
                 Exit Function
             End If
