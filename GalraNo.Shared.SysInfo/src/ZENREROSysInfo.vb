@@ -257,7 +257,7 @@ Public Class ZENREROSysInfo
 		lRC = SHGetFolderPath(0, CInt(eCSIDL), -1, SHGFP_TYPE_CURRENT, sBuffer.Value)
 		If lRC = S_OK Then
 			' The path ends at the first null character, and the padding after it is dropped.
-			GetFolderPath = Left(sBuffer.Value, InStr(sBuffer.Value, Chr(0)) - 1)
+			GetFolderPath = Left(sBuffer.Value, InStr(sBuffer.Value, vbNullChar) - 1)
 		Else
 			' Any non-zero return code yields Nothing instead of a path.
 			GetFolderPath = vbNullString
