@@ -467,7 +467,7 @@ namespace GalraNo.Erx.SureScripts
 			{
 				// Sub-item 10 holds the drug schedule. A list item with fewer sub-items throws,
 				// and CatchHandler shows the error.
-				string schedule = lvi.SubItems[10].Text.ToString();
+				string schedule = lvi.SubItems[10].Text;
 
 				// Unbinds before clearing, since Items can't be cleared while a DataSource is set.
 				cmbDenialReason.DataSource = null;
@@ -576,7 +576,7 @@ namespace GalraNo.Erx.SureScripts
 
 			if(this.bDenyMode == true)
 			{
-				this.Text = string.Format("Deny Rx Refill Request for {0}", lvi.SubItems[1].Text.ToString());
+				this.Text = string.Format("Deny Rx Refill Request for {0}", lvi.SubItems[1].Text);
 				this.lbGrantDeny.Text = "Denial Reason:";
 				this.mskRefillAmount.Visible = false;
 				this.cmbDenialReason.Visible = true;
@@ -585,7 +585,7 @@ namespace GalraNo.Erx.SureScripts
 			}
 			else
 			{
-				this.Text = string.Format("Approve Rx Refill Request for {0}", lvi.SubItems[1].Text.ToString());
+				this.Text = string.Format("Approve Rx Refill Request for {0}", lvi.SubItems[1].Text);
 				this.lbGrantDeny.Text = "Refills Granted:";
 				this.mskRefillAmount.Visible = true;
 				this.cmbDenialReason.Visible = false;
@@ -597,17 +597,17 @@ namespace GalraNo.Erx.SureScripts
 			// throw.
 			UnmatchedRefillRequest urr = (UnmatchedRefillRequest)lvi.Tag;
 
-			this.lbFromData.Text = lvi.SubItems[9].Text.ToString();
+			this.lbFromData.Text = lvi.SubItems[9].Text;
 			
 			// Replaces the text set just above with the formatted pharmacy address.
 			this.lbFromData.Text = AddressString(urr.RequestData.PharmacyName, urr.RequestData.PharmacyAddress1, urr.RequestData.PharmacyCity, urr.RequestData.PharmacyState, urr.RequestData.PharmacyZip, urr.RequestData.PharmacyPhone);
 			
 			// The request detail goes on a second line only when sub-item 3 has text.
-			string reqDet = string.Format("{0} {1}{2}", lvi.SubItems[2].Text.ToString(), lvi.SubItems[3].Text.Length > 0 ? "\n" : "", lvi.SubItems[3].Text.ToString());
+			string reqDet = string.Format("{0} {1}{2}", lvi.SubItems[2].Text, lvi.SubItems[3].Text.Length > 0 ? "\n" : "", lvi.SubItems[3].Text);
 			this.lbRequestData.Text = reqDet;
-			this.tbPharmacyNote.Text = lvi.SubItems[7].Text.ToString();
+			this.tbPharmacyNote.Text = lvi.SubItems[7].Text;
 
-			lbRefillsData.Text = lvi.SubItems[5].Text.ToString();
+			lbRefillsData.Text = lvi.SubItems[5].Text;
 			if(lbRefillsData.Text == String.Empty)
 			{
 				lbRefillsData.Text = "0";
@@ -622,9 +622,9 @@ namespace GalraNo.Erx.SureScripts
 			{
 				mskRefillAmount.Text = lbRefillsData.Text;
 			}
-			lbQtyData.Text = lvi.SubItems[4].Text.ToString();
-			lbLastFillData.Text = lvi.SubItems[12].Text.ToString();
-			lbDaysData.Text = lvi.SubItems[11].Text.ToString();
+			lbQtyData.Text = lvi.SubItems[4].Text;
+			lbLastFillData.Text = lvi.SubItems[12].Text;
+			lbDaysData.Text = lvi.SubItems[11].Text;
 			// Hides the "Last Filled:" caption when no date is given.
 			lbLastFill.Visible = (lbLastFillData.Text.Length > 0);
 		}

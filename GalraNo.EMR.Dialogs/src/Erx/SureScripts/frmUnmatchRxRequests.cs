@@ -513,7 +513,7 @@ namespace GalraNo.Erx.SureScripts
             lvi.SubItems.GetEnumerator();
             // The bound check uses "greater than", so a column equal to Count still indexes past
             // the end and throws. Callers rely on their own catch blocks for that case.
-            return ((column > lvi.SubItems.Count)) ? "" : lvi.SubItems[(int)Column].Text.ToString();
+            return ((column > lvi.SubItems.Count)) ? "" : lvi.SubItems[(int)Column].Text;
 
         }
 
@@ -759,12 +759,12 @@ namespace GalraNo.Erx.SureScripts
                 }
 
                 if (lvi.SubItems[8].Text.Length > 0)
-                    lblProviderSentTo.Text = lvi.SubItems[8].Text.ToString();
+                    lblProviderSentTo.Text = lvi.SubItems[8].Text;
                 else
                     lblProviderSentTo.Text = "<Prescriber Not Listed>";
 
                 if (lvi.SubItems[9].Text.Length > 0)
-                    lblPharmacySentFrom.Text = lvi.SubItems[9].Text.ToString();
+                    lblPharmacySentFrom.Text = lvi.SubItems[9].Text;
                 else
                     lblPharmacySentFrom.Text = string.Empty;
 
@@ -1267,7 +1267,7 @@ namespace GalraNo.Erx.SureScripts
                         bool bFullyAuthorized = false;
                         // The refill count is treated as fully authorized only when the pharmacy
                         // asked for a non-zero count and the granted count differs from it.
-                        if (lvi.SubItems[5].Text.ToString() == "0" || Req.ResponseData.RefillsGranted == lvi.SubItems[5].Text.ToString())
+                        if (lvi.SubItems[5].Text == "0" || Req.ResponseData.RefillsGranted == lvi.SubItems[5].Text)
                             bFullyAuthorized = false; // No change
                         else
                             bFullyAuthorized = true;
@@ -1275,7 +1275,7 @@ namespace GalraNo.Erx.SureScripts
                         // this NDC. OrderId is reset for each row, so it stays empty otherwise.
                         OrderId = string.Empty;
                         if (da.sp_GetRenewMedID(Req.GalraNoData.PatientID, Req.RequestData.RequestNDC, ref RenewMedID))
-                            da.sp_RenewMed(RenewMedID, ref OrderId, lvi.SubItems[9].Text.ToString(), Req.ResponseData.RefillsGranted,Req.GalraNoData.ProviderID);
+                            da.sp_RenewMed(RenewMedID, ref OrderId, lvi.SubItems[9].Text, Req.ResponseData.RefillsGranted,Req.GalraNoData.ProviderID);
 
                         SureScriptsNewRx scRx = new SureScriptsNewRx();
                         scRx.ApproveRefill(Req.ResponseData.RefillsGranted, bFullyAuthorized, enumSureScriptRefillType.RefillGranted, Req.ResponseData.NoteToPharmacy);
@@ -1404,7 +1404,7 @@ namespace GalraNo.Erx.SureScripts
                     lvi.Text = "Approved";
                     // iChanges is not raised here, unlike the other decision buttons.
                     Req.MatchStatus = MatchStatus.Approved;
-                    Req.ResponseData.RefillsGranted = lvi.SubItems[5].Text.ToString();
+                    Req.ResponseData.RefillsGranted = lvi.SubItems[5].Text;
                     SetButtons(ref lvi);
 
 

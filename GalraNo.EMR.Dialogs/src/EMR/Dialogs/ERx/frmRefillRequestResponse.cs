@@ -73,7 +73,7 @@ namespace GalraNo.EMR.Dialogs.ERx
             {
                 // Reading column 10 throws if the item has fewer sub-items. The catch below then
                 // reports the error and returns -1.
-                String RequestorRelationship = lvi.SubItems[10].Text.ToString();
+                String RequestorRelationship = lvi.SubItems[10].Text;
 
                 // The data source is cleared before Items.Clear, because Items cannot be changed
                 // while the combo is bound.
@@ -203,7 +203,7 @@ namespace GalraNo.EMR.Dialogs.ERx
             this.lbGrantDeny.Visible = true;
             if (bDenyMode)
             {
-                this.Text = $"Deny Rx Refill Request for {lvi.SubItems[1].Text.ToString()}";
+                this.Text = $"Deny Rx Refill Request for {lvi.SubItems[1].Text}";
                 lbGrantDeny.Text = "Denial Reason:";
                 this.mskRefillAmount.Visible = false;
                 this.cmbDenialReason.Visible = true;
@@ -214,7 +214,7 @@ namespace GalraNo.EMR.Dialogs.ERx
             }
             else
             {
-                this.Text = $"Approve Rx Refill Request for {lvi.SubItems[1].Text.ToString()}";
+                this.Text = $"Approve Rx Refill Request for {lvi.SubItems[1].Text}";
                 lbGrantDeny.Text = "1 fill with:";
                 this.lblRefills.Visible = true;
                 this.mskRefillAmount.Visible = true;
@@ -225,10 +225,10 @@ namespace GalraNo.EMR.Dialogs.ERx
             UnmatchedRefillRequest urfq = (UnmatchedRefillRequest)lvi.Tag;
    
             // The line break between columns 2 and 3 is added only when column 3 has text.
-            String sRequestorName = $"{lvi.SubItems[2].Text.ToString()} {(lvi.SubItems[3].Text.Length > 0 ? "\n" : "")}{lvi.SubItems[3].Text.ToString()}";
+            String sRequestorName = $"{lvi.SubItems[2].Text} {(lvi.SubItems[3].Text.Length > 0 ? "\n" : "")}{lvi.SubItems[3].Text}";
             lbRequestData.Text = sRequestorName;
             //  Set previous fills for 1 fill grants.  Zero in response will nullify external system request.
-            String sRefillsRequested = lvi.SubItems[5].Text.ToString();
+            String sRefillsRequested = lvi.SubItems[5].Text;
             if (!int.TryParse(sRefillsRequested, out numRequestedFills))
                 sRefillsRequested = "0";
             // A non-numeric request was rewritten to "0" above, so it also lands here and leaves

@@ -434,7 +434,7 @@ namespace GalraNo.EMR.Dialogs.ERx
         private string GetSubItemText( ref ListViewItem lvi, UnmatchedRxListViewColumns Column )
         {
             if ((int)Column <= lvi.SubItems.Count)
-                return lvi.SubItems[(int)Column].Text.ToString();
+                return lvi.SubItems[(int)Column].Text;
             else
                 return "";
         }
@@ -612,11 +612,11 @@ namespace GalraNo.EMR.Dialogs.ERx
 				if (proceed) {
 					// Subitems 8 and 9 are the hidden Sent To and From columns.
 					if (lvi.SubItems[8].Text.Length > 0)
-						lblProviderSentTo.Text = lvi.SubItems[8].Text.ToString();
+						lblProviderSentTo.Text = lvi.SubItems[8].Text;
 					else
 						lblProviderSentTo.Text = "<Prescriber Not Listed>";
 					if (lvi.SubItems[9].Text.Length > 0)
-						lblPharmacySentFrom.Text = lvi.SubItems[9].Text.ToString();
+						lblPharmacySentFrom.Text = lvi.SubItems[9].Text;
 					else
 						lblPharmacySentFrom.Text = string.Empty;
 				}
@@ -897,7 +897,7 @@ namespace GalraNo.EMR.Dialogs.ERx
                         {
                             // Subitem 10 is the DEA Class column. A class "2" request is always
                             // answered with one refill granted, whatever value was set before.
-                            if (lvi.SubItems[10].Text.ToString() == "2")
+                            if (lvi.SubItems[10].Text == "2")
                                 refReq.ResponseData.RefillsGranted = "1";
 
                             // approve request
@@ -1212,7 +1212,7 @@ namespace GalraNo.EMR.Dialogs.ERx
 
                     // Get refills text if we have some
                     int iCnt = 1;
-                    if (Int32.TryParse(lvi.SubItems[REFILLS_COLUMN_INDEX].Text.ToString(), out iCnt))
+                    if (Int32.TryParse(lvi.SubItems[REFILLS_COLUMN_INDEX].Text, out iCnt))
                     {
                         if (iCnt == 0)
                             iCnt++;
