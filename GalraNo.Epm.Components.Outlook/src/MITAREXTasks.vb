@@ -62,7 +62,7 @@ Friend Class MITAREXTasks
             .Trans = "SELECT"
             .Table = "task_mstr t, task_user_xref tu"
             .Columns = "t.subject, t.start_date, t.due_date, t.task_details"
-            .Where = "where t.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and tu.practice_id = t.practice_id and tu.task_id = t.task_id and tu.task_recipient_ind = 'Y' and tu.user_id = '" & Replace(CStr(mcMisc.User), "'", "''") & "' and t.task_status in (1,3) and isnull(t.delete_ind,'N') = 'N'"
+            .Where = "where t.practice_id = '" & Replace(mcMisc.PracticeID, "'", "''") & "' and tu.practice_id = t.practice_id and tu.task_id = t.task_id and tu.task_recipient_ind = 'Y' and tu.user_id = '" & Replace(mcMisc.User, "'", "''") & "' and t.task_status in (1,3) and isnull(t.delete_ind,'N') = 'N'"
             .OrderBy = "order by t.due_date"
             hReturnCode = mcODBC.DBLoadArray(mcTrans, masData, iReturnCode, lRecordCount)
             iReturnCode = mcMisc.Process(hReturnCode)
