@@ -35,7 +35,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Function GeneralMiscControls() As Object()
         Return New Object() {Nothing, chkRequireDobSexForGuar, txtCustomStatusBarText, cboMedNecState,
-            spnData(0), spnData(14), txtExcludeSSN, chkExcludeSSNAll, chkBalAdj, chkDupePayer,
+            spnData(mmSpinLogout), spnData(mmSpinMinimize), txtExcludeSSN, chkExcludeSSNAll, chkBalAdj, chkDupePayer,
             chkForceExistingPayer, chkDispLst4SSNChrs, chkDispContactPref, chkCaseManAllowPayerEdit, chkEnableCaseMan,
             chkSSNAllowAlphaNum, chkOutsource, chkPWDMinSession, chkBatchGroups, chkEligRef, chkAutoClosing,
             chkLBSDup, chkSSNDup, chkSuffPrefixes, chkEligSecTer,
@@ -193,7 +193,7 @@ Partial Friend Class frmPracticePrefs
 
     Private Function InkjetFormsControls() As Object()
         Return New Object() {Nothing, chkCheckPayable, chkAddress, chkRemit, chkDemand, chkShowAmt, chkDefAdd, chkDefReturnAdd,
-            spnData(4), spnData(5), spnData(6), spnData(7), spnData(8), spnData(9)}
+            spnData(mmSpinFormsCheckTop), spnData(mmSpinFormsCheckLeft), spnData(mmSpinFormsAddTop), spnData(mmSpinFormsAddLeft), spnData(mmSpinFormsRemitTop), spnData(mmSpinFormsRemitLeft)}
     End Function
 
     ' Reports page (9).
@@ -282,7 +282,7 @@ Partial Friend Class frmPracticePrefs
                 ' Budget plans page (6): what LoadBudgetInfo reads, written back.
                 SavePracticeRow("practice_budget", "budget_min_month_pay, print_lead_days, grace_period_days, budget_min_percent_pay, budget_max_months, " _
                         & "budget_days_till_defunct, budget_days_till_term, budget_dunning_mstr_id, budget_def_agency_id",
-                    New Object() {Nothing, txtMinPay, spnData(2), spnData(3), txtPercentOfSelfPay, spnData(17), spnData(16), spnData(18),
+                    New Object() {Nothing, txtMinPay, spnData(mmSpinBudgetLead), spnData(mmSpinBudgetGrace), txtPercentOfSelfPay, spnData(mmSpinBudgetMaxMon), spnData(mmSpinBudgetDefunct), spnData(mmSpinBudgetTerminate),
                         cboBudgetDunning, cboBudgetAgency},
                     "budget_def_type, budget_min_interval, budget_letter_ind",
                     New String() {Nothing, If(cboBudgetTypeDefault.SelectedIndex = 1, "N", "P"),
@@ -297,7 +297,7 @@ Partial Friend Class frmPracticePrefs
                 SavePracticeRow("practice_forms", StmtFormsColumns,
                     New Object() {Nothing, txtMinAmt, cboStmtAging, chkState(6), chkState(5), chkForceStmtInd,
                         chkState(8), chkShowVisitNumber, chkShowLastStatement, chkShowPhoneNumber,
-                        chkExcludeZeroEncounter, chkVoidCharge, spnData(12), spnData(13),
+                        chkExcludeZeroEncounter, chkVoidCharge, spnData(mmSpinStmtDaysBetExist), spnData(mmSpinStmtDaysBetNew),
                         chkStmtRemitPhone, chkPrefixPrac, chkState(2), chkState(1), txtStmtCountDollar,
                         txtStmtCountPercent, chkState(10), chkState(11), chkState(12), txtMaxAmt, chkSuppressSSN},
                     StmtFormsVarColumns,
