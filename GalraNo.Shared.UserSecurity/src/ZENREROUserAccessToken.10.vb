@@ -88,8 +88,7 @@ Partial Public Class ZENREROUserAccessToken
         Else
             sValue = "'" & sValue & "'"
         End If
-        Dim result = sValue
-        Return result
+        Return sValue
     End Function
 
 #End Region
