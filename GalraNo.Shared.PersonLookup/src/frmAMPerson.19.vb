@@ -335,9 +335,9 @@ ErrorHandler:
 
 
             sDupeDemoCheck = "1"                        ' set demographic dupe flag
-            sInputParm = gcODBC.DBCheckSingleQuotes(CStr(txtLast.Text))
+            sInputParm = gcODBC.DBCheckSingleQuotes(txtLast.Text)
             ' The birth date is passed in the same Date_8 format the other queries here use.
-            sDupeCheckBirthdate = gcODBC.DBFormat(CStr(txtBirthDate.Text), TransTypeFormat.Date_8)
+            sDupeCheckBirthdate = gcODBC.DBFormat(txtBirthDate.Text, TransTypeFormat.Date_8)
             sInputParm2 = CStr(gcMisc.MMGetCurrentComboValue(cboSex, 1, cboSex.ListIndex))
 
         Else

@@ -259,7 +259,7 @@ ErrHandler:
             ' Without the QRF indicator, a filled SSN is the only required field. If SSN is empty,
             ' first name, last name and sex are all required.
             If gcEMPI.UseQrfInd <> "Y" Then
-                If CStr(txtSSN.Text) <> vbNullString Then
+                If txtSSN.Text <> vbNullString Then
                     vaControl(1) = txtSSN
                     vLabel(1) = lblLabel.Item(4)
                 Else

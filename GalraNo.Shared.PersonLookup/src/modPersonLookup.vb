@@ -172,7 +172,7 @@ Module modPersonLookup
         End If
 
         If gcMisc.HideList(msDescription, True, 1) Then
-            gcAppHelper.Hide("person_relationship", True, sPersonID, CStr(sRelatedPerson))
+            gcAppHelper.Hide("person_relationship", True, sPersonID, sRelatedPerson)
             LogSigEvents("Relationship to " & msRelationship & " (" & msDescription & ") hidden", sPersonID, EventIDConstants.PatientAddressChanged)
         End If
 
