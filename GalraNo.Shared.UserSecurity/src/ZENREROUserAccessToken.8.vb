@@ -423,7 +423,7 @@ Partial Public Class ZENREROUserAccessToken
             If String.IsNullOrEmpty(sUri) Then
                 sModuleName = CType(msaExecutableNames(ProductType), String)
             Else
-                sModuleName = CType(sUri, String)
+                sModuleName = sUri
             End If
 
             ' The target is started through the shell with the single argument "1". Any start
