@@ -218,7 +218,7 @@ ProcError:
         ' is returned and nothing new is stored.
         If Err.Number = 457 Then
             'this error happens when a dup key is added.  Just add to the existing object in this case
-            objAccount = mcolAccounts.Item(CStr(sKey))
+            objAccount = mcolAccounts.Item(sKey)
             Resume Next
         End If
         ' In silent mode the failure is raised again as error 30003. Otherwise it is shown to the

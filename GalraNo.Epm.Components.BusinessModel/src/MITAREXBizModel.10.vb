@@ -422,9 +422,9 @@ Partial Public Class MITAREXBizModel
             'If practice pref 122 is set to split anesthesia units, add rows to pat proc
             If .AnesthesiaBillingInd = "Y" Or .BHBillingInd = "Y" Then
                 gcMisc.WriteToDebugLogFile(frame_title & " -- Anes_flag = Y")
-                gcMisc.WriteToDebugLogFile(frame_title & " -- sPayerID " & CStr(sPayerID))
+                gcMisc.WriteToDebugLogFile(frame_title & " -- sPayerID " & sPayerID)
                 AnesID = GetAnesModifierLibId(sPayerID)
-                gcMisc.WriteToDebugLogFile(frame_title & " -- AnesID " & CStr(AnesID))
+                gcMisc.WriteToDebugLogFile(frame_title & " -- AnesID " & AnesID)
                 ' Val normalizes total time to a numeric string, so "~" or blank becomes "0"
                 ' before the helpers use it.
                 mcPatProc.TotalTime = CStr(Val(mcPatProc.TotalTime))

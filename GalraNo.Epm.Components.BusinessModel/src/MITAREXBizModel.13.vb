@@ -266,7 +266,7 @@ Partial Public Class MITAREXBizModel
 
             objAccount = New MITAREXAccount
             With objAccount
-               .Id = CStr(gAccountID.ToString())
+               .Id = gAccountID.ToString()
                .LoadProperties()
                Gcmisc.WriteToDebugLogFile("      In MITAREXBizModel::CreateAccountPayment -- ExpressLoadCharges ")
                .ExpressLoadCharges(False, , True)

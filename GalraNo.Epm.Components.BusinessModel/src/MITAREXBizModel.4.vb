@@ -194,7 +194,7 @@ L1:
                 End If
             End With
 
-            If CBool(CBool(bSIMException)) Then
+            If bSIMException Then
                 mcPatProc.SIMException = sSIMException
             End If
 

@@ -35,7 +35,7 @@ Public Class MITAREXDiagnosis
 
     Public Property DiagnosisType() As DiagnosisTypeConstants
         Get
-            DiagnosisType = CType(menumDiagnosisType, DiagnosisTypeConstants)
+            DiagnosisType = menumDiagnosisType
         End Get
         Set(ByVal Value As DiagnosisTypeConstants)
             Select Case Value

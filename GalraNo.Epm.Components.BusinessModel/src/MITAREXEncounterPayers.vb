@@ -2199,7 +2199,7 @@ ErrHandler:
             ' Each claim finding is appended to NewData, followed by a space.
             If colErrors.Count > 0 Then
                 For i = 1 To colErrors.Count
-                    .NewData = .NewData & colErrors(CInt(i)) & " "
+                    .NewData = .NewData & colErrors(i) & " "
                 Next
 
 

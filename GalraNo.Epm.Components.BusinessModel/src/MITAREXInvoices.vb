@@ -470,7 +470,7 @@ ErrorHandler:
       ' Renumbers the invoices after the removed one so each Index matches its new position.
       If iIndex >= 0 Then
         For iTmpIndex = iIndex To Count2 - 1
-          Item(CShort(iTmpIndex)).Index = CShort(iTmpIndex)
+          Item(iTmpIndex).Index = iTmpIndex
         Next iTmpIndex
       End If
     End If

@@ -289,14 +289,14 @@ CleanUp:
                 ' COB1Amount 45.00. COB1 takes the remainder, so the two always add up to the
                 ' base.
                 cPatientAmt = Decimal.Round(CDec((oCharge.Amount + mcAutoAdjAmt) * (dPerPat * 0.01)), 2)
-                oCharge.PatientAmount = CDec(cPatientAmt)
+                oCharge.PatientAmount = cPatientAmt
 
                 'BUG #:6212 - CODE CHANGES BEGIN
                 oCharge.COB1Amount = (oCharge.Amount + mcAutoAdjAmt) - oCharge.PatientAmount
                 'BUG #:6212 - END
             Else
                 cPatientAmt = Decimal.Round(CDec(oCharge.Amount * (dPerPat * 0.01)), 2)
-                oCharge.PatientAmount = CDec(cPatientAmt)
+                oCharge.PatientAmount = cPatientAmt
 
                 'BUG #:6212 - CODE CHANGES BEGIN
                 oCharge.COB1Amount = oCharge.Amount - oCharge.PatientAmount

@@ -856,7 +856,7 @@ SkipToNextDefTran5:
                     If dSpreadAmount >= 0 And dSpreadAmount <> dTransactionAmount And bChargeAmountChanged Then
                         If sSpreadBy <> Nothing Then
                             objTransaction.Details(sSpreadBy).Amount = _
-                                objTransaction.Details(sSpreadBy).Amount + ((CDec(dSpreadAmount) - CDec(dTransactionAmount)) * lSignedNumFactor)
+                                objTransaction.Details(sSpreadBy).Amount + ((dSpreadAmount - dTransactionAmount) * lSignedNumFactor)
                         End If
                     End If
 

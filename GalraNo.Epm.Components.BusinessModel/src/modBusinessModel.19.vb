@@ -404,7 +404,7 @@ ErrHandler:
         End If
 
         vSQLarray(1).Sql = vSQLarray(1).Sql & " where practice_id = '" & gcMisc.PracticeID & _
-         "' and source_id = '" & CStr(sEncId) & "' and source_type = 'V' AND (enc_rate_ind = 'N' OR (enc_rate_ind = 'Y' AND charge_id <> '" & CStr(sChargeId) & "')) "
+         "' and source_id = '" & sEncId & "' and source_type = 'V' AND (enc_rate_ind = 'N' OR (enc_rate_ind = 'Y' AND charge_id <> '" & sChargeId & "')) "
         vSQLarray(1).Sql = vSQLarray(1).Sql & " AND charge_id = '" & sChargeId & "'"
         vSQLarray(1).Signature = SignatureFormat.ePMC
         If bProcess = True Then
@@ -438,8 +438,8 @@ ErrorHandler:
                 .Trans = "select"
                 .Table = "charges"
                 .Columns = "location_id, rendering_id, seq_nbr, service_item_lib_id, service_item_id, closing_date, icd9cm_code_id, referring_id, cob" & CStr(iCob) & "_amt, charge_id, cpt4_code_id "
-                .Where = "where practice_id = '" & gcMisc.PracticeID & "' and source_id = '" & CStr(sEncounter) & "' and source_type = 'V' and person_id = '" & sPersonID & "' and link_id is null "
-                .Where &= "AND service_item_id NOT IN (SELECT c.service_item_id FROM charges c, practice_location_alt_payer ap WHERE c.enterprise_id = '" & gcMisc.EnterpriseID & "' AND c.practice_id = '" & gcMisc.PracticeID & "' AND c.source_id = '" & CStr(sEncounter) & "' AND c.practice_id = ap.practice_id AND ap.location_id = '" & sLocation_id & "' AND ap.payer_id = '" & sClaimPayer_id & "' AND c.service_item_id BETWEEN from_sim AND to_sim)"
+                .Where = "where practice_id = '" & gcMisc.PracticeID & "' and source_id = '" & sEncounter & "' and source_type = 'V' and person_id = '" & sPersonID & "' and link_id is null "
+                .Where &= "AND service_item_id NOT IN (SELECT c.service_item_id FROM charges c, practice_location_alt_payer ap WHERE c.enterprise_id = '" & gcMisc.EnterpriseID & "' AND c.practice_id = '" & gcMisc.PracticeID & "' AND c.source_id = '" & sEncounter & "' AND c.practice_id = ap.practice_id AND ap.location_id = '" & sLocation_id & "' AND ap.payer_id = '" & sClaimPayer_id & "' AND c.service_item_id BETWEEN from_sim AND to_sim)"
                 .Where &= "AND NOT EXISTS (SELECT 1 from enc_rate_claim_sim_opts WHERE library_id = '" & sEncRateLibID & "' and from_sim < = charges.service_item_id and to_sim > = charges.service_item_id and ex_from_cob_adjustments_ind = 'Y')"
                 .OrderBy = "order by seq_nbr"
             End With
@@ -474,7 +474,7 @@ ErrorHandler:
             .Trans = "select"
             .Table = "encounter_payer ep join patient_encounter pe on ep.enc_id = pe.enc_id"
             .Columns = "ep.insured_person_id, ep.person_id, ep.payer_id, ep.person_payer_id, pe.location_id"
-            .Where = "where ep.cob = " & CStr(iCob) & " and ep.enc_id = '" & CStr(sEncounter) & "'"
+            .Where = "where ep.cob = " & CStr(iCob) & " and ep.enc_id = '" & sEncounter & "'"
         End With
 
         iRet = gcMisc.Process(gcODBC.DBLoadArray(vSQL, asSQLData, iCol, lNumRows))

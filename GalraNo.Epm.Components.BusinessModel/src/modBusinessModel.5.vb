@@ -270,7 +270,7 @@ Partial Module modBusinessModel
 			' vNewChargeAmount untouched and also guards the division in
 			' GetBehavioralHealthMinuteUnits.
 			If iBHMinPerUnit > 0 Then
-				dChargeBaseUnit = GetBehavioralHealthMinuteUnits(CStr(sBHRounding), iValidMinutes, iBHMinPerUnit)
+				dChargeBaseUnit = GetBehavioralHealthMinuteUnits(sBHRounding, iValidMinutes, iBHMinPerUnit)
 				iAnesUnits = GetAnesModUnits(sAnesModLibId, sMod1, sMod2, sMod3, sMod4, Nothing, Nothing, Nothing)
 				' For example, 53 minutes at 15 per unit rounded up is 4 units. Adding 1
 				' modifier unit at a price of 20 gives 100.
