@@ -156,7 +156,7 @@ Partial Module modBusinessModel
                                             'Display message asking user if they want to apply a sliding fee adjustment even though the charge has a date
                                             'of service that is past the re-verification date for family size and income.
                                             iResponse = gcMisc.ShowMessageBox("This charge has a date of service that is past the re-verification date for family size and income.  Would you still like to apply the sliding fee adjustment?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                                            If iResponse = 6 Then
+                                            If iResponse = MsgBoxResult.Yes Then
                                                 'User wants to apply line item sfa
                                                 sVerifyDateOverride = "Y"
                                             End If

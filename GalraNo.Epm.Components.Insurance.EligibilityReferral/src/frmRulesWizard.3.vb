@@ -373,12 +373,12 @@ ErrorHandler:
         If mbDirty Then
             iAnswer = mcMisc.ShowMessageBox("Do you want to save your changes?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore, "")
 
-            ' 2 is the Cancel result: the close is stopped and the dialog stays open.
-            If iAnswer = 2 Then
+            ' Cancel stops the close and the dialog stays open.
+            If iAnswer = MsgBoxResult.Cancel Then
                 Cancel = True
                 eventArgs.Cancel = Cancel
                 Exit Sub
-            ElseIf iAnswer = 7 Then
+            ElseIf iAnswer = MsgBoxResult.No Then
                 Exit Sub
             Else
                 Cancel = True

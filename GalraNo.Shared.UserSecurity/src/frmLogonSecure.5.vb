@@ -699,9 +699,9 @@ Partial Friend Class frmLogonSecure
                   " Please contact the system administrator to enroll users." & vbNewLine &
                     vbNewLine & "Continue validation with out fingerprint authentication?", MsgBoxStyle.YesNo +
                      MsgBoxStyle.Critical + MsgBoxStyle.Question, "No Enrolled Users")
-            ' 6 is the Yes result of MsgBox. Yes clears miUseBioAuth, so the caller's bit test
+            ' Yes clears miUseBioAuth, so the caller's bit test
             ' skips the fingerprint step. No returns 1, which makes the caller close the form.
-            If iRes <> 6 Then
+            If iRes <> MsgBoxResult.Yes Then
                 iConnect = 1
             Else
                 miUseBioAuth = 0
@@ -730,14 +730,14 @@ Partial Friend Class frmLogonSecure
         ToggleBiometric(False, sGreyedOut)
         ' A non-zero result means the check could not begin. It is returned so the caller closes
         ' the form.
-        Dim nik As Integer = BioAuth1.THDauthenticateUser("username", moUserAccessToken.UserID, 0)
+        Dim iAuthResult As Integer = BioAuth1.THDauthenticateUser("username", moUserAccessToken.UserID, 0)
 
-        If nik <> 0 Then
-            MsgBox("Fail to begin Fingerprint Authentication: " & nik, MsgBoxStyle.Exclamation, "Login Failed")
-            Return nik
+        If iAuthResult <> 0 Then
+            MsgBox("Fail to begin Fingerprint Authentication: " & iAuthResult, MsgBoxStyle.Exclamation, "Login Failed")
+            Return iAuthResult
         End If
 
-        Return nik
+        Return iAuthResult
     End Function
 
     Private Function GetMaxPwdAgeDays(sDomain As String, sProxyUsername As String, sProxyPassword As String) As Integer
