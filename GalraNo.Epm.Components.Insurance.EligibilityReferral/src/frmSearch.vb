@@ -422,7 +422,7 @@ LalaLand:
     End Sub
 
     Private Sub lstItemList_KeyPress(ByRef KeyAscii As Short) Handles lstItemList.KeyPress
-        If KeyAscii = 13 Then Call cmdAdd_ClickEvent(cmdAdd, New System.EventArgs())
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then Call cmdAdd_ClickEvent(cmdAdd, New System.EventArgs())
     End Sub
 
 	Private Sub lstSelectDiag_ColumnSize() Handles lstSelectDiag.ColumnSize
@@ -591,7 +591,7 @@ LalaLand:
     Private Sub txtSearch_KeyPressEvent(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyPressEvent
         ' Enter adds the highlighted match instead of reaching the search, the same as Enter in
         ' the result list.
-        If eventArgs.KeyCode = 13 Then
+        If eventArgs.KeyCode = System.Windows.Forms.Keys.Enter Then
             Call cmdAdd_ClickEvent(cmdAdd, New System.EventArgs())
         Else
             mcSearch.TextBoxKeyPress(eventArgs)

@@ -797,7 +797,7 @@ L0:
     ''' handling Enter itself.
     ''' </summary>
     Private Sub lstListing_KeyDown(ByRef KeyCode As Short, ByRef Shift As Short) Handles lstListing.KeyDownEvent
-        If KeyCode = 13 Then
+        If KeyCode = System.Windows.Forms.Keys.Enter Then
             KeyCode = 0
             mbKeyDown = True
         Else
@@ -808,7 +808,7 @@ L0:
     Private Sub lstListing_KeyUp(ByRef KeyCode As Short, ByRef Shift As Short) Handles lstListing.KeyUpEvent
         ' Both the press and the release must reach the list. An Enter pressed elsewhere and
         ' released here does not select.
-        If KeyCode = 13 And mbKeyDown = True Then
+        If KeyCode = System.Windows.Forms.Keys.Enter And mbKeyDown = True Then
             SelectItem()
         End If
         mbKeyDown = False

@@ -693,7 +693,7 @@ Friend Class frmEmployerLookup
    End Sub
 
    Private Sub lstListing_KeyPress(ByRef KeyAscii As Short) Handles lstListing.KeyPress
-      If KeyAscii = 13 Then SelectEmployer()
+      If KeyAscii = System.Windows.Forms.Keys.Enter Then SelectEmployer()
    End Sub
 
 
@@ -877,7 +877,7 @@ Friend Class frmEmployerLookup
 
 		' Enter in the name box searches only while the Find button is visible.
 		If Me.cmdFind.Visible Then
-			If KeyAscii = 13 Then 'Enter pressed
+			If KeyAscii = System.Windows.Forms.Keys.Enter Then 'Enter pressed
             cmdFind_Click(cmdFind, New System.EventArgs())
 			End If
 		End If

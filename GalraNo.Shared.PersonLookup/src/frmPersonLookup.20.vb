@@ -30,8 +30,8 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        ' Key code 13 is Enter, which runs the same search as clicking Find.
-        If KeyAscii = 13 Then
+        ' Enter runs the same search as clicking Find.
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -59,7 +59,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             ' While a fast path search is already initiated, Enter here does nothing more.
             If mbFastPathSearchInitiated Then Exit Sub
 
@@ -95,7 +95,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -121,7 +121,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -159,7 +159,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -173,7 +173,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -280,7 +280,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             cmdFind_Click(cmdFind, New System.EventArgs())
         End If
 
@@ -312,7 +312,7 @@ Partial Friend Class frmPersonLookup
 
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = 13 Then
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             ' Same fast path rule as the chart number: Enter is ignored once a fast path search is
             ' initiated or when the SSN is empty.
             If mbFastPathSearchInitiated Then Exit Sub

@@ -372,8 +372,8 @@ ErrHandler:
 
     Private Sub txtZipCode_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtZipCode.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        ' Enter (13) runs the same find as clicking the Find button.
-        If KeyAscii = 13 Then
+        ' Enter runs the same find as clicking the Find button.
+        If KeyAscii = System.Windows.Forms.Keys.Enter Then
             Call cmdFind_Click(cmdFind, New System.EventArgs())
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
