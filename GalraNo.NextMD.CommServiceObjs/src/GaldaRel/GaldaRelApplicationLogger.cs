@@ -84,14 +84,14 @@ namespace GalraNo.GaldaRel
 
                 // Each level also enables all lower ones, e.g. 4 turns on Fatal, Critical, Error
                 // and Warning.
-                Logger.LevelSettings.LogFatal = (int)m_LoggingLevel >= 1;
-                Logger.LevelSettings.LogCritial = (int)m_LoggingLevel >= 2;
-                Logger.LevelSettings.LogError = (int)m_LoggingLevel >= 3;
-                Logger.LevelSettings.LogWarning = (int)m_LoggingLevel >= 4;
-                Logger.LevelSettings.LogInfo = (int)m_LoggingLevel >= 5;
-                Logger.LevelSettings.LogTrace = (int)m_LoggingLevel >= 6;
-                Logger.LevelSettings.LogProtocol = (int)m_LoggingLevel >= 7;
-                Logger.LevelSettings.LogSQL = (int)m_LoggingLevel >= 8;
+                Logger.LevelSettings.LogFatal = (int)m_LoggingLevel >= (int)LogLevel.LogFatal;
+                Logger.LevelSettings.LogCritial = (int)m_LoggingLevel >= (int)LogLevel.LogCritial;
+                Logger.LevelSettings.LogError = (int)m_LoggingLevel >= (int)LogLevel.LogError;
+                Logger.LevelSettings.LogWarning = (int)m_LoggingLevel >= (int)LogLevel.LogWarning;
+                Logger.LevelSettings.LogInfo = (int)m_LoggingLevel >= (int)LogLevel.LogInfo;
+                Logger.LevelSettings.LogTrace = (int)m_LoggingLevel >= (int)LogLevel.LogTrace;
+                Logger.LevelSettings.LogProtocol = (int)m_LoggingLevel >= (int)LogLevel.LogProtocol;
+                Logger.LevelSettings.LogSQL = (int)m_LoggingLevel >= (int)LogLevel.LogSQL;
                 Logger.LevelSettings.LogAdmin = (int)m_LoggingLevel >= 0;
 
                 string LogRetensionInDays = System.Configuration.ConfigurationManager.AppSettings[CFG_LOG_RETENSION];
