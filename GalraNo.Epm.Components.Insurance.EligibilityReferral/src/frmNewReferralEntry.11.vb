@@ -193,7 +193,7 @@ CleanUp:
 		Exit Sub
 
 CatchAllError:
-		mcMisc.MMErrorMsg(Err, TypeName(Me), "CreateAutomaticReferral" & sbmsTrace.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, TypeName(Me), "CreateAutomaticReferral" & sbmsTrace.ToString())
 		GoTo CleanUp
 
 	End Sub
@@ -239,7 +239,7 @@ CleanUp:
 		Exit Sub
 
 CatchAllError:
-		mcMisc.MMErrorMsg(Err, TypeName(Me), "DeactivateInsurance" & sbmsTrace.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, TypeName(Me), "DeactivateInsurance" & sbmsTrace.ToString())
 		GoTo CleanUp
 
 	End Sub

@@ -203,7 +203,7 @@ Partial Friend Class frmNewReferralEntry
             ' The message is the method name followed directly by the last section label, which
             ' starts with two spaces. The catch only reports the failure. sImageText keeps
             ' whatever partial text was built before it, with RESPONSES still open.
-            mcMisc.MMErrorMsg(Err, TypeName(Me), "CreateEligDemoRecord" & sbText.ToString.ToString)
+            mcMisc.MMErrorMsg(Err, TypeName(Me), "CreateEligDemoRecord" & sbText.ToString)
         End Try
     End Sub
 

@@ -216,7 +216,7 @@ ModuleError:
         Dim lsMessage As String
         Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem getting patient name", "MMGetPatName", "frmNewReferralEntry", mcMisc, mcODBC)
         ' The section text is appended to the method name passed to MMErrorMsg.
-        lsMessage = "MMGetPatName" & sd.ToString.ToString
+        lsMessage = "MMGetPatName" & sd.ToString
         mcMisc.MMErrorMsg(Err, TypeName(Me), lsMessage)
         GoTo ErrHandler
 
@@ -422,7 +422,7 @@ ModuleError:
         ' does not hide the error report.
         mcMisc.SuppressMessageBox = False
         mcMisc.SilentMode = False
-        lsMessage = "MMGetInsurances" & sd.ToString.ToString
+        lsMessage = "MMGetInsurances" & sd.ToString
         mcMisc.MMErrorMsg(Err, TypeName(Me), lsMessage)
         GoTo ErrHandler
 
@@ -464,7 +464,7 @@ ErrHandler:
 
 ModuleError:
         Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with setting provider", "MMSetProviders", "frmNewReferralEntry", mcMisc, mcODBC)
-        Dim lsMessage As String = "MMSetProviders" & sd.ToString.ToString
+        Dim lsMessage As String = "MMSetProviders" & sd.ToString
         mcMisc.MMErrorMsg(Err, TypeName(Me), lsMessage)
         GoTo ErrHandler
     End Sub

@@ -91,7 +91,7 @@ Partial Friend Class frmNewReferralEntry
 MMErrorHandler:
 
         mcMisc.MMErrorMsg(Err(), TypeName(Me), "MMGetTypeOfService" & _
-            msDebugSection.ToString().ToString())
+            msDebugSection.ToString())
 
 MMExit:
 
@@ -226,7 +226,7 @@ MMErrorHandler:
             "Problem with getting rendering provider", "MMGetRenderingProvider", "frmNewReferralEntry", mcMisc, mcODBC)
 
         mcMisc.MMErrorMsg(Err(), TypeName(Me), "MMGetRenderingProvider" & _
-            msDebugSection.ToString().ToString())
+            msDebugSection.ToString())
 
 MMExit:
 
@@ -351,7 +351,7 @@ MMErrorHandler:
             "Problem with getting referred to Provider", "MMGetReferToProvider", "frmNewReferralEntry", mcMisc, mcODBC)
 
         mcMisc.MMErrorMsg(Err(), TypeName(Me), "MMGetReferToProvider" & _
-            msDebugSection.ToString().ToString())
+            msDebugSection.ToString())
 
 MMExit:
 

@@ -378,7 +378,7 @@ Partial Friend Class frmNewReferralEntry
 
             ' Any exception ends the layout where it stands; controls already moved keep their new
             ' positions, and the handler receives the last section text.
-            mcMisc.MMErrorMsg(Err, Me.GetType().Name, "MMInitForm" & lsCallPath.ToString.ToString)
+            mcMisc.MMErrorMsg(Err, Me.GetType().Name, "MMInitForm" & lsCallPath.ToString)
 
         End Try
 

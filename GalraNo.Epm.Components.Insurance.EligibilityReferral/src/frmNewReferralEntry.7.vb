@@ -239,7 +239,7 @@ MMGetProviderLocationExit:
 
 MMGetProviderLocationErr:
         MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with getting Provider Location", "MMGetProviderLocation", "frmNewReferralEntry", mcMisc, mcODBC)
-        mcMisc.MMErrorMsg(Err, TypeName(Me), "MMGetProviderLocation" & sbSqlStatement.ToString.ToString)
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "MMGetProviderLocation" & sbSqlStatement.ToString)
         GoTo MMGetProviderLocationExit
     End Sub
     ''' <summary>
@@ -289,7 +289,7 @@ MMMultiLocationExit:
 
 MMMultiLocationErr:
         MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with getting Multiple location info", "MMMultiLocation", "frmNewReferralEntry", mcMisc, mcODBC)
-        mcMisc.MMErrorMsg(Err, TypeName(Me), "MMMultiLocation" & sbSqlStatement.ToString.ToString)
+        mcMisc.MMErrorMsg(Err, TypeName(Me), "MMMultiLocation" & sbSqlStatement.ToString)
         GoTo MMMultiLocationExit
 
     End Sub
@@ -332,7 +332,7 @@ MMMultiLocationErr:
 
             End Select
         Catch ex As Exception
-            mcMisc.MMErrorMsg(Err, TypeName(Me), "MMProviderLocationLoad" & sbSqlStatement.ToString.ToString)
+            mcMisc.MMErrorMsg(Err, TypeName(Me), "MMProviderLocationLoad" & sbSqlStatement.ToString)
         End Try
     End Sub
 
@@ -392,7 +392,7 @@ MMMultiLocationErr:
             End If
 
         Catch ex As Exception
-            mcMisc.MMErrorMsg(ex, TypeName(Me), "MMSetDefaultDataExit" & sbSqlStatement.ToString.ToString())
+            mcMisc.MMErrorMsg(ex, TypeName(Me), "MMSetDefaultDataExit" & sbSqlStatement.ToString)
         Finally
 
             ' Runs on success and after a caught exception alike.

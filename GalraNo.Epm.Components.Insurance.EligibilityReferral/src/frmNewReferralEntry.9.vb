@@ -94,7 +94,7 @@ Partial Friend Class frmNewReferralEntry
 			End If
 
 		Catch Excep As Exception
-			mcMisc.MMErrorMsg(Excep, Me.GetType().Name, "MMSetDefaultDataExit" & sbLogMessage.ToString().ToString())
+			mcMisc.MMErrorMsg(Excep, Me.GetType().Name, "MMSetDefaultDataExit" & sbLogMessage.ToString())
 		Finally
 			oTrans = Nothing
 			asRTSValues = Nothing
@@ -193,7 +193,7 @@ Partial Friend Class frmNewReferralEntry
 				iAction = mcMisc.Process(mcODBC.DBTransSingle(vParams, oTrans))
 			End If
 		Catch Excep As Exception
-			mcMisc.MMErrorMsg(Excep, Me.GetType().Name, "MMStoreEligRefDefaults" & sbLogMessage.ToString().ToString())
+			mcMisc.MMErrorMsg(Excep, Me.GetType().Name, "MMStoreEligRefDefaults" & sbLogMessage.ToString())
 		Finally
 			oTrans = Nothing
 			oItem = Nothing
@@ -243,7 +243,7 @@ Ret:
 		Exit Sub
 Man_Err:
 		Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with saving XML Image", "SaveXMLImage", "frmNewReferralEntry", mcMisc, mcODBC)
-		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SaveXMLImage" & sbLogMessage.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SaveXMLImage" & sbLogMessage.ToString())
 		GoTo Ret
 	End Sub
 
@@ -291,7 +291,7 @@ Ret:
 		Exit Function
 Man_Err:
 		Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with getting service type code", "MMGetServiceTypeCode", "frmNewReferralEntry", mcMisc, mcODBC)
-		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "MMGetServiceTypeCode" & sbLogMessage.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "MMGetServiceTypeCode" & sbLogMessage.ToString())
 		GoTo Ret
 	End Function
 
@@ -449,7 +449,7 @@ Ret:
 		mcMisc.ReRaiseError()
 		Exit Sub
 Man_Err:
-		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SubmitEligibilityInquiry" & sbLogMessage.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SubmitEligibilityInquiry" & sbLogMessage.ToString())
 		Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with submitting eligibility inquiry", "SubmitEligibilityInquiry", "frmNewReferralEntry", mcMisc, mcODBC)
 		GoTo Ret
 	End Sub
@@ -609,7 +609,7 @@ Ret:
 		Exit Sub
 Man_Err:
 		Call MMLogEligRefError(msReferenceID, msPersonID, msPayer, msRelationPersonID, msNewReferralMode, "Problem with submitting eligibility inquiry", "SubmitEligibilityInquiry", "frmNewReferralEntry", mcMisc, mcODBC)
-		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SubmitEligibilityInquiry" & sbLogMessage.ToString().ToString())
+		mcMisc.MMErrorMsg(Err, Me.GetType().Name, "SubmitEligibilityInquiry" & sbLogMessage.ToString())
 		GoTo Ret
 	End Sub
 

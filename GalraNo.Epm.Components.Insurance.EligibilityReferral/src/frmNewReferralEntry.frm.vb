@@ -564,7 +564,7 @@ ErrorHandler:
                                    "ValidateData", "frmNewReferralEntry", mcMisc,
                                    mcODBC)
 
-      mcMisc.MMErrorMsg(Err, TypeName(Me), "ValidateData" + sStep.ToString.ToString)
+      mcMisc.MMErrorMsg(Err, TypeName(Me), "ValidateData" + sStep.ToString)
       GoTo ExitPoint
 
    End Function
