@@ -417,7 +417,7 @@ ErrorHandler:
         If Not Parent Is Nothing AndAlso ParentTaxLinkID = String.Empty Then
             If TypeOf Parent Is MITAREXEncounter Then
                 If Diagnoses.Count <= 0 Then
-                    If Not gcMisc.SilentMode Then DiagnosisCheck = gcMisc.ShowMessageBox("Warning: The diagnosis has not been entered for this charge and could cause reimbursement to be denied.  Do you want to continue?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "") = 1
+                    If Not gcMisc.SilentMode Then DiagnosisCheck = gcMisc.ShowMessageBox("Warning: The diagnosis has not been entered for this charge and could cause reimbursement to be denied.  Do you want to continue?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "") = MsgBoxResult.Ok
                 End If
             End If
         End If

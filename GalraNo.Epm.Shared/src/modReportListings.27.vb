@@ -268,10 +268,10 @@ Partial Public Module modReportListings
     i = gcMisc.ShowMessageBox("This report is database intensive and will affect all users. This should be run after hours. " & vbCrLf & _
               "Are you sure you wish to continue?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), "GalraNo")
 
-    ' 7 is the value of MsgBoxResult.No, so only a No answer stops here, and any other result
+    ' Only a No answer stops here, and any other result
     ' goes on to run the database-heavy report. The prompt comes before the report-server check,
     ' so the user is warned even when that check would end the routine.
-    If (i = 7) Then
+    If (i = MsgBoxResult.No) Then
       Exit Sub
     End If
 

@@ -458,7 +458,7 @@ ErrHandler:
 								' add list above, so later clicks take the update branch.
 								meMode = ModificationMode.ngUpdatePerson
 								'60072 Remove First Name From Confirmation Msg
-								If gcMisc.ShowMessageBox("Confirm create of account?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "") = 1 Then '69479
+								If gcMisc.ShowMessageBox("Confirm create of account?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "") = MsgBoxResult.Ok Then '69479
 									mbDirty = False
 									.Close()
 
@@ -508,7 +508,7 @@ ErrHandler:
 									'48111 - Added back in check for status so it will confirm a new account
 									' 60072 Remove First Name from Confirm Msg
 									'49249 Change Yes to OK
-									If gcMisc.ShowMessageBox("Confirm create of account?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "") = 1 Then  '69478
+									If gcMisc.ShowMessageBox("Confirm create of account?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "") = MsgBoxResult.Ok Then  '69478
 										.Close()
 
 										If Not moPMInstance Is Nothing Then

@@ -31,8 +31,8 @@ Partial Friend Class frmAMPerson
 		Select Case meMode
 			Case ModificationMode.ngUpdateGuarantor
 				iRtn = gcMisc.ShowMessageBox("Confirm removal of legal guarantor from patient chart?", vbOKCancel + vbQuestion + vbDefaultButton2, "")
-				' 1 is vbOK; Cancel leaves the chart unchanged.
-				If iRtn = 1 Then
+				' Cancel leaves the chart unchanged.
+				If iRtn = vbOK Then
 					' Only element 1 is filled, so the batch holds one statement.
 					ReDim maobjTransTS(1)
 					maobjTransTS(1) = New MITAREXTransTSType()
@@ -48,7 +48,7 @@ Partial Friend Class frmAMPerson
 				End If
 			Case ModificationMode.ngUpdateContact
 				iRtn = gcMisc.ShowMessageBox("Confirm removal of patient contact?", vbOKCancel + vbQuestion + vbDefaultButton2, "")
-				If iRtn = 1 Then
+				If iRtn = vbOK Then
 					ReDim maobjTransTS(1)
 					maobjTransTS(1) = New MITAREXTransTSType()
 					maobjTransTS(1).Sql = "Update patient set contact_person_id = null where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & Replace(msPatientPersonID, "'", "''") & "'"
@@ -61,7 +61,7 @@ Partial Friend Class frmAMPerson
 				End If
 			Case ModificationMode.ngUpdateHOH
 				iRtn = gcMisc.ShowMessageBox("Confirm removal of patient head of household?", vbOKCancel + vbQuestion + vbDefaultButton2, "")
-				If iRtn = 1 Then
+				If iRtn = vbOK Then
 					ReDim maobjTransTS(1)
 					maobjTransTS(1) = New MITAREXTransTSType()
 					maobjTransTS(1).Sql = "Update patient set head_of_household_id = null where practice_id = '" & Replace(gcMisc.PracticeID, "'", "''") & "' and person_id = '" & Replace(msPatientPersonID, "'", "''") & "'"
