@@ -121,8 +121,7 @@ namespace ImageGear.ART
 		{
 			get
 			{
-				ImGearARTMarkType ty = ImGearARTMarkType.FILLED_RECTANGLE;
-				return ty;
+				return ImGearARTMarkType.FILLED_RECTANGLE;
 			}
 		}
 

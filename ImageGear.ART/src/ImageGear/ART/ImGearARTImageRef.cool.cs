@@ -131,8 +131,7 @@ namespace ImageGear.ART
 		{
 			get
 			{
-				ImGearARTMarkType ty = ImGearARTMarkType.IMAGE_REFERENCE;
-				return ty;
+				return ImGearARTMarkType.IMAGE_REFERENCE;
 			}
 		}
 
