@@ -20,8 +20,7 @@ namespace ImageGear.ART
         {
             get
             {
-                var points = Points;
-                return points;
+                return Points;
             }
         }
 

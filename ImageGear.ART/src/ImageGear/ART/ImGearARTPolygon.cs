@@ -66,8 +66,7 @@ namespace ImageGear.ART
         {
             get
             {
-                ImGearPoint[] points = this.Points;
-                return points;
+                return this.Points;
             }
         }
 

@@ -73,8 +73,7 @@ namespace ImageGear.ART
 		{
 			get
 			{
-				ImGearPoint[] result = this.Points;
-				return result;
+				return this.Points;
 			}
 		}
 
