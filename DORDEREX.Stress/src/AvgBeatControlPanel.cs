@@ -21,11 +21,11 @@ namespace DORDEREX.Stress
   /// <summary>
   /// Delay in milliseconds before a held Prev/Next button starts repeating.
   /// </summary>
-  private const int MOUSE_HOLD_BEGIN_INTERVAL = (int) 220;
+  private const int MOUSE_HOLD_BEGIN_INTERVAL = 220;
   /// <summary>
   /// Repeat period in milliseconds once a hold is under way.
   /// </summary>
-  private const int MOUSE_HOLD_CONTINUE_INTERVAL = (int) 50;
+  private const int MOUSE_HOLD_CONTINUE_INTERVAL = 50;
 #endregion
 #region Non-UI Data Members
 		protected Scaling           m_Scaling;

@@ -43,7 +43,7 @@ namespace DORDEREX.Stress
                         else
                         {
                             // in bytes, not Int16s
-                            int FileSize = Convert.ToInt32(fi.Length / (long)2);
+                            int FileSize = Convert.ToInt32(fi.Length / 2);
 
                             // total signal + status = 9
                             m_DemoFileSamples = FileSize / 9;
@@ -72,7 +72,7 @@ namespace DORDEREX.Stress
                 return;
             }
             // in bytes, not Int16s
-            int FileSize = Convert.ToInt32(fi.Length / (long)2);
+            int FileSize = Convert.ToInt32(fi.Length / 2);
 
             // total signal + status = 9
             m_DemoFileSamples = FileSize / 9;

@@ -98,7 +98,7 @@ namespace DORDEREX.Stress
 		{
 			// 2400 baud, even parity; a handle of -1 means the open failed, and every later port
 			// call checks for that value.
-			m_idComDev = Win32Com.OpenSimpleConnection(m_ComPort, (int)2400, true, true, Win32Com.Parity.even, 200);
+			m_idComDev = Win32Com.OpenSimpleConnection(m_ComPort, 2400, true, true, Win32Com.Parity.even, 200);
 			m_TangoState = TangoState.Idle;
 
 			if (m_idComDev == new IntPtr(-1))
