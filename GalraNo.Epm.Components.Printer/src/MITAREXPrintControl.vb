@@ -1357,8 +1357,7 @@ Partial Public Class MITAREXPrintControl
         '=================================================================
         Using aa As Drawing.Graphics = CreateGraphics()
 
-            Dim gsize As Size = aa.MeasureString(str, mfnt).ToSize
-            Return gsize
+            Return aa.MeasureString(str, mfnt).ToSize
         End Using
         '=================================================================
     End Function

@@ -146,15 +146,13 @@ Public Class Printer
         Get
             CheckLoaded()
             ' Fixed value, not read from the printer.
-            Dim res As Single = 15
-            Return res
+            Return 15
         End Get
     End Property
     Public ReadOnly Property TwipsPerPixelY() As Single
         Get
             CheckLoaded()
-            Dim res As Int32 = 15
-            Return res
+            Return 15
         End Get
     End Property
     Public Property DeviceName() As String
