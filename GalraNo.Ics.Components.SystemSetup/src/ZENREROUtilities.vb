@@ -294,8 +294,7 @@ Public Class ZENREROUtilities
         ' giving "ab".
         iPos = InStr(sTmpName, Chr(0))
         If iPos > 0 Then sTmpName = Left(sTmpName, iPos - 1)
-        Dim sRetVal As String = sTmpName
-        Return sRetVal
+        Return sTmpName
     End Function
 
     Public Function Ping(sHostName As String) As String
