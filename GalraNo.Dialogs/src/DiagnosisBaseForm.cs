@@ -353,8 +353,8 @@ namespace GalraNo.Dialogs
             {
                 // Reads the grid cell by its column name. This depends on LoadUserPreferences
                 // re-applying the names after a saved layout is restored.
-                double firstColumnValue = ConvertNullableColumnValueToDouble(searchResults.SelectedRows[0], "RxHccNliCoefficient");
-                return firstColumnValue;
+                double rxHccNliCoefficientValue = ConvertNullableColumnValueToDouble(searchResults.SelectedRows[0], "RxHccNliCoefficient");
+                return rxHccNliCoefficientValue;
             }
         }
 
