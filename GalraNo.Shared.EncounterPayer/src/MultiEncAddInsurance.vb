@@ -290,10 +290,10 @@ ErrHandler:
 
         iAnswer = gcMisc.ShowMessageBox("You are about to attach insurance to the " & iCountCheckedRows & " selected encounter(s).  Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Encounter Payer")
         ' OK closes the form and keeps the list for the caller.
-        If iAnswer = 1 Then
+        If iAnswer = MsgBoxResult.Ok Then
             Me.Close()
 
-        ElseIf iAnswer = 2 Then
+        ElseIf iAnswer = MsgBoxResult.Cancel Then
             ' Cancel clears the list. Without this, the next click would append the same IDs
             ' again.
             msEncIDs = vbNullString
