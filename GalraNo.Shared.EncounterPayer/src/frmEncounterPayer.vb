@@ -484,9 +484,8 @@ ExitMMClipTextLabel:
                     ' form.
                     sExpDate1 = gcODBC.DBGetDateTime("YYYYMMDD")
 
-                    ' 6 is the Yes result of a message box. Without an expired plan the add
-                    ' proceeds as if Yes had been answered.
-                    ret = 6
+                    ' Without an expired plan the add proceeds as if Yes had been answered.
+                    ret = MsgBoxResult.Yes
                     If sExpDate <> vbNullString Then
                         If sExpDate < sExpDate1 Then
                             ret = gcMisc.ShowMessageBox("The plan selected has expired.  Add plan to encounter anyway?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, "")
@@ -502,7 +501,7 @@ ExitMMClipTextLabel:
                             Exit Sub
                         End If
                     End If
-                    If ret = 6 Then
+                    If ret = MsgBoxResult.Yes Then
                         With mclstRelations
                             Dim insert_str As String
                             ' Tab-delimited row: payer_id, person_id, person_payer_id, three empty
