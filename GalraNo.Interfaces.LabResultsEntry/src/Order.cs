@@ -208,14 +208,14 @@
 			// The flag is true when m_OrderID is NOT exactly 36 characters, that is, not a
 			// hyphenated Guid string. In that case the UFO number is used for the lookup. A
 			// 36-character id always takes precedence over a UFO number.
-			bool OrderID = !(m_OrderID.Length == 36);
-			if (OrderID && m_UfoNum.Length == 0)
+			bool UseUfoNum = !(m_OrderID.Length == 36);
+			if (UseUfoNum && m_UfoNum.Length == 0)
 
 				throw new ApplicationException("Either OrderID or UFO number must be provided.");
 
 			string strSql = "";
 			List<SmartParam> paramList = new List<SmartParam>();
-			if (!OrderID)
+			if (!UseUfoNum)
 			{
 				strSql = "SELECT enterprise_id, practice_id, enc_id, person_id, ordering_provider, test_status, ufo_num, lab_id, enc_timestamp, create_timestamp, created_by, test_location, order_num FROM lab_nor WHERE order_num = @orderId";
 				paramList.Add(new SmartParam("@orderId", m_OrderID));
@@ -234,13 +234,13 @@
 		/// </summary>
 		public void SelectPersonOrder()
 		{
-			bool OrderID = !(m_OrderID.Length == 36);
-			if (OrderID && m_UfoNum.Length == 0)
+			bool UseUfoNum = !(m_OrderID.Length == 36);
+			if (UseUfoNum && m_UfoNum.Length == 0)
 				throw new ApplicationException("Either OrderID or UFO number must be provided.");
 
 			string strSql = "";
 			List<SmartParam> paramList = new List<SmartParam>();
-			if (!OrderID)
+			if (!UseUfoNum)
 			{
 				strSql = "SELECT l.enterprise_id, l.practice_id, l.enc_id, l.person_id, l.ordering_provider, l.test_status, l.ufo_num, l.lab_id, l.enc_timestamp, l.create_timestamp, l.created_by, l.test_location, l.order_num FROM lab_nor l, person p WHERE order_num = @orderNum AND l.enterprise_id = @enterpriseId AND l.practice_id = @practiceId AND l.person_id = p.person_id AND l.delete_ind <> 'Y'";
 				paramList.Add(new SmartParam("@orderNum", m_OrderID));
