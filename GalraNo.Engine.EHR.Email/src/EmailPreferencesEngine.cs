@@ -62,13 +62,13 @@ namespace GalraNo.Engine.EHR.Email
         }
 
         /// <summary>
-        /// Every bit in hasPermission must be set. For example, permValue 5 (binary 101) passes for
+        /// Every bit in permMask must be set. For example, permValue 5 (binary 101) passes for
         /// mask 4 and fails for mask 2.
         /// </summary>
-        private bool HasPermission(int permPos, int hasPermission)
+        private bool HasPermission(int permPos, int permMask)
         {
             int permValue = SecurityHelper.GetPermission(permPos, 'S');
-            return ((permValue & hasPermission) == hasPermission);
+            return ((permValue & permMask) == permMask);
         }
     }
 }
