@@ -50,7 +50,7 @@ Partial Class frmEncounterPayer
         End If
         'check Cond if the patient age is < 65 Task #52506
         If Len(Trim(masSQLData(1, 1))) > 0 Then
-            Dim s64ndDayOfMon As String = gcODBC.DBGetDateTime("YYYYMMDD") 'New way 
+            Dim sToday As String = gcODBC.DBGetDateTime("YYYYMMDD") 'New way 
             Dim sAgeChk As String
             ' date_of_birth is read as YYYYMMDD text and rebuilt as MM/DD/YYYY for CDate, e.g.
             ' "19580314" becomes "03/14/1958". The 65th birthday is then "20230314".
@@ -59,7 +59,7 @@ Partial Class frmEncounterPayer
             'Checked if the patient is greater than or equal to 65 if yes the write else return false
             '(#47842) added condition to check before age
             '#5365 changed condition to check before age
-            If sAgeChk <= s64ndDayOfMon Then
+            If sAgeChk <= sToday Then
                 For lCnt = 0 To mclstPayers.ListCount - 1
                     Dim sPayerMapping As String = mclstPayers.TextMatrix(lCnt, 0)
                     mtTrans.Init()
