@@ -54,7 +54,7 @@ Partial Class frmEncounterPayer
             Dim sAgeChk As String
             ' date_of_birth is read as YYYYMMDD text and rebuilt as MM/DD/YYYY for CDate, e.g.
             ' "19580314" becomes "03/14/1958". The 65th birthday is then "20230314".
-            Dim sDOB As String = CStr(Mid(masSQLData(1, 1), 5, 2)) & "/" & CStr(Mid(masSQLData(1, 1), 7, 2)) & "/" & CStr(Strings.Left(masSQLData(1, 1), 4))
+            Dim sDOB As String = Mid(masSQLData(1, 1), 5, 2) & "/" & Mid(masSQLData(1, 1), 7, 2) & "/" & Strings.Left(masSQLData(1, 1), 4)
             sAgeChk = VB6.Format(DateAdd(DateInterval.Year, 65, CDate(sDOB)), "YYYYMMDD")
             'Checked if the patient is greater than or equal to 65 if yes the write else return false
             '(#47842) added condition to check before age
