@@ -97,8 +97,7 @@ Partial Friend Class frmEncounterPayer
         Dim iRetval As Short
         Dim OEAuthMaint As New MITAREXAuthorizations(gcMisc, gcODBC, gcPlaybook, gcEventsSettings)
         On Error GoTo PROC_ERR
-        ' Despite its name, this is used below as row index 0, the first row of mclstPayers.
-        Const NO_ROWS_AFFECTED As Short = 0
+        Const FIRST_ROW As Short = 0
 
         'If there is no payer, get out.
         If mclstPayers.ListCount = 0 Then GoTo PROC_EXIT
@@ -114,7 +113,7 @@ Partial Friend Class frmEncounterPayer
             .Table = "person_payer"
             ' Only the first payer row is checked. Column 2 holds the person_payer_id, and single
             ' quotes are doubled for the SQL literal.
-            .Where = "where person_payer_id = '" & Replace(mclstPayers.TextMatrix(NO_ROWS_AFFECTED, 2, Nothing), "'", "''") & "'"
+            .Where = "where person_payer_id = '" & Replace(mclstPayers.TextMatrix(FIRST_ROW, 2, Nothing), "'", "''") & "'"
         End With
 
         iRetval = gcMisc.Process(gcODBC.DBLoadArray(mtTrans, vData, iNumCols, iNumRows, Nothing))
@@ -127,11 +126,11 @@ Partial Friend Class frmEncounterPayer
                         InitPass(OEAuthMaint)
                         With OEAuthMaint
                             .ReferralFlag = False
-                            .InsuredPersonID = mclstPayers.TextMatrix(NO_ROWS_AFFECTED, 1, Nothing)
+                            .InsuredPersonID = mclstPayers.TextMatrix(FIRST_ROW, 1, Nothing)
                             .PersonID = msPersonID
                             .EncounterID = msEncounterID
-                            .PayerID = mclstPayers.TextMatrix(NO_ROWS_AFFECTED, 0, Nothing)
-                            .PersonPayerID = mclstPayers.TextMatrix(NO_ROWS_AFFECTED, 2, Nothing)
+                            .PayerID = mclstPayers.TextMatrix(FIRST_ROW, 0, Nothing)
+                            .PersonPayerID = mclstPayers.TextMatrix(FIRST_ROW, 2, Nothing)
 
                             'Open Form
                             .MMMaintainAuthCodes(False)
