@@ -48,9 +48,9 @@ namespace GalraNo.Interfaces.Installation.Process.Install
                 string fiveSevenConfigDir = FileSystemManager.GetParentDirectory(Configuration.FiveSevenConfigFilePath);
                 string fiveSevenZSegMapFilePath = ZSegMapFileHelper.CreateFullPath(fiveSevenConfigDir);
 
-                // Despite its name this holds the full destination file path under the install
-                // folder, built the same way as the source path.
-                string rosettaConfigDir = ZSegMapFileHelper.CreateFullPath(Configuration.InstallPath);
+                // The full destination file path under the install folder, built the same way as
+                // the source path.
+                string rosettaZSegMapFilePath = ZSegMapFileHelper.CreateFullPath(Configuration.InstallPath);
 
                 //Nothing to copy if the 5.7 install has no zsegmap file
                 if (!FileSystemManager.FileExists(fiveSevenZSegMapFilePath))
@@ -64,7 +64,7 @@ namespace GalraNo.Interfaces.Installation.Process.Install
                 OnProgressChanged("Copying ZSegMap.xml File...");
 
                 //Copy the zSegMap
-                FileSystemManager.CopyFile(fiveSevenZSegMapFilePath, rosettaConfigDir, true);
+                FileSystemManager.CopyFile(fiveSevenZSegMapFilePath, rosettaZSegMapFilePath, true);
 
                 return new OperationResult { Status = OperationStatus.Success };
             }
