@@ -83,42 +83,40 @@ namespace ImageGear.Processing
 
                     double lum = col[0] * 0.222 + col[1] * 0.704 + col[2] * 0.071;
 
-                    // YFrom and YTo run along x (columns) and XFrom and XTo along y (rows),
-                    // despite their names.
-                    int YFrom = x - halfNearness, XFrom = y - halfNearness;
-                    int YTo = x + halfNearness, XTo = y + halfNearness;
+                    int XFrom = x - halfNearness, YFrom = y - halfNearness;
+                    int XTo = x + halfNearness, YTo = y + halfNearness;
 
                     // We cannot access pixel that is out of the image bounds.
                     // So if one of our coordinates are wrong, assign coordinates
                     // to the image border and draw a frame.
                     bool isFrame = false;
-                    if (YFrom < 0)
-                    {
-                        YFrom = 0;
-                        isFrame = true;
-                    }
-
                     if (XFrom < 0)
                     {
                         XFrom = 0;
                         isFrame = true;
                     }
 
-                    if (YTo >= width)
+                    if (YFrom < 0)
                     {
-                        YTo = width - 1;
+                        YFrom = 0;
                         isFrame = true;
                     }
 
-                    if (XTo >= height)
+                    if (XTo >= width)
                     {
-                        XTo = height - 1;
+                        XTo = width - 1;
                         isFrame = true;
                     }
 
-                    for (int row2 = XFrom; row2 <= XTo; row2++)
+                    if (YTo >= height)
                     {
-                        for (int column2 = YFrom; column2 <= YTo; column2++)
+                        YTo = height - 1;
+                        isFrame = true;
+                    }
+
+                    for (int row2 = YFrom; row2 <= YTo; row2++)
+                    {
+                        for (int column2 = XFrom; column2 <= XTo; column2++)
                         {
                             offset = row2 * rowSize + column2 * 3;
                             if (offset < 0)
@@ -137,7 +135,7 @@ namespace ImageGear.Processing
                     {
                         // Near edges the sum is scaled by the clipped window span over 49; an
                         // interior window would give 6*6/49.
-                        totaldif *= 1.0f * (YTo - YFrom) * (XTo - XFrom) / (2 * halfNearness + 1) / (2 * halfNearness + 1);
+                        totaldif *= 1.0f * (XTo - XFrom) * (YTo - YFrom) / (2 * halfNearness + 1) / (2 * halfNearness + 1);
                     }
 
                     offset = y * rowSize + x * 3;
