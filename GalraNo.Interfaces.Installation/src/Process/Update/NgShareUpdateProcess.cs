@@ -39,9 +39,7 @@ namespace GalraNo.Interfaces.Installation.Process.Update
             var windowsProcessManager = new DefaultWindowsProcessManager();
             var serviceController = new WindowsServiceController();
             var serviceNameListFactory = new ServiceNameListFactory();
-            // Despite the local name, this is a factory for config version repositories and not
-            // the framework ConfigurationManager class.
-            var ConfigurationManager = new RosettaConfigVersionRepositoryFactory();
+            var configVersionRepositoryFactory = new RosettaConfigVersionRepositoryFactory();
 
             // components
             Components.Add(new UpdateDiscorveryServiceUrlComponent(dbRepo)); // update url, fix for RoR-1191
@@ -53,7 +51,7 @@ namespace GalraNo.Interfaces.Installation.Process.Update
             Components.Add(new StopServicesComponent(serviceController, serviceNameListFactory));
             // Gathers version and backup directory information that the backup, file and upgrade
             // steps after it depend on.
-            Components.Add(new UpdateInformationGathererComponent(ConfigurationManager, backupDirectoryNameProvider, new DefaultXDocumentRepository()));
+            Components.Add(new UpdateInformationGathererComponent(configVersionRepositoryFactory, backupDirectoryNameProvider, new DefaultXDocumentRepository()));
             // The backup has to exist before UpdateFileComponent overwrites the installed files.
             Components.Add(new UpdateBackUpComponent(filesystemManager, new UpdateFileListCopierFactory(filesystemManager)));
             Components.Add(new UpdateFileComponent(new UpdateFileListCopierFactory(filesystemManager)));
