@@ -37,8 +37,7 @@ namespace GalraNo.Interfaces.QueueManager.Contracts.IREM
 
 		public string GetCaptionString()
 		{
-			string str = this.OriginalValue;
-			return str;
+			return this.OriginalValue;
 		}
 
 		public bool IsEquivalent(Category otherCategory)
