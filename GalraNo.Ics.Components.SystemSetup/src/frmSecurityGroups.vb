@@ -416,29 +416,29 @@ Friend Class frmSecurityGroups
 
                         ' Column 1 "Y" marks the row as stored. DocTypeExists counts only rows
                         ' carrying it.
-                        .CellText((.ListCount) - 1, 1) = "Y"
-                        .CellText((.ListCount) - 1, 0) = DTNew.GUID
-                        .CellText((.ListCount) - 1, 2) = DTNew.Description
+                        .CellText((.ListCount) - 1, ngCol_DT_STORED) = "Y"
+                        .CellText((.ListCount) - 1, ngCol_DT_GUID) = DTNew.GUID
+                        .CellText((.ListCount) - 1, ngCol_DT_DESC) = DTNew.Description
 
-                        .CellPicture((.ListCount) - 1, 3, Nothing) = pCheck
-                        .CellPictureAlign((.ListCount) - 1, 3, Nothing) = PictureHAlignments.ccHRight
+                        .CellPicture((.ListCount) - 1, ngCol_DT_VIEW, Nothing) = pCheck
+                        .CellPictureAlign((.ListCount) - 1, ngCol_DT_VIEW, Nothing) = PictureHAlignments.ccHRight
 
-                        .CellPicture((.ListCount) - 1, 4, Nothing) = pCheck
-                        .CellPictureAlign((.ListCount) - 1, 4, Nothing) = PictureHAlignments.ccHRight
+                        .CellPicture((.ListCount) - 1, ngCol_DT_ADD, Nothing) = pCheck
+                        .CellPictureAlign((.ListCount) - 1, ngCol_DT_ADD, Nothing) = PictureHAlignments.ccHRight
 
-                        .CellPicture((.ListCount) - 1, 6, Nothing) = pCheck
-                        .CellPictureAlign((.ListCount) - 1, 6, Nothing) = PictureHAlignments.ccHRight
+                        .CellPicture((.ListCount) - 1, ngCol_DT_DELETE, Nothing) = pCheck
+                        .CellPictureAlign((.ListCount) - 1, ngCol_DT_DELETE, Nothing) = PictureHAlignments.ccHRight
 
-                        .CellPicture((.ListCount) - 1, 7, Nothing) = pCheck
-                        .CellPictureAlign((.ListCount) - 1, 7, Nothing) = PictureHAlignments.ccHRight
+                        .CellPicture((.ListCount) - 1, ngCol_DT_PRINT, Nothing) = pCheck
+                        .CellPictureAlign((.ListCount) - 1, ngCol_DT_PRINT, Nothing) = PictureHAlignments.ccHRight
 
 
-                        .CellPicture((.ListCount) - 1, 5, Nothing) = pCheck
-                        .CellPictureAlign((.ListCount) - 1, 5, Nothing) = PictureHAlignments.ccHRight
+                        .CellPicture((.ListCount) - 1, ngCol_DT_UPDATE, Nothing) = pCheck
+                        .CellPictureAlign((.ListCount) - 1, ngCol_DT_UPDATE, Nothing) = PictureHAlignments.ccHRight
 
                         ' 31 is 1 + 2 + 4 + 8 + 16, every right. It matches the five check
                         ' pictures set above, including the hidden Add, Update and Delete columns.
-                        DTNew.Security.Save(31, txtGroupName.Tag, .TextMatrix((.ListCount) - 1, 0, Nothing), False)
+                        DTNew.Security.Save(31, txtGroupName.Tag, .TextMatrix((.ListCount) - 1, ngCol_DT_GUID, Nothing), False)
                         DTs.Add(DTNew)
                     End If
                 Else
@@ -447,9 +447,9 @@ Friend Class frmSecurityGroups
                         ' The loop walks backwards so RemoveItem cannot shift rows still to be
                         ' checked. It stops at the first match.
                         For iCount = .ListCount - 1 To 0 Step -1
-                            If .TextMatrix(iCount, 0, Nothing) = DT.GUID Then
+                            If .TextMatrix(iCount, ngCol_DT_GUID, Nothing) = DT.GUID Then
                                 DTs = CType(mcolGroupDTs.Item(txtGroupName.Tag), ZENRERODocTypes)
-                                DTs.Item(DT.GUID).Security.Save(0, txtGroupName.Tag, .TextMatrix(iCount, 0, Nothing), True)
+                                DTs.Item(DT.GUID).Security.Save(0, txtGroupName.Tag, .TextMatrix(iCount, ngCol_DT_GUID, Nothing), True)
 
                                 DTs.Remove(DT.GUID)
                                 .RemoveItem(iCount, Nothing, False)
@@ -464,7 +464,7 @@ Friend Class frmSecurityGroups
 
             ' New rows are appended at the end, so the list is re-sorted by description (column
             ' 2).
-            .SortDependents(-1, 2, 0, False, "")
+            .SortDependents(-1, ngCol_DT_DESC, 0, False, "")
 
             'ngNewGroup
             If String.IsNullOrEmpty(sLookupGroup) Then
@@ -489,8 +489,8 @@ Err_Renamed:
 
         With mclstDocTypes
             For i = 0 To (.ListCount - 1)
-                If .TextMatrix(i, 1, Nothing) = "Y" Then
-                    If .TextMatrix(i, 0, Nothing) = sDTGuid Then
+                If .TextMatrix(i, ngCol_DT_STORED, Nothing) = "Y" Then
+                    If .TextMatrix(i, ngCol_DT_GUID, Nothing) = sDTGuid Then
                         bFound = True
                         Exit For
                     End If
