@@ -1878,7 +1878,7 @@ IsPrinterDirty_Err:
                     ' it overwrote both. They are set back to the requested document so a
                     ' following UpdatePrinterPreferences writes under this document and not under
                     ' the default record.
-                    miDocTypeID = CShort(iDocTypeId)
+                    miDocTypeID = iDocTypeId
                     Me.SpecificDocumentId = sSpecificDocumentId
                 End If
             End If
@@ -1921,7 +1921,7 @@ IsPrinterDirty_Err:
                 Next
                 If bFoundxml Then
                     PrinterDirty = True
-                    miDocTypeID = CShort(iDocTypeId)
+                    miDocTypeID = iDocTypeId
                     Me.SpecificDocumentId = sSpecificDocumentId
                 End If
             End If
