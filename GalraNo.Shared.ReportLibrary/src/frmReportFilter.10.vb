@@ -325,10 +325,9 @@ Partial Friend Class frmReportFilter
 	Private Sub cboPFilter_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboPFilter.SelectedIndexChanged
         If IsInitializing Then Exit Sub
         Dim Index As Short = cboPFilter.GetIndex(eventSender)
-		Dim index_cast As Short = CShort(Index)
 		' Rows 0, 3, 4 and 5 are text boxes, emptied only on option 0. Rows 1 and 2 are dates,
 		' with option 7 as the range choice.
-		Select Case index_cast
+		Select Case Index
 			Case 0 'txtPServiceDescription
                 If cboPFilter(0).SelectedIndex = 0 Then
                     txtPServiceDescription.Text = String.Empty
