@@ -941,14 +941,14 @@ namespace GalraNo.Dialogs
                                 selectedResults.Rows[selectedRowIndex].Cells[cell.ColumnIndex].Value = cell.Value;
                             }
 
-                            string tempvar1 = selectedResults.Rows[selectedRowIndex].Cells[3].Value.ToString();
-                            string tempvar2 = selectedResults.Rows[selectedRowIndex].Cells[11].Value.ToString();
+                            string descriptionAndCode = selectedResults.Rows[selectedRowIndex].Cells[3].Value.ToString();
+                            string clinicalDescription = selectedResults.Rows[selectedRowIndex].Cells[11].Value.ToString();
                             // Every occurrence of the clinical description inside the combined
                             // column 3 text is replaced by the synonym. Example: "Foo (X1)" with
                             // description "Foo" and synonym "Bar" becomes "Bar (X1)". If column 3
                             // does not contain the exact description, column 3 is left unchanged
                             // while column 11 still changes.
-                            selectedResults.Rows[selectedRowIndex].Cells[3].Value =tempvar1.Replace(tempvar2,synonym.SelectedSynonym);
+                            selectedResults.Rows[selectedRowIndex].Cells[3].Value =descriptionAndCode.Replace(clinicalDescription,synonym.SelectedSynonym);
                             selectedResults.Rows[selectedRowIndex].Cells[11].Value = synonym.SelectedSynonym;
                             ResizeSelectedResultsColumns();
                         }
@@ -994,9 +994,9 @@ namespace GalraNo.Dialogs
                                 selectedResults.Rows[selectedRowIndex].Cells[cell.ColumnIndex].Value = cell.Value;
                             }
 
-                            string tempvar1 = selectedResults.Rows[selectedRowIndex].Cells[3].Value.ToString();
-                            string tempvar2 = selectedResults.Rows[selectedRowIndex].Cells[11].Value.ToString();
-                            selectedResults.Rows[selectedRowIndex].Cells[3].Value = tempvar1.Replace(tempvar2, synonym.SelectedSynonym);
+                            string descriptionAndCode = selectedResults.Rows[selectedRowIndex].Cells[3].Value.ToString();
+                            string clinicalDescription = selectedResults.Rows[selectedRowIndex].Cells[11].Value.ToString();
+                            selectedResults.Rows[selectedRowIndex].Cells[3].Value = descriptionAndCode.Replace(clinicalDescription, synonym.SelectedSynonym);
                             selectedResults.Rows[selectedRowIndex].Cells[11].Value = synonym.SelectedSynonym;
                             ResizeSelectedResultsColumns();
                         }
