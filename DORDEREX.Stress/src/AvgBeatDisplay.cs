@@ -559,7 +559,7 @@ namespace DORDEREX.Stress
 		{
 			set
 			{
-				ECG_GAIN GainVal = (ECG_GAIN)value;
+				ECG_GAIN GainVal = value;
 				switch (GainVal)
 				{
 					case ECG_GAIN.ONE_HALF:

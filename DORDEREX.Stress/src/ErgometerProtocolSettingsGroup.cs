@@ -79,7 +79,7 @@ namespace DORDEREX.Stress
 			ErgometerStageListView.EndUpdate();
 			if (ErgometerStageListView.Items.Count > 0)
 			{
-				((ListViewItem)ErgometerStageListView.Items[0]).Selected = true;
+				ErgometerStageListView.Items[0].Selected = true;
 			}
 		}
 		protected override void Dispose(bool disposing)
@@ -283,7 +283,7 @@ namespace DORDEREX.Stress
 			ErgometerStageListView.EndUpdate();
 			if (ErgometerStageListView.Items.Count > 0)
 			{
-				((ListViewItem)ErgometerStageListView.Items[0]).Selected = true;
+				ErgometerStageListView.Items[0].Selected = true;
 			}
 		}
 		#endregion

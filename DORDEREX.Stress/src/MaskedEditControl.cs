@@ -375,7 +375,7 @@ namespace DORDEREX.Stress
 		// OnValidating Event
 		protected override void OnValidating(System.ComponentModel.CancelEventArgs e)
 		{
-			MaskedEditControl mctl = (MaskedEditControl) this;
+			MaskedEditControl mctl = this;
 
 			if ( mctl.Text.Length == 0)
 			{

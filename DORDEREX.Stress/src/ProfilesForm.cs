@@ -253,7 +253,7 @@ namespace DORDEREX.Stress
 				// The profile's step collection is untyped, so each element is cast to
 				// GradualStopStep, and an element of any other type throws an InvalidCastException
 				// here.
-				GradualStopStep currentStep = (GradualStopStep)recoveryPhase.GradualStopSteps[index];
+				GradualStopStep currentStep = recoveryPhase.GradualStopSteps[index];
 				// Each step is rebuilt from its speed reduction, grade reduction and duration,
 				// which gives a new object rather than a shared reference to the profile's step.
 				m_GradualStopSteps.Add(new GradualStopStep(currentStep.SpeedReductionPct, currentStep.GradeReductionPct, currentStep.Duration));

@@ -1698,8 +1698,8 @@ namespace DORDEREX.Stress
 			RestingECGGenMeasGrid_Sheet1.DefaultStyle.HorizontalAlignment = RestingECGGenMeasGrid_Sheet1.RowHeader.DefaultStyle.HorizontalAlignment =
 				FarPoint.Win.Spread.CellHorizontalAlignment.Left;
 			RestingECGGenMeasGrid_Sheet1.DefaultStyle.VerticalAlignment = FarPoint.Win.Spread.CellVerticalAlignment.Center;
-			RestingECGGenMeasGrid_Sheet1.DefaultStyle.Font = (Font)m_ButtonFont;
-			RestingECGGenMeasGrid_Sheet1.RowHeader.DefaultStyle.Font = (Font)m_ButtonFont;
+			RestingECGGenMeasGrid_Sheet1.DefaultStyle.Font = m_ButtonFont;
+			RestingECGGenMeasGrid_Sheet1.RowHeader.DefaultStyle.Font = m_ButtonFont;
 			RestingECGGenMeasGrid_Sheet1.SetMultipleColumnWidths(0, 2, m_Scaling.ScaleX(88));
 			RestingECGGenMeasGrid_Sheet1.SetMultipleRowHeights(0, RestingECGGenMeasGrid_Sheet1.Rows.Count, m_Scaling.ScaleY(22));
 			RestingECGGenMeasGrid_Sheet1.RowHeader.Columns[0].Width = (float)m_Scaling.ScaleX(90);			
@@ -1792,7 +1792,7 @@ namespace DORDEREX.Stress
             Chart.Top = m_Scaling.ScaleY(Chart.Top);
 
             // Scale charts so the text fits when they are enlarged
-            Chart.Font = (Font)m_ChartFont;
+            Chart.Font = m_ChartFont;
             Chart.ChartArea.Location = new Point(m_Scaling.ScaleX(Chart.ChartArea.Location.X),
                 m_Scaling.ScaleY(Chart.ChartArea.Location.Y));
             // The plot area is scaled from the chart's size before scaling, not from its new size.
@@ -2354,7 +2354,7 @@ namespace DORDEREX.Stress
 			// Every gain button, including the resting and rhythm ones, advances the single shared
 			// m_Gain through avgBeatGainBtn. That keeps all tabs at the same gain, and each other
 			// display is then set from m_Gain.
-			GenFunc.SwitchToNextGainFactor((System.Windows.Forms.Button) avgBeatGainBtn, ref m_Gain);
+			GenFunc.SwitchToNextGainFactor(avgBeatGainBtn, ref m_Gain);
 			for (int i = 0; i < m_AvgBeatCtrlList.Count; i++)
 			{
 				AvgBeatReviewDisplay abrd = (AvgBeatReviewDisplay) m_AvgBeatCtrlList[i];

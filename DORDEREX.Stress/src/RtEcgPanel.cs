@@ -248,7 +248,7 @@ namespace DORDEREX.Stress
             // below the channel top. For example, 600 px and 12 leads give 50 px channels and
             // centres at 25, 75, 125 and so on.
             int chanHt = this.ClientSize.Height/ numActiveLeads;
-            int halfChanHt = (int) (chanHt/2);  // offset from top of channel (called ecg panel)
+            int halfChanHt = chanHt/2;  // offset from top of channel (called ecg panel)
             for ( int chan = 0; chan < numActiveLeads; chan++)
                 m_ChanCenters[chan] = halfChanHt + (chanHt*chan);   // same for OldDisp and NewDisp
         }

@@ -492,7 +492,7 @@ namespace DORDEREX.Stress
                 if (m_CurProfile.StSettings.LevelInMM)
                     strItem = string.Format(GenFunc.LoadString("STLevelMMFormat"), Rpt.TestSummary.PreSTLevel);
                 else
-                    strItem = string.Format(GenFunc.LoadString("STLevelMvFormat"), (float)Rpt.TestSummary.PreSTLevel / 10);
+                    strItem = string.Format(GenFunc.LoadString("STLevelMvFormat"), Rpt.TestSummary.PreSTLevel / 10);
 
                 TestDataGridView.Cells[14, i].Text = strItem; 
                 if (m_CurProfile.StSettings.LevelInMM)

@@ -324,7 +324,7 @@ namespace DORDEREX.Stress
 			// Write out analog chs
 			for( ChanIdx = 0; ChanIdx < m_HardwareSettings.NumAnalogOutputs; ChanIdx++ )
 			{
-				actualCh = (Int16)GetAnalogChannel(ChanIdx);
+				actualCh = GetAnalogChannel(ChanIdx);
 				// Inverts the sample so a positive input gives a lower code. With the offset
 				// below, 0 becomes 2048, +2047 becomes 1 and -2048 becomes 4096.
 				nTemp = -actualCh;

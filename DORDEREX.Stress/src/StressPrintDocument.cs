@@ -788,7 +788,7 @@ namespace DORDEREX.Stress
 					iTotalPage = 3;
 					sbPageFormat.AppendFormat(GenFunc.LoadString("PageNumFormat"),
 						(m_RPI.CurRhythmStrip.PageNumber).ToString(),
-						((int)iTotalPage).ToString());
+						iTotalPage.ToString());
 				}
 				else if(m_RPI.CurRhythmStrip.TotalPages == 1)
 				{
@@ -985,7 +985,7 @@ namespace DORDEREX.Stress
 			
 				try
 				{
-					m_SummarySpread.OwnerPrintDraw((System.Drawing.Graphics)e.Graphics, contentRect, 0, m_CurPage-nFirst+1);
+					m_SummarySpread.OwnerPrintDraw(e.Graphics, contentRect, 0, m_CurPage-nFirst+1);
 				}
 				catch(Exception ex)
 				{

@@ -643,8 +643,8 @@ namespace DORDEREX.Stress
          // window processing.
          m_WinHook.HookEventProcessed = false;
          bool KeyDown = false;
-         long lParam = (long)((Int64) e.lParam);
-         long wParam = (long)((Int64) e.wParam);
+         long lParam = (Int64) e.lParam;
+         long wParam = (Int64) e.wParam;
          // Bit 31 of lParam is the key-transition flag; it is clear while the key is pressed and
          // set on release. Auto-repeat also arrives with the bit clear, and KeyIsDown filters that
          // out.

@@ -420,7 +420,7 @@ namespace DORDEREX.Stress
 				{
 					if (maxHR < m_StressReport.HrTrend[i])
 					{
-						maxHR = (short)m_StressReport.HrTrend[i];
+						maxHR = m_StressReport.HrTrend[i];
 					}
 				}
 			}
@@ -452,7 +452,7 @@ namespace DORDEREX.Stress
 				{
 					if (maxVeOverMin < m_StressReport.VeCountTrend[i])
 					{
-						maxVeOverMin = (short)m_StressReport.VeCountTrend[i];
+						maxVeOverMin = m_StressReport.VeCountTrend[i];
 					}
 				}
 			}

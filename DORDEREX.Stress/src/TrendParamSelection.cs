@@ -503,7 +503,7 @@ namespace DORDEREX.Stress
 		/// </summary>
 		private void btnOK_Click(object sender, System.EventArgs e)
 		{
-			if( (int)LeftParamCombo.SelectedIndex == (int)RightParamCombo.SelectedIndex )
+			if( LeftParamCombo.SelectedIndex == RightParamCombo.SelectedIndex )
 			{
                 GenFunc.ShowErrorMessage( "ErrSameTrendParamForLfRtAxis" );
 				return;
