@@ -477,7 +477,7 @@ namespace GalraNo.Dialogs
                 Obtador.DeaId = deaid;
             }
 
-            Obtador.DeleteInd = ((bool)chkHide.Checked ? 'Y' : 'N');
+            Obtador.DeleteInd = (chkHide.Checked ? 'Y' : 'N');
 
             // RunOBTADORSp must come before everything that uses MedId and ObtadorId, because both are
             // read from the medication after this call.

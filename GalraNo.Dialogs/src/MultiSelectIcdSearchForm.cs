@@ -344,7 +344,7 @@ namespace GalraNo.Dialogs
 
                 //ensuring that columns are added to the selectedResults data grid in the order they are in the search results grid
                 string[] columnOrder = new string[searchResults.Columns.Count];
-                foreach (DataGridViewColumn column in searchResults.Columns as DataGridViewColumnCollection)
+                foreach (DataGridViewColumn column in searchResults.Columns)
                 {
                     // Indexed by DisplayIndex, so columnOrder[i] is the name of the column shown
                     // in position i. Example: a column named ICDCode with DisplayIndex 3 lands in
@@ -418,7 +418,7 @@ namespace GalraNo.Dialogs
                 //ensuring that columns are added to the selectedResults data grid in the order they are in the search results grid
                 string[] columnOrder = new string[searchResults.Columns.Count];
                 // Same DisplayIndex-to-name mapping as in LoadUserPreferences.
-                foreach (DataGridViewColumn column in searchResults.Columns as DataGridViewColumnCollection)
+                foreach (DataGridViewColumn column in searchResults.Columns)
                 {
                     columnOrder[column.DisplayIndex] = column.Name;
                 }
