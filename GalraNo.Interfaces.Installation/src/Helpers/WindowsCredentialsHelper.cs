@@ -192,7 +192,7 @@ namespace GalraNo.Interfaces.Installation.Helpers
                 uint ret0 = LsaOpenPolicy(
                     ref systemStringNameUnicodeString,
                     ref objectAttributes,
-                    (int)policyAccess,
+                    policyAccess,
                     out PolicyHandle
                     );
 
