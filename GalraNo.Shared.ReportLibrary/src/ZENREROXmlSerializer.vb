@@ -530,8 +530,7 @@ L1:
 
     Private Function CheckValue(ByRef strValue As String) As Boolean
 
-        Dim bResult As Boolean = (InStr(strValue, "<") > 0 Or InStr(strValue, ">") > 0)
-        CheckValue = bResult
+        CheckValue = (InStr(strValue, "<") > 0 Or InStr(strValue, ">") > 0)
     End Function
 
     Private Function ConvertCharacters(ByRef strValue As String) As String
