@@ -344,8 +344,7 @@ namespace GalraNo.Dialogs
             bool bAllowNonNumericQty = PreferenceLoader.GetAllowNonNumericQuantityPreference();
             // The preference is read again on every validation, so a change to it applies to the
             // next save.
-            var bret = MedicationData.ValidateQuantity(sQty, bAllowNonNumericQty, out sErrorMsg, true);
-            return bret;
+            return MedicationData.ValidateQuantity(sQty, bAllowNonNumericQty, out sErrorMsg, true);
         }
         #endregion
 
