@@ -1871,8 +1871,7 @@ namespace DORDEREX.Stress
                 {
                     throw new System.Exception(string.Format(GenFunc.LoadString("CannotGetStressReport"), GenFunc.LoadString("WorstSTLead")));
                 }
-                string sRet = GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead);
-                return sRet;
+                return GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.MaxSTLead, m_StressReport.TestData.Standard12Lead);
             }
         }
 
@@ -1884,8 +1883,7 @@ namespace DORDEREX.Stress
                 {
                     throw new System.Exception(string.Format(GenFunc.LoadString("CannotGetStressReport"), GenFunc.LoadString("SecondWorstSTLead")));
                 }
-                string sRet = GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.SecondMaxSTLead, m_StressReport.TestData.Standard12Lead);
-                return sRet;
+                return GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.SecondMaxSTLead, m_StressReport.TestData.Standard12Lead);
             }
         }
 
@@ -1897,8 +1895,7 @@ namespace DORDEREX.Stress
                 {
                     throw new System.Exception(string.Format(GenFunc.LoadString("CannotGetStressReport"), GenFunc.LoadString("ThirdWorstSTLead")));
                 }
-                string sRet = GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.ThirdMaxSTLead, m_StressReport.TestData.Standard12Lead);
-                return sRet;
+                return GenFunc.GetLeadLabel((int)m_StressReport.TestSummary.ThirdMaxSTLead, m_StressReport.TestData.Standard12Lead);
             }
         }
 
