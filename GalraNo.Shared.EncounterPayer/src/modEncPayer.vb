@@ -310,15 +310,14 @@ Friend Module modEncPayer
         Dim c As Collection
         Dim sEncounterID As String
         Dim sActiveEncounterID As String
-        Dim sHoldDate As String
+        Dim sPolicyDateWhere As String
         Dim sExtraWhere As String
 
         sEncounterID = String.Empty
         sActiveEncounterID = String.Empty
-        ' sHoldDate is a SQL WHERE fragment, unlike the date parameter of the same name in the
-        ' helpers. It stays Nothing when an encounter is passed, so the policy and relationship
-        ' branches then have no date filter.
-        sHoldDate = Nothing
+        ' The policy date filter stays Nothing when an encounter is passed, so the policy and
+        ' relationship branches then have no date filter.
+        sPolicyDateWhere = Nothing
         sExtraWhere = String.Empty
 
         ReDim asEncList(0, 0)
@@ -331,7 +330,7 @@ Friend Module modEncPayer
 
             ' Both ends are inclusive here: a policy expiring on sActiveDate or starting on it is
             ' kept.
-            sHoldDate = " and (pp.policy_exp_date >= '" & SqlEscape(sActiveDate) & "' " & _
+            sPolicyDateWhere = " and (pp.policy_exp_date >= '" & SqlEscape(sActiveDate) & "' " & _
                 "OR pp.policy_exp_date = '' OR pp.policy_exp_date IS NULL) " & _
                 "and (pp.policy_eff_date <= '" & SqlEscape(sActiveDate) & "' " & _
                 "OR pp.policy_eff_date = '' OR pp.policy_eff_date IS NULL) " & _
@@ -402,8 +401,8 @@ Friend Module modEncPayer
                 tSelect.Where = "Where (per.person_id = '" & SqlEscape(sPersonID) & "') and (per.person_id = pp.person_id) and (pp.active_ind = 'Y') and " & _
                        "pp.delete_ind <> 'Y' and (pmf.practice_id = '" & gcMisc.PracticeID &
                        "') and (pp.payer_id = pm.payer_id) and (pp.payer_id = pmf.mstr_file_id) and (pmf.mstr_file_type = 'PY') and not exists (select person_id from person_payers_rel_exclud ppre Where ppre.person_id = pp.person_id and pp.person_payer_id = ppre.person_payer_id) "
-                If sHoldDate <> vbNullString Then
-                    tSelect.Where = tSelect.Where & sHoldDate
+                If sPolicyDateWhere <> vbNullString Then
+                    tSelect.Where = tSelect.Where & sPolicyDateWhere
                 End If
 
                 tSelect.Where = tSelect.Where & " Union Select "
@@ -448,8 +447,8 @@ Friend Module modEncPayer
                    "and ((pr.relation_code <> '21') and (pr.relation_code <> 'G8') or exists (select pt.guar_id from patient pt where pt.person_id = '" & SqlEscape(sPersonID) & "' and pt.guar_id = per.person_id)) " & _
                    " and not exists (select person_id from person_payers_rel_exclud ppre where person_id = '" & SqlEscape(sPersonID) & "' and relation_person_id = pp.person_id and pp.person_payer_id = ppre.person_payer_id) " & _
                    " and (pr.delete_ind <> 'Y' or pr.delete_ind is null) "
-                If sHoldDate <> vbNullString Then
-                    tSelect.Where = tSelect.Where & sHoldDate
+                If sPolicyDateWhere <> vbNullString Then
+                    tSelect.Where = tSelect.Where & sPolicyDateWhere
                 End If
 
                 ' Column 6 is 'N' and column 14 is NULL for these rows, so they sort after dated
@@ -509,8 +508,8 @@ Friend Module modEncPayer
                                  "(per.person_id = pp.person_id) and (pp.payer_id = pm.payer_id) and (pp.active_ind = 'Y') and pp.delete_ind <> 'Y' and not exists (select person_id from person_payers_rel_exclud npre " & _
                                  "Where Person_ID = pp.person_id and pp.person_payer_id = npre.person_payer_id) "
 
-                If sHoldDate <> vbNullString Then
-                    tSelect.Where = tSelect.Where & sHoldDate
+                If sPolicyDateWhere <> vbNullString Then
+                    tSelect.Where = tSelect.Where & sPolicyDateWhere
                 End If
 
                 tSelect.Where = tSelect.Where & " Union Select ep.payer_id, per.person_id, ep.employer_payer_id, ep.employer_id, 0, " & _
@@ -542,8 +541,8 @@ Friend Module modEncPayer
                    "and ((pr.relation_code <> '21') and (pr.relation_code <> 'G8') or exists (select pt.guar_id from patient pt where pt.person_id = '" & SqlEscape(sPersonID) & "' and pt.guar_id = per.person_id)) " & _
                    " and not exists (select person_id from person_payers_rel_exclud ppre where person_id = '" & SqlEscape(sPersonID) & "' and relation_person_id = pp.person_id and pp.person_payer_id = ppre.person_payer_id) " & _
                    " and (pr.delete_ind <> 'Y' or pr.delete_ind is null) "
-                If sHoldDate <> vbNullString Then
-                    tSelect.Where = tSelect.Where & sHoldDate
+                If sPolicyDateWhere <> vbNullString Then
+                    tSelect.Where = tSelect.Where & sPolicyDateWhere
                 End If
 
                 tSelect.Where = tSelect.Where & "Union Select ep.payer_id, per.person_id, ep.employer_payer_id, ep.employer_id, 0, " & _
