@@ -314,7 +314,7 @@ namespace Dravonix.Symphonia3.Definition {
 							for(int i=0; i<iNumUserData; ++i) {
 								int key = stream.ReadSmallInt();
 								string val = stream.ReadWideString();
-								mapUserData[(int)key] = val;
+								mapUserData[key] = val;
 							}
 						}
 					}
@@ -1510,7 +1510,7 @@ namespace Dravonix.Symphonia3.Definition {
 				return -1;
 			}
 			for (int i=0; i<m_userDataKeys.Length; ++i) {
-				string key2 = (string) m_userDataKeys[i];
+				string key2 = m_userDataKeys[i];
 				if (key.Equals(key2)) {
 					return i;
 				}

@@ -524,7 +524,7 @@ namespace Dravonix.Symphonia3.MessageComponents
                     // the nearest offset after pos among those separators, so the write covers
                     // only this separator's slot. When no other separator follows, endPos stays at
                     // pos + 1 and a single character is written.
-                    for (sepType = (SeparatorDefn.SeparatorType)(SeparatorDefn.SeparatorType.Segment);
+                    for (sepType = SeparatorDefn.SeparatorType.Segment;
                         (int)sepType < (int)(SeparatorDefn.SeparatorType.Count); sepType++)
                     {
                         // see if this separator type is at same place in message
