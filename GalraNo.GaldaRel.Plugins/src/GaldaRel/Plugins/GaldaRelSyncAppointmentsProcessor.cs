@@ -69,7 +69,7 @@ namespace GalraNo.GaldaRel.Plugins
                  m_LastPollTime = m_LastRunTime;
             }
             FireEvent(string.Format("m_LastPollTime {0}, m_LastRunTime {1}", m_LastPollTime, m_LastRunTime), enumQueueProcessorMessageType.Verbose);
-            GaldaRelSyncAppointmentsConfig config = (GaldaRelSyncAppointmentsConfig)this.Config;
+            GaldaRelSyncAppointmentsConfig config = this.Config;
 
             //for custom appointment updates
             var customSyncMode = !string.IsNullOrEmpty(config.CustomProcedureName.Trim());
@@ -457,7 +457,7 @@ namespace GalraNo.GaldaRel.Plugins
             ExportAuditData EditData = new ExportAuditData();
             using (ClientDatabaseConnection con = this.GetDBConnection())
             {
-                GaldaRelSyncAppointmentsConfig config = (GaldaRelSyncAppointmentsConfig)this.Config;
+                GaldaRelSyncAppointmentsConfig config = this.Config;
                 FireEvent(string.Format("reminderPeroid: {0} PracticeId {1}", config.ReminderTimePeriod.ToString(), cfg.Id), enumQueueProcessorMessageType.Verbose);
                 EPMAppointmentCollection appts = new EPMAppointmentCollection(con, DateTime.Now, (int)config.ReminderTimePeriod, new string[] { cfg.Id });
                 FireEvent(string.Format("# of apppointment for reminding: {0}", appts.Count), enumQueueProcessorMessageType.Verbose);
