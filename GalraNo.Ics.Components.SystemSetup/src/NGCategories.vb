@@ -351,7 +351,7 @@ Public Class ZENREROCategories
                         .ColKey = .GUID
                         .Desc = Trim(sVals(2, lRow))
                         ' delete_ind "Y" loads as Hidden.
-                        .Hidden = CBool(sVals(3, lRow) = "Y")
+                        .Hidden = (sVals(3, lRow) = "Y")
                         'Determine if the category has DocTypes assigned
                         If InStr(1, sCategoriesWithDocTypes, .GUID, CompareMethod.Text) <> 0 Then
                             .DocTypes = oDocTypesCol(.GUID)

@@ -571,7 +571,7 @@ Err_Renamed:
                     ' The sum is a bit mask: Add 1, View 2, Update 4, Delete 8, Print 16. For
                     ' example, View and Print checked gives 2 + 16 = 18. lCellPermVal is a local,
                     ' so it starts at 0 on each call.
-                    lCellPermVal = CShort(lCellPermVal + lRPermValue)
+                    lCellPermVal = lCellPermVal + lRPermValue
                 End If
             Next j
             ' This relies on the selected group's collection being in mcolGroupDTs, keyed by
