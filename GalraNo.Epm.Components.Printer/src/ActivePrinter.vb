@@ -136,7 +136,7 @@ Public Class ActivePrinter
         ' Snapshot of the current settings, used to restore them on Cancel and to detect changes
         ' on OK.
         printerName = _ActivePrintDocument.PrinterSettings.PrinterName
-        landscape = If(_ActivePrintDocument.DefaultPageSettings.Landscape, CInt(1), CInt(0))
+        landscape = If(_ActivePrintDocument.DefaultPageSettings.Landscape, 1, 0)
         oldPaperSource = _ActivePrintDocument.DefaultPageSettings.PaperSource.RawKind
         copies = _ActivePrintDocument.PrinterSettings.Copies
         oldPaperSize = _ActivePrintDocument.DefaultPageSettings.PaperSize.RawKind
@@ -159,7 +159,7 @@ Public Class ActivePrinter
                 .UseEXDialog = False
                 If (.ShowDialog() = DialogResult.OK) Then
                     If (Not printerName.Equals(.PrinterSettings.PrinterName)) Then PrinterSettingsDirty = True
-                    If (landscape <> If(_ActivePrintDocument.DefaultPageSettings.Landscape, CInt(1), CInt(0))) Then PrinterSettingsDirty = True
+                    If (landscape <> If(_ActivePrintDocument.DefaultPageSettings.Landscape, 1, 0)) Then PrinterSettingsDirty = True
                     If (oldPaperSource <> _ActivePrintDocument.DefaultPageSettings.PaperSource.RawKind) Then PrinterSettingsDirty = True
                     If (copies <> _ActivePrintDocument.PrinterSettings.Copies) Then PrinterSettingsDirty = True
                     If (oldPaperSize <> _ActivePrintDocument.DefaultPageSettings.PaperSize.RawKind) Then PrinterSettingsDirty = True
@@ -223,7 +223,7 @@ Public Class ActivePrinter
                 .Document = _ActivePrintDocument
                 If (.ShowDialog() = DialogResult.OK) Then
                     If (Not printerName.Equals(.PrinterSettings.PrinterName)) Then PrinterSettingsDirty = True
-                    If (landscape <> If(_ActivePrintDocument.DefaultPageSettings.Landscape, CInt(1), CInt(0))) Then PrinterSettingsDirty = True
+                    If (landscape <> If(_ActivePrintDocument.DefaultPageSettings.Landscape, 1, 0)) Then PrinterSettingsDirty = True
                     If (oldPaperSource <> _ActivePrintDocument.DefaultPageSettings.PaperSource.RawKind) Then PrinterSettingsDirty = True
                     If (copies <> _ActivePrintDocument.PrinterSettings.Copies) Then PrinterSettingsDirty = True
                     If (oldPaperSize <> _ActivePrintDocument.DefaultPageSettings.PaperSize.RawKind) Then PrinterSettingsDirty = True
