@@ -373,7 +373,7 @@ Friend Module modEncPayer
 
         ' With this enterprise preference on, every branch also requires the payer to be in the
         ' current practice's master file (type 'PY').
-        If gcODBC.GetEnterprisePref(CType(4020, EnterprisePreferenceKeyID), False) Then
+        If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticePayersInd, False) Then
             If bUsePassedInEncID = True Then 'if an encounterID was passed in.  Pass that in for the dataview
                 tSelect.Init()
                 tSelect.Table = Nothing
@@ -761,7 +761,7 @@ PreExitNow:
 
             ' Same enterprise preference as in LoadActiveInsForEncounter: it adds the practice
             ' master file filter.
-            If gcODBC.GetEnterprisePref(CType(4020, EnterprisePreferenceKeyID), False) Then
+            If gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntPracticePayersInd, False) Then
                 tSelect.Init()
 
                 tSelect.Trans = "Select"
