@@ -2839,9 +2839,9 @@ End Sub
             SearchColumn = Nothing
 
             Select Case strTabName
-                Case "Diagnosis" : SearchMsg = "ICD9 code " : SearchColumn = "icd9cm_code_id" : NumberOfColumns = CInt(20)
-                Case "Medication" : SearchMsg = "NDC code " : SearchColumn = "ndc_id" : NumberOfColumns = CInt(10)
-                Case "Procedure" : SearchMsg = "CPT4 code " : SearchColumn = "cpt4_code_id" : NumberOfColumns = CInt(20)
+                Case "Diagnosis" : SearchMsg = "ICD9 code " : SearchColumn = "icd9cm_code_id" : NumberOfColumns = 20
+                Case "Medication" : SearchMsg = "NDC code " : SearchColumn = "ndc_id" : NumberOfColumns = 10
+                Case "Procedure" : SearchMsg = "CPT4 code " : SearchColumn = "cpt4_code_id" : NumberOfColumns = 20
             End Select
 
             For Each SQL In SelectedSQLs
@@ -2983,9 +2983,9 @@ End Sub
             SearchColumn = Nothing
 
             Select Case strTabName
-                Case "Allergy" : SearchMsg = "Allergy " : SearchColumn = "description" : NumberOfColumns = CInt(5)
-                Case "Laboratory" : SearchMsg = "Lab Test " : SearchColumn = "data" : NumberOfColumns = CInt(2)
-                Case "Providers" : SearchMsg = "Rendering Provider " : SearchColumn = "name" : NumberOfColumns = CInt(1)
+                Case "Allergy" : SearchMsg = "Allergy " : SearchColumn = "description" : NumberOfColumns = 5
+                Case "Laboratory" : SearchMsg = "Lab Test " : SearchColumn = "data" : NumberOfColumns = 2
+                Case "Providers" : SearchMsg = "Rendering Provider " : SearchColumn = "name" : NumberOfColumns = 1
             End Select
 
 
