@@ -38,7 +38,7 @@ Module modUnFiledDocumentsRpt
 
 		' CREATE TEMP TABLE:
 		gacTempTbls = Nothing
-		ReDim gacTempTbls(CInt(4))
+		ReDim gacTempTbls(4)
 		For i = 1 To UBound(gacTempTbls)
 			gacTempTbls(i) = New BelraVo
 		Next i
