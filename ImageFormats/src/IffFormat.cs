@@ -19,7 +19,7 @@ namespace ImageFormats
     {
       IffFormat.IffHeader header = (IffFormat.IffHeader) formatHeader;
       int[] igBitsPerPixels = (int[]) null;
-      ImGearRasterPage igPage = (ImGearRasterPage) null;
+      ImGearRasterPage igPage = null;
       ImGearColorSpace igColorSpace = new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale);
       uint planes = header.Bmhd.planes;
       if (((int) header.ViewModeChunk.view_mode & 2048) > 0 && (planes == 6U || planes == 8U))

@@ -28,7 +28,7 @@ internal partial class VersionedRasterCodec : RasterFormatBase
   public override ImGearRasterPage CreatePage(FormatInfoBase formatHeader)
   {
     VersionedHeader header = (VersionedHeader) formatHeader;
-    ImGearRasterPage page = (ImGearRasterPage) null;
+    ImGearRasterPage page = null;
     ImGearResolution imGearResolution = new ImGearResolution((ImGearResolutionUnits) 2);
     imGearResolution.XNumerator = imGearResolution.YNumerator = 300;
     imGearResolution.XDenominator = imGearResolution.YDenominator = 1;

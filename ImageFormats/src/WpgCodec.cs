@@ -13,8 +13,7 @@ namespace ImageFormats
       ImGearSaveOptions saveOptions,
       bool allocateBuffers)
     {
-      ConversionResult savingParams = (ConversionResult) null;
-      return savingParams;
+      return null;
     }
 
     public WpgCodec()
@@ -26,7 +25,7 @@ namespace ImageFormats
     public override ImGearRasterPage CreatePage(
       FormatInfoBase formatHeader)
     {
-      ImGearRasterPage igPage = (ImGearRasterPage) null;
+      ImGearRasterPage igPage = null;
       WpgCodec.WpgHeader wpgHeader = (WpgCodec.WpgHeader) formatHeader;
       int[] channelDepths = new int[1] { (int) wpgHeader.depth };
       igPage = new ImGearRasterPage((int) wpgHeader.width, (int) wpgHeader.height, new ImGearColorSpace(ImGearColorSpaceIDs.RGB), channelDepths, false);
