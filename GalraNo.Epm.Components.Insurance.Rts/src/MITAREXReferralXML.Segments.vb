@@ -35,7 +35,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartSTRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartSTRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartSTRecord")
 		GoTo CleanUp
 	End Function
 
@@ -77,7 +77,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartAAARecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartAAARecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartAAARecord")
 		GoTo CleanUp
 	End Function
 
@@ -99,7 +99,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartTA1Record = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartTA1Record")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartTA1Record")
 		GoTo CleanUp
 	End Function
 
@@ -154,7 +154,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartTRNRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartTRNRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartTRNRecord")
 		GoTo CleanUp
 	End Function
 
@@ -235,7 +235,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetViewReferralXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetViewReferralXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetViewReferralXML")
 		GoTo CleanUp
 	End Function
 End Class

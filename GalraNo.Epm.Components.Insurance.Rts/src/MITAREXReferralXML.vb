@@ -261,7 +261,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "ConvertResponse")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "ConvertResponse")
 		GoTo CleanUp
 	End Function
 
@@ -345,7 +345,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartRecord")
 		GoTo ErrorExit
 	End Function
 
@@ -416,7 +416,7 @@ CleanUp:
 
 ErrHandler:
 
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetResponseFile")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetResponseFile")
 		GoTo CleanUp
 	End Function
 
@@ -459,7 +459,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "CreateFile")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "CreateFile")
 
 		CreateFile = False
 		GoTo CleanUp
@@ -494,7 +494,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetMessageXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetMessageXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetMessageXML")
 		GoTo CleanUp
 	End Function
 
@@ -540,7 +540,7 @@ CleanUp:
 		Exit Function
 
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetDateInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetDateInformationXML")
 		GetDateInformationXML = False
 		GoTo CleanUp
 	End Function
@@ -646,7 +646,7 @@ CleanUp:
 
 ErrHandler:
 		GetTransactionInformationXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetTransactionInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetTransactionInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -728,7 +728,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetSubscriberInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetSubscriberInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -800,7 +800,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetDependentInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetDependentInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -843,7 +843,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetProcedureDiagnosisXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetProcedureDiagnosisXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetProcedureDiagnosisXML")
 		GoTo CleanUp
 	End Function
 
@@ -875,7 +875,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetServiceInformationXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetServiceInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetServiceInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -918,7 +918,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetRejectionInformationXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetRejectionInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetRejectionInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -1038,7 +1038,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetProviderInformationXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetProviderInformationXML")
 		GoTo CleanUp
 	End Function
 
@@ -1159,7 +1159,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		GetServiceReviewXML = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "GetServiceReviewXML")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "GetServiceReviewXML")
 		GoTo CleanUp
 	End Function
 
@@ -1203,7 +1203,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartISARecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartISARecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartISARecord")
 		GoTo CleanUp
 	End Function
 
@@ -1242,7 +1242,7 @@ CleanUp:
 
 ErrHandler:
 		TakeApartBHTRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartBHTRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartBHTRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1281,7 +1281,7 @@ CleanUp:
 
 ErrHandler:
 		TakeApartSIDRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartSIDRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartSIDRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1451,7 +1451,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartNM1Record = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartNM1Record")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartNM1Record")
 		GoTo CleanUp
 	End Function
 
@@ -1517,7 +1517,7 @@ CleanUp:
 
 ErrHandler:
 		TakeApartHSDRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartHSDRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartHSDRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1591,7 +1591,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartMSGRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartMSGRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartMSGRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1652,7 +1652,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartDMGRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartDMGRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartDMGRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1778,7 +1778,7 @@ CleanUp:
 
 ErrHandler:
 		TakeApartDTPRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartDTPRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartDTPRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1835,7 +1835,7 @@ CleanUp:
 		Exit Function
 ErrHandler:
 		TakeApartHCRRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartHCRRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartHCRRecord")
 		GoTo CleanUp
 	End Function
 
@@ -1980,7 +1980,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartREFRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartREFRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartREFRecord")
 		GoTo ErrorExit
 
 	End Function
@@ -2050,7 +2050,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartN3Record = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartN3Record")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartN3Record")
 		GoTo ErrorExit
 	End Function
 
@@ -2128,7 +2128,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartN4Record")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartN4Record")
 		GoTo CleanUp
 	End Function
 
@@ -2245,7 +2245,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartPERRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartPERRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartPERRecord")
 		GoTo ErrorExit
 	End Function
 
@@ -2318,7 +2318,7 @@ ErrHandler:
 ErrorExit:
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartLSPRVRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartLSPRVRecord")
 		GoTo ErrorExit
 	End Function
 
@@ -2366,7 +2366,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartINSRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartINSRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartINSRecord")
 		GoTo ErrorExit
 
 	End Function
@@ -2463,7 +2463,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartHIRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartHIRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartHIRecord")
 		GoTo ErrorExit
 	End Function
 
@@ -2570,7 +2570,7 @@ ErrorExit:
 		Exit Function
 ErrHandler:
 		TakeApartHLRecord = False
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartHLRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartHLRecord")
 		GoTo ErrorExit
 	End Function
 	''' <summary>
@@ -2635,7 +2635,7 @@ ErrHandler:
 ErrorExit:
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartUMRecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartUMRecord")
 		GoTo ErrorExit
 	End Function
 
@@ -2703,7 +2703,7 @@ CleanUp:
 		mcMisc.ReRaiseError()
 		Exit Function
 ErrHandler:
-		Call mcMisc.MMErrorMsg(Err(), CStr(TypeName(Me)), "TakeApartTOORecord")
+		Call mcMisc.MMErrorMsg(Err(), TypeName(Me), "TakeApartTOORecord")
 		GoTo CleanUp
 	End Function
 
