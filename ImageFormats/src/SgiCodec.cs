@@ -401,7 +401,7 @@ namespace ImageFormats
 			int i;
 			int StreamOffset = 0;
 			int DestOffset = 0;
-			int SrcCount = (int)Src.Length;
+			int SrcCount = Src.Length;
 
 			if (Remainder <= 0)
 				return;
