@@ -130,7 +130,7 @@ Public Class NGEPMWebCam
 
         ' Copy frame; save in clipboard
         If bPreviewing Then
-            SendMessage(hPreview, WM_CAP_EDIT_COPY, CType(0, Integer), 0)
+            SendMessage(hPreview, WM_CAP_EDIT_COPY, 0, 0)
             ' Return contents of clipboard
             If System.Windows.Forms.Clipboard.ContainsImage Then
                 Return System.Windows.Forms.Clipboard.GetImage
