@@ -2022,16 +2022,16 @@ namespace GalraNo.NextMD
             string sQuery = "select restricted_ind from ngweb_vw_userpatlist where user_id = @user_id and person_id = @person_id and practice_id = @practice_id and enterprise_id = @enterprise_id";
             
             
-            string isRestricted = string.Empty;
+            string restrictionInd = string.Empty;
             try
             {
                 using (ServiceProvider context = CreateContext())
                 {
-                     isRestricted  = context.DB.ExecuteSmartValue(sQuery, new SmartParam("@user_id", m_Session.CurrentUserId), new SmartParamNextMDGuid("@person_id", patientId, context.DB), new SmartParam("@practice_id", m_Session.CurrentPracticeEmrId), new SmartParam("@enterprise_id", m_Session.CurrentEnterpriseEmrId)).GetString();
+                     restrictionInd  = context.DB.ExecuteSmartValue(sQuery, new SmartParam("@user_id", m_Session.CurrentUserId), new SmartParamNextMDGuid("@person_id", patientId, context.DB), new SmartParam("@practice_id", m_Session.CurrentPracticeEmrId), new SmartParam("@enterprise_id", m_Session.CurrentEnterpriseEmrId)).GetString();
 
                     NextMDPatient pat = new NextMDPatient();
                     pat.Id = patientId;
-                    pat.RestrictionIndicator = isRestricted;
+                    pat.RestrictionIndicator = restrictionInd;
                     return m_Session.IsRestrictedItem(pat);
                 }
             }
@@ -2055,15 +2055,15 @@ namespace GalraNo.NextMD
                 return string.Empty;
 
             string sQuery = "select restricted_ind from ngweb_vw_userpatlist where user_id = @user_id and person_id = @person_id and practice_id = @practice_id and enterprise_id = @enterprise_id";
-            string isRestricted = string.Empty;
+            string restrictionInd = string.Empty;
             try
             {
                 using (ServiceProvider context = CreateContext())
                 {
-                    isRestricted = context.DB.ExecuteSmartValue(sQuery, new SmartParam("@user_id", m_Session.CurrentUserId), new SmartParamNextMDGuid("@person_id", patientId, context.DB), new SmartParam("@practice_id", m_Session.CurrentPracticeEmrId), new SmartParam("@enterprise_id", m_Session.CurrentEnterpriseEmrId)).GetString();
+                    restrictionInd = context.DB.ExecuteSmartValue(sQuery, new SmartParam("@user_id", m_Session.CurrentUserId), new SmartParamNextMDGuid("@person_id", patientId, context.DB), new SmartParam("@practice_id", m_Session.CurrentPracticeEmrId), new SmartParam("@enterprise_id", m_Session.CurrentEnterpriseEmrId)).GetString();
                 }
 
-                return isRestricted;
+                return restrictionInd;
 
             }
             catch (Exception e)
