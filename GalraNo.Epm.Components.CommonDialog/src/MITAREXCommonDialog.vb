@@ -798,7 +798,7 @@ Public Class MITAREXCommonDialog
         Dim retvalue As Long
         Dim errorValue As Integer
         Dim lpLogFont As Integer
-        Dim bRC As Integer
+        Dim pLockedLogFont As Integer
         Dim Fonts As LOGFONT
 
         With Fonts
@@ -819,7 +819,7 @@ Public Class MITAREXCommonDialog
 
         ' The dialog reads and writes the LOGFONT through the pointer returned here. The chosen
         ' font is read back from cf.lpLogFont after the call.
-        bRC = GlobalLock(lpLogFont)
+        pLockedLogFont = GlobalLock(lpLogFont)
         ' lock the object into memory 
         Dim ptrFont As IntPtr
 
@@ -828,7 +828,7 @@ Public Class MITAREXCommonDialog
         ptrFont = Marshal.AllocHGlobal(Len(Fonts) + 32)
         Marshal.StructureToPtr(Fonts, ptrFont, False)
 
-        Call CopyMemory(bRC, ptrFont.ToInt32, Len(Fonts))
+        Call CopyMemory(pLockedLogFont, ptrFont.ToInt32, Len(Fonts))
         Marshal.FreeHGlobal(ptrFont)
 
         cf.lStructSize = Len(cf)
@@ -837,7 +837,7 @@ Public Class MITAREXCommonDialog
         cf.hwndOwner = Application.OpenForms(0).Handle.ToInt32
         cf.hDC = 0
         cf.hInstance = GetHInstance.ToInt32
-        cf.lpLogFont = bRC
+        cf.lpLogFont = pLockedLogFont
 
         'Set our font size
         cf.iPointSize = 120
