@@ -384,10 +384,10 @@ Partial Public Class frmRptDesigner
         Dim iDetailColumn As Short
         Dim iIndex As Short
         Dim sGroupBy As String
-        Dim iGroupName As Boolean
+        Dim bRemoveColumn As Boolean
 
         MMRemoveColumnFromDetailQuery = False
-        iGroupName = False
+        bRemoveColumn = False
 
         ' An empty or blank name never matches.
         If Len(Trim(sColumn)) = 0 Then Exit Function
@@ -443,7 +443,7 @@ Partial Public Class frmRptDesigner
                         'TTP#58757
                         If ColumnTempTblFilterUsed(macFilterColumns(iDetailColumn).ColumnTempTblType) Then
                             'do not add the column because we don't want this column in order by column on temp table.
-                            iGroupName = False
+                            bRemoveColumn = False
 
                             Exit For
                         End If
@@ -452,10 +452,10 @@ Partial Public Class frmRptDesigner
                         ' visible, or whose temp table filter is used, resets the result to False
                         ' and stops the search. So True is returned only when some matching column
                         ' is hidden and no matching column is visible or temp-table filtered.
-                        iGroupName = True
+                        bRemoveColumn = True
 
                     Else
-                        iGroupName = False
+                        bRemoveColumn = False
                         Exit For
                     End If
 
@@ -463,7 +463,7 @@ Partial Public Class frmRptDesigner
             End If
         Next
 
-        MMRemoveColumnFromDetailQuery = iGroupName
+        MMRemoveColumnFromDetailQuery = bRemoveColumn
 
 
     End Function
