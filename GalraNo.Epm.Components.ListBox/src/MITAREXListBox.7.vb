@@ -347,8 +347,7 @@ Partial Public Class MITAREXListBox
         <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
         Public Property Text() As String
             Get
-                Dim retval As String = m_cell.Text
-                Return retval
+                Return m_cell.Text
             End Get
             Set(ByVal Value As String)
                 m_cell.Value = Value
