@@ -94,9 +94,9 @@ namespace GalraNo.EvdeVo
 
                     // The stream is left open because a Bitmap built from a stream needs that
                     // stream for the bitmap's lifetime.
-                    System.IO.MemoryStream m_MemoryStream = new System.IO.MemoryStream((byte[])axesCap.GetImageBytes(width, height, GetImageType(m_eImageType), 100, 25));
+                    System.IO.MemoryStream memoryStream = new System.IO.MemoryStream((byte[])axesCap.GetImageBytes(width, height, GetImageType(m_eImageType), 100, 25));
 
-                    System.Drawing.Bitmap m_Bitmap = new System.Drawing.Bitmap(m_MemoryStream);
+                    System.Drawing.Bitmap m_Bitmap = new System.Drawing.Bitmap(memoryStream);
                     return m_Bitmap;
                 }
                 return null;
