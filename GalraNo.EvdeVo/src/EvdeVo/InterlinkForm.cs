@@ -96,8 +96,7 @@ namespace GalraNo.EvdeVo
                     // stream for the bitmap's lifetime.
                     System.IO.MemoryStream memoryStream = new System.IO.MemoryStream((byte[])axesCap.GetImageBytes(width, height, GetImageType(m_eImageType), 100, 25));
 
-                    System.Drawing.Bitmap m_Bitmap = new System.Drawing.Bitmap(memoryStream);
-                    return m_Bitmap;
+                    return new System.Drawing.Bitmap(memoryStream);
                 }
                 return null;
             }
