@@ -28,13 +28,13 @@ namespace GalraNo.EvdeVo
             blob = "";
             try
             {
-                short m_nRegStyle = 1;
+                short regStyle = 1;
                 // The second argument to SetSignAppearanceOptionsEx is 0 for jpg documents and 1
                 // for every other document type.
                 if (m_eDocumentType == ESig.enumDocumentType.jpg)
                 {
 
-                    m_nRegStyle = 0;
+                    regStyle = 0;
                 }
                 var axesCap = axesCapture1;
                 // Only an existing control reporting IsSigned == 1 produces an image; any other
@@ -44,7 +44,7 @@ namespace GalraNo.EvdeVo
                     blob = axesCap.GetSignData();
                     // Appearance options are set before GetImageBytes so the rendered image uses
                     // them.
-                    axesCap.SetSignAppearanceOptionsEx(0, m_nRegStyle, 0, 0, 0, 1);
+                    axesCap.SetSignAppearanceOptionsEx(0, regStyle, 0, 0, 0, 1);
                     return (byte[])axesCap.GetImageBytes(width, height, GetImageType(m_eImageType), 100, 25);
                 }
             }
@@ -78,11 +78,11 @@ namespace GalraNo.EvdeVo
         public System.Drawing.Image GetImage(int width, int height, ESig.enumImageType m_eImageType, ESig.enumDocumentType m_eDocumentType)
         {
 
-            short m_nRegStyle = 1;
+            short regStyle = 1;
             if (m_eDocumentType == ESig.enumDocumentType.jpg)
             {
 
-                m_nRegStyle = 0;
+                regStyle = 0;
             }
 
             try
@@ -90,7 +90,7 @@ namespace GalraNo.EvdeVo
                 var axesCap = axesCapture1;
                 if (axesCap != null && axesCap.IsSigned == 1)
                 {
-                    axesCap.SetSignAppearanceOptionsEx(0, m_nRegStyle, 0, 0, 0, 1);
+                    axesCap.SetSignAppearanceOptionsEx(0, regStyle, 0, 0, 0, 1);
 
                     // The stream is left open because a Bitmap built from a stream needs that
                     // stream for the bitmap's lifetime.
