@@ -87,13 +87,13 @@ namespace GalraNo.EMR.PatientInfoControl
                     {
                         HasNewDataRequestArgs arguments = ew.Argument as HasNewDataRequestArgs;
                         ServerDateTime now = new ServerDateTime();
-                        ServerDateTime m_personDataTimestamp =
+                        ServerDateTime personDataTimestamp =
                             new ServerDateTime(m_personData.ModifyTimestamp, m_personData.ModifyTimestampTimeZone);
 
                         // Floors the elapsed time at one minute, so a future or just-written
                         // modify timestamp still counts as at least 1 minute old and the wait
                         // below never exceeds 2 minutes.
-                        double minutesDiff = Math.Max(((now - m_personDataTimestamp).TotalMinutes), 1);
+                        double minutesDiff = Math.Max(((now - personDataTimestamp).TotalMinutes), 1);
 
                         // When the person record changed less than three minutes ago, the worker
                         // waits out the rest of that window before querying the exchange. Example:
