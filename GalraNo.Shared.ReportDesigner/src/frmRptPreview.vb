@@ -1861,7 +1861,7 @@ Friend Class frmRptPreview
                     'the export delimiter...preventing unwanted border lines from
                     'extending into then columns that will not be in the client report.
                     If lCol Mod 2 <> 1 Then
-                        msBlankRow = msBlankRow & CStr(vbNullString) & mmColSep
+                        msBlankRow = msBlankRow & vbNullString & mmColSep
                     End If
                 Next lCol
                 msBlankRow = Microsoft.VisualBasic.Left(msBlankRow, Len(msBlankRow) - 1) & mmRowSep
