@@ -522,8 +522,8 @@ Module modMisc
         Else
             ' IsNothing("") is False, so tab and CR/LF are used only when Nothing is passed.
             ' Leaving the arguments out gives empty delimiters.
-            If IsNothing(sFDelim) Then sFDelim = Chr(9) 'tab
-            If IsNothing(sRDelim) Then sRDelim = Chr(13) & Chr(10) 'CR/LF
+            If IsNothing(sFDelim) Then sFDelim = vbTab 'tab
+            If IsNothing(sRDelim) Then sRDelim = vbCrLf 'CR/LF
             ' Only the table named "table1" is read.
             rdrTmp = rstTmp.CreateDataReader(rstTmp.Tables("table1"))
             With rdrTmp
