@@ -120,7 +120,7 @@ Partial Public Class MITAREXMisc
 
         If bHideDirtyFlag = True Then
             If iCheckHide = 1 Then
-                psMsg = "This action will hide " & sTemp & " in other practices." & Chr(13) & Chr(10) & "Confirm hide of " & sTemp & "?"
+                psMsg = "This action will hide " & sTemp & " in other practices." & vbCrLf & "Confirm hide of " & sTemp & "?"
                 If ShowMessageBox(psMsg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, String.Empty) = MsgBoxResult.No Then
                     HideListMulti = False
                 End If
