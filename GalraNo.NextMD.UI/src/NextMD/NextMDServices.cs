@@ -639,8 +639,7 @@ namespace GalraNo.NextMD
         /// </summary>
         public DialogResult CreateNewTask(string[] patientIdsList, string subject, string categoryId, string description, bool isRestricted = false)
         {
-            var result = ShowTaskDialog(patientIdsList, null, subject, description, isRestricted);
-            return result;
+            return ShowTaskDialog(patientIdsList, null, subject, description, isRestricted);
         }
 
         /// <summary>

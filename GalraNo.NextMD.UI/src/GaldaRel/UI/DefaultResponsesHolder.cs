@@ -1381,8 +1381,7 @@ namespace GalraNo.GaldaRel.UI
 			Predicate<GaldaRelPracticeDefaultResponse> sameCat = delegate(GaldaRelPracticeDefaultResponse cmpData){ 
 				return string.Compare(cmpData.SubCategory.Trim(), subCategory.Trim(), m_caseInsensitiveFlag) == 0 &&
 					UtilityFunctions.GuidCompare(cmpData.OwnerId, m_ownerId);};
-			List<GaldaRelPracticeDefaultResponse> itemsToDelete = m_Responses.FindAll(sameCat);
-			return itemsToDelete;
+			return m_Responses.FindAll(sameCat);
 		}
 
 		/// <summary>

@@ -761,8 +761,7 @@ namespace GalraNo.GaldaRel.UI
         private string GetStoreFilePath()
         {
             string userModifier = (m_currentUser != null) ? "_" + m_currentUser.Id : "";
-            string fileName = Path.Combine(Path.GetTempPath(), SaveDataKey + userModifier + ".XML");
-            return fileName;
+            return Path.Combine(Path.GetTempPath(), SaveDataKey + userModifier + ".XML");
         }
 
         /// <summary>

@@ -548,8 +548,7 @@ namespace GalraNo.GaldaRel.UI
             // name. Critical, for example, looks up "AppointmentPriorities_Critical". A missing
             // key gives null.
             string key = string.Format("{0}_{1}", typeof(AppointmentPriorities).Name, forPriority.ToString());
-            string result = GalraNo.GaldaRel.UI.Properties.Resources.ResourceManager.GetString(key);
-            return result;
+            return GalraNo.GaldaRel.UI.Properties.Resources.ResourceManager.GetString(key);
         }
 
         /// <summary>

@@ -1355,12 +1355,10 @@ namespace GalraNo.GaldaRel.UI
             
             if (IsDeleted)
             {
-                var DeletedEvents = EventsList.Where(rr => rr.delete_ind == "Y").ToList<ApptNotificationConfigItem>();
-                return DeletedEvents;
+                return EventsList.Where(rr => rr.delete_ind == "Y").ToList<ApptNotificationConfigItem>();
             }
 
-            var AvailableEvents = EventsList.Where(rr => rr.delete_ind == "N").ToList<ApptNotificationConfigItem>();
-            return AvailableEvents;
+            return EventsList.Where(rr => rr.delete_ind == "N").ToList<ApptNotificationConfigItem>();
         }
 
         private void FillSelectedEvents(List<ApptNotificationConfigItem> EventsList)

@@ -40,8 +40,7 @@ namespace GalraNo.NextMD.Templates
         {
             // An imageName that is an absolute path makes Path.Combine return it unchanged,
             // ignoring TemplateImagePath.
-            var imagePath = Path.Combine(setting.TemplateImagePath, imageName);
-            return imagePath;
+            return Path.Combine(setting.TemplateImagePath, imageName);
         }
     }
 }

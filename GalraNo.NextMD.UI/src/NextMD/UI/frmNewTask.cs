@@ -368,8 +368,7 @@ namespace GalraNo.NextMD.UI
         {
             // The field shows the placeholder when restricted, so the stored original text is used
             // instead; any other text is what the user typed and is kept.
-            var result = (restrValue == "*** Restricted ***") ? origValue : restrValue;
-            return result;
+            return (restrValue == "*** Restricted ***") ? origValue : restrValue;
         }
         #region Private Fuctions
         /// <summary>
