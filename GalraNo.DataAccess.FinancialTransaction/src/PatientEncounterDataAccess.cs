@@ -41,8 +41,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         public PatientEncounterData Get(Guid encounterId)
         {
             // The filter is unqualified because Read selects from patient_encounter alone.
-            var pe = Read("enc_id=@EncounterId", new SmartParam("@EncounterId", encounterId)).FirstOrDefault();           
-            return pe;
+            return Read("enc_id=@EncounterId", new SmartParam("@EncounterId", encounterId)).FirstOrDefault();
         }
 
         /// <summary>
@@ -53,8 +52,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
         {
             // The column is qualified with e. because encounter_payer also has an enc_id column,
             // so an unqualified name would be ambiguous.
-            var pe = ReadWithEncounterPayer("e.enc_id=@EncounterId", new SmartParam("@EncounterId", encounterId)).FirstOrDefault();
-            return pe;
+            return ReadWithEncounterPayer("e.enc_id=@EncounterId", new SmartParam("@EncounterId", encounterId)).FirstOrDefault();
         }
 
         /// <summary>

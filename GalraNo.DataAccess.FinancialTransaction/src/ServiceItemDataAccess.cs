@@ -176,8 +176,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
 
             // Read adds the item and library delete filters, so only active items in active
             // libraries come back.
-            var serviceItems = Read(where, parameters.ToArray());
-            return serviceItems;
+            return Read(where, parameters.ToArray());
         }
 
         /// <summary>
@@ -240,8 +239,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                 where += " AND @DateOfService BETWEEN eff_date AND exp_date ";
                 parameters.Add(new SmartParam("@DateOfService", new NGValue(serviceDate).GetDateInyyyyMMdd()));
             }
-            var items = Read(where, parameters.ToArray());
-            return items;
+            return Read(where, parameters.ToArray());
         }
 
         /// <summary>
@@ -275,8 +273,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                 parameters.Add(new SmartParam("@DateOfService", new NGValue(serviceDate).GetDateInyyyyMMdd()));
             }
 
-            var items = ReadWithoutDeleteIndicator(where, parameters.ToArray());
-            return items;
+            return ReadWithoutDeleteIndicator(where, parameters.ToArray());
         }
 
         /// <summary>
@@ -319,8 +316,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
             cpt4Where += " AND (eff_date <= @DateOfService3 AND exp_date >= @DateOfService4) ";
             cpt4Where += " AND sim.delete_ind <> 'Y' ";
 
-            var items = ReadCPT4LookUp(simWhere, cpt4Where, parameters.ToArray());
-            return items;
+            return ReadCPT4LookUp(simWhere, cpt4Where, parameters.ToArray());
         }
 
         public IEnumerable<ServiceItemData> GetServiceItemDataByCPT4CodeWith(string cpt4CodeID, List<ServiceItemLibraryData> serviceItemLibraries, DateTime serviceDate)
@@ -345,8 +341,7 @@ namespace GalraNo.DataAccess.FinancialTransaction
                 "                                    AND (eff_date <= @DateOfService3 AND exp_date >= @DateOfService4) \r\n" +
                 "                                     AND sim.delete_ind <> 'Y' ", GetSimLibraryIdsWhere(serviceItemLibraries));
 
-            var items = ReadCPT4LookUp(simWhere, cpt4Where, parameters.ToArray());
-            return items;
+            return ReadCPT4LookUp(simWhere, cpt4Where, parameters.ToArray());
         }
 
         /// <summary>
