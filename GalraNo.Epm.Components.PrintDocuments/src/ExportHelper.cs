@@ -73,8 +73,7 @@ namespace GalraNo.Epm.Components.PrintDocuments
             {
                 // Works only on input that parses as a number. For example, 5551234567 becomes
                 // (555) 123-4567. Anything that does not parse is returned unchanged.
-                string dphone = double.Parse(_sPhone).ToString("(###) ###-####");
-                return dphone;
+                return double.Parse(_sPhone).ToString("(###) ###-####");
             }
             catch (Exception)
             {

@@ -44,8 +44,7 @@ namespace GalraNo.Epm.Components.PrintDocuments.Preferences
       // PrintTicket reads from the current position.
       stream.Position = 0;
 
-      PrintTicket printTicket = new PrintTicket(stream);
-      return printTicket;
+      return new PrintTicket(stream);
     }
   }
 }
