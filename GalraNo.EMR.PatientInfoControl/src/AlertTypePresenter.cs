@@ -329,8 +329,7 @@ namespace GalraNo.EMR.PatientInfoControl
 				}
 			}
 			List<AlertMessagesModel> res = mAlertMessagesModel.Where(message => message.PracticeId == mCurrentEnv.PracticeId).ToList();
-			var list = new BindingList<AlertMessagesModel>(res);
-            return list;
+			return new BindingList<AlertMessagesModel>(res);
         }
 
         public void Initialize()

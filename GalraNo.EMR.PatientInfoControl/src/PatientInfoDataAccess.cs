@@ -1501,8 +1501,7 @@ namespace GalraNo.EMR.PatientInfoControl
                 pParams.Add(new SmartParam("p_CreatedBy", CurrentEnv.user_id));
                 try
                 {
-                    var rows = db.ExecuteNonQuery("insert into patient_alerts_ehr_audit (audit_id, alert_id, created_by, modified_by) VALUES (p_AuditID,p_AlertId,p_CreatedBy,p_ModifiedBy)", pParams.ToArray());
-                    return rows;
+                    return db.ExecuteNonQuery("insert into patient_alerts_ehr_audit (audit_id, alert_id, created_by, modified_by) VALUES (p_AuditID,p_AlertId,p_CreatedBy,p_ModifiedBy)", pParams.ToArray());
                 }
                 catch (Exception Exc)
                 {
@@ -1888,8 +1887,7 @@ namespace GalraNo.EMR.PatientInfoControl
                 pParams.Add(new SmartParam("p_ModifyTimeStampTimezone", string.Empty));
                 try
                 {
-                    var rows = conn.ExecuteNonQuery("INSERT INTO ehr_alerts_mstr ( enterprise_id, practice_id, alerttype_id, message_id, description, delete_ind, create_timestamp, created_by, modify_timestamp, modified_by) VALUES (p_EnterpriseId,p_PracticeId,p_AlertTypeId,p_MessageId,p_Description,p_Deleted,getdate(),p_CreatedBy,getdate(),p_ModifiedBy)", pParams.ToArray());
-                    return rows;
+                    return conn.ExecuteNonQuery("INSERT INTO ehr_alerts_mstr ( enterprise_id, practice_id, alerttype_id, message_id, description, delete_ind, create_timestamp, created_by, modify_timestamp, modified_by) VALUES (p_EnterpriseId,p_PracticeId,p_AlertTypeId,p_MessageId,p_Description,p_Deleted,getdate(),p_CreatedBy,getdate(),p_ModifiedBy)", pParams.ToArray());
                 }
                 catch (Exception Exc)
                 {
@@ -1912,8 +1910,7 @@ namespace GalraNo.EMR.PatientInfoControl
                 try
                 {
                     // The update is matched by message_id alone, with no practice filter.
-                    var rows = conn.ExecuteNonQuery("update ehr_alerts_mstr set description = p_Description, alerttype_id = p_AlertTypeId, modified_by = p_ModifiedBy, modify_timestamp = getdate() where message_id = p_MessageId", pParams.ToArray());
-                    return rows;
+                    return conn.ExecuteNonQuery("update ehr_alerts_mstr set description = p_Description, alerttype_id = p_AlertTypeId, modified_by = p_ModifiedBy, modify_timestamp = getdate() where message_id = p_MessageId", pParams.ToArray());
                 }
                 catch (Exception Exc)
                 {
@@ -1934,8 +1931,7 @@ namespace GalraNo.EMR.PatientInfoControl
                 try
                 {
                     // This is a soft delete. The master row stays, marked delete_ind 'Y'.
-                    var rows = conn.ExecuteNonQuery("update ehr_alerts_mstr set delete_ind = 'Y',modify_timestamp = getdate(),modified_by = p_ModifiedBy where message_id = p_AlertMsgId", pParams.ToArray());
-                    return rows;
+                    return conn.ExecuteNonQuery("update ehr_alerts_mstr set delete_ind = 'Y',modify_timestamp = getdate(),modified_by = p_ModifiedBy where message_id = p_AlertMsgId", pParams.ToArray());
                 }
                 catch (Exception Exc)
                 {
