@@ -310,7 +310,7 @@ L1:
                     .Columns = "description, report_id,report_type_id"
                     .Where = "where report_type = " & 42
                     .OrderBy = "order by description"
-                    .FormatCol(0) = CType(10000, TransTypeFormat)
+                    .FormatCol(0) = TransTypeFormat.mmFormatNoDeselect
                 End With
                 lTransRow = mcMisc.Process(mcODBC.DBTransMulti(cboMemRpt, mcTrans, miNumCols, mlNumRows))
 
