@@ -588,7 +588,7 @@ ErrorHandler:
         If mcRptProps.ReportTypeID = vbNullString Then GoTo Cleanup
         If mcRptProps.ReportID = vbNullString Then GoTo Cleanup
 
-        dtRunDate = CDate(mcODBC.DBFormat(mcODBC.DBGetDateTime("FULL"), CType(42, TransTypeFormat), True) & "M")
+        dtRunDate = CDate(mcODBC.DBFormat(mcODBC.DBGetDateTime("FULL"), TransTypeFormat.mmFormatDateTimeDateTime, True) & "M")
 
         With oTrans
             .Init()
