@@ -1064,7 +1064,7 @@ Module modClaimRequests
             Dim prefValue As String
             ' The preference value, when present, is used as the column heading. An empty or
             ' missing preference gives the raw field name and width -1.
-            prefValue = gcODBC.GetEnterprisePref(CType(4074, EnterprisePreferenceKeyID), False)
+            prefValue = gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemographic1Caption, False)
             ' In VB a String compared to Nothing is treated as empty text, so an empty preference
             ' counts as missing here.
             .ColumnName = IIf(prefValue = Nothing, "pat_race_desc", prefValue)
@@ -1079,7 +1079,7 @@ Module modClaimRequests
         llTransCtr = llTransCtr + 1
         With gacColumns(llTransCtr)
             Dim prefValue As String
-            prefValue = gcODBC.GetEnterprisePref(CType(4075, EnterprisePreferenceKeyID), False)
+            prefValue = gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemographic2Caption, False)
             ' This heading is fixed. The preference only decides the width.
             .ColumnName = "Preferred Language"
             .ColumnWidth = IIf(prefValue <> Nothing, 0, -1S)
@@ -1091,7 +1091,7 @@ Module modClaimRequests
         llTransCtr = llTransCtr + 1
         With gacColumns(llTransCtr)
             Dim prefValue As String
-            prefValue = gcODBC.GetEnterprisePref(CType(4076, EnterprisePreferenceKeyID), False)
+            prefValue = gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemographic3Caption, False)
             .ColumnName = IIf(prefValue = Nothing, "pat_religion_desc", prefValue)
             .ColumnWidth = IIf(prefValue <> Nothing, 0, -1S)
             .FilterColumn = "pat_religion_desc"
@@ -1102,7 +1102,7 @@ Module modClaimRequests
         llTransCtr = llTransCtr + 1
         With gacColumns(llTransCtr)
             Dim prefValue As String
-            prefValue = gcODBC.GetEnterprisePref(CType(4077, EnterprisePreferenceKeyID), False)
+            prefValue = gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.mmEntDefinedDemographic4Caption, False)
             .ColumnName = IIf(prefValue = Nothing, "pat_church_desc", prefValue)
             .ColumnWidth = IIf(prefValue <> Nothing, 0, -1S)
             .FilterColumn = "pat_church_desc"
