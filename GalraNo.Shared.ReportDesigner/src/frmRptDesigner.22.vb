@@ -601,7 +601,7 @@ ErrorHandler:
             .Vars(1) = mcMisc.User
             .Vars(2) = CStr(dtRunDate)
             .VarFormat(2) = TransTypeFormat.DBDateTime
-            .Signature = CType(-2, SignatureFormat)
+            .Signature = SignatureFormat.mmSigFull
         End With
         ' Report server runs write through mcODBCRS; other runs use mcODBC.
         If mcMisc.IsReportServer And ReportServerEXE Then
