@@ -464,7 +464,7 @@ ErrorHandler:
                 .Trans = "INSERT INTO"
                 .Table = "person_external_xref"
                 .VarColumns = "person_id, external_id, external_system_id"
-                .Signature = -2
+                .Signature = Epm.Components.Odbc.SignatureFormat.mmSigFull
                 .Vars(1) = sPersonID
                 .Vars(2) = sEnrolleeID
                 .Vars(3) = msExternalSystemID
@@ -516,7 +516,7 @@ ErrorHandler:
                 .Trans = "INSERT INTO"
                 .Table = "person_external_xref"
                 .VarColumns = "person_id, external_id, external_system_id"
-                .Signature = -2
+                .Signature = Epm.Components.Odbc.SignatureFormat.mmSigFull
                 .Vars(1) = sPersonID
                 .Vars(2) = sEnrolleeID
                 .Vars(3) = strAdditionalExternalSystemID

@@ -447,7 +447,7 @@ Partial Public Class NGCEMPI
                                                                              Replace(masReturnRace(miIndex)(raceItemsCount), "'", "''"), raceItemsCount)
 
                             ' This matches the Signature set on the person update.
-                            masUpdRaceID(raceItemsCount + 2).Signature = -1
+                            masUpdRaceID(raceItemsCount + 2).Signature = SignatureFormat.mmSigPartial
                         End If
                     Next
 
@@ -505,7 +505,7 @@ Partial Public Class NGCEMPI
             .Trans = "UPDATE"
             .Table = "person"
             .VarColumns = sActionFilter
-            .Signature = -1
+            .Signature = SignatureFormat.mmSigPartial
             .Where = "WHERE enterprise_id = '" & mcMisc.EnterpriseID & "' AND " & _
                 " person_id = '" & mcPerson.PersonID() & "'"
         End With
