@@ -540,7 +540,7 @@ Class_InitializeErr:
                 ' Vars(n) supplies the value for the nth column in VarColumns, counting from 1.
                 .VarColumns = "resubmit_trans_id"
                 .Vars(1) = msTransID
-                .Signature = -2
+                .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
             End With
             csMsg.Clear.Append("  Section :-   Process update elig_ref_transactions transaction")
             miRC = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
@@ -706,7 +706,7 @@ SaveXMLImageErr:
             .VarColumns = "status, error_desc"
             .Vars(1) = sStatus
             .Vars(2) = sErrorDescription
-            .Signature = -2
+            .Signature = GalraNo.Epm.Components.Odbc.SignatureFormat.mmSigFull
         End With
         iRC = mcMisc.Process(mcODBC.DBTransSingle(moTrans, mcTrans, Nothing))
 Error_Renamed_Exit:
