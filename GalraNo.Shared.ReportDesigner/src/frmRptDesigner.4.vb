@@ -65,7 +65,7 @@ Partial Public Class frmRptDesigner
                 ' ** DO NOT remove or expose without a GLOBAL change check.
             Else
                 If mcRptProps.ReportMemorized = False Then
-                    mcRptProps.ReportTextWrapping = mcODBC.GetPracticePref(1727, False)
+                    mcRptProps.ReportTextWrapping = mcODBC.GetPracticePref(PreferenceKeyID.mmReportTextWrapping, False)
                 End If
 
             End If
