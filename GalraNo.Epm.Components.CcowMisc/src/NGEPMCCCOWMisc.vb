@@ -94,7 +94,6 @@ Public Class NGEPMCCCOWMisc
 
     Dim sTemp As String = String.Empty
     Dim iLoop As Integer
-    Dim sReturn As String = Nothing
 
     ' This compares against 0, so both a missing and an empty collection exit here and the
     ' function returns Nothing, not an empty string.
@@ -111,8 +110,7 @@ Public Class NGEPMCCCOWMisc
       End If
     Next
 
-    sReturn = sTemp
-    Return sReturn
+    Return sTemp
 
   End Function
   Public Sub InitializeCollection()
