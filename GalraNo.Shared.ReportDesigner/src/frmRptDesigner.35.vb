@@ -519,9 +519,7 @@ ErrHandler:
 
     End Sub
     Public Function convertQuotes(ByVal str As String) As String
-        Dim sconvt As String
-        sconvt = str.Replace("'", "''")
-        Return sconvt
+        Return str.Replace("'", "''")
 
     End Function
     ''' <summary>
