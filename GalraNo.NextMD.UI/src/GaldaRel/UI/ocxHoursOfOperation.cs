@@ -317,12 +317,12 @@ namespace GalraNo.GaldaRel.UI
 
 				if (OperatingHours.IsOperating(operatingHour, operatingMinute))
 				{
-					m_Grid[column.Index, i].Tag = (int)1;
+					m_Grid[column.Index, i].Tag = 1;
 					m_Grid[column.Index, i].Style.BackColor = m_OperatingColor;
 				}
 				else
 				{
-					m_Grid[column.Index, i].Tag = (int)0;
+					m_Grid[column.Index, i].Tag = 0;
 					m_Grid[column.Index, i].Style.BackColor = m_NotOperatingColor;
 				}
 			}
@@ -457,12 +457,12 @@ namespace GalraNo.GaldaRel.UI
 					if ((selectedCell.Tag == null) || ((int)selectedCell.Tag == 0))
 					{
 						selectedCell.Style.BackColor = m_OperatingColor;
-						selectedCell.Tag = (int)1;
+						selectedCell.Tag = 1;
 					}
 					else
 					{
 						selectedCell.Style.BackColor = m_NotOperatingColor;
-						selectedCell.Tag = (int)0;
+						selectedCell.Tag = 0;
 					}
 					selectedCell.Selected = false;
 				}
