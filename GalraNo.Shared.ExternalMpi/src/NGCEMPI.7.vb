@@ -32,7 +32,7 @@ Partial Public Class NGCEMPI
 		Dim sErrorDescription As String
 		Dim sProcName As String = "PopResultsEMPI"
 
-		Dim lErrLineNumber As String
+		Dim sErrField As String
 
 
 		' Rereads the external MPI settings that the check below relies on whenever the current
@@ -57,7 +57,7 @@ Partial Public Class NGCEMPI
 						i += 1
 
 						If IsNothing(.Birthday) = False Then
-							lErrLineNumber = "Birthday"
+							sErrField = "Birthday"
 							masReturnDOB(i) = CStr(.Birthday)
 							' Only a string form of 8 to 10 characters is reformatted. For
 							' example, a date shown as 01/02/1990 becomes 19900102. A longer form,
@@ -70,7 +70,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.FirstName) = False Then
-							lErrLineNumber = "FirstName"
+							sErrField = "FirstName"
 							If IsDeleteString(.FirstName) Then
 								masReturnFirstName(i) = String.Empty
 							Else
@@ -79,7 +79,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.MiddleName) = False Then
-							lErrLineNumber = "MiddleName"
+							sErrField = "MiddleName"
 							If IsDeleteString(.MiddleName) Then
 								masReturnMiddleName(i) = String.Empty
 							Else
@@ -87,7 +87,7 @@ Partial Public Class NGCEMPI
 							End If
 						End If
 						If IsNothing(.LastName) = False Then
-							lErrLineNumber = "LastName"
+							sErrField = "LastName"
 							If IsDeleteString(.LastName) Then
 								masReturnLastName(i) = String.Empty
 							Else
@@ -95,7 +95,7 @@ Partial Public Class NGCEMPI
 							End If
 						End If
 						If IsNothing(.Sex) = False Then
-							lErrLineNumber = "Sex"
+							sErrField = "Sex"
 							If IsDeleteString(.Sex) Then
 								masReturnGender(i) = String.Empty
 							Else
@@ -103,7 +103,7 @@ Partial Public Class NGCEMPI
 							End If
 						End If
 						If IsNothing(.SSN) = False Then
-							lErrLineNumber = "SSN"
+							sErrField = "SSN"
 							If IsDeleteString(.SSN) Then
 								masReturnSSN(i) = String.Empty
 							Else
@@ -112,42 +112,42 @@ Partial Public Class NGCEMPI
 						End If
 						If IsNothing(.HomePhoneNumber) = False Then
 							If IsDeleteString(.HomePhoneNumber) Then
-								lErrLineNumber = "HomePhoneNumber"
+								sErrField = "HomePhoneNumber"
 								masReturnHomePhone(i) = String.Empty
 							Else
-								lErrLineNumber = "HomePhoneNumber1"
+								sErrField = "HomePhoneNumber1"
 								' The number is cut to 13 characters before its punctuation is
 								' stripped. For example, (555)123-4567 becomes 5551234567.
 								masReturnHomePhone(i) = Left(.HomePhoneNumber, 13)
-								lErrLineNumber = "HomePhoneNumber2"
+								sErrField = "HomePhoneNumber2"
 								masReturnHomePhone(i) = mcMisc.RemoveChar(masReturnHomePhone(i), "(")
-								lErrLineNumber = "HomePhoneNumber3"
+								sErrField = "HomePhoneNumber3"
 								masReturnHomePhone(i) = mcMisc.RemoveChar(masReturnHomePhone(i), ")")
-								lErrLineNumber = "HomePhoneNumber4"
+								sErrField = "HomePhoneNumber4"
 								masReturnHomePhone(i) = mcMisc.RemoveChar(masReturnHomePhone(i), "-")
 							End If
 						End If
 						If IsNothing(.WorkPhoneNumber) = False Then
-							lErrLineNumber = "WorkPhone"
+							sErrField = "WorkPhone"
 							If IsDeleteString(.WorkPhoneNumber) Then
 								masReturnWorkPhone(i) = String.Empty
 							Else
-								lErrLineNumber = "WorkPhone1"
+								sErrField = "WorkPhone1"
 								masReturnWorkPhone(i) = Left(.WorkPhoneNumber, 13)
-								lErrLineNumber = "WorkPhone2"
+								sErrField = "WorkPhone2"
 								masReturnWorkPhone(i) = mcMisc.RemoveChar(masReturnWorkPhone(i), "(")
-								lErrLineNumber = "WorkPhone3"
+								sErrField = "WorkPhone3"
 								masReturnWorkPhone(i) = mcMisc.RemoveChar(masReturnWorkPhone(i), ")")
-								lErrLineNumber = "WorkPhone4"
+								sErrField = "WorkPhone4"
 								masReturnWorkPhone(i) = mcMisc.RemoveChar(masReturnWorkPhone(i), "-")
 
-								lErrLineNumber = "WorkPhone5"
+								sErrField = "WorkPhone5"
 								' Anything past 13 characters is taken as the extension, and
 								' character 14 is skipped as a separator. For example,
 								' "(555)123-4567 12" has length 16, so Right takes 2 characters
 								' and gives 12.
 								If Len(.WorkPhoneNumber) > 13 Then
-									lErrLineNumber = "WorkPhone6"
+									sErrField = "WorkPhone6"
 									masReturnWorkPhoneExt(i) = Right(.WorkPhoneNumber, Len(.WorkPhoneNumber) - 14)
 
 								End If
@@ -156,7 +156,7 @@ Partial Public Class NGCEMPI
 						' This runs after the split above, so an explicit extension overwrites one
 						' cut from the work phone.
 						If IsNothing(.WorkPhoneExtension) = False Then
-							lErrLineNumber = "WorkPhoneExtension"
+							sErrField = "WorkPhoneExtension"
 							If IsDeleteString(.WorkPhoneExtension) Then
 								masReturnWorkPhoneExt(i) = String.Empty
 							Else
@@ -165,7 +165,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.HomePhoneComment) = False Then
-							lErrLineNumber = "HomePhoneComment"
+							sErrField = "HomePhoneComment"
 							If IsDeleteString(.HomePhoneComment) Then
 								masReturnHomePhoneComment(i) = String.Empty
 							Else
@@ -174,7 +174,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.WorkPhoneComment) = False Then
-							lErrLineNumber = "WorkPhoneComment"
+							sErrField = "WorkPhoneComment"
 							If IsDeleteString(.WorkPhoneComment) Then
 								masReturnWorkPhoneComment(i) = String.Empty
 							Else
@@ -183,7 +183,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.SecondHomePhoneNumber) = False Then
-							lErrLineNumber = "SecondHomePhoneNumber"
+							sErrField = "SecondHomePhoneNumber"
 							If IsDeleteString(.SecondHomePhoneNumber) Then
 								masReturnSecondHomePhone(i) = String.Empty
 							Else
@@ -194,7 +194,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.SecondHomePhoneComment) = False Then
-							lErrLineNumber = "SecondHomePhoneComment"
+							sErrField = "SecondHomePhoneComment"
 							If IsDeleteString(.SecondHomePhoneComment) Then
 								masReturnSecondHomePhoneComment(i) = String.Empty
 							Else
@@ -203,7 +203,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.MobilePhoneNumber) = False Then
-							lErrLineNumber = "MobilePhoneNumber"
+							sErrField = "MobilePhoneNumber"
 							If IsDeleteString(.MobilePhoneNumber) Then
 								masReturnMobilePhone(i) = String.Empty
 							Else
@@ -214,7 +214,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.MobilePhoneComment) = False Then
-							lErrLineNumber = "MobilePhoneComment"
+							sErrField = "MobilePhoneComment"
 							If IsDeleteString(.MobilePhoneComment) Then
 								masReturnMobilePhoneComment(i) = String.Empty
 							Else
@@ -223,7 +223,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.EmailAddress) = False Then
-							lErrLineNumber = "EmailAddres"
+							sErrField = "EmailAddres"
 							If IsDeleteString(.EmailAddress) Then
 								masReturnEmail(i) = String.Empty
 							Else
@@ -233,7 +233,7 @@ Partial Public Class NGCEMPI
 
 
 						If IsNothing(.Address) = False AndAlso IsNothing(.Address.AddressTypeCode) = False Then
-							lErrLineNumber = "AddressType"
+							sErrField = "AddressType"
 							If IsDeleteString(.Address.AddressTypeCode) Then
 								masReturnAddressType(i) = String.Empty
 							Else
@@ -246,7 +246,7 @@ Partial Public Class NGCEMPI
 
 						If IsNothing(.Address) = False Then
 							If IsNothing(.Address.Address1) = False Then
-								lErrLineNumber = "Address1"
+								sErrField = "Address1"
 								If IsDeleteString(.Address.Address1) Then
 									masReturnAddress1(i) = String.Empty
 								Else
@@ -254,7 +254,7 @@ Partial Public Class NGCEMPI
 								End If
 							End If
 							If IsNothing(.Address.Address2) = False Then
-								lErrLineNumber = "Address2"
+								sErrField = "Address2"
 								If IsDeleteString(.Address.Address2) Then
 									masReturnAddress2(i) = String.Empty
 								Else
@@ -262,7 +262,7 @@ Partial Public Class NGCEMPI
 								End If
 							End If
 							If IsNothing(.Address.City) = False Then
-								lErrLineNumber = "City"
+								sErrField = "City"
 								If IsDeleteString(.Address.City) Then
 									masReturnCity(i) = String.Empty
 								Else
@@ -270,7 +270,7 @@ Partial Public Class NGCEMPI
 								End If
 							End If
 							If IsNothing(.Address.State) = False Then
-								lErrLineNumber = "State"
+								sErrField = "State"
 								If IsDeleteString(.Address.State) Then
 									masReturnState(i) = String.Empty
 								Else
@@ -278,7 +278,7 @@ Partial Public Class NGCEMPI
 								End If
 							End If
 							If IsNothing(.Address.ZipCode) = False Then
-								lErrLineNumber = "ZipCode"
+								sErrField = "ZipCode"
 								If IsDeleteString(.Address.ZipCode) Then
 									masReturnZip(i) = String.Empty
 								Else
@@ -288,7 +288,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.NamePrefix) = False Then
-							lErrLineNumber = "NamePrefix"
+							sErrField = "NamePrefix"
 							If IsDeleteString(.NamePrefix) Then
 								masReturnPrefix(i) = String.Empty
 							Else
@@ -296,7 +296,7 @@ Partial Public Class NGCEMPI
 							End If
 						End If
 						If IsNothing(.NameSuffix) = False Then
-							lErrLineNumber = "NameSuffix"
+							sErrField = "NameSuffix"
 							If IsDeleteString(.NameSuffix) Then
 								masReturnSuffix(i) = String.Empty
 							Else
@@ -304,7 +304,7 @@ Partial Public Class NGCEMPI
 							End If
 						End If
 						If IsNothing(.MothersMaidenName) = False Then
-							lErrLineNumber = "MothersMaidentName"
+							sErrField = "MothersMaidentName"
 							If IsDeleteString(.MothersMaidenName) Then
 								masReturnMothersMaidenName(i) = String.Empty
 							Else
@@ -313,7 +313,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.ExternalId) = False Then
-							lErrLineNumber = "ExternalId"
+							sErrField = "ExternalId"
 							If IsDeleteString(.ExternalId) Then
 								masReturnExternalID(i) = String.Empty
 							Else
@@ -322,7 +322,7 @@ Partial Public Class NGCEMPI
 						End If
 
 						If IsNothing(.DeceasedFlag) = False Then
-							lErrLineNumber = "DeceasedFlag"
+							sErrField = "DeceasedFlag"
 							If IsDeleteString(.DeceasedFlag) Then
 								masReturnExpiredIndicator(i) = String.Empty
 							Else
@@ -333,7 +333,7 @@ Partial Public Class NGCEMPI
 						' Uses the same 8 to 10 character rule as the birth date, with the result
 						' in yyyyMMdd form.
 						If IsNothing(.DateOfDeath) = False Then
-							lErrLineNumber = "DateOfDeath"
+							sErrField = "DateOfDeath"
 							masReturnDateofDeath(i) = CStr(.DateOfDeath)
 							If Len(masReturnDateofDeath(i)) >= 8 And Len(masReturnDateofDeath(i)) <= 10 Then
 								masReturnDateofDeath(i) = Format(.DateOfDeath, "yyyyMMdd")
@@ -346,7 +346,7 @@ Partial Public Class NGCEMPI
 							' For strings, <> Nothing compares against "", so both a Nothing code
 							' and an empty code are skipped, and those slots stay Nothing.
 							If .MaritalStatus.Code <> Nothing Then
-								lErrLineNumber = "MaritalStatus"
+								sErrField = "MaritalStatus"
 								masReturnMaritalStatusID(i) = .MaritalStatus.Code
 								' The description slot is filled by ConvertMaritalStatus from the
 								' code. The same pattern repeats below for religion, race,
@@ -359,7 +359,7 @@ Partial Public Class NGCEMPI
 
 						If .Religion IsNot Nothing Then
 							If .Religion.Code <> Nothing Then
-								lErrLineNumber = "Religion"
+								sErrField = "Religion"
 								masReturnReligionID(i) = .Religion.Code
 								ConvertReligion(Nothing, masReturnReligion(i), masReturnReligionID(i), 0)
 							End If
@@ -378,7 +378,7 @@ Partial Public Class NGCEMPI
 								ReDim masReturnRaceID(i)(.Races.Count - 1)
 								For j = 0 To .Races.Count - 1
 									If .Races(j).Code <> Nothing Then
-										lErrLineNumber = "Race"
+										sErrField = "Race"
 										masReturnRaceID(i)(j) = .Races(j).Code
 										ConvertRace(Nothing, masReturnRace(i)(j), masReturnRaceID(i)(j), 0)
 									End If
@@ -400,7 +400,7 @@ Partial Public Class NGCEMPI
 
 						If .Ethnicity IsNot Nothing Then
 							If .Ethnicity.Code <> Nothing Then
-								lErrLineNumber = "Ethnicity"
+								sErrField = "Ethnicity"
 								masReturnEthnicityID(i) = .Ethnicity.Code
 								ConvertEthnicity(Nothing, masReturnEthnicity(i), masReturnEthnicityID(i), 0)
 							End If
@@ -410,7 +410,7 @@ Partial Public Class NGCEMPI
 
 						If .Church IsNot Nothing Then
 							If .Church.Code <> Nothing Then
-								lErrLineNumber = "Church"
+								sErrField = "Church"
 								masReturnChurchID(i) = .Church.Code
 								ConvertChurch(Nothing, masReturnChurch(i), masReturnChurchID(i), 0)
 							End If
@@ -420,7 +420,7 @@ Partial Public Class NGCEMPI
 
 						If .Language IsNot Nothing Then
 							If .Language.Code <> Nothing Then
-								lErrLineNumber = "Language"
+								sErrField = "Language"
 								masReturnLanguageID(i) = .Language.Code
 								ConvertLanguage(Nothing, masReturnLanguage(i), masReturnLanguageID(i), 0)
 							End If
@@ -446,15 +446,15 @@ Partial Public Class NGCEMPI
 ExitHere:
 		Exit Sub
 
-' lErrLineNumber holds the tag of the last field started, so the log shows which field failed and
+' sErrField holds the tag of the last field started, so the log shows which field failed and
 ' i shows which patient.
 ErrorHandler:
 		lErrorNumber = Err.Number
 		sErrorDescription = Err.Description
-		mcMisc.MMErrorMsg(Err, TypeName(Me), "PopResultsMeditech " & lErrLineNumber)
+		mcMisc.MMErrorMsg(Err, TypeName(Me), "PopResultsMeditech " & sErrField)
 
-		LogEvent(TypeName(Me), "PopResultsMeditech", "Error in PopResultsMeditech: " & lErrLineNumber & " " & lErrorNumber & " - " & sErrorDescription)
-		LogEvent(TypeName(Me), "PopResultsMeditech", "On error, count = " & i & " " & lErrLineNumber)
+		LogEvent(TypeName(Me), "PopResultsMeditech", "Error in PopResultsMeditech: " & sErrField & " " & lErrorNumber & " - " & sErrorDescription)
+		LogEvent(TypeName(Me), "PopResultsMeditech", "On error, count = " & i & " " & sErrField)
 		GoTo ExitHere
 	End Sub
 
