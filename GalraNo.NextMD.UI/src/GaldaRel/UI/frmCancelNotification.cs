@@ -381,7 +381,7 @@ namespace GalraNo.GaldaRel.UI
         private void ObjectToFormPatientInfo(GaldaRelAppointmentRequest request, GaldaRelPatient patient)
         {
             // Name shown as "Last, First", e.g. "Smith, Ann".
-            m_lblPatientName.Text = string.Format("{0}, {1}", (string)request.PatientLastName, (string)request.PatientFirstName);
+            m_lblPatientName.Text = string.Format("{0}, {1}", request.PatientLastName, request.PatientFirstName);
 
             if (request.PatientHomePhone != null)
                 m_lblHomePhone.Text = WinFormsUtility.FormatPhoneNumber(request.PatientHomePhone);
@@ -1171,7 +1171,7 @@ namespace GalraNo.GaldaRel.UI
                 ffi.Icon = Icon;
                 // The item description is built from the patient's name, or from the name on the
                 // request when no patient is matched.
-                ffi.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, m_Data.Patient != null ? m_Data.Patient.BuildNameString() : string.Format("{0}, {1}", (string)m_Data.Request.PatientLastName, (string)m_Data.Request.PatientFirstName));
+                ffi.ItemDescription = string.Format(m_sAppointmentRequestFrom.Value, m_Data.Patient != null ? m_Data.Patient.BuildNameString() : string.Format("{0}, {1}", m_Data.Request.PatientLastName, m_Data.Request.PatientFirstName));
                 ffi.ItemId = m_Data.Request.Id;
                 ffi.Thread = m_Data.Request.Notes;
 
