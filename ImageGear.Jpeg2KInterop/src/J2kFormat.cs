@@ -86,8 +86,7 @@ namespace ImageGear.Jpeg2KInterop
 		public override int GetPageCount(EndianStream IOStream, FormatOptions FrmtOptions)
 		{
 			// This format always reports a single page without reading the stream.
-			int PageCount = 1;
-			return PageCount;
+			return 1;
 		}
 
 		public override FormatInfoBase DecodeHeader(EndianStream IOStream, int PageNum, bool ReadMetaData, FormatOptions FrmtOptions)
