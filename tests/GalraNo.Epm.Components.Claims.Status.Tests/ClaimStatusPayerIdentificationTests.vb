@@ -27,7 +27,7 @@ Public Class ClaimStatusPayerIdentificationTests
 
     Public Sub New()
         EpmDatabase.Ready()
-        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.VB7.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.Claims.Status.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
         Clean()
         m_Misc.ErrorLogfile = IO.Path.Combine(IO.Path.GetTempPath(), "claimstatus-tests.log")
         m_Misc.EnterpriseID = "92530"

@@ -39,7 +39,7 @@ Public Class ClaimStatusTests
 
     Public Sub New()
         EpmDatabase.Ready()
-        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.VB7.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.Claims.Status.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
         Clean()
         For Each code As String() In {New String() {"claim_status_cat_code", "A2", "T227 Acknowledged"}, New String() {"claim_status_code", "20", "T227 Accepted for processing"},
                                       New String() {"elig_ref_ps_id_qual", "HC", "T227 HCPCS"}}
