@@ -1,7 +1,7 @@
 Imports GalraNo.Shared.ProviderLookup
 
 ' The provider lookup's (120) checks of what the user typed, before it searches (its search on the database is
-' tests/GalraNo.Epm.Components.Tests.VB13/ProviderLookupTests.vb).
+' tests/GalraNo.Shared.PersonLookup.Tests/ProviderLookupTests.vb).
 Public Class ProviderLookupTests
 
     Private Shared Function NewLookup() As ProviderLookupForm

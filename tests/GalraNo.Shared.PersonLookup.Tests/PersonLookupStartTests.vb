@@ -20,7 +20,7 @@ Public Class PersonLookupStartTests
 
     ''' <summary>The user's rows in the local database: removed, then written again unless <paramref name="remove"/>.</summary>
     Private Shared Sub User(ByVal remove As Boolean)
-        Using db As New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.VB13.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        Using db As New DatabaseClient(New InstanceMgr("GalraNo.Shared.PersonLookup.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
             Exec(db, "DELETE FROM user_group_xref WHERE user_id = @p0", UserId)
             Exec(db, "DELETE FROM user_mstr WHERE user_id = @p0", UserId)
             Exec(db, "DELETE FROM security_groups WHERE group_id = @p0", UserId)

@@ -15,7 +15,7 @@ Public Class ProviderLookupTests
 
     Public Sub New()
         EpmDatabase.Ready()
-        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Epm.Components.VB13.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
+        m_Local = New DatabaseClient(New InstanceMgr("GalraNo.Shared.PersonLookup.Tests"), "Interface58UD2", EpmDatabase.User, EpmDatabase.Password)
         Clean()
         m_Local.ExecuteNonQuery("INSERT INTO provider_mstr (provider_id, first_name, last_name, middle_name, description, delete_ind, national_provider_id, address_line_1, address_line_2, city, state, zip) " &
                                 "VALUES (@id, 'Ann', 'Zzlookup', 'Q', 'Zzlookup, Ann MD', 'N', '1234567893', '1 Main St', '', 'Springfield', 'IL', '62701')", New SmartParam("@id", ProviderId))
