@@ -22,7 +22,7 @@ Public Class CmnTests
     Public Sub New()
         SyncLock s_Lock
             If InstanceMgr.ProcessInstance Is Nothing Then
-                InstanceMgr.InitializeProcessInstance(New InstanceMgr("GalraNo.Epm.Components.VB18.Tests"))
+                InstanceMgr.InitializeProcessInstance(New InstanceMgr("GalraNo.Shared.CMN.Tests"))
             End If
         End SyncLock
         Using db As New DatabaseClient(InstanceMgr.ProcessInstance, Dsn, DbUser, DbPassword)
