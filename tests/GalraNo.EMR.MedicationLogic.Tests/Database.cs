@@ -2,7 +2,7 @@ using System;
 using GalraNo.Core;
 using GalraNo.Data;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>
     /// The local database (db/setup.sh: DSN Interface58UD2) as the process instance, with practice 0195: user 1951
@@ -56,7 +56,7 @@ namespace GalraNo.EMR.BusinessLogic2.Tests
             {
                 if (s_Ready)
                     return;
-                var instance = new InstanceMgr("GalraNo.EMR.BusinessLogic2.Tests");
+                var instance = new InstanceMgr("GalraNo.EMR.MedicationLogic.Tests");
                 InstanceMgr.InitializeProcessInstance(instance);
                 using (var db = new DatabaseClient(instance, "Interface58UD2", "testuser", "<password>"))
                 {

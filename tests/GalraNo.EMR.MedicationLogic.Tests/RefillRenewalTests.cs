@@ -3,7 +3,7 @@ using GalraNo.Data;
 using GalraNo.EMR.Dialogs.ERx;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>
     /// A pharmacy's request matched to the patient and the drug, added to the patient's medications by 201's renewal

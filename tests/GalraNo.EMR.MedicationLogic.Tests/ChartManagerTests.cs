@@ -6,7 +6,7 @@ using GalraNo.EMR.Cache;
 using GalraNo.EMR.Data.Diagnosis;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>The allergy and diagnosis managers as the chart screens call them.</summary>
     public class ChartManagerTests

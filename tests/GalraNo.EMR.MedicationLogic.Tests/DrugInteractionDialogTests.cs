@@ -9,7 +9,7 @@ using GalraNo.EMR.Dialogs.DrugInteraction.Presenter;
 using GalraNo.EMR.Dialogs.DrugInteraction.View;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>The drug interaction review dialog (part 049) and its presenter, as the EHR screens open them (run under xvfb-run).</summary>
     public class DrugInteractionDialogTests

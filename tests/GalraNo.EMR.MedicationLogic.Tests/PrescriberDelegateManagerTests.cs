@@ -5,7 +5,7 @@ using GalraNo.EMR.BusinessLogic.Medication;
 using GalraNo.EMR.Data.Medication;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>PrescriberDelegateManager.ValidateDelegate as the send and print screens call it before sending.</summary>
     public class PrescriberDelegateManagerTests

@@ -3,7 +3,7 @@ using GalraNo.Data;
 using GalraNo.EMR.Dialogs.Popups;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>
     /// Whether 201's renewal screen may e-prescribe (MedicationRenewalDbHelper.ErxEnabled): the site is set up for

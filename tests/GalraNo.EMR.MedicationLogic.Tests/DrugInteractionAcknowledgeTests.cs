@@ -6,7 +6,7 @@ using GalraNo.EMR.Dialogs.DrugInteraction.Model;
 using GalraNo.EMR.Dialogs.DrugInteraction.View;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>The acknowledging drug interaction dialog (part 049): a listed warning is acknowledged before Done (run under xvfb-run).</summary>
     public class DrugInteractionAcknowledgeTests

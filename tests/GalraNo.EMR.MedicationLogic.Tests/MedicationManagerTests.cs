@@ -7,7 +7,7 @@ using GalraNo.EMR.Data;
 using GalraNo.EMR.Data.Medication;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>MedicationManager as the medication web service (the "external interface") and the medication screens call it.</summary>
     public class MedicationManagerTests

@@ -10,7 +10,7 @@ using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Data.Medication.DrugInteraction;
 using Xunit;
 
-namespace GalraNo.EMR.BusinessLogic2.Tests
+namespace GalraNo.EMR.MedicationLogic.Tests
 {
     /// <summary>The drug interaction check of two drugs, as the medication web service runs it before prescribing.</summary>
     public class DrugInteractionManagerTests
