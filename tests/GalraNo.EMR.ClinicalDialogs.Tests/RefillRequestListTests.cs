@@ -6,7 +6,7 @@ using GalraNo.EMR.Dialogs.ERx;
 using GalraNo.EMR.Dialogs.Tests;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The unmatched refill requests dialog as the EHR opens it for the practice (all providers, as the practice's

@@ -7,7 +7,7 @@ using GalraNo.EMR.Data.Medication.Preference;
 using GalraNo.EMR.Dialogs.Popups;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The drug interaction dialog (DrugInteractionForm) opened to review a medication whose interactions were

@@ -7,7 +7,7 @@ using GalraNo.EMR.Dialogs;
 using GalraNo.EMR.Dialogs.Tests;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The document security form and the drug-allergy picker as the EHR opens them through their COM classes: each
@@ -24,7 +24,7 @@ namespace GalraNo.EMR.Screens2.Tests
         [Fact]
         public void TheSecurityFormListsTheFolderFilesAndTheDocumentsOfTheSecurityLevel()
         {
-            string folder = Path.Combine(Path.GetTempPath(), "GalraNo.EMR.Screens2.Tests.Documents");
+            string folder = Path.Combine(Path.GetTempPath(), "GalraNo.EMR.ClinicalDialogs.Tests.Documents");
             Directory.CreateDirectory(folder);
             File.WriteAllText(Path.Combine(folder, "Referral letter.ngn"), "document");
             Database.Execute("DELETE FROM security_items WHERE id_1 = 1 AND id_2 = 17 AND id_3 = 92011");

@@ -6,7 +6,7 @@ using GalraNo.EMR.Data.Medication;
 using GalraNo.EMR.Dialogs.Medications.Service;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>Medication maintenance: a problem's (ICD-9 code's) medication list saved and read back (TypedMedListHelper).</summary>
     public class MedicationListTests

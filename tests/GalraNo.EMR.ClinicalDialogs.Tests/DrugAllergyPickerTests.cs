@@ -6,7 +6,7 @@ using GalraNo.EMR.Dialogs;
 using GalraNo.EMR.Dialogs.Tests;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The drug-allergy picker as the EHR opens it (DrugAllergy.LoadDialog, its COM entry): the typed text is searched

@@ -6,7 +6,7 @@ using GalraNo.EMR.Dialogs.ICDMapping;
 using GalraNo.EMR.Dialogs.ProcedureChargeMapping;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// An ICD-9 code whose ICD-10 scenarios are numbered 1 and 3 (icd_mapping_scenario): both scenarios are listed with

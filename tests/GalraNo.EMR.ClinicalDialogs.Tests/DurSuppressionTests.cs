@@ -7,7 +7,7 @@ using GalraNo.EMR.Dialogs.ManageUserDUR.UserDURDataService;
 using GalraNo.EMR.Dialogs.SuppressDUR;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// DUR suppression: the practice's suppressed findings by DUR type (SuppressDURService), and the user's suppressed

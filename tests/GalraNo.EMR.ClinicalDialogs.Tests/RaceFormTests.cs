@@ -7,7 +7,7 @@ using GalraNo.EMR.Dialogs.Popups;
 using GalraNo.EMR.Dialogs.Tests;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The patient's race form: a race added and kept with OK is saved as the patient's first race, and the change is

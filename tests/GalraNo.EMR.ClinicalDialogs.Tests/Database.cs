@@ -3,7 +3,7 @@ using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.EMR.Cache;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The local database (db/setup.sh: DSN Interface58UD2) as the process instance, and the session (CurrentEnv) of
@@ -35,7 +35,7 @@ namespace GalraNo.EMR.Screens2.Tests
             {
                 if (!s_Ready)
                 {
-                    var instance = new InstanceMgr("GalraNo.EMR.Screens2.Tests");
+                    var instance = new InstanceMgr("GalraNo.EMR.ClinicalDialogs.Tests");
                     InstanceMgr.InitializeProcessInstance(instance);
                     using (var db = new DatabaseClient(instance, "Interface58UD2", "testuser", "<password>"))
                     {

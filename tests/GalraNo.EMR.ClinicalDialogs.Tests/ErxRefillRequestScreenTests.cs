@@ -5,7 +5,7 @@ using GalraNo.Data;
 using GalraNo.EMR.Dialogs.Tests;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The e-prescribing unmatched refill requests screen (GalraNo.Erx.SureScripts.frmUnmatchRxRequests) lists the

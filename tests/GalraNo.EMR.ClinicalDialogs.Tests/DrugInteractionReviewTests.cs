@@ -6,7 +6,7 @@ using GalraNo.EMR.Data.Medication.DrugInteraction;
 using GalraNo.EMR.Dialogs.Popups;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>
     /// The review of a drug about to be given (DrugIneractionImpl.ReviewVaccineInteraction, the immunization editor's

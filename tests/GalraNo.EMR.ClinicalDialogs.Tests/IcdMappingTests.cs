@@ -5,7 +5,7 @@ using GalraNo.EMR.Dialogs.ICDMapping;
 using GalraNo.EMR.Dialogs.ProcedureChargeMapping;
 using Xunit;
 
-namespace GalraNo.EMR.Screens2.Tests
+namespace GalraNo.EMR.ClinicalDialogs.Tests
 {
     /// <summary>ICD mapping: the ICD-10 scenarios of an ICD-9 code as the mapping screen lists them (ScenariosControl), one row a scenario.</summary>
     public class IcdMappingTests
