@@ -14,7 +14,7 @@ using GalraNo.Hie.Xds.Core.BusinessLayer;
 using GalraNo.Hie.Xds.Core.ServiceLayer;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     /// <summary>An XDS.b registry on this machine (the exchange's): answers stored queries with its documents through 067's mappers.</summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Single)]

@@ -9,7 +9,7 @@ using GalraNo.Core.Cryptography;
 using GalraNo.Hie.Gateway.Service;
 using GalraNo.Hie.Gateway.Contracts;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     /// <summary>
     /// The gateway as its service host (209) serves it: the Windows service's start opens the gateway's services at the

@@ -10,7 +10,7 @@ using GalraNo.Hie.Gateway.Contracts.AuditService.DataContracts;
 using GalraNo.Hie.Gateway.Contracts.AuditService.ServiceContracts;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     [Collection("Gateway")]
     public class AtnaAuditTests
@@ -27,7 +27,7 @@ namespace GalraNo.Hie.Gateway2.Tests
                 AtnaMessageResponse response = factory.CreateChannel().AuditApplicationStart(new AuditApplicationRequest
                 {
                     Success = true,
-                    ProcessName = "GalraNo.Hie.Gateway2.Tests",
+                    ProcessName = "GalraNo.Hie.Gateway.Host.Tests",
                     UserContext = Gateway.UserContext()
                 });
 
@@ -35,7 +35,7 @@ namespace GalraNo.Hie.Gateway2.Tests
                 Assert.True(received.Wait(TimeSpan.FromSeconds(10)), "no audit message came to the UDP port");
                 string message = Encoding.UTF8.GetString(received.Result.Buffer);
                 Assert.Contains("<AuditMessage", message);
-                Assert.Contains("GalraNo.Hie.Gateway2.Tests", message);
+                Assert.Contains("GalraNo.Hie.Gateway.Host.Tests", message);
             }
             finally
             {

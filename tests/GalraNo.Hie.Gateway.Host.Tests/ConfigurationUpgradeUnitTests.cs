@@ -9,7 +9,7 @@ using GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v56;
 using GalraNo.Hie.Gateway.Configuration.UpgradeUnits.v57;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     /// <summary>
     /// The gateway's configuration upgrade units, each run on a configuration document as the upgrade hands it over.

@@ -16,7 +16,7 @@ using GalraNo.Hie.Gateway.Contracts.PatientServices.ServiceContracts;
 using GalraNo.Hie.Gateway.PatientServices;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     [Collection("Gateway")]
     public class PatientDemographicsQueryTests

@@ -2,7 +2,7 @@ using GalraNo.Hie.Gateway.XdsClientServices.Mappers;
 using GalraNo.Hie.Xds.Core.BusinessLayer;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     public class XdsPatientMappingTests
     {

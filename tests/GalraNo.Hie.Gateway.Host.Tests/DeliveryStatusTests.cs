@@ -8,7 +8,7 @@ using GalraNo.Hie.Gateway.GalraNoServices.BL;
 using GalraNo.Hie.Gateway.GalraNoServices.Dao;
 using Xunit;
 
-namespace GalraNo.Hie.Gateway2.Tests
+namespace GalraNo.Hie.Gateway.Host.Tests
 {
     public class DeliveryStatusTests
     {
