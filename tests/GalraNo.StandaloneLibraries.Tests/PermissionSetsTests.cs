@@ -1,7 +1,7 @@
 using GalraNo.Shared.PermissionSets;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class PermissionSetsTests
     {

@@ -1,7 +1,7 @@
 using GalraNo.Shared.PermissionSets;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     /// <summary>Overrides for a template block beyond the blocks that a permission set holds so far.</summary>
     public class PermissionSetTemplateOverrideTests

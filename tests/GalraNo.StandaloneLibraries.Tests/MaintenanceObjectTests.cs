@@ -3,7 +3,7 @@ using System.Runtime.Serialization.Formatters.Binary;
 using GalraNo.RT.MaintenanceObject;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class MaintenanceObjectTests
     {

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using GalraNo.Shared.MemClean;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class MemCleanTests
     {

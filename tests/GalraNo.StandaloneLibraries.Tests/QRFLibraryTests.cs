@@ -2,7 +2,7 @@ using System;
 using QRFLibrary;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class QRFLibraryTests
     {

@@ -1,7 +1,7 @@
 using GalraNo.Shared.Concurrency.common;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class ConcurrencyCommonTests
     {

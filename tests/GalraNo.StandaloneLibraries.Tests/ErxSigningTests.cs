@@ -4,7 +4,7 @@ using System.Text;
 using GalraNo.Erx.Signing;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class ErxSigningTests
     {

@@ -4,7 +4,7 @@ using GalraNo.Interfaces.MRI.Contracts.Channels;
 using GalraNo.Interfaces.MRI.Helpers;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class InterfacesMRITests
     {

@@ -3,7 +3,7 @@ using System.IO;
 using System.Reflection;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     public class InteropAndProgramTests
     {

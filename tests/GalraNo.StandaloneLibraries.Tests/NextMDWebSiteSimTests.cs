@@ -5,7 +5,7 @@ using System.ServiceModel.Channels;
 using GalraNo.NextMD.API.WebSiteSim;
 using Xunit;
 
-namespace GalraNo.Layer0.Tests
+namespace GalraNo.StandaloneLibraries.Tests
 {
     [ServiceContract]
     public interface ISessionEcho
