@@ -6,7 +6,7 @@ using GalraNo.Data;
 using GalraNo.GaldaRel.QueueProcessorService;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins4.Tests
+namespace GalraNo.PatientPortal.Plugins.JALNOTIA.Tests
 {
     // 228's JALNOTIA queue processors as the queue-processor service (153) runs them: the plug-in assembly
     // named in QueueProcessor.Plugins.txt beside the program, the data source of its configuration file
@@ -61,7 +61,7 @@ namespace GalraNo.PatientPortal.Plugins4.Tests
 
         private static DatabaseClient Db()
         {
-            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins4.Tests"), Dsn, User, Password);
+            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins.JALNOTIA.Tests"), Dsn, User, Password);
         }
 
         private static void Exec(string sql, params SmartParam[] parms)

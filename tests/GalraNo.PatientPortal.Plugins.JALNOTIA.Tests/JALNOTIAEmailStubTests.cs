@@ -6,7 +6,7 @@ using GalraNo.Data;
 using GalraNo.GaldaRel.QueueProcessorService;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins4.Tests
+namespace GalraNo.PatientPortal.Plugins.JALNOTIA.Tests
 {
     // 228's JALNOTIA e-mail stub as the queue-processor service (153) polls it (its settings in configuration_options
     // for this machine): an appointment of an evaluation request that was cancelled today is exported as an e-mail stub
@@ -57,7 +57,7 @@ namespace GalraNo.PatientPortal.Plugins4.Tests
 
         private static void Exec(string sql, params SmartParam[] parms)
         {
-            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins4.Tests"), Dsn, "testuser", "<password>"))
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins.JALNOTIA.Tests"), Dsn, "testuser", "<password>"))
                 db.ExecuteNonQuery(sql, parms);
         }
 
