@@ -9,7 +9,7 @@ using GalraNo.GaldaRel.Messages;
 using GalraNo.NextMD.Data;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins6.Tests
+namespace GalraNo.PatientPortal.Plugins.Server.Tests
 {
     // 210's person document transmit queue as the queue-processor service polls it: its settings for this
     // machine in configuration_options (enabled, a queue limit above the backlog, so no support mail), the patients'
@@ -38,7 +38,7 @@ namespace GalraNo.PatientPortal.Plugins6.Tests
 
         private static DatabaseClient Db()
         {
-            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins6.Tests"), Dsn, User, Password);
+            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins.Server.Tests"), Dsn, User, Password);
         }
 
         private static void Exec(string sql, params SmartParam[] parms)

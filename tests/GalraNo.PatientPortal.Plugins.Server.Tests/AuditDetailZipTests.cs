@@ -8,7 +8,7 @@ using GalraNo.NextMD.Data;
 using GalraNo.NextMD.Plugins;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins6.Tests
+namespace GalraNo.PatientPortal.Plugins.Server.Tests
 {
     // 210's audit detail processor: the practice zips it writes into a dated folder under its directory path, and the
     // retention pass over that directory. The settings are the defaults (no rows for this instance), with the directory
