@@ -10,7 +10,7 @@ using GalraNo.GaldaRel.Data;
 using GalraNo.NextMD.Plugins;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins7.Tests
+namespace GalraNo.PatientPortal.Plugins.Sync.Tests
 {
     // 140's comm-service update check as the service polls it: the update site of NextMDAutoUpgrade.dat beside
     // the program (here an HTTP server on 127.0.0.1 giving folder listings as a web server does), a newer
@@ -54,7 +54,7 @@ namespace GalraNo.PatientPortal.Plugins7.Tests
 
         private static void Exec(string sql, params SmartParam[] parms)
         {
-            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins7.Tests"), Dsn, User, Password))
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins.Sync.Tests"), Dsn, User, Password))
                 db.ExecuteNonQuery(sql, parms);
         }
 

@@ -10,7 +10,7 @@ using GalraNo.NextMD.Plugins;
 using GalraNo.Research.Foothold.Contracts;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Plugins7.Tests
+namespace GalraNo.PatientPortal.Plugins.Sync.Tests
 {
     // 140's queue processors as the queue-processor service runs them: each built on the local database of
     // db/setup.sh (DSN Interface58UD2; tables of db/300_portal_plugins.sql), its settings for this machine in
@@ -42,7 +42,7 @@ namespace GalraNo.PatientPortal.Plugins7.Tests
 
         private static DatabaseClient Db()
         {
-            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins7.Tests"), Dsn, User, Password);
+            return new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Plugins.Sync.Tests"), Dsn, User, Password);
         }
 
         private static void Exec(string sql, params SmartParam[] parms)
