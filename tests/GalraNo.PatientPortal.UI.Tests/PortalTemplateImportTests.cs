@@ -10,7 +10,7 @@ using GalraNo.GaldaRel.Templates;
 using GalraNo.NextMD.Data;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // 011's patient template import, opened through the COM class for a stored assignment,
     // lists the forms of the assignment's set that the patient answered, as they were stored.

@@ -4,7 +4,7 @@ using GalraNo.GaldaRel.Guardian;
 using GalraNo.GaldaRel.Practice;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // The patient's portal enrollment panel (011's ocxNextMDEnrollment).
     public class EnrollmentControlTests

@@ -13,7 +13,7 @@ using Xunit;
 // Windows of different test classes must not be open at once: Mono's WinForms keeps one display connection.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     /// <summary>
     /// The EHR host as the portal screens see it: it creates the COM class (ProgId "GalraNo.NextMD") through its
@@ -58,7 +58,7 @@ namespace GalraNo.PatientPortal.Screens2.Tests
             {
                 if (!s_InstanceReady)
                 {
-                    GalraNo.Core.InstanceMgr instance = new GalraNo.Core.InstanceMgr("GalraNo.PatientPortal.Screens2.Tests");
+                    GalraNo.Core.InstanceMgr instance = new GalraNo.Core.InstanceMgr("GalraNo.PatientPortal.UI.Tests");
                     GalraNo.Core.InstanceMgr.InitializeProcessInstance(instance);
                     new DatabaseClient(instance, Dsn, DbUser, DbPassword).Dispose();
                     s_InstanceReady = true;

@@ -7,7 +7,7 @@ using GalraNo.NextMD;
 using GalraNo.NextMD.Data;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // 011's practice screen model (PracticesDataModel) on a practice with no payment setup and no default
     // responses yet: Fetch gives it the setup of "no payment provider" (the provider of the empty Guid), and what the

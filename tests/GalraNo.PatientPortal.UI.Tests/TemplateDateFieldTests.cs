@@ -4,7 +4,7 @@ using GalraNo.NextMD.Templates;
 using System.Windows.Forms;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // The date field of an online form template (011's NextMDTemplateUIControlDate).
     public class TemplateDateFieldTests

@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using GalraNo.NextMD.UI;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // The date columns of the patient template import list (011's frmImportTemplate sorter).
     public class TemplateImportSortTests

@@ -9,7 +9,7 @@ using GalraNo.NextMD;
 using GalraNo.NextMD.Data;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // 011's screen models and helpers on plain input: a stored portal setting, a routing setup's new online identity,
     // and the patient's latest reply to an appointment request.

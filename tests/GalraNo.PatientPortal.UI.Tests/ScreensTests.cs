@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 using GalraNo.NextMD;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // One screen of each job of the portal screens (011), opened through the COM class as the EHR host opens it.
     public class ScreensTests : IDisposable

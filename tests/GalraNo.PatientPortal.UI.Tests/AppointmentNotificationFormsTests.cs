@@ -7,7 +7,7 @@ using GalraNo.GaldaRel.Interop;
 using GalraNo.NextMD;
 using Xunit;
 
-namespace GalraNo.PatientPortal.Screens2.Tests
+namespace GalraNo.PatientPortal.UI.Tests
 {
     // 011's appointment notification setup and cancelled-appointment notice, created as the portal services create
     // them (their context after the host's sign-in) and used as a user uses them.
