@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats2.Tests
+namespace ImageGear.Jpeg2K.Tests
 {
     // The JPEG 2000 formats (part 034) read and write through the native JPEG 2000 library
     // (igjpeg2k17nu.dll, a Windows DLL): a load and a save reach it through the core's format list
