@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's IFF codec: an Amiga interleaved bitmap is read into a page and the page saved as IFF again.
     public class IffTests

@@ -3,7 +3,7 @@ using System.Reflection;
 using ImageGear.Core;
 using ImageGear.Formats;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // Pages are made through the core's licence check, which refuses here (no key). The tests begin
     // behind it: a page is made from the core's array DIB and its page constructor by reflection,

@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's IFF codec: an 8-plane hold-and-modify (HAM8) image.
     public class IffHamTests

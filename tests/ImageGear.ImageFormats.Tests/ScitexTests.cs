@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's Scitex CT codec: a continuous-tone CMYK image is read into a page and saved as Scitex again.
     public class ScitexTests

@@ -3,7 +3,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's BTR codec: a page is written as its 128-byte header and CCITT Group 3 data (coded by part
     // 187's encoder, one- or two-dimensional by the compression) and read back by the same codec.

@@ -6,7 +6,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's PSD codec: a Photoshop document with one layer is read (its layer record, the layer's
     // pixels and the composite image), and a page is saved as PSD and read back.

@@ -4,7 +4,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's DCX codec (MagicCodec): a table of page offsets after the magic number, each page a PCX image.
     public class DcxTests

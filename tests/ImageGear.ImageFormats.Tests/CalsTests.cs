@@ -6,7 +6,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's CALS codec: the header records give the page; the Group 4 pixels are decoded by part 187's
     // CCITT decoder.

@@ -3,7 +3,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's TGA format: a 32-bit image whose rows are stored from the right.
     public class TgaRightToLeftTests

@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's XPM codec: an X PixMap is read into an indexed page and the page saved as XPM again.
     public class XpmTests

@@ -4,7 +4,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's Sun raster codec: a RAS image is read into a page and the page saved as RAS again.
     public class SunRasterTests

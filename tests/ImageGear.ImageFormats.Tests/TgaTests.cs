@@ -5,7 +5,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's TGA format: a Truevision image is read into a page and the page saved as TGA again.
     public class TgaTests

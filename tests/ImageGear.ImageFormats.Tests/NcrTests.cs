@@ -3,7 +3,7 @@ using ImageGear.Core;
 using ImageGear.Formats;
 using Xunit;
 
-namespace ImageGear.Formats3.Tests
+namespace ImageGear.ImageFormats.Tests
 {
     // 023's NCR codec: a page is written as its header and CCITT Group 4 data (coded by part 187's
     // encoder) and read back by the same codec.
