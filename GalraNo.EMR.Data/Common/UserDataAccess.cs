@@ -41,8 +41,7 @@ namespace GalraNo.EMR.Data.Common
         public string GetUserLoginName(int userId)
         {
             UserData user;
-            string login = Load(userId, out user);
-            return login;
+            return Load(userId, out user);
         }
 
         /// <summary>"First M. Last", or an empty string for an unknown user.</summary>
