@@ -7,13 +7,13 @@ using GalraNo.Hie.Audit;
 using GalraNo.Interfaces.Common;
 using Xunit;
 
-namespace GalraNo.Hie.GatewayService.Tests
+namespace GalraNo.Hie.Audit.Tests
 {
     // Runs against the local database that db/setup.sh makes: DSN Interface58UD2, table audit_event.
     public class AdvancedAuditTests : IDisposable
     {
         private const string ConnectionString = "DSN=Interface58UD2;UID=testuser;PWD=<password>";
-        private readonly DatabaseClient db = new DatabaseClient(new InstanceMgr("GalraNo.Hie.GatewayService.Tests"), DatabaseDriver.Odbc, ConnectionString);
+        private readonly DatabaseClient db = new DatabaseClient(new InstanceMgr("GalraNo.Hie.Audit.Tests"), DatabaseDriver.Odbc, ConnectionString);
         private readonly Guid personId = Guid.NewGuid();
 
         public void Dispose()

@@ -5,7 +5,7 @@ using GalraNo.Hie.Audit;
 using GalraNo.Shared.UserSecurity;
 using Xunit;
 
-namespace GalraNo.Hie.GatewayService.Tests
+namespace GalraNo.Hie.Audit.Tests
 {
     // Who may switch the advanced audit off: a user of the practice whose group holds operation 770 (and the module
     // above it). Rows in the local database as the sign-on (part 110) reads them: users, groups, gperms, security_items.
@@ -23,7 +23,7 @@ namespace GalraNo.Hie.GatewayService.Tests
         {
             if (InstanceMgr.ProcessInstance == null)
             {
-                InstanceMgr.InitializeProcessInstance(new InstanceMgr("GalraNo.Hie.GatewayService.Tests"));
+                InstanceMgr.InitializeProcessInstance(new InstanceMgr("GalraNo.Hie.Audit.Tests"));
             }
             UserSecurityDBClient.DbDsn = Dsn;
             UserSecurityDBClient.DbUser = DbUser;
