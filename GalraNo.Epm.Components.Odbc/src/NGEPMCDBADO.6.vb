@@ -161,8 +161,7 @@ Partial Public Class NGEPMCDBADO
     End Function
 
     Public Function DBFormat(ByVal sItem As String, ByVal iType As TransTypeFormat, ByVal bSwitch As Boolean) As String Implements INGEPMCDB.DBFormat
-        Dim sTemp As String = FormatBase(sItem, iType, bSwitch)
-        Return sTemp
+        Return FormatBase(sItem, iType, bSwitch)
     End Function
 
     Public Function DBGetCodeFileDesc(ByVal sCodeListFile As String, _

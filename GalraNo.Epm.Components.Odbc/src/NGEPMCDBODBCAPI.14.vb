@@ -277,8 +277,7 @@ ErrorHandler:
 
     Public Function DBReadBinary(ByVal sImageID As String, ByRef outputStream As MemoryStream) As Short Implements INGEPMCDB.DBReadBinary
 
-        Dim result As Short = CType(0, Short)
-        Return result
+        Return 0
 
     End Function
 

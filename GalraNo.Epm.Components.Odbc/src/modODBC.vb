@@ -511,8 +511,7 @@ Module modODBC
     End Function
 
     Private Function AddQuotes(ByVal sInput As String) As String
-        Dim sTemp As String = "'" & sInput & "'"
-        Return sTemp
+        Return "'" & sInput & "'"
     End Function
 
     'Numbers and NULL are passed through as they are; any other text is emitted as a quoted literal
