@@ -26,7 +26,7 @@ Partial Public Class NGEPMCDBODBCAPI
 
         ' Both 'date' and 'datetime' become 'datetime'. The Oracle tests on the first four letters
         ' still see 'date', so both reach to_date.
-        If CStr(Left(sToDataType, 4)) = "date" Then
+        If Left(sToDataType, 4) = "date" Then
             sToDataType = "datetime"
         End If
 
@@ -34,33 +34,33 @@ Partial Public Class NGEPMCDBODBCAPI
 
             ' 'char(x)' matches through its first four letters, so the length is dropped and
             ' Oracle gets plain to_char.
-            If (CStr(Left(sToDataType, 7)) = "varchar" Or CStr(Left(sToDataType, 4)) = "char") And sDateFormat <> String.Empty Then
+            If (Left(sToDataType, 7) = "varchar" Or Left(sToDataType, 4) = "char") And sDateFormat <> String.Empty Then
 
                 sReturn = "to_char(" & sColName & ", '" & sDateFormat & "')"
 
-            ElseIf (CStr(Left(sToDataType, 7)) = "varchar" Or CStr(Left(sToDataType, 4)) = "char") And sDateFormat = String.Empty Then
+            ElseIf (Left(sToDataType, 7) = "varchar" Or Left(sToDataType, 4) = "char") And sDateFormat = String.Empty Then
 
                 sReturn = "to_char(" & sColName & ")"
 
-            ElseIf CStr(Left(sToDataType, 4)) = "date" And sDateFormat <> String.Empty Then
+            ElseIf Left(sToDataType, 4) = "date" And sDateFormat <> String.Empty Then
 
                 sReturn = "to_date(" & sColName & ", '" & sDateFormat & "')"
 
-            ElseIf CStr(Left(sToDataType, 4)) = "date" And sDateFormat = String.Empty Then
+            ElseIf Left(sToDataType, 4) = "date" And sDateFormat = String.Empty Then
 
                 ' With no format given, Oracle reads the text as YYYYMMDD, for example '20030506'.
                 sReturn = "to_date(" & sColName & ", 'YYYYMMDD')"
 
-            ElseIf CStr(Left(sToDataType, 9)) = "timestamp" And sDateFormat <> String.Empty Then
+            ElseIf Left(sToDataType, 9) = "timestamp" And sDateFormat <> String.Empty Then
 
                 sReturn = "to_timestamp(" & sColName & ", '" & sDateFormat & "')"
 
-            ElseIf CStr(Left(sToDataType, 6)) = "number" Or CStr(Left(sToDataType, 7)) = "integer" _
-                Or CStr(Left(sToDataType, 7)) = "numeric" Or CStr(Left(sToDataType, 5)) = "float" Then
+            ElseIf Left(sToDataType, 6) = "number" Or Left(sToDataType, 7) = "integer" _
+                Or Left(sToDataType, 7) = "numeric" Or Left(sToDataType, 5) = "float" Then
 
                 sReturn = "to_number(" & sColName & ")"
 
-            ElseIf CStr(Left(sToDataType, 16)) = "uniqueidentifier" Then
+            ElseIf Left(sToDataType, 16) = "uniqueidentifier" Then
 
                 sReturn = "to_char(" & sColName & ")"
 
