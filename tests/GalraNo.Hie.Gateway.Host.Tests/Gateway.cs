@@ -31,7 +31,7 @@ namespace GalraNo.Hie.Gateway.Host.Tests
         /// <summary>Writes the HIE settings file, then starts the service as the service manager starts it.</summary>
         public static ServiceBase Start()
         {
-            File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HieGateway2.config"), Settings());
+            File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HieGatewayHost.config"), Settings());
             var service = new HieGatewayWindowsService();
             typeof(ServiceBase).GetMethod("OnStart", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(service, new object[] { new string[0] });
             return service;
@@ -105,7 +105,7 @@ namespace GalraNo.Hie.Gateway.Host.Tests
     <CleaningFrequency>Never</CleaningFrequency>
   </Logger>
   <InboundService><UserId>0</UserId></InboundService>
-</HieConfiguration>", AuditPort, PixPort, RegistryPort, Path.Combine(Path.GetTempPath(), "HieGateway2Tests"));
+</HieConfiguration>", AuditPort, PixPort, RegistryPort, Path.Combine(Path.GetTempPath(), "HieGatewayHostTests"));
         }
 
         private static int FreeTcpPort()
