@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 
 namespace GalraNo.Shared.Letters
@@ -38,8 +40,38 @@ namespace GalraNo.Shared.Letters
             memoryStream.Position = 0;
 
             BinaryFormatter binaryFormatter = new BinaryFormatter();
+            binaryFormatter.Binder = new LetterTypesBinder();
 
             return (Letter)binaryFormatter.Deserialize(memoryStream);
+        }
+
+        /// <summary>
+        /// Binds only the types that SerializeObject writes for a letter, and refuses any other type.
+        /// </summary>
+        private sealed class LetterTypesBinder : SerializationBinder
+        {
+            private static readonly Type[] LetterTypes =
+            {
+                typeof(Letter),
+                typeof(LetterPageSetup),
+                typeof(List<Utilities.AliasToken>),
+                typeof(Utilities.AliasToken),
+                typeof(List<DataRepositoryModel>),
+                typeof(DataRepositoryModel)
+            };
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                foreach (Type letterType in LetterTypes)
+                {
+                    if (letterType.FullName == typeName)
+                    {
+                        return letterType;
+                    }
+                }
+
+                throw new SerializationException("A stored letter holds a type that is not part of a letter: " + typeName);
+            }
         }
     }
 }
