@@ -191,8 +191,38 @@ namespace GalraNo.Shared.ReportSnapshot
                 stream.Write(bytes, 0, bytes.Length);
                 stream.Position = 0;
                 System.Runtime.Serialization.Formatters.Binary.BinaryFormatter binFormatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                binFormatter.Binder = new SnapshotTypesBinder();
                 return (NGSnapshot)binFormatter.Deserialize(stream);
      
+        }
+
+        /// <summary>
+        /// Binds only the types that SerializeObject writes for a snapshot (its report columns and
+        /// report properties), and refuses any other type.
+        /// </summary>
+        private sealed class SnapshotTypesBinder : SerializationBinder
+        {
+            private static readonly Type[] SnapshotTypes =
+            {
+                typeof(NGSnapshot),
+                typeof(GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns),
+                typeof(GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns.SQL_ANDOR),
+                typeof(GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns.DateType),
+                typeof(GalraNo.Epm.Components.Reports.Properties.MITAREXRptProperties)
+            };
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                foreach (Type snapshotType in SnapshotTypes)
+                {
+                    if (snapshotType.FullName == typeName)
+                    {
+                        return snapshotType;
+                    }
+                }
+
+                throw new SerializationException("A stored snapshot holds a type that is not part of a snapshot: " + typeName);
+            }
         }
     }
 }
