@@ -820,7 +820,7 @@ Partial Public Class MITAREXPrintControl
     End Property
     Public Overrides Property Font() As Font
         Get
-            Return mfnt
+            Return If(mfnt, MyBase.Font)
         End Get
         Set(ByVal Value As Font)
             mfnt = Value
