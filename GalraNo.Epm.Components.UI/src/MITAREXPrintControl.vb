@@ -73,7 +73,7 @@ Partial Public Class MITAREXPrintControl
     Dim mdOldX As Integer
     Dim mdOldY As Integer
     Dim mbTextWrap As Boolean
-    Private mMargins As Printing.Margins
+    Private mMargins As New Printing.Margins
     Private mDefaultBounds As Rectangle
     Private mDefaultMargins As Printing.Margins
     Private miLeft As Integer
