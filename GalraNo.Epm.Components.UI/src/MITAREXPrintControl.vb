@@ -701,6 +701,9 @@ Partial Public Class MITAREXPrintControl
         End Get
         Set(ByVal Value As String)
             msTableSep = Value
+            ' The first character separates columns, the second rows (TableSep = "|" & Chr(230)).
+            msColSep = Mid(Value, 1, 1)
+            msRowSep = Mid(Value, 2)
         End Set
     End Property
     <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)> Public Shadows Property Text() As String
