@@ -1705,6 +1705,7 @@ GoodExit:
     Public Sub LoadDoc(ByVal sFileName As String)
         Dim fs As IO.FileStream
         Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        bf.Binder = New DocBinder
         fs = IO.File.Open(sFileName, IO.FileMode.Open)
         Try
             malPages = bf.Deserialize(fs)
@@ -1713,6 +1714,21 @@ GoodExit:
         End Try
         EndDoc()
     End Sub
+    ''' <summary>Binds only the types that SaveDoc writes: the pages, their texts, lines and tables, and the fonts and colors these hold.</summary>
+    Private NotInheritable Class DocBinder
+        Inherits Runtime.Serialization.SerializationBinder
+        Private Shared ReadOnly mTypes() As Type = {GetType(List(Of ArrayList)), GetType(ArrayList), GetType(Hashtable), _
+            GetType(PrintText), GetType(PrintTextRtf), GetType(PrintParagraphText), GetType(PrintLine), GetType(TextAlignSettings), _
+            GetType(TableFormat), GetType(List(Of ColumnFormat)), GetType(ColumnFormat), _
+            GetType(ColumnFormat.AlignHorizontalSettings), GetType(ColumnFormat.AlignVerticalSettings), _
+            GetType(Font), GetType(FontStyle), GetType(GraphicsUnit), GetType(Color)}
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each t As Type In mTypes
+                If t.FullName = typeName AndAlso t.Assembly.GetName().Name = New Reflection.AssemblyName(assemblyName).Name Then Return t
+            Next
+            Throw New Runtime.Serialization.SerializationException("Unexpected type in a print document: " & typeName)
+        End Function
+    End Class
     Public Sub OnBeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs)
     End Sub
     Public Sub EndDoc()
