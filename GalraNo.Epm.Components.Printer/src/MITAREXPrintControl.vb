@@ -2199,11 +2199,28 @@ NextCol:
         '=================================================================
         Using FS As System.IO.FileStream = System.IO.File.Open(sFileName, System.IO.FileMode.Open)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Binder = New DocBinder
             malPages = CType(formatter.Deserialize(FS), List(Of ArrayList))
             FS.Close()
         End Using
         EndDoc()
     End Sub
+
+    ''' <summary>Binds only the types that SaveDoc writes: the pages, their texts, lines and tables, and the fonts and colors these hold.</summary>
+    Private NotInheritable Class DocBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+        Private Shared ReadOnly mTypes() As Type = {GetType(List(Of ArrayList)), GetType(ArrayList), GetType(Hashtable), _
+            GetType(PrintText), GetType(PrintTextRtf), GetType(PrintParagraphText), GetType(PrintLine), GetType(TextAlignSettings), _
+            GetType(TableFormat), GetType(List(Of ColumnFormat)), GetType(ColumnFormat), _
+            GetType(ColumnFormat.AlignHorizontalSettings), GetType(ColumnFormat.AlignVerticalSettings), _
+            GetType(Font), GetType(FontStyle), GetType(GraphicsUnit), GetType(Color)}
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each t As Type In mTypes
+                If t.FullName = typeName AndAlso t.Assembly.GetName().Name = New System.Reflection.AssemblyName(assemblyName).Name Then Return t
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("Unexpected type in a print document: " & typeName)
+        End Function
+    End Class
     Public Sub OnBeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
 
     End Sub
