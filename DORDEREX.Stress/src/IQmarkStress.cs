@@ -958,6 +958,7 @@ namespace DORDEREX.Stress
             }
 
             BinaryFormatter formatter = new BinaryFormatter();
+            formatter.Binder = new StressReport.ReportBinder();
             Stream stream = new FileStream(ReportFile, FileMode.Open, FileAccess.Read, FileShare.Read);
 
             try
@@ -978,6 +979,7 @@ namespace DORDEREX.Stress
         public void SetStressReportFromMemory(byte[] StressReportArray)
         {
             BinaryFormatter formatter = new BinaryFormatter();
+            formatter.Binder = new StressReport.ReportBinder();
             MemoryStream ms = new MemoryStream(StressReportArray);
 
             try

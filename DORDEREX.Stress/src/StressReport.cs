@@ -1,4 +1,5 @@
 using System.Collections;
+using System.Collections.Specialized;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
@@ -1285,6 +1286,39 @@ namespace DORDEREX.Stress
       info.AddValue("SoftwareVersion", SoftwareVersion);
       info.AddValue("ReportDate", ReportDate);
       info.AddValue("LeadsToExclude", LeadsToExclude, typeof(ArrayList));
+    }
+
+    /// <summary>
+    /// Binds only the types that GetObjectData writes into a saved report, its parts included, and
+    /// refuses any other type in a report file or array.
+    /// </summary>
+    internal sealed class ReportBinder : SerializationBinder
+    {
+      private static readonly Type[] ReportTypes =
+      {
+        typeof(StressReport), typeof(PatientData), typeof(TestData), typeof(TestSummary),
+        typeof(AvgBeat), typeof(StMeas), typeof(CompEcg), typeof(PhaseStageData),
+        typeof(ExerciseLevel), typeof(TreadmillLevel), typeof(ErgoLevel), typeof(PharmLevel),
+        typeof(RhythmStrip), typeof(RestingEcg), typeof(FilterSettings),
+        typeof(DeviceTrend), typeof(TreadmillTrend), typeof(ErgoTrend), typeof(PharmTrend),
+        typeof(BpSample), typeof(PhaseStageInfo), typeof(StageInfo),
+        typeof(ECG_GAIN), typeof(Gender), typeof(PhysicalActivity), typeof(RiskFactorStatus),
+        typeof(EstrogenStatus), typeof(RestingEcgStatus), typeof(AnginaHistory), typeof(TestType),
+        typeof(ST_MEAS_POINT), typeof(PhaseType), typeof(STD_12_LEADS), typeof(ChestPainLevel),
+        typeof(RhythmStripType), typeof(MuscleFilter),
+        typeof(ArrayList), typeof(StringCollection)
+      };
+
+      public override Type BindToType(string assemblyName, string typeName)
+      {
+        string simpleName = new System.Reflection.AssemblyName(assemblyName).Name;
+        foreach (Type t in ReportTypes)
+        {
+          if (t.FullName == typeName && t.Assembly.GetName().Name == simpleName)
+            return t;
+        }
+        throw new SerializationException("Type not allowed in a stress report: " + typeName);
+      }
     }
   }
 }

@@ -1,7 +1,9 @@
 using System;
+using System.Collections;
 using System.Collections.Specialized;
 using System.IO;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using Xunit;
@@ -83,6 +85,93 @@ namespace DORDEREX.Stress.Tests
                 bf.Serialize(ms, o);
                 ms.Position = 0;
                 return bf.Deserialize(ms);
+            }
+        }
+
+        private static object NewOf(string name, params object[] args)
+        {
+            return Activator.CreateInstance(Stress.GetType("DORDEREX.Stress." + name), BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, args, null);
+        }
+
+        private static ArrayList ListOf(object o, string field)
+        {
+            return (ArrayList)o.GetType().GetField(field).GetValue(o);
+        }
+
+        /// <summary>
+        /// Saves a new stress report, after fill has added to it, the way the product saves one.
+        /// </summary>
+        private static string SaveReport(Action<object> fill)
+        {
+            object report = NewOf("StressReport");
+            fill(report);
+            var stress = new IQmarkStress();
+            typeof(IQmarkStress).GetField("m_StressReport", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(stress, report);
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".SDR");
+            stress.GetStressReportToFile(file);
+            return file;
+        }
+
+        /// <summary>
+        /// A saved report with beats, strips, blood pressures, stages and each kind of trend and
+        /// exercise level loads again from its file.
+        /// </summary>
+        [Fact]
+        public void StressReport_SaveAndLoadFromFile_KeepsItsContent()
+        {
+            foreach (string trend in new[] { "TreadmillTrend", "ErgoTrend", "PharmTrend" })
+            {
+                string file = SaveReport(r =>
+                {
+                    Type t = r.GetType();
+                    foreach (string level in new[] { "TreadmillLevel", "ErgoLevel", "PharmLevel" })
+                    {
+                        object beat = NewOf("AvgBeat");
+                        beat.GetType().GetField("ExerciseLevel").SetValue(beat, NewOf(level));
+                        ListOf(r, "AvgBeats").Add(beat);
+                    }
+                    ListOf(r, "RhythmStrips").Add(NewOf("RhythmStrip"));
+                    ListOf(r, "BpSamples").Add(NewOf("BpSample"));
+                    object stages = t.GetField("PhaseAndStageInfo").GetValue(r);
+                    foreach (string list in new[] { "PreExerStages", "ExerciseStages", "RecoveryStages" })
+                        ListOf(stages, list).Add(NewOf("StageInfo"));
+                    t.GetField("DeviceTrend").SetValue(r, NewOf(trend, 10));
+                    object summary = t.GetField("TestSummary").GetValue(r);
+                    ((StringCollection)summary.GetType().GetField("Reasons").GetValue(summary)).Add("Fatigue");
+                    object patient = t.GetField("PatientData").GetValue(r);
+                    ((StringCollection)patient.GetType().GetField("MedsList").GetValue(patient)).Add("Aspirin");
+                });
+                try
+                {
+                    var stress = new IQmarkStress();
+                    stress.SetStressReportFromFile(file, "");
+                    object loaded = typeof(IQmarkStress).GetField("m_StressReport", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(stress);
+                    Assert.Equal(3, ListOf(loaded, "AvgBeats").Count);
+                    Assert.Equal(trend, loaded.GetType().GetField("DeviceTrend").GetValue(loaded).GetType().Name);
+                }
+                finally
+                {
+                    File.Delete(file);
+                }
+            }
+        }
+
+        /// <summary>
+        /// A report file that holds a type no stress report writes (here a Hashtable among the
+        /// blood pressure samples) is refused.
+        /// </summary>
+        [Fact]
+        public void SetStressReportFromFile_ForeignTypeInReport_Refused()
+        {
+            string file = SaveReport(r => ListOf(r, "BpSamples").Add(new Hashtable()));
+            try
+            {
+                var stress = new IQmarkStress();
+                Assert.Throws<SerializationException>(() => stress.SetStressReportFromFile(file, ""));
+            }
+            finally
+            {
+                File.Delete(file);
             }
         }
 
