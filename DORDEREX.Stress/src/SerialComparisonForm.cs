@@ -121,6 +121,7 @@ namespace DORDEREX.Stress
 					try 
 					{
 						BinFormatter = new BinaryFormatter();
+						BinFormatter.Binder = new StressReport.ReportBinder();
 						report = (StressReport) BinFormatter.Deserialize(Str);
 						m_RptList.Add(report);
 					}

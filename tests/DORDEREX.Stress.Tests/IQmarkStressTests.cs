@@ -176,6 +176,46 @@ namespace DORDEREX.Stress.Tests
         }
 
         /// <summary>
+        /// The serial comparison skips, with a message, a report file that holds a type no stress
+        /// report writes. The message is closed as soon as it is shown.
+        /// </summary>
+        [Fact]
+        public void SerialComparison_ForeignTypeInReport_Skipped()
+        {
+            string file = SaveReport(r => ListOf(r, "BpSamples").Add(new Hashtable()));
+            Type formType = Stress.GetType("DORDEREX.Stress.SerialComparisonForm");
+            object form = FormatterServices.GetUninitializedObject(formType);
+            var list = new ArrayList();
+            formType.GetField("m_RptList", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, list);
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms)
+                {
+                    if (f.Modal)
+                    {
+                        timer.Stop();
+                        f.Close();
+                        return;
+                    }
+                }
+            };
+            timer.Start();
+            try
+            {
+                formType.GetMethod("AddStressReportsToList", BindingFlags.Instance | BindingFlags.NonPublic)
+                    .Invoke(form, new object[] { new StringCollection { file } });
+            }
+            finally
+            {
+                timer.Dispose();
+                File.Delete(file);
+            }
+
+            Assert.Empty(list);
+        }
+
+        /// <summary>
         /// Only the right-arm electrode is off: leads I and II (which use RA) drop, lead III
         /// (LA and LL) stays on.
         /// </summary>
