@@ -181,6 +181,7 @@ namespace GalraNo.RT.ComClient
 		public string RetrieveDataRulesNew(string sDatabaseId, int transactionType, string sPayerIdentificationCode, bool batch)
 		{
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(List<ErrorObject>));
 			LogWriter logger = new XLogWriter("rtc_log", traceLog.AppPath + "\\RTCLog.txt", true);
 			Logger.StartLogging(logger);
 			
@@ -370,6 +371,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(Transaction));
 
 			try 
 			{
@@ -532,6 +534,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(Transaction), typeof(List<ErrorObject>));
 			LogWriter logger = new XLogWriter("rtc_log", traceLog.AppPath + "\\RTCLog.txt", true);
 			Logger.StartLogging(logger);
 			
@@ -777,6 +780,7 @@ namespace GalraNo.RT.ComClient
 
 				//decode the substring in the response
 				IFormatter formatter1 = new BinaryFormatter();
+				formatter1.Binder = new ResponseBinder(typeof(Maintenance));
 				MemoryStream memStrm1 = new MemoryStream(decodedTxBytes);
 				objMaintenance = (Maintenance) formatter1.Deserialize(memStrm1);
 				
@@ -1018,6 +1022,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter1 = new BinaryFormatter();
+			formatter1.Binder = new ResponseBinder(typeof(Transaction), typeof(List<ErrorObject>));
 			LogWriter logger = new XLogWriter("rtc_log", traceLog.AppPath + "\\RTCLog.txt", true);
 			Logger.StartLogging(logger);
 			
@@ -1138,6 +1143,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter1 = new BinaryFormatter();
+			formatter1.Binder = new ResponseBinder(typeof(Transaction));
 
 			int intRetryCount = 0;
 			RetVal = string.Empty;
@@ -1518,6 +1524,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(Transaction), typeof(List<ErrorObject>));
 			LogWriter logger = new XLogWriter("rtc_log", traceLog.AppPath + "\\RTCLog.txt", true);
 			Logger.StartLogging(logger);
 			
@@ -1609,6 +1616,7 @@ namespace GalraNo.RT.ComClient
 
 			//serialize the object
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(Transaction));
 			
 			try 
 			{
@@ -1685,6 +1693,7 @@ namespace GalraNo.RT.ComClient
 	    private string CheckReturnType(MemoryStream obJMemStrm)
 	    {
 			IFormatter formatter = new BinaryFormatter();
+			formatter.Binder = new ResponseBinder(typeof(Transaction), typeof(List<ErrorObject>));
 			
 	        try
 	        {
@@ -1705,6 +1714,60 @@ namespace GalraNo.RT.ComClient
 	            }
 	        }
 	    }
+
+		/// <summary>
+		/// Binds only the types of the graphs that the RTS server writes in its answers: the given
+		/// root types and, through their serialized fields, the types they hold. Any other type in
+		/// an answer is refused with a SerializationException.
+		/// </summary>
+		private sealed class ResponseBinder : SerializationBinder
+		{
+			private readonly HashSet<Type> allowed = new HashSet<Type>();
+
+			public ResponseBinder(params Type[] roots)
+			{
+				foreach (Type root in roots)
+				{
+					Allow(root);
+				}
+			}
+
+			private void Allow(Type type)
+			{
+				if (type.IsInterface || !allowed.Add(type))
+				{
+					return;
+				}
+				if (type.HasElementType)
+				{
+					Allow(type.GetElementType());
+				}
+				foreach (Type argument in type.GetGenericArguments())
+				{
+					Allow(argument);
+				}
+				for (Type t = type; t != null; t = t.BaseType)
+				{
+					foreach (System.Reflection.FieldInfo field in t.GetFields(System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.DeclaredOnly))
+					{
+						if (!field.IsNotSerialized)
+						{
+							Allow(field.FieldType);
+						}
+					}
+				}
+			}
+
+			public override Type BindToType(string assemblyName, string typeName)
+			{
+				Type type = Type.GetType(typeName + ", " + assemblyName, false);
+				if (type != null && allowed.Contains(type))
+				{
+					return type;
+				}
+				throw new SerializationException("Type not allowed: " + typeName);
+			}
+		}
 
 	    
 	}

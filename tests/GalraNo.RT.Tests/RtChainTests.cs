@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using GalraNo.RT.ComClient;
 using GalraNo.RT.ErrorManager;
+using Maint = GalraNo.RT.MaintenanceObject;
 using GalraNo.RT.TransactionsObject;
 using Xunit;
 using Client = GalraNo.RT.Client;
@@ -150,6 +151,40 @@ namespace GalraNo.RT.Tests
         }
 
         [Fact]
+        public void SubmitRequest_RefusesAnAnswerOfAnotherType()
+        {
+            NotATransaction.Built = false;
+            string answer = RtsHub.Encode(new NotATransaction());
+            using (RtsHub hub = new RtsHub((m, a) => answer))
+            {
+                Transaction tx = Hub.EligibilityQuestion("ACME HEALTH");
+                string xml = null;
+                int err = 0;
+
+                Transaction resp = (Transaction)new Outbox().SubmitRequest("db1", tx, ref xml, ref err);
+
+                Assert.False(NotATransaction.Built);
+                Assert.Same(tx, resp);
+                Assert.Equal((int)RTError.TransactionDeserializationFailure, err);
+            }
+        }
+
+        [Fact]
+        public void LoadMaintenanceInfo_ReadsTheHubsAnswer()
+        {
+            Maint.Maintenance sent = new Maint.Maintenance();
+            sent.BillingAccounts.Add(new Maint.BillingAccount { Id = "BA1" });
+            using (RtsHub hub = new RtsHub((m, a) => RtsHub.Encode(sent)))
+            {
+                int err = 0;
+
+                Maint.Maintenance got = new Outbox().LoadMaintenanceInfo("db1", ref err);
+
+                Assert.Equal("BA1", got.BillingAccounts[0].Id);
+            }
+        }
+
+        [Fact]
         public void SubmitRequestNew_ErrorListFromHubIsThrown()
         {
             ModifyErrorObject mod = new ModifyErrorObject();
@@ -249,6 +284,19 @@ namespace GalraNo.RT.Tests
             Assert.True(client.EligibilityRequestBatch.Add(new Client.EligibilityRequest(), "P", ref err));
             Assert.False(client.EligibilityRequestBatch.Add(new Client.EligibilityRequest(), "P", ref err));
             Assert.Equal(22, err);
+        }
+    }
+
+    /// <summary>A serializable type that no RTS answer holds; notes when it is built.</summary>
+    [Serializable]
+    internal sealed class NotATransaction
+    {
+        public static bool Built;
+
+        [System.Runtime.Serialization.OnDeserialized]
+        private void OnDeserialized(System.Runtime.Serialization.StreamingContext context)
+        {
+            Built = true;
         }
     }
 
