@@ -49,6 +49,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
 		protected override bool ClientMessageSpecificProcessing(ClientDatabaseConnection cdb)
 		{
 			bool retVal = true;
+			bool prevLogTrace = Logger.LevelSettings.LogTrace;
+			bool prevLogSql = Logger.LevelSettings.LogSQL;
 
 			try
 			{
@@ -94,8 +96,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
 
                     //Force a turn on of Log Trace and Log SQL
                     Logger.LevelSettings.LogTrace = true;
-                    // These flags are set process-wide on Logger, so they stay on for every
-                    // message handled after this one, not just this import.
+                    // These flags are set process-wide on Logger; they are set back to their
+                    // earlier values at the end of this method.
                     Logger.LevelSettings.LogSQL = true;
 				
 					// With no attachment there is nothing to import, so the throw below sends
@@ -195,6 +197,8 @@ namespace GalraNo.GaldaRel.MessageHandlers
 				retVal = false;
 			}
 
+			Logger.LevelSettings.LogTrace = prevLogTrace;
+			Logger.LevelSettings.LogSQL = prevLogSql;
 			return retVal;
 		}
 
