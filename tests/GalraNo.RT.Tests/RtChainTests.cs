@@ -174,6 +174,10 @@ namespace GalraNo.RT.Tests
         {
             Maint.Maintenance sent = new Maint.Maintenance();
             sent.BillingAccounts.Add(new Maint.BillingAccount { Id = "BA1" });
+            Maint.Clearinghouse ch = new Maint.Clearinghouse { Id = "CH1", Batch = true };
+            ch.Payers.Add(new Maint.Payer { Id = "P1" });
+            sent.MasterClearinghouses.Add(new Maint.MasterClearinghouse { Id = "M1" });
+            sent.MasterClearinghouses[0].Clearinghouses.Add(ch);
             using (RtsHub hub = new RtsHub((m, a) => RtsHub.Encode(sent)))
             {
                 int err = 0;
@@ -181,6 +185,7 @@ namespace GalraNo.RT.Tests
                 Maint.Maintenance got = new Outbox().LoadMaintenanceInfo("db1", ref err);
 
                 Assert.Equal("BA1", got.BillingAccounts[0].Id);
+                Assert.Equal("P1", got.MasterClearinghouses[0].Clearinghouses[0].Payers[0].Id);
             }
         }
 
