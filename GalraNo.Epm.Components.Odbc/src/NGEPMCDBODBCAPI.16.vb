@@ -453,7 +453,7 @@ lbl_Exit:
 		DBMousePointer(True, lCursor)
 		
 		waListData = Nothing
-		adThisData(0) = New MITAREXTransTSType
+		adThisData(1) = New MITAREXTransTSType
 		
 		' get the file handle
 		iFileNumber = FreeFile
@@ -465,9 +465,9 @@ lbl_Exit:
 			
 			' tells us if we want to empty the table before the insert
 			If bTruncateTable Then
-				adThisData(0).Sql = "DELETE FROM " & sBatchInsertTable
+				adThisData(1).Sql = "DELETE FROM " & sBatchInsertTable
 				DBBatchInsert = DBExecManyTS(adThisData, False, False)
-				adThisData(0) = New MITAREXTransTSType
+				adThisData(1) = New MITAREXTransTSType
 			End If
 			
 			' get the first record
