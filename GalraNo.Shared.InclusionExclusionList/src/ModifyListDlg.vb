@@ -119,8 +119,6 @@ Partial Public Class ModifyListDlg
         '** Fill Users List **
         FillUsersList()
 
-        mbAdmin = True
-
         '** Multiple Users or Multiple User Lists **
         '*************************************************
         '** 9999 - 6.8.2: CHG For Verify Transaction Bug **
@@ -129,8 +127,7 @@ Partial Public Class ModifyListDlg
             If SetDlgType() = False Then
                 '***************************************************************
                 '**	Currently is codeset to exit App if none of the 3 perms **
-                '**	are set. Please note this no longer matters, as list	 **
-                '**	modification is exlusively administrattive task.		 **
+                '**	are set.												 **
                 '***************************************************************
                 If Not mbPermModifyOthers AndAlso Not mbPermModifyGroup AndAlso Not mbAdmin Then
                     If mbPermModifyOwnList = False Then

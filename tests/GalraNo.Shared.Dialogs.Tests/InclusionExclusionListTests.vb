@@ -212,6 +212,31 @@ Public Class InclusionExclusionListTests
         Next
     End Sub
 
+    ' A user who is no administrator and holds none of the list permissions, and has no list of his own, is refused:
+    ' the list editor says so and does not open.
+    <Fact>
+    Public Sub ListEditorRefusesAUserWithoutPermissions()
+        db.ExecuteNonQuery("DELETE FROM user_filter WHERE enterprise_id = @e AND user_id = 5001", New SmartParam("@e", Enterprise))
+
+        Dim shown As New List(Of String)
+        UiDriver.Run(
+            Function()
+                Using dlg As New ModifyListDlg(5001, Enterprise, Practice, False, True, False, False, False, False)
+                    dlg.ShowDialog()
+                End Using
+                Return True
+            End Function,
+            Sub(form)
+                ' The editor is closed here only once it stands alone, that is when it opened.
+                If TypeOf form Is ModifyListDlg AndAlso Application.OpenForms.Count > 1 Then Return
+                shown.Add(If(TypeOf form Is ModifyListDlg, "editor", form.Text))
+                form.Close()
+            End Sub)
+
+        ' The message that he has no list of his own comes first, then the refusal.
+        Assert.Equal(New String() {"No existing List.", "GalraNo"}, shown.ToArray())
+    End Sub
+
     ' A patient on the user's exclusion list is refused, and nothing is written.
     <Fact>
     Public Sub AnExcludedPatientIsNotAdded()
