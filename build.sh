@@ -24,12 +24,13 @@ for proj in $(dotnet sln Enterprise.sln list | grep '^tests/' | tr '\\' '/'); do
   [ -n "$name" ] || name=$(basename "$proj" | sed 's/\.[cv][sb]proj$//')
   dll="$(dirname "$proj")/bin/Release/net48/$name.dll"
   # Mono now and then hangs unloading the runner's test AppDomain after the last test: a run cut off by the
-  # timeout is run again (up to three times in all).
+  # timeout is run again (up to three times in all). The timeout kills the whole run at once: a Mono that hangs in its
+  # own crash report blocks SIGTERM, and would outlive an xvfb-run that SIGTERM ends (and keep tee waiting).
   # A run whose screen did not start (xvfb-run now and then fails to open its display) is run again too, and so is
   # one that Mono's own native code crashed (now and then a SIGSEGV while X11 maps a window), and one that ended
   # before it wrote its results at all (Xvfb itself failing to start is one such end).
   for attempt in 1 2 3; do
-    timeout -k 10 300 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" 2>&1 | tee "TestResults/$name.log"; rc=${PIPESTATUS[0]}
+    timeout -s KILL 300 $xr mono "$runner" "$dll" -noshadow -nologo -parallel none -xml "TestResults/$name.xml" 2>&1 | tee "TestResults/$name.log"; rc=${PIPESTATUS[0]}
     [ $rc -ne 0 ] && { [ ! -s "TestResults/$name.xml" ] || [ $rc -eq 124 ] || [ $rc -eq 137 ] || grep -q "Could not open display" "TestResults/$name.log" || grep -q "Native Crash Reporting" "TestResults/$name.log"; } || break
   done
   [ $rc -eq 0 ] || status=1
