@@ -18,9 +18,9 @@ Partial Module modPatient
         strPKList = ""
 
         If gcReport.Tabs.Item(vReportType).PKs.Count > 0 Then
-            If gcReport.Tabs.Item(vReportType).PKs.Item(1).Columns.Count > 0 Then
-                For intTabNumber = 1 To gcReport.Tabs.Item(vReportType).PKs.Count
-                    For intColNumber = 1 To gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Count
+            If gcReport.Tabs.Item(vReportType).PKs.Item(0).Columns.Count > 0 Then
+                For intTabNumber = 0 To gcReport.Tabs.Item(vReportType).PKs.Count - 1
+                    For intColNumber = 0 To gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Count - 1
                         If gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Item(intColNumber).DataType = ZALRONIXColumn.FieldType.Numeric_Field Then
                             strPKList = strPKList & "," & _
                             gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Item(intColNumber).FieldValue

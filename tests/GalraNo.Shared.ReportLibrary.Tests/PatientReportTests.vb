@@ -114,4 +114,32 @@ Public Class PatientReportTests
         Assert.EndsWith(" GROUP BY pa.person_id,pa.enterprise_id,pa.practice_id,pa.enc_id, allergy_type ", sInsert)
     End Sub
 
+    ' The key list of a tab with two stored keys, each a numeric and a text column: every key and
+    ' column is listed, and a text key stays one quoted SQL string.
+    <Theory>
+    <InlineData("A1", "7,'A1',8,'B2'")>
+    Public Sub KeyListNamesEveryKeyOfTheTab(ByVal sTextKey As String, ByVal sExpected As String)
+        Dim report = NewReport()
+        report.Tabs("Allergy").PKs.Add(NewKey("First", "7", sTextKey))
+        report.Tabs("Allergy").PKs.Add(NewKey("Second", "8", "B2"))
+
+        Assert.Equal(sExpected, CStr(CallPatient("CreatePKList", "Allergy")))
+    End Sub
+
+    Private Shared Function NewKey(ByVal sDescription As String, ByVal sNumber As String, ByVal sText As String) As NGEMRCPK
+        Dim pk As New NGEMRCPK()
+        pk.PKDescription = sDescription
+        Dim numericKey As New ZALRONIXColumn()
+        numericKey.ColumnName = "seq_no"
+        numericKey.DataType = ZALRONIXColumn.FieldType.Numeric_Field
+        numericKey.FieldValue = sNumber
+        pk.Columns.Add(numericKey)
+        Dim textKey As New ZALRONIXColumn()
+        textKey.ColumnName = "allergy_code"
+        textKey.DataType = ZALRONIXColumn.FieldType.Text_Field
+        textKey.FieldValue = sText
+        pk.Columns.Add(textKey)
+        Return pk
+    End Function
+
 End Class
