@@ -25,7 +25,7 @@ Partial Module modPatient
                             strPKList = strPKList & "," & _
                             gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Item(intColNumber).FieldValue
                         Else
-                            strPKList = strPKList & ",'" & gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Item(intColNumber).FieldValue & "'"
+                            strPKList = strPKList & ",'" & VB.Replace(gcReport.Tabs.Item(vReportType).PKs.Item(intTabNumber).Columns.Item(intColNumber).FieldValue, "'", "''") & "'"
                         End If
                     Next
                 Next

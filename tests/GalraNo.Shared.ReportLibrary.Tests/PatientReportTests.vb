@@ -118,6 +118,7 @@ Public Class PatientReportTests
     ' column is listed, and a text key stays one quoted SQL string.
     <Theory>
     <InlineData("A1", "7,'A1',8,'B2'")>
+    <InlineData("O'Neil", "7,'O''Neil',8,'B2'")>
     Public Sub KeyListNamesEveryKeyOfTheTab(ByVal sTextKey As String, ByVal sExpected As String)
         Dim report = NewReport()
         report.Tabs("Allergy").PKs.Add(NewKey("First", "7", sTextKey))
