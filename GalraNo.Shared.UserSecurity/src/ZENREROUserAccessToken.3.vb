@@ -21,7 +21,11 @@ Partial Public Class ZENREROUserAccessToken
     'MAR 4581 - Single Sign On Support
     Private Function CreateGalraNoGatewaySSOClient() As GatewaySSO.GalraNoGatewaySSOClient
         'Real channel
-        Dim bind As System.ServiceModel.Channels.Binding = New System.ServiceModel.BasicHttpBinding(System.ServiceModel.BasicHttpSecurityMode.None)
+        Dim securityMode As System.ServiceModel.BasicHttpSecurityMode = System.ServiceModel.BasicHttpSecurityMode.None
+        If String.Equals(New Uri(SSOUrl).Scheme, Uri.UriSchemeHttps, StringComparison.OrdinalIgnoreCase) Then
+            securityMode = System.ServiceModel.BasicHttpSecurityMode.Transport
+        End If
+        Dim bind As System.ServiceModel.Channels.Binding = New System.ServiceModel.BasicHttpBinding(securityMode)
         Dim point As System.ServiceModel.EndpointAddress = New System.ServiceModel.EndpointAddress(SSOUrl)
 
         Dim client As New GatewaySSO.GalraNoGatewaySSOClient(bind, point)
