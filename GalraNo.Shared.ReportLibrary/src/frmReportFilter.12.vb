@@ -35,9 +35,8 @@ Partial Friend Class frmReportFilter
             End Using
         Else
             cTab = gcReport.Tabs.Item("Allergy")
-            ' The PKs collection is 1-based. Walking it backwards adds the descriptions in reverse
-            ' order.
-            For x = cTab.PKs.Count To 1 Step -1
+            ' Walking the PKs collection backwards adds the descriptions in reverse order.
+            For x = cTab.PKs.Count - 1 To 0 Step -1
                 'Get Current Report Records
                 cboAllergy.Items.Add((cTab.PKs(x).PKDescription))
             Next

@@ -91,4 +91,33 @@ Public Class ReportFilterTests
         Assert.Equal({5, 6}, codes)
     End Sub
 
+    ' An allergy tab with no tab SQL and two stored keys: the allergy list shows both keys'
+    ' descriptions, the last stored first.
+    <Fact>
+    Public Sub AllergyListShowsTheTabsStoredKeys()
+        Dim report As New ZALRONIXReport()
+        report.SyncGlobalReport()
+        report.Tabs("Allergy").PKs.Add(New NGEMRCPK() With {.PKDescription = "Penicillin"})
+        report.Tabs("Allergy").PKs.Add(New NGEMRCPK() With {.PKDescription = "Latex"})
+        Dim current = MainType.GetField("gcReport")
+        Dim before = current.GetValue(Nothing)
+        current.SetValue(Nothing, report)
+
+        Dim listed As List(Of String)
+        Try
+            listed = UiDriver.Run(
+                Function()
+                    Using form = NewFilterForm()
+                        FilterType.GetMethod("LoadAllergyCombo").Invoke(form, New Object() {False})
+                        Return Control(Of ComboBox)(form, "cboAllergy").Items.Cast(Of Object).Select(Function(i) CStr(i)).ToList()
+                    End Using
+                End Function,
+                Sub(form As Form) form.Close())
+        Finally
+            current.SetValue(Nothing, before)
+        End Try
+
+        Assert.Equal({"Latex", "Penicillin"}, listed)
+    End Sub
+
 End Class
