@@ -44,7 +44,7 @@ Module modContractExc
             ' The select gives the two name expressions no alias, so the Created By and Modified
             ' By filters repeat the same expressions in full. A change here must be copied to
             ' those FilterColumn values.
-            .Columns = "ce.description, c.description, ce.create_timestamp, " & _
+            .Columns = "c.description, ce.description, ce.create_timestamp, " & _
             "isnull(um1.last_name,'') " & gcODBC.GetDBConcat & " ', ' " & gcODBC.GetDBConcat & _
                 " isnull(um1.first_name,'') " & gcODBC.GetDBConcat & " ' ' " & gcODBC.GetDBConcat & " isnull(um1.mi,''), ce.modify_timestamp, " & _
                 "isnull(um2.last_name,'') " & gcODBC.GetDBConcat & " ', ' " & gcODBC.GetDBConcat & _
@@ -54,7 +54,7 @@ Module modContractExc
             ' the contract_mstr row to the exception.
             .Where = "WHERE ce.contract_id = '" & Replace(sLibraryID, "'", "''") & "' and ce.contract_id = c.contract_id"
             ' This ordering matches SortOrder 1 on Lib Name and SortOrder 2 on Name.
-            .OrderBy = "order by ce.description, c.description"
+            .OrderBy = "order by c.description, ce.description"
         End With
 
         'Set up column spec
@@ -68,7 +68,7 @@ Module modContractExc
         With gacColumns(lCol)
             .ColumnName = "Lib Name"
             .ColumnWidth = 106
-            .FilterColumn = "ce.description"
+            .FilterColumn = "c.description"
             .SkipLine = True
             .ColumnAlias = 702
             .SortOrder = 1
@@ -78,7 +78,7 @@ Module modContractExc
         With gacColumns(lCol)
             .ColumnName = "Name"
             .ColumnWidth = 93
-            .FilterColumn = "c.description"
+            .FilterColumn = "ce.description"
             .ColumnAlias = 1303
             .SortOrder = 2
             .RepeatColumn = True

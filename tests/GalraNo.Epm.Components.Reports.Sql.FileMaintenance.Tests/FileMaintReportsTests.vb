@@ -54,4 +54,25 @@ Public Class FileMaintReportsTests
         Next
     End Sub
 
+    Private Shared Function Columns(ByVal oReports As MITAREXFileMaintRpts) As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns()
+        Dim acColumns() As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns = Nothing
+        oReports.ReportColumns(acColumns)
+        Return acColumns.Skip(1).ToArray()
+    End Function
+
+    Private Shared Function Named(ByVal acColumns() As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns, ByVal name As String) As GalraNo.Epm.Components.Reports.Columns.MITAREXReportColumns
+        Return acColumns.Single(Function(c) c.ColumnName = name)
+    End Function
+
+    ' Contract exceptions of one library: Lib Name (the group the rows fall under) shows the library's description and
+    ' Name each exception's own.
+    <Fact>
+    Public Sub ContractExceptionsShowTheLibraryUnderLibNameAndTheExceptionUnderName()
+        Dim oReports = NewReports()
+        oReports.MMRptContractExceptions("a1111111-0000-0000-0000-000000000047")
+        Dim acColumns = Columns(oReports)
+        Assert.Equal("c.description", Named(acColumns, "Lib Name").FilterColumn)
+        Assert.Equal("ce.description", Named(acColumns, "Name").FilterColumn)
+    End Sub
+
 End Class
