@@ -34,8 +34,8 @@ Module modFormat
 		ReDim gacColumns(10)
 		For nCol = 1 To UBound(gacColumns)
 			gacColumns(nCol) = New MITAREXReportColumns
-			' Every column starts as a numeric filter; only columns 1, 6 and 8 override it.
-			gacColumns(nCol).FilterType = eFilterType.numeric
+			' Every column starts as a text filter; only columns 1, 6 and 8 override it.
+			gacColumns(nCol).FilterType = eFilterType.DEFAULTFILTER
 		Next 
 		With gacColumns(1)
 			.ColumnName = "Hid"

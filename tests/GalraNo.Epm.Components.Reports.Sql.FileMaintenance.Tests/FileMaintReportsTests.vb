@@ -75,4 +75,16 @@ Public Class FileMaintReportsTests
         Assert.Equal("ce.description", Named(acColumns, "Name").FilterColumn)
     End Sub
 
+    ' Insurance number formats: the description, value, example, note and user name columns hold text, and take a text
+    ' filter.
+    <Fact>
+    Public Sub FormatFiltersItsTextColumnsAsText()
+        Dim oReports = NewReports()
+        oReports.MMRptFormat()
+        Dim acColumns = Columns(oReports)
+        For Each name In {"Description", "Fmt Val", "Example", "Note", "Created By", "Modified By"}
+            Assert.Equal(CByte(GalraNo.Epm.Components.Reports.Misc.ReportFilterType.mmReportCharType), Named(acColumns, name).FilterType)
+        Next
+    End Sub
+
 End Class
