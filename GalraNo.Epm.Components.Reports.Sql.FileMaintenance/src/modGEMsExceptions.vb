@@ -55,7 +55,7 @@ Module modGEMsExceptions
                "(icd9cd_code_id, description, mapping_1, mapping_2, mapping_3, eff_date, exp_date, new_eff_date, new_exp_date, del_imp_ind) "
         ' The inner join drops any exception whose code has no row in icd9cm_code_mstr. Every
         ' inserted row gets del_imp_ind 'N'.
-        lsql = lsql & "select T.icd9cd_code_id, M.description, T.mapping_1, T.mapping_2, T.mapping_3, T.new_eff_date, T.new_exp_date, T.new_eff_Date, T.new_exp_date, 'N' from ICD_Import_Excep_TEMP T inner join icd9cm_code_mstr M on M.icd9cm_code_id = T.icd9cd_code_id"
+        lsql = lsql & "select T.icd9cd_code_id, M.description, T.mapping_1, T.mapping_2, T.mapping_3, M.eff_date, M.exp_date, T.new_eff_Date, T.new_exp_date, 'N' from ICD_Import_Excep_TEMP T inner join icd9cm_code_mstr M on M.icd9cm_code_id = T.icd9cd_code_id"
         gacTransTS(2).Sql = lsql
 
         'Report SQL

@@ -87,4 +87,24 @@ Public Class FileMaintReportsTests
         Next
     End Sub
 
+    ' GEMs import exceptions: the load puts the master record's dates under Eff Date and Exp Date and the import's new
+    ' dates under New Eff Date and New Exp Date (the load's column list and select list taken side by side).
+    <Fact>
+    Public Sub GEMsImportExceptionsLoadTheCurrentDatesFromTheMaster()
+        Dim oReports = NewReports()
+        oReports.MMRptGEMsImportExceptions()
+        Dim acTransTS() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
+        oReports.TransSQL(acTransTS)
+        Dim sSql As String = acTransTS(2).Sql
+        Dim iOpen = sSql.IndexOf("("c)
+        Dim asInto = sSql.Substring(iOpen + 1, sSql.IndexOf(")"c) - iOpen - 1).Split(","c).Select(Function(c) c.Trim()).ToArray()
+        Dim iSelect = sSql.IndexOf("select ", StringComparison.OrdinalIgnoreCase) + 7
+        Dim asFrom = sSql.Substring(iSelect, sSql.IndexOf(" from ", StringComparison.OrdinalIgnoreCase) - iSelect).Split(","c).Select(Function(c) c.Trim().ToLowerInvariant()).ToArray()
+        Assert.Equal(asInto.Length, asFrom.Length)
+        Assert.Equal("m.eff_date", asFrom(Array.IndexOf(asInto, "eff_date")))
+        Assert.Equal("m.exp_date", asFrom(Array.IndexOf(asInto, "exp_date")))
+        Assert.Equal("t.new_eff_date", asFrom(Array.IndexOf(asInto, "new_eff_date")))
+        Assert.Equal("t.new_exp_date", asFrom(Array.IndexOf(asInto, "new_exp_date")))
+    End Sub
+
 End Class
