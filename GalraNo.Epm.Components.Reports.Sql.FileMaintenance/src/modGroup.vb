@@ -298,13 +298,13 @@ Module modGroup
             .Columns = "delete_ind, group_id, group_description, phone, tax_id_nbr, note, " &
                        "national_provider_id, taxonomy_description, opt_group_val, " &
                        "create_timestamp, creator_name, " &
-                       "modify_timetamp, modify_name, suppress_rendering_description, " &
+                       "modify_timestamp, modify_name, suppress_rendering_description, " &
                        "location_desc, payer_desc, " &
                        "dtl_group_nbr, address_line_1, address_line_2, city, state, zip, country_desc, county_desc, " &
                        "name_org, dtl_opt_group_val, dtl_national_provider_id, " &
                        "eff_date, exp_date, dtl_taxonomy_description, dtl_suppress_rendering_description, bill_to_location_desc," & _
                        "from_cpt4_code_id,to_cpt4_code_id,cpt4_taxonomy_desc"
-            .OrderBy = "order by practice_name, group_description"
+            .OrderBy = "order by group_description"
         End With
 
         ' Setup columns to be used for display.
