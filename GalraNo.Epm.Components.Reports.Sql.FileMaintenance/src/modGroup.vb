@@ -624,7 +624,7 @@ Module modGroup
             .ColumnName = "Created By"
             .ColumnWidth = 93
             .FilterColumn = "creator_name"
-            .SQLStatement = "2"
+            .SQLStatement = "3"
             .RepeatColumn = True
             .ColumnAlias = 65
         End With
@@ -645,7 +645,7 @@ Module modGroup
             .ColumnName = "Modified By"
             .ColumnWidth = 93
             .FilterColumn = "modify_name"
-            .SQLStatement = "3"
+            .SQLStatement = "4"
             .RepeatColumn = True
             .ColumnAlias = 67
         End With

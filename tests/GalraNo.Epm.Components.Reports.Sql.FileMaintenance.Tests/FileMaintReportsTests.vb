@@ -107,4 +107,25 @@ Public Class FileMaintReportsTests
         Assert.Equal("t.new_exp_date", asFrom(Array.IndexOf(asInto, "new_exp_date")))
     End Sub
 
+    ' Group: each column that names a statement names the update that fills it, so taking Created By or Modified By off
+    ' the report skips only its own name update (the designer runs a statement only while a column that names it is
+    ' shown or filtered).
+    <Fact>
+    Public Sub GroupNamesTheStatementsThatFillItsColumns()
+        Dim oReports = NewReports()
+        oReports.MMRptGroup()
+        Dim acTransTS() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
+        oReports.TransSQL(acTransTS)
+        Dim iChecked As Integer
+        For Each c In Columns(oReports)
+            If Not String.IsNullOrEmpty(c.SQLStatement) Then
+                For Each sStmt In c.SQLStatement.Split(","c)
+                    Assert.Contains("SET " & c.FilterColumn & " =", acTransTS(CInt(sStmt)).Sql)
+                    iChecked += 1
+                Next
+            End If
+        Next
+        Assert.Equal(11, iChecked)
+    End Sub
+
 End Class
