@@ -40,12 +40,11 @@ Partial Friend Class NGEPMCNReferralRead
                         sDataElement2 = .CompositeMedicalProcedureIdentifier.ProductServiceIdQualifier
                         ' Every part is appended after a ":" even when empty, so the parts keep
                         ' their positions. For example, qualifier "HC" and code "99213" with
-                        ' nothing else gives "HC:99213" followed by seven colons.
+                        ' nothing else gives "HC:99213" followed by six colons.
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProductServiceId)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier1)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier2)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier3)
-                        sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier4)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier4)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.Description)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProductServiceId2)
@@ -100,7 +99,6 @@ ErrorHandler:
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier1)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier2)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier3)
-                        sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier4)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProcedureModifier4)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.Description)
                         sDataElement2 = sDataElement2 & ":" & (.CompositeMedicalProcedureIdentifier.ProductServiceId2)
