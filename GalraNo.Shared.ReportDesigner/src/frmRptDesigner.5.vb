@@ -772,9 +772,10 @@ Partial Public Class frmRptDesigner
                                     End If
 
                                 Case mcReportFunctions.mmAddendumRow
-                                    If lCollapseToRow = 0 Then
-                                        lCollapseToRow = lRow
-                                    End If
+                                    ' The walk runs upward, so the last addendum row met is the
+                                    ' first. It is kept counted from the last row: rows deleted
+                                    ' above it shift it up, and no row below it is deleted.
+                                    lCollapseToRow = .MaxRows - lRow + 1
 
                                     'Get rid of addendum data in 'hidden' totals only rows
                                     For iCalledByRows = 1 To iCalledByCol
@@ -790,6 +791,10 @@ Partial Public Class frmRptDesigner
                         End If
                     Next lRow
 
+                    ' The first addendum row, counted from the last row, back to its row number.
+                    If lCollapseToRow <> 0 Then
+                        lCollapseToRow = .MaxRows - lCollapseToRow + 1
+                    End If
                 End If
 
                 If lCollapseToRow <> 0 Then
