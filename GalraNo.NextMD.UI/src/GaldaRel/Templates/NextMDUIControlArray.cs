@@ -151,7 +151,7 @@ namespace GalraNo.GaldaRel.Templates
 
         public GaldaRelTemplateUIControl(Control ctl, EMRTemplateField fld, TemplateSettings settings)
         {
-            this.Field = new GaldaRelTemplateField(fld);
+            this.Field = fld as GaldaRelTemplateField ?? new GaldaRelTemplateField(fld);
             this.ValidatorControls = null;
             this.SetStandardAttributes(ctl, settings);
         }
