@@ -49,5 +49,25 @@ namespace GalraNo.PatientPortal.UI.Tests
 
             Assert.False(((GaldaRelTemplateUIControl)controls[1]).Control.Enabled);
         }
+
+        [Fact]
+        public void APopulateOfAFieldNotOnTheFormStoresTheResultUnderTheTargetName()
+        {
+            GaldaRelTemplateField weight = TextField("weight1", "vitals", "weight");
+            weight.Triggers.Add(new GaldaRelTriggerBase
+            {
+                Event = EMRTriggerEvent.FocusLost,
+                Action = EMRTriggerAction.Populate,
+                Target = "vitals.bmi",
+                FieldValue = "vitals.weight / 4"
+            });
+            GaldaRelTemplate template = new GaldaRelTemplate();
+            template.Fields.Add(weight);
+            GaldaRelTemplateUIControlArray controls;
+
+            GaldaRelPatientTemplateData data = RenderTriggers(template, out controls);
+
+            Assert.Equal("20", data.DataTables.GetValue("vitals.bmi"));
+        }
     }
 }

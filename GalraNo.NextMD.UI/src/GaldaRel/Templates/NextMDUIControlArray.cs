@@ -281,8 +281,8 @@ namespace GalraNo.GaldaRel.Templates
                                             else
                                             {
                                                 // With no matching control, only the data store is
-                                                // written, keyed by the expression text.
-                                                data.DataTables.SetValue(values[i], returnValue.ToString());
+                                                // written, keyed by the target name.
+                                                data.DataTables.SetValue(targets[i], returnValue.ToString());
                                             }
                                         }
                                     }
