@@ -28,18 +28,18 @@ namespace GalraNo.PatientPortal.Proxy
     }
 
     /// <summary>
-    /// Raises the string quota only when the base binding is a NetTcpBinding. Any other binding
-    /// type is returned unchanged, with no error and no raised quota.
+    /// Raises the string quota on the binary encoder of the base class's CustomBinding. A binding
+    /// without one is returned unchanged, with no error and no raised quota.
     /// </summary>
     protected override Binding CreateBinding()
     {
       var b = base.CreateBinding();
-      var ntb = b as System.ServiceModel.NetTcpBinding;
-      if (ntb != null)
+      var encoder = b is CustomBinding ? ((CustomBinding)b).Elements.Find<BinaryMessageEncodingBindingElement>() : null;
+      if (encoder != null)
       {
         // 104857600 bytes is 100 × 1024 × 1024, which is 100 MiB. This lets long strings such as
         // serialized CCD documents be read without hitting the default reader quota.
-        ntb.ReaderQuotas.MaxStringContentLength = (104857600);
+        encoder.ReaderQuotas.MaxStringContentLength = (104857600);
       }
       return b;
     }
