@@ -40,11 +40,12 @@ namespace GalraNo.PatientPortal.Proxy
             // Starts from the base binding so that its other settings, such as security and
             // timeouts, are kept and only the string quota changes.
             Binding binding = base.CreateBinding();
-            // The quota is raised only for net.tcp. Any other binding type is returned with its
-            // default reader quotas, so large strings may still fail on it.
-            if (binding as NetTcpBinding != null)
+            // The quota is raised on the binary encoder of the base class's CustomBinding. A binding
+            // without one is returned with its default reader quotas, so large strings may still
+            // fail on it.
+            if (binding is CustomBinding && (binding as CustomBinding).Elements.Find<BinaryMessageEncodingBindingElement>() != null)
             {
-                (binding as NetTcpBinding).ReaderQuotas.MaxStringContentLength = 104857600;
+                (binding as CustomBinding).Elements.Find<BinaryMessageEncodingBindingElement>().ReaderQuotas.MaxStringContentLength = 104857600;
             }
 
             // 104857600 is 100 * 1024 * 1024, so string content up to 100 MB is accepted when

@@ -1,6 +1,7 @@
 using System;
 using System.Configuration;
 using System.ServiceModel;
+using GalraNo.PatientPortal.Contract.PatientChart;
 using GalraNo.PatientPortal.Contract.PHR;
 using GalraNo.PatientPortal.Proxy;
 using Xunit;
@@ -15,9 +16,17 @@ namespace GalraNo.iFX.Tests
         CcdDataPointHtml[] GetDataPointHtml(Guid requestId);
     }
 
+    /// <summary>The practice lookup of the chart manager's contract (same name and namespace on the wire).</summary>
+    [ServiceContract(Name = "IPatientChartManager", Namespace = "http://www.vendor.example/PatientPortal")]
+    public interface IChartPersonPracticesService
+    {
+        [OperationContract]
+        PhrUnlockedPractice[] GetPersonPractices(Guid personId);
+    }
+
     /// <summary>Test host that answers with text as long as a CCD's: 20000 characters, more than the reader's default string quota.</summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single)]
-    public class LargeStringService : IPhrDataPointService
+    public class LargeStringService : IPhrDataPointService, IChartPersonPracticesService
     {
         public static readonly string Text = new string('c', 20000);
 
@@ -25,9 +34,14 @@ namespace GalraNo.iFX.Tests
         {
             return new[] { new CcdDataPointHtml { DataPoint = requestId.ToString(), DataPointHtml = Text } };
         }
+
+        public PhrUnlockedPractice[] GetPersonPractices(Guid personId)
+        {
+            return new[] { new PhrUnlockedPractice { PracticeId = personId, PracticeName = Text } };
+        }
     }
 
-    /// <summary>The PHR proxy reads answers that carry long strings, such as a CCD.</summary>
+    /// <summary>The PHR and chart proxies read answers that carry long strings, such as a CCD.</summary>
     public class LargeStringProxyTests
     {
         private static readonly string BaseAddress = ConfigurationManager.AppSettings["Services/BaseAddress"];
@@ -53,6 +67,27 @@ namespace GalraNo.iFX.Tests
 
                     Assert.Equal(requestId.ToString(), point.DataPoint);
                     Assert.Equal(LargeStringService.Text, point.DataPointHtml);
+                }
+            }
+            finally
+            {
+                host.Close();
+            }
+        }
+
+        [Fact]
+        public void PatientChartProxyReadsAStringLongerThanTheDefaultStringQuota()
+        {
+            var host = Host<IChartPersonPracticesService>(typeof(PatientChartProxy));
+            try
+            {
+                using (var proxy = new PatientChartProxy(BaseAddress))
+                {
+                    var personId = Guid.NewGuid();
+                    var practice = ((IPatientChartManager)proxy).GetPersonPractices(personId)[0];
+
+                    Assert.Equal(personId, practice.PracticeId);
+                    Assert.Equal(LargeStringService.Text, practice.PracticeName);
                 }
             }
             finally
