@@ -32,24 +32,25 @@ namespace GalraNo.PatientPortal.Proxy
 
         #endregion
         /// <summary>
-        /// Chart responses can carry large text, such as CCD documents. The default reader quota
-        /// would fault on those strings when they are read.
+        /// Chart responses can carry large text, such as CCD documents, and whole PDFs. The default
+        /// reader quotas would fault on those when they are read.
         /// </summary>
         protected override Binding CreateBinding()
         {
             // Starts from the base binding so that its other settings, such as security and
-            // timeouts, are kept and only the string quota changes.
+            // timeouts, are kept and only the string and array quotas change.
             Binding binding = base.CreateBinding();
-            // The quota is raised on the binary encoder of the base class's CustomBinding. A binding
-            // without one is returned with its default reader quotas, so large strings may still
-            // fail on it.
+            // The quotas are raised on the binary encoder of the base class's CustomBinding. A
+            // binding without one is returned with its default reader quotas, so large strings and
+            // PDFs may still fail on it.
             if (binding is CustomBinding && (binding as CustomBinding).Elements.Find<BinaryMessageEncodingBindingElement>() != null)
             {
                 (binding as CustomBinding).Elements.Find<BinaryMessageEncodingBindingElement>().ReaderQuotas.MaxStringContentLength = 104857600;
+                (binding as CustomBinding).Elements.Find<BinaryMessageEncodingBindingElement>().ReaderQuotas.MaxArrayLength = 104857600;
             }
 
-            // 104857600 is 100 * 1024 * 1024, so string content up to 100 MB is accepted when
-            // reading.
+            // 104857600 is 100 * 1024 * 1024, so string content and byte arrays such as a PDF up
+            // to 100 MB are accepted when reading.
             return binding;
         }
 

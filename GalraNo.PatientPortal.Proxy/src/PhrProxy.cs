@@ -28,8 +28,8 @@ namespace GalraNo.PatientPortal.Proxy
     }
 
     /// <summary>
-    /// Raises the string quota on the binary encoder of the base class's CustomBinding. A binding
-    /// without one is returned unchanged, with no error and no raised quota.
+    /// Raises the string and array quotas on the binary encoder of the base class's CustomBinding.
+    /// A binding without one is returned unchanged, with no error and no raised quota.
     /// </summary>
     protected override Binding CreateBinding()
     {
@@ -38,8 +38,10 @@ namespace GalraNo.PatientPortal.Proxy
       if (encoder != null)
       {
         // 104857600 bytes is 100 × 1024 × 1024, which is 100 MiB. This lets long strings such as
-        // serialized CCD documents be read without hitting the default reader quota.
+        // serialized CCD documents, and whole PDFs as byte arrays, be read without hitting the
+        // default reader quotas.
         encoder.ReaderQuotas.MaxStringContentLength = (104857600);
+        encoder.ReaderQuotas.MaxArrayLength = 104857600;
       }
       return b;
     }

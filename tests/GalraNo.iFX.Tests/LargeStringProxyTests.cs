@@ -1,6 +1,7 @@
 using System;
 using System.Configuration;
 using System.ServiceModel;
+using GalraNo.PatientPortal.Contract.Audit;
 using GalraNo.PatientPortal.Contract.PatientChart;
 using GalraNo.PatientPortal.Contract.PHR;
 using GalraNo.PatientPortal.Proxy;
@@ -8,23 +9,32 @@ using Xunit;
 
 namespace GalraNo.iFX.Tests
 {
-    /// <summary>The data point operation of the PHR manager's contract (same name and namespace on the wire).</summary>
+    /// <summary>The data point and PDF operations of the PHR manager's contract (same name and namespace on the wire).</summary>
     [ServiceContract(Name = "IPhrManager", Namespace = "http://www.galrano.com/PatientPortal")]
     public interface IPhrDataPointService
     {
         [OperationContract]
         CcdDataPointHtml[] GetDataPointHtml(Guid requestId);
+
+        [OperationContract]
+        byte[] GetPdfStreamForDownload(Guid requestId, Guid documentId, string personName, Guid practiceId, string inline, string source);
     }
 
-    /// <summary>The practice lookup of the chart manager's contract (same name and namespace on the wire).</summary>
+    /// <summary>The practice lookup and PDF operations of the chart manager's contract (same name and namespace on the wire).</summary>
     [ServiceContract(Name = "IPatientChartManager", Namespace = "http://www.vendor.example/PatientPortal")]
     public interface IChartPersonPracticesService
     {
         [OperationContract]
         PhrUnlockedPractice[] GetPersonPractices(Guid personId);
+
+        [OperationContract]
+        byte[] GetPdfStream(Guid documentId, AuditEntry auditEntry);
     }
 
-    /// <summary>Test host that answers with text as long as a CCD's: 20000 characters, more than the reader's default string quota.</summary>
+    /// <summary>
+    /// Test host that answers with text as long as a CCD's and with a PDF of a few pages: 20000
+    /// characters or bytes, more than the reader's default string and array quotas.
+    /// </summary>
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single)]
     public class LargeStringService : IPhrDataPointService, IChartPersonPracticesService
     {
@@ -35,13 +45,25 @@ namespace GalraNo.iFX.Tests
             return new[] { new CcdDataPointHtml { DataPoint = requestId.ToString(), DataPointHtml = Text } };
         }
 
+        public static readonly byte[] Pdf = new byte[20000];
+
+        public byte[] GetPdfStreamForDownload(Guid requestId, Guid documentId, string personName, Guid practiceId, string inline, string source)
+        {
+            return Pdf;
+        }
+
+        public byte[] GetPdfStream(Guid documentId, AuditEntry auditEntry)
+        {
+            return Pdf;
+        }
+
         public PhrUnlockedPractice[] GetPersonPractices(Guid personId)
         {
             return new[] { new PhrUnlockedPractice { PracticeId = personId, PracticeName = Text } };
         }
     }
 
-    /// <summary>The PHR and chart proxies read answers that carry long strings, such as a CCD.</summary>
+    /// <summary>The PHR and chart proxies read answers that carry long strings, such as a CCD, and whole PDFs.</summary>
     public class LargeStringProxyTests
     {
         private static readonly string BaseAddress = ConfigurationManager.AppSettings["Services/BaseAddress"];
@@ -76,6 +98,25 @@ namespace GalraNo.iFX.Tests
         }
 
         [Fact]
+        public void PhrProxyReadsAPdfLargerThanTheDefaultArrayQuota()
+        {
+            var host = Host<IPhrDataPointService>(typeof(PhrProxy));
+            try
+            {
+                using (var proxy = new PhrProxy(BaseAddress))
+                {
+                    var pdf = proxy.GetPdfStreamForDownload(Guid.NewGuid(), Guid.NewGuid(), "Tester, Ann", Guid.NewGuid(), "true", "portal");
+
+                    Assert.Equal(LargeStringService.Pdf, pdf);
+                }
+            }
+            finally
+            {
+                host.Close();
+            }
+        }
+
+        [Fact]
         public void PatientChartProxyReadsAStringLongerThanTheDefaultStringQuota()
         {
             var host = Host<IChartPersonPracticesService>(typeof(PatientChartProxy));
@@ -88,6 +129,25 @@ namespace GalraNo.iFX.Tests
 
                     Assert.Equal(personId, practice.PracticeId);
                     Assert.Equal(LargeStringService.Text, practice.PracticeName);
+                }
+            }
+            finally
+            {
+                host.Close();
+            }
+        }
+
+        [Fact]
+        public void PatientChartProxyReadsAPdfLargerThanTheDefaultArrayQuota()
+        {
+            var host = Host<IChartPersonPracticesService>(typeof(PatientChartProxy));
+            try
+            {
+                using (var proxy = new PatientChartProxy(BaseAddress))
+                {
+                    var pdf = ((IPatientChartManager)proxy).GetPdfStream(Guid.NewGuid(), new AuditEntry());
+
+                    Assert.Equal(LargeStringService.Pdf, pdf);
                 }
             }
             finally
