@@ -62,7 +62,7 @@ namespace ImageGear.Recognition
             }
         }
         /// <summary>
-        /// When this is true, fixed-width Courier is not chosen for proportional letters.
+        /// When this is true, fixed-width letters get Helvetica or Times instead of Courier.
         /// </summary>
         public bool ForceProportional
         {

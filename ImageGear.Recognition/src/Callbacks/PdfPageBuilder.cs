@@ -580,9 +580,9 @@ namespace ImageGear.Recognition.Callbacks
 
                     // Set font
                     ImageGear.Formats.PDF.ImGearPDEFont font = fontx;
-                    // Proportional letters get Courier unless ForceProportional is set. Otherwise,
+                    // Fixed-width letters get Courier unless ForceProportional is set. Otherwise,
                     // sans-serif letters get Helvetica and the rest get Times.
-                    if ((letter.FontAttribute & ImageGear.Recognition.ImGearRecFontAttribute.IR_FONT_FIXEDWIDTH) == 0 && !options.ForceProportional)
+                    if ((letter.FontAttribute & ImageGear.Recognition.ImGearRecFontAttribute.IR_FONT_FIXEDWIDTH) != 0 && !options.ForceProportional)
                     {
                         font = fontc;
                     }
