@@ -275,8 +275,15 @@ namespace ImageGear.Recognition
 				mParent.SetProgressCallback( false );
 			}
 
-            // get back the zones with their detected filling methods
+            // get back the zones with their detected filling methods, keeping the caller's zone
+            // objects (their check-word handlers and user data) where there were some
+			ArrayList oldZones = new ArrayList(mZones);
 			RefreshZones();
+			for (int i = 0; i < oldZones.Count && i < mZones.Count; i++)
+			{
+				((ImGearRecZone)oldZones[i]).FillingMethod = ((ImGearRecZone)mZones[i]).FillingMethod;
+				mZones[i] = oldZones[i];
+			}
 		}
 
         public void Locate()
