@@ -301,9 +301,9 @@ namespace ImageFormats
 			header.fh.Height = (ushort) page.DIB.Height;
 			
 
-			// Uncompressed requests are stored as one-dimensional G3 (1), matching the
-			// one-dimensional encoder that WritePage uses for them.
-			byte Storageformat = 0;
+			// Every request but two-dimensional G3, uncompressed and G4 included, is stored as
+			// one-dimensional G3 (1), matching the one-dimensional encoder that WritePage uses for them.
+			byte Storageformat = 1;
 			switch (compression)
 			{
 				case ImGearCompressions.CCITT_G3:

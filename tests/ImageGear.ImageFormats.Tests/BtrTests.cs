@@ -12,6 +12,8 @@ namespace ImageGear.ImageFormats.Tests
         [Theory]
         [InlineData(ImGearCompressions.CCITT_G3)]
         [InlineData(ImGearCompressions.CCITT_G32D)]
+        // G4 is written one-dimensional, as the header says.
+        [InlineData(ImGearCompressions.CCITT_G4)]
         public void ABtrPageIsSavedAndReadBackWithTheSamePixels(ImGearCompressions compression)
         {
             IImGearFormat btr = Pages.Format("ImageFormats.RasterFileFormat");
