@@ -230,6 +230,8 @@ namespace ImageFormats
 			Header.pixmax = 255;
 			Header.colormap = 0;
 			GetMetadata(Page, Header);
+			// The storage flag follows the compression the data is written with, not the loaded file's.
+			Header.rle = (byte)(options.RLEEnabled ? 1 : 0);
 			// if possible, save FileName
 			if (igStream.BaseIO is System.IO.FileStream)
 			{

@@ -67,5 +67,27 @@ namespace ImageGear.ImageFormats.Tests
                 }
             });
         }
+
+        // A page loaded from an SGI file keeps the file's header as its metadata (as CreatePage gives
+        // it); saved with the other storage, the new file's header names the storage its data has.
+        [Theory]
+        [InlineData(ImGearCompressions.RLE, ImGearCompressions.NONE)]
+        [InlineData(ImGearCompressions.NONE, ImGearCompressions.RLE)]
+        public void AnSgiPageLoadedWithOneStorageIsSavedWithTheOther(ImGearCompressions loaded, ImGearCompressions saved)
+        {
+            IImGearFormat sgi = Pages.Format("ImageFormats.SgiCodec");
+            ImGearRasterPage drawn = Pages.Make(Width, Height, ImGearColorSpaceIDs.RGB, new[] { 8, 8, 8 });
+            Pages.Read(sgi, SgiFile(Picture), drawn);
+            byte[] file = Pages.Write(sgi, drawn, loaded);
+
+            ImGearRasterPage page = Pages.Make(Width, Height, ImGearColorSpaceIDs.RGB, new[] { 8, 8, 8 });
+            Pages.Read(sgi, file, page);
+            object header = Pages.Call(sgi, "DecodeHeader", Pages.Stream(file), 0, true, Pages.Call(sgi, "GetOptions"));
+            page.Metadata.Child = (ImGearMetadataNode)header.GetType().GetProperty("Metadata", Pages.Any).GetValue(header);
+
+            ImGearRasterPage back = Pages.Make(Width, Height, ImGearColorSpaceIDs.RGB, new[] { 8, 8, 8 });
+            Pages.Read(sgi, Pages.Write(sgi, page, saved), back);
+            Assert.Equal(Picture, Pages.Pixels(back));
+        }
     }
 }
