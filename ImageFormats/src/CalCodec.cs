@@ -71,7 +71,7 @@ namespace ImageFormats
             header.fh.Width = header.fh.Height = 0;
             header.fh.Res.XDenominator = header.fh.Res.YDenominator = 1;
             header.fh.Res.XNumerator = header.fh.Res.YNumerator = 0;
-            header.fh.Res.Units = ImGearResolutionUnits.CENTIMETERS;
+            header.fh.Res.Units = ImGearResolutionUnits.INCHES;
 
             // Every field starts out null, so the checks below can tell an absent record from one
             // that was present.
@@ -309,7 +309,7 @@ namespace ImageFormats
             {
                 // Only the first number in rdens is read, and it is used for both axes. For
                 // "rdens: 0200" both numerators become 200 over a denominator of 1. The units stay
-                // Centimeter because that is what the defaults set.
+                // the defaults' inches, as rdens gives pels per inch.
                 for (j = 0; j < hblock.Density.Length && !IsDigit(hblock.Density[j]); j++) ;
                 header.fh.Res.XNumerator = 0;
                 for (; j < hblock.Density.Length && IsDigit(hblock.Density[j]); j++)

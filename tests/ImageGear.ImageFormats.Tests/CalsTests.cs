@@ -56,6 +56,8 @@ namespace ImageGear.ImageFormats.Tests
             Assert.Equal(ImGearOrientationModes.BOTTOM_RIGHT, fields.GetType().GetField("Orient").GetValue(fields));
             var resolution = (ImGearResolution)fields.GetType().GetField("Res").GetValue(fields);
             Assert.Equal(200, resolution.XNumerator);
+            // rdens is in pels per inch.
+            Assert.Equal(ImGearResolutionUnits.INCHES, resolution.Units);
 
             // The page CreatePage makes (1-bit, black is zero).
             ImGearRasterPage page = Pages.Make(16, 8, ImGearColorSpaceIDs.Grayscale, new[] { 1 });
