@@ -51,7 +51,9 @@ namespace ImageFormats
                 case ImGearOrientationModes.LEFT_BOTTOM: ro = 0; co = 90; break;
                 default: ro = 0; co = 270; break;
             }
-            IImGearResolution res = page.DIB.ImageResolution;
+            // rdens is in pels per inch.
+            ImGearResolution res = (ImGearResolution)page.DIB.ImageResolution;
+            res.ConvertUnits(ImGearResolutionUnits.INCHES);
             int density = res.XDenominator == 0 ? res.XNumerator : res.XNumerator / res.XDenominator;
 
             string[] records = new string[]

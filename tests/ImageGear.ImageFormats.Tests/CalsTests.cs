@@ -93,6 +93,11 @@ namespace ImageGear.ImageFormats.Tests
             ImGearRasterPage read = Pages.Make(16, 8, ImGearColorSpaceIDs.Grayscale, new[] { 1 });
             Pages.Read(cal, file, read);
             Assert.Equal(pixels, Pages.Bits(read));
+
+            // rdens is in pels per inch: a page at 80 per centimetre is written as 203 per inch.
+            page.DIB.ImageResolution = new ImGearResolution(80, 1, 80, 1, ImGearResolutionUnits.CENTIMETERS);
+            file = Pages.Write(cal, page, ImGearCompressions.CCITT_G4);
+            Assert.Equal("rdens: 0203", Encoding.ASCII.GetString(file, 9 * 128, 128).TrimEnd());
         }
     }
 }
