@@ -396,9 +396,9 @@ Partial Public Class MITAREXListBox
                 Dim iCol As Integer = 0
                 Dim iRow As Integer = AsGrid.ActiveRow.Index
                 If MultiBand Then
-                    ' miListIndex is set before the empty-key check, so a row with an empty __key
-                    ' still updates it but raises no ItemClick.
-                    miListIndex = CInt(AsGrid.ActiveRow.Cells("__key").Value)
+                    ' A row with an empty __key (a header row) leaves miListIndex as it was and
+                    ' raises no ItemClick.
+                    If Not String.IsNullOrEmpty(AsGrid.ActiveRow.Cells("__key").Value) Then miListIndex = CInt(AsGrid.ActiveRow.Cells("__key").Value)
                 Else
                     miListIndex = iRow
                 End If

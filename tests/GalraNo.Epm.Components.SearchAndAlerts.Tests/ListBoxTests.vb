@@ -49,4 +49,40 @@ Public Class ListBoxTests
         Assert.Throws(Of NotImplementedException)(Sub() oList.SortDependents(-1, 0, ListBoxSort.sortAscItemData))
     End Sub
 
+    ' A click reaches the list as its grid's click at the point the mouse went down.
+    Private Shared Sub ClickRow(ByVal oList As MITAREXListBox, ByVal row As Infragistics.Win.UltraWinGrid.UltraGridRow)
+        Dim r As Rectangle = row.GetUIElement().Rect
+        Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        GetType(MITAREXListBox).GetField("mptClick", flags).SetValue(oList, New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+        GetType(MITAREXListBox).GetMethod("grd_Clicked", flags).Invoke(oList, Nothing)
+    End Sub
+
+    ' In a tree list a row with an empty key (a header row) raises no item click, and the list
+    ' still takes the next click: the keyed row clicked after it is reported.
+    <Fact>
+    Public Sub ClickOnATreeRowWithoutAKeyLeavesTheListTakingClicks()
+        Dim oList As New MITAREXListBox()
+        Dim frm As New Form()
+        frm.Controls.Add(oList)
+        frm.Show()
+        oList.Columns = 2
+        oList.AutoRespond = True
+        oList.AddTreeItem("Visits" & vbTab & "", -1, 0)
+        oList.AddTreeItem("99213" & vbTab & "Office visit", -1, 0)
+        Dim grid = CType(GetType(MITAREXListBox).GetProperty("AsGrid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(oList), Infragistics.Win.UltraWinGrid.UltraGrid)
+        grid.Rows(0).Cells("__key").Value = ""
+        Dim clicked As New List(Of Integer)
+        AddHandler oList.ItemClick, Sub(iRow, iCol, iArea, iButton, iShift) clicked.Add(iRow)
+
+        ClickRow(oList, grid.Rows(0))
+        Assert.Empty(clicked)
+        Assert.False(oList.IgnoreEvent)
+
+        ClickRow(oList, grid.Rows(1))
+        Dim iKey As Integer = CInt(grid.Rows(1).Cells("__key").Value)
+        Assert.Equal({iKey, iKey}, clicked)
+        Assert.Equal(iKey, oList.ListIndex)
+        frm.Close()
+    End Sub
+
 End Class
