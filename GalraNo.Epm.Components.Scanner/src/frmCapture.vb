@@ -116,14 +116,16 @@ Friend Class frmCapture
                 cboDevices.Items.Add(LogListEntry)
             Next LogListEntry
             cboDevices.SelectedIndex = 0
-            ' Only a lone device is connected automatically; with several, the user picks one and
-            ' presses Connect.
+            ' Only a lone device is connected automatically; with several, the form opens and the
+            ' user picks one and presses Connect.
             If cboDevices.Items.Count = 1 Then
                 If ConnectCaptureDevice() = True Then
                     LoadCaptureDevices = True
                 Else
                     LoadCaptureDevices = False
                 End If
+            Else
+                LoadCaptureDevices = True
             End If
         Else
             Microsoft.VisualBasic.Compatibility.VB6.Support.SetItemString(cboDevices, 0, "No Capture Devices")

@@ -211,6 +211,24 @@ Public Class ScannerTests
         Assert.Equal(0, oCamera.DeviceVersions.Count)
     End Sub
 
+    ' With two capture drivers the capture form fills its device list and is shown (Go shows it when
+    ' the load succeeds), so the user can pick a device and connect.
+    <Fact>
+    Public Sub TheCaptureFormOpensWithTwoCaptureDrivers()
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim oCamera As New NGEPMWebCam()
+        oCamera.Go()
+        oCamera.Devices.AddRange({"Front camera", "Desk camera"})
+        oCamera.DeviceVersions.AddRange({"1.0", "2.0"})
+        Dim formType As Type = GetType(NGEPMWebCam).Assembly.GetType("GalraNo.Epm.Components.Scanner.frmCapture")
+        Using frm As Form = CType(Activator.CreateInstance(formType, New MITAREXMisc()), Form)
+            formType.GetField("moWebCamera", flags).SetValue(frm, oCamera)
+            Assert.True(CBool(formType.GetMethod("LoadCaptureDevices", flags).Invoke(frm, Nothing)))
+            Dim cboDevices = UiDriver.Find(Of ComboBox)(frm, "cboDevices")
+            Assert.Equal({"Front camera", "Desk camera"}, cboDevices.Items.Cast(Of String)().ToArray())
+        End Using
+    End Sub
+
     ' Removing a patient picture with no person deletes nothing and reports success; the database
     ' object (not connected here) is not asked.
     <Fact>
