@@ -597,6 +597,9 @@ Partial Public Class MITAREXListBox
         Dim iCell As Integer
         Dim iRow As Integer = -1
         If Me.MultiBand Then
+            ' A row with an empty __key (a header row) raises no double click, as SendClick
+            ' raises no click for it.
+            If String.IsNullOrEmpty(e.Row.Cells("__key").Value) Then Exit Sub
             ' The row value is taken before the mbIgnoreEvent check.
             iRow = e.Row.Cells("__key").Value
         Else

@@ -82,6 +82,16 @@ Public Class ListBoxTests
         Dim iKey As Integer = CInt(grid.Rows(1).Cells("__key").Value)
         Assert.Equal({iKey, iKey}, clicked)
         Assert.Equal(iKey, oList.ListIndex)
+
+        ' A double click on the header row raises no item double click either; one on the keyed
+        ' row is reported with its key.
+        Dim dblClicked As New List(Of Integer)
+        AddHandler oList.ItemDblClick, Sub(iRow, iCol, iArea, iButton, iShift) dblClicked.Add(iRow)
+        Dim dblClick = GetType(MITAREXListBox).GetMethod("grd_DoubleClickRow", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        dblClick.Invoke(oList, {grid, New Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs(grid.Rows(0))})
+        Assert.Empty(dblClicked)
+        dblClick.Invoke(oList, {grid, New Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs(grid.Rows(1))})
+        Assert.Equal({iKey, iKey}, dblClicked)
         frm.Close()
     End Sub
 
