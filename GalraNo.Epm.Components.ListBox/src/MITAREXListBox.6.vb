@@ -48,7 +48,9 @@ Partial Public Class MITAREXListBox
 			Dim iMyListIndex As Integer
 			If MultiBand Then
 				' In multiband lists the list index is read from the "__key" cell, not the row
-				' position. The cell value must convert to Int32 or this throws.
+				' position. A row with an empty "__key" (a header row) keeps the list index and
+				' raises no caret change.
+				If String.IsNullOrEmpty(AsGrid.ActiveRow.Cells("__key").Value) Then Exit Sub
 				iMyListIndex = CType(AsGrid.ActiveRow.Cells("__key").Value, Int32)
 			Else
 				iMyListIndex = AsGrid.ActiveRow.Index

@@ -92,6 +92,12 @@ Public Class ListBoxTests
         Assert.Empty(dblClicked)
         dblClick.Invoke(oList, {grid, New Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs(grid.Rows(1))})
         Assert.Equal({iKey, iKey}, dblClicked)
+
+        ' Moving onto the header row (the grid activates it) keeps the list index of the keyed row.
+        grid.ActiveRow = grid.Rows(0)
+        grid.ActiveRow = grid.Rows(1)
+        grid.ActiveRow = grid.Rows(0)
+        Assert.Equal(iKey, oList.ListIndex)
         frm.Close()
     End Sub
 
