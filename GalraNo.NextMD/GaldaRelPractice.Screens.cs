@@ -22,7 +22,8 @@ namespace GalraNo.GaldaRel.Practice
             set { m_WebSettings = value; }
         }
 
-        public bool NextMDEnabled { get; set; }
+        /// <summary>Whether the practice is on the portal (its GaldaRelEnabled).</summary>
+        public bool NextMDEnabled { get { return GaldaRelEnabled; } set { GaldaRelEnabled = value; } }
         public bool AppointmentRequestEnabled { get; set; }
         public bool PatientInitiatedEnrollmentEnabled { get; set; }
         public string PatientInitiatedEnterpriseLink { get; set; }

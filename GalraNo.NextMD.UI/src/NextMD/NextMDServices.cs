@@ -1240,7 +1240,7 @@ namespace GalraNo.NextMD
                         ReadLoginToken(accessToken);
                         result = true;
                     }
-                    m_NextMDConfigured = result;
+                    m_NextMDConfigured = result && m_NextMDConfigured;
                 }
                 finally
                 {
