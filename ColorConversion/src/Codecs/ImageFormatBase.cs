@@ -32,7 +32,7 @@ namespace Codecs
         public abstract FormatOptions GetOptions();
 
         /// <summary>
-        /// The first set-up steps that the format constructors of the decompiled format parts
+        /// The first set-up steps that the format constructors of the other format parts
         /// call under these short names; no body of them is in the repository, so they do
         /// nothing here and each format's own information and options stay with the format.
         /// </summary>

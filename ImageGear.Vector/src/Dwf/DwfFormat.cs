@@ -270,7 +270,7 @@ namespace Dwf
                     int offset = 0;
                     int chunkSize = 0;
                     // The raster format codes of the native writer. The case names are the core's formats; of
-                    // the names the two decompiled copies give (this one and 047's PXD), only PDF for 33 (the
+                    // the names the two copies give (this one and 047's PXD), only PDF for 33 (the
                     // default) agrees, and the core holds no TIFF-with-JPEG format.
                     switch (dwfOptions.ig)
                     {

@@ -26,7 +26,7 @@ namespace ImageGear.Formats.PDF
             set { m_handle = value; }
         }
 
-        // The decompiled wrappers read the same handle under these names as well.
+        // The other wrappers read the same handle under these names as well.
         internal IntPtr m_obj
         {
             get { return m_handle; }
