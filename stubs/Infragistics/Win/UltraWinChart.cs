@@ -705,7 +705,8 @@ namespace Infragistics.Win.UltraWinChart
         }
 
         public void SaveTo(string fileName, ImageFormat format) { using (var bmp = Render()) bmp.Save(fileName, format); }
-        public void CopyToClipboard() { using (var bmp = Render()) Clipboard.SetImage(bmp); }
+        // The clipboard keeps the picture itself (Mono hands it over only when it is asked for it), so it is not disposed here.
+        public void CopyToClipboard() { Clipboard.SetImage(Render()); }
 
         public void PrintChart() { PrintChart(new PrinterSettings(), new PageSettings()); }
 
