@@ -1243,7 +1243,7 @@ Module modSIMPayer
             .ColumnWidth = 66
             .ColumnAlign = 0
             .FilterType = 5
-            .FilterColumn = "base_pct_facility"
+            .FilterColumn = "base_amount_facility"
             .ColumnAlias = 2662
         End With
         a = a + 1
@@ -1254,7 +1254,7 @@ Module modSIMPayer
             .ColumnFormat = "#0 %"
             .ColumnAlign = 0
             .FilterType = 3
-            .FilterColumn = "base_amount_facility"
+            .FilterColumn = "base_pct_facility"
             .ColumnAlias = 2663
         End With
         a = a + 1

@@ -128,4 +128,21 @@ Public Class FileMaintReportsTests
         Assert.Equal(11, iChecked)
     End Sub
 
+    ' Service item payer settings: each User Def price column (currency filter) shows an amount column of the report's
+    ' table and each pricing percentage column ("#0 %", number filter) a percentage column, at the facility as elsewhere.
+    <Fact>
+    Public Sub SIMPayerShowsTheUserDefPricesUnderPriceAndThePercentagesUnderPct()
+        Dim oReports = NewReports()
+        oReports.MMRptSIMPayer()
+        Dim acTransTS() As GalraNo.Epm.Components.Odbc.MITAREXTransTSType = Nothing
+        oReports.TransSQL(acTransTS)
+        Dim acColumns = Columns(oReports)
+        For Each name In {"User Def 1 Cur Non Fac Price", "User Def 2 Cur Non Fac Price", "User Def 1 Cur Fac Price", "User Def 2 Cur Fac Price"}
+            Assert.Contains(" " & Named(acColumns, name).FilterColumn & " numeric(19,2) ", acTransTS(1).Sql)
+        Next
+        For Each name In {"User Def 1 Child Non-Fac Pricing Pct", "User Def 2 Child Non-Fac Pricing Pct", "User Def 1 Child Fac Pricing Pct", "User Def 2 Child Fac Pricing Pct"}
+            Assert.Contains(" " & Named(acColumns, name).FilterColumn & " int ", acTransTS(1).Sql)
+        Next
+    End Sub
+
 End Class
