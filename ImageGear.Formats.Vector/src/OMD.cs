@@ -189,19 +189,17 @@ namespace A
 				string transform = string.Format(CultureInfo.InvariantCulture, JZD.B(10027), new object[] { this.savedTransform, this.PG.C.I, this.QG.C.I });
 				this.SetAttribute(JZD.B(724), transform);
 			}
-			// For a matching target, width and height are taken from this element when present,
-			// otherwise from a fixed fallback value.
+			// For a matching target, its own width and height are saved for HR, then taken from this
+			// element when present, otherwise from a fixed fallback value.
 			if (string.Equals(element.Name, JZD.B(10072), StringComparison.OrdinalIgnoreCase))
 			{
+				this.savedWidth = element.GetAttribute(JZD.B(10003));
+				this.savedHeight = element.GetAttribute(JZD.B(10014));
 				element.SetAttribute(JZD.B(10003), this.HasAttribute(JZD.B(10003)) ? base.GetAttribute(JZD.B(10003)) : JZD.B(10085));
 				element.SetAttribute(JZD.B(10014), this.HasAttribute(JZD.B(10014)) ? base.GetAttribute(JZD.B(10014)) : JZD.B(10085));
 			}
 			if (string.Equals(element.Name, JZD.B(10072), StringComparison.OrdinalIgnoreCase))
 			{
-				// The values saved here are those already written by the block above, and HR
-				// writes them back.
-				this.savedWidth = element.GetAttribute(JZD.B(10003));
-				this.savedHeight = element.GetAttribute(JZD.B(10014));
 				if (this.HasAttribute(JZD.B(10003)))
 				{
 					element.SetAttribute(JZD.B(10003), this.GetAttribute(JZD.B(10003)));
