@@ -20,5 +20,11 @@ namespace GalraNo.Letters.Tests
             Assert.Equal("Signed &budget_first_contract_date&", Upgrade("FTBDGTFIRST", "Signed &H17&"));
             Assert.Equal("Signed &budget_final_contract_date& at AT&T", Upgrade("FTBDGTFINAL", "Signed &H17& at AT&T"));
         }
+
+        [Fact]
+        public void DemandAccountLetterGetsTheLastLetterDate()
+        {
+            Assert.Equal("Last letter &last_letter_date&", Upgrade("FTDEMANDACCT", "Last letter &H17&"));
+        }
     }
 }

@@ -29,7 +29,7 @@ namespace GalraNo.Shared.Letters.ConversionList
                     new ConversionAliasToken ("Guar_AcctID",    14 , "Account Number","acct_acct_nbr","Guar_Acct_ID"),
                     new ConversionAliasToken ("PayThisAmt",     15 , "Guarantor Total Balance","","" ),
                     new ConversionAliasToken ("Last_Stmt_Date", 16 , "Account Last Statement Date","last_statement_date","Acc_Last_Stmt_Dt"),
-                    new ConversionAliasToken ("Last_Letter_Date",17, "Account Last Letter Date","last_statement_date","Acc_Last_Ltr_Dt"),
+                    new ConversionAliasToken ("Last_Letter_Date",17, "Account Last Letter Date","last_letter_date","Acc_Last_Ltr_Dt"),
                     new ConversionAliasToken ("Next_Stmt_Date", 18 , "Account Next Statement Date","next_stmt_date","Acc_Next_Stmt_Dt"),
                     new ConversionAliasToken ("Guar_Phone",     20 , "Account Guarantor Phone","gr_phone","Guar_Phone"),
                     new ConversionAliasToken ("Prac_Phone",     21 , "Practice Phone","pm_phone","Prac_Phone"),
