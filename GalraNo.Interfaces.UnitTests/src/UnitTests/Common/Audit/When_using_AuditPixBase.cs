@@ -14,6 +14,15 @@ namespace GalraNo.Interfaces.UnitTests.Common.Audit {
 		protected abstract void SetupParticipantObjectIdTypeCodeFormatterMock();
 		protected abstract void CreateSut();
 
+		public override void setupContext() {
+			CreateSut();
+			SetupParticipantObjectIdTypeCodeFormatterMock();
+			sut.ParticipantObjectIdTypeCodeFormatter = Mocked<IParticipantObjectIdTypeCodeFormatter>();
+		}
+		public override void act() {
+			sut.Build();
+		}
+
 		[Test]
 		public void Should_use_ParticipantObjectIdTypeCodeFormatter() {
 			Mocked<IParticipantObjectIdTypeCodeFormatter>().VerifyAllExpectations();

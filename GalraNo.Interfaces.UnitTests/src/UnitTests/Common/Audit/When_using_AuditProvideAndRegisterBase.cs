@@ -16,6 +16,18 @@ namespace GalraNo.Interfaces.UnitTests.Common.Audit {
 		protected abstract void SetupEventTypeCodeFormatterMock();
 		protected abstract void SetupRoleIdCodeFormatterMock();
 
+		public override void setupContext() {
+			CreateSut();
+			SetupEventTypeCodeFormatterMock();
+			SetupRoleIdCodeFormatterMock();
+		}
+		public override void act() {
+			sut.Build();
+		}
+		public AuditMessage Result {
+			get { return sut.AuditMessage; }
+		}
+
 		[Test]
 		public void Should_use_RoleIdFormatter() {
 			// Passes only if the expectations set in SetupRoleIdCodeFormatterMock were met while

@@ -20,6 +20,21 @@ namespace GalraNo.Interfaces.UnitTests.Common.Audit
     {
         public abstract void CreateSut();
 
+        public override void setupContext()
+        {
+            CreateSut();
+        }
+
+        public override void act()
+        {
+            sut.Build();
+        }
+
+        public AuditMessage Result
+        {
+            get { return sut.AuditMessage; }
+        }
+
         [Test]
         public void Should_build_Base()
         {
