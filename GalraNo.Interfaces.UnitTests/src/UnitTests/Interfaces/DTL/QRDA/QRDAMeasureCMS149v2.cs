@@ -103,12 +103,12 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
          DBHelpers.AddCQMExclusion(agentInfo, patientPersonId, "0001", encounterId1, 19, 1);
       }
       /// <summary>
-      /// Only the procedure records are cleared; the orders and exclusion rows added above are not
-      /// removed here.
+      /// The procedure records and exclusion rows are cleared here; the orders go with the patient.
       /// </summary>
       public override void RemoveCustomPatientData()
       {
          DBHelpers.ClearFtsMaster(agentInfo, patientPersonId);
+         DBHelpers.RemoveCQMExclusion(agentInfo, patientPersonId);
       }
       public override Guid MeasureId { get { return new Guid("40280381-3d61-56a7-013e-57fa83af36fa"); } }
       /// <summary>

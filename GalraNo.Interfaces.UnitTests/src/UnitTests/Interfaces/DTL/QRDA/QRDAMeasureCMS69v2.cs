@@ -152,12 +152,14 @@ namespace GalraNo.Interfaces.UnitTests.Interfaces.DTL.QRDA
         }
         
         /// <summary>
-        /// Clears only the procedure table and the vital signs.
+        /// Clears the procedure table, the vital signs and the exclusion; the orders go with the
+        /// patient.
         /// </summary>
         public override void RemoveCustomPatientData()
         {
             DBHelpers.ClearFtsMaster(agentInfo, patientPersonId);
             DBHelpers.RemoveVitalSign(agentInfo, patientPersonId);
+            DBHelpers.RemoveCQMExclusion(agentInfo, patientPersonId);
         }
 
         public override Guid MeasureId
