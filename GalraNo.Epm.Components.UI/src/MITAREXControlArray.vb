@@ -356,7 +356,6 @@ Public Class MITAREXControlArray(Of T)
         ' reaching the later tests.
         If TypeOf oItemToAdd Is System.Windows.Forms.ComboBox Then
             With CType(oVBCtl, System.Windows.Forms.ComboBox)
-                AddHandler .Click, AddressOf Me.OnClickEvent
                 AddHandler .KeyDown, AddressOf Me.OnKeyDown
                 AddHandler .DropDown, AddressOf Me.OnDropDown
                 AddHandler .TextChanged, AddressOf Me.OnChange
