@@ -680,7 +680,8 @@ localErr:
     End Sub
     Public Sub ChartPaste()
         On Error Resume Next
-        Me.chartPie = CType(Clipboard.GetDataObject, Object)
+        Dim oData As Object = Clipboard.GetDataObject
+        If Not oData Is Nothing Then Me.chartPie = CType(oData, Object)
     End Sub
     ''' <summary>
     ''' The flag flips on every call, whatever the chart type. Only the four pie and doughnut types
