@@ -91,6 +91,30 @@ namespace ImageGear.Xmp.Tests
             Assert.Equal("2026-03-14", xmp.DublinCore.Date[0].ToString());
         }
 
+        // The Dynamic Media track number reads the packet's xmpDM:trackNumber.
+        [Fact]
+        public void TheDynamicMediaTrackNumberReadsTheTrackNumber()
+        {
+            RegisterXmpAccessor();
+            ImGearMetadataHead head = TiffHead();
+            string packet =
+                "<x:xmpmeta xmlns:x=\"adobe:ns:meta/\">" +
+                "<rdf:RDF xmlns:rdf=\"http://www.w3.org/1999/02/22-rdf-syntax-ns#\">" +
+                "<rdf:Description rdf:about=\"\" xmlns:xmpDM=\"http://ns.adobe.com/xmp/1.0/DynamicMedia/\">" +
+                "<xmpDM:album>Dictation</xmpDM:album>\n<xmpDM:trackNumber>7</xmpDM:trackNumber>" +
+                "</rdf:Description>" +
+                "</rdf:RDF>" +
+                "</x:xmpmeta>";
+            ImGearMetadataTree tree = (ImGearMetadataTree)XmpCodec.GetMethod("ParseXmpTree", Any)
+                .Invoke(null, new object[] { new MemoryStream(Encoding.UTF8.GetBytes(packet)) });
+            XmpCodec.GetMethod("SetXmpTree", Any).Invoke(null, new object[] { head, tree });
+
+            var xmp = (ImageGear.Formats.XMP.ImGearXMPMetadataRoot)head.XMP;
+
+            Assert.Equal("Dictation", xmp.DynamicMedia.Album.Value);
+            Assert.Equal(7, xmp.DynamicMedia.TrackNumber.Value);
+        }
+
         // A packet written without whitespace between the properties of a description keeps every
         // property.
         [Fact]

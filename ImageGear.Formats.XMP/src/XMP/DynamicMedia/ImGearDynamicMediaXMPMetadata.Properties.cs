@@ -646,9 +646,8 @@ namespace ImageGear.Formats.XMP.DynamicMedia
 		/// <value>The track number.</value>
 		public ImGearXMPInteger TrackNumber
 		{
-			// Reads and writes the property named "Version" in this namespace, not "trackNumber".
-			get { return GetInteger("Version"); }
-			set { SetValue("Version", value); }
+			get { return GetInteger("trackNumber"); }
+			set { SetValue("trackNumber", value); }
 		}
 
 		/// <summary>
