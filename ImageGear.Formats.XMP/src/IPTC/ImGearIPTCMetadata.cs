@@ -2790,7 +2790,7 @@ namespace ImageGear.Formats.IPTC
 					// The ulong is narrowed to uint before storage. Only values up to 4294967295
 					// survive, and larger ones keep their low 32 bits; for example, 4294967296 is
 					// stored as 0.
-					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IPTCPreObjectData, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaxSubfileSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2824,7 +2824,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				if ((tree != null)) {
 					// The same uint narrowing as MaxSubfileSize.
-					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IPTCPreObjectData, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.ObjectDataSizeAnnounced), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
@@ -2858,7 +2858,7 @@ namespace ImageGear.Formats.IPTC
 				ImGearMetadataTree tree = this.GetRecord(7);
 				if ((tree != null)) {
 					// The same uint narrowing as MaxSubfileSize.
-					tree.SetValue(ImGearMetadataFormats.IptcNewsPhotoMetadata, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
+					tree.SetValue(ImGearMetadataFormats.IPTCPreObjectData, (System.Enum)(ImGearIPTCRecord7PreObjDatasetTags.MaximumObjectDataSize), this.ToUIntArray((System.Nullable<uint>)((System.Nullable<ulong>)(value))));
 				}
 			}
 		}
