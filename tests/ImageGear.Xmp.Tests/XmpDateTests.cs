@@ -24,5 +24,13 @@ namespace ImageGear.Xmp.Tests
             Assert.Equal(5, date.ZoneOffsetHour.Value);
             Assert.Equal(0, date.ZoneOffsetMinute.Value);
         }
+
+        [Fact]
+        public void ADateWithFewMillisecondsKeepsThreeFractionDigits()
+        {
+            ImGearXMPDate date = new ImGearXMPDate(new System.DateTime(2009, 3, 7, 14, 5, 9, 45, System.DateTimeKind.Utc));
+
+            Assert.Equal("2009-03-07T14:05:09.045", date.ToString());
+        }
     }
 }

@@ -96,7 +96,7 @@ namespace ImageGear.Formats.XMP
         {
             // Builds text in the form YYYY-MM-DDThh:mm:ss.f±hh:mm, stopping at the first missing
             // component. If Year is null, the result is null. For example, year 2009, month 3, day
-            // 7, 14:05:09, Fraction 25, offset +2:00 gives "2009-03-07T14:05:09.25+02:00".
+            // 7, 14:05:09, Fraction 250, offset +2:00 gives "2009-03-07T14:05:09.250+02:00".
             String date = null;
             if (Year != null)
             {
@@ -118,9 +118,9 @@ namespace ImageGear.Formats.XMP
                                     date += ":" + string.Format("{0:00}", Second.Value);
                                     if (Fraction != null)
                                     {
-                                        // The fraction is written as its plain digits with no
-                                        // padding.
-                                        date += "." + string.Format("{0}", Fraction.Value);
+                                        // The fraction is milliseconds, written with at least
+                                        // three digits, so Fraction 45 gives ".045".
+                                        date += "." + string.Format("{0:000}", Fraction.Value);
                                     }
                                     // The zone is only written when seconds are present.
                                     if (ZoneOffsetHour != null)
@@ -193,12 +193,13 @@ namespace ImageGear.Formats.XMP
             }
             if (rest.Length > 0 && rest[0] == '.')
             {
-                // Counts the run of digits after the point. For ".250Z", Fraction becomes 250 and
-                // "Z" remains. Since no sign follows, the zone is then left unset.
+                // Counts the run of digits after the point; fewer than three are padded to
+                // milliseconds, so ".25" gives 250. For ".250Z", Fraction becomes 250 and "Z"
+                // remains. Since no sign follows, the zone is then left unset.
                 int i = 1;
                 while ((i < rest.Length) && (Char.IsDigit(rest[i])))
                     ++i;
-                date.Fraction = ImGearXMPInteger.FromString(rest.Substring(1, i - 1));
+                date.Fraction = ImGearXMPInteger.FromString(rest.Substring(1, i - 1).PadRight(3, '0'));
                 rest = rest.Substring(i);
             }
             string zoneSign = null;
