@@ -13,9 +13,6 @@ namespace ImageGear.Formats.PDF
         [DllImport("igPDF20nu.dll")]
         private static extern int CPDEColorSpace_GetBaseColorComponents(IntPtr hColorSpace);
 
-        /// <summary>
-        /// HiVal post-processes this raw value.
-        /// </summary>
         [DllImport("igPDF20nu.dll")]
         private static extern int CPDEColorSpace_GetHiVal(IntPtr hColorSpace);
 
@@ -162,17 +159,6 @@ namespace ImageGear.Formats.PDF
                 try
                 {
                     iHi = CPDEColorSpace_GetHiVal(m_pObject);
-
-                    // Rounds up to one less than the next power of two above the native value. For
-                    // example, 200 becomes 255, 255 stays 255, 256 becomes 511, and 0 becomes 0.
-                    int i = 1;
-                    while (i <= iHi)
-                    {
-                        // Repeated doubling overflows into negative values if the native value is
-                        // 2^30 or more.
-                        i <<= 1;
-                    }
-                    iHi = i - 1;
                 }
                 catch (Exception eX)
                 {
@@ -311,8 +297,7 @@ namespace ImageGear.Formats.PDF
             try
             {
                 // The size is components times entries. For example, 3 components with HiVal 255
-                // give 768 bytes. The rounding in HiVal can make this larger than the native
-                // table.
+                // give 768 bytes.
                 rgBytes = new byte[BaseColorComponents * (HiVal + 1)];
                 // The native side is not given the buffer length, so the size computed above must
                 // cover all it writes.

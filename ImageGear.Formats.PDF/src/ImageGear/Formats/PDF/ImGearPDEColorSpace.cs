@@ -69,12 +69,6 @@ namespace ImageGear.Formats.PDF
                     try
                     {
                         size = CPDEColorSpace_GetHiVal (this.Native);
-                        // round up to the next power of 2, minus one.
-                        int i =1;
-                        // Rounds the engine value up to the next power of two, minus one: 200
-                        // gives 255, 255 gives 255, 256 gives 511, and 0 gives 0.
-                        for (;i<=size;i*=2) ;
-                        size = i-1;
                     }
                     catch (Exception exc)
                     {
@@ -202,7 +196,7 @@ namespace ImageGear.Formats.PDF
 
             try
             {
-                // Table size is components times entries, using the rounded HiVal: 3 components
+                // Table size is components times entries, using HiVal: 3 components
                 // with HiVal 255 give 3 * 256 = 768 bytes; the engine writes into this buffer
                 // without being told its length.
                 ret = new byte[BaseColorComponents * (HiVal+1)];
