@@ -26,6 +26,15 @@ namespace ImageGear.Xmp.Tests
         }
 
         [Fact]
+        public void AWestZoneWithHalfAnHourReadsItsMinutes()
+        {
+            ImGearXMPDate date = Parse("2008-05-12T10:30:00-03:30");
+
+            Assert.Equal(-3, date.ZoneOffsetHour.Value);
+            Assert.Equal(30, date.ZoneOffsetMinute.Value);
+        }
+
+        [Fact]
         public void ADateWithFewMillisecondsKeepsThreeFractionDigits()
         {
             ImGearXMPDate date = new ImGearXMPDate(new System.DateTime(2009, 3, 7, 14, 5, 9, 45, System.DateTimeKind.Utc));

@@ -79,7 +79,7 @@ namespace ImageGear.Formats.XMP
                 TimeZone tz = TimeZone.CurrentTimeZone;
                 TimeSpan utcOffset = tz.GetUtcOffset(dateTime);
                 ZoneOffsetHour = new ImGearXMPInteger(utcOffset.Hours);
-                ZoneOffsetMinute = new ImGearXMPInteger(utcOffset.Minutes);
+                ZoneOffsetMinute = new ImGearXMPInteger(Math.Abs(utcOffset.Minutes));
             }
             else
             {
@@ -229,7 +229,7 @@ namespace ImageGear.Formats.XMP
                 }
                 if (rest.Length > 0)
                 {
-                    date.ZoneOffsetMinute = ImGearXMPInteger.FromString(zoneSign + rest.Substring(0, 2));
+                    date.ZoneOffsetMinute = ImGearXMPInteger.FromString(rest.Substring(0, 2));
                     rest = rest.Substring(Math.Min(2, rest.Length));
                 }
             }
