@@ -101,5 +101,18 @@ namespace ImageGear.Tests
             Assert.Equal(1, at(1, 0));
             Assert.Equal(1, at(1, 1));
         }
+
+        // A view over unsigned samples reads values above the signed range as they are.
+        [Fact]
+        public void UnsignedSampleArraysReadBackWithoutTurningNegative()
+        {
+            MethodInfo create = Library.GetType("App.Metadata.ArrayAccessor").GetMethod("CreateAccessor", Any, null, new[] { typeof(Array) }, null);
+            object shorts = create.Invoke(null, new object[] { new ushort[] { 40000 } });
+            object ints = create.Invoke(null, new object[] { new uint[] { 3000000000 } });
+
+            Assert.Equal(40000, (int)shorts.GetType().GetMethod("Get32", Any).Invoke(shorts, new object[] { 0 }));
+            MethodInfo wide = ints.GetType().GetMethod("Get_t", Any, null, new[] { typeof(int), typeof(ulong) }, null);
+            Assert.Equal(3000000000UL, (ulong)wide.Invoke(ints, new object[] { 0, 0UL }));
+        }
     }
 }

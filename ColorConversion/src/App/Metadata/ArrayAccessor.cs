@@ -50,9 +50,10 @@ namespace App.Metadata
 		}
 
 		/// <summary>
-		/// Only byte, short, int and double arrays get typed views; any other array, ushort and
-		/// uint included, falls to the generic view, whose reads return 0 and whose writes do
-		/// nothing.
+		/// Only byte, short, ushort, int, uint and double arrays get typed views; any other array
+		/// falls to the generic view, whose reads return 0 and whose writes do nothing. The runtime
+		/// lets a ushort array pass as short[] and a uint array as int[], so those two are told
+		/// apart by their exact type first.
 		/// </summary>
 		public static ArrayAccessor CreateAccessor(Array array, int offset)
 		{
@@ -61,9 +62,17 @@ namespace App.Metadata
 			{
 				accessor = new ByteArrayAccessor((byte[])array, offset);
 			}
+			else if (array?.GetType() == typeof(ushort[]))
+			{
+				accessor = new UInt16ArrayAccessor { Content = array, Offset = offset };
+			}
 			else if ((object)array is short[])
 			{
 				accessor = new Int16ArrayAccessor((short[])array, offset);
+			}
+			else if (array?.GetType() == typeof(uint[]))
+			{
+				accessor = new UInt32ArrayAccessor { Content = array, Offset = offset };
 			}
 			else if ((object)array is int[])
 			{
