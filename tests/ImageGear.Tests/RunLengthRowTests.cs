@@ -35,5 +35,20 @@ namespace ImageGear.Tests
             Assert.Equal(row.Length, row[0]);
             Assert.Equal(new[] { 8, 8, 8 }, new[] { row[row.Length - 3], row[row.Length - 2], row[row.Length - 1] });
         }
+
+        // An area read takes the rows it names, as pixel reads of the same coordinates do.
+        [Fact]
+        public void AnAreaReadTakesTheRowsItNames()
+        {
+            Type dibType = Library.GetType("App.Metadata.RunLengthDib");
+            var dib = (ImGearDIB)Activator.CreateInstance(dibType, Any, null,
+                new object[] { 4, 10, new ImGearColorSpace(ImGearColorSpaceIDs.Indexed), true }, null);
+            dibType.GetMethod("WritePixel", Any).Invoke(dib, new object[] { 1, 3, 0 });
+
+            ImGearPixelArray area = dib.GetAreaCopy(0, 2, 4, 5);
+            for (int y = 2; y < 5; y++)
+                for (int x = 0; x < 4; x++)
+                    Assert.Equal(dib.GetPixelCopy(x, y)[0], area[(y - 2) * 4 + x, 0]);
+        }
     }
 }

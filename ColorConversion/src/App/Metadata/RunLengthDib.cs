@@ -245,10 +245,6 @@ namespace App.Metadata
 
       ValidateCoordinates(xEnd - 1, yEnd - 1);
       var pixels = new IG.ImGearPixelArray(rW * rH, DefaultChannelDepths.Length, BitsPerChannel);
-      // Rows are stored bottom-up against the area's y, so the band is taken from
-      // PixelHeight-yEnd. With height 10 and y 2..5, rows 5..7 are read.
-      yStart = PixelHeight - yEnd;
-      yEnd = yStart + rH;
       for (int y = yStart, pxIndex = 0; y < yEnd; y++, pxIndex += rW)
         DrawRow(RowRuns[y], xStart, xEnd, pixels, pxIndex);
       return pixels;
@@ -262,10 +258,6 @@ namespace App.Metadata
       if (rW > 0 && rH > 0)
       {
         ValidateCoordinates(xEnd - 1, yEnd - 1);
-        // Same bottom-up row mapping as GetAreaCopy, so areas written here read back through that
-        // method.
-        yStart = PixelHeight - yEnd;
-        yEnd = yStart + rH;
         for (int y = yStart, pxIndex = 0; y < yEnd; y++, pxIndex += rW)
           RowRuns[y] = RewriteRow(RowRuns[y], xStart, pixels, pxIndex, rW);
       }
