@@ -114,5 +114,19 @@ namespace ImageGear.Tests
             MethodInfo wide = ints.GetType().GetMethod("Get_t", Any, null, new[] { typeof(int), typeof(ulong) }, null);
             Assert.Equal(3000000000UL, (ulong)wide.Invoke(ints, new object[] { 0, 0UL }));
         }
+
+        // Channels wider than 32 bits have no row processor; inverting or stretching such an
+        // image leaves it as it is, as the other contrast passes do.
+        [Fact]
+        public void ContrastPassesWithNoRowProcessorForTheDepthLeaveTheImage()
+        {
+            Type arrayDib = Library.GetType("App.Metadata.ArrayDIB");
+            var dib = (ImGearDIB)Activator.CreateInstance(arrayDib, Any, null,
+                new object[] { 2, 2, new ImGearColorSpace(ImGearColorSpaceIDs.Grayscale), new[] { 64 }, true }, null);
+            Type contrast = Library.GetType("ColorConversion.ContrastProcessor");
+
+            foreach (string name in new[] { "ApplyContrast", "ApplyMinMaxStretch" })
+                Assert.Same(dib, contrast.GetMethod(name, Any).Invoke(null, new object[] { dib, ImGearContrastModes.PIXEL, 0, 1, null, false }));
+        }
     }
 }

@@ -166,7 +166,10 @@ namespace ColorConversion
 				processor = new ContrastProcessor.NegateIntProcessor(dib, channel, count, rect, convertToRGB);
 				break;
 			}
-			processor.ProcessRows();
+			if (processor != null)
+			{
+				processor.ProcessRows();
+			}
 			return dib;
 		}
 
@@ -287,8 +290,11 @@ namespace ColorConversion
 			// The minimum and maximum must be gathered over the whole rectangle before any pixel
 			// is rewritten, otherwise the stretch would be measured partly on pixels it has
 			// already changed.
-			processor.CollectMinMax();
-			processor.ProcessRows();
+			if (processor != null)
+			{
+				processor.CollectMinMax();
+				processor.ProcessRows();
+			}
 			return dib;
 		}
 
