@@ -112,6 +112,29 @@ namespace GalraNo.PatientPortal.Framework.Tests
                 Assert.IsType(pick.Item2, handler.CreateObject(ref cfg, ref msg, false));
             }
         }
+
+        [Fact]
+        public void WebCancellationOfAnAppointmentIsQueuedAsAWebCancel()
+        {
+            string id = Guid.NewGuid().ToString().ToUpper();
+            using (var db = new DatabaseClient(new InstanceMgr("GalraNo.PatientPortal.Framework.Tests"), Dsn, User, Password))
+            {
+                db.ExecuteNonQuery("INSERT INTO nx_appointment (row_id, nx_practice_id, description) VALUES (@id, '0001', 'Checkup')", new SmartParam("@id", id));
+                try
+                {
+                    var export = new GalraNo.GaldaRel.CommServiceObjs.Transport.MessagingExportService { ConfigurationProfile = config };
+                    Assert.True(export.ExportCancelAppointment("TEST", id, "0001"));
+
+                    QueuedMessage[] queued = new MessageQueueEngine(config, config, config, MessagesQueues.ServerMessageQueue, 0, "APTCANCEL2").DeQueue(0);
+                    Assert.Single(queued, m => m is GalraNo.GaldaRel.Appointments.EPMAppointment && ((GalraNo.GaldaRel.Appointments.EPMAppointment)m).AppointmentId == id);
+                }
+                finally
+                {
+                    db.ExecuteNonQuery("DELETE FROM message_queue WHERE message_xml LIKE @id", new SmartParam("@id", "%" + id + "%"));
+                    db.ExecuteNonQuery("DELETE FROM nx_appointment WHERE row_id = @id", new SmartParam("@id", id));
+                }
+            }
+        }
     }
 
     // The settings of the test processor: the local data source, the Messages queue, nothing read from the repository.

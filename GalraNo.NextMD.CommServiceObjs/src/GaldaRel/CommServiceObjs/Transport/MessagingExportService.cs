@@ -278,9 +278,10 @@ namespace GalraNo.GaldaRel.CommServiceObjs.Transport
                     // make.
                     EPMAppointment EpmApt = appointmentData.FetchAppointmentById(appointmentId, nxPracticeId);
 
-                    // The fetched appointment is queued as it stands. A failure while fetching or
-                    // queuing is logged under "ExportCancelAppointment" and the method returns
-                    // false.
+                    // The fetched appointment is queued as a web cancellation. A failure while
+                    // fetching or queuing is logged under "ExportCancelAppointment" and the method
+                    // returns false.
+                    EpmApt.Type = AppointmentCancelledFromWeb;
                     messageEngine.EnQueue(EpmApt);
 
             }
