@@ -62,7 +62,7 @@ namespace GalraNo.Hie.Configuration
             {
                 // DynamicInvoke wraps what the provider throws, so the inner exception carries the
                 // real cause; failed loads are not cached and are retried on the next call.
-                throw new Exception(ErrorMessages.ErrorLoadingConfig.FormatStr(configName, ex.InnerException.Message),
+                throw new Exception(ErrorMessages.ErrorLoadingConfig.FormatStr(ex.InnerException.Message, configName, ex.InnerException.StackTrace),
                     ex.InnerException);
             }
 
