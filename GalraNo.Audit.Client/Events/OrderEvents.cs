@@ -2,7 +2,7 @@ using System;
 
 namespace GalraNo.Audit.Client
 {
-    /// <summary>Lab order events: results read by the patient or a guardian.</summary>
+    /// <summary>Lab order events: results read by the patient or a guardian, or sent by a provider.</summary>
     public class OrderEvents : AuditEvents
     {
         internal OrderEvents(AuditContext context)
@@ -18,6 +18,11 @@ namespace GalraNo.Audit.Client
         public void LabResultReadByPatient(Guid personId, string personName, Guid testId, string procedureName)
         {
             Write("LabResultReadByPatient", personId, personName, null, "Test Id", testId, "Procedure Name", procedureName);
+        }
+
+        public void LabResultSentByProvider(Guid personId, string personName, string providerName, Guid testId, string procedureName)
+        {
+            Write("LabResultSentByProvider", personId, personName, null, "Provider Name", providerName, "Test Id", testId, "Procedure Name", procedureName);
         }
     }
 }

@@ -1510,11 +1510,11 @@ namespace GalraNo.GaldaRel.Auditing
                 {
                     // A testId that is not a valid Guid, such as its default of null, is logged
                     // as Guid.Empty.
-                    AuditLog.Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, testGuid, providerName);
+                    AuditLog.Order.LabResultSentByProvider(new Guid(patientId), personName, providerName, testGuid, procedureName);
                 }
                 else
                 {
-                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultReadByGuardian(new Guid(patientId), personName, providerName, testGuid, providerName);
+                    AuditLog.Context[ZENDAVO_AUDIT_CONTEXT].Order.LabResultSentByProvider(new Guid(patientId), personName, providerName, testGuid, procedureName);
                 }
             }
             catch (Exception e)

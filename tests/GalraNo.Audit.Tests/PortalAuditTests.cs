@@ -63,5 +63,20 @@ namespace GalraNo.Audit.Tests
             Assert.Equal("DocSentToPortalAllPagesViewed", events[0]["event_name"].GetString());
             Assert.Equal("PortalDocRecalledImageNotViewed", events[1]["event_name"].GetString());
         }
+
+        [Fact]
+        public void LabResultSentByProviderIsAuditedWithItsProcedure()
+        {
+            var audit = GalraNo.GaldaRel.Auditing.Audit.GetInstance();
+            audit.SetContext("00001", "0001", db.DataSourceName, db.NGUserName, db.NGPassword, db.ConnectionString);
+
+            audit.LabResultSentByProvider(personId.ToString(), "CBC", Guid.NewGuid().ToString(), "Doe, Jane", "Smith, John");
+
+            var events = new SmartDataTable("SELECT event_name, details FROM audit_event WHERE person_id = @person_id",
+                db, new SmartParam("@person_id", personId));
+            Assert.Equal(1, events.Count);
+            Assert.Equal("LabResultSentByProvider", events[0]["event_name"].GetString());
+            Assert.Contains("Procedure Name: CBC", events[0]["details"].GetString());
+        }
     }
 }
