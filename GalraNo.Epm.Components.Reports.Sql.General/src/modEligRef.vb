@@ -669,7 +669,7 @@ Module modEligRef
             .ColumnName = "Referred To"
             .ColumnWidth = 106
             .FilterColumn = "referring_to_provider_name"
-            .SQLStatement = "29"
+            .SQLStatement = "34"
             .ColumnAlias = 2296
             .FilterType = MITAREXReportColumns.FilterTypes.FILTER_COLUMN_TEXT
         End With

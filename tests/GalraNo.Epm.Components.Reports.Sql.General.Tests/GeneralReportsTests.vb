@@ -155,4 +155,13 @@ Public Class GeneralReportsTests
                                                               approval.Statements(CInt(c.SQLStatement)).Sql.Contains("SET task_subgrouping1_desc"))
     End Sub
 
+    ' The designer runs a statement that a column names only while that column is shown or filtered: the
+    ' eligibility/referral report's Referred To column names the statement that fills the referred-to provider.
+    <Fact>
+    Public Sub EligReferralReferredToColumnNamesTheStatementThatFillsIt()
+        Dim d = BuildReport("MMRptEligReferral")
+        Dim referredTo = d.Columns.Skip(1).Single(Function(c) c.ColumnName = "Referred To")
+        Assert.Contains("SET referring_to_provider_name", d.Statements(CInt(referredTo.SQLStatement)).Sql)
+    End Sub
+
 End Class
