@@ -449,7 +449,7 @@ Module modEligRef
         strSQLTransTmp = gcODBC.OracleUpdateStatementConversion(strSQLTransTmp, "~")
         gacTransTS(33).Sql = strSQLTransTmp
 
-        strSQLTransTmp = "UPDATE " & strCHTempTbl & " SET referring_to_provider_name = pm.last_name + ', ' + pm.first_name + ' ' + pm.middle_name FROM provider_mstr pm WHERE " & strCHTempTbl & ".phys_receiving_referral_id = pm.provider_id"
+        strSQLTransTmp = "UPDATE " & strCHTempTbl & " SET referring_to_provider_name = pm.last_name + ', ' + pm.first_name + ' ' + isnull(pm.middle_name,'') FROM provider_mstr pm WHERE " & strCHTempTbl & ".phys_receiving_referral_id = pm.provider_id"
         strSQLTransTmp = gcODBC.OracleUpdateStatementConversion(strSQLTransTmp, "~")
         gacTransTS(34).Sql = strSQLTransTmp
 

@@ -23,6 +23,7 @@ Public Class AlertsAndEligReferralListingTests
             Exec("DELETE FROM " & table & " WHERE practice_id = @p0", Practice)
         Next
         Exec("DELETE FROM payer_mstr WHERE payer_id IN (@p0, @p1)", Acme, Best)
+        Exec("DELETE FROM provider_mstr WHERE provider_id = @p0", Id("d", 1))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -101,10 +102,10 @@ Public Class AlertsAndEligReferralListingTests
     End Sub
 
     ''' <summary>An eligibility or referral inquiry of the practice for a patient with that payer, made that day.</summary>
-    Private Sub Inquiry(ByVal n As Integer, ByVal payer As String, ByVal created As String, ByVal encounters As String)
-        Exec("INSERT INTO elig_ref_transactions (trans_id, person_id, practice_id, insured_person_id, payer_id, inquiry_type, status, resp_status, results, number_of_enc, submit_number, created_by, create_timestamp) " &
-             "VALUES (@p0, @p1, @p2, @p1, @p3, 'E', 'S', 'A', 'Active coverage', @p4, @p5, @p6, CAST(@p7 AS timestamp))",
-             Id("e", n), Id("c", n), Practice, payer, encounters, "95181" & n, CInt(Practice), created)
+    Private Sub Inquiry(ByVal n As Integer, ByVal payer As String, ByVal created As String, ByVal encounters As String, Optional ByVal referredTo As String = Nothing)
+        Exec("INSERT INTO elig_ref_transactions (trans_id, person_id, practice_id, insured_person_id, payer_id, inquiry_type, status, resp_status, results, number_of_enc, submit_number, created_by, create_timestamp, phys_receiving_referral_id) " &
+             "VALUES (@p0, @p1, @p2, @p1, @p3, 'E', 'S', 'A', 'Active coverage', @p4, @p5, @p6, CAST(@p7 AS timestamp), @p8)",
+             Id("e", n), Id("c", n), Practice, payer, encounters, "95181" & n, CInt(Practice), created, referredTo)
     End Sub
 
     ' Eligibility/referral: Ann's 2025 Acme inquiry for 5 encounters is listed; not Ben's of 2024, Cy's of Best Care
@@ -138,6 +139,18 @@ Public Class AlertsAndEligReferralListingTests
         Assert.Empty(report.Messages)
         Assert.Equal({"Ann Patient"}, report.Column("Pat Name"))
         Assert.Equal({"Acme Health"}, report.Column("Payer Name"))
+    End Sub
+
+    ' Eligibility/referral: the provider that a referral is sent to is named under Referred To also when the provider
+    ' has no middle name.
+    <Fact>
+    Public Sub EligReferralNamesAReferredToProviderWithoutAMiddleName()
+        Person(1, "Ann")
+        Exec("INSERT INTO provider_mstr (provider_id, last_name, first_name, delete_ind) VALUES (@p0, 'Alpha', 'Al', 'N')", Id("d", 1))
+        Inquiry(1, Acme, "2025-03-01 08:00", "5", Id("d", 1))
+        Dim report = RunReport(AddressOf modReportListings.MMRptEligReferral, Sub(form) Filter(form, "Number Of Encs", "Equals", "5"))
+        Assert.Empty(report.Messages)
+        Assert.Equal({"Alpha, Al"}, report.Column("Referred To"))
     End Sub
 
 End Class
