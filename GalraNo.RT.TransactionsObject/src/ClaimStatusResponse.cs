@@ -244,12 +244,13 @@ namespace GalraNo.RT.TransactionsObject
                                     xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "X12", System.Security.SecurityElement.Escape(x12));
                                   }
 
-                                  // The functional acknowledgment is written under a tag named
-                                  // "997". The implementation acknowledgment and the transaction
-                                  // guid are never written into this XML.
+                                  // The functional acknowledgment is written as its own
+                                  // FUNCTIONAL_ACKNOWLEDGMENT element. The implementation
+                                  // acknowledgment and the transaction guid are never written
+                                  // into this XML.
                                   if (!string.IsNullOrEmpty(functionalAcknowledgment.XML))
                                   {
-                                    xmlObject.AppendFormat(@"<{0}>{1}</{0}>", "997", functionalAcknowledgment.XML);
+                                    xmlObject.Append(functionalAcknowledgment.XML);
                                   }
 
                                   xmlObject.Append("</CLAIM_STATUS_RESPONSE>");

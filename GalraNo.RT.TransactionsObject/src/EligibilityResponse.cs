@@ -159,7 +159,7 @@ namespace GalraNo.RT.TransactionsObject
 
                 // 997 FUNCTIONAL ACKNOWLEDGMENT RESPONSE
                 if (!string.IsNullOrEmpty(functionalAcknowledgment.XML))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "997", functionalAcknowledgment.XML);
+                    returnValue.Append(functionalAcknowledgment.XML);
 
                 returnValue.Append(@"</ELIGIBILITY_RESPONSE>");
 

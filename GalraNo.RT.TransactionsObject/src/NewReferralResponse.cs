@@ -70,8 +70,8 @@ namespace GalraNo.RT.TransactionsObject
         }
 
         /// <summary>
-        /// The 997 element follows the referral body and appears only when it has content. The 999
-        /// object and TransactionGuid are not written.
+        /// The 997 (FUNCTIONAL_ACKNOWLEDGMENT) element follows the referral body and appears only
+        /// when it has content. The 999 object and TransactionGuid are not written.
         /// </summary>
         public override string XML
         {
@@ -84,7 +84,7 @@ namespace GalraNo.RT.TransactionsObject
 
                 // 997 FUNCTIONAL ACKNOWLEDGMENT RESPONSE
                 if (!string.IsNullOrEmpty(functionalAcknowledgment.XML))
-                    returnValue.AppendFormat(@"<{0}>{1}</{0}>", "997", functionalAcknowledgment.XML);
+                    returnValue.Append(functionalAcknowledgment.XML);
 
                 returnValue.Append(@"</NEW_REFERRAL_RESPONSE>");
 

@@ -51,6 +51,18 @@ namespace GalraNo.RT.Tests
         }
 
         [Fact]
+        public void EligibilityResponse_XmlParsesWithItsFunctionalAcknowledgment()
+        {
+            EligibilityResponse resp = new EligibilityResponse();
+            resp.FunctionalAcknowledgment.X12 = "ISA*00*~";
+
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.LoadXml(resp.XML);
+
+            Assert.Equal("ISA*00*~", doc.SelectSingleNode("/ELIGIBILITY_RESPONSE/FUNCTIONAL_ACKNOWLEDGMENT/X12").InnerText);
+        }
+
+        [Fact]
         public void ImplementationAcknowledgment_XmlKeepsRawX12WithMarkupCharactersAndNames999()
         {
             const string x12 = "ISA*00*~NM1*PR*2*SMITH & SONS <WEST>~";
