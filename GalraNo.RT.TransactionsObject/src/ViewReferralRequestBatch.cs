@@ -116,11 +116,8 @@ namespace GalraNo.RT.TransactionsObject
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_DATE", SecurityElement.Escape(transactionDate)); }
                 if (!String.IsNullOrEmpty(transactionTime))
                 { xmlString.AppendFormat("<{0}>{1}</{0}>", "TRANSACTION_TIME", SecurityElement.Escape(transactionTime)); }
-                // The batch element is closed before base.XML is appended. The result is therefore
-                // the batch element followed by the collection's own XML as a sibling, not nested
-                // inside it.
-                xmlString.Append("</VIEW_REFERRAL_REQUEST_BATCH>");
                 xmlString.Append(base.XML);
+                xmlString.Append("</VIEW_REFERRAL_REQUEST_BATCH>");
                 return xmlString.ToString();
             }
         }

@@ -63,6 +63,18 @@ namespace GalraNo.RT.Tests
         }
 
         [Fact]
+        public void ViewReferralRequestBatch_XmlHoldsItsRequests()
+        {
+            ViewReferralRequestBatch batch = new ViewReferralRequestBatch();
+            batch.Append();
+
+            System.Xml.XmlDocument doc = new System.Xml.XmlDocument();
+            doc.LoadXml(batch.XML);
+
+            Assert.NotNull(doc.SelectSingleNode("/VIEW_REFERRAL_REQUEST_BATCH/VIEW_REFERRAL_REQUEST"));
+        }
+
+        [Fact]
         public void ImplementationAcknowledgment_XmlKeepsRawX12WithMarkupCharactersAndNames999()
         {
             const string x12 = "ISA*00*~NM1*PR*2*SMITH & SONS <WEST>~";
