@@ -69,21 +69,17 @@ namespace GalraNo.RT.TransactionsObject
             get
             {
                 StringBuilder sb = new StringBuilder("");
-                // The element names written here differ from the property names, so output is
-                // tagged PROVIDER_SPECIALTY_CODE, AGENCY_QUALIFIER_CODE and
-                // YES_NO_CONDITION_OR_RESPONSE_CODE, and readers of the XML must expect those
-                // tags.
                 if (!string.IsNullOrEmpty(this.raceOrEthnicityCode))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "PROVIDER_SPECIALTY_CODE", this.raceOrEthnicityCode);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "RACE_OR_ETHNICITY_CODE", this.raceOrEthnicityCode);
                 }
                 if (!string.IsNullOrEmpty(this.codeListQualifierCode))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "AGENCY_QUALIFIER_CODE", this.codeListQualifierCode);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "CODE_LIST_QUALIFIER_CODE", this.codeListQualifierCode);
                 }
                 if (!string.IsNullOrEmpty(this.industryCode))
                 {
-                    sb.AppendFormat("<{0}>{1}</{0}>", "YES_NO_CONDITION_OR_RESPONSE_CODE", this.industryCode);
+                    sb.AppendFormat("<{0}>{1}</{0}>", "INDUSTRY_CODE", this.industryCode);
                 }
 
                 // No outer element is added, and null or empty fields are left out.

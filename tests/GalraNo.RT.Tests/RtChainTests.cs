@@ -75,6 +75,15 @@ namespace GalraNo.RT.Tests
         }
 
         [Fact]
+        public void RaceOrEthnicityComposite_XmlNamesTheRaceCode()
+        {
+            C056 race = new C056();
+            race.RaceOrEthnicityCode = "2106-3";
+
+            Assert.Equal("<RACE_OR_ETHNICITY_CODE>2106-3</RACE_OR_ETHNICITY_CODE>", race.XML);
+        }
+
+        [Fact]
         public void ImplementationAcknowledgment_XmlKeepsRawX12WithMarkupCharactersAndNames999()
         {
             const string x12 = "ISA*00*~NM1*PR*2*SMITH & SONS <WEST>~";
