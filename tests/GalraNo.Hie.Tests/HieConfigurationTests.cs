@@ -6,6 +6,7 @@ using System.Threading;
 using System.Xml.Linq;
 using GalraNo.Hie.Configuration;
 using GalraNo.Hie.Configuration.Attributes;
+using GalraNo.Hie.Configuration.ConfigProviders;
 using GalraNo.Hie.Configuration.ProgressReporters;
 using GalraNo.Hie.Configuration.ConfigSections;
 using GalraNo.Hie.Configuration.Versioning;
@@ -116,6 +117,19 @@ namespace GalraNo.Hie.Tests
             var backups = Directory.GetFiles(dir, "*configBackup_*", SearchOption.AllDirectories);
             Directory.Delete(dir, true);
             Assert.Equal(2, backups.Length);
+        }
+
+        [Fact]
+        public void ConfigRegistry_ReportsAConfigThatFailsToLoadWithItsNameAndCause()
+        {
+            var dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "hieregistry-" + System.Guid.NewGuid().ToString("N"))).FullName;
+            File.WriteAllText(Path.Combine(dir, "web.config"), "<configuration />");
+            var registry = new ConfigRegistry(r => r.RegisterConfigProvider(new DbConfigProvider(Path.Combine(dir, "web.config"))));
+
+            var ex = Assert.ThrowsAny<System.Exception>(() => registry.GetConfig<DbConfigSection>());
+            Directory.Delete(dir, true);
+
+            Assert.Contains("description: " + ex.InnerException.Message + " ; configKey: DbConfigSection", ex.Message);
         }
     }
 }
