@@ -914,7 +914,7 @@ ErrorHandler:
             End If
             .Columns = .Columns & ", vc.cpt4_code_id, ISNULL(vc.amt,0), vc.source_id, vc.begin_date_of_service, vc.seq_nbr, vc.source_type, vc.link_id, um.last_name, vc.create_timestamp, um2.last_name, vc.modify_timestamp, vc.row_timestamp, ISNULL(vc.cob1_amt, 0), ISNULL(vc.cob2_amt, 0), ISNULL(vc.cob3_amt, 0), ISNULL(vc.pat_amt, 0), vc.rendering_id, pm.description, pe.enc_nbr, pe.enc_status, "
             .Columns = .Columns & "ISNULL((SELECT SUM(ISNULL(td.paid_amt,0)) + SUM(ISNULL(td.adj_amt,0)) from trans_detail td WHERE td.practice_id = vc.practice_id and td.charge_id = vc.charge_id and td.source_id = vc.source_id GROUP BY td.charge_id),0) as total_trans_detail"
-            .Columns = .Columns & ",vc.invoice_desc_1, vc.invoice_desc_2 "
+            .Columns = .Columns & ",vc.invoice_desc_1, vc.invoice_desc_2, pe.pat_resp_date "
             ' Indexes are positions in the select list: 7 is begin_date_of_service, 12 and 14 are
             ' the create and modify timestamps, and 15 is row_timestamp.
             .FormatCol(7) = 13
@@ -941,7 +941,7 @@ ErrorHandler:
             End If
             .Where = .Where & " , vc.cpt4_code_id, ISNULL(vc.amt, 0), vc.source_id, vc.begin_date_of_service, vc.seq_nbr, vc.source_type, vc.link_id, um.last_name, vc.create_timestamp, um2.last_name, vc.modify_timestamp, vc.row_timestamp, ISNULL(vc.cob1_amt, 0), ISNULL(vc.cob2_amt, 0), ISNULL(vc.cob3_amt, 0), ISNULL(vc.pat_amt, 0), vc.rendering_id, pm.description, iv.invoice_nbr, iv.status, "
             .Where = .Where & "ISNULL((SELECT SUM(ISNULL(td.paid_amt,0)) + SUM(ISNULL(td.adj_amt,0)) from trans_detail td WHERE td.practice_id = vc.practice_id and td.charge_id = vc.charge_id and td.source_id = vc.source_id GROUP BY td.charge_id),0) as total_trans_detail "
-            .Where = .Where & ",vc.invoice_desc_1, vc.invoice_desc_2 "
+            .Where = .Where & ",vc.invoice_desc_1, vc.invoice_desc_2, NULL "
             .Where = .Where & "from charges vc inner join invoices iv on vc.practice_id = iv.practice_id and vc.source_id = iv.invoice_id "
             .Where = .Where & "inner join accounts ac on iv.practice_id = ac.practice_id and iv.acct_id = ac.acct_id "
             .Where = .Where & "left join user_mstr um on vc.created_by = um.user_id "
@@ -989,7 +989,7 @@ ErrorHandler:
                                 Case "I"
                                     objEncounter.Status = MITAREXBusinessEnums.EncounterStatusConstants.mmEncounterStatusInProgress
                             End Select
-                            objEncounter.PatientResponsibilityDate = (aData(26, I))
+                            objEncounter.PatientResponsibilityDate = (aData(27, I))
                         End If
                         If objEncounter Is Nothing Then
                             gcMisc.ShowMessageBox("Internal error: Encounter not found (" & TypeName(Me) & ".LoadSingleChargeGrande)" & vbNewLine & gcMisc.ErrorContactMsg, vbCritical, "")

@@ -87,6 +87,40 @@ Public Class BusinessModelTests
         End Using
     End Sub
 
+    ' One charge loaded on its own for an account (LoadSingleChargeGrande) brings its encounter with the encounter's
+    ' patient responsibility date as stored, not the charge's second invoice description.
+    <Fact>
+    Public Sub SingleChargeBringsItsEncounterPatientResponsibilityDate()
+        Using s As New EpmSession("9693")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim account = Guid.NewGuid().ToString().ToUpper()
+            Dim encounter = Guid.NewGuid().ToString().ToUpper()
+            Dim charge = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9693001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (@p0, '9693', @p1, 'P', @p2)", account, person, s.PracticeId)
+                s.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, billable_timestamp, billable_timestamp_tz, enc_status, billable_ind, guar_id, guar_type, pat_resp_date) VALUES (@p0, @p1, @p2, @p3, 9, now(), now(), 0, 'B', 'Y', @p3, 'P', '20240310')", encounter, s.EnterpriseId, s.PracticeId, person)
+                s.Exec("INSERT INTO charges (enterprise_id, practice_id, charge_id, person_id, source_id, source_type, service_item_id, amt, quantity, unit_price, cob1_amt, cob2_amt, cob3_amt, pat_amt, begin_date_of_service, end_date_of_service, status, seq_nbr, created_by, modified_by, invoice_desc_1, invoice_desc_2) VALUES (@p0, @p1, @p2, @p3, @p4, 'V', '99213', 100, 1, 100, 0, 0, 0, 100, '20240304', '20240304', 'B', 1, 1, 1, 'Left knee', 'Follow-up')", s.EnterpriseId, s.PracticeId, charge, person, encounter)
+                Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, New GalraNo.Epm.Components.AppHelper.MITAREXAppHelper(s.Misc, s.ODBC))
+                Dim loaded As Boolean, oEncounter As MITAREXEncounter = Nothing
+                EpmSession.Messages(Sub()
+                                        Dim oAccount As New MITAREXAccount()
+                                        oAccount.Id = account
+                                        loaded = oAccount.LoadSingleChargeGrande(charge)
+                                        oEncounter = oAccount.Encounters(encounter)
+                                    End Sub)
+                Assert.True(loaded)
+                Assert.Equal("20240310", oEncounter.PatientResponsibilityDate)
+                Assert.Equal("Follow-up", oEncounter.Charges.Item(charge).Description2)
+            Finally
+                s.Exec("DELETE FROM charges WHERE charge_id = @p0", charge)
+                s.Exec("DELETE FROM patient_encounter WHERE enc_id = @p0", encounter)
+                s.Exec("DELETE FROM accounts WHERE acct_id = @p0", account)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
     ' Reapplying an encounter's discounts takes each one back before writing it again: when the discount can't be
     ' taken back (its encounter is not in the database) it is not written again, and the call answers False.
     <Fact>
