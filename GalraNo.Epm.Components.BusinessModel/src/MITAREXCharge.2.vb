@@ -321,7 +321,7 @@ PROC_ERR:
             If TypeOf Parent Is MITAREXInvoice Then
                 ' Invoices are not eligible
             Else
-                If Parent.Payers Is Nothing Then
+                If Parent.Payers IsNot Nothing Then
 
                     If Not Parent.Payers.Load(Parent) Then
                         GoTo PROC_EXIT

@@ -50,6 +50,50 @@ Public Class EncounterPayersLoadTests
         End Using
     End Sub
 
+    ' A charge of an encounter whose payers are not loaded yet: asking whether its primary claim may change loads the
+    ' encounter's payers, and with one payer on file the answer is yes.
+    <Fact>
+    Public Sub ClaimChangeCheckLoadsTheEncounterPayers()
+        Using s As New EpmSession("9854")
+            Dim person = Guid.NewGuid().ToString().ToUpper()
+            Dim account = Guid.NewGuid().ToString().ToUpper()
+            Dim encounter = Guid.NewGuid().ToString().ToUpper()
+            Dim payer = Guid.NewGuid().ToString().ToUpper()
+            Dim personPayer = Guid.NewGuid().ToString().ToUpper()
+            Try
+                s.Exec("INSERT INTO person (person_id, person_nbr, enterprise_id, practice_id, last_name, first_name, date_of_birth, sex) VALUES (@p0, '9854001', @p1, @p2, 'Payne', 'Ann', '19700101', 'F')", person, s.EnterpriseId, s.PracticeId)
+                s.Exec("INSERT INTO accounts (acct_id, acct_nbr, guar_id, guar_type, practice_id) VALUES (@p0, '9854', @p1, 'P', @p2)", account, person, s.PracticeId)
+                s.Exec("INSERT INTO patient_encounter (enc_id, enterprise_id, practice_id, person_id, enc_nbr, enc_timestamp, billable_timestamp, billable_timestamp_tz, enc_status, billable_ind, guar_id, guar_type) VALUES (@p0, @p1, @p2, @p3, 7, now(), now(), 0, 'B', 'Y', @p3, 'P')", encounter, s.EnterpriseId, s.PracticeId, person)
+                s.Exec("INSERT INTO payer_mstr (payer_id, payer_name, claim_type) VALUES (@p0, 'Test Health Plan 9854', 'CI')", payer)
+                s.Exec("INSERT INTO practice_payers (practice_id, payer_id) VALUES (@p0, @p1)", s.PracticeId, payer)
+                s.Exec("INSERT INTO person_payer (person_payer_id, person_id, payer_id, payer_name, cob, practice_id, active_ind, policy_nbr) VALUES (@p0, @p1, @p2, 'Test Health Plan 9854', '1', @p3, 'Y', 'POL9854')", personPayer, person, payer, s.PracticeId)
+                s.Exec("INSERT INTO encounter_payer (enc_id, person_payer_id, payer_id, cob, practice_id, person_id, insured_person_id) VALUES (@p0, @p1, @p2, 1, @p3, @p4, @p4)", encounter, personPayer, payer, s.PracticeId, person)
+                Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
+                Dim allowed As Boolean
+                EpmSession.Messages(
+                    Sub()
+                        Dim oAccount As New MITAREXAccount()
+                        oAccount.Id = account
+                        oAccount.LoadProperties()
+                        Dim encounters As New MITAREXEncounters()
+                        encounters.Load(s.PracticeId, oAccount)
+                        Dim oCharge As New MITAREXCharge()
+                        oCharge.Parent = encounters.Item(encounter)
+                        allowed = oCharge.AllowProcClaimChange(1)
+                    End Sub)
+                Assert.True(allowed)
+            Finally
+                s.Exec("DELETE FROM encounter_payer WHERE enc_id = @p0", encounter)
+                s.Exec("DELETE FROM person_payer WHERE person_payer_id = @p0", personPayer)
+                s.Exec("DELETE FROM practice_payers WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM payer_mstr WHERE payer_id = @p0", payer)
+                s.Exec("DELETE FROM patient_encounter WHERE enc_id = @p0", encounter)
+                s.Exec("DELETE FROM accounts WHERE acct_id = @p0", account)
+                s.Exec("DELETE FROM person WHERE person_id = @p0", person)
+            End Try
+        End Using
+    End Sub
+
     ' The encounter's payer added again as the payer screen writes the encounter's payers (insert mode over its stored
     ' row): the stored row's pro date is written back with the row's other values, not cleared.
     <Fact>
