@@ -971,9 +971,10 @@ ClearSQLTS_Error:
                 ' Then insert in their place
                 For Each objDetail In Details
                     ' Process charge adjustments
-                    If objDetail.Dirty() Then
-                        ' A detail that is not dirty, or has no procedure code, gets no insert
-                        ' statement.
+                    ' Every detail is inserted again, changed or not, as all were deleted above.
+                    ' Dirty refreshes the values that objDetail.Process writes.
+                    Call objDetail.Dirty()
+                        ' A detail that has no procedure code gets no insert statement.
                         If Len(objDetail.HCPCSProcedureCode) > 0 Then
                             ' The slot is added before objDetail.Process runs. If that call
                             ' returns anything other than success, the method exits with Process
@@ -995,7 +996,6 @@ ClearSQLTS_Error:
                                 mobjTransTS(UBound(mobjTransTS)).Sql = objClaimAdj.SQL
                             Next
                         End If
-                    End If
                 Next 'objDetail
                 objDetail = Nothing
             End If
