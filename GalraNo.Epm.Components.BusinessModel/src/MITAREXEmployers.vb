@@ -18,8 +18,7 @@ Public Class MITAREXEmployers
             'note: this routine does not raise ANY errors
             If mcolEmployers.Count > 0 Then
                 ' Short or Integer keys are used as positions; any other key is converted to a
-                ' string key. So the string "3" is a key here, while Remove treats it as a
-                ' position.
+                ' string key. So the string "3" is a key here, as it is in Remove.
                 If VarType(vKey) = VariantType.Short Then
                     Item = CType(mcolEmployers.Item(CShort(vKey)), MITAREXEmployer)
                 ElseIf VarType(vKey) = VariantType.Integer Then
@@ -104,17 +103,16 @@ SetErr:
     '- methods ----------------------------------------------------------------------------
 
     '---------------------------------------------------------------------------------------
-    Public Function Remove(ByVal sValue As String) As Boolean
+    Public Function Remove(ByVal vValue As Object) As Boolean
         '---------------------------------------------------------------------------------------
         On Error GoTo ErrHandler
 
-        ' A string that IsNumeric accepts is used as a position. An employer keyed by a numeric
-        ' ID, e.g. "1045", is therefore removed by position, and a value past the Short range,
-        ' e.g. "40000", fails and returns False.
-        If IsNumeric(sValue) Then
-            Call mcolEmployers.Remove(CShort(sValue))
+        ' A Short is a position and any other value a string key, so an employer keyed by a
+        ' numeric ID, e.g. "1045", is removed by that key.
+        If VarType(vValue) = VariantType.Short Then
+            Call mcolEmployers.Remove(CShort(vValue))
         Else
-            Call mcolEmployers.Remove(sValue)
+            Call mcolEmployers.Remove(CStr(vValue))
         End If
 
         Remove = True

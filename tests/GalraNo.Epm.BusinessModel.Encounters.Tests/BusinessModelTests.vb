@@ -121,6 +121,27 @@ Public Class BusinessModelTests
         End Using
     End Sub
 
+    ' An account's employers keyed by their numeric IDs "1" and "2": removing "1" removes that employer and keeps "2".
+    <Fact>
+    Public Sub EmployerWithNumericIdIsRemovedByItsId()
+        Using s As New EpmSession("9856")
+            Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
+            Dim employers As New MITAREXEmployers()
+            employers.Items = New GalraNo.Epm.Collections.ValueKeyCollection()
+            For Each id In {"1", "2"}
+                Dim oEmployer As New MITAREXEmployer()
+                oEmployer.Id = id
+                employers.Items.Add(oEmployer, id)
+            Next
+            Dim removed As Boolean
+            EpmSession.Messages(Sub() removed = employers.Remove("1"))
+            Assert.True(removed)
+            Assert.Equal(1, CInt(employers.Count))
+            Assert.True(employers.Item("1") Is Nothing)
+            Assert.True(employers.Item("2") IsNot Nothing)
+        End Using
+    End Sub
+
     ' Reapplying an encounter's discounts takes each one back before writing it again: when the discount can't be
     ' taken back (its encounter is not in the database) it is not written again, and the call answers False.
     <Fact>
