@@ -87,7 +87,7 @@ SetErr:
         Get
             If Not mcolEmployers Is Nothing Then
                 If Count > 0 Then
-                    First = CType(mcolEmployers.Item(1), MITAREXEmployer)
+                    First = CType(mcolEmployers.Item(0), MITAREXEmployer)
                 Else
                     Return Nothing
                 End If

@@ -142,6 +142,20 @@ Public Class BusinessModelTests
         End Using
     End Sub
 
+    ' An account with one employer: that employer is its first.
+    <Fact>
+    Public Sub OnlyEmployerIsTheFirst()
+        Using s As New EpmSession("9857")
+            Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
+            Dim employers As New MITAREXEmployers()
+            employers.Items = New GalraNo.Epm.Collections.ValueKeyCollection()
+            Dim oEmployer As New MITAREXEmployer()
+            oEmployer.Id = "1045"
+            employers.Items.Add(oEmployer, oEmployer.Id)
+            Assert.True(employers.First Is oEmployer)
+        End Using
+    End Sub
+
     ' Reapplying an encounter's discounts takes each one back before writing it again: when the discount can't be
     ' taken back (its encounter is not in the database) it is not written again, and the call answers False.
     <Fact>
