@@ -61,11 +61,11 @@ Partial Public Class MITAREXTransaction
 		' value and writes nothing.
 		If Parent Is Nothing Then Exit Function
 
-		' With bPrompt set, only a dirty transaction outside silent mode is saved. A clean
-		' transaction, or silent mode, leaves here without saving. "No" discards the edits and
-		' returns KillAction.
+		' With bPrompt set, only a dirty transaction is saved, and the user is asked first
+		' outside silent mode. A clean transaction leaves here without saving. "No" discards the
+		' edits and returns KillAction.
 		If bPrompt Then
-			If CBool(Dirty()) And Not gcMisc.SilentMode Then
+			If CBool(Dirty()) Then
 				If Not gcMisc.SilentMode Then
 					Select Case gcMisc.ShowMessageBox("Transaction modified, save changes?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2)
 						Case vbNo

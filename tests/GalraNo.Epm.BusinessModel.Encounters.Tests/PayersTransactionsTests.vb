@@ -1,6 +1,6 @@
 Imports GalraNo.Epm.Components.BusinessModel
 
-' An encounter's payers and a transaction's detail lines (113) as the business model walks and balances them.
+' An encounter's payers and a transaction's detail lines (113) as the business model walks, balances and saves them.
 Public Class PayersTransactionsTests
 
     ' An encounter with a primary and a secondary payer, loaded twice as the charge and prorate steps both do: the
@@ -92,6 +92,26 @@ Public Class PayersTransactionsTests
             oDetail.SetCheckPoint()
             oDetail.DBAmount = "-40.00"
             Assert.Equal(90D, oDetail.LineItemBalance)
+        End Using
+    End Sub
+
+    ' A saved payment changed and then saved with Save's defaults in silent mode, as a run without a screen does: the
+    ' save goes on to check the payment (refused here, as the payment is incomplete) instead of stopping as if nothing
+    ' changed.
+    <Fact>
+    Public Sub ChangedTransactionSavedInSilentModeIsCheckedForSaving()
+        Using s As New EpmSession("9858")
+            Call New MITAREXBizModel().InitCom(s.Misc, s.ODBC, s.PlayBook, s.Security, s.License, s.SigEvents, Nothing)
+            s.Misc.SilentMode = True
+            Dim oTrans As New MITAREXTransaction()
+            oTrans.Parent = New MITAREXAccount()
+            oTrans.PracticeID = s.PracticeId
+            oTrans.Id = Guid.NewGuid().ToString().ToUpper()
+            oTrans.SetCheckPoint()
+            oTrans.Amount = "-25.50"
+            Dim rc As MITAREXBusinessEnums.ReturnCodeConstants
+            EpmSession.Messages(Sub() rc = oTrans.Save())
+            Assert.Equal(MITAREXBusinessEnums.ReturnCodeConstants.mmReturnCodeFailure, rc)
         End Using
     End Sub
 
