@@ -58,16 +58,16 @@ namespace GalraNo.Epm.Shared.ElectronicSignature
         private IElectronicSignatureBase CheckElink()
         {
             //Test if there is an elink device attached
-            var resources = new System.ComponentModel.ComponentResourceManager(typeof(ElectronicSignatureForm));
-            var padController = new AxesCapture();
-            padController.CreateControl();
-            padController.BeginInit();
-            padController.Enabled = true;
-            padController.Name = "axPad";
-            padController.OcxState = ((System.Windows.Forms.AxHost.State)(resources.GetObject("axesCapture1.OcxState")));
-            padController.EndInit();
             try
             {
+                var resources = new System.ComponentModel.ComponentResourceManager(typeof(ElectronicSignatureForm));
+                var padController = new AxesCapture();
+                padController.CreateControl();
+                padController.BeginInit();
+                padController.Enabled = true;
+                padController.Name = "axPad";
+                padController.OcxState = ((System.Windows.Forms.AxHost.State)(resources.GetObject("axesCapture1.OcxState")));
+                padController.EndInit();
 
                 var connectedDevice = padController.ConnectedDevice;
 
