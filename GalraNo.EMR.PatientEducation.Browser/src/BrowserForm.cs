@@ -230,8 +230,12 @@ namespace GalraNo.EMR.PatientEducation {
                 else
                 {
                     // If the document already exists in the encounter, nothing is saved in this
-                    // session. SavedDocumentID then keeps whatever value it had before, possibly
-                    // null, and that value is what gets sent.
+                    // session: the copy already there is the one sent.
+                    using (GalraNo.Data.DatabaseClient client = new GalraNo.Data.DatabaseClient(GalraNo.Core.InstanceMgr.ProcessInstance))
+                    {
+                        SavedDocumentID = client.ExecuteSmartValue("select document_id from patient_education where enc_id=@enc_id and pat_educ_doc_uniq_id=@pat_educ_doc_uniq_id",
+                            new GalraNo.Data.SmartParam("@enc_id", _encounterID), new GalraNo.Data.SmartParam("@pat_educ_doc_uniq_id", this.SelectedDocument.IDString)).GetString();
+                    }
                     nextMdFlag = true;
                 }
                 if (nextMdFlag)

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Reflection;
 using System.Windows.Forms;
 using GalraNo.Data;
 using GalraNo.EMR.Cache;
@@ -81,6 +82,26 @@ namespace GalraNo.EMR.BusinessLogic.Tests
 
             Assert.Equal("Asma en niños", doc.Title);
             Assert.Equal("respiración", doc.Keywords);
+        }
+
+        [Fact]
+        public void SendingAHandoutAlreadyInTheEncounterSendsTheCopyThere()
+        {
+            string encounter = Guid.NewGuid().ToString();
+            string source = Path.Combine(Path.Combine(Database.ServerPath, "content"), Database.HandoutFile);
+            Guid saved = new PatientEducationDataDbHelper().AddDocument(encounter, "Asthma sheet", Database.HandoutId.ToString(), source, 0);
+            CurrentEnv.person_id = Database.PersonId.ToString();
+            CurrentEnv.PatientInfo = new LegacyStructs.PATINFO { person_id = CurrentEnv.person_id, patient_name = "Pat Education", sex = "F" };
+
+            using (var browser = new BrowserForm(encounter))
+            {
+                object control = typeof(BrowserForm).GetField("_advanceBrowserControl", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(browser);
+                typeof(AdvanceBrowserControl).GetField("_activeDocument", BindingFlags.Instance | BindingFlags.NonPublic)
+                    .SetValue(control, PatientEducationBroswerBO.Instance.GetDocument(Database.HandoutId));
+                typeof(BrowserForm).GetMethod("OnSendNextMDButton", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(browser, new object[] { null, EventArgs.Empty });
+
+                Assert.Equal(saved.ToString(), browser.SavedDocumentID);
+            }
         }
 
         [Fact]
