@@ -149,13 +149,11 @@ namespace GalraNo.EMR.PatientEducation
 
 				_activeDocument = document;
 
-				// This records the URL shown before the new navigation, which is about:blank after
-				// Clear, not the new file's path.
-				if (_webBrowserControl.Url != null)
-					if (!_viewHistory.ContainsKey(_webBrowserControl.Url.LocalPath))
-						_viewHistory.Add(_webBrowserControl.Url.LocalPath, _activeDocument);
-
 				string fullPath = PatientEducationBroswerBO.Instance.GetDocumentFullPath(document.Filename, document.LanguageType);
+
+				// This records the new file's path, as the browser's URL gives it once it is shown.
+				if (Uri.TryCreate(fullPath, UriKind.Absolute, out Uri shown) && !_viewHistory.ContainsKey(shown.LocalPath))
+					_viewHistory.Add(shown.LocalPath, _activeDocument);
 
 				_webBrowserControl.Navigate(fullPath);                  
 				_titleTextBox.Text = document.Title;

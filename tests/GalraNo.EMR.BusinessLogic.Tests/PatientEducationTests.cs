@@ -105,6 +105,24 @@ namespace GalraNo.EMR.BusinessLogic.Tests
         }
 
         [Fact]
+        public void ShownHandoutIsRememberedUnderItsOwnPath()
+        {
+            var doc = new PatientEducationDocument { Filename = "test24_bronchitis.en-us.htm" };
+            string path = PatientEducationBroswerBO.Instance.GetDocumentFullPath(doc.Filename, doc.LanguageType);
+
+            using (var viewer = new DocumentViewer())
+            {
+                viewer.LoadDocument(doc);
+
+                var history = (SortedList<string, PatientEducationDocument>)typeof(DocumentViewer)
+                    .GetField("_viewHistory", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(viewer);
+                KeyValuePair<string, PatientEducationDocument> shown = Assert.Single(history);
+                Assert.Equal(new Uri(path).LocalPath, shown.Key);
+                Assert.Same(doc, shown.Value);
+            }
+        }
+
+        [Fact]
         public void UnknownEncounterOrDescriptionGivesNoPath()
         {
             Assert.Equal("", PatientEducationBroswerBO.Instance.GetPatientDocumentPath("not-a-guid", "Asthma sheet"));
