@@ -346,13 +346,14 @@ Partial Friend Class frmAMPerson
       ElseIf gcODBC.GetEnterprisePref(EnterprisePreferenceKeyID.MULTI_ETHNICITY, False) Then
         .AddParmVar("pi_ethnicity", cboUDS(6).Text, TransTypeFormat.mmFormatText)
         .AddParmObject("pi_ethnicity_id", cboUDS(6), TransTypeFormat.mmFormatText)
+      Else
+        .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.mmFormatText)
       End If
 
 
       .AddParmVar("pi_language", cboLang.Text, TransTypeFormat.mmFormatText)
       .AddParmVar("pi_religion", cboReligion.Text, TransTypeFormat.mmFormatText)
       .AddParmVar("pi_church", cboChurch.Text, TransTypeFormat.mmFormatText)
-      .AddParmObject("pi_ethnicity_id", cboEthnicity, TransTypeFormat.mmFormatText)
       .AddParmObject("pi_language_id", cboLang, TransTypeFormat.mmFormatText)
 
       If Not String.IsNullOrEmpty(cboReligion.Text) AndAlso cboReligion.ListIndex = -1 Then
