@@ -173,7 +173,7 @@ Module modPersonLookup
 
         If gcMisc.HideList(msDescription, True, 1) Then
             gcAppHelper.Hide("person_relationship", True, sPersonID, sRelatedPerson)
-            LogSigEvents("Relationship to " & msRelationship & " (" & msDescription & ") hidden", sPersonID, EventIDConstants.PatientAddressChanged)
+            LogSigEvents("Relationship to " & msRelationship & " (" & msDescription & ") hidden", sPersonID, EventIDConstants.mmRelationshipHidden)
         End If
 
         ' Also returns True when HideList declines and nothing is hidden. It returns False only
