@@ -562,7 +562,7 @@ Partial Friend Class frmNewReferralEntry
                 oBatchInfo.Seg2100C_N4(2) = UCase(Trim(laResults(4, 1)))
                 oBatchInfo.Seg2100C_N4(3) = UCase(Trim(laResults(5, 1)))
 
-                oBatchInfo.Seg2100C_NM1(1) = "1L"
+                oBatchInfo.Seg2100C_NM1(1) = "IL"
                 oBatchInfo.Seg2100C_NM1(2) = "1"
                 oBatchInfo.Seg2100C_N4(4) = UCase(Trim(laResults(9, 1)))
 
