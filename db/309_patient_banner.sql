@@ -18,7 +18,10 @@ CREATE TABLE IF NOT EXISTS person_relationship (
     person_id          varchar(36)  NOT NULL,
     related_person_id  varchar(36)  NOT NULL,
     relation_code      varchar(10),
-    delete_ind         char(1)      NOT NULL DEFAULT 'N'
+    delete_ind         char(1)      NOT NULL DEFAULT 'N',
+    modified_by        integer,
+    modify_timestamp   timestamp,
+    row_timestamp      timestamp    DEFAULT now()
 );
 
 CREATE TABLE IF NOT EXISTS person_support_role (
